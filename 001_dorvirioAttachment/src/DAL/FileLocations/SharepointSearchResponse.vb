@@ -1,0 +1,20 @@
+Namespace DAL.FileLocations
+Public Class SharepointSearchResponse
+
+    Private _SharepoinSite As List(Of SharepoinSearchResult)
+    Public Property value() As List(Of SharepoinSearchResult)
+        Get
+            Return _SharepoinSite
+        End Get
+        Set(ByVal Value As List(Of SharepoinSearchResult))
+            _SharepoinSite = Value
+        End Set
+    End Property
+End Class
+
+Public Class SharepoinSearchResult
+    Public Property id() As String
+    Public Property name() As String
+    Public Property displayName() As String
+End Class
+End Namespace

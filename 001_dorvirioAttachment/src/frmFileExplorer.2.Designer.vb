@@ -1,0 +1,52 @@
+Partial Class frmFileExplorer
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents BarManager1 As DevExpress.XtraBars.BarManager
+    Friend WithEvents barDockControlTop As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlBottom As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlLeft As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlRight As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents bbiAdd As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbiDelete As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbiEdit As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbiView As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents griAttachments As DevExpress.XtraGrid.GridControl
+    Friend WithEvents vwAttachments As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents pePreview As ctrPreview
+    Friend WithEvents colFileAttachmentId As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents colName As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents colDescription As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents colAttachDate As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents chkShowPreview As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents RepositoryItemComboBox1 As DevExpress.XtraEditors.Repository.RepositoryItemComboBox
+    Friend WithEvents GridColumn1 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents cmdArchive As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents cmdUndoArchive As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents PopupMenu1 As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents GridColumn2 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents bbiShowDoc As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbiHideDoc As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbiRefresh As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbiChangeDes As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents RepositoryItemMemoEdit1 As DevExpress.XtraEditors.Repository.RepositoryItemMemoEdit
+    Friend WithEvents cmdcopyFile2Clipboard As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents cmdDownload As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem1 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents cmdAddToInvoice As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents cmdRemoveFromInvoice As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents GridColumn3 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents GridColumn4 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents bbiSignable As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbiNonSignable As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents chkCheck As DevExpress.XtraEditors.Repository.RepositoryItemCheckEdit
+    Friend WithEvents LayoutControl1 As DevExpress.XtraLayout.LayoutControl
+    Friend WithEvents cboSource As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents Root As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents LayoutControlItem1 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents cboStatus As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents LayoutControlItem2 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents dtFrom As DevExpress.XtraEditors.DateEdit
+    Friend WithEvents loFrom As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents dtTo As DevExpress.XtraEditors.DateEdit
+    Friend WithEvents loTo As DevExpress.XtraLayout.LayoutControlItem
+End Class

@@ -1,0 +1,42 @@
+Namespace Allocate.SSO
+Public Class Token
+    Public Property access_token As String
+    Public Property refresh_token As String
+    ''' <summary>
+    ''' Setting this also fixes the expiry 30 seconds early. For example, 3600 set at 10:00:00 UTC
+    ''' gives 10:59:30. Int16 caps the value at 32767.
+    ''' </summary>
+    Public Property expires_in As Int16
+        Set(value As Int16)
+            Me._expires_in = value
+            valid_to = DateTime.UtcNow.AddSeconds(Me._expires_in - 30)
+        End Set
+        Get
+            Return Me._expires_in
+        End Get
+
+
+    End Property
+    Public Property scope As String
+    Private valid_to As DateTime?
+
+    Public ReadOnly Property isExpired As Boolean
+        Get
+            ' A token whose expires_in was never set counts as expired.
+            If Not valid_to.HasValue Then
+                Return True
+
+            End If
+            If DateTime.UtcNow > valid_to Then
+                Return True
+            Else
+                Return False 'Its not expired yet
+            End If
+
+        End Get
+
+    End Property
+
+    Private _expires_in As Int16
+End Class
+End Namespace

@@ -1,0 +1,158 @@
+Imports System.IO
+Imports System.Net
+Imports System.Runtime.Serialization.Json
+Imports System.Text
+Imports System.Threading
+Imports System.Xml.Linq
+Imports Newtonsoft.Json
+Imports Newtonsoft.Json.Linq
+
+
+Namespace GoogleAPI
+Public Class GEOUtils
+    Const GOOGLE_API_KEY = "YOUR_GOOGLE_API_KEY"
+    Shared Function geoDecode(address As String) As GEOLocation
+        Dim retryCount = 0
+        Dim ret As GEOLocation = Nothing
+        While True
+            ret = Nothing
+            Try
+                Dim xml = XDocument.Load(WebRequest.Create($"https://maps.googleapis.com/maps/api/geocode/xml?address={Uri.EscapeDataString(address)}&key={GOOGLE_API_KEY}").GetResponse().GetResponseStream())
+                Dim resultElement = xml.Element("GeocodeResponse").Element("result")
+                Dim location = resultElement.Element("geometry").Element("location")
+                Dim lat As XElement = location.Element("lat")
+                Dim lng As XElement = location.Element("lng")
+                ret = New GEOLocation()
+                Dim x As Double = 0
+                Double.TryParse(lat.Value, x)
+                ret.Lat = x
+                x = 0
+                Double.TryParse(lng.Value, x)
+                ret.Lng = x
+            Catch ex As Exception
+
+            End Try
+
+            If ret IsNot Nothing OrElse retryCount > 3 Then
+                Exit While
+            End If
+            retryCount += 1
+            Thread.Sleep(5000)
+
+        End While
+
+        Return ret
+    End Function
+    Shared Function ReverseGeocoding(lat As Double, lng As Double) As String
+        Dim retryCount = 0
+        Dim ret As String = ""
+        While True
+            Try
+                Dim request = WebRequest.Create($"https://maps.googleapis.com/maps/api/geocode/json?latlng={lat},{lng}&key={GOOGLE_API_KEY}")
+                Dim response = request.GetResponse()
+                Dim res As String = ""
+                Using dataStream As Stream = response.GetResponseStream()
+                    res = New StreamReader(dataStream, Encoding.UTF8).ReadToEnd()
+                End Using
+                If res.Length > 0 Then
+                    Dim obj = JObject.Parse(res)
+                    If obj IsNot Nothing Then
+                        If obj.Item("results") IsNot Nothing Then
+                            ret = CStr(obj.Item("results").Item(0).Item("formatted_address"))
+
+                        End If
+                    End If
+
+                End If
+            Catch ex As Exception
+
+            End Try
+
+            If (ret IsNot Nothing AndAlso ret.Length > 0) OrElse retryCount > 3 Then
+                Exit While
+            End If
+            retryCount += 1
+            Thread.Sleep(5000)
+
+        End While
+
+        Return ret
+    End Function
+    Shared Function getDirection(fromAdddress As GEOLocation, toAddress As GEOLocation) As GEODirection
+        Dim retryCount = 0
+        Dim ret As GEODirection = Nothing
+        While True
+            ret = Nothing
+            Try
+                ret = JsonConvert.DeserializeObject(Of GEODirection)(New StreamReader(WebRequest.Create($"https://maps.googleapis.com/maps/api/directions/json?origin={fromAdddress.Lat},{fromAdddress.Lng}&destination={toAddress.Lat},{toAddress.Lng}&key={GOOGLE_API_KEY}").GetResponse().GetResponseStream()).ReadToEnd())
+            Catch ex As Exception
+
+            End Try
+
+            If ret IsNot Nothing OrElse retryCount > 3 Then
+                Exit While
+            End If
+            retryCount += 1
+            Thread.Sleep(5000)
+
+        End While
+
+        Return ret
+
+    End Function
+    Shared Function decodePolyline(polyline As String) As List(Of GEOLocation)
+        If polyline Is Nothing OrElse polyline = "" Then
+            Return Nothing
+        End If
+        Dim ress As Char() = polyline.ToCharArray()
+
+        Dim currentPosition As New List(Of GEOLocation)()
+        Dim Lat = 0
+        Dim Lng = 0
+        Dim shift As Integer
+        Dim [next] As Integer
+        Dim b As Integer
+        Dim result As Integer = 0
+        While result < ress.Length
+            [next] = 0
+            shift = 0
+
+            Do
+                result += 1
+                b = AscW(ress(result - 1)) - 63
+                [next] = [next] Or ((b And &H1F) << shift)
+                shift += 5
+            Loop While b >= 32 AndAlso result < ress.Length
+
+            If result >= ress.Length Then
+                Exit While
+            End If
+            Lat = Lat + (If(([next] And 1) = 1, Not ([next] >> 1), [next] >> 1))
+            [next] = 0
+            shift = 0
+
+            Do
+                result += 1
+                b = AscW(ress(result - 1)) - 63
+                [next] = [next] Or ((b And &H1F) << shift)
+                shift += 5
+            Loop While b >= 32 AndAlso result < ress.Length
+
+            If result >= ress.Length AndAlso b >= 32 Then
+                Exit While
+            End If
+            Lng = Lng + (If(([next] And 1) = 1, Not ([next] >> 1), [next] >> 1))
+
+            Dim latitude As Double = Convert.ToDouble(Lat) / 100000R
+            Dim longitude As Double = Convert.ToDouble(Lng) / 100000R
+            Dim tem = New GEOLocation()
+            tem.Lat = latitude
+            tem.Lng = longitude
+            currentPosition.Add(tem)
+        End While
+
+        Return currentPosition
+    End Function
+
+End Class
+End Namespace

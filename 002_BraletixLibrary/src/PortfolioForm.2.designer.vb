@@ -1,0 +1,69 @@
+Partial Class PortfolioForm
+    Inherits Braletix.Library.BaseForm
+
+    Friend WithEvents cmdSave As Braletix.Library.BaseButton
+    Friend WithEvents btnCancel As Braletix.Library.BaseButton
+    Friend WithEvents cboPortfolioType As DevExpress.XtraEditors.ComboBoxEdit
+    Friend WithEvents txtName As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtIdentifier As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents memoDescription As DevExpress.XtraEditors.MemoEdit
+    Friend WithEvents dateExpiry As DevExpress.XtraEditors.DateEdit
+    Friend WithEvents checkReceiveSMS As BaseCheckEdit
+    Friend WithEvents checkBookingReminder As BaseCheckEdit
+    Friend WithEvents memoNotes As DevExpress.XtraEditors.MemoEdit
+    Friend WithEvents errorProvider As DevExpress.XtraEditors.DXErrorProvider.DXErrorProvider
+    Friend WithEvents dateObtained As DevExpress.XtraEditors.DateEdit
+    Friend WithEvents LayoutControl1 As DevExpress.XtraLayout.LayoutControl
+    Friend WithEvents LayoutControlGroup1 As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents tabDetail As DevExpress.XtraLayout.TabbedControlGroup
+    Friend WithEvents groupDetail As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents LayoutControlItem2 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents LayoutControlItem3 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents FileAttachment1 As _dorvirio.Attachment.ctrFileAttachment
+    Friend WithEvents layoutGroupAttachment As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents LayoutControlItem4 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents EmptySpaceItem1 As DevExpress.XtraLayout.EmptySpaceItem
+    Friend WithEvents cmdSaveAndKeep As BaseButton
+    Friend WithEvents layoutSaveAndKeep As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents LayoutControlItem5 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents LayoutControlItem6 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents LayoutControlItem7 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents LayoutControlItem8 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents LayoutControlItem9 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents LayoutControlItem11 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents LayoutControlItem12 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents LayoutControlItem13 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents LayoutControlItem10 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents chkPrivate As BaseCheckEdit
+    Friend WithEvents LayoutControlItem1 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents griUser As DevExpress.XtraGrid.GridControl
+    Friend WithEvents vwUser As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents colName As Braletix.Library.BaseGridColumn
+    Friend WithEvents colIdentifier As Braletix.Library.BaseGridColumn
+    Friend WithEvents LayoutControlItem14 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents GridColumn1 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents chkAllowUser As DevExpress.XtraEditors.Repository.RepositoryItemCheckEdit
+    Friend WithEvents chkArchive As BaseCheckEdit
+    Friend WithEvents LayoutControlItem15 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents EmptySpaceItem2 As DevExpress.XtraLayout.EmptySpaceItem
+    Friend WithEvents cboOperator As DevExpress.XtraEditors.LookUpEdit
+    Friend WithEvents layoutOperator As DevExpress.XtraLayout.LayoutControlItem
+
+    Friend WithEvents cboMachine As DevExpress.XtraEditors.GridLookUpEdit
+
+    Friend WithEvents glueGVMachinesDelivery As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents colSupplierMachineConfigID As Braletix.Library.BaseGridColumn
+    Friend WithEvents colSupplierMachineID As Braletix.Library.BaseGridColumn
+    Friend WithEvents colMachineID1 As Braletix.Library.BaseGridColumn
+    Friend WithEvents colMachineName As Braletix.Library.BaseGridColumn
+    Friend WithEvents colAssetID As Braletix.Library.BaseGridColumn
+    Friend WithEvents colMakeName As Braletix.Library.BaseGridColumn
+    Friend WithEvents colModelName As Braletix.Library.BaseGridColumn
+    Friend WithEvents colYear As Braletix.Library.BaseGridColumn
+    Friend WithEvents layoutMachine As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents txtBrokerPhone As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtBrokerEmail As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtBrokerName As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents tabBrokerDetail As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents LayoutControlItem16 As DevExpress.XtraLayout.LayoutControlItem
+End Class

@@ -1,0 +1,16 @@
+using System.Collections.Generic;
+
+namespace DevExpress.Design.DataAccess {
+    class XPCollectionSourceSettingsModelForXaml : XPCollectionSourceSettingsModel {
+        public XPCollectionSourceSettingsModelForXaml(IDataSourceInfo info)
+            :base(info){
+        }
+        /// <summary>
+        /// Offers XPCollection and XPView only. XPCollection stays first, so it remains the default
+        /// selection.
+        /// </summary>
+        protected override List<IXPCollectionSourceType> CreateTypes() {
+            return new List<IXPCollectionSourceType>() { new XPCollectionSourceTypeItem(XPCollectionSourceTypeCodeName.XPCollection),new XPCollectionSourceTypeItem(XPCollectionSourceTypeCodeName.XPView) };
+        }
+    }
+}
