@@ -83,7 +83,7 @@ Public Class Form1
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Try
             Dim remoteServiceClient As New WCF.Service1Client
-            Dim url As String = "http://data.example/data.svc"
+            Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             ' This replaces the address from configuration. It must be set before the first call,
             ' which opens the channel.
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
@@ -100,7 +100,7 @@ Public Class Form1
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         Try
             Dim remoteServiceClient As New WCF.Service1Client
-            Dim url As String = "http://data.example/data.svc"
+            Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
             Dim myBool As Byte() = remoteServiceClient.QR_GetAssetInformation(37)
@@ -151,7 +151,7 @@ Public Class Form1
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         Try
             Dim remoteServiceClient As New WCF.Service1Client
-            Dim url As String = "http://data.example/data.svc"
+            Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
             Dim myBool As Byte() = remoteServiceClient.GetServiceSchedule(1234)
@@ -191,7 +191,7 @@ Public Class Form1
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         Try
             Dim remoteServiceClient As New WCF.Service1Client
-            Dim url As String = "http://203.0.113.10:8089/data.svc"
+            Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
             remoteServiceClient.GetDocketPDF(1038)
@@ -203,7 +203,7 @@ Public Class Form1
     Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click
         Try
             Dim remoteServiceClient As New WCF.Service1Client
-            Dim url As String = "http://data.example/data.svc"
+            Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
             Dim str As String = remoteServiceClient.APP_CreateDocketFromFormData(txtJSON.Text)
@@ -216,7 +216,7 @@ Public Class Form1
     Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
         Try
             Dim remoteServiceClient As New WCF.Service1Client
-            Dim url As String = "http://203.0.113.20:8181/data.svc"
+            Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
             ' Both bounds are included, so this makes 191 calls one after another. The first
@@ -235,7 +235,7 @@ Public Class Form1
     Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
         Try
             Dim remoteServiceClient As New WCF.Service1Client
-            Dim url As String = "http://data.example/data.svc"
+            Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
             Dim str As String = remoteServiceClient.CompleteService(txtJSON.Text)
@@ -248,7 +248,7 @@ Public Class Form1
     Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click
         Try
             Dim remoteServiceClient As New WCF.Service1Client
-            Dim url As String = "http://prestart.example/data.svc"
+            Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
             Dim str As String = remoteServiceClient.SubmitPreStart(txtJSON.Text)
@@ -262,7 +262,7 @@ Public Class Form1
     Private Sub Button11_Click(sender As Object, e As EventArgs) Handles Button11.Click
         Try
             Dim remoteServiceClient As New WCF.Service1Client
-            Dim url As String = "http://data.example/data.svc"
+            Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
             Dim str As String = remoteServiceClient.APP_CreateDocketFromFormData(txtJSON.Text)
@@ -275,7 +275,7 @@ Public Class Form1
     Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
         Try
             Dim remoteServiceClient As New WCF.Service1Client
-            Dim url As String = "http://data.example/data.svc"
+            Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
             Dim str As String = remoteServiceClient.AH_SendJobDetails(1012643)
@@ -289,7 +289,7 @@ Public Class Form1
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
         Try
             Dim remoteServiceClient As New WCF.Service1Client
-            Dim url As String = "http://data.example/data.svc"
+            Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
             Dim lst As Byte() = remoteServiceClient.GetEquipmentByEquipmentTypeAndSupplierId(1, 3236)
@@ -315,7 +315,7 @@ Public Class Form1
     Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
         Try
             Dim remoteServiceClient As New WCF.Service1Client
-            Dim url As String = "http://data.example/data.svc"
+            Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
             Dim lst As Byte() = remoteServiceClient.GetCustomerContacts(35255)
