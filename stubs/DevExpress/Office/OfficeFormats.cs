@@ -632,7 +632,7 @@ namespace DevExpress.Office
             for (int i = from; i < to; i++)
             {
                 var e = d.Elems[i];
-                if (!open && (e.IsText || e.Image != null) && e.Ch != '\n') { sb.Append("<p>"); open = true; }
+                if (!open && (e.IsText || e.Image != null) && e.Ch != '\n') { sb.Append(ParagraphTag(d, i, to)); open = true; }
                 if (e.TableStart != null)
                 {
                     if (open) { sb.Append("</p>"); open = false; }
@@ -653,7 +653,7 @@ namespace DevExpress.Office
                 }
                 else if (e.Ch == '\n')
                 {
-                    if (!open) sb.Append("<p>");
+                    if (!open) sb.Append(ParagraphTag(d, i, to));
                     sb.Append("</p>");
                     open = false;
                 }
@@ -669,6 +669,13 @@ namespace DevExpress.Office
                 }
             }
             if (open) sb.Append("</p>");
+        }
+
+        static string ParagraphTag(SubDocument d, int i, int to)
+        {
+            while (i < to - 1 && !d.Elems[i].EndsParagraph) i++;
+            var a = d.Elems[i].Align;
+            return a == ParagraphAlignment.Left ? "<p>" : "<p style=\"text-align:" + (a == ParagraphAlignment.Justify ? "justify" : a.ToString().ToLowerInvariant()) + "\">";
         }
 
         // ---------------------------------------------------------------- PDF

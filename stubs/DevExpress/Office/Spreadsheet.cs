@@ -26,12 +26,14 @@ namespace DevExpress.Spreadsheet
         public static SpreadsheetImageSource FromStream(Stream stream) => new SpreadsheetImageSource { Image = Image.FromStream(stream) };
     }
 
+    /// <summary>A picture keeps its aspect ratio: setting one side scales the other.</summary>
     public partial class Picture
     {
         internal Image Image;
         internal Cell Anchor;
-        public float Width { get; set; }
-        public float Height { get; set; }
+        float width, height;
+        public float Width { get => width; set { if (width > 0) height = height * value / width; width = value; } }
+        public float Height { get => height; set { if (height > 0) width = width * value / height; height = value; } }
     }
 
     public partial class PictureCollection : IEnumerable<Picture>
@@ -41,7 +43,9 @@ namespace DevExpress.Spreadsheet
         /// <summary>Places the picture at the cell, sized in document units (1/300 inch) from its pixels at 96 dpi.</summary>
         public Picture AddPicture(SpreadsheetImageSource source, Cell topLeftCell)
         {
-            var p = new Picture { Image = source.Image, Anchor = topLeftCell, Width = source.Image.Width * 300f / 96f, Height = source.Image.Height * 300f / 96f };
+            var p = new Picture { Image = source.Image, Anchor = topLeftCell };
+            p.Width = source.Image.Width * 300f / 96f;
+            p.Height = source.Image.Height * 300f / 96f;
             List.Add(p);
             return p;
         }
