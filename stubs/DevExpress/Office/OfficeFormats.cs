@@ -19,7 +19,7 @@ using W = DocumentFormat.OpenXml.Wordprocessing;
 namespace DevExpress.Office
 {
     /// <summary>Appends paragraphs, tables, images and shapes to a (cleared) subdocument.</summary>
-    internal sealed class DocBuilder
+    internal sealed partial class DocBuilder
     {
         readonly SubDocument doc;
         readonly List<DocElem> e;
@@ -122,7 +122,7 @@ namespace DevExpress.Office
         }
     }
 
-    internal static class OfficeFormats
+    internal static partial class OfficeFormats
     {
         /// <summary>Reads a file by its content (RTF, a .docx package, HTML) or else as plain text.</summary>
         public static void Read(Document doc, byte[] data, string extension, XtraRichEdit.DocumentFormat format)
@@ -156,7 +156,7 @@ namespace DevExpress.Office
         }
 
         // ---------------------------------------------------------------- RTF
-        sealed class RtfState
+        sealed partial class RtfState
         {
             public bool Bold, Italic, InTable, Skip, Picture;
             public float Size;
@@ -280,7 +280,7 @@ namespace DevExpress.Office
                         case "ldblquote": Emit("\u201C"); break;
                         case "rdblquote": Emit("\u201D"); break;
                         case "u":
-                            if (param.HasValue) { int v = param.Value < 0 ? param.Value + 65536 : param.Value; Emit(((char)v).ToString()); skipChars = cur.Uc; }
+                            if (param.HasValue && !cur.Skip) { int v = param.Value < 0 ? param.Value + 65536 : param.Value; Emit(((char)v).ToString()); skipChars = cur.Uc; }
                             break;
                         case "uc": cur.Uc = param ?? 1; break;
                         case "pard": cur.Align = ParagraphAlignment.Left; cur.InTable = false; break;

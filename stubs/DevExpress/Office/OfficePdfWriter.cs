@@ -14,7 +14,7 @@ using UglyToad.PdfPig.Writer;
 namespace DevExpress.Office
 {
     /// <summary>A piece of a paragraph: text in one style, or an image.</summary>
-    internal sealed class PdfRun
+    internal sealed partial class PdfRun
     {
         public string Text = "";
         public bool Bold, Italic, Mono;
@@ -24,28 +24,28 @@ namespace DevExpress.Office
     }
 
     /// <summary>A paragraph as the writer lays it out (0 left, 1 centre, 2 right).</summary>
-    internal sealed class PdfParagraph
+    internal sealed partial class PdfParagraph
     {
         public List<PdfRun> Runs = new List<PdfRun>();
         public int Align;
     }
 
     /// <summary>One cell of a grid table: its paragraphs and its fixed width in points (0 = share the rest).</summary>
-    internal sealed class PdfCell
+    internal sealed partial class PdfCell
     {
         public List<PdfBlock> Blocks = new List<PdfBlock>();
         public double Width;
     }
 
     /// <summary>A paragraph or a table of rows of cells.</summary>
-    internal sealed class PdfBlock
+    internal sealed partial class PdfBlock
     {
         public PdfParagraph Paragraph;
         public List<List<PdfCell>> Rows;
         public bool Borders = true;
     }
 
-    internal sealed class OfficePdfWriter : IDisposable
+    internal sealed partial class OfficePdfWriter : IDisposable
     {
         public readonly PdfDocumentBuilder Builder = new PdfDocumentBuilder();
         public double PageWidth = 595, PageHeight = 842, Margin = 54;
@@ -58,7 +58,7 @@ namespace DevExpress.Office
         double y, bodyBottom;
 
         // One laid-out line: items with their x offsets, and the line's height and ascent.
-        sealed class Line
+        sealed partial class Line
         {
             public List<(double X, PdfRun Run, string Text, double W)> Items = new List<(double, PdfRun, string, double)>();
             public double Width, Height, Ascent;

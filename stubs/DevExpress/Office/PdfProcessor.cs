@@ -71,7 +71,7 @@ namespace DevExpress.Pdf
         public IList<PdfBookmark> Bookmarks { get; } = new List<PdfBookmark>();
 
         // A page added here belongs to this document, so that a destination can tell its index.
-        sealed class PageCollection : Collection<PdfPage>
+        sealed partial class PageCollection : Collection<PdfPage>
         {
             readonly PdfDocument doc;
             public PageCollection(PdfDocument d) : base(d.PageList) { doc = d; }

@@ -26,7 +26,7 @@ namespace DevExpress.XtraRichEdit.API.Native
 
     /// <summary>One character of a document, or a marked element (paragraph mark '\n', line break '\v',
     /// image, shape, table and cell boundaries).</summary>
-    internal sealed class DocElem
+    internal sealed partial class DocElem
     {
         public char Ch;
         public bool Bold, Italic;
