@@ -1,0 +1,65 @@
+// Stand-in for DevExpress.Drawing (DXFont, DXMargins, DXPaperKind ...): the value types that report layouts are written with.
+// Plain data; no drawing engine behind them.
+using System.Drawing;
+
+namespace DevExpress.Drawing
+{
+    [System.Flags]
+    public enum DXFontStyle { Regular = 0, Bold = 1, Italic = 2, Underline = 4, Strikeout = 8 }
+
+    public enum DXGraphicsUnit { World, Display, Pixel, Point, Inch, Document, Millimeter }
+
+    public enum DXStringTrimming { None, Character, Word, EllipsisCharacter, EllipsisWord, EllipsisPath }
+
+    public partial class DXFontAdditionalProperty
+    {
+        public DXFontAdditionalProperty(string name, object value) { Name = name; Value = value; }
+        public string Name { get; }
+        public object Value { get; }
+    }
+
+    public partial class DXFont
+    {
+        public DXFont(string name, float size) : this(name, size, DXFontStyle.Regular) { }
+        public DXFont(string name, float size, DXFontStyle style) : this(name, size, style, DXGraphicsUnit.Point) { }
+        public DXFont(string name, float size, DXFontStyle style, DXGraphicsUnit unit, params DXFontAdditionalProperty[] additionalProperties)
+        {
+            Name = name; Size = size; Style = style; Unit = unit;
+        }
+        public string Name { get; }
+        public float Size { get; }
+        public DXFontStyle Style { get; }
+        public DXGraphicsUnit Unit { get; }
+        public bool Bold => (Style & DXFontStyle.Bold) != 0;
+        public bool Italic => (Style & DXFontStyle.Italic) != 0;
+        public bool Underline => (Style & DXFontStyle.Underline) != 0;
+
+        /// <summary>Size in points, whatever the unit it was given in.</summary>
+        internal float SizeInPoints =>
+            Unit == DXGraphicsUnit.Pixel || Unit == DXGraphicsUnit.Display ? Size * 72f / 96f :
+            Unit == DXGraphicsUnit.Inch ? Size * 72f :
+            Unit == DXGraphicsUnit.Millimeter ? Size * 72f / 25.4f :
+            Unit == DXGraphicsUnit.Document ? Size * 72f / 300f : Size;
+
+        public static implicit operator DXFont(Font font) =>
+            font == null ? null : new DXFont(font.Name, font.SizeInPoints, (DXFontStyle)(int)font.Style);
+
+        public static implicit operator Font(DXFont font) =>
+            font == null ? null : new Font(font.Name, font.SizeInPoints, (FontStyle)(int)font.Style, GraphicsUnit.Point);
+    }
+
+    public partial class DXMargins
+    {
+        public DXMargins() { }
+        public DXMargins(float left, float right, float top, float bottom) { Left = left; Right = right; Top = top; Bottom = bottom; }
+        public float Left { get; set; }
+        public float Right { get; set; }
+        public float Top { get; set; }
+        public float Bottom { get; set; }
+    }
+}
+
+namespace DevExpress.Drawing.Printing
+{
+    public enum DXPaperKind { Custom = 0, Letter = 1, Legal = 5, A3 = 8, A4 = 9, A5 = 11 }
+}

@@ -1,0 +1,211 @@
+// Stand-in for the exports and the preview of DevExpress.XtraReports / DevExpress.XtraPrinting.Preview: the rendered
+// document is written as PDF through PdfPig (standard 14 fonts), as xlsx through MiniExcel (a row a printed line),
+// and shown as text lines in a plain Windows Forms window.
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Data;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Text;
+using System.Windows.Forms;
+using DevExpress.XtraPrinting;
+using DevExpress.XtraReports.UI;
+using MiniExcelLibs;
+using UglyToad.PdfPig.Core;
+using UglyToad.PdfPig.Fonts.Standard14Fonts;
+using UglyToad.PdfPig.Writer;
+
+namespace DevExpress.XtraReports.UI
+{
+    public partial class XtraReport
+    {
+        public void ExportToPdf(string path) => ExportToPdf(path, null);
+
+        public void ExportToPdf(string path, PdfExportOptions options)
+        {
+            using (var stream = File.Create(path)) ExportToPdf(stream, options);
+        }
+
+        public void ExportToPdf(Stream stream) => ExportToPdf(stream, null);
+
+        public void ExportToPdf(Stream stream, PdfExportOptions options)
+        {
+            var bytes = EnsureDocument().ToPdf();
+            stream.Write(bytes, 0, bytes.Length);
+        }
+
+        public void ExportToXlsx(string path) => ExportToXlsx(path, null);
+
+        public void ExportToXlsx(string path, XlsxExportOptions options)
+        {
+            using (var stream = File.Create(path)) ExportToXlsx(stream, options);
+        }
+
+        public void ExportToXlsx(Stream stream) => ExportToXlsx(stream, null);
+
+        public void ExportToXlsx(Stream stream, XlsxExportOptions options) =>
+            MiniExcel.SaveAs(stream, EnsureDocument().ToTable(), printHeader: false, excelType: ExcelType.XLSX);
+
+        public void ShowPreview()
+        {
+            var viewer = new XtraPrinting.Preview.DocumentViewer { Dock = DockStyle.Fill };
+            var form = new Form { Text = GetType().Name, Width = 1000, Height = 750, StartPosition = FormStartPosition.CenterScreen };
+            form.Controls.Add(viewer);
+            EnsureDocument();
+            viewer.DocumentSource = this;
+            form.Show();
+        }
+    }
+
+    internal sealed partial class RenderedDocument
+    {
+        /// <summary>One printed line of text: its fragments left to right.</summary>
+        internal sealed partial class Fragment
+        {
+            public float X, Y;
+            public string Text;
+        }
+
+        /// <summary>The text of a page as lines (fragments whose baselines are within two points), top to bottom.</summary>
+        internal static List<List<Fragment>> LinesOf(IEnumerable<RenderedItem> items)
+        {
+            var fragments = items.SelectMany(it => it.Lines.Select((text, i) => new Fragment { X = it.X + it.PadLeft, Y = it.Y + it.PadTop + i * it.LineHeight, Text = text.Trim() }))
+                                 .Where(f => f.Text.Length > 0).OrderBy(f => f.Y).ThenBy(f => f.X);
+            var lines = new List<List<Fragment>>();
+            foreach (var f in fragments)
+            {
+                if (lines.Count > 0 && f.Y - lines[lines.Count - 1][0].Y < 2) lines[lines.Count - 1].Add(f);
+                else lines.Add(new List<Fragment> { f });
+            }
+            lines.ForEach(l => l.Sort((a, b) => a.X.CompareTo(b.X)));
+            return lines;
+        }
+
+        /// <summary>The pages as text, each fragment near its column (five points a character).</summary>
+        internal string ToText()
+        {
+            var text = new StringBuilder();
+            for (int p = 0; p < Pages.Count; p++)
+            {
+                if (p > 0) text.AppendLine().AppendLine(new string('-', 100));
+                foreach (var line in LinesOf(Pages[p].Items))
+                {
+                    var row = new StringBuilder();
+                    foreach (var f in line)
+                    {
+                        int column = (int)(f.X / 5);
+                        if (row.Length > 0 && row.Length >= column) row.Append(' ');
+                        row.Append(' ', Math.Max(0, column - row.Length)).Append(f.Text);
+                    }
+                    text.AppendLine(row.ToString());
+                }
+            }
+            return text.ToString();
+        }
+
+        /// <summary>A row a printed line, a cell a fragment; page headers and footers only as printed on the first page.</summary>
+        internal DataTable ToTable()
+        {
+            var lines = Pages.SelectMany((page, p) => LinesOf(page.Items.Where(it => p == 0 || !it.OnPageBand))).ToList();
+            var table = new DataTable("Sheet1");
+            for (int c = 0, n = lines.Count == 0 ? 1 : lines.Max(l => l.Count); c < n; c++) table.Columns.Add("C" + c);
+            foreach (var line in lines) table.Rows.Add(line.Select(f => (object)f.Text).ToArray());
+            return table;
+        }
+
+        internal byte[] ToPdf()
+        {
+            var builder = new PdfDocumentBuilder();
+            var regular = builder.AddStandard14Font(Standard14Font.Helvetica);
+            var bold = builder.AddStandard14Font(Standard14Font.HelveticaBold);
+            if (Pages.Count == 0) builder.AddPage(595, 842);
+            foreach (var source in Pages)
+            {
+                var page = builder.AddPage(source.Width, source.Height);
+                float height = source.Height;
+                foreach (var item in source.Items)
+                {
+                    if (item.Borders != BorderSide.None)
+                    {
+                        page.SetStrokeColor(0, 0, 0);
+                        float x1 = item.X, x2 = item.X + item.W, y1 = height - item.Y, y2 = height - item.Y - item.H;
+                        if ((item.Borders & BorderSide.Left) != 0) page.DrawLine(new PdfPoint(x1, y1), new PdfPoint(x1, y2), 0.5);
+                        if ((item.Borders & BorderSide.Right) != 0) page.DrawLine(new PdfPoint(x2, y1), new PdfPoint(x2, y2), 0.5);
+                        if ((item.Borders & BorderSide.Top) != 0) page.DrawLine(new PdfPoint(x1, y1), new PdfPoint(x2, y1), 0.5);
+                        if ((item.Borders & BorderSide.Bottom) != 0) page.DrawLine(new PdfPoint(x1, y2), new PdfPoint(x2, y2), 0.5);
+                    }
+                    var font = item.Bold ? bold : regular;
+                    float block = item.Lines.Length * item.LineHeight;
+                    int align = (int)item.Alignment;
+                    float top = (align & 0x70) != 0 ? item.Y + (item.H - block) / 2
+                              : (align & 0x700) != 0 ? item.Y + item.H - item.PadBottom - block : item.Y + item.PadTop;
+                    page.SetTextAndFillColor(item.ForeColor.R, item.ForeColor.G, item.ForeColor.B);
+                    for (int i = 0; i < item.Lines.Length; i++)
+                    {
+                        var text = Printable(page, item.Lines[i], item.FontSize, font);
+                        if (text.Length == 0) continue;
+                        var baseline = new PdfPoint(0, height - (top + i * item.LineHeight + item.FontSize));
+                        var letters = page.MeasureText(text, item.FontSize, baseline, font);
+                        double width = letters.Count == 0 ? 0 : letters[letters.Count - 1].EndBaseLine.X - letters[0].StartBaseLine.X;
+                        double x = (align & 0x222) != 0 ? item.X + (item.W - width) / 2
+                                 : (align & 0x444) != 0 ? item.X + item.W - item.PadRight - width : item.X + item.PadLeft;
+                        page.AddText(text, item.FontSize, new PdfPoint(x, baseline.Y), font);
+                    }
+                }
+            }
+            return builder.Build();
+        }
+
+        /// <summary>The text with each character the standard font cannot write replaced by '?'.</summary>
+        static string Printable(PdfPageBuilder page, string text, float size, PdfDocumentBuilder.AddedFont font)
+        {
+            text = text.Replace('\t', ' ');
+            try { page.MeasureText(text, size, new PdfPoint(0, 0), font); return text; }
+            catch (Exception) { }
+            var result = new StringBuilder();
+            foreach (char c in text)
+            {
+                try { page.MeasureText(c.ToString(), size, new PdfPoint(0, 0), font); result.Append(c); }
+                catch (Exception) { result.Append('?'); }
+            }
+            return result.ToString();
+        }
+    }
+}
+
+namespace DevExpress.XtraPrinting.Preview
+{
+    /// <summary>Shows the document of its DocumentSource (a report) as text lines in a read-only text box.</summary>
+    public partial class DocumentViewer : UserControl
+    {
+        readonly TextBox text = new TextBox
+        {
+            Multiline = true, ReadOnly = true, WordWrap = false, ScrollBars = ScrollBars.Both, Dock = DockStyle.Fill,
+            Font = new Font(FontFamily.GenericMonospace, 9f)
+        };
+        object documentSource;
+
+        public DocumentViewer() { Controls.Add(text); }
+
+        public PrintingSystem PrintingSystem { get; } = new PrintingSystem();
+
+        public object DocumentSource
+        {
+            get => documentSource;
+            set
+            {
+                if (documentSource is XtraReport old) old.DocumentCreated -= ShowDocument;
+                documentSource = value;
+                if (value is XtraReport report) report.DocumentCreated += ShowDocument;
+                ShowDocument(this, EventArgs.Empty);
+            }
+        }
+
+        void ShowDocument(object sender, EventArgs e) => text.Text = (documentSource as XtraReport)?.Document?.ToText() ?? "";
+    }
+
+    /// <summary>Declared by the viewer's layout only; the plain viewer has no ribbon.</summary>
+    public partial class PrintPreviewRibbonPageGroup : Component { }
+}
