@@ -24,33 +24,19 @@ namespace DevExpress.Drawing
         public DXFont(string name, float size, DXFontStyle style) : this(name, size, style, DXGraphicsUnit.Point) { }
         public DXFont(string name, float size, DXFontStyle style, DXGraphicsUnit unit, params DXFontAdditionalProperty[] additionalProperties)
         {
-            Name = name; Size = size; Style = style; Unit = unit;
+            Name = name; Size = size; Style = style;
         }
         public string Name { get; }
         public float Size { get; }
         public DXFontStyle Style { get; }
-        public DXGraphicsUnit Unit { get; }
         public bool Bold => (Style & DXFontStyle.Bold) != 0;
-        public bool Italic => (Style & DXFontStyle.Italic) != 0;
-        public bool Underline => (Style & DXFontStyle.Underline) != 0;
-
-        /// <summary>Size in points, whatever the unit it was given in.</summary>
-        internal float SizeInPoints =>
-            Unit == DXGraphicsUnit.Pixel || Unit == DXGraphicsUnit.Display ? Size * 72f / 96f :
-            Unit == DXGraphicsUnit.Inch ? Size * 72f :
-            Unit == DXGraphicsUnit.Millimeter ? Size * 72f / 25.4f :
-            Unit == DXGraphicsUnit.Document ? Size * 72f / 300f : Size;
 
         public static implicit operator DXFont(Font font) =>
             font == null ? null : new DXFont(font.Name, font.SizeInPoints, (DXFontStyle)(int)font.Style);
-
-        public static implicit operator Font(DXFont font) =>
-            font == null ? null : new Font(font.Name, font.SizeInPoints, (FontStyle)(int)font.Style, GraphicsUnit.Point);
     }
 
     public partial class DXMargins
     {
-        public DXMargins() { }
         public DXMargins(float left, float right, float top, float bottom) { Left = left; Right = right; Top = top; Bottom = bottom; }
         public float Left { get; set; }
         public float Right { get; set; }

@@ -337,7 +337,7 @@ namespace DevExpress.XtraReports.UI
             foreach (var c in controls.ToList())
             {
                 if (!Prints(c)) continue;
-                float x = ox + c.LeftF * k, cy = oy + c.TopF * k, h = c.HeightF * k;
+                float x = ox + c.LeftF * k, cy = oy + c.LocationFloat.Y * k, h = c.HeightF * k;
                 switch (c)
                 {
                     case XRSubreport s:
@@ -386,7 +386,7 @@ namespace DevExpress.XtraReports.UI
             var rows = list.Cast<object>().ToList();
             var fields = (list as ITypedList)?.GetItemProperties(null) ?? (rows.Count > 0 ? TypeDescriptor.GetProperties(rows[0]) : null);
             if (fields == null || fields.Count == 0) return 0;
-            float size = container.Font.SizeInPoints, lineHeight = size * 1.4f, width = container.WidthF * k / fields.Count, cy = y0;
+            float size = container.Font.Size, lineHeight = size * 1.4f, width = container.WidthF * k / fields.Count, cy = y0;
             var lines = new[] { fields.Cast<PropertyDescriptor>().Select(f => f.DisplayName).ToArray() }
                 .Concat(rows.Select(r => fields.Cast<PropertyDescriptor>().Select(f => Format(f.GetValue(r))).ToArray()));
             bool header = true;
@@ -408,7 +408,7 @@ namespace DevExpress.XtraReports.UI
             float pk = 72f / (padding.Dpi > 0 ? padding.Dpi : 100f);
             var item = new RenderedItem
             {
-                X = x, Y = y0, W = width, H = height, FontSize = font.SizeInPoints, Bold = font.Bold, Alignment = c.TextAlignment,
+                X = x, Y = y0, W = width, H = height, FontSize = font.Size, Bold = font.Bold, Alignment = c.TextAlignment,
                 Borders = c.Borders, ForeColor = c.ForeColor,
                 PadLeft = padding.Left * pk, PadRight = padding.Right * pk, PadTop = padding.Top * pk, PadBottom = padding.Bottom * pk
             };
@@ -460,8 +460,7 @@ namespace DevExpress.XtraReports.UI
         }
     }
 
-    /// <summary>Evaluates the simple expressions of calculated fields: [Field], 'text', numbers, True/False, + - * /,
-    /// comparisons, And/Or/Not, Iif(...) and IsNull(...).</summary>
+    /// <summary>Evaluates the simple expressions of calculated fields: [Field], 'text', numbers, +, comparisons and Iif(...).</summary>
     internal sealed partial class ExpressionEvaluator
     {
         readonly string s;
@@ -474,20 +473,17 @@ namespace DevExpress.XtraReports.UI
         {
             i = 0;
             if (s.Trim().Length == 0) return null;
-            var value = Or();
+            var value = Comparison();
             Skip();
             if (i < s.Length) throw new FormatException("Unexpected '" + s.Substring(i) + "' in " + s);
             return value;
         }
 
         internal static bool IsNumber(object v) =>
-            v is bool || v is byte || v is short || v is int || v is long || v is float || v is double || v is decimal
-            || v is sbyte || v is ushort || v is uint || v is ulong;
+            v is bool || v is byte || v is short || v is int || v is long || v is float || v is double || v is decimal;
 
         static double Num(object v) =>
             v == null ? 0 : v is string t ? (double.TryParse(t, NumberStyles.Any, CultureInfo.InvariantCulture, out var d) ? d : 0) : Convert.ToDouble(v);
-
-        static bool Truth(object v) => v is bool b ? b : v != null && Num(v) != 0;
 
         static string Str(object v) => Convert.ToString(v, CultureInfo.CurrentCulture) ?? "";
 
@@ -501,45 +497,20 @@ namespace DevExpress.XtraReports.UI
             return true;
         }
 
-        bool Word(string word)
-        {
-            Skip();
-            int end = i + word.Length;
-            if (end > s.Length || string.Compare(s, i, word, 0, word.Length, StringComparison.OrdinalIgnoreCase) != 0
-                || end < s.Length && (char.IsLetterOrDigit(s[end]) || s[end] == '_')) return false;
-            i = end;
-            return true;
-        }
-
         void Expect(string op) { if (!Op(op)) throw new FormatException("'" + op + "' expected in " + s); }
-
-        object Or()
-        {
-            var a = And();
-            while (Word("or") || Op("||")) { var b = And(); a = Truth(a) || Truth(b); }
-            return a;
-        }
-
-        object And()
-        {
-            var a = Comparison();
-            while (Word("and") || Op("&&")) { var b = Comparison(); a = Truth(a) && Truth(b); }
-            return a;
-        }
 
         object Comparison()
         {
             var a = Sum();
-            foreach (var op in new[] { "<>", "!=", "<=", ">=", "==", "=", "<", ">" })
+            foreach (var op in new[] { "<>", "<=", ">=", "=", "<", ">" })
             {
                 if (!Op(op)) continue;
                 var b = Sum();
                 int c = a == null || b == null ? (a == b ? 0 : 1)
-                      : IsNumber(a) && IsNumber(b) || IsNumber(a) && b is string || a is string && IsNumber(b) ? Num(a).CompareTo(Num(b))
-                      : string.CompareOrdinal(Str(a), Str(b));
+                      : IsNumber(a) || IsNumber(b) ? Num(a).CompareTo(Num(b)) : string.CompareOrdinal(Str(a), Str(b));
                 switch (op)
                 {
-                    case "<>": case "!=": return c != 0;
+                    case "<>": return c != 0;
                     case "<=": return c <= 0;
                     case ">=": return c >= 0;
                     case "<": return c < 0;
@@ -552,31 +523,13 @@ namespace DevExpress.XtraReports.UI
 
         object Sum()
         {
-            var a = Product();
-            while (true)
+            var a = Primary();
+            while (Op("+"))
             {
-                if (Op("+")) { var b = Product(); a = a is string || b is string ? Str(a) + Str(b) : (object)(Num(a) + Num(b)); }
-                else if (Op("-")) a = Num(a) - Num(Product());
-                else return a;
+                var b = Primary();
+                a = a is string || b is string ? Str(a) + Str(b) : (object)(Num(a) + Num(b));
             }
-        }
-
-        object Product()
-        {
-            var a = Unary();
-            while (true)
-            {
-                if (Op("*")) a = Num(a) * Num(Unary());
-                else if (Op("/")) a = Num(a) / Num(Unary());
-                else return a;
-            }
-        }
-
-        object Unary()
-        {
-            if (Op("-")) return -Num(Unary());
-            if (Word("not") || Op("!")) return !Truth(Unary());
-            return Primary();
+            return a;
         }
 
         object Primary()
@@ -584,58 +537,38 @@ namespace DevExpress.XtraReports.UI
             Skip();
             if (i >= s.Length) throw new FormatException("Unexpected end of " + s);
             char ch = s[i];
-            if (ch == '(') { i++; var v = Or(); Expect(")"); return v; }
+            if (ch == '(') { i++; var v = Comparison(); Expect(")"); return v; }
             if (ch == '[')
             {
                 int end = s.IndexOf(']', i);
                 if (end < 0) throw new FormatException("']' expected in " + s);
-                var name = s.Substring(i + 1, end - i - 1);
+                var v = field(s.Substring(i + 1, end - i - 1));
                 i = end + 1;
-                var v = field(name);
                 return v is DBNull ? null : v;
             }
             if (ch == '\'')
             {
-                var text = new StringBuilder();
-                for (i++; i < s.Length; i++)
-                {
-                    if (s[i] != '\'') { text.Append(s[i]); continue; }
-                    if (i + 1 < s.Length && s[i + 1] == '\'') { text.Append('\''); i++; continue; }
-                    break;
-                }
-                i++;
-                return text.ToString();
+                int end = s.IndexOf('\'', i + 1);
+                if (end < 0) throw new FormatException("Unclosed text in " + s);
+                var text = s.Substring(i + 1, end - i - 1);
+                i = end + 1;
+                return text;
             }
-            if (char.IsDigit(ch) || ch == '.')
+            if (char.IsDigit(ch))
             {
                 int start = i;
                 while (i < s.Length && (char.IsDigit(s[i]) || s[i] == '.')) i++;
                 return double.Parse(s.Substring(start, i - start), CultureInfo.InvariantCulture);
             }
-            if (char.IsLetter(ch))
+            if (string.Compare(s, i, "iif(", 0, 4, StringComparison.OrdinalIgnoreCase) == 0)
             {
-                int start = i;
-                while (i < s.Length && (char.IsLetterOrDigit(s[i]) || s[i] == '_')) i++;
-                var name = s.Substring(start, i - start);
-                if (name.Equals("true", StringComparison.OrdinalIgnoreCase)) return true;
-                if (name.Equals("false", StringComparison.OrdinalIgnoreCase)) return false;
-                Expect("(");
-                var args = new List<object>();
-                if (!Op(")"))
-                {
-                    do args.Add(Or()); while (Op(","));
-                    Expect(")");
-                }
-                switch (name.ToLowerInvariant())
-                {
-                    case "iif":
-                        for (int j = 0; j + 1 < args.Count; j += 2)
-                            if (Truth(args[j])) return args[j + 1];
-                        return args.Count % 2 == 1 ? args[args.Count - 1] : null;
-                    case "isnull":
-                        return args.Count == 1 ? (object)(args[0] == null) : args[0] ?? args[1];
-                    default: throw new NotSupportedException("Function " + name + " in " + s);
-                }
+                i += 4;
+                var args = new List<object> { Comparison() };
+                while (Op(",")) args.Add(Comparison());
+                Expect(")");
+                for (int j = 0; j + 1 < args.Count; j += 2)
+                    if (Convert.ToBoolean(args[j])) return args[j + 1];
+                return args.Count % 2 == 1 ? args[args.Count - 1] : null;
             }
             throw new FormatException("Unexpected '" + ch + "' in " + s);
         }

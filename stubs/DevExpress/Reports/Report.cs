@@ -25,7 +25,6 @@ namespace DevExpress.XtraReports.UI
     [Flags] public enum HorizontalAnchorStyles { None = 0, Left = 1, Right = 2, Both = 3 }
     public enum XRColumnSortOrder { None, Ascending, Descending }
     public enum SummaryRunning { None, Group, Report, Page }
-    public enum SummaryFunc { Sum, Avg, Count, Min, Max }
     public enum PageBreak { None, BeforeBand, AfterBand, BeforeBandExceptFirstEntry, AfterBandExceptLastEntry }
 
     /// <summary>A list that sets the owner of what is added to it.</summary>
@@ -94,7 +93,6 @@ namespace DevExpress.XtraReports.UI
         public PointFloat LocationFloat { get; set; }
         public SizeF SizeF { get; set; }
         public float LeftF { get => LocationFloat.X; set => LocationFloat = new PointFloat(value, LocationFloat.Y); }
-        public float TopF { get => LocationFloat.Y; set => LocationFloat = new PointFloat(LocationFloat.X, value); }
         public virtual float WidthF { get => SizeF.Width; set => SizeF = new SizeF(value, SizeF.Height); }
         public virtual float HeightF { get => SizeF.Height; set => SizeF = new SizeF(SizeF.Width, value); }
         public float Dpi { get; set; } = 100f;
@@ -118,7 +116,6 @@ namespace DevExpress.XtraReports.UI
         public bool LockedInUserDesigner { get; set; }
         public VerticalAnchorStyles AnchorVertical { get; set; }
         public HorizontalAnchorStyles AnchorHorizontal { get; set; }
-        public string StyleName { get; set; } = "";
         public StylePriority StylePriority { get; } = new StylePriority();
         public XRControlScripts Scripts { get; } = new XRControlScripts();
         public XRBindingCollection DataBindings { get; } = new XRBindingCollection();
@@ -278,25 +275,15 @@ namespace DevExpress.XtraReports.UI
 
     public partial class XRSummary
     {
-        readonly List<object> values = new List<object>();
+        double total;
         public SummaryRunning Running { get; set; }
-        public SummaryFunc Func { get; set; }
         public string FormatString { get; set; } = "";
 
-        internal void Reset() => values.Clear();
-        internal void Add(object value) { if (value != null && !(value is DBNull)) values.Add(value); }
+        internal void Reset() => total = 0;
+        internal void Add(object value) { if (value != null && !(value is DBNull)) total += Convert.ToDouble(value); }
 
-        public object GetResult()
-        {
-            switch (Func)
-            {
-                case SummaryFunc.Count: return values.Count;
-                case SummaryFunc.Avg: return values.Count == 0 ? 0d : values.Average(v => Convert.ToDouble(v));
-                case SummaryFunc.Min: return values.Count == 0 ? null : values.Min();
-                case SummaryFunc.Max: return values.Count == 0 ? null : values.Max();
-                default: return values.Sum(v => Convert.ToDouble(v));
-            }
-        }
+        /// <summary>The sum of the values printed since the summary was last reset.</summary>
+        public object GetResult() => total;
     }
 
     public partial class CalculatedField : Component
@@ -409,7 +396,6 @@ namespace DevExpress.XtraReports.Parameters
     public partial class Parameter : Component
     {
         public string Name { get; set; }
-        public string Description { get; set; }
         public object Value { get; set; }
         public bool Visible { get; set; } = true;
     }
