@@ -11,11 +11,10 @@ namespace DevExpress.Drawing
 
     public enum DXStringTrimming { None, Character, Word, EllipsisCharacter, EllipsisWord, EllipsisPath }
 
+    /// <summary>A GDI detail of a font (its character set); the renderer has no use for it.</summary>
     public partial class DXFontAdditionalProperty
     {
-        public DXFontAdditionalProperty(string name, object value) { Name = name; Value = value; }
-        public string Name { get; }
-        public object Value { get; }
+        public DXFontAdditionalProperty(string name, object value) { }
     }
 
     public partial class DXFont

@@ -69,12 +69,11 @@ namespace DevExpress.XtraReports.UI
         public XRBinding(string propertyName, object dataSource, string dataMember) : this(propertyName, dataSource, dataMember, "") { }
         public XRBinding(string propertyName, object dataSource, string dataMember, string formatString)
         {
-            PropertyName = propertyName; DataSource = dataSource; DataMember = dataMember; FormatString = formatString;
+            PropertyName = propertyName; DataMember = dataMember; FormatString = formatString;
         }
         public string PropertyName { get; }
-        public object DataSource { get; }
         public string DataMember { get; }
-        public string FormatString { get; set; }
+        public string FormatString { get; }
     }
 
     public partial class XRControl : Component
