@@ -104,7 +104,7 @@ Public Class AccountingInterpreter
         Try
             For Each _obj In objects
                 If _obj.GetType().IsArray Then
-                    For Each val In _obj
+                    For Each val As Object In _obj
                         If val.GetType() Is GetType(Purchase) Then
                             Call AddPurchase(CType(val, Purchase))
                         ElseIf val.GetType() Is GetType(PurchaseItem) Then

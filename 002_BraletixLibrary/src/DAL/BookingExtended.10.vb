@@ -178,7 +178,7 @@ Namespace DAL
 
             Dim user As New SqlParameter("@userId", SqlDbType.Int)
             user.Direction = ParameterDirection.Input
-            user.Value = UsUserID
+            user.Value = GlobalApp.UsUserID
             params.Add(user)
 
             If (isDynamic) Then
@@ -210,7 +210,7 @@ Namespace DAL
 
             Dim user As New SqlParameter("@userId", SqlDbType.Int)
             user.Direction = ParameterDirection.Input
-            user.Value = UsUserID
+            user.Value = GlobalApp.UsUserID
             params.Add(user)
 
             If (isDynamic) Then
@@ -239,7 +239,7 @@ Namespace DAL
 
             objParams(2) = New SqlParameter("@userId", SqlDbType.Int)
             objParams(2).Direction = ParameterDirection.Input
-            objParams(2).Value = UsUserID
+            objParams(2).Value = GlobalApp.UsUserID
 
             Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
@@ -259,7 +259,7 @@ Namespace DAL
 
             objParams(2) = New SqlParameter("@userId", SqlDbType.Int)
             objParams(2).Direction = ParameterDirection.Input
-            objParams(2).Value = UsUserID
+            objParams(2).Value = GlobalApp.UsUserID
 
             Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
@@ -278,7 +278,7 @@ Namespace DAL
 
             objParams(2) = New SqlParameter("@userId", SqlDbType.Int)
             objParams(2).Direction = ParameterDirection.Input
-            objParams(2).Value = UsUserID
+            objParams(2).Value = GlobalApp.UsUserID
 
             Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
@@ -301,7 +301,7 @@ Namespace DAL
 
             objParams(3) = New SqlParameter("@userId", SqlDbType.Int)
             objParams(3).Direction = ParameterDirection.Input
-            objParams(3).Value = UsUserID
+            objParams(3).Value = GlobalApp.UsUserID
 
             Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
@@ -351,7 +351,7 @@ Namespace DAL
 
             objParams(7) = New SqlParameter("@userId", SqlDbType.Int)
             objParams(7).Direction = ParameterDirection.Input
-            objParams(7).Value = UsUserID
+            objParams(7).Value = GlobalApp.UsUserID
 
             objParams(8) = New SqlParameter("@AttachmentIds", SqlDbType.VarChar)
             objParams(8).Direction = ParameterDirection.Input
@@ -375,7 +375,7 @@ Namespace DAL
 
             objParams(2) = New SqlParameter("@userId", SqlDbType.Int)
             objParams(2).Direction = ParameterDirection.Input
-            objParams(2).Value = UsUserID
+            objParams(2).Value = GlobalApp.UsUserID
 
             Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
@@ -395,7 +395,7 @@ Namespace DAL
 
             objParams(2) = New SqlParameter("@userId", SqlDbType.Int)
             objParams(2).Direction = ParameterDirection.Input
-            objParams(2).Value = UsUserID
+            objParams(2).Value = GlobalApp.UsUserID
 
             Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
@@ -415,7 +415,7 @@ Namespace DAL
 
             objParams(2) = New SqlParameter("@userId", SqlDbType.Int)
             objParams(2).Direction = ParameterDirection.Input
-            objParams(2).Value = UsUserID
+            objParams(2).Value = GlobalApp.UsUserID
 
             Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
@@ -435,7 +435,7 @@ Namespace DAL
 
             objParams(2) = New SqlParameter("@userId", SqlDbType.Int)
             objParams(2).Direction = ParameterDirection.Input
-            objParams(2).Value = UsUserID
+            objParams(2).Value = GlobalApp.UsUserID
 
             Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
@@ -472,7 +472,7 @@ Namespace DAL
 
             objParams(4) = New SqlParameter("@userId", SqlDbType.Int)
             objParams(4).Direction = ParameterDirection.Input
-            objParams(4).Value = UsUserID
+            objParams(4).Value = GlobalApp.UsUserID
 
             Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                          "Booking_Search", objParams)
@@ -520,7 +520,7 @@ Namespace DAL
 
                 objParams(6) = New SqlParameter("@userId", SqlDbType.Int)
                 objParams(6).Direction = ParameterDirection.Input
-                objParams(6).Value = UsUserID
+                objParams(6).Value = GlobalApp.UsUserID
 
                 Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
@@ -560,7 +560,7 @@ Namespace DAL
 
             objParams(4) = New SqlParameter("@userId", SqlDbType.Int)
             objParams(4).Direction = ParameterDirection.Input
-            objParams(4).Value = UsUserID
+            objParams(4).Value = GlobalApp.UsUserID
 
             Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                          "Booking_Search", objParams)

@@ -36,6 +36,28 @@ Partial Public Class BookingExtended
         Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "rptCODPaymentsOutstandingReport", prams).Tables(0)
     End Function
 
+    Public Shared Function rptPriceList(ByVal PriceListID As Integer) As DataTable
+        Dim prams(0) As SqlParameter
+        prams(0) = New SqlParameter("@PriceListID", SqlDbType.Int)
+        prams(0).Direction = ParameterDirection.Input
+        prams(0).Value = PriceListID
+        Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "rptPriceList", prams).Tables(0)
+    End Function
+
+    ''' <summary>
+    ''' A jobID of 0 leaves the docket number alone to pick the docket.
+    ''' </summary>
+    Public Shared Function rptProcessDocket(ByVal DocketNumber As String, ByVal jobID As Integer) As DataTable
+        Dim prams(1) As SqlParameter
+        prams(0) = New SqlParameter("@DocketNumber", SqlDbType.VarChar)
+        prams(0).Direction = ParameterDirection.Input
+        prams(0).Value = DocketNumber
+        prams(1) = New SqlParameter("@BookingID", SqlDbType.Int)
+        prams(1).Direction = ParameterDirection.Input
+        prams(1).Value = jobID
+        Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "rptProcessDocket", prams).Tables(0)
+    End Function
+
     Public Shared Function getBookingMapLocations(ByVal bookingId As Integer) As DataTable
         Dim prams(0) As SqlParameter
         ' An Integer ID goes into a BigInt parameter; the widening cannot lose digits.

@@ -8,6 +8,28 @@ Namespace DAL
     Partial Public Class BookingExtended
         Public m_BookingsDS As DataSet ' dataset holding all Bookings
 
+        ''' <summary>
+        ''' Operated, NonOperated and OperatorOnly are the values 1 to 3 stored in DefaultRentalType.
+        ''' Ongoing and FixedTerm are the service's request values "1" and "2".
+        ''' </summary>
+        Public Enum RentalTypeEnum
+            None = 0
+            Operated = 1
+            NonOperated = 2
+            OperatorOnly = 3
+            Ongoing = 1
+            FixedTerm = 2
+        End Enum
+
+        Public Enum CancelBookingOptions
+            Cancel
+            User
+        End Enum
+
+        Public Enum JobMode
+            OpenBooking
+        End Enum
+
         Public Shared Function getBookingSupplierContactId(ByVal BookingID As Long) As Integer
             Dim parameter(0) As SqlParameter
 

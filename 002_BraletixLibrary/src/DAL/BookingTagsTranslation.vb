@@ -131,7 +131,7 @@ Public Class BookingTagsTranslation
 
             ' Message types without a friendly title use the enum name as the dialog title.
             Dim smstitle As String = messageType.ToString
-            If messageType = SystemSettingsExtended.BookingMessage.BookingSMS Then smstitle = "Job Message"
+            If messageType = SystemSettingsExtended.BookingMessage.JobSMS Then smstitle = "Job Message"
             If messageType = SystemSettingsExtended.BookingMessage.CancelledSMS Then smstitle = "Cancellation Message"
             If messageType = SystemSettingsExtended.BookingMessage.TipSMS Then smstitle = "Tip Message"
             If messageType = SystemSettingsExtended.BookingMessage.DriverSMS Then smstitle = "Driver Message"

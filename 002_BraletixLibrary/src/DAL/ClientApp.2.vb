@@ -508,11 +508,11 @@ Partial Public Class ClientApp
 			End If
 
 
-			Dim gBooking As Braletix.Library.Booking = Booking.SelectBooking(bookingId)
+			Dim gBooking As Booking = Booking.SelectBooking(bookingId)
 			Dim supplierName As String = String.Empty
 			If gBooking IsNot Nothing Then
 
-				Dim gSupplier As Braletix.Library.Supplier = Braletix.Library.Supplier.SelectSupplier(gBooking.SupplierID)
+				Dim gSupplier As Supplier = Supplier.SelectSupplier(gBooking.SupplierID)
 				If gSupplier IsNot Nothing Then
 					supplierName = gSupplier.Name
 				End If

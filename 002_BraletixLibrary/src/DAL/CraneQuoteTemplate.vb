@@ -16,7 +16,7 @@ Public Class CraneQuoteTemplate
     ''' Tag values come from the first table returned by spTagProcessing for this quote, mode and
     ''' current user.
     ''' </summary>
-    Public Shared Sub translateQuoteTags(ByRef message As Library.BookingMessage, QuoteId As Integer, mode As String, Optional ByRef RTFDocument As DevExpress.XtraRichEdit.API.Native.Document = Nothing)
+    Public Shared Sub translateQuoteTags(ByRef message As BookingMessage, QuoteId As Integer, mode As String, Optional ByRef RTFDocument As DevExpress.XtraRichEdit.API.Native.Document = Nothing)
         Dim DBParams(2) As SqlParameter
 
         DBParams(0) = New SqlParameter("@Id", SqlDbType.BigInt)
@@ -29,7 +29,7 @@ Public Class CraneQuoteTemplate
 
         DBParams(2) = New SqlParameter("@userId", SqlDbType.Int)
         DBParams(2).Direction = ParameterDirection.Input
-        DBParams(2).Value = UsUserID
+        DBParams(2).Value = GlobalApp.UsUserID
 
         Dim dt As DataTable = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "spTagProcessing", DBParams).Tables(0)
         Dim lst As New List(Of BookingMessage) From {

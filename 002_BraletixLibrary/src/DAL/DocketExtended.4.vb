@@ -143,11 +143,11 @@ Namespace DAL
                 ' are ignored.
                 For Each childPriceList As PriceList In childPriceLists
                     Select Case childPriceList.PriceListType
-                        Case PriceList.PriceListTypeClass.DailyPriceType
+                        Case PriceListExtended.PriceListTypeEnum.Daily
                             dailyPriceListInfo = childPriceList
-                        Case PriceList.PriceListTypeClass.WeeklyPriceType
+                        Case PriceListExtended.PriceListTypeEnum.Weekly
                             weeklyPriceListInfo = childPriceList
-                        Case PriceList.PriceListTypeClass.MonthlyPriceType
+                        Case PriceListExtended.PriceListTypeEnum.Monthly
                             monthlyPriceListInfo = childPriceList
                     End Select
                 Next

@@ -49,6 +49,7 @@ Namespace DAL
             Monthly
             All
             AllCombined
+            Booking
         End Enum
 
     End Class

@@ -6,7 +6,7 @@ Public Class InventoryType
     Public Shared Function getInventoryType() As DataTable
         ' Adds a changed column that is false on every row and is not stored in the table. Rows
         ' are ordered by Name, not by displayOrder.
-        Dim ds As DataSet = SqlHelper.ExecuteDataset(Global.Utils.ConnectionString, CommandType.Text, "select * , cast(0 as bit) as changed from InventoryType order by Name", Nothing)
+        Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, "select * , cast(0 as bit) as changed from InventoryType order by Name", Nothing)
         Return ds.Tables(0)
     End Function
 
@@ -21,7 +21,7 @@ Public Class InventoryType
         paramArr(1).Value = displayOrder
 
         ' An id with no matching row changes nothing and raises no error.
-        SqlHelper.ExecuteNonQuery(Global.Utils.ConnectionString, CommandType.Text, "update InventoryType set displayOrder=@displayOrder where Id=@Id", paramArr)
+        SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.Text, "update InventoryType set displayOrder=@displayOrder where Id=@Id", paramArr)
     End Sub
 
     Public Shared Function getInventoryTypeByID(ByVal ID As Integer) As DataRow
@@ -31,7 +31,7 @@ Public Class InventoryType
         paramArr(0).Value = ID
 
         Dim ds As DataSet
-        ds = SqlHelper.ExecuteDataset(Global.Utils.ConnectionString, CommandType.Text, "select * from InventoryType where ID=@ID", paramArr)
+        ds = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, "select * from InventoryType where ID=@ID", paramArr)
         ' Returns Nothing when no type has this ID.
         If ds.Tables(0).Rows.Count > 0 Then
             Return ds.Tables(0).Rows(0)
@@ -48,7 +48,7 @@ Public Class InventoryType
         paramArr(0).Direction = ParameterDirection.Input
         paramArr(0).Value = id
 
-        SqlHelper.ExecuteNonQuery(Global.Utils.ConnectionString, CommandType.Text, commandString, paramArr)
+        SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.Text, commandString, paramArr)
         ' Always returns True, even when no row matched. Failures surface only as exceptions.
         Return True
 
@@ -74,7 +74,7 @@ Public Class InventoryType
 
         ' The same procedure handles both new and existing types, with the incoming Id passed
         ' unchanged.
-        Dim ds As DataSet = SqlHelper.ExecuteDataset(Global.Utils.ConnectionString, CommandType.StoredProcedure, "Save_InventoryType", paramArr)
+        Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "Save_InventoryType", paramArr)
 
         ' The caller's Id is overwritten with the id column of the first returned row. If the
         ' procedure returns no row, this throws before True is returned.

@@ -76,7 +76,7 @@ Namespace DAL
 
                     Dim tags As String() = BookingTagsTranslation.getAllImageTags(BookingId).ToArray
                     BookingTagsTranslation.translateImageTags(tags, DS.Tables(0), DirectCast(rch.Document, Document))
-                    BookingTagsTranslation.Translate(BookingId, 0, Nothing, DirectCast(rch.Document, Document), False, 0)
+                    BookingTagsTranslation.Translate(BookingId, 0, CType(Nothing, BookingMessage), DirectCast(rch.Document, Document), False, 0)
                     rch.EndUpdate()
                     If File.Exists(TempFileName) Then File.Delete(TempFileName)
 

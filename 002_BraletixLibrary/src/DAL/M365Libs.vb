@@ -12,7 +12,7 @@ Public Class M365Libs
         ' connection string only in its database. For example, "Data Source=S;Initial Catalog=A"
         ' with DBName "B" gives "Data Source=S;Initial Catalog=B". Without such a segment, the
         ' main string is returned unchanged.
-        Dim cnnstr As String = Global.Utils.ConnectionString
+        Dim cnnstr As String = Utils.ConnectionString
         Dim sList As List(Of String) = New List(Of String)(cnnstr.Split(";"c))
         For i = 0 To sList.Count - 1
             If sList(i).StartsWith("Initial Catalog") Then
@@ -33,7 +33,7 @@ Public Class M365Libs
     ''' </summary>
     Private Shared Function getM365DatabaseName() As String
         ' Only the first SystemSetting row is read.
-        Dim ds As DataSet = SqlHelper.ExecuteDataset(Global.Utils.ConnectionString, CommandType.Text, "select Maintain365DBName from SystemSetting", Nothing)
+        Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, "select Maintain365DBName from SystemSetting", Nothing)
         Dim M365DatabaseName As String
         ' A missing row and a NULL value both give "", which createMaintainRequest treats as "not
         ' configured".
@@ -46,7 +46,7 @@ Public Class M365Libs
     End Function
 
     Public Shared Function isConnect2Maintain365() As Boolean
-        Dim ds As DataSet = SqlHelper.ExecuteDataset(Global.Utils.ConnectionString, CommandType.Text, "select isConnect2Maintain365 from SystemSetting", Nothing)
+        Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, "select isConnect2Maintain365 from SystemSetting", Nothing)
         Dim flag As Boolean
         ' A missing row or a NULL flag counts as not connected rather than raising an error.
         If ds.Tables(0).Rows.Count = 0 OrElse System.DBNull.Value.Equals(ds.Tables(0).Rows(0).Item("isConnect2Maintain365")) Then
@@ -65,7 +65,7 @@ Public Class M365Libs
         ' This is the only lookup here that swallows failures. On error it logs and returns
         ' Nothing, so callers must handle Nothing. The other lookups let exceptions propagate.
         Try
-            Return SqlHelper.ExecuteDataset(Global.Utils.ConnectionString, CommandType.StoredProcedure, "spInventory", paramArr).Tables(0)
+            Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spInventory", paramArr).Tables(0)
         Catch ex As Exception
             Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
         End Try
@@ -77,7 +77,7 @@ Public Class M365Libs
         paramArr(0) = New SqlParameter("@mode", SqlDbType.VarChar)
         paramArr(0).Direction = ParameterDirection.Input
         paramArr(0).Value = "UOM"
-        Return SqlHelper.ExecuteDataset(Global.Utils.ConnectionString, CommandType.StoredProcedure, "spInventory", paramArr).Tables(0)
+        Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spInventory", paramArr).Tables(0)
     End Function
 
     Public Shared Function getM365Manufacturer() As DataTable
@@ -85,7 +85,7 @@ Public Class M365Libs
         paramArr(0) = New SqlParameter("@mode", SqlDbType.VarChar)
         paramArr(0).Direction = ParameterDirection.Input
         paramArr(0).Value = "Manufacturer"
-        Return SqlHelper.ExecuteDataset(Global.Utils.ConnectionString, CommandType.StoredProcedure, "spInventory", paramArr).Tables(0)
+        Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spInventory", paramArr).Tables(0)
     End Function
 
     Public Shared Function getM365Tax() As DataTable
@@ -93,7 +93,7 @@ Public Class M365Libs
         paramArr(0) = New SqlParameter("@mode", SqlDbType.VarChar)
         paramArr(0).Direction = ParameterDirection.Input
         paramArr(0).Value = "Tax"
-        Return SqlHelper.ExecuteDataset(Global.Utils.ConnectionString, CommandType.StoredProcedure, "spInventory", paramArr).Tables(0)
+        Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spInventory", paramArr).Tables(0)
     End Function
 
     Public Shared Function getM365Suppliers() As DataTable
@@ -101,7 +101,7 @@ Public Class M365Libs
         paramArr(0) = New SqlParameter("@mode", SqlDbType.VarChar)
         paramArr(0).Direction = ParameterDirection.Input
         paramArr(0).Value = "Supplier"
-        Return SqlHelper.ExecuteDataset(Global.Utils.ConnectionString, CommandType.StoredProcedure, "spInventory", paramArr).Tables(0)
+        Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spInventory", paramArr).Tables(0)
     End Function
 
     Public Shared Function getM365SupplierById(SupplierId As Integer) As DataRow
@@ -109,7 +109,7 @@ Public Class M365Libs
         paramArr(0) = New SqlParameter("@SupplierId", SqlDbType.Int)
         paramArr(0).Direction = ParameterDirection.Input
         paramArr(0).Value = SupplierId
-        Dim ds As DataSet = SqlHelper.ExecuteDataset(Global.Utils.ConnectionString, CommandType.Text, "select * from Supplier where SupplierId = @SupplierId", paramArr)
+        Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, "select * from Supplier where SupplierId = @SupplierId", paramArr)
         ' Returns Nothing when no supplier matches.
         If ds.Tables(0).Rows.Count > 0 Then
             Return ds.Tables(0).Rows(0)
@@ -129,7 +129,7 @@ Public Class M365Libs
         paramArr(2) = New SqlParameter("@Id", SqlDbType.BigInt)
         paramArr(2).Direction = ParameterDirection.Input
         paramArr(2).Value = InventoryItemID
-        Return SqlHelper.ExecuteDataset(Global.Utils.ConnectionString, CommandType.StoredProcedure, "spInventory", paramArr).Tables(0)
+        Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spInventory", paramArr).Tables(0)
     End Function
 
     Public Shared Function getM365InventoryStock(InventoryItemID As Integer) As Integer
@@ -142,7 +142,7 @@ Public Class M365Libs
         paramArr(1).Value = InventoryItemID
         ' Requires the procedure to return at least one row with a non-NULL StockQuantity.
         ' Otherwise this line throws instead of returning 0.
-        Return CInt(SqlHelper.ExecuteDataset(Global.Utils.ConnectionString, CommandType.StoredProcedure, "spInventory", paramArr).Tables(0).Rows(0)("StockQuantity"))
+        Return CInt(SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spInventory", paramArr).Tables(0).Rows(0)("StockQuantity"))
     End Function
 
     Public Shared Sub deleteM365InventoryItems(Ids As String)
@@ -154,7 +154,7 @@ Public Class M365Libs
         paramArr(1).Direction = ParameterDirection.Input
         ' The whole id list travels as one string and is split by the procedure.
         paramArr(1).Value = Ids
-        SqlHelper.ExecuteNonQuery(Global.Utils.ConnectionString, CommandType.StoredProcedure, "spInventory", paramArr)
+        SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "spInventory", paramArr)
     End Sub
 
     Public Shared Sub UpdateStockQTY(ItemID As Integer, Qty As Decimal)
@@ -165,7 +165,7 @@ Public Class M365Libs
         paramArr(1) = New SqlParameter("Qty", SqlDbType.Decimal)
         paramArr(1).Direction = ParameterDirection.Input
         paramArr(1).Value = Qty
-        SqlHelper.ExecuteNonQuery(Global.Utils.ConnectionString, CommandType.StoredProcedure, "spInventoryUpdateStock", paramArr)
+        SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "spInventoryUpdateStock", paramArr)
     End Sub
 
     Public Shared Function saveM365InventoryItem(ByRef InventoryItemId As Integer, Code As String, Description As String, InventoryTypeId As Integer,
@@ -266,12 +266,12 @@ Public Class M365Libs
         ' Zero means insert and any other id means update. The ByRef argument is never reassigned,
         ' so the new id is available only from the return value.
         If (InventoryItemId = 0) Then
-            SqlHelper.ExecuteScalar(Global.Utils.ConnectionString, CommandType.StoredProcedure, "InventoryItem_Insert", paramArr)
+            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "InventoryItem_Insert", paramArr)
             ' The id is read from the output parameter after execution, and ExecuteScalar's own
             ' result is ignored. A NULL output makes CInt throw.
             Return CInt(paramArr(0).Value)
         Else
-            SqlHelper.ExecuteScalar(Global.Utils.ConnectionString, CommandType.StoredProcedure, "InventoryItem_Update", paramArr)
+            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "InventoryItem_Update", paramArr)
             Return InventoryItemId
         End If
     End Function
@@ -281,7 +281,7 @@ Public Class M365Libs
         paramArr(0) = New SqlParameter("@InventoryItemId", SqlDbType.Int)
         paramArr(0).Direction = ParameterDirection.Input
         paramArr(0).Value = InventoryItemId
-        Dim ds As DataSet = SqlHelper.ExecuteDataset(Global.Utils.ConnectionString, CommandType.Text, "select * from InventoryItem where InventoryItemId =@InventoryItemId", paramArr)
+        Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, "select * from InventoryItem where InventoryItemId =@InventoryItemId", paramArr)
         ' Returns Nothing when the item does not exist.
         If ds.Tables(0).Rows.Count > 0 Then
             Return ds.Tables(0).Rows(0)
@@ -300,7 +300,7 @@ Public Class M365Libs
         paramArr(1).Direction = ParameterDirection.Input
         paramArr(1).Value = "info"
 
-        Dim ds As DataSet = SqlHelper.ExecuteDataset(Global.Utils.ConnectionString, CommandType.StoredProcedure, "spMaintenace365", paramArr)
+        Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spMaintenace365", paramArr)
         ' Only the first row is used. Nothing means the booking produced no row.
         If ds.Tables(0).Rows.Count > 0 Then
             Return ds.Tables(0).Rows(0)

@@ -240,7 +240,7 @@ Public Class OperatorPortfolioExtended
         SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "spPortfolioRequirement", arParams)
     End Sub
 
-    Public Shared Function JobAllocatedWithExpiredItem(ByVal theMonth As DateTime, ByVal SupplierTypeIds As String, ByVal IncludeInactiveAsset As Boolean) As DataTable
+    Public Shared Function JobAllocatedWithExpiredItem(ByVal theMonth As DateTime, Optional ByVal SupplierTypeIds As String = Nothing, Optional ByVal IncludeInactiveAsset As Boolean = False) As DataTable
         Dim arParams(2) As SqlParameter
 
         arParams(0) = New SqlParameter("@date", SqlDbType.DateTime)

@@ -298,7 +298,7 @@ Public Class PreStartTemplate
                 Dim drDocket As DataRow = ds.Tables(0).Rows(0)
 
                 ' The generic Translate pass runs after all the prestart-specific handlers above.
-                BookingTagsTranslation.Translate(BookingId, 0, Nothing, richControl.Document, False, 0)
+                BookingTagsTranslation.Translate(BookingId, 0, CType(Nothing, BookingMessage), richControl.Document, False, 0)
 
                 richControl.EndUpdate()
 
@@ -578,7 +578,7 @@ Public Class PreStartTemplate
 
                 BookingTagsTranslation.translateAssetTags(Nothing, JSONData.supplierMachineID, richControl.Document)
 
-                BookingTagsTranslation.Translate(0, 0, Nothing, richControl.Document, False, 0)
+                BookingTagsTranslation.Translate(0, 0, CType(Nothing, BookingMessage), richControl.Document, False, 0)
 
                 richControl.EndUpdate()
 

@@ -1,5 +1,5 @@
-Imports Braletix.Connection.DataLayer
-Imports Braletix.Connection
+Imports DataLayer = Braletix.Library.DAL
+Imports Connection = Braletix.Library
 Imports Braletix.Library.Errors
 Imports System.Data.SqlClient
 Imports Microsoft.ApplicationBlocks.Data

@@ -312,7 +312,7 @@ Public Class ProcessTemplateDataFunctions
 
     End Function
 
-    Public Shared Function getDataOfTableTag(ByVal Id As Long, ByVal Tag As String, Optional ByVal ExtendedIds As String = "") As DataTable
+    Public Shared Function getDataOfTableTag(ByVal Id As Long, ByVal Tag As String, Optional ByVal ExtendedIds As String = "") As DataSet
 
         Dim p(2) As SqlParameter
 
@@ -329,7 +329,7 @@ Public Class ProcessTemplateDataFunctions
         ' When ExtendedIds is omitted, an empty string is sent, not DBNull.
         p(2).Value = ExtendedIds
 
-        Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spTagProcessing_Tables", p).Tables(0)
+        Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spTagProcessing_Tables", p)
 
     End Function
 

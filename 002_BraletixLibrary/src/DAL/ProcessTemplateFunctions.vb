@@ -98,7 +98,7 @@ Public Class ProcessTemplateFunctions
 						' known to both passes is therefore filled from the invoice query, because
 						' it is gone by the time Translate runs.
 						translateInvoiceTags(InvoiceId, doc.Document)
-						Dim bTranslated As Boolean = BookingTagsTranslation.Translate(BookingId, 0, Nothing, doc.Document, False, 0)
+						BookingTagsTranslation.Translate(BookingId, 0, CType(Nothing, BookingMessage), doc.Document, False, 0)
 						' table ST tags
 						BookingTagsTranslation.translateTableTags("SUB_INVOICE_TABLES", InvoiceId, doc.Document, "")
 					Catch ex As Exception
@@ -181,7 +181,7 @@ Public Class ProcessTemplateFunctions
 				Dim bookingID As Int64 = Credits.getCreditBookingId(CreditId)
 				' CreditId goes in the last argument so credit-specific values are available to
 				' the booking translation.
-				Dim translated As Boolean = BookingTagsTranslation.Translate(bookingID, 0, Nothing, doc.Document, False, CreditId)
+				BookingTagsTranslation.Translate(bookingID, 0, CType(Nothing, BookingMessage), doc.Document, False, CreditId)
 				' table ST tags
 				BookingTagsTranslation.translateTableTags("INVOICE_CREDIT_TABLES", CreditId, doc.Document, "")
 				doc.EndUpdate()
@@ -301,7 +301,7 @@ Public Class ProcessTemplateFunctions
 						doc.BeginUpdate()
 						doc.LoadDocument(newFile)
 						translateInvoiceTags(InvoiceId, doc.Document)
-						Dim bTranslated As Boolean = BookingTagsTranslation.Translate(BookingId, 0, Nothing, doc.Document, False, 0)
+						BookingTagsTranslation.Translate(BookingId, 0, CType(Nothing, BookingMessage), doc.Document, False, 0)
 						' table ST tags
 						BookingTagsTranslation.translateTableTags("INVOICE_TABLES", InvoiceId, doc.Document, "")
 					Catch ex As Exception
@@ -379,7 +379,7 @@ Public Class ProcessTemplateFunctions
 				doc.BeginUpdate()
 				doc.LoadDocument(newFile)
 
-				Dim translated As Boolean = BookingTagsTranslation.Translate(BookingId, 0, Nothing, doc.Document, False, 0)
+				BookingTagsTranslation.Translate(BookingId, 0, CType(Nothing, BookingMessage), doc.Document, False, 0)
 				doc.EndUpdate()
 
 				If File.Exists(newFile) Then File.Delete(newFile)
@@ -445,7 +445,7 @@ Public Class ProcessTemplateFunctions
 				Dim doc As New DevExpress.XtraRichEdit.RichEditControl
 				doc.BeginUpdate()
 				doc.LoadDocument(newFile)
-				Dim translated As Boolean = BookingTagsTranslation.Translate(BookingId, 0, Nothing, doc.Document, False, 0)
+				BookingTagsTranslation.Translate(BookingId, 0, CType(Nothing, BookingMessage), doc.Document, False, 0)
 				' table ST tags
 				BookingTagsTranslation.translateTableTags("JOB_CONFIRMATION_TABLES", BookingId, doc.Document, "")
 				doc.EndUpdate()
@@ -510,7 +510,7 @@ Public Class ProcessTemplateFunctions
 				Dim doc As New DevExpress.XtraRichEdit.RichEditControl
 				doc.BeginUpdate()
 				doc.LoadDocument(newFile)
-				Dim translated As Boolean = BookingTagsTranslation.Translate(BookingId, 0, Nothing, doc.Document, False, 0)
+				BookingTagsTranslation.Translate(BookingId, 0, CType(Nothing, BookingMessage), doc.Document, False, 0)
 				doc.EndUpdate()
 
 				If File.Exists(newFile) Then File.Delete(newFile)
@@ -573,7 +573,7 @@ Public Class ProcessTemplateFunctions
 				Dim doc As New DevExpress.XtraRichEdit.RichEditControl
 				doc.BeginUpdate()
 				doc.LoadDocument(newFile)
-				Dim translated As Boolean = BookingTagsTranslation.Translate(BookingId, 0, Nothing, doc.Document, False, 0)
+				BookingTagsTranslation.Translate(BookingId, 0, CType(Nothing, BookingMessage), doc.Document, False, 0)
 				' table ST tags
 				BookingTagsTranslation.translateTableTags("CUSTOMER_FOLLOW_UP_TABLES", BookingId, doc.Document, "")
 				doc.EndUpdate()
@@ -762,7 +762,7 @@ Public Class ProcessTemplateFunctions
 				doc.LoadDocument(newFile)
 				' Transport image tags are filled before the general translation pass.
 				processTransportImages(BpudID, doc.Document)
-				Dim translated As Boolean = BookingTagsTranslation.Translate(BookingId, BpudID, Nothing, doc.Document, False, 0)
+				BookingTagsTranslation.Translate(BookingId, BpudID, CType(Nothing, BookingMessage), doc.Document, False, 0)
 				doc.EndUpdate()
 
 				If File.Exists(newFile) Then File.Delete(newFile)
@@ -833,7 +833,7 @@ Public Class ProcessTemplateFunctions
 				doc.BeginUpdate()
 				doc.LoadDocument(newFile)
 				processTransportImages(BpudID, doc.Document)
-				Dim translated As Boolean = BookingTagsTranslation.Translate(BookingId, BpudID, Nothing, doc.Document, False, 0)
+				BookingTagsTranslation.Translate(BookingId, BpudID, CType(Nothing, BookingMessage), doc.Document, False, 0)
 				doc.EndUpdate()
 
 				If File.Exists(newFile) Then File.Delete(newFile)
@@ -900,7 +900,7 @@ Public Class ProcessTemplateFunctions
 				Dim doc As New DevExpress.XtraRichEdit.RichEditControl
 				doc.BeginUpdate()
 				doc.LoadDocument(newFile)
-				Dim translated As Boolean = BookingTagsTranslation.Translate(BookingId, 0, Nothing, doc.Document, False, 0)
+				BookingTagsTranslation.Translate(BookingId, 0, CType(Nothing, BookingMessage), doc.Document, False, 0)
 				' table ST tags
 				BookingTagsTranslation.translateTableTags("SUPPLIER_REQUEST_TABLES", BookingId, doc.Document, "")
 				doc.EndUpdate()
@@ -971,7 +971,7 @@ Public Class ProcessTemplateFunctions
 				Dim doc As New DevExpress.XtraRichEdit.RichEditControl
 				doc.BeginUpdate()
 				doc.LoadDocument(newFile)
-				Dim translated As Boolean = BookingTagsTranslation.Translate(BookingId, 0, Nothing, doc.Document, False, 0)
+				BookingTagsTranslation.Translate(BookingId, 0, CType(Nothing, BookingMessage), doc.Document, False, 0)
 				doc.EndUpdate()
 
 				If File.Exists(newFile) Then File.Delete(newFile)
@@ -1304,7 +1304,7 @@ Public Class ProcessTemplateFunctions
 				PreStartTemplate.processPreStartResponses(BookingId, 0, doc.Document)
 
 
-				Dim translated As Boolean = BookingTagsTranslation.Translate(BookingId, 0, Nothing, doc.Document, False, 0)
+				BookingTagsTranslation.Translate(BookingId, 0, CType(Nothing, BookingMessage), doc.Document, False, 0)
 				doc.EndUpdate()
 				If File.Exists(newFile) Then File.Delete(newFile)
 
@@ -1416,7 +1416,7 @@ Public Class ProcessTemplateFunctions
 				Dim doc As New DevExpress.XtraRichEdit.RichEditControl
 				doc.BeginUpdate()
 				doc.LoadDocument(newFile)
-				Dim translated As Boolean = BookingTagsTranslation.Translate(BookingId, BpudID, Nothing, doc.Document, False, 0)
+				BookingTagsTranslation.Translate(BookingId, BpudID, CType(Nothing, BookingMessage), doc.Document, False, 0)
 				' table ST tags
 				BookingTagsTranslation.translateTableTags("TRANSPORTATION_TABLES", BpudID, doc.Document, "")
 				processTransportImages(BpudID, doc.Document)

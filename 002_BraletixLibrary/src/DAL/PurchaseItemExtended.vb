@@ -18,7 +18,7 @@ Public Class PurchaseItemExtended
             m_spArgs(0).Direction = ParameterDirection.Input
             m_spArgs(0).Value = purchaseID
 
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(DAL.Utils.ConnectionString, CommandType.StoredProcedure, "PurchaseItem_SelectAll_ByPurchaseID", m_spArgs)
+            Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "PurchaseItem_SelectAll_ByPurchaseID", m_spArgs)
 
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim dai As New DAL.PurchaseItem(dr)
@@ -48,7 +48,7 @@ Public Class PurchaseItemExtended
         m_spArgs(1).Value = SupplierID
 
         Try
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(DAL.Utils.ConnectionString, CommandType.StoredProcedure, "PurchaseItem_Select_ByDocketItemID", m_spArgs)
+            Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "PurchaseItem_Select_ByDocketItemID", m_spArgs)
 
             If ds Is Nothing Then Return Nothing
             If ds.Tables.Count < 1 Then Return Nothing

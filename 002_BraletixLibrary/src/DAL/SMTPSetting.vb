@@ -262,6 +262,9 @@ Public Class SMTPSetting
                                                  OrElse Not Boolean.TryParse(xmlElement.ChildNodes(i).InnerText, iecUseSSL) Then
                         iecUseSSL = False
                     End If
+
+                    ' 1 is SecureSocketOptions.Auto, the value getSMTPSetting gives a null ssl column.
+                    defaultSetting.SSL = If(iecUseSSL, 1, 0)
                 ElseIf attString = "smtpbcccustomer" Then
                     Dim iecBCCCustomer As Boolean = False
                     If String.IsNullOrEmpty(xmlElement.ChildNodes(i).InnerText) _

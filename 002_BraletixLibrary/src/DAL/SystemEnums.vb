@@ -9,6 +9,13 @@ Public Enum ScheduleAvailableShowType
     Hourly = 1
 End Enum
 
+''' <summary>
+''' Sent to Alert.InsertAlert as the alert's priority; ClientApp passes 1 for the same docket alert.
+''' </summary>
+Public Enum enuWebNotificationSource
+    BookingInfo = 1
+End Enum
+
 End Namespace
 
 Namespace SMSAPI

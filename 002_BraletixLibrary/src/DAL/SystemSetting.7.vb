@@ -12,13 +12,6 @@ Namespace DAL
     Partial Public Class SystemSetting
 
         ''' <summary>
-        ''' This is a public auto-property with its own hidden backing field, not a plain field.
-        ''' SupConfirmation_BCC_CusContact reads and writes through it, so both public names expose
-        ''' the same value. Removing or renaming this line breaks that wrapper.
-        ''' </summary>
-        Public Property mSupConfirmation_BCC_CusContact As Boolean
-
-        ''' <summary>
         ''' This string is Nothing until set, like the other string settings in this class. Callers
         ''' must handle Nothing as well as "".
         ''' </summary>

@@ -72,6 +72,15 @@ Public Class SystemSettingsExtended
 		OperatorInviteEmailContent = 49
 		SalesPerson = 50
 		InvoiceNotes = 51
+		' Read by the service under these element names.
+		Cancel = 52
+		New_Booking = 53
+		PreStart = 54
+		PreStartSubject = 55
+		Super = 56
+		SuperSubject = 57
+		SubbySubject = 58
+		Subconsultant = 59
 	End Enum
 	Public Enum TruckJobFormat
 		SameIJN = 0

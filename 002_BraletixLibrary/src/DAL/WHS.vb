@@ -423,7 +423,7 @@ Namespace DAL
                         ' control applies them as one batch.
                         richedit.BeginUpdate()
                         richedit.LoadDocument(WHSFilePath)
-                        BookingTagsTranslation.Translate(BookingID, 0, Nothing, richedit.Document, False, 0)
+                        BookingTagsTranslation.Translate(BookingID, 0, CType(Nothing, BookingMessage), richedit.Document, False, 0)
                         richedit.EndUpdate()
 
                         ' The scratch copy is no longer needed once the document is in memory. It
@@ -657,7 +657,7 @@ Namespace DAL
                         BookingTagsTranslation.translateSalesPersonTags(Nothing, salesPersonId, richedit.Document)
                         BookingTagsTranslation.translateCustomerTags(Nothing, customerId, richedit.Document)
                         BookingTagsTranslation.translateSiteAddressTags(Nothing, siteAddressId, richedit.Document)
-                        BookingTagsTranslation.Translate(0, 0, Nothing, richedit.Document, False, 0)
+                        BookingTagsTranslation.Translate(0, 0, CType(Nothing, BookingMessage), richedit.Document, False, 0)
                         richedit.EndUpdate()
 
                         If IO.File.Exists(WHSFilePath) Then

@@ -135,4 +135,13 @@ Namespace DAL
 
     End Class
 
+    ''' <summary>
+    ''' One GPS point of a timesheet; timestamp is ISO 8601 text.
+    ''' </summary>
+    Public Class timesheetGPS
+        Public Property latitude As Double
+        Public Property longitude As Double
+        Public Property timestamp As String
+    End Class
+
 End Namespace

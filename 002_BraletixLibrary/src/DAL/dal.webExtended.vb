@@ -70,23 +70,23 @@ Namespace DAL
                 If Not FileAttachmentID > 0 Then Return
 
                 ' Settings is shared and loaded lazily. The first call in the process fills it.
-                If Settings Is Nothing Then Settings = SystemSettingsExtended.SelectTopSystemSetting()
-                Dim g_ClientID As String = Settings.ClientID
+                If GlobalApp.Settings Is Nothing Then GlobalApp.Settings = SystemSettingsExtended.SelectTopSystemSetting()
+                Dim g_ClientID As String = GlobalApp.Settings.ClientID
 
                 ' An existing ActiveConnection supplies the client ID in place of the one in
                 ' Settings.
-                If ActiveConnection Is Nothing Then
-                    ActiveConnection = New BraletixConnection
-                    ActiveConnection.ConnectionString = ConnectionString
-                    ActiveConnection.isSelected = True
-                    ActiveConnection.ClientID = Settings.ClientID
+                If GlobalApp.ActiveConnection Is Nothing Then
+                    GlobalApp.ActiveConnection = New BraletixConnection
+                    GlobalApp.ActiveConnection.ConnectionString = ConnectionString
+                    GlobalApp.ActiveConnection.isSelected = True
+                    GlobalApp.ActiveConnection.ClientID = GlobalApp.Settings.ClientID
                 Else
-                    g_ClientID = ActiveConnection.ClientID
+                    g_ClientID = GlobalApp.ActiveConnection.ClientID
                 End If
 
                 ' These are shared fields on FileAttachment and must be set before
                 ' SelectFileAttachment. Every caller in the process sees the last values written.
-                _dorvirio.Attachment.DAL.FileAttachment.g_AttachmentLocation = Settings.AttachmentLocation
+                _dorvirio.Attachment.DAL.FileAttachment.g_AttachmentLocation = GlobalApp.Settings.AttachmentLocation
                 _dorvirio.Attachment.DAL.FileAttachment.g_ConnectionString = ConnectionString
                 _dorvirio.Attachment.DAL.FileAttachment.g_UserID = 1
                 _dorvirio.Attachment.DAL.FileAttachment.g_ClientId = g_ClientID
@@ -129,7 +129,7 @@ Namespace DAL
 
                 ' downloadFile returns a local path, or text starting with "Error" that is logged
                 ' below.
-                Dim resultPath As String = _dorvirio.Attachment.Utils.downloadFile(att.SourceId, att.Name, att.SourceType, Settings.FileLocationType, AddressOf LogError.Write)
+                Dim resultPath As String = _dorvirio.Attachment.Utils.downloadFile(att.SourceId, att.Name, att.SourceType, GlobalApp.Settings.FileLocationType, AddressOf LogError.Write)
                 If resultPath.Length > 0 AndAlso Not resultPath.StartsWith("Error") AndAlso File.Exists(resultPath) Then
 
                     Dim ext As String = Path.GetExtension(resultPath).ToLower().Trim
@@ -163,7 +163,7 @@ Namespace DAL
 
                                 ' Temporary files are deleted only after this upload returns. If
                                 ' it throws, they stay on disk and only the outer error is logged.
-                                _dorvirio.Attachment.Utils.SaveToFileSystem(resultPath, att.Name, att.SourceId, att.SourceType, Settings.FileLocationType, AddressOf LogError.Write, "", False, "")
+                                _dorvirio.Attachment.Utils.SaveToFileSystem(resultPath, att.Name, att.SourceId, att.SourceType, GlobalApp.Settings.FileLocationType, AddressOf LogError.Write, "", False, "")
 
                                 Library.Errors.LogError.Write(String.Format("webSignedDocument_AppendPDF OK: {0} is coppied to the server.", resultPath))
 
@@ -387,7 +387,7 @@ Namespace DAL
         ''' </summary>
         Public Shared Function SubmitSWMSWorkActivity(ByVal SWMSWorkActivityJSON As String) As Boolean
             Try
-                If Settings Is Nothing Then Settings = SystemSettingsExtended.SelectTopSystemSetting()
+                If GlobalApp.Settings Is Nothing Then GlobalApp.Settings = SystemSettingsExtended.SelectTopSystemSetting()
                 Dim objSWMSWorkActivity = JsonConvert.DeserializeObject(Of SWMSWorkActivity)(SWMSWorkActivityJSON)
                 If objSWMSWorkActivity IsNot Nothing Then
 
@@ -446,8 +446,8 @@ Namespace DAL
         ''' </summary>
         Public Shared Function SubmitLeaveRequest(ByVal JSONString As String) As Int32
             Try
-                If Settings Is Nothing Then
-                    Settings = SystemSettingsExtended.SelectTopSystemSetting()
+                If GlobalApp.Settings Is Nothing Then
+                    GlobalApp.Settings = SystemSettingsExtended.SelectTopSystemSetting()
                 End If
                 Dim leaveRequest = JsonConvert.DeserializeObject(Of LeaveRequest)(JSONString)
                 If leaveRequest IsNot Nothing Then

@@ -614,7 +614,7 @@ Partial Public Class webExtended
         params(1).Value = SupplierContactID
 
         Try
-            SqlHelper.ExecuteNonQuery(DAL.Utils.ConnectionString, CommandType.StoredProcedure, "AH_UpdateJobMode1", params)
+            SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "AH_UpdateJobMode1", params)
             Return True
         Catch ex As Exception
             Errors.LogError.Write(ex.Message + vbCrLf + ex.StackTrace, ex)
@@ -639,7 +639,7 @@ Partial Public Class webExtended
         params(2).Value = SupplierMachineID
 
         Try
-            SqlHelper.ExecuteNonQuery(DAL.Utils.ConnectionString, CommandType.StoredProcedure, "AH_UpdateJobMode2", params)
+            SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "AH_UpdateJobMode2", params)
             Return True
         Catch ex As Exception
             Errors.LogError.Write(ex.Message + vbCrLf + ex.StackTrace, ex)

@@ -1,5 +1,5 @@
 Imports Braletix.Library.DAL
-Imports Braletix.Library.BLL
+Imports BLL = Braletix.Library.DAL
 Imports Newtonsoft.Json.Linq
 Imports Newtonsoft.Json
 Imports System.Globalization

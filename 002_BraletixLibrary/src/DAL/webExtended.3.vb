@@ -21,6 +21,7 @@ Partial Public Class webExtended
 
     Public Shared Function CreateDocketFromFormData(ByVal JSONString As String, Optional ByVal BookingID As Integer = 0) As String
         Try
+            _cnnIxvaTor = Utils.ConnectionString
             Dim template365 As String = getAppPath()
 
             Dim tmpPath As String = getTMPFolder()
@@ -504,6 +505,55 @@ Partial Public Class webExtended
             Return ex.ToString
         End Try
     End Function
+
+    ''' <summary>
+    ''' Downloads the files uploaded with one form submission (the form API's file list, filtered
+    ''' by submission) into one zip in the temp folder and returns its path; "" when there are none.
+    ''' The API address and key come from the JotFormURL and JotFormAPIKey app settings.
+    ''' </summary>
+    Private Shared Function downloadAttachmentFiles(ByVal FormID As String, ByVal FormSubmissionID As String) As String
+        Dim apiKey As String = System.Configuration.ConfigurationManager.AppSettings("JotFormAPIKey")
+        If String.IsNullOrEmpty(apiKey) Then Return ""
+        Dim apiUrl As String = If(System.Configuration.ConfigurationManager.AppSettings("JotFormURL"), "https://api.jotform.com")
+        Dim folder As String = Path.Combine(getTMPFolder(), FormSubmissionID)
+        Dim zipPath As String = folder & ".zip"
+        Using client As New WebClient()
+            ServicePointManager.SecurityProtocol = ServicePointManager.SecurityProtocol Or SecurityProtocolType.Tls12
+            Dim response = Newtonsoft.Json.JsonConvert.DeserializeObject(Of JotAttachmentResponse)(client.DownloadString(String.Format("{0}/form/{1}/files?apiKey={2}", apiUrl.TrimEnd("/"c), FormID, apiKey)))
+            If response Is Nothing OrElse response.content Is Nothing Then Return ""
+            Dim files = response.content.Where(Function(f) f.submission_id = FormSubmissionID).ToList()
+            If files.Count = 0 Then Return ""
+            Directory.CreateDirectory(folder)
+            For Each f In files
+                client.DownloadFile(f.url, Path.Combine(folder, Path.GetFileName(f.name)))
+            Next
+        End Using
+        If File.Exists(zipPath) Then File.Delete(zipPath)
+        IO.Compression.ZipFile.CreateFromDirectory(folder, zipPath)
+        Directory.Delete(folder, True)
+        Return zipPath
+    End Function
+
+    ''' <summary>
+    ''' Sends the day-works files to the web docket alert address (webSetting.DocketAlertEmailTo);
+    ''' nothing is sent when that address is empty.
+    ''' </summary>
+    Private Shared Sub sendEmailSolmetia(ByVal Files() As String, ByVal EmailSubject As String, ByVal JobNumber As String)
+        Dim setting As webSetting = webSetting.SelectwebSetting(1)
+        If setting Is Nothing OrElse String.IsNullOrWhiteSpace(setting.DocketAlertEmailTo) Then Return
+        EmailUtils.SendEmail(String.Format("Day works report for job {0} attached.", JobNumber), setting.DocketAlertEmailTo, EmailSubject, Files:=Files)
+    End Sub
+
+    ''' <summary>
+    ''' Marks the form submission as turned into a docket.
+    ''' </summary>
+    Private Shared Sub updateJobForm(ByVal FormSubmissionID As String)
+        Dim param(0) As SqlParameter
+        param(0) = New SqlParameter("@FormSubmissionID", SqlDbType.VarChar)
+        param(0).Direction = ParameterDirection.Input
+        param(0).Value = FormSubmissionID
+        SqlHelper.ExecuteNonQuery(_cnnIxvaTor, CommandType.StoredProcedure, "Forms_Update_JobForm", param)
+    End Sub
 
     Private Shared Function IsPathInsideFolder(ByVal folder As String, ByVal filePath As String) As Boolean
         Dim baseFull As String = Path.GetFullPath(If(String.IsNullOrEmpty(folder), ".", folder)).TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar) & Path.DirectorySeparatorChar

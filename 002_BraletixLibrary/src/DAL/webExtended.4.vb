@@ -37,6 +37,41 @@ Namespace DAL
             Return 0
         End Function
         ''' <summary>
+        ''' Reads a timesheet date ("yyyy-MM-dd", "dd/MM/yyyy", "dd-MM-yyyy", else the current
+        ''' culture); Nothing when it cannot be read.
+        ''' </summary>
+        Private Shared Function convertString2Date(ByVal value As String) As Date?
+            Dim result As Date
+            If Date.TryParseExact(value, {"yyyy-MM-dd", "dd/MM/yyyy", "dd-MM-yyyy"}, System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, result) _
+                OrElse Date.TryParse(value, result) Then
+                Return result.Date
+            End If
+            Return Nothing
+        End Function
+
+        ''' <summary>
+        ''' The time of day in value (such as "07:30" or "7:30 AM") on the given day; Nothing when
+        ''' value holds no time.
+        ''' </summary>
+        Private Shared Function parseTime(ByVal value As String, ByVal day As Date) As Date?
+            Dim result As Date
+            If String.IsNullOrWhiteSpace(value) OrElse Not Date.TryParse(value, System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, result) Then
+                Return Nothing
+            End If
+            Return day.Date.Add(result.TimeOfDay)
+        End Function
+
+        ''' <summary>
+        ''' An ISO 8601 timestamp as local time; DBNull when it cannot be read.
+        ''' </summary>
+        Private Shared Function convert8601(ByVal value As String) As Object
+            Dim result As DateTimeOffset
+            If DateTimeOffset.TryParse(value, System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.AssumeLocal, result) Then
+                Return result.LocalDateTime
+            End If
+            Return DBNull.Value
+        End Function
+        ''' <summary>
         ''' Returns True only when the header and every child list were written. It returns False
         ''' when the JSON deserializes to Nothing, when the timesheet is already approved, or on any
         ''' exception, which is logged. Each stored procedure call runs separately with no

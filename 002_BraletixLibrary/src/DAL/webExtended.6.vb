@@ -515,8 +515,8 @@ Namespace DAL
                         End If
                     End If
 
-                    Dim subjectTemplate As New BookingMessage(Braletix.Library.SystemSettingsExtended.BookingMessage.WebDocketNotificationSubject, -1)
-                    Dim messageTemplate As New BookingMessage(Braletix.Library.SystemSettingsExtended.BookingMessage.WebDocketNotificationContent, -1)
+                    Dim subjectTemplate As New BookingMessage(SystemSettingsExtended.BookingMessage.WebDocketNotificationSubject, -1)
+                    Dim messageTemplate As New BookingMessage(SystemSettingsExtended.BookingMessage.WebDocketNotificationContent, -1)
 
                     BookingTagsTranslation.Translate(bookingId, 0, subjectTemplate, Nothing, False, 0)
                     BookingTagsTranslation.Translate(bookingId, 0, messageTemplate, Nothing, False, 0)
@@ -575,6 +575,27 @@ Namespace DAL
                 LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
             End Try
 
+        End Sub
+
+        ''' <summary>
+        ''' For a pre-start without a booking: the notification names the operator and the asset.
+        ''' </summary>
+        Public Shared Sub createPreStartNotification(ByVal data As PrestartHeader)
+            Try
+                Dim params(2) As SqlParameter
+                params(0) = New SqlParameter("@BookingID", SqlDbType.Int)
+                params(0).Direction = ParameterDirection.Input
+                params(0).Value = 0
+                params(1) = New SqlParameter("@SupplierContactID", SqlDbType.BigInt)
+                params(1).Direction = ParameterDirection.Input
+                params(1).Value = data.supplierContactID
+                params(2) = New SqlParameter("@SupplierMachineID", SqlDbType.BigInt)
+                params(2).Direction = ParameterDirection.Input
+                params(2).Value = data.supplierMachineID
+                SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "spCreatePrestartNotification", params)
+            Catch ex As Exception
+                LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
+            End Try
         End Sub
 
 #End Region

@@ -200,7 +200,7 @@ Namespace DAL.EmailClients
                 If Message.Attachments IsNot Nothing AndAlso Message.Attachments.Count > 0 Then
                     For Each att In Message.Attachments
                         ' Attachment paths that do not exist on disk are skipped silently.
-                        If IO.File.Exists(att) Then
+                        If System.IO.File.Exists(att) Then
                             emailBuilder.Attachments.Add(att)
                         End If
                     Next

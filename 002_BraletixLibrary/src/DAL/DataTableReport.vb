@@ -1,0 +1,81 @@
+Imports DevExpress.XtraReports.UI
+
+Namespace DAL
+''' <summary>
+''' A report that prints its DataSource table as it comes: a title, the column names and one row
+''' per data row. The mobile quote, signed-document and SWMS work-activity reports take this form.
+''' </summary>
+Public Class DataTableReport
+    Inherits XtraReport
+
+    Private ReadOnly m_Title As String
+    Private m_Built As Boolean = False
+
+    Public Sub New(ByVal Title As String)
+        m_Title = Title
+    End Sub
+
+    ''' <summary>
+    ''' The bands are built from the bound table's columns the first time the report prints.
+    ''' </summary>
+    Private Sub BuildBands() Handles MyBase.BeforePrint
+        If m_Built Then Return
+        Dim table As DataTable = TryCast(DataSource, DataTable)
+        If table Is Nothing AndAlso TypeOf DataSource Is DataSet Then table = CType(DataSource, DataSet).Tables(DataMember)
+        If table Is Nothing Then Return
+        m_Built = True
+        Dim width As Single = PageWidth - Margins.Left - Margins.Right
+        Dim header As New ReportHeaderBand With {.HeightF = 50}
+        header.Controls.Add(New XRLabel With {.Text = m_Title, .WidthF = width, .HeightF = 25})
+        Dim captions As XRTable = NewRow(table, width, True)
+        captions.TopF = 25
+        header.Controls.Add(captions)
+        Dim detail As New DetailBand With {.HeightF = 25}
+        detail.Controls.Add(NewRow(table, width, False))
+        Bands.AddRange(New Band() {header, detail})
+    End Sub
+
+    ''' <summary>
+    ''' A one-row table with a cell per column: the column names, or the current row's values.
+    ''' </summary>
+    Private Shared Function NewRow(ByVal table As DataTable, ByVal width As Single, ByVal captions As Boolean) As XRTable
+        Dim row As New XRTableRow
+        For Each column As DataColumn In table.Columns
+            Dim cell As New XRTableCell
+            If captions Then
+                cell.Text = column.ColumnName
+            Else
+                cell.DataBindings.Add(New XRBinding("Text", Nothing, column.ColumnName))
+            End If
+            row.Cells.Add(cell)
+        Next
+        Dim result As New XRTable With {.WidthF = width, .HeightF = 25}
+        result.Rows.Add(row)
+        Return result
+    End Function
+End Class
+
+''' <summary>
+''' The mobile quote; UserID is the user the quote is printed for.
+''' </summary>
+Public Class rptQuoteMobile
+    Inherits DataTableReport
+    Public Sub New(ByVal UserID As Integer)
+        MyBase.New("Quote")
+    End Sub
+End Class
+
+Public Class rptwebSignedDocument
+    Inherits DataTableReport
+    Public Sub New(ByVal FileAttachmentID As Integer)
+        MyBase.New("Signed by")
+    End Sub
+End Class
+
+Public Class rptWebSWMSWorkActivity
+    Inherits DataTableReport
+    Public Sub New(ByVal FileAttachmentID As Integer)
+        MyBase.New("SWMS work activity")
+    End Sub
+End Class
+End Namespace
