@@ -358,7 +358,7 @@ Partial Public Class ClientApp
 
                     rpt.ExportToPdf(tempFileName)
 
-                    Dim sendResult As Boolean = CBool(EmailUtils.SendEmail($"As requested, Northwind Equipment Rentals (NER) has pleasure in submitting the attached quotation for above mentioned project." & vbCrLf &
+                    Dim sendResult As Boolean = String.IsNullOrEmpty(EmailUtils.SendEmail($"As requested, Northwind Equipment Rentals (NER) has pleasure in submitting the attached quotation for above mentioned project." & vbCrLf &
                     $"If you have any further queries, please do not hesitate contacting me to discuss." & vbCrLf & vbCrLf &
                     $"Kind regards," & vbCrLf &
                     $"{TeamMember.FullName}" & vbCrLf &
