@@ -28,7 +28,7 @@ Public Class DataTableReport
         Dim header As New ReportHeaderBand With {.HeightF = 50}
         header.Controls.Add(New XRLabel With {.Text = m_Title, .WidthF = width, .HeightF = 25})
         Dim captions As XRTable = NewRow(table, width, True)
-        captions.TopF = 25
+        captions.LocationFloat = New DevExpress.Utils.PointFloat(0, 25)
         header.Controls.Add(captions)
         Dim detail As New DetailBand With {.HeightF = 25}
         detail.Controls.Add(NewRow(table, width, False))

@@ -394,7 +394,7 @@ Partial Public Class webExtended
             Dim _FileSize As Decimal = _dorvirio.Attachment.Utils.SizeInKB(_FileName)
 
             If IO.File.Exists(_FileName) Then
-                _dorvirio.Attachment.Utils.SaveToFileSystem(_FileName, _FileNameOnly, BookingID, _dorvirio.Attachment.DAL.SourceType.tblBooking, GlobalApp.Settings.FileLocationType, AddressOf Errors.LogError.Write, "", False, "")
+                _dorvirio.Attachment.Utils.SaveToFileSystem(_FileName, _FileNameOnly, BookingID, _dorvirio.Attachment.DAL.SourceType.Booking, GlobalApp.Settings.FileLocationType, AddressOf Errors.LogError.Write, "", False, "")
             End If
 
             Try
@@ -429,7 +429,7 @@ Partial Public Class webExtended
                     Dim strWebBackupLoc As String = _dorvirio.Attachment.DAL.FileAttachmentExtended.getWebBackupLocation(1)
 
                     If strWebBackupLoc.Length > 0 And clientId <> "VALNERIA" Then
-                        _dorvirio.Attachment.Utils.SaveToFileSystem(_FileName, _FileNameOnly, BookingID, _dorvirio.Attachment.DAL.SourceType.tblBooking, GlobalApp.Settings.FileLocationType, AddressOf Errors.LogError.Write, strWebBackupLoc, isC2C, "")
+                        _dorvirio.Attachment.Utils.SaveToFileSystem(_FileName, _FileNameOnly, BookingID, _dorvirio.Attachment.DAL.SourceType.Booking, GlobalApp.Settings.FileLocationType, AddressOf Errors.LogError.Write, strWebBackupLoc, isC2C, "")
                     End If
                 Catch ex As Exception
 
@@ -443,7 +443,7 @@ Partial Public Class webExtended
                     Dim strWebBackupLoc As String = _dorvirio.Attachment.DAL.FileAttachmentExtended.getWebBackupLocation(2)
 
                     If strWebBackupLoc.Length > 0 And (clientId <> "RALBEMEX" And clientId <> "VALNERIA") Then
-                        _dorvirio.Attachment.Utils.SaveToFileSystem(_FileName, _FileNameOnly, BookingID, _dorvirio.Attachment.DAL.SourceType.tblBooking, GlobalApp.Settings.FileLocationType, AddressOf Errors.LogError.Write, strWebBackupLoc, isC2C, "")
+                        _dorvirio.Attachment.Utils.SaveToFileSystem(_FileName, _FileNameOnly, BookingID, _dorvirio.Attachment.DAL.SourceType.Booking, GlobalApp.Settings.FileLocationType, AddressOf Errors.LogError.Write, strWebBackupLoc, isC2C, "")
                     End If
                 Catch ex As Exception
 

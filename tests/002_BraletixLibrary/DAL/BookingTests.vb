@@ -1,0 +1,30 @@
+Imports Braletix.Library.DAL
+
+<Collection("SQL stand-in")>
+Public Class BookingTests
+    <Fact>
+    Public Sub SelectedBookingIsUpdatedWithItsFields()
+        Dim db As New StandInDatabase()
+        db.Answer("Booking_Select", "BookingID,CustomerID,Notes,BookingDate,RentalType,DepotTime,Rate",
+                  {7, 3, "old", New Date(2025, 3, 4), 2, DBNull.Value, "120"})
+        Dim job = Booking.SelectBooking(7)
+        Assert.Equal(BookingExtended.RentalTypeEnum.NonOperated, job.RentalType)
+        Assert.False(job.DepotTime.HasValue)
+
+        job.Notes = "new"
+        Assert.Equal(0, BookingExtended.UpdateBooking(job))
+        Dim line = db.Executed
+        Assert.StartsWith("StoredProcedure Booking_Update @BookingID=7 ", line)
+        Assert.Contains(" @CustomerID=3 ", line)
+        Assert.Contains(" @Notes=new ", line)
+        Assert.Contains(" @RentalType=2 ", line)
+        Assert.Contains(" @Rate=120 ", line)
+        Assert.Contains(" @DepotTime=NULL ", line)
+    End Sub
+
+    <Fact>
+    Public Sub MissingBookingGivesNothing()
+        Dim db As New StandInDatabase()
+        Assert.Null(Booking.SelectBooking(7))
+    End Sub
+End Class
