@@ -71,7 +71,7 @@ Public Class EmailUtils
             ' the next check.
             Dim smtp = DAL.SMTPSetting.getSMTPSetting()
 
-            If smtp.DeliveryMethod = DAL.SMTPSetting.SMTPMethods.Normal Then
+            If smtp.DeliveryMethod = DAL.SMTPSetting.SMTPMethods.SMTPServer Then
 
                 Dim ss As New DAL.EmailClients.EmailNormal(smtp, useEmailFromThisUser)
                 If ss.isSTMPReady() = False Then
@@ -115,7 +115,7 @@ Public Class EmailUtils
 
             Dim smtp = DAL.SMTPSetting.getSMTPSetting()
 
-            If smtp.DeliveryMethod = DAL.SMTPSetting.SMTPMethods.Normal Then
+            If smtp.DeliveryMethod = DAL.SMTPSetting.SMTPMethods.SMTPServer Then
 
                 Dim ss As New DAL.EmailClients.EmailNormal(smtp, useEmailFromThisUser)
                 ss.cancelToken = token

@@ -79,3 +79,18 @@ Public Enum SearchTextOptions
     <Description("Contains")>
     Contain
 End Enum
+
+''' <summary>
+''' The SystemSettingID that SystemSettingsExtended.SelectSystemSetting reads; the settings row is
+''' number 1.
+''' </summary>
+Public Enum enumSystemSettingID
+    enuSS_AllSettings = 1
+End Enum
+
+''' <summary>
+''' The filterMode that Contacts.getLinkObject sends; 1 is its default.
+''' </summary>
+Public Enum LinkType
+    Supplier = 1
+End Enum

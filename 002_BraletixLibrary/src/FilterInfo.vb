@@ -214,23 +214,23 @@ Public Class FilterInfo
                         End If
                     End If
                 ElseIf FilterType = FilterType.CustomerOrderNumber AndAlso FilterByText IsNot Nothing Then
-                    Return String.Format("Order #: {0}", FilterByText.ib)
+                    Return String.Format("Order #: {0}", FilterByText.Value)
                 ElseIf FilterType = FilterType.InvoiceNumber AndAlso FilterByText IsNot Nothing Then
-                    Return String.Format("Inv #: {0}", FilterByText.ib)
+                    Return String.Format("Inv #: {0}", FilterByText.Value)
                 ElseIf FilterType = FilterType.AssetID AndAlso FilterByText IsNot Nothing Then
                     ' This caption uses two-digit years and reads both dates, so an AssetID filter
                     ' with text must also carry DateFrom and DateTo.
-                    Return String.Format("Asset#: {0}, From: {1:dd/MM/yy} - To: {2:dd/MM/yy}", FilterByText.ib, DateFrom.Value, DateTo.Value)
+                    Return String.Format("Asset#: {0}, From: {1:dd/MM/yy} - To: {2:dd/MM/yy}", FilterByText.Value, DateFrom.Value, DateTo.Value)
                 ElseIf FilterType = FilterType.DocketNumber AndAlso FilterByText IsNot Nothing Then
-                    Return String.Format("Docket#: {0}", FilterByText.ib)
+                    Return String.Format("Docket#: {0}", FilterByText.Value)
                 ElseIf FilterType = FilterType.BookingID AndAlso FilterByText IsNot Nothing Then
-                    Return String.Format("Booking #: {0}", FilterByText.ib)
+                    Return String.Format("Booking #: {0}", FilterByText.Value)
                 ElseIf FilterType = FilterType.DumpSiteOrderID AndAlso FilterByText IsNot Nothing Then
-                    Return String.Format("Dumpsite Ord #: {0}", FilterByText.ib)
+                    Return String.Format("Dumpsite Ord #: {0}", FilterByText.Value)
                 ElseIf FilterType = FilterType.WorkOrderNumber AndAlso FilterByText IsNot Nothing Then
-                    Return String.Format("Work Order #: {0}", FilterByText.ib)
+                    Return String.Format("Work Order #: {0}", FilterByText.Value)
                 ElseIf FilterType = FilterType.CustomerAbbreviation AndAlso FilterByText IsNot Nothing Then
-                    Return String.Format("Cust. Abbr: {0}", FilterByText.ib)
+                    Return String.Format("Cust. Abbr: {0}", FilterByText.Value)
                 Else
                     ' Generic caption made of the filter description, the search option
                     ' description and the quoted text. For example, InternalJobNumber with Contain
@@ -243,9 +243,9 @@ Public Class FilterInfo
                     If FilterByText Is Nothing Then
                         Return filterTypeDesc
                     ElseIf Me.FilterType = FilterType.AssetID Then
-                        Return String.Format("{0} {1} '{2}' from {3:dd/MM/yyyy} to {4:dd/MM/yyyy}", filterTypeDesc, FilterByText.searchOption.ToString(), FilterByText.ib, DateFrom, DateTo)
+                        Return String.Format("{0} {1} '{2}' from {3:dd/MM/yyyy} to {4:dd/MM/yyyy}", filterTypeDesc, FilterByText.searchOption.ToString(), FilterByText.Value, DateFrom, DateTo)
                     Else
-                        Return String.Format("{0} {1} '{2}'", filterTypeDesc, searchType, FilterByText.ib)
+                        Return String.Format("{0} {1} '{2}'", filterTypeDesc, searchType, FilterByText.Value)
                     End If
                 End If
             End If

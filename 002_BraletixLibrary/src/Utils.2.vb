@@ -375,7 +375,7 @@ Public Class Utils
         ' Lowercasing first is needed because ToTitleCase leaves all-uppercase words unchanged.
         ' Null input throws.
         source = source.ToLower()
-        Return Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(source)
+        Return System.Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(source)
 
     End Function
 

@@ -1,5 +1,4 @@
 Imports Bugsnag
-Imports Bugsnag.Payload
 
 Namespace Errors
 Public Class LogError
@@ -35,7 +34,7 @@ Public Class LogError
                 "UTC: " & DateTime.UtcNow.ToString("o") & Environment.NewLine &
                 "Machine: " & Environment.MachineName & Environment.NewLine &
                 "User: " & Environment.UserName & Environment.NewLine &
-                "Version: " & Reflection.Assembly.GetEntryAssembly()?.GetName().Version?.ToString() & Environment.NewLine &
+                "Version: " & System.Reflection.Assembly.GetEntryAssembly()?.GetName().Version?.ToString() & Environment.NewLine &
                 Environment.NewLine &
                 ex.ToString() & Environment.NewLine & Environment.NewLine
 
@@ -57,7 +56,7 @@ Public Class LogError
             SyncLock _lock
                 If _BugsnagClient Is Nothing Then
                     Dim config = New Configuration("YOUR_BUGSNAG_API_KEY")
-                    config.AppVersion = Reflection.AssemblyName.GetAssemblyName("Braletix.exe").Version.ToString()
+                    config.AppVersion = System.Reflection.AssemblyName.GetAssemblyName("Braletix.exe").Version.ToString()
                     config.ReleaseStage = "production"
                     _BugsnagClient = New Client(config)
                     ' This callback runs for every report as it is sent, so the client ID and user

@@ -1,0 +1,15 @@
+''' <summary>
+''' The button the library's forms place.
+''' </summary>
+Public Class BaseButton
+    Inherits DevExpress.XtraEditors.SimpleButton
+
+    Public Sub New(ByVal container As System.ComponentModel.IContainer)
+        MyClass.New()
+    End Sub
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+End Class

@@ -1,0 +1,19 @@
+''' <summary>
+''' Grid column that adds a translation key.
+''' </summary>
+Public Class BaseGridColumn
+    Inherits DevExpress.XtraGrid.Columns.GridColumn
+
+    Public Sub New(ByVal container As System.ComponentModel.IContainer)
+        MyClass.New()
+    End Sub
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    <System.ComponentModel.Description("Translation Name used to get the translation from XML")>
+    <System.ComponentModel.DefaultValue("")>
+    Public Property TranslationName As String = String.Empty
+
+End Class

@@ -1,0 +1,28 @@
+Namespace Errors
+''' <summary>
+''' Tells the user about a handled error: what happened, how the user is affected, what the user
+''' can do, and the error's own message.
+''' </summary>
+Public Class HandledExceptionManager
+
+    Public Enum UserErrorDefaultButton
+        [Default]
+        Button1
+        Button2
+        Button3
+    End Enum
+
+    Public Shared Function ShowDialog(ByVal strWhatHappened As String, ByVal strHowUserAffected As String, ByVal strWhatUserCanDo As String, ByVal exceptionCaught As Exception, ByVal Buttons As MessageBoxButtons, ByVal Icon As MessageBoxIcon, ByVal DefaultButton As UserErrorDefaultButton) As DialogResult
+        Dim text As String = strWhatHappened & vbCrLf & vbCrLf & strHowUserAffected & vbCrLf & vbCrLf & strWhatUserCanDo
+        If exceptionCaught IsNot Nothing Then
+            text &= vbCrLf & vbCrLf & exceptionCaught.Message
+        End If
+        ' Default and Button1 both make the first button the default one.
+        Dim button As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1
+        If DefaultButton = UserErrorDefaultButton.Button2 Then button = MessageBoxDefaultButton.Button2
+        If DefaultButton = UserErrorDefaultButton.Button3 Then button = MessageBoxDefaultButton.Button3
+        Return MessageBox.Show(text, Application.ProductName, Buttons, Icon, button)
+    End Function
+
+End Class
+End Namespace
