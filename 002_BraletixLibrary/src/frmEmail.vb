@@ -350,4 +350,12 @@ Public Class frmEmail
         End If
     End Sub
 
+    ''' <summary>
+    ''' Closing a booking's tab leaves that booking's email out of the send.
+    ''' </summary>
+    Private Sub XtraTabControl1_CloseButtonClick(sender As Object, e As EventArgs)
+        Dim page As XtraTabPage = TryCast(DirectCast(e, DevExpress.XtraTab.ViewInfo.ClosePageButtonEventArgs).Page, XtraTabPage)
+        If page IsNot Nothing Then XtraTabControl1.TabPages.Remove(page)
+    End Sub
+
 End Class

@@ -55,7 +55,7 @@ Partial Class rptAssetQRCode
         Me.lblHeader.Multiline = True
         Me.lblHeader.Name = "lblHeader"
         Me.lblHeader.Padding = New DevExpress.XtraPrinting.PaddingInfo(2, 2, 0, 0, 100.0!)
-        Me.lblHeader.SizeF = New System.Drawing.SizeF(733.9583!, 34.dorvirio39!)
+        Me.lblHeader.SizeF = New System.Drawing.SizeF(733.9583!, 34.039!)
         Me.lblHeader.StylePriority.UseFont = False
         Me.lblHeader.StylePriority.UseTextAlignment = False
         Me.lblHeader.Text = "Internal"
@@ -125,11 +125,11 @@ Partial Class rptAssetQRCode
         '
         Me.lblAssetID1.CanGrow = False
         Me.lblAssetID1.Font = New DevExpress.Drawing.DXFont("Tahoma", 20.0!, DevExpress.Drawing.DXFontStyle.Bold)
-        Me.lblAssetID1.LocationFloat = New DevExpress.Utils.PointFloat(17.04166!, 65.dorvirio39!)
+        Me.lblAssetID1.LocationFloat = New DevExpress.Utils.PointFloat(17.04166!, 65.039!)
         Me.lblAssetID1.Multiline = True
         Me.lblAssetID1.Name = "lblAssetID1"
         Me.lblAssetID1.Padding = New DevExpress.XtraPrinting.PaddingInfo(2, 2, 0, 0, 100.0!)
-        Me.lblAssetID1.SizeF = New System.Drawing.SizeF(733.9583!, 34.dorvirio39!)
+        Me.lblAssetID1.SizeF = New System.Drawing.SizeF(733.9583!, 34.039!)
         Me.lblAssetID1.StylePriority.UseFont = False
         Me.lblAssetID1.StylePriority.UseTextAlignment = False
         Me.lblAssetID1.Text = "lblAssetID1"
@@ -153,7 +153,7 @@ Partial Class rptAssetQRCode
         '
         'TopMargin
         '
-        Me.TopMargin.HeightF = 34.dorvirio39!
+        Me.TopMargin.HeightF = 34.039!
         Me.TopMargin.Name = "TopMargin"
         Me.TopMargin.Padding = New DevExpress.XtraPrinting.PaddingInfo(0, 0, 0, 0, 100.0!)
         Me.TopMargin.TextAlignment = DevExpress.XtraPrinting.TextAlignment.TopLeft

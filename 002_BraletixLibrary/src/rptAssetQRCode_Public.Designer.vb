@@ -55,7 +55,7 @@ Partial Class rptAssetQRCode_Public
         Me.lblHeader.LocationFloat = New DevExpress.Utils.PointFloat(10.0!, 0.0!)
         Me.lblHeader.Name = "lblHeader"
         Me.lblHeader.Padding = New DevExpress.XtraPrinting.PaddingInfo(2, 2, 0, 0, 100.0!)
-        Me.lblHeader.SizeF = New System.Drawing.SizeF(738.422!, 34.dorvirio39!)
+        Me.lblHeader.SizeF = New System.Drawing.SizeF(738.422!, 34.039!)
         Me.lblHeader.StylePriority.UseFont = False
         Me.lblHeader.StylePriority.UseTextAlignment = False
         Me.lblHeader.Text = "Public"

@@ -79,7 +79,7 @@ Partial Class rptEquipment_Public
         '
         Me.XrPictureBox4.BackColor = System.Drawing.Color.FromArgb(CType(CType(12, Byte), Integer), CType(CType(16, Byte), Integer), CType(CType(15, Byte), Integer))
         Me.XrPictureBox4.ImageSource = New DevExpress.XtraPrinting.Drawing.ImageSource(My.Resources.Resources._1, True)
-        Me.XrPictureBox4.LocationFloat = New DevExpress.Utils.PointFloat(414.8599!, 34.dorvirio38!)
+        Me.XrPictureBox4.LocationFloat = New DevExpress.Utils.PointFloat(414.8599!, 34.038!)
         Me.XrPictureBox4.Name = "XrPictureBox4"
         Me.XrPictureBox4.SizeF = New System.Drawing.SizeF(612.7864!, 384.7556!)
         Me.XrPictureBox4.Sizing = DevExpress.XtraPrinting.ImageSizeMode.StretchImage
@@ -228,7 +228,7 @@ Partial Class rptEquipment_Public
         '
         'XrPictureBox1
         '
-        Me.XrPictureBox1.LocationFloat = New DevExpress.Utils.PointFloat(70.62986!, 34.dorvirio38!)
+        Me.XrPictureBox1.LocationFloat = New DevExpress.Utils.PointFloat(70.62986!, 34.038!)
         Me.XrPictureBox1.Name = "XrPictureBox1"
         Me.XrPictureBox1.SizeF = New System.Drawing.SizeF(331.1248!, 384.7556!)
         '
@@ -248,7 +248,7 @@ Partial Class rptEquipment_Public
         '
         'TopMargin
         '
-        Me.TopMargin.HeightF = 34.dorvirio39!
+        Me.TopMargin.HeightF = 34.039!
         Me.TopMargin.Name = "TopMargin"
         Me.TopMargin.Padding = New DevExpress.XtraPrinting.PaddingInfo(0, 0, 0, 0, 100.0!)
         Me.TopMargin.TextAlignment = DevExpress.XtraPrinting.TextAlignment.TopLeft
@@ -278,7 +278,7 @@ Partial Class rptEquipment_Public
         Me.DataMember = "EquipmentQR"
         Me.DataSource = Me.LeReports1
         Me.Landscape = True
-        Me.Margins = New DevExpress.Drawing.DXMargins(25.0!, 25.0!, 34.dorvirio39!, 0.0!)
+        Me.Margins = New DevExpress.Drawing.DXMargins(25.0!, 25.0!, 34.039!, 0.0!)
         Me.PageHeight = 827
         Me.PageWidth = 1169
         Me.PaperKind = DevExpress.Drawing.Printing.DXPaperKind.A4

@@ -151,7 +151,7 @@ Partial Class rptOperatorQRCode_Public
         Me.XrLabel2.Multiline = True
         Me.XrLabel2.Name = "XrLabel2"
         Me.XrLabel2.Padding = New DevExpress.XtraPrinting.PaddingInfo(2, 2, 0, 0, 100.0!)
-        Me.XrLabel2.SizeF = New System.Drawing.SizeF(331.1246!, 34.dorvirio39!)
+        Me.XrLabel2.SizeF = New System.Drawing.SizeF(331.1246!, 34.039!)
         Me.XrLabel2.StylePriority.UseFont = False
         Me.XrLabel2.StylePriority.UseTextAlignment = False
         Me.XrLabel2.TextAlignment = DevExpress.XtraPrinting.TextAlignment.MiddleCenter
@@ -194,7 +194,7 @@ Partial Class rptOperatorQRCode_Public
         Me.XrBarCode1.Alignment = DevExpress.XtraPrinting.TextAlignment.MiddleCenter
         Me.XrBarCode1.AutoModule = True
         Me.XrBarCode1.DataBindings.AddRange(New DevExpress.XtraReports.UI.XRBinding() {New DevExpress.XtraReports.UI.XRBinding("Text", Nothing, "OperatorQRCode.barcode")})
-        Me.XrBarCode1.LocationFloat = New DevExpress.Utils.PointFloat(129.6299!, 75.dorvirio36!)
+        Me.XrBarCode1.LocationFloat = New DevExpress.Utils.PointFloat(129.6299!, 75.036!)
         Me.XrBarCode1.Name = "XrBarCode1"
         Me.XrBarCode1.Padding = New DevExpress.XtraPrinting.PaddingInfo(10, 10, 0, 0, 100.0!)
         Me.XrBarCode1.ShowText = False
@@ -240,7 +240,7 @@ Partial Class rptOperatorQRCode_Public
         '
         'XrPictureBox1
         '
-        Me.XrPictureBox1.LocationFloat = New DevExpress.Utils.PointFloat(70.62986!, 34.dorvirio38!)
+        Me.XrPictureBox1.LocationFloat = New DevExpress.Utils.PointFloat(70.62986!, 34.038!)
         Me.XrPictureBox1.Name = "XrPictureBox1"
         Me.XrPictureBox1.SizeF = New System.Drawing.SizeF(331.1248!, 384.7556!)
         '
@@ -260,7 +260,7 @@ Partial Class rptOperatorQRCode_Public
         '
         'TopMargin
         '
-        Me.TopMargin.HeightF = 34.dorvirio39!
+        Me.TopMargin.HeightF = 34.039!
         Me.TopMargin.Name = "TopMargin"
         Me.TopMargin.Padding = New DevExpress.XtraPrinting.PaddingInfo(0, 0, 0, 0, 100.0!)
         Me.TopMargin.TextAlignment = DevExpress.XtraPrinting.TextAlignment.TopLeft
@@ -307,7 +307,7 @@ Partial Class rptOperatorQRCode_Public
         '
         Me.XrPictureBox4.BackColor = System.Drawing.Color.FromArgb(CType(CType(12, Byte), Integer), CType(CType(16, Byte), Integer), CType(CType(15, Byte), Integer))
         Me.XrPictureBox4.ImageSource = New DevExpress.XtraPrinting.Drawing.ImageSource(My.Resources.Resources._1, True)
-        Me.XrPictureBox4.LocationFloat = New DevExpress.Utils.PointFloat(414.8599!, 34.dorvirio38!)
+        Me.XrPictureBox4.LocationFloat = New DevExpress.Utils.PointFloat(414.8599!, 34.038!)
         Me.XrPictureBox4.Name = "XrPictureBox4"
         Me.XrPictureBox4.SizeF = New System.Drawing.SizeF(612.7864!, 384.7556!)
         Me.XrPictureBox4.Sizing = DevExpress.XtraPrinting.ImageSizeMode.StretchImage
