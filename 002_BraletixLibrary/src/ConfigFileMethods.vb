@@ -92,7 +92,7 @@ Public Class ConfigFileMethods
                 Else
                     st = st & "Connection Timeout=120"
                 End If
-                elem.FirstChild.InnerText = st
+                elem.FirstChild.InnerText = EncryptUtils.EncryptString128Bit(st)
                 modified = True
             End If
 

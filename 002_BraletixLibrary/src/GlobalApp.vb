@@ -283,6 +283,11 @@ Public Class GlobalApp
 
     Public Shared Property SupplierTypeColours() As Dictionary(Of String, Color)
         Get
+            ' Read once from the supplier type colours kept in the system settings (SystemColors).
+            If _supplierTypeColours Is Nothing Then
+                If Settings Is Nothing Then Settings = SystemSettingsExtended.SelectTopSystemSetting
+                If Settings IsNot Nothing Then _supplierTypeColours = SystemSettingsExtended.SystemColours(Settings.SystemColors)
+            End If
             Return _supplierTypeColours
         End Get
         Set(ByVal value As Dictionary(Of String, Color))

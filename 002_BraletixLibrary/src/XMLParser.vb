@@ -147,7 +147,7 @@ Public Class XMLParser
         Try
             xmlDoc.DocumentElement.AppendChild(newElem)
             ' These defaults are written only when the section is created.
-            Me.AddElement(xmlDoc, newElem, "ServiceLogDirectory", "C:\EMS\Logs")
+            Me.AddElement(xmlDoc, newElem, "LogDirectory", "C:\EMS\Logs")
             Me.AddElement(xmlDoc, newElem, "SendToEmailAddress", String.Empty)
             Me.AddElement(xmlDoc, newElem, "SendError", String.Empty)
             Me.AddElement(xmlDoc, newElem, "SendErrorToEmail", String.Empty)

@@ -172,9 +172,9 @@ Public Class MicsoftSSO
             request.AddHeader("Content-Type", "application/x-www-form-urlencoded")
             request.AddParameter("client_id", Me.ClientId)
             request.AddParameter("scope", scopes)
-            request.AddParameter("refresh_token ", refreshtoken)
+            request.AddParameter("refresh_token", refreshtoken)
             request.AddParameter("redirect_uri", Me.RedirectUrl)
-            request.AddParameter("grant_type", "refresh_token ")
+            request.AddParameter("grant_type", "refresh_token")
             Dim response As IRestResponse = restClient.Execute(request)
             Dim tokenObj as Token = JsonConvert.DeserializeObject(Of Token)(response.Content)
             return tokenObj

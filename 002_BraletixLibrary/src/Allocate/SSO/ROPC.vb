@@ -64,9 +64,9 @@ Public Class ROPC
         request.AddParameter("client_id", ClientId)
         request.AddParameter("scope", "User.Read")
 
-        request.AddParameter("password ", _pw)
+        request.AddParameter("password", _pw)
         request.AddParameter("username", _email)
-        request.AddParameter("grant_type", "password ")
+        request.AddParameter("grant_type", "password")
 
 
         Dim result As IRestResponse = restClient.Execute(request)
