@@ -60,7 +60,7 @@ Public Class ctlAccumulatedSupplierHours
             mReport.runreport(dtFrom.DateTime, dtTo.DateTime, supplierIds)
             frm.ShowReport(mReport)
             ' Rows are kept so export can reuse them without querying again.
-            mData = mReport.getData()
+            mData = mReport.Data
         Catch ex As Exception
             If frm IsNot Nothing Then
                 frm.closeWF()

@@ -39,7 +39,7 @@ Public Class ctlAssetPortfolioExpiring
     End Function
 
 
-    Public Sub RunDefault()
+    Public Sub RunDefault() Implements IReport.RunDefault
         GenerateReport()
     End Sub
 

@@ -63,7 +63,7 @@ Public Class ctlComplianceRegister
         End If
 
     End Function
-    Public Sub RunDefault()
+    Public Sub RunDefault() Implements IReport.RunDefault
         Me.GenerateReport()
     End Sub
     Private Sub GenerateReport()

@@ -18,7 +18,7 @@ Public Class ctlEquipmentRequirementForecast
 
 #End Region
 
-    Public ReadOnly Property report() As DevExpress.XtraReports.UI.XtraReport Implements Library.IReport.report
+    Public ReadOnly Property report() As DevExpress.XtraReports.UI.XtraReport Implements IReport.report
         Get
 
             Return mReport
@@ -26,7 +26,7 @@ Public Class ctlEquipmentRequirementForecast
         End Get
     End Property
 
-    Public ReadOnly Property reportId() As String Implements Library.IReport.reportId
+    Public ReadOnly Property reportId() As String Implements IReport.reportId
         Get
 
             Return "EquipmentRequirementForecastReport"
@@ -86,7 +86,7 @@ Public Class ctlEquipmentRequirementForecast
 
     End Function
 
-    Public Sub RunDefault() Implements Library.IReport.RunDefault
+    Public Sub RunDefault() Implements IReport.RunDefault
 
     End Sub
 

@@ -47,7 +47,7 @@ Public Class ctlJobAllocatedWithExpiredItem : Inherits Braletix.Library.BaseUser
         End If
     End Function
 
-    Public Sub RunDefault()
+    Public Sub RunDefault() Implements IReport.RunDefault
         GenerateReport()
     End Sub
 

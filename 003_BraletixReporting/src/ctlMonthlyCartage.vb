@@ -49,7 +49,7 @@ Public Class ctlMonthlyCartage : Inherits Library.BaseUserControl
         mReport = New rptMonthlyCartage
     End Sub
 
-    Public Sub RunDefault()
+    Public Sub RunDefault() Implements IReport.RunDefault
 
     End Sub
 

@@ -57,7 +57,7 @@ Public Class ctlMonthlySummary
 
     End Function
 
-    Public Sub RunDefault()
+    Public Sub RunDefault() Implements IReport.RunDefault
         GenerateReport()
     End Sub
     Private Sub GenerateReport()

@@ -16,13 +16,13 @@ Public Class ctlOperatorSkillsMatrix
 
 #Region " Properties "
 
-    Public ReadOnly Property report() As DevExpress.XtraReports.UI.XtraReport Implements Braletix.Library.IReport.report
+    Public ReadOnly Property report() As DevExpress.XtraReports.UI.XtraReport Implements IReport.report
         Get
             Return mReport
         End Get
     End Property
 
-    Public ReadOnly Property reportId() As String Implements Braletix.Library.IReport.reportId
+    Public ReadOnly Property reportId() As String Implements IReport.reportId
         Get
             Return "OperatorSkillsMatrixReport"
         End Get
@@ -75,7 +75,7 @@ Public Class ctlOperatorSkillsMatrix
         Return result
     End Function
 
-    Public Sub RunDefault()
+    Public Sub RunDefault() Implements IReport.RunDefault
         GenerateReport()
     End Sub
 
@@ -143,7 +143,7 @@ Public Class ctlOperatorSkillsMatrix
             GenerateReport()
         End If
 
-        Library.ReportUtils.Export(mData)
+        ReportUtils.Export(mData)
     End Sub
 
 #End Region

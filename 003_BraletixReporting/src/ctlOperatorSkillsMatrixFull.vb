@@ -22,7 +22,7 @@ Public Class ctlOperatorSkillsMatrixFull
         mReport = New rptOperatorSkillsMatrixFull
     End Sub
 
-    Public Sub Initme() Implements IReport.Initme
+    Public Sub Initme()
         runReport("0", getParent)
     End Sub
 

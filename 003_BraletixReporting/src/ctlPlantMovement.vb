@@ -43,7 +43,7 @@ Public Class ctlPlantMovement
 
     End Function
 
-    Public Sub RunDefault()
+    Public Sub RunDefault() Implements IReport.RunDefault
 
     End Sub
 

@@ -43,7 +43,7 @@ Public Class ctlProcessedDocket
         Return Nothing
     End Function
 
-    Public Sub RunDefault()
+    Public Sub RunDefault() Implements IReport.RunDefault
 
     End Sub
     Private Sub GetData()

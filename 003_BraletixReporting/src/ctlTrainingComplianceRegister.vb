@@ -8,18 +8,18 @@ Imports Braletix.Library.Data.DstMain
 
 Public Class ctlTrainingComplianceRegister
    Inherits Braletix.Library.BaseUserControl
-   Implements Braletix.Library.Data.IReport
+   Implements IReport
 
 
 #Region "Public Properties"
 
-   Public ReadOnly Property report() As DevExpress.XtraReports.UI.XtraReport Implements Library.Data.IReport.report
+   Public ReadOnly Property report() As DevExpress.XtraReports.UI.XtraReport Implements IReport.report
       Get
          Return mReport
       End Get
    End Property
 
-   Public ReadOnly Property reportId() As String Implements Library.Data.IReport.reportId
+   Public ReadOnly Property reportId() As String Implements IReport.reportId
       Get
          Return "AssetRegisterTraining"
       End Get
@@ -83,7 +83,7 @@ Public Class ctlTrainingComplianceRegister
       Return Nothing
    End Function
 
-   Public Sub RunDefault()
+   Public Sub RunDefault() Implements IReport.RunDefault
       GenerateReport()
    End Sub
 

@@ -25,7 +25,7 @@ Public Class ctlWorkOrderByMonth
 #Region "IReport"
 
   ' ReadOnly Properties...
-  ReadOnly Property report() As DevExpress.XtraReports.UI.XtraReport Implements Braletix.Library.IReport.report
+  ReadOnly Property report() As DevExpress.XtraReports.UI.XtraReport Implements IReport.report
     Get
       Return mReport
     End Get
@@ -143,7 +143,7 @@ Public Class ctlWorkOrderByMonth
   End Sub
 
   Private Sub LoadMonths()
-    PopulateMonthCbombox(Me.comboMonth)
+    ReportUtils.PopulateMonthCbombox(Me.comboMonth)
     ' Index is month - 1, so the list must hold the months in order, with January at index 0.
     Me.comboMonth.SelectedIndex = Now.Month - 1
     Me.spinYear.Text = Now.Year.ToString()

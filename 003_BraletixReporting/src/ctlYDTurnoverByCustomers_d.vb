@@ -37,7 +37,7 @@ Partial Public Class ctlYDTurnoverByCustomers
         Return TryCast(Me.ParentForm, ReportsCenter)
     End Function
 
-    Public Sub RunDefault()
+    Public Sub RunDefault() Implements IReport.RunDefault
         Me.GenerateReport()
     End Sub
 

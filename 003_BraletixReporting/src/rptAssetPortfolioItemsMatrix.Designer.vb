@@ -53,7 +53,7 @@ Partial Class rptAssetPortfolioItemsMatrix
         Me.PageFooter = New DevExpress.XtraReports.UI.PageFooterBand()
         Me.lblReportFooterBrand = New DevExpress.XtraReports.UI.XRLabel()
         Me.lblPageInfor = New DevExpress.XtraReports.UI.XRPageInfo()
-        Me.LeReports1 = New Braletix.Reporting.LeReports()
+        Me.LeReports1 = New Braletix.Library.LeReports()
         Me.GroupHeader2 = New DevExpress.XtraReports.UI.GroupHeaderBand()
         Me.lbSupplier = New DevExpress.XtraReports.UI.XRLabel()
         CType(Me.tbMachine, System.ComponentModel.ISupportInitialize).BeginInit()

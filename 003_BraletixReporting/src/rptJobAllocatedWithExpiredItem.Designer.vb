@@ -50,7 +50,7 @@ Partial Class rptJobAllocatedWithExpiredItem
         Me.TopMarginBand1 = New DevExpress.XtraReports.UI.TopMarginBand()
         Me.BottomMarginBand1 = New DevExpress.XtraReports.UI.BottomMarginBand()
         Me.CalculatedField1 = New DevExpress.XtraReports.UI.CalculatedField()
-        Me.LeReports1 = New Braletix.Reporting.LeReports()
+        Me.LeReports1 = New Braletix.Library.LeReports()
         CType(Me.XrTable1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.DS_BookingReport1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.bs_BookingFull, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -328,7 +328,7 @@ Partial Class rptJobAllocatedWithExpiredItem
     Friend WithEvents lblReportFooter As DevExpress.XtraReports.UI.XRLabel
     Friend WithEvents DS_BookingReport1 As Reporting.DS_BookingReport
     Friend WithEvents CalculatedField1 As DevExpress.XtraReports.UI.CalculatedField
-    Friend WithEvents LeReports1 As Reporting.LeReports
+    Friend WithEvents LeReports1 As Library.LeReports
     Friend WithEvents XrTable6 As DevExpress.XtraReports.UI.XRTable
     Friend WithEvents XrTableRow6 As DevExpress.XtraReports.UI.XRTableRow
     Friend WithEvents XrTableCell10 As DevExpress.XtraReports.UI.XRTableCell

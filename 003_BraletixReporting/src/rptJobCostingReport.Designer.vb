@@ -76,7 +76,7 @@ Partial Class rptJobCostingReport
         Me.XrTableCell19 = New DevExpress.XtraReports.UI.XRTableCell()
         Me.lblNextProfit = New DevExpress.XtraReports.UI.XRTableCell()
         Me.DS_SupplierFleet1 = New Braletix.Reporting.DS_SupplierFleet()
-        Me.LeReports1 = New Braletix.Reporting.LeReports()
+        Me.LeReports1 = New Braletix.Library.LeReports()
         Me.GroupHeader2 = New DevExpress.XtraReports.UI.GroupHeaderBand()
         Me.XrLabel5 = New DevExpress.XtraReports.UI.XRLabel()
         Me.GroupHeader1 = New DevExpress.XtraReports.UI.GroupHeaderBand()
@@ -729,7 +729,7 @@ Partial Class rptJobCostingReport
     Friend WithEvents cellSupplierHD As DevExpress.XtraReports.UI.XRTableCell
     Friend WithEvents XrTableCell5 As DevExpress.XtraReports.UI.XRTableCell
     Friend WithEvents XrTableCell6 As DevExpress.XtraReports.UI.XRTableCell
-    Friend WithEvents LeReports1 As Braletix.Reporting.LeReports
+    Friend WithEvents LeReports1 As Braletix.Library.LeReports
     Friend WithEvents GroupHeader2 As DevExpress.XtraReports.UI.GroupHeaderBand
     Friend WithEvents XrLabel5 As DevExpress.XtraReports.UI.XRLabel
     Friend WithEvents XrTable2 As DevExpress.XtraReports.UI.XRTable

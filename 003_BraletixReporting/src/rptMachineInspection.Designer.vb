@@ -50,7 +50,7 @@ Partial Class rptMachineInspection
         PageFooter = New DevExpress.XtraReports.UI.PageFooterBand()
         lblReportFooter = New DevExpress.XtraReports.UI.XRLabel()
         XrPageInfo1 = New DevExpress.XtraReports.UI.XRPageInfo()
-        LeReports1 = New Braletix.Reporting.LeReports()
+        LeReports1 = New Braletix.Library.LeReports()
         ReportFooter = New DevExpress.XtraReports.UI.ReportFooterBand()
         lblPreviousReading = New DevExpress.XtraReports.UI.XRLabel()
         XrLabel14 = New DevExpress.XtraReports.UI.XRLabel()
@@ -603,7 +603,7 @@ Partial Class rptMachineInspection
     Friend WithEvents XrPageInfo1 As DevExpress.XtraReports.UI.XRPageInfo
     Friend WithEvents XrSubreport1 As DevExpress.XtraReports.UI.XRSubreport
     Friend WithEvents lblReportFooter As DevExpress.XtraReports.UI.XRLabel
-    Friend WithEvents LeReports1 As Braletix.Reporting.LeReports
+    Friend WithEvents LeReports1 As Braletix.Library.LeReports
     Friend WithEvents lblHeader As DevExpress.XtraReports.UI.XRLabel
     Friend WithEvents lblFleetNo As DevExpress.XtraReports.UI.XRLabel
     Friend WithEvents lblCustomer As DevExpress.XtraReports.UI.XRLabel

@@ -95,7 +95,7 @@ Partial Class rptMontlyJobsReport
         Me.subHeader.LocationFloat = New DevExpress.Utils.PointFloat(0.0!, 0.0!)
         Me.subHeader.LockedInUserDesigner = True
         Me.subHeader.Name = "subHeader"
-        Me.subHeader.ReportSource = New Braletix.Reporting.rptReportsHeader()
+        Me.subHeader.ReportSource = New Braletix.Library.rptReportsHeader()
         Me.subHeader.SizeF = New System.Drawing.SizeF(787.4016!, 37.63944!)
         '
         'PageFooter

@@ -60,7 +60,7 @@ Partial Class rptOperatorSkillsMatrixFull
         Me.lblPageInfor = New DevExpress.XtraReports.UI.XRPageInfo()
         Me.GroupHeader1 = New DevExpress.XtraReports.UI.GroupHeaderBand()
         Me.lblSupplier = New DevExpress.XtraReports.UI.XRLabel()
-        Me.LeReports1 = New Braletix.Reporting.LeReports()
+        Me.LeReports1 = New Braletix.Library.LeReports()
         Me.GroupFooter1 = New DevExpress.XtraReports.UI.GroupFooterBand()
         CType(Me.tbDetailCompliance, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.tbDetailAsset, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -531,7 +531,7 @@ Partial Class rptOperatorSkillsMatrixFull
     Friend WithEvents cellCompliance As DevExpress.XtraReports.UI.XRTableCell
     Friend WithEvents rowCompliance As DevExpress.XtraReports.UI.XRTableRow
     Friend WithEvents cellOperatorName As DevExpress.XtraReports.UI.XRTableCell
-    Friend WithEvents LeReports1 As Braletix.Reporting.LeReports
+    Friend WithEvents LeReports1 As Braletix.Library.LeReports
     Friend WithEvents tbAsset As DevExpress.XtraReports.UI.XRTable
     Friend WithEvents XrTableRow2 As DevExpress.XtraReports.UI.XRTableRow
     Friend WithEvents XrTableCell2 As DevExpress.XtraReports.UI.XRTableCell

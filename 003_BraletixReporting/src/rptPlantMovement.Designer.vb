@@ -86,7 +86,7 @@ Partial Class rptPlantMovement
         Me.TopMarginBand1 = New DevExpress.XtraReports.UI.TopMarginBand()
         Me.BottomMarginBand1 = New DevExpress.XtraReports.UI.BottomMarginBand()
         Me.CalculatedField1 = New DevExpress.XtraReports.UI.CalculatedField()
-        Me.LeReports1 = New Braletix.Reporting.LeReports()
+        Me.LeReports1 = New Braletix.Library.LeReports()
         CType(Me.tbSiteMoves, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.tbPickup, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.tbDelivery, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -814,7 +814,7 @@ Partial Class rptPlantMovement
         Me.XrSubreport1.LocationFloat = New DevExpress.Utils.PointFloat(0.0!, 0.0!)
         Me.XrSubreport1.LockedInUserDesigner = True
         Me.XrSubreport1.Name = "XrSubreport1"
-        Me.XrSubreport1.ReportSource = New Braletix.Reporting.rptReportsHeader()
+        Me.XrSubreport1.ReportSource = New Braletix.Library.rptReportsHeader()
         Me.XrSubreport1.SizeF = New System.Drawing.SizeF(784.6957!, 37.63944!)
         '
         'PageFooter

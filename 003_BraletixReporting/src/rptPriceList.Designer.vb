@@ -37,7 +37,7 @@ Partial Class rptPriceList
         Me.XrLabel5 = New DevExpress.XtraReports.UI.XRLabel()
         Me.XrLabel4 = New DevExpress.XtraReports.UI.XRLabel()
         Me.XrLabel3 = New DevExpress.XtraReports.UI.XRLabel()
-        Me.LeReports1 = New Braletix.Reporting.LeReports()
+        Me.LeReports1 = New Braletix.Library.LeReports()
         Me.GroupFooter1 = New DevExpress.XtraReports.UI.GroupFooterBand()
         CType(Me.LeReports1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -68,7 +68,7 @@ Partial Class rptPriceList
         '
         Me.XrLabel13.DataBindings.AddRange(New DevExpress.XtraReports.UI.XRBinding() {New DevExpress.XtraReports.UI.XRBinding("Text", Nothing, "PriceList.DefaultPrice", "{0:c2}")})
         Me.XrLabel13.Font = New DevExpress.Drawing.DXFont("Verdana", 10.0!)
-        Me.XrLabel13.LocationFloat = New DevExpress.Utils.PointFloat(453.dorvirio4!, 0!)
+        Me.XrLabel13.LocationFloat = New DevExpress.Utils.PointFloat(453.3652!, 0!)
         Me.XrLabel13.Name = "XrLabel13"
         Me.XrLabel13.Padding = New DevExpress.XtraPrinting.PaddingInfo(2, 2, 0, 0, 100.0!)
         Me.XrLabel13.SizeF = New System.Drawing.SizeF(141.4265!, 16.30709!)
@@ -116,7 +116,7 @@ Partial Class rptPriceList
         Me.XrSubreport1.LocationFloat = New DevExpress.Utils.PointFloat(0!, 0!)
         Me.XrSubreport1.LockedInUserDesigner = True
         Me.XrSubreport1.Name = "XrSubreport1"
-        Me.XrSubreport1.ReportSource = New Braletix.Reporting.rptReportsHeader()
+        Me.XrSubreport1.ReportSource = New Braletix.Library.rptReportsHeader()
         Me.XrSubreport1.SizeF = New System.Drawing.SizeF(787.4016!, 37.63944!)
         '
         'PageHeader
@@ -199,7 +199,7 @@ Partial Class rptPriceList
         'XrLabel4
         '
         Me.XrLabel4.Font = New DevExpress.Drawing.DXFont("Verdana", 10.0!, DevExpress.Drawing.DXFontStyle.Bold)
-        Me.XrLabel4.LocationFloat = New DevExpress.Utils.PointFloat(453.dorvirio4!, 27.42787!)
+        Me.XrLabel4.LocationFloat = New DevExpress.Utils.PointFloat(453.3652!, 27.42787!)
         Me.XrLabel4.Name = "XrLabel4"
         Me.XrLabel4.Padding = New DevExpress.XtraPrinting.PaddingInfo(2, 2, 0, 0, 100.0!)
         Me.XrLabel4.SizeF = New System.Drawing.SizeF(141.4265!, 18.83334!)
@@ -263,6 +263,6 @@ Partial Class rptPriceList
     Friend WithEvents XrLabel5 As DevExpress.XtraReports.UI.XRLabel
     Friend WithEvents XrLabel4 As DevExpress.XtraReports.UI.XRLabel
     Friend WithEvents lblReportFooterBrand As DevExpress.XtraReports.UI.XRLabel
-    Friend WithEvents LeReports1 As Braletix.Reporting.LeReports
+    Friend WithEvents LeReports1 As Braletix.Library.LeReports
     Friend WithEvents GroupFooter1 As DevExpress.XtraReports.UI.GroupFooterBand
 End Class

@@ -137,7 +137,7 @@ Partial Class rptSupplierByDateRangeReport
         XrSubreport1.LocationFloat = New DevExpress.Utils.PointFloat(9.842524!, 0.0!)
         XrSubreport1.LockedInUserDesigner = True
         XrSubreport1.Name = "XrSubreport1"
-        XrSubreport1.ReportSource = New Braletix.Reporting.rptReportsHeader()
+        XrSubreport1.ReportSource = New Braletix.Library.rptReportsHeader()
         XrSubreport1.SizeF = New System.Drawing.SizeF(762.0736!, 37.63944!)
         '
         'bs_Suppliers

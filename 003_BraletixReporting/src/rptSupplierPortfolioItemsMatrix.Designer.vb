@@ -393,6 +393,6 @@ Partial Class rptSupplierPortfolioItemsMatrix
     Friend WithEvents XrTableRow4 As DevExpress.XtraReports.UI.XRTableRow
     Friend WithEvents lblHD2 As DevExpress.XtraReports.UI.XRTableCell
     Friend WithEvents XrPictureBox1 As DevExpress.XtraReports.UI.XRPictureBox
-    Friend WithEvents LeReports1 As Braletix.Reporting.LeReports
+    Friend WithEvents LeReports1 As Braletix.Library.LeReports
     Friend WithEvents lblReportFooterBrand As DevExpress.XtraReports.UI.XRLabel
 End Class

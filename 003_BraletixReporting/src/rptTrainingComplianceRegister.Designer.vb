@@ -52,7 +52,7 @@ Partial Class rptTrainingComplianceRegister
         Me.GroupHeader1 = New DevExpress.XtraReports.UI.GroupHeaderBand()
         Me.lblSupplier = New DevExpress.XtraReports.UI.XRLabel()
         Me.GroupFooter1 = New DevExpress.XtraReports.UI.GroupFooterBand()
-        Me.LeReports1 = New Braletix.Reporting.LeReports()
+        Me.LeReports1 = New Braletix.Library.LeReports()
         CType(Me.tbDetailCompliance, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.tbReportHeader, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.tbCompliance, System.ComponentModel.ISupportInitialize).BeginInit()
