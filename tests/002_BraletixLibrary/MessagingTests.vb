@@ -1,0 +1,69 @@
+Imports Braletix.Library
+Imports MimeKit
+
+<Collection("SQL stand-in")>
+Public Class MessagingTests
+    Private Shared Function SmsTo(ByVal mobile As String) As MyMessage
+        Return New MyMessage With {.BookingID = 12, .Content = "Job 12 at 7am", .SentFrom = New MailboxAddress("Depot", "Depot"),
+            .SentTo = New List(Of MailboxAddress) From {New MailboxAddress(mobile, mobile)}}
+    End Function
+
+    <Fact>
+    Public Sub SendEmailGoesOutThroughTheStoredSmtpServer()
+        Dim db As New StandInDatabase()
+        Dim smtp As New LocalSmtp()
+        db.Answer("SMTPSetting", "ServerName,Port,isAuthenticated,BCCCustomer,BCCCustomerContact,SentFromUserId,SentFromDocketUserId,SentFromWHSUserId,InvoicingUserId,ssl,DeliveryMethod",
+                  {"127.0.0.1", smtp.Port, True, False, False, 5, DBNull.Value, DBNull.Value, DBNull.Value, 0, 0})
+        db.Answer("spUserSetting.smtp_setting", "SmtpUsername,SmtpPassword", {"depot", "secret"})
+
+        Dim result = EmailUtils.SendEmail("Your docket", "site@mail.test; office@mail.test", "Docket 12", SendFromEmail:="depot@mail.test", useEmailFromThisUser:=5, BookingId:=12)
+
+        Assert.Equal("", result)
+        smtp.Session.Wait(10000)
+        Dim text = smtp.Transcript.ToString()
+        Assert.Contains("MAIL FROM:<depot@mail.test>", text)
+        Assert.Contains("RCPT TO:<site@mail.test>", text)
+        Assert.Contains("RCPT TO:<office@mail.test>", text)
+        Assert.Contains("Subject: Docket 12", text)
+    End Sub
+
+    <Fact>
+    Public Sub SmsGoesToTheConfiguredProviderAndIsLogged()
+        Dim db As New StandInDatabase()
+        db.Answer("SystemSetting", "SMSAppID,SMSAccountID,SMSUsername,SMSPassword", {"", "SMSBROADCAST", "acct", "pw"})
+        LocalWeb.Route(Function(r) "OK: 0400111222: 99", "https://api.smsbroadcast.com.au/")
+
+        Assert.True(SendSMS.doSendSMS(SmsTo("0400111222"), New Date(2025, 6, 1)))
+
+        Dim sent = LocalWeb.Requests.Single()
+        Assert.StartsWith("/api.smsbroadcast.com.au/api-adv.php?username=acct&password=pw&to=0400111222&from=Depot&message=Job+12+at+7am", sent.Url)
+    End Sub
+
+    <Fact>
+    Public Sub AProviderRefusalIsNotSent()
+        Dim db As New StandInDatabase()
+        db.Answer("SystemSetting", "SMSAppID,SMSAccountID,SMSUsername,SMSPassword", {"", "SMSBROADCAST", "acct", "pw"})
+        LocalWeb.Route(Function(r) "BAD:0400111222:Invalid Number", "https://api.smsbroadcast.com.au/")
+
+        Assert.False(SendSMS.doSendSMS(SmsTo("0400111222"), New Date(2025, 6, 1)))
+    End Sub
+
+    <Fact>
+    Public Sub PushGoesToOneSignalWithThePushAccount()
+        Dim db As New StandInDatabase()
+        Dim app = Guid.NewGuid()
+        db.Answer("SystemSetting", "PushBox_APPID,PushBox_Secret", {app.ToString(), "rest-key"})
+        LocalWeb.Route(Function(r) "{""id"":""n-1"",""recipients"":1}", "https://onesignal.com/")
+        Dim msg = SmsTo("0400111222")
+        msg.MsgType = SMSUtils.MessageType.Push
+
+        Assert.True(Push.doSendPUSH(msg, New Date(2025, 6, 1), "Allocation"))
+
+        Dim sent = LocalWeb.Requests.Single()
+        Assert.Equal("/onesignal.com/api/v1/notifications", sent.Url)
+        Assert.Equal("Basic rest-key", sent.Headers("Authorization"))
+        Assert.Contains(app.ToString(), sent.Body)
+        Assert.Contains("""value"":""0400111222""", sent.Body)
+        Assert.Contains("Job 12 at 7am", sent.Body)
+    End Sub
+End Class
