@@ -86,7 +86,6 @@ Public Class StartTests
 
     <Fact>
     Public Sub AnErrorIsWrittenToTheCrashLog()
-        LocalWeb.Route(Function(r) "", "https://notify.bugsnag.com/", "https://sessions.bugsnag.com/")
         Dim text = "crash " & Guid.NewGuid().ToString()
 
         Errors.LogError.Write(text, New InvalidOperationException(text))

@@ -58,6 +58,9 @@ Public Class LogError
                     Dim config = New Configuration("YOUR_BUGSNAG_API_KEY")
                     config.AppVersion = System.Reflection.AssemblyName.GetAssemblyName("Braletix.exe").Version.ToString()
                     config.ReleaseStage = "production"
+                    ' A run on a machine of its own points the reports elsewhere through app settings.
+                    Dim endpoint As String = System.Configuration.ConfigurationManager.AppSettings("BugsnagEndpoint")
+                    If Not String.IsNullOrEmpty(endpoint) Then config.Endpoint = New Uri(endpoint)
                     _BugsnagClient = New Client(config)
                     ' This callback runs for every report as it is sent, so the client ID and user
                     ' name come from whoever is active when the error happens, not when the client
