@@ -143,4 +143,26 @@ Public Class FormTests
         Assert.Contains("@isOverrideSupplierRate=True @OverrideSupplierRate=900 @RateTypeID=2", db.Executed)
         Assert.Contains("@CivilProjectsID=10 @userId=5", db.Executed)
     End Sub
+    <Fact>
+    Public Sub ASuppliersActiveComplianceItemsAreListed()
+        Dim db = New StandInDatabase()
+        GlobalApp.currentUser = New DAL.User With {.UserID = 5, .IsAdministrator = True}
+        db.Answer("spPortfolio.suppliers", "OperatorPortfolioID,proftfoliotype,Name,Identifier,ExpiryDate,isArchive,PortfolioTags",
+                  {31, "Insurance", "Public liability", "PL-1", New Date(2026, 1, 31), False, ""}, {32, "Licence", "EPA licence", "EPA-9", New Date(2025, 12, 1), False, ""})
+
+        Using host As New Form(), ctr As New ctrPortfolio() With {.Dock = DockStyle.Fill}
+            host.Controls.Add(ctr)
+            host.Show()
+            ctr.Init(9, DAL.PortfolioSource.SupplierPortfolio, 9, "")
+            Dim until = Date.Now.AddSeconds(10)
+            While ctr.vwPortfolio.RowCount < 2 AndAlso Date.Now < until
+                Pump()
+            End While
+
+            Assert.Equal("Public liability", ctr.vwPortfolio.GetDataRow(0)("Name"))
+            Assert.Equal("EPA-9", ctr.vwPortfolio.GetDataRow(1)("Identifier"))
+            Assert.False(ctr.vwPortfolio.Columns("isArchive").Visible)
+            Assert.True(ctr.cmdAdd.Enabled)
+        End Using
+    End Sub
 End Class
