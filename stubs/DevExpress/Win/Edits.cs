@@ -1,0 +1,871 @@
+// Stand-in for DevExpress (WinForms part): the DevExpress.XtraEditors editors. Text editors are text boxes with their
+// buttons beside the text; drop-downs (combo, lookup, date, checked combo, popup container) open a Windows Forms drop-down.
+// Every editor keeps EditValue, shows its display text and raises EditValueChanged and the events the code handles.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Globalization;
+using System.Linq;
+using System.Windows.Forms;
+using DevExpress.Utils;
+using DevExpress.XtraEditors.Controls;
+using DevExpress.XtraEditors.Repository;
+
+namespace DevExpress.XtraEditors
+{
+    /// <summary>A single-line (or memo) text editor; the base of the button and drop-down editors.</summary>
+    public partial class TextEdit : TextBox
+    {
+        readonly RepositoryItem item;
+        object editValue;
+        bool settingText;
+        Panel buttonPanel;
+        public TextEdit()
+        {
+            item = CreateRepositoryItem();
+            item.OwnerEdit = this;
+            item.PropertiesChanged += (s, e) => OnPropertiesChanged();
+            item.Appearance.Bind(this);
+            OnPropertiesChanged();
+        }
+        protected virtual RepositoryItem CreateRepositoryItem() => new RepositoryItemTextEdit();
+        public RepositoryItemTextEdit Properties => (RepositoryItemTextEdit)item;
+        public object StyleController { get; set; }
+        public object MenuManager { get; set; }
+        public bool EnterMoveNextControl { get; set; }
+        public bool IsModified { get; set; }
+        public string ErrorText { get; set; }
+        public virtual string EditorTypeName => GetType().Name;
+        public bool IsEditorActive => Focused;
+        public event EventHandler EditValueChanged;
+        public event ChangingEventHandler EditValueChanging;
+
+        public virtual object EditValue
+        {
+            get => editValue;
+            set
+            {
+                if (RepositoryItemLookUpEditBase.SameValue(editValue, value) && (editValue == null) == (value == null)) { ShowDisplayText(); return; }
+                var changing = new ChangingEventArgs(editValue, value);
+                EditValueChanging?.Invoke(this, changing);
+                if (changing.Cancel || !item.RaiseEditValueChanging(this, changing)) return;
+                editValue = changing.NewValue;
+                ShowDisplayText();
+                OnEditValueChanged();
+            }
+        }
+        protected virtual void OnEditValueChanged()
+        {
+            IsModified = true;
+            EditValueChanged?.Invoke(this, EventArgs.Empty);
+            item.RaiseEditValueChanged(this, EventArgs.Empty);
+        }
+        /// <summary>Sets the value without raising events (for derived editors).</summary>
+        protected void SetEditValueSilently(object value) { editValue = value; ShowDisplayText(); }
+        protected void ShowDisplayText()
+        {
+            settingText = true;
+            try { base.Text = GetDisplayText(); } finally { settingText = false; }
+        }
+        protected virtual string GetDisplayText() => Focused && editValue is string s ? s : item.GetDisplayText(editValue);
+        /// <summary>The value typed text stands for (for a plain text editor, the text itself).</summary>
+        protected virtual object ParseText(string text) => text;
+        protected virtual bool ParsesWhileTyping => true;
+        protected override void OnTextChanged(EventArgs e)
+        {
+            if (!settingText && ParsesWhileTyping && !ReadOnly)
+            {
+                var v = ParseText(base.Text);
+                if (!RepositoryItemLookUpEditBase.SameValue(editValue, v))
+                {
+                    var changing = new ChangingEventArgs(editValue, v);
+                    EditValueChanging?.Invoke(this, changing);
+                    if (!changing.Cancel) { editValue = v; OnEditValueChanged(); }
+                }
+            }
+            base.OnTextChanged(e);
+        }
+        protected override void OnLeave(EventArgs e)
+        {
+            if (!ParsesWhileTyping && !ReadOnly) EditValue = ParseText(base.Text);
+            base.OnLeave(e);
+        }
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            if (e.KeyCode == Keys.Enter && !Multiline)
+            {
+                if (!ParsesWhileTyping && !ReadOnly) EditValue = ParseText(base.Text);
+                if (EnterMoveNextControl) Parent?.SelectNextControl(this, true, true, true, true);
+            }
+            base.OnKeyDown(e);
+        }
+        public void DoValidate() { if (!ParsesWhileTyping && !ReadOnly) EditValue = ParseText(base.Text); }
+        public void Reset() => EditValue = null;
+        public void SendKey(object message, KeyEventArgs e) { }
+
+        /// <summary>Brings the settings (read-only, length, buttons) to the text box.</summary>
+        protected virtual void OnPropertiesChanged()
+        {
+            var t = item as RepositoryItemTextEdit;
+            var b = item as RepositoryItemButtonEdit;
+            base.ReadOnly = item.ReadOnly || (b != null && b.TextEditStyle != TextEditStyles.Standard) || ForceReadOnlyText;
+            if (base.ReadOnly && !item.ReadOnly) BackColor = SystemColors.Window;
+            if (t != null) MaxLength = t.MaxLength > 0 ? t.MaxLength : 32767;
+            if (b != null) BuildButtons(b);
+            if (!settingText && IsHandleCreated) ShowDisplayText();
+        }
+        /// <summary>Editors whose text is only shown (lookups) keep the text box read-only.</summary>
+        protected virtual bool ForceReadOnlyText => false;
+
+        void BuildButtons(RepositoryItemButtonEdit b)
+        {
+            var visible = ShownButtons(b.Buttons).Where(x => x.Visible).ToList();
+            if (buttonPanel == null && visible.Count == 0) return;
+            if (buttonPanel == null) { buttonPanel = new Panel { Dock = DockStyle.Right, Cursor = Cursors.Default }; Controls.Add(buttonPanel); }
+            buttonPanel.Controls.Clear();
+            int h = Math.Max(ClientSize.Height, 16), x = 0;
+            foreach (var eb in visible)
+            {
+                int w = eb.Width > 0 ? eb.Width : (eb.Kind == ButtonPredefines.SpinUp || eb.Kind == ButtonPredefines.SpinDown ? 14 : 18);
+                var btn = new Button { Text = eb.ImageOptions?.Image == null ? eb.Glyph() : "", Image = eb.ImageOptions?.Image, Enabled = eb.Enabled && !item.ReadOnly, Tag = eb, TabStop = false, FlatStyle = FlatStyle.Flat, Font = new Font(FontFamily.GenericSansSerif, 7f), Bounds = new Rectangle(x, 0, w, h) };
+                btn.FlatAppearance.BorderSize = 0;
+                btn.Click += (s, e) => OnButtonClick(eb);
+                buttonPanel.Controls.Add(btn);
+                x += w;
+            }
+            buttonPanel.Width = x;
+            buttonPanel.Visible = x > 0;
+        }
+        protected override void OnResize(EventArgs e)
+        {
+            base.OnResize(e);
+            if (buttonPanel != null) foreach (Control c in buttonPanel.Controls) c.Height = Math.Max(ClientSize.Height, 16);
+        }
+        protected virtual void OnButtonClick(EditorButton button) { }
+        protected RepositoryItem Item => item;
+        /// <summary>The buttons shown: the collection's, or the editor's default button while it is empty.</summary>
+        protected virtual IEnumerable<EditorButton> ShownButtons(EditorButtonCollection buttons) =>
+            buttons.Count > 0 || DefaultButton == null ? buttons.Cast<EditorButton>() : new[] { DefaultButton };
+        protected virtual EditorButton DefaultButton => null;
+    }
+
+    public partial class MemoEdit : TextEdit
+    {
+        public MemoEdit() { Multiline = true; AcceptsReturn = true; ScrollBars = ScrollBars.Vertical; WordWrap = true; }
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemMemoEdit();
+        public new RepositoryItemMemoEdit Properties => (RepositoryItemMemoEdit)Item;
+    }
+
+    public partial class ButtonEdit : TextEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemButtonEdit();
+        public new RepositoryItemButtonEdit Properties => (RepositoryItemButtonEdit)Item;
+        public event ButtonPressedEventHandler ButtonClick;
+        public event ButtonPressedEventHandler ButtonPressed;
+        protected override EditorButton DefaultButton => defaultButton ?? (defaultButton = new EditorButton(GetType() == typeof(ButtonEdit) ? ButtonPredefines.Ellipsis : ButtonPredefines.Combo));
+        EditorButton defaultButton;
+        protected override void OnButtonClick(EditorButton button) => PerformClick(button);
+        public void PerformClick(EditorButton button)
+        {
+            var e = new ButtonPressedEventArgs(button);
+            ButtonPressed?.Invoke(this, e);
+            ButtonClick?.Invoke(this, e);
+            Properties.RaiseButtonClick(this, e);
+        }
+    }
+
+    public partial class SpinEdit : ButtonEdit
+    {
+        public SpinEdit() { SetEditValueSilently(0m); TextAlign = HorizontalAlignment.Right; }
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemSpinEdit();
+        public new RepositoryItemSpinEdit Properties => (RepositoryItemSpinEdit)Item;
+        protected override bool ParsesWhileTyping => false;
+        static readonly EditorButton[] spinButtons = { new EditorButton(ButtonPredefines.SpinUp), new EditorButton(ButtonPredefines.SpinDown) };
+        protected override IEnumerable<EditorButton> ShownButtons(EditorButtonCollection buttons) => spinButtons;
+        public decimal Value
+        {
+            get { try { return EditValue == null || EditValue is DBNull ? 0m : Convert.ToDecimal(EditValue); } catch (FormatException) { return 0m; } }
+            set => EditValue = Properties.Clamp(value);
+        }
+        protected override object ParseText(string text)
+        {
+            if (string.IsNullOrWhiteSpace(text)) return Properties.AllowNullInput == DefaultBoolean.True ? null : (object)0m;
+            return decimal.TryParse(text, NumberStyles.Any, CultureInfo.CurrentCulture, out var d) ? Properties.Clamp(Properties.IsFloatValue ? d : Math.Round(d)) : EditValue;
+        }
+        protected override void OnButtonClick(EditorButton button)
+        {
+            if (button.Kind == ButtonPredefines.SpinUp) Value += Properties.Increment;
+            else if (button.Kind == ButtonPredefines.SpinDown) Value -= Properties.Increment;
+            else base.OnButtonClick(button);
+        }
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            if (!ReadOnly && e.KeyCode == Keys.Up) { Value += Properties.Increment; e.Handled = true; }
+            else if (!ReadOnly && e.KeyCode == Keys.Down) { Value -= Properties.Increment; e.Handled = true; }
+            base.OnKeyDown(e);
+        }
+    }
+
+    /// <summary>The Windows Forms drop-down an editor's popup is shown in.</summary>
+    internal sealed class PopupHost
+    {
+        ToolStripDropDown dropDown;
+        public bool IsOpen => dropDown != null && dropDown.Visible;
+        public event EventHandler<ToolStripDropDownClosedEventArgs> Closed;
+        public void Show(Control owner, Control content, Size size)
+        {
+            Close();
+            content.Size = size;
+            var host = new ToolStripControlHost(content) { Margin = Padding.Empty, Padding = Padding.Empty, AutoSize = false, Size = size };
+            dropDown = new ToolStripDropDown { Padding = Padding.Empty, AutoClose = true };
+            dropDown.Items.Add(host);
+            var dd = dropDown;
+            dd.Closed += (s, e) => { dd.Items.Clear(); Closed?.Invoke(owner, e); };
+            dd.Show(owner, new Point(0, owner.Height));
+            content.Focus();
+        }
+        public void Close() { if (IsOpen) dropDown.Close(ToolStripDropDownCloseReason.CloseCalled); }
+    }
+
+    /// <summary>A text editor whose drop-down button (or click) opens a popup.</summary>
+    public partial class PopupBaseEdit : ButtonEdit
+    {
+        readonly PopupHost popup = new PopupHost();
+        bool accept;
+        public PopupBaseEdit() { popup.Closed += (s, e) => OnPopupClosed(); }
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemPopupBase();
+        public new RepositoryItemPopupBase Properties => (RepositoryItemPopupBase)Item;
+        public bool IsPopupOpen => popup.IsOpen;
+        public event EventHandler Popup;
+        public event CancelEventHandler QueryPopUp;
+        public event CloseUpEventHandler CloseUp;
+        public event ClosedEventHandler Closed;
+        protected override void OnButtonClick(EditorButton button)
+        {
+            if (button.Kind == ButtonPredefines.Combo || button.Kind == ButtonPredefines.DropDown) { if (IsPopupOpen) ClosePopup(); else ShowPopup(); }
+            else base.OnButtonClick(button);
+        }
+        protected override void OnClick(EventArgs e)
+        {
+            base.OnClick(e);
+            if (ReadOnly && !Properties.ReadOnly && !IsPopupOpen) ShowPopup();
+        }
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            if (e.Alt && e.KeyCode == Keys.Down || e.KeyCode == Keys.F4) { ShowPopup(); e.Handled = true; }
+            base.OnKeyDown(e);
+        }
+        /// <summary>The control the popup shows; null for none.</summary>
+        protected virtual Control CreatePopupContent() => null;
+        /// <summary>The value the popup chose, taken when it closes with acceptance.</summary>
+        protected virtual object GetPopupValue() => EditValue;
+        protected virtual void OnPopupClosing() { }
+        public virtual void ShowPopup()
+        {
+            if (Properties.ReadOnly || !Enabled) return;
+            var q = new CancelEventArgs();
+            QueryPopUp?.Invoke(this, q);
+            if (q.Cancel) return;
+            var content = CreatePopupContent();
+            if (content == null) return;
+            accept = false;
+            var size = Properties.PopupFormSize;
+            if (size.Width <= 0 || Properties.PopupWidthMode == PopupWidthMode.UseEditorWidth) size.Width = Math.Max(Width, size.Width > 0 && Properties.PopupWidthMode != PopupWidthMode.UseEditorWidth ? size.Width : Width);
+            if (size.Height <= 0) size.Height = content.Height > 0 && content.Height != 100 ? content.Height : Math.Min(300, 18 * Math.Max(Properties.DropDownRows, 3) + 4);
+            popup.Show(this, content, size);
+            Popup?.Invoke(this, EventArgs.Empty);
+            Properties.RaisePopup(this);
+        }
+        /// <summary>Closes the popup and takes its value.</summary>
+        public void ClosePopup() { accept = true; popup.Close(); }
+        public void CancelPopup() { accept = false; popup.Close(); }
+        /// <summary>Called by popup content when a choice is made.</summary>
+        internal void AcceptAndClose() => ClosePopup();
+        internal void AcceptOnClose() => accept = true;
+        void OnPopupClosed()
+        {
+            OnPopupClosing();
+            var e = new CloseUpEventArgs(accept ? GetPopupValue() : EditValue, accept);
+            CloseUp?.Invoke(this, e);
+            Properties.RaiseCloseUp(this, e);
+            if (e.AcceptValue) EditValue = e.Value;
+            var c = new ClosedEventArgs(accept ? PopupCloseMode.Normal : PopupCloseMode.Cancel);
+            Closed?.Invoke(this, c);
+            Properties.RaiseClosed(this, c);
+            accept = false;
+        }
+    }
+
+    public partial class ComboBoxEdit : PopupBaseEdit
+    {
+        int lastIndex = -1;
+        ListBox list;
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemComboBox();
+        public new RepositoryItemComboBox Properties => (RepositoryItemComboBox)Item;
+        public event EventHandler SelectedIndexChanged;
+        public event EventHandler SelectedValueChanged;
+        public int SelectedIndex
+        {
+            get => IndexOfValue(EditValue);
+            set => EditValue = value >= 0 && value < Properties.Items.Count ? Properties.Items[value] : null;
+        }
+        public object SelectedItem { get => SelectedIndex >= 0 ? Properties.Items[SelectedIndex] : null; set => EditValue = value; }
+        int IndexOfValue(object v)
+        {
+            int i = Properties.Items.IndexOf(v);
+            if (i < 0 && v != null) for (int k = 0; k < Properties.Items.Count; k++) if (Convert.ToString(Properties.Items[k]) == Convert.ToString(v)) return k;
+            return i;
+        }
+        protected override void OnEditValueChanged()
+        {
+            base.OnEditValueChanged();
+            int i = SelectedIndex;
+            if (i != lastIndex) { lastIndex = i; SelectedIndexChanged?.Invoke(this, EventArgs.Empty); SelectedValueChanged?.Invoke(this, EventArgs.Empty); }
+        }
+        protected override Control CreatePopupContent()
+        {
+            list = new ListBox { IntegralHeight = false, BorderStyle = BorderStyle.None };
+            foreach (var i in Properties.Items) list.Items.Add(i);
+            list.SelectedIndex = SelectedIndex;
+            list.Click += (s, e) => { if (list.SelectedIndex >= 0) AcceptAndClose(); };
+            list.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) AcceptAndClose(); };
+            list.Height = Math.Min(Properties.DropDownRows, Math.Max(1, list.Items.Count)) * list.ItemHeight + 4;
+            return list;
+        }
+        protected override object GetPopupValue() => list != null && list.SelectedIndex >= 0 ? Properties.Items[list.SelectedIndex] : EditValue;
+    }
+    public partial class ImageComboBoxEdit : ComboBoxEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemImageComboBox();
+        public new RepositoryItemImageComboBox Properties => (RepositoryItemImageComboBox)Item;
+    }
+
+    public partial class DateEdit : PopupBaseEdit
+    {
+        MonthCalendar calendar;
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemDateEdit();
+        public new RepositoryItemDateEdit Properties => (RepositoryItemDateEdit)Item;
+        protected override bool ParsesWhileTyping => false;
+        /// <summary>The date; DateTime.MinValue while the editor is empty.</summary>
+        public DateTime DateTime
+        {
+            get => EditValue is DateTime d ? d : (EditValue == null || EditValue is DBNull ? DateTime.MinValue : Convert.ToDateTime(EditValue));
+            set => EditValue = value;
+        }
+        public DateTime DateTimeOffset => DateTime;
+        protected override object ParseText(string text)
+        {
+            if (string.IsNullOrWhiteSpace(text)) return null;
+            var f = Properties.FormatFor();
+            if (!string.IsNullOrEmpty(f) && DateTime.TryParseExact(text, f, CultureInfo.CurrentCulture, DateTimeStyles.AllowWhiteSpaces, out var exact)) return exact;
+            return DateTime.TryParse(text, CultureInfo.CurrentCulture, DateTimeStyles.AllowWhiteSpaces, out var d) ? d : EditValue;
+        }
+        protected override Control CreatePopupContent()
+        {
+            calendar = new MonthCalendar { MaxSelectionCount = 1 };
+            if (EditValue is DateTime d) calendar.SetDate(d);
+            calendar.DateSelected += (s, e) => AcceptAndClose();
+            Properties.PopupFormSize = calendar.Size + new Size(2, 2);
+            return calendar;
+        }
+        protected override object GetPopupValue() => calendar == null ? EditValue : (object)(calendar.SelectionStart.Date + (EditValue is DateTime d ? d.TimeOfDay : TimeSpan.Zero));
+    }
+    public partial class TimeEdit : DateEdit { }
+
+    /// <summary>The lookup editors: EditValue is the ValueMember of a row of DataSource, the text its DisplayMember.</summary>
+    public partial class LookUpEditBase : PopupBaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemLookUpEditBase();
+        public new RepositoryItemLookUpEditBase Properties => (RepositoryItemLookUpEditBase)Item;
+        protected override bool ForceReadOnlyText => true;
+        public object GetSelectedDataRow() => Properties.GetDataSourceRowByKeyValue(EditValue);
+        public object GetColumnValue(string fieldName) => RepositoryItemLookUpEditBase.Field(GetSelectedDataRow(), fieldName);
+        public int ItemIndex { get => Properties.GetDataSourceRowIndex(EditValue); set => EditValue = Properties.GetKeyValue(value); }
+        public void RefreshEditValue() => ShowDisplayText();
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            if ((e.KeyCode == Keys.Delete || e.KeyCode == Keys.Back) && !Properties.ReadOnly) { EditValue = null; e.Handled = true; }
+            base.OnKeyDown(e);
+        }
+    }
+    public partial class LookUpEdit : LookUpEditBase
+    {
+        DataGridView rowsView;
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemLookUpEdit();
+        public new RepositoryItemLookUpEdit Properties => (RepositoryItemLookUpEdit)Item;
+        protected override Control CreatePopupContent()
+        {
+            var rows = Properties.Rows();
+            var cols = Properties.Columns.Cast<LookUpColumnInfo>().Where(c => c.Visible).ToList();
+            if (cols.Count == 0) cols.Add(new LookUpColumnInfo(Properties.DisplayMember, Properties.DisplayMember));
+            rowsView = new DataGridView
+            {
+                ReadOnly = true, AllowUserToAddRows = false, AllowUserToDeleteRows = false, RowHeadersVisible = false, BorderStyle = BorderStyle.None,
+                SelectionMode = DataGridViewSelectionMode.FullRowSelect, MultiSelect = false, AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill,
+                ColumnHeadersVisible = Properties.ShowHeader && cols.Count > 1, BackgroundColor = SystemColors.Window
+            };
+            foreach (var c in cols) rowsView.Columns.Add(c.FieldName, c.Caption);
+            foreach (var r in rows) rowsView.Rows.Add(cols.Select(c => (object)Properties.GetDisplayTextOf(r, c)).ToArray());
+            int sel = ItemIndex;
+            if (sel >= 0 && sel < rowsView.Rows.Count) rowsView.CurrentCell = rowsView.Rows[sel].Cells[0];
+            else rowsView.ClearSelection();
+            rowsView.CellClick += (s, e) => { if (e.RowIndex >= 0) AcceptAndClose(); };
+            rowsView.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) { e.Handled = true; AcceptAndClose(); } };
+            rowsView.Height = Math.Min(Properties.DropDownRows, Math.Max(1, rows.Count)) * rowsView.RowTemplate.Height + (rowsView.ColumnHeadersVisible ? rowsView.ColumnHeadersHeight : 0) + 4;
+            return rowsView;
+        }
+        protected override object GetPopupValue() => rowsView?.CurrentRow == null ? EditValue : Properties.GetKeyValue(rowsView.CurrentRow.Index);
+    }
+
+    /// <summary>A lookup whose drop-down is a grid showing Properties.PopupView's columns.</summary>
+    public partial class GridLookUpEditBase : LookUpEditBase
+    {
+        DevExpress.XtraGrid.GridControl grid;
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemGridLookUpEdit();
+        public new RepositoryItemGridLookUpEditBase Properties => (RepositoryItemGridLookUpEditBase)Item;
+        protected virtual bool ShowFindBox => false;
+        protected override Control CreatePopupContent()
+        {
+            var panel = new Panel { Height = 260 };
+            grid = new DevExpress.XtraGrid.GridControl { Dock = DockStyle.Fill };
+            grid.MainView = Properties.PopupView;
+            grid.DataSource = Properties.DataSource;
+            panel.Controls.Add(grid);
+            if (ShowFindBox)
+            {
+                var find = new TextBox { Dock = DockStyle.Top };
+                find.TextChanged += (s, e) => Properties.PopupView.ApplyFindFilter(find.Text);
+                panel.Controls.Add(find);
+            }
+            var row = GetSelectedDataRow();
+            if (row != null) Properties.PopupView.FocusedRowHandle = Properties.PopupView.FindRow(row);
+            grid.CellClick += (s, e) => { if (e.RowIndex >= 0) AcceptAndClose(); };
+            grid.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) { e.Handled = true; AcceptAndClose(); } };
+            return panel;
+        }
+        protected override object GetPopupValue()
+        {
+            var v = Properties.PopupView;
+            var row = v.GetRow(v.FocusedRowHandle);
+            return row == null ? EditValue : RepositoryItemLookUpEditBase.Field(row, Properties.ValueMember);
+        }
+        protected override void OnPopupClosing() { if (grid != null) { grid.MainView = null; grid = null; } }
+    }
+    public partial class GridLookUpEdit : GridLookUpEditBase
+    {
+        public new RepositoryItemGridLookUpEdit Properties => (RepositoryItemGridLookUpEdit)Item;
+    }
+    public partial class SearchLookUpEdit : GridLookUpEditBase
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemSearchLookUpEdit();
+        public new RepositoryItemSearchLookUpEdit Properties => (RepositoryItemSearchLookUpEdit)Item;
+        protected override bool ShowFindBox => true;
+    }
+
+    /// <summary>The panel a PopupContainerEdit shows as its drop-down.</summary>
+    public partial class PopupContainerControl : Panel
+    {
+        public PopupContainerControl() { Visible = false; BorderStyle = BorderStyle.FixedSingle; }
+        public PopupContainerEdit OwnerEdit { get; internal set; }
+        public bool ShowSizeGrip { get; set; }
+        public bool AutoScaleMode { get; set; }
+    }
+
+    public partial class PopupContainerEdit : PopupBaseEdit
+    {
+        Control parentBefore; Point locationBefore;
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemPopupContainerEdit();
+        public new RepositoryItemPopupContainerEdit Properties => (RepositoryItemPopupContainerEdit)Item;
+        protected override bool ForceReadOnlyText => true;
+        protected override Control CreatePopupContent()
+        {
+            var pc = Properties.PopupControl;
+            if (pc == null) return null;
+            pc.OwnerEdit = this;
+            parentBefore = pc.Parent; locationBefore = pc.Location;
+            parentBefore?.Controls.Remove(pc);
+            pc.Visible = true;
+            if (Properties.PopupFormSize.IsEmpty) Properties.PopupFormSize = pc.Size;
+            return pc;
+        }
+        protected override void OnPopupClosing()
+        {
+            var pc = Properties.PopupControl;
+            if (pc == null || parentBefore == null) return;
+            pc.Visible = false; pc.Location = locationBefore;
+            parentBefore.Controls.Add(pc);
+            parentBefore = null;
+        }
+        protected override object GetPopupValue() => Properties.RaiseQueryResultValue(this, EditValue);
+        protected override string GetDisplayText() => Properties.RaiseQueryDisplayText(this, EditValue, base.GetDisplayText());
+    }
+
+    /// <summary>A drop-down list of check boxes; EditValue is the checked values joined by the separator.</summary>
+    public partial class CheckedComboBoxEdit : PopupContainerEdit
+    {
+        CheckedListBox list;
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemCheckedComboBoxEdit();
+        public new RepositoryItemCheckedComboBoxEdit Properties => (RepositoryItemCheckedComboBoxEdit)Item;
+        protected override Control CreatePopupContent()
+        {
+            list = new CheckedListBox { CheckOnClick = true, IntegralHeight = false, BorderStyle = BorderStyle.None };
+            foreach (CheckedListBoxItem i in Properties.Items) list.Items.Add(i, i.CheckState);
+            list.Height = Math.Min(Math.Max(Properties.DropDownRows, 7), Math.Max(1, list.Items.Count)) * list.ItemHeight + 6;
+            list.ItemCheck += (s, e) => AcceptOnClose();
+            return list;
+        }
+        protected override object GetPopupValue()
+        {
+            if (list != null) for (int i = 0; i < list.Items.Count; i++) ((CheckedListBoxItem)list.Items[i]).CheckState = list.GetItemCheckState(i);
+            return Properties.CheckedValueText();
+        }
+        protected override void OnEditValueChanged()
+        {
+            Properties.SetChecked(EditValue);
+            base.OnEditValueChanged();
+        }
+        protected override string GetDisplayText() => Properties.CheckedDisplayText();
+        /// <summary>Sets the edit value and checks the items it names.</summary>
+        public void SetEditValue(object value) { Properties.SetChecked(value); EditValue = value; }
+        public void CheckAll() { foreach (CheckedListBoxItem i in Properties.Items) i.CheckState = CheckState.Checked; EditValue = Properties.CheckedValueText(); }
+        public void UnCheckAll() { foreach (CheckedListBoxItem i in Properties.Items) i.CheckState = CheckState.Unchecked; EditValue = Properties.CheckedValueText(); }
+        public void RefreshEditValue() => EditValue = Properties.CheckedValueText();
+    }
+
+    public enum TokenEditHitTest { None, Token, Glyph, TextArea, Button }
+    public partial class TokenEditHitInfo
+    {
+        public TokenEditHitTest HitTest { get; internal set; }
+        public TokenEditToken Token { get; internal set; }
+        public bool InToken => HitTest == TokenEditHitTest.Token;
+    }
+    public partial class TokenEditToken
+    {
+        public TokenEditToken() { }
+        public TokenEditToken(object value) { Value = value; Description = Convert.ToString(value); }
+        public TokenEditToken(string description, object value) { Description = description; Value = value; }
+        public string Description { get; set; }
+        public object Value { get; set; }
+        public override string ToString() => Description;
+    }
+    public partial class TokenEditTokenCollection : List<TokenEditToken>
+    {
+        public TokenEditToken AddToken(object value) { var t = new TokenEditToken(value); Add(t); return t; }
+        public TokenEditToken AddToken(string description, object value) { var t = new TokenEditToken(description, value); Add(t); return t; }
+        public void BeginUpdate() { }
+        public void EndUpdate() { }
+    }
+    public partial class TokenEditSeparatorCollection : List<string>
+    {
+        public void AddRange(string[] items) => base.AddRange(items);
+    }
+    public partial class TokenEditValidateTokenEventArgs : EventArgs
+    {
+        public TokenEditValidateTokenEventArgs(string description) { Description = description; Value = description; }
+        public string Description { get; }
+        public object Value { get; set; }
+        public bool IsValid { get; set; }
+    }
+    public delegate void TokenEditValidateTokenEventHandler(object sender, TokenEditValidateTokenEventArgs e);
+
+    /// <summary>Tokens typed as text, separated by commas; the drop-down lists the known tokens to add.</summary>
+    public partial class TokenEdit : TextEdit
+    {
+        readonly PopupHost popup = new PopupHost();
+        CheckedListBox list;
+        public TokenEdit() { popup.Closed += (s, e) => OnTokensPicked(); }
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemTokenEdit();
+        public new RepositoryItemTokenEdit Properties => (RepositoryItemTokenEdit)Item;
+        public event TokenEditValidateTokenEventHandler ValidateToken;
+        protected override bool ParsesWhileTyping => false;
+        public bool IsPopupOpen => popup.IsOpen;
+        string Sep => Properties.EditValueSeparatorChar.ToString();
+        List<string> Parts(object v) => Convert.ToString(v is DBNull ? null : v).Split(new[] { Properties.EditValueSeparatorChar, ',', ';' }).Select(s => s.Trim()).Where(s => s.Length > 0).ToList();
+        protected override string GetDisplayText() => string.Join(", ", Parts(EditValue).Select(p => Properties.Tokens.FirstOrDefault(t => Convert.ToString(t.Value) == p)?.Description ?? p));
+        /// <summary>Typed text becomes tokens: known descriptions give their values, new ones must pass ValidateToken.</summary>
+        protected override object ParseText(string text)
+        {
+            var values = new List<string>();
+            foreach (var p in Parts(text))
+            {
+                var known = Properties.Tokens.FirstOrDefault(t => string.Equals(t.Description, p, StringComparison.CurrentCultureIgnoreCase));
+                if (known != null) { values.Add(Convert.ToString(known.Value)); continue; }
+                var e = new TokenEditValidateTokenEventArgs(p);
+                ValidateToken?.Invoke(this, e);
+                Properties.RaiseValidateToken(this, e);
+                if (e.IsValid) { Properties.Tokens.AddToken(p, e.Value ?? p); values.Add(Convert.ToString(e.Value ?? p)); }
+            }
+            return values.Count == 0 ? null : string.Join(Sep, values);
+        }
+        public TokenEditHitInfo CalcHitInfo(Point pt)
+        {
+            if (!ClientRectangle.Contains(pt)) return new TokenEditHitInfo();
+            int i = GetCharIndexFromPosition(pt);
+            bool onText = i >= 0 && i < base.Text.Length - 1 && base.Text[i] != ',' && base.Text[i] != ' ';
+            return new TokenEditHitInfo { HitTest = onText ? TokenEditHitTest.Token : TokenEditHitTest.TextArea };
+        }
+        public void ShowPopup()
+        {
+            if (Properties.ReadOnly || IsPopupOpen || Properties.Tokens.Count == 0) return;
+            var chosen = new HashSet<string>(Parts(EditValue));
+            list = new CheckedListBox { CheckOnClick = true, IntegralHeight = false, BorderStyle = BorderStyle.None };
+            foreach (var t in Properties.Tokens) list.Items.Add(t, chosen.Contains(Convert.ToString(t.Value)));
+            popup.Show(this, list, new Size(Width, Math.Min(10, list.Items.Count) * list.ItemHeight + 6));
+        }
+        public void ClosePopup() => popup.Close();
+        void OnTokensPicked()
+        {
+            if (list == null) return;
+            var typedOnly = Parts(EditValue).Where(p => !Properties.Tokens.Any(t => Convert.ToString(t.Value) == p));
+            var picked = list.CheckedItems.Cast<TokenEditToken>().Select(t => Convert.ToString(t.Value));
+            var all = typedOnly.Concat(picked).ToList();
+            list = null;
+            EditValue = all.Count == 0 ? null : string.Join(Sep, all);
+        }
+    }
+
+    /// <summary>A check box whose EditValue is Checked (or the ValueChecked/ValueUnchecked settings).</summary>
+    public partial class CheckEdit : CheckBox
+    {
+        readonly RepositoryItemCheckEdit item;
+        public CheckEdit()
+        {
+            item = CreateRepositoryItem();
+            item.OwnerEdit = this;
+            item.PropertiesChanged += (s, e) => { if (!string.IsNullOrEmpty(item.Caption)) base.Text = item.Caption; AutoCheck = !item.ReadOnly; };
+            item.Appearance.Bind(this);
+            AutoSize = false;
+        }
+        protected virtual RepositoryItemCheckEdit CreateRepositoryItem() => new RepositoryItemCheckEdit();
+        public RepositoryItemCheckEdit Properties => item;
+        public object StyleController { get; set; }
+        public object MenuManager { get; set; }
+        public bool IsModified { get; set; }
+        public event EventHandler EditValueChanged;
+        public override string Text { get => base.Text; set { base.Text = value; } }
+        public object EditValue
+        {
+            get => CheckState == CheckState.Indeterminate ? item.ValueGrayed : Checked ? item.ValueChecked : item.ValueUnchecked;
+            set
+            {
+                if (value == null || value is DBNull) CheckState = item.AllowGrayed ? CheckState.Indeterminate : CheckState.Unchecked;
+                else Checked = RepositoryItemLookUpEditBase.SameValue(value, item.ValueChecked) || (item.ValueChecked is bool && value is bool b && b);
+            }
+        }
+        protected override void OnCheckStateChanged(EventArgs e)
+        {
+            base.OnCheckStateChanged(e);
+            IsModified = true;
+            EditValueChanged?.Invoke(this, EventArgs.Empty);
+            item.RaiseEditValueChanged(this, EventArgs.Empty);
+            item.RaiseCheckedChanged(this, EventArgs.Empty);
+        }
+    }
+    public partial class ToggleSwitch : CheckEdit
+    {
+        protected override RepositoryItemCheckEdit CreateRepositoryItem() => new RepositoryItemToggleSwitch();
+        public bool IsOn { get => Checked; set => Checked = value; }
+        public event EventHandler Toggled { add => CheckedChanged += value; remove => CheckedChanged -= value; }
+    }
+
+    public partial class PictureEdit : PictureBox
+    {
+        readonly RepositoryItemPictureEdit item = new RepositoryItemPictureEdit();
+        object editValue;
+        public PictureEdit()
+        {
+            item.OwnerEdit = this;
+            item.PropertiesChanged += (s, e) => base.SizeMode = ToSizeMode(item.SizeMode);
+        }
+        static PictureBoxSizeMode ToSizeMode(PictureSizeMode m) =>
+            m == PictureSizeMode.Stretch ? PictureBoxSizeMode.StretchImage : m == PictureSizeMode.Zoom || m == PictureSizeMode.Squeeze ? PictureBoxSizeMode.Zoom : PictureBoxSizeMode.Normal;
+        public RepositoryItemPictureEdit Properties => item;
+        public object StyleController { get; set; }
+        public object MenuManager { get; set; }
+        public event EventHandler EditValueChanged;
+        /// <summary>The picture: an Image, or its bytes.</summary>
+        public object EditValue
+        {
+            get => editValue ?? Image;
+            set
+            {
+                editValue = value;
+                if (value is byte[] bytes && bytes.Length > 0) using (var ms = new System.IO.MemoryStream(bytes)) base.Image = new Bitmap(Image.FromStream(ms));
+                else base.Image = value as Image;
+                EditValueChanged?.Invoke(this, EventArgs.Empty);
+            }
+        }
+        public new Image Image { get => base.Image; set { editValue = null; base.Image = value; EditValueChanged?.Invoke(this, EventArgs.Empty); } }
+    }
+
+    public partial class RadioGroup : Panel
+    {
+        readonly RepositoryItemRadioGroup item = new RepositoryItemRadioGroup();
+        int selectedIndex = -1;
+        bool building;
+        public RadioGroup()
+        {
+            item.OwnerEdit = this;
+            item.PropertiesChanged += (s, e) => Build();
+            item.Appearance.Bind(this);
+        }
+        public RepositoryItemRadioGroup Properties => item;
+        public object StyleController { get; set; }
+        public object MenuManager { get; set; }
+        public event EventHandler SelectedIndexChanged;
+        public event EventHandler EditValueChanged;
+        public new BorderStyles BorderStyle { get; set; }
+        public int SelectedIndex
+        {
+            get => selectedIndex;
+            set
+            {
+                if (value == selectedIndex) return;
+                selectedIndex = value;
+                building = true;
+                for (int i = 0; i < Controls.Count; i++) ((RadioButton)Controls[i]).Checked = i == value;
+                building = false;
+                SelectedIndexChanged?.Invoke(this, EventArgs.Empty);
+                EditValueChanged?.Invoke(this, EventArgs.Empty);
+            }
+        }
+        public object EditValue
+        {
+            get => selectedIndex >= 0 && selectedIndex < item.Items.Count ? item.Items[selectedIndex].Value : null;
+            set => SelectedIndex = item.Items.GetItemIndexByValue(value);
+        }
+        void Build()
+        {
+            building = true;
+            Controls.Clear();
+            int n = item.Items.Count, cols = item.Columns > 0 ? item.Columns : Math.Max(1, n);
+            for (int i = 0; i < n; i++)
+            {
+                int k = i;
+                var rb = new RadioButton { Text = item.Items[i].Description, Enabled = item.Items[i].Enabled && !item.ReadOnly, Checked = i == selectedIndex, Tag = item.Items[i].Value };
+                rb.CheckedChanged += (s, e) => { if (!building && rb.Checked) SelectedIndex = k; };
+                Controls.Add(rb);
+            }
+            building = false;
+            LayoutItems(cols);
+        }
+        void LayoutItems(int cols)
+        {
+            int n = Controls.Count; if (n == 0) return;
+            int rows = (n + cols - 1) / cols, w = Math.Max(1, ClientSize.Width / cols), h = Math.Max(18, ClientSize.Height / rows);
+            for (int i = 0; i < n; i++) Controls[i].SetBounds(i % cols * w + 2, i / cols * h, w - 2, Math.Min(h, 24));
+        }
+        protected override void OnResize(EventArgs e) { base.OnResize(e); LayoutItems(item.Columns > 0 ? item.Columns : Math.Max(1, Controls.Count)); }
+    }
+
+    public partial class ProgressBarControl : ProgressBar
+    {
+        readonly RepositoryItemProgressBar item = new RepositoryItemProgressBar();
+        public ProgressBarControl() { item.OwnerEdit = this; item.PropertiesChanged += (s, e) => { Minimum = item.Minimum; Maximum = item.Maximum; Step = item.Step; }; }
+        public RepositoryItemProgressBar Properties => item;
+        public object StyleController { get; set; }
+        public object EditValue { get => Value; set => Position = Convert.ToInt32(value ?? 0); }
+        public int Position { get => Value; set => Value = Math.Max(Minimum, Math.Min(Maximum, value)); }
+        public new int Maximum { get => base.Maximum; set { base.Maximum = value; if (item.Maximum != value) item.Maximum = value; } }
+        public new void Increment(int value) => Position = Position + value;
+        public void Reset() => Position = Minimum;
+    }
+    public partial class MarqueeProgressBarControl : ProgressBar
+    {
+        public MarqueeProgressBarControl() { Style = ProgressBarStyle.Marquee; }
+        public RepositoryItemMarqueeProgressBar Properties { get; } = new RepositoryItemMarqueeProgressBar();
+    }
+
+    public partial class ListBoxDrawItemEventArgs : EventArgs
+    {
+        public ListBoxDrawItemEventArgs(Graphics graphics, AppearanceObject appearance, Rectangle bounds, object item, int index, DrawItemState state)
+        { Graphics = graphics; Appearance = appearance; Bounds = bounds; Item = item; Index = index; State = state; }
+        public Graphics Graphics { get; }
+        public AppearanceObject Appearance { get; }
+        public Rectangle Bounds { get; }
+        public object Item { get; }
+        public int Index { get; }
+        public DrawItemState State { get; }
+        public bool Handled { get; set; }
+        public DevExpress.Utils.GraphicsCache Cache => new DevExpress.Utils.GraphicsCache(Graphics);
+    }
+    public delegate void ListBoxDrawItemEventHandler(object sender, ListBoxDrawItemEventArgs e);
+
+    /// <summary>A checked list; its DrawItem lets the code colour each item.</summary>
+    public partial class CheckedListBoxControl : CheckedListBox
+    {
+        public CheckedListBoxControl() { CheckOnClick = true; }
+        public object StyleController { get; set; }
+        public new event ListBoxDrawItemEventHandler DrawItem;
+        public new CheckedListBoxControlItems Items => new CheckedListBoxControlItems(this);
+        internal ObjectCollection BaseItems => base.Items;
+        public CheckedListBoxItem[] CheckedItemsValues => base.CheckedItems.OfType<CheckedListBoxItem>().ToArray();
+        public List<object> GetCheckedValues => base.CheckedItems.Cast<object>().Select(o => o is CheckedListBoxItem c ? c.Value : o).ToList();
+        public void CheckAll() { for (int i = 0; i < base.Items.Count; i++) SetItemChecked(i, true); }
+        public void UnCheckAll() { for (int i = 0; i < base.Items.Count; i++) SetItemChecked(i, false); }
+        protected override void OnDrawItem(DrawItemEventArgs e)
+        {
+            if (DrawItem != null && e.Index >= 0)
+            {
+                var a = new AppearanceObject();
+                DrawItem(this, new ListBoxDrawItemEventArgs(e.Graphics, a, e.Bounds, base.Items[e.Index], e.Index, e.State));
+                if (!a.ForeColor.IsEmpty) { base.OnDrawItem(new DrawItemEventArgs(e.Graphics, e.Font, e.Bounds, e.Index, e.State, a.ForeColor, e.BackColor)); return; }
+            }
+            base.OnDrawItem(e);
+        }
+    }
+    /// <summary>The items of a CheckedListBoxControl, added as CheckedListBoxItem (value, description, state).</summary>
+    public partial class CheckedListBoxControlItems : IEnumerable
+    {
+        readonly CheckedListBoxControl owner;
+        internal CheckedListBoxControlItems(CheckedListBoxControl owner) { this.owner = owner; }
+        public int Count => owner.BaseItems.Count;
+        public CheckedListBoxItem this[int index] => owner.BaseItems[index] as CheckedListBoxItem ?? new CheckedListBoxItem(owner.BaseItems[index]);
+        public int Add(CheckedListBoxItem item) { int i = owner.BaseItems.Add(item); owner.SetItemCheckState(i, item.CheckState); return i; }
+        public int Add(object value) => Add(value as CheckedListBoxItem ?? new CheckedListBoxItem(value));
+        public int Add(object value, string description) => Add(new CheckedListBoxItem(value, description));
+        public int Add(object value, bool isChecked) => Add(new CheckedListBoxItem(value, isChecked));
+        public int Add(object value, string description, CheckState state, bool enabled) => Add(new CheckedListBoxItem(value, description, state, enabled));
+        public void AddRange(CheckedListBoxItem[] items) { foreach (var i in items) Add(i); }
+        public void Clear() => owner.BaseItems.Clear();
+        public void BeginUpdate() => owner.BeginUpdate();
+        public void EndUpdate() => owner.EndUpdate();
+        public IEnumerator GetEnumerator() => owner.BaseItems.GetEnumerator();
+    }
+}
+
+namespace DevExpress.XtraEditors.Controls
+{
+    public partial class QueryResultValueEventArgs : EventArgs { public object Value { get; set; } }
+    public delegate void QueryResultValueEventHandler(object sender, QueryResultValueEventArgs e);
+    public partial class QueryDisplayTextEventArgs : EventArgs
+    {
+        public QueryDisplayTextEventArgs(object editValue, string displayText) { EditValue = editValue; DisplayText = displayText; }
+        public object EditValue { get; }
+        public string DisplayText { get; set; }
+    }
+    public delegate void QueryDisplayTextEventHandler(object sender, QueryDisplayTextEventArgs e);
+}
+
+namespace DevExpress.Utils
+{
+    /// <summary>Drawing helpers handed to custom-draw events: a thin wrapper over Graphics.</summary>
+    public partial class GraphicsCache
+    {
+        public GraphicsCache(Graphics graphics) { Graphics = graphics; }
+        public Graphics Graphics { get; }
+        public void DrawImage(Image image, Point pt) { if (image != null) Graphics.DrawImage(image, pt); }
+        public void DrawImage(Image image, int x, int y, int width, int height) { if (image != null) Graphics.DrawImage(image, x, y, width, height); }
+        public void DrawImage(Image image, Rectangle rect) { if (image != null) Graphics.DrawImage(image, rect); }
+        public void DrawString(string s, Font font, Brush brush, Rectangle rect, StringFormat format) => Graphics.DrawString(s, font, brush, rect, format);
+        public void DrawString(string s, Font font, Brush brush, Rectangle rect) => Graphics.DrawString(s, font, brush, rect);
+        public void FillRectangle(Brush brush, Rectangle rect) => Graphics.FillRectangle(brush, rect);
+        public void FillRectangle(Color color, Rectangle rect) { using (var b = new SolidBrush(color)) Graphics.FillRectangle(b, rect); }
+        public void DrawRectangle(Pen pen, Rectangle rect) => Graphics.DrawRectangle(pen, rect);
+        public Brush GetSolidBrush(Color color) => new SolidBrush(color);
+        public Pen GetPen(Color color) => new Pen(color);
+        public Font GetFont(Font font, FontStyle style) => new Font(font, style);
+    }
+}

@@ -1,0 +1,434 @@
+// Stand-in for DevExpress (WinForms part): DevExpress.XtraLayout. LayoutControl places its items' controls where the
+// designer put them, and stretches the layout with the control: free space goes to the stretchable rows and columns
+// (those not held by an item of fixed size). Items show their caption; tabbed groups show a tab strip and their selected page.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Linq;
+using System.Windows.Forms;
+using DevExpress.Utils;
+using DevExpress.XtraLayout.Utils;
+
+namespace DevExpress.XtraLayout.Utils
+{
+    public enum LayoutVisibility { Always, Never, OnlyInCustomization, OnlyInRuntime }
+    public enum LayoutType { Horizontal, Vertical }
+    public partial struct Padding
+    {
+        public Padding(int all) : this(all, all, all, all) { }
+        public Padding(int left, int right, int top, int bottom) { Left = left; Right = right; Top = top; Bottom = bottom; }
+        public int Left { get; set; }
+        public int Right { get; set; }
+        public int Top { get; set; }
+        public int Bottom { get; set; }
+        public int All { get => Left; set { Left = Right = Top = Bottom = value; } }
+        public static Padding Empty => new Padding(0);
+    }
+}
+
+namespace DevExpress.XtraLayout
+{
+    public enum SizeConstraintsType { Default, SupportHorzAlignment, Custom }
+    public enum TextAlignModeItem { UseParentOptions, AutoSize, CustomSize, UseParentOptionsAndCustomSize }
+    public enum TextAlignModeGroup { UseParentOptions, AlignLocal, AlignWithChildren, AutoSize, CustomSize }
+
+    public partial class OptionsTableLayoutItem { public int ColumnIndex { get; set; } public int RowIndex { get; set; } public int ColumnSpan { get; set; } = 1; public int RowSpan { get; set; } = 1; }
+    public partial class OptionsCustomizationForm
+    {
+        public Rectangle DesignTimeCustomizationFormPositionAndSize { get; set; }
+        public bool ShowPropertyGrid { get; set; }
+        public bool ShowLoadButton { get; set; } = true;
+        public bool ShowSaveButton { get; set; } = true;
+    }
+    public partial class LayoutOptionsView
+    {
+        public bool HighlightFocusedItem { get; set; }
+        public bool UseDefaultDragAndDropRendering { get; set; } = true;
+        public bool AlwaysScrollActiveControlIntoView { get; set; } = true;
+        public bool ShareLookAndFeelWithChildren { get; set; } = true;
+        public bool EnableIndentsInGroupsWithoutBorders { get; set; }
+        public bool UseParentAutoScaleFactor { get; set; }
+        public bool AllowItemSkinning { get; set; } = true;
+    }
+    public partial class OptionsItemText { public int TextToControlDistance { get; set; } = 5; public TextAlignModeGroup TextAlignMode { get; set; } }
+    public partial class TabAppearance
+    {
+        public AppearanceObject HeaderActive { get; } = new AppearanceObject();
+        public AppearanceObject Header { get; } = new AppearanceObject();
+        public AppearanceObject PageClient { get; } = new AppearanceObject();
+    }
+
+    /// <summary>An item of a layout: its place in its group (Location, Size as designed) and visibility.</summary>
+    public partial class BaseLayoutItem : Component, ISupportInitialize
+    {
+        LayoutVisibility visibility; string text = "";
+        public string Name { get; set; }
+        public string Text { get => text; set { text = value ?? ""; Relayout(); } }
+        public string CustomizationFormText { get; set; }
+        public Point Location { get; set; }
+        public Size Size { get; set; }
+        public int Width { get => Size.Width; set => Size = new Size(value, Size.Height); }
+        public int Height { get => Size.Height; set => Size = new Size(Size.Width, value); }
+        public Rectangle Bounds => new Rectangle(Location, Size);
+        public LayoutVisibility Visibility { get => visibility; set { visibility = value; Relayout(); } }
+        public bool Visible => visibility != LayoutVisibility.Never && visibility != LayoutVisibility.OnlyInCustomization;
+        public bool TextVisible { get; set; } = true;
+        public Locations TextLocation { get; set; }
+        public Size TextSize { get; set; }
+        public int TextToControlDistance { get; set; } = 5;
+        public TextAlignModeItem TextAlignMode { get; set; }
+        public DevExpress.XtraLayout.Utils.Padding Padding { get; set; } = new DevExpress.XtraLayout.Utils.Padding(2);
+        public DevExpress.XtraLayout.Utils.Padding Spacing { get; set; }
+        public AppearanceObject AppearanceItemCaption { get; } = new AppearanceObject();
+        public AppearanceObject AppearanceItemCaptionDisabled { get; } = new AppearanceObject();
+        public bool AllowHotTrack { get; set; } = true;
+        public bool AllowHtmlStringInCaption { get; set; }
+        public object Tag { get; set; }
+        public object Image { get; set; }
+        public object ImageOptions { get; set; }
+        public object OptionsToolTip { get; set; }
+        public OptionsTableLayoutItem OptionsTableLayoutItem { get; } = new OptionsTableLayoutItem();
+        public LayoutControlGroup Parent { get; internal set; }
+        public virtual LayoutControl Owner => Parent?.Owner;
+        public bool IsHidden => !Visible;
+        protected void Relayout() => Owner?.RequestLayout();
+        public void BeginInit() { }
+        public void EndInit() { }
+        public void HideToCustomization() => Visibility = LayoutVisibility.Never;
+        public void RestoreFromCustomization() => Visibility = LayoutVisibility.Always;
+        internal virtual IEnumerable<BaseLayoutItem> Children => Enumerable.Empty<BaseLayoutItem>();
+        internal virtual bool FixedWidth => false;
+        internal virtual bool FixedHeight => false;
+    }
+
+    public partial class LayoutControlItem : BaseLayoutItem
+    {
+        Control control;
+        public LayoutControlItem() { }
+        public LayoutControlItem(LayoutControl layoutControl, Control control) { this.control = control; layoutControl?.Root?.AddItem(this); }
+        public Control Control { get => control; set { control = value; Relayout(); } }
+        public Size MinSize { get; set; }
+        public Size MaxSize { get; set; }
+        public SizeConstraintsType SizeConstraintsType { get; set; }
+        public ContentAlignment ContentHorzAlignment { get; set; }
+        public ContentAlignment ContentVertAlignment { get; set; }
+        public bool ContentVisible { get; set; } = true;
+        public LayoutType TextLocationType { get; set; }
+        internal Label CaptionLabel;
+        internal bool? Shown;
+        internal override bool FixedWidth =>
+            (SizeConstraintsType == SizeConstraintsType.Custom && MaxSize.Width > 0 && MaxSize.Width <= Size.Width) || (control != null && control.MaximumSize.Width > 0);
+        internal override bool FixedHeight
+        {
+            get
+            {
+                if (SizeConstraintsType == SizeConstraintsType.Custom && MaxSize.Height > 0 && MaxSize.Height <= Size.Height) return true;
+                if (control == null) return this is SimpleLabelItem || this is SimpleSeparator;
+                if (control.MaximumSize.Height > 0) return true;
+                if (control is DevExpress.XtraEditors.MemoEdit || control is DevExpress.XtraEditors.TokenEdit) return false;
+                return control is TextBoxBase || control is ButtonBase || control is Label || control is ComboBox || control is DateTimePicker || control is DevExpress.XtraEditors.ProgressBarControl;
+            }
+        }
+    }
+    public partial class EmptySpaceItem : LayoutControlItem { }
+    public partial class SimpleLabelItem : LayoutControlItem { }
+    public partial class SimpleSeparator : LayoutControlItem { }
+    public partial class SplitterItem : LayoutControlItem
+    {
+        public int Position { get; set; }
+        public bool ShowSplitGlyph { get; set; }
+        public bool IsVertical => Size.Height > Size.Width;
+        internal override bool FixedWidth => IsVertical;
+        internal override bool FixedHeight => !IsVertical;
+    }
+
+    public partial class LayoutGroupItemCollection : CollectionBase
+    {
+        readonly LayoutControlGroup owner;
+        internal LayoutGroupItemCollection(LayoutControlGroup owner) { this.owner = owner; }
+        public BaseLayoutItem this[int index] => (BaseLayoutItem)List[index];
+        public int Add(BaseLayoutItem item) { item.Parent = owner; int i = List.Add(item); owner.Owner?.RequestLayout(); return i; }
+        public void AddRange(BaseLayoutItem[] items) { foreach (var i in items) { i.Parent = owner; List.Add(i); } owner.Owner?.RequestLayout(); }
+        public void Remove(BaseLayoutItem item) { List.Remove(item); owner.Owner?.RequestLayout(); }
+        public bool Contains(BaseLayoutItem item) => List.Contains(item);
+        public int IndexOf(BaseLayoutItem item) => List.IndexOf(item);
+        public BaseLayoutItem FindByName(string name) => List.Cast<BaseLayoutItem>().FirstOrDefault(i => i.Name == name);
+    }
+
+    public partial class LayoutControlGroup : BaseLayoutItem
+    {
+        internal LayoutControl RootOwner;
+        public LayoutControlGroup() { Items = new LayoutGroupItemCollection(this); }
+        public LayoutGroupItemCollection Items { get; }
+        public override LayoutControl Owner => RootOwner ?? Parent?.Owner ?? OwnerTab?.Owner;
+        internal TabbedControlGroup OwnerTab;
+        public bool GroupBordersVisible { get; set; } = true;
+        public DefaultBoolean EnableIndentsWithoutBorders { get; set; }
+        public TabAppearance AppearanceTabPage { get; } = new TabAppearance();
+        public AppearanceObject AppearanceGroup { get; } = new AppearanceObject();
+        public OptionsItemText OptionsItemText { get; } = new OptionsItemText();
+        public LayoutType DefaultLayoutType { get; set; }
+        public bool Expanded { get; set; } = true;
+        public bool ExpandButtonVisible { get; set; }
+        public int TabPageWidth { get; set; }
+        public LayoutMode LayoutMode { get; set; }
+        public object OptionsTableLayoutGroup { get; set; }
+        public LayoutControlItem AddItem() { var i = new LayoutControlItem(); AddItem(i); return i; }
+        public LayoutControlItem AddItem(string text, Control control) { var i = new LayoutControlItem { Text = text, Control = control, Size = control.Size, Location = new Point(0, Items.Cast<BaseLayoutItem>().Select(x => x.Location.Y + x.Size.Height).DefaultIfEmpty(0).Max()) }; AddItem(i); if (control.Parent == null) Owner?.Controls.Add(control); return i; }
+        public BaseLayoutItem AddItem(BaseLayoutItem item) { Items.Add(item); return item; }
+        public LayoutControlGroup AddGroup(string text = "") { var g = new LayoutControlGroup { Text = text }; Items.Add(g); return g; }
+        public TabbedControlGroup AddTabbedGroup() { var t = new TabbedControlGroup(); Items.Add(t); return t; }
+        public void AppendChild(BaseLayoutItem item) => Items.Add(item);
+        public void RemoveChild(BaseLayoutItem item) { Items.Remove(item); if (item is LayoutControlItem li && li.Control != null) li.Control.Visible = false; }
+        public void Remove(BaseLayoutItem item) => RemoveChild(item);
+        public void BeginUpdate() { }
+        public void EndUpdate() => Owner?.RequestLayout();
+        internal override IEnumerable<BaseLayoutItem> Children => Items.Cast<BaseLayoutItem>();
+        internal override bool FixedWidth => Items.Count > 0 && Items.Cast<BaseLayoutItem>().All(i => i.FixedWidth);
+        internal override bool FixedHeight => Items.Count > 0 && Items.Cast<BaseLayoutItem>().All(i => i.FixedHeight);
+    }
+    public enum LayoutMode { Regular, Flow, Table }
+
+    public partial class LayoutTabPageChangedEventArgs : EventArgs
+    {
+        public LayoutTabPageChangedEventArgs(LayoutGroup prevPage, LayoutGroup page) { PrevPage = prevPage; Page = page; }
+        public LayoutGroup PrevPage { get; }
+        public LayoutGroup Page { get; }
+    }
+    public delegate void LayoutTabPageChangedEventHandler(object sender, LayoutTabPageChangedEventArgs e);
+    public partial class LayoutGroup : LayoutControlGroup { }
+
+    public partial class TabbedGroupPageCollection : CollectionBase
+    {
+        readonly TabbedControlGroup owner;
+        internal TabbedGroupPageCollection(TabbedControlGroup owner) { this.owner = owner; }
+        public LayoutControlGroup this[int index] => (LayoutControlGroup)List[index];
+        public int Add(LayoutControlGroup page) { page.OwnerTab = owner; int i = List.Add(page); owner.Owner?.RequestLayout(); return i; }
+        public void AddRange(BaseLayoutItem[] pages) { foreach (LayoutControlGroup p in pages) { p.OwnerTab = owner; List.Add(p); } owner.Owner?.RequestLayout(); }
+        public int IndexOf(LayoutControlGroup page) => List.IndexOf(page);
+        public void Remove(LayoutControlGroup page) => List.Remove(page);
+    }
+
+    /// <summary>Pages of layout groups under a tab strip; only the selected page's items show.</summary>
+    public partial class TabbedControlGroup : BaseLayoutItem
+    {
+        LayoutControlGroup selected;
+        internal TabControl Header;
+        public TabbedControlGroup() { TabPages = new TabbedGroupPageCollection(this); }
+        public TabbedGroupPageCollection TabPages { get; }
+        public TabAppearance AppearanceTabPage { get; } = new TabAppearance();
+        public event LayoutTabPageChangedEventHandler SelectedPageChanged;
+        public event LayoutTabPageChangingEventHandler SelectedPageChanging;
+        public LayoutControlGroup SelectedTabPage
+        {
+            get => selected ?? (TabPages.Count > 0 ? TabPages[0] : null);
+            set
+            {
+                var prev = SelectedTabPage;
+                if (value == prev && selected != null) return;
+                var changing = new LayoutTabPageChangingEventArgs(prev, value);
+                SelectedPageChanging?.Invoke(this, changing);
+                if (changing.Cancel) return;
+                selected = value;
+                Relayout();
+                if (value != prev) SelectedPageChanged?.Invoke(this, new LayoutTabPageChangedEventArgs(prev as LayoutGroup, value as LayoutGroup));
+            }
+        }
+        public int SelectedTabPageIndex { get => TabPages.IndexOf(SelectedTabPage); set { if (value >= 0 && value < TabPages.Count) SelectedTabPage = TabPages[value]; } }
+        public bool ShowTabHeader { get; set; } = true;
+        internal override IEnumerable<BaseLayoutItem> Children => TabPages.Cast<BaseLayoutItem>();
+        internal override bool FixedWidth => false;
+        internal override bool FixedHeight => TabPages.Count > 0 && TabPages.Cast<BaseLayoutItem>().All(p => p.FixedHeight);
+    }
+    public partial class LayoutTabPageChangingEventArgs : CancelEventArgs
+    {
+        public LayoutTabPageChangingEventArgs(LayoutControlGroup prevPage, LayoutControlGroup page) { PrevPage = prevPage; Page = page; }
+        public LayoutControlGroup PrevPage { get; }
+        public LayoutControlGroup Page { get; }
+    }
+    public delegate void LayoutTabPageChangingEventHandler(object sender, LayoutTabPageChangingEventArgs e);
+
+    /// <summary>The container: places the items of Root over its client area.</summary>
+    public partial class LayoutControl : ContainerControl, ISupportInitialize
+    {
+        LayoutControlGroup root;
+        bool initializing, layingOut;
+        readonly List<(Rectangle rect, string text, Font font)> groupFrames = new List<(Rectangle, string, Font)>();
+        public LayoutControl() { SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); }
+        public LayoutControlGroup Root
+        {
+            get => root ?? (root = new LayoutControlGroup { RootOwner = this, GroupBordersVisible = false, TextVisible = false });
+            set { root = value; if (value != null) value.RootOwner = this; RequestLayout(); }
+        }
+        public bool AllowCustomization { get; set; } = true;
+        public LayoutOptionsView OptionsView { get; } = new LayoutOptionsView();
+        public OptionsCustomizationForm OptionsCustomizationForm { get; } = new OptionsCustomizationForm();
+        public OptionsItemText OptionsItemText { get; } = new OptionsItemText();
+        public object OptionsFocus { get; set; }
+        public object OptionsSerialization { get; set; }
+        public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
+        public AppearanceObject Appearance { get; } = new AppearanceObject();
+        public bool IsUpdateLocked => initializing;
+        public void BeginInit() => initializing = true;
+        public void EndInit() { initializing = false; RequestLayout(); }
+        public void BeginUpdate() => initializing = true;
+        public void EndUpdate() => EndInit();
+        public void BestFit() => RequestLayout();
+        public void Refresh(bool layout) => RequestLayout();
+        public LayoutControlItem GetItemByControl(Control control) => AllItems(Root).OfType<LayoutControlItem>().FirstOrDefault(i => i.Control == control);
+        public void ShowCustomizationForm() { }
+        public void HideCustomizationForm() { }
+        static IEnumerable<BaseLayoutItem> AllItems(BaseLayoutItem item) => new[] { item }.Concat(item.Children.SelectMany(AllItems));
+
+        internal void RequestLayout() { if (!initializing && !layingOut && IsHandleCreated) PerformLayout(); }
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); PerformLayout(); }
+        protected override void OnLayout(LayoutEventArgs e)
+        {
+            base.OnLayout(e);
+            if (initializing || layingOut || root == null) return;
+            layingOut = true;
+            try
+            {
+                groupFrames.Clear();
+                SuspendLayout();
+                PlaceGroup(root, ClientRectangle, true, true);
+                ResumeLayout(false);
+                Invalidate();
+            }
+            finally { layingOut = false; }
+        }
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            foreach (var f in groupFrames)
+            {
+                ControlPaint.DrawBorder(e.Graphics, f.rect, SystemColors.ControlDark, ButtonBorderStyle.Solid);
+                if (!string.IsNullOrEmpty(f.text)) TextRenderer.DrawText(e.Graphics, f.text, f.font ?? Font, new Point(f.rect.X + 6, f.rect.Y + 4), ForeColor);
+            }
+        }
+
+        /// <summary>Places a group in a rectangle: its frame, then its items over the content area.</summary>
+        void PlaceGroup(LayoutControlGroup g, Rectangle rect, bool shown, bool isRoot)
+        {
+            var items = g.Items.Cast<BaseLayoutItem>().ToList();
+            var design = Extent(items);
+            var size = g.Size.IsEmpty ? design + new Size(isRoot ? 20 : 0, isRoot ? 20 : 0) : g.Size;
+            bool framed = !isRoot && g.OwnerTab == null && g.GroupBordersVisible;
+            int mx = Math.Max(0, (size.Width - design.Width) / 2), my = Math.Max(0, size.Height - design.Height);
+            int top = framed && g.TextVisible ? Math.Max(0, my - mx) : my / 2, bottom = my - top;
+            if (framed && shown && g.Visible) groupFrames.Add((rect, g.TextVisible ? g.Text : "", g.AppearanceGroup.Font));
+            var content = new Rectangle(rect.X + mx, rect.Y + top, Math.Max(0, rect.Width - 2 * mx), Math.Max(0, rect.Height - top - bottom));
+            PlaceItems(items, design, content, shown && g.Visible);
+        }
+        static Size Extent(List<BaseLayoutItem> items) =>
+            new Size(items.Select(i => i.Location.X + i.Size.Width).DefaultIfEmpty(0).Max(), items.Select(i => i.Location.Y + i.Size.Height).DefaultIfEmpty(0).Max());
+
+        /// <summary>Maps the items' designed rectangles onto the content area, stretching the stretchable spans.</summary>
+        void PlaceItems(List<BaseLayoutItem> items, Size design, Rectangle content, bool shown)
+        {
+            var mapX = Axis(items, design.Width, content.Width, i => i.Location.X, i => i.Size.Width, i => i.FixedWidth);
+            var mapY = Axis(items, design.Height, content.Height, i => i.Location.Y, i => i.Size.Height, i => i.FixedHeight);
+            foreach (var i in items)
+            {
+                int x0 = mapX(i.Location.X), x1 = mapX(i.Location.X + i.Size.Width), y0 = mapY(i.Location.Y), y1 = mapY(i.Location.Y + i.Size.Height);
+                var r = new Rectangle(content.X + x0, content.Y + y0, Math.Max(0, x1 - x0), Math.Max(0, y1 - y0));
+                bool visible = shown && i.Visible;
+                switch (i)
+                {
+                    case LayoutControlGroup grp: PlaceGroup(grp, r, visible, false); break;
+                    case TabbedControlGroup tab: PlaceTabs(tab, r, visible); break;
+                    case LayoutControlItem item: PlaceItem(item, r, visible); break;
+                }
+            }
+        }
+        static Func<int, int> Axis(List<BaseLayoutItem> items, int design, int actual, Func<BaseLayoutItem, int> pos, Func<BaseLayoutItem, int> len, Func<BaseLayoutItem, bool> isFixed)
+        {
+            var edges = items.SelectMany(i => new[] { pos(i), pos(i) + len(i) }).Append(0).Append(design).Distinct().OrderBy(v => v).ToArray();
+            var flexible = new bool[Math.Max(0, edges.Length - 1)];
+            int flexLength = 0;
+            for (int k = 0; k < flexible.Length; k++)
+            {
+                int a = edges[k], b = edges[k + 1];
+                flexible[k] = !items.Any(i => isFixed(i) && pos(i) <= a && b <= pos(i) + len(i));
+                if (flexible[k]) flexLength += b - a;
+            }
+            int extra = actual - design;
+            var mapped = new double[edges.Length];
+            for (int k = 1; k < edges.Length; k++)
+            {
+                double d = edges[k] - edges[k - 1];
+                if (flexible[k - 1] && flexLength > 0) d = Math.Max(0, d + extra * d / flexLength);
+                mapped[k] = mapped[k - 1] + d;
+            }
+            return v => { int k = Array.BinarySearch(edges, v); return k >= 0 ? (int)Math.Round(mapped[k]) : v; };
+        }
+        void PlaceTabs(TabbedControlGroup tab, Rectangle rect, bool shown)
+        {
+            var pages = tab.TabPages.Cast<LayoutControlGroup>().ToList();
+            if (tab.Header == null)
+            {
+                tab.Header = new TabControl { TabStop = false };
+                tab.Header.SelectedIndexChanged += (s, e) => { var h = (TabControl)s; if (h.SelectedIndex >= 0 && h.SelectedIndex < tab.TabPages.Count) tab.SelectedTabPage = tab.TabPages[h.SelectedIndex]; };
+                Controls.Add(tab.Header);
+            }
+            var header = tab.Header;
+            if (header.TabPages.Count != pages.Count || pages.Where((p, k) => header.TabPages[k].Text != p.Text).Any())
+            {
+                header.TabPages.Clear();
+                foreach (var p in pages) header.TabPages.Add(new TabPage(p.Text));
+            }
+            var design = new Size(pages.Select(p => p.Size.Width).DefaultIfEmpty(0).Max(), pages.Select(p => p.Size.Height).DefaultIfEmpty(0).Max());
+            int mx = Math.Max(0, (tab.Size.Width - design.Width) / 2), top = Math.Max(24, tab.Size.Height - design.Height - mx);
+            var selected = tab.SelectedTabPage;
+            bool visible = shown && tab.Visible && pages.Count > 0;
+            header.Visible = visible && tab.ShowTabHeader;
+            header.SetBounds(rect.X, rect.Y, rect.Width, Math.Min(rect.Height, top - 2));
+            int index = pages.IndexOf(selected);
+            if (index >= 0 && header.SelectedIndex != index) header.SelectedIndex = index;
+            var content = new Rectangle(rect.X + mx, rect.Y + top, Math.Max(0, rect.Width - 2 * mx), Math.Max(0, rect.Height - top - mx));
+            foreach (var p in pages) PlaceGroup(p, content, visible && p == selected, false);
+            groupFrames.Add((new Rectangle(rect.X, rect.Y + top - 4, rect.Width, Math.Max(0, rect.Height - top + 4)), "", null));
+            if (!visible) groupFrames.RemoveAt(groupFrames.Count - 1);
+        }
+        void PlaceItem(LayoutControlItem item, Rectangle rect, bool shown)
+        {
+            var pad = item.Padding;
+            var r = new Rectangle(rect.X + pad.Left, rect.Y + pad.Top, Math.Max(0, rect.Width - pad.Left - pad.Right), Math.Max(0, rect.Height - pad.Top - pad.Bottom));
+            bool caption = item.TextVisible && !string.IsNullOrEmpty(item.Text) && !(item is EmptySpaceItem) && !(item is SplitterItem);
+            if (caption || item is SimpleSeparator)
+            {
+                if (item.CaptionLabel == null) { item.CaptionLabel = new Label { AutoSize = false, AutoEllipsis = true }; Controls.Add(item.CaptionLabel); }
+                var label = item.CaptionLabel;
+                label.Text = item is SimpleSeparator ? "" : item.Text;
+                if (item.AppearanceItemCaption.Font != null) label.Font = item.AppearanceItemCaption.Font;
+                if (!item.AppearanceItemCaption.ForeColor.IsEmpty) label.ForeColor = item.AppearanceItemCaption.ForeColor;
+                if (item is SimpleSeparator) { label.BorderStyle = BorderStyle.Fixed3D; label.SetBounds(r.X, r.Y + r.Height / 2, r.Width, 2); }
+                else if (item.Control == null) label.SetBounds(r.X, r.Y, r.Width, r.Height);
+                else if (item.TextLocation == Locations.Top)
+                {
+                    int h = Math.Max(item.TextSize.Height, label.PreferredHeight);
+                    label.SetBounds(r.X, r.Y, r.Width, h);
+                    r = new Rectangle(r.X, r.Y + h + 3, r.Width, Math.Max(0, r.Height - h - 3));
+                }
+                else
+                {
+                    int w = item.TextSize.Width > 0 ? item.TextSize.Width : label.PreferredWidth;
+                    label.TextAlign = ContentAlignment.MiddleLeft;
+                    label.SetBounds(r.X, r.Y, w, Math.Min(r.Height, Math.Max(20, item.Control.Height)));
+                    int d = w + item.TextToControlDistance;
+                    r = new Rectangle(r.X + d, r.Y, Math.Max(0, r.Width - d), r.Height);
+                }
+                label.Visible = shown;
+            }
+            else if (item.CaptionLabel != null) item.CaptionLabel.Visible = false;
+            var c = item.Control;
+            if (c == null) return;
+            if (c.Parent == null) Controls.Add(c);
+            if (c.Parent == this) c.SetBounds(r.X, r.Y, r.Width, r.Height);
+            // The first pass only hides; later passes apply changes, so a control the code hid itself stays hidden.
+            if (item.Shown != shown) { if (!shown || item.Shown != null) c.Visible = shown; item.Shown = shown; }
+        }
+    }
+}
