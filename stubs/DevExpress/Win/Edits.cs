@@ -129,8 +129,7 @@ namespace DevExpress.XtraEditors
             foreach (var eb in visible)
             {
                 int w = eb.Width > 0 ? eb.Width : (eb.Kind == ButtonPredefines.SpinUp || eb.Kind == ButtonPredefines.SpinDown ? 14 : 18);
-                var btn = new Button { Text = eb.ImageOptions?.Image == null ? eb.Glyph() : "", Image = eb.ImageOptions?.Image, Enabled = eb.Enabled && !item.ReadOnly, Tag = eb, TabStop = false, FlatStyle = FlatStyle.Flat, Font = new Font(FontFamily.GenericSansSerif, 7f), Bounds = new Rectangle(x, 0, w, h) };
-                btn.FlatAppearance.BorderSize = 0;
+                var btn = new EditorButtonControl(eb) { Enabled = eb.Enabled && !item.ReadOnly, TabStop = false, Bounds = new Rectangle(x, 0, w, h) };
                 btn.Click += (s, e) => OnButtonClick(eb);
                 buttonPanel.Controls.Add(btn);
                 x += w;
@@ -149,6 +148,38 @@ namespace DevExpress.XtraEditors
         protected virtual IEnumerable<EditorButton> ShownButtons(EditorButtonCollection buttons) =>
             buttons.Count > 0 || DefaultButton == null ? buttons.Cast<EditorButton>() : new[] { DefaultButton };
         protected virtual EditorButton DefaultButton => null;
+    }
+
+    /// <summary>An editor button: its image, caption or a drawn glyph (arrow, dots, cross).</summary>
+    internal sealed class EditorButtonControl : Button
+    {
+        readonly EditorButton button;
+        public EditorButtonControl(EditorButton button)
+        {
+            this.button = button;
+            Image = button.ImageOptions?.Image;
+            Text = Image == null && !string.IsNullOrEmpty(button.Caption) ? button.Caption : "";
+            FlatStyle = FlatStyle.Flat; FlatAppearance.BorderSize = 0; BackColor = SystemColors.Control; Cursor = Cursors.Default;
+        }
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            if (Image != null || Text.Length > 0) return;
+            var g = e.Graphics; int cx = Width / 2, cy = Height / 2;
+            using (var b = new SolidBrush(Enabled ? SystemColors.ControlText : SystemColors.GrayText))
+            using (var p = new Pen(b, 1.5f))
+                switch (button.Kind)
+                {
+                    case ButtonPredefines.Combo: case ButtonPredefines.DropDown: case ButtonPredefines.Down: case ButtonPredefines.SpinDown:
+                        g.FillPolygon(b, new[] { new Point(cx - 4, cy - 2), new Point(cx + 4, cy - 2), new Point(cx, cy + 3) }); break;
+                    case ButtonPredefines.Up: case ButtonPredefines.SpinUp: case ButtonPredefines.Plus:
+                        g.FillPolygon(b, new[] { new Point(cx - 4, cy + 2), new Point(cx + 4, cy + 2), new Point(cx, cy - 3) }); break;
+                    case ButtonPredefines.Delete: case ButtonPredefines.Close: case ButtonPredefines.Clear:
+                        g.DrawLine(p, cx - 3, cy - 3, cx + 3, cy + 3); g.DrawLine(p, cx - 3, cy + 3, cx + 3, cy - 3); break;
+                    default:
+                        for (int i = -1; i <= 1; i++) g.FillRectangle(b, cx + i * 4 - 1, cy, 2, 2); break;
+                }
+        }
     }
 
     public partial class MemoEdit : TextEdit
@@ -465,9 +496,9 @@ namespace DevExpress.XtraEditors
     }
 
     /// <summary>The panel a PopupContainerEdit shows as its drop-down.</summary>
-    public partial class PopupContainerControl : Panel
+    public partial class PopupContainerControl : PanelControl
     {
-        public PopupContainerControl() { Visible = false; BorderStyle = BorderStyle.FixedSingle; }
+        public PopupContainerControl() { Visible = false; BorderStyle = BorderStyles.Simple; }
         public PopupContainerEdit OwnerEdit { get; internal set; }
         public bool ShowSizeGrip { get; set; }
         public bool AutoScaleMode { get; set; }

@@ -362,6 +362,9 @@ namespace DevExpress.XtraLayout
                 if (flexible[k - 1] && flexLength > 0) d = Math.Max(0, d + extra * d / flexLength);
                 mapped[k] = mapped[k - 1] + d;
             }
+            // Too little room even with the stretchable spans at nothing: everything shrinks in proportion.
+            if (extra < 0 && mapped[edges.Length - 1] > actual + 1 && design > 0)
+                for (int k = 0; k < edges.Length; k++) mapped[k] = edges[k] * (double)actual / design;
             return v => { int k = Array.BinarySearch(edges, v); return k >= 0 ? (int)Math.Round(mapped[k]) : v; };
         }
         void PlaceTabs(TabbedControlGroup tab, Rectangle rect, bool shown)

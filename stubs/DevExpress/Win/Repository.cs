@@ -51,21 +51,6 @@ namespace DevExpress.XtraEditors.Controls
         public string ToolTip { get; set; }
         public object Tag { get; set; }
         public int Index => Collection?.IndexOf(this) ?? -1;
-        internal string Glyph()
-        {
-            if (!string.IsNullOrEmpty(Caption)) return Caption;
-            switch (Kind)
-            {
-                case ButtonPredefines.Combo: case ButtonPredefines.DropDown: case ButtonPredefines.Down: return "▾";
-                case ButtonPredefines.Ellipsis: case ButtonPredefines.Glyph: case ButtonPredefines.OpenRead: return "…";
-                case ButtonPredefines.Delete: case ButtonPredefines.Close: case ButtonPredefines.Clear: return "×";
-                case ButtonPredefines.Plus: case ButtonPredefines.SpinUp: case ButtonPredefines.Up: return "▴";
-                case ButtonPredefines.Minus: case ButtonPredefines.SpinDown: return "▾";
-                case ButtonPredefines.Search: return "?";
-                case ButtonPredefines.OK: return "✓";
-                default: return Kind.ToString();
-            }
-        }
     }
     public partial class EditorButtonImageOptions
     {
