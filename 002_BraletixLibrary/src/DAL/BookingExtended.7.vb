@@ -117,6 +117,21 @@ Namespace DAL
             Return Nothing
         End Function
 
+        ''' <summary>
+        ''' The labels offered for one kind of labelled record (mode "PortfolioTags" for portfolio
+        ''' items), as rows with a Label column.
+        ''' </summary>
+        Public Shared Function getLabels(ByVal Id As Long, ByVal mode As String) As DataTable
+            Dim params(1) As SqlParameter
+            params(0) = New SqlParameter("@Id", SqlDbType.BigInt)
+            params(0).Direction = ParameterDirection.Input
+            params(0).Value = Id
+            params(1) = New SqlParameter("@mode", SqlDbType.VarChar)
+            params(1).Direction = ParameterDirection.Input
+            params(1).Value = mode
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "spLabels", params).Tables(0)
+        End Function
+
         Public Overloads Shared Function SelectAllCustomersForBilling(ByVal Month As Integer, ByVal Year As Integer) As System.Data.DataSet
             Dim params(1) As SqlParameter
             params(0) = New SqlParameter("@Month", SqlDbType.Int)
