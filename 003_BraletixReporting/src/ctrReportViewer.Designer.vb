@@ -35,7 +35,7 @@ Partial Class ctrReportViewer
         'pnParameters
         '
         Me.pnParameters.Controls.Add(Me.DockPanel1_Container)
-        Me.pnParameters.Dock = System.Windows.Forms.DockStyle.Left
+        Me.pnParameters.Dock = DevExpress.XtraBars.Docking.DockingStyle.Left
         Me.pnParameters.Name = "pnParameters"
         Me.pnParameters.Size = New System.Drawing.Size(260, 665)
         Me.pnParameters.Text = "Parameters"

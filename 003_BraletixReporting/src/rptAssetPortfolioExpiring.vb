@@ -8,4 +8,8 @@ Public Class rptAssetPortfolioExpiring
         MyBase.New("Asset Portfolio Expiring")
     End Sub
 
+    Public Sub runreport(ByVal fromDate As Date, ByVal toDate As Date)
+        setTitle(String.Format("Asset Portfolio Expiring from {0:MM/yyyy} to {1:MM/yyyy}", fromDate, toDate))
+    End Sub
+
 End Class

@@ -186,7 +186,7 @@ Public Class rptOperatorSkillsMatrixFull
             ' The same cell objects are reused for every row, so the text and colour are reset
             ' here. Otherwise one operator's tick or red shading would carry over to the next
             ' operator.
-            cel.BackColor = Drawing.Color.White
+            cel.BackColor = System.Drawing.Color.White
 
             If Not cel.Tag Is Nothing Then
                 'calculate
@@ -202,7 +202,7 @@ Public Class rptOperatorSkillsMatrixFull
 
                     ' Only the first matching row decides the red shading.
                     If CType(findRow(0)("isExpired"), Boolean) = True Then
-                        cel.BackColor = Drawing.Color.Red
+                        cel.BackColor = System.Drawing.Color.Red
                     End If
 
                 End If

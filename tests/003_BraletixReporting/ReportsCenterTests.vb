@@ -1,0 +1,260 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Braletix.Library
+Imports Braletix.Reporting
+Imports DevExpress.XtraEditors
+Imports DevExpress.XtraReports.UI
+Imports UglyToad.PdfPig
+Imports T = Braletix.Tests.ReportsStandIn
+
+<Collection("SQL stand-in")>
+Public Class ReportsCenterTests
+
+    Private Const Suppliers As String = "SupplierID:Int32,Name,SupplierTypeID:Int32"
+    Private Const Moves As String = "FromAddress,ToAddress,BDate:DateTime,SupplierName"
+    Private Const SupplierTypes As String = "SupplierTypeID:Int32,TypeName"
+    Private Shared ReadOnly Property FiscalYear As DataTable
+        Get
+            Return T.Table("FiscalYear:Int32,StartDate:DateTime,EndDate:DateTime", {2025, New Date(2024, 7, 1), New Date(2025, 6, 30)})
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Writes what the report's parameter control and report read, and gives the text a row of it
+    ''' prints. Controls whose default run does nothing are run by their Run button.
+    ''' </summary>
+    ''' <summary>
+    ''' Writes what the report's parameter control and report read, with a row whose text the report
+    ''' prints.
+    ''' </summary>
+    Private Shared Sub Arrange(db As T, reportId As String)
+        Select Case reportId
+            Case "OffHireReport" : db.Answer("rptCivilOffHireReport", T.Table("Site", {"Off hired at Main St"}))
+            Case "StandDownReport" : db.Answer("Booking_SelectAll_ByDateRange_ForStandDownReport", T.Table("Reason", {"Stood down for rain"}))
+            Case "CODPaymentsOutstandingReport" : db.Answer("rptCODPaymentsOutstandingReport", T.Table("CustomerName", {"Cash customer owing"}))
+            Case "MontlyJobsReport"
+                db.Answer("rptMonthlyJobReport.summaryOptions", T.Table("chk:Int32,name,id:Int32", {1, "Jobs", 1}))
+                db.Answer("rptMonthlyJobReport.data", T.Table("Summary,Total:Int32", {"Jobs", 12}), T.Table("MachineName,Jobs:Int32", {"Busiest excavator", 5}), T.Table("SupplierName,Jobs:Int32", {"Top Hire Co", 4}), T.Table("CustomerName,Jobs:Int32", {"Top customer", 3}))
+            Case "WorkOrderByMonthReport" : db.Answer("Booking_SelectAll_ByMonth_ForWorkOrderReport", T.Table("WorkOrderNumber", {"Work order W-12"}))
+            Case "JobSheet" : db.Answer("rptBookingReportByDate", T.Table("CustomerName", {"Job for today"}))
+            Case "JobAllocatedWithExpiredItem" : db.Answer("rptJobAllocatedWithExpiredItem", T.Table("UserName,ContactName,AccountingID,SupplierName,InternalJobNumber,Suburb,ExpiredItems", {"amy", "Op Ray", "A1", "Hire Co", "IJN1", "Town", "Expired ticket"}))
+            Case "PreStartsCompleted" : db.Answer("rptPreStartsCompleted", T.Table("Operator", {"Pre-start by Jo"}))
+            Case "ExpiringRental" : db.Answer("rptExpiringRental", T.Table("Customer", {"Rental ending soon"}))
+            Case "DeclinedJob" : db.Answer("rptDeclinedJob", T.Table("Reason", {"Declined, no truck"}))
+            Case "SupplierRatesReport"
+                db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}))
+                db.Answer("Supplier_SelectRates", T.Table("Rate", {"Rate per hour 95"}))
+            Case "SupplierFleetReport"
+                db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}))
+                db.Answer("rptSupplierFleet", T.Table("AssetID", {"Fleet asset F-1"}))
+            Case "AccumulatedSupplierHoursReport"
+                db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}))
+                db.Answer("rptAccumulatedSupplierHours", T.Table("Hours", {"Hours 120"}))
+            Case "SupplierReconciliationReport"
+                db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}))
+                db.Answer("rptSupplierReconciliationReport", T.Table("Total", {"Reconciled 300"}))
+            Case "MonthlySummaryReport"
+                db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}))
+                db.Answer("rptSupplierSummaryNonFleet", T.Table("Value", {"Summary value 42"}))
+            Case "MonthlyCartageReport"
+                db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}))
+                db.Answer("rptMonthlyCartageReport", T.Table("Loads", {"Cartage 18 loads"}))
+            Case "SupplierAvailabilityByRangeDateReport" : db.Answer("rptSupplierAvailabilityByRangeDate", T.Table("Name,Description,IsAvailable,SelectedDate:DateTime", {"Hire Co", "Away on leave", "False", New Date(2025, 3, 4)}))
+            Case "SupplierPortfolioExpiring"
+                db.Answer("SupplierType_SelectAll", T.Table(SupplierTypes, {1, "Crane"}))
+                db.Answer("rpt_SupplierPortfolioExpiring", T.Table("Portfolio", {"Insurance expiring"}))
+            Case "SupplierByDateRangeReport"
+                db.Answer("SupplierType_SelectAll", T.Table(SupplierTypes, {1, "Crane"}))
+                db.Answer("Supplier_SelectAllAvailable_ByDatesAndSupplierTypeID", T.Table("Name", {"Free Hire Co"}))
+            Case "Expenditure" : db.Answer("rptExpenditureReport", T.Table("Spend", {"Spent 500"}))
+            Case "TotalHires" : db.Answer("rptSupplierTotalHires", T.Table("Hires", {"Hires 9"}))
+            Case "SupplierPortfolioItemsMatrix"
+                db.Answer("SupplierType_SelectAll", T.Table(SupplierTypes, {1, "Crane"}))
+                db.Answer("rptSupplierPortfolioItemsMatrix", T.Table("SupplierID:Int32,SupplierName", {5, "Matrix Hire Co"}), T.Table("id:Int32,name", {1, "Insurance"}), T.Table("SupplierID:Int32,PortfolioTypeID:Int32,isExpired:Boolean", {5, 1, False}))
+            Case "OperatorPortfolioExpiringReport" : db.Answer("rpt_OperatorsPortfolioExpiring", T.Table("Portfolio", {"Licence expiring"}))
+            Case "OperatorSkillsMatrixReport"
+                db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}))
+                db.Answer("OperatorPortfolio_Select_By_SupplierIDs", T.Table("ContactName", {"Skilled Op Lee"}))
+            Case "OperatorSkillsMatrixFull"
+                db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}))
+                db.Answer("rpt_OperatorMatrixFull", T.Table("SupplierContactID:Int32,ContactName,SupplierName", {8, "Full Op Kim", "Hire Co"}), T.Table("id:Int32,name", {1, "Licence"}), T.Table("id:Int32,name", {2, "Excavator"}), T.Table("SupplierContactID:Int32,PortfolioTypeID:Int32,isExpired:Boolean", {8, 1, False}), T.Table("SupplierContactID:Int32,MachineID:Int32", {8, 2}))
+            Case "OperatorForwardExpiration" : db.Answer("rpt_OperatorsForwardExpiration", T.Table("Portfolio", {"Ticket due"}))
+            Case "OperatorWorkedHours" : db.Answer("rptOperatorWorkedHours", T.Table("ContactName", {"Operator Sam worked"}))
+            Case "TipReconciliationByMonthReport" : db.Answer("DumpSite_SelectAll_ByMonth_ForTipReconciliation", T.Table("DumpSiteName", {"Tip at North pit"}))
+            Case "TipRunSchedule"
+                db.Answer("DumpSite_SelectAll", T.Table("DumpSiteID:Int32,DumpSiteName", {3, "North pit"}))
+                db.Answer("rptTipRunSchedule", T.Table("Material,DumpSiteName,BookingDate:DateTime,supplier", {"Clean fill", "North pit", New Date(2025, 3, 4), "Hire Co"}))
+            Case "CustomerReport" : db.Answer("rptCustomerReport", T.Table("Name", {"Customer Acme"}))
+            Case "CustomerPortfolioExpiring" : db.Answer("rpt_CustomerPortfolioExpiring", T.Table("Portfolio", {"Induction expiring"}))
+            Case "EquipmentRequirementForecastReport"
+                db.Answer("Customer_SelectAll_Active_NameAndId", T.Table("CustomerID:Int32,Name", {4, "Acme"}))
+                db.Answer("SupplierType_SelectAll", T.Table(SupplierTypes, {1, "Crane"}))
+                db.Answer("Customer_EquipmentRequirementForecast_ByCustomerIDSupplierTypeAndDate", T.Table("Need", {"Needs 2 cranes"}))
+            Case "OnHireReport"
+                db.Answer("Proc_TruckQuote.CUSTOMER_LIST", T.Table("CustomerID:Int32,Name", {4, "Acme"}))
+                db.Answer("Proc_TruckBooking.SITE_ADDRESS", T.Table("SiteAddressID:Int32,Name", {6, "Site 6"}))
+                db.Answer("Customer", T.Table("CSiteAddressID:Int32", {6}))
+                db.Answer("rptOnHireReport", T.Table("SupplierName,AssetID,MachineName,siteName", {"Hire Co", "A-1", "Crane on hire", "Site 6"}))
+            Case "NewCustomerReport" : db.Answer("rptNewCustomerReport", T.Table("Name", {"Newly added customer"}))
+            Case "ProcessedDocket" : db.Answer("rptProcessDocket", T.Table("DocketNum", {"Docket D-55"}))
+            Case "OutstandingDockets" : db.Answer("rptOutstandingDockets", T.Table("DocketNum", {"Docket D-77"}))
+            Case "OutstandingInvoices" : db.Answer("rptOutstandingInvoices", T.Table("InvoiceNum", {"Invoice I-88"}))
+            Case "InvoiceDetails" : db.Answer("Invoice_SelectInvoiceDetailsForReport", T.Table("InvoiceNum", {"Invoice line I-99"}))
+            Case "TurnoverByMachineTypes"
+                db.Answer("rptTurnOverReport.current_fiscal_year", FiscalYear)
+                db.Answer("rptTurnOverReport.asset_type_YTD", T.Table("MachineName", {"Excavators turnover"}))
+            Case "TurnoverByAssetId"
+                db.Answer("rptTurnOverReport.current_fiscal_year", FiscalYear)
+                db.Answer("rptTurnOverReport.asset_id_YTD", T.Table("AssetID", {"Asset A-9 turnover"}))
+            Case "YDTurnoverByCustomersReport"
+                db.Answer("rptTurnOverReport.current_fiscal_year", FiscalYear)
+                db.Answer("rptTurnOverReport.customer_YTD", T.Table("CustomerName", {"Acme turnover"}))
+            Case "PriceListReport"
+                db.Answer("Country", T.Table("CountryName,TaxName"))
+                db.Answer("PriceList_SelectAll_ByParentID", T.Table("PriceListID:Int32,ListName,UpdatedBy:Int32,LastUpdated:DateTime,UpdateVer:Byte[],PriceListType:Int32,ParentID:Int32,ExpireDate:DateTime,AlertUserIds,RevertTo:Int32,EX_OvertimeRate:Decimal,EX_StandDown:Decimal,EX_LAHA:Decimal,EX_Minimum130T:Decimal,EX_CrewTravel:Decimal,IsArchived:Boolean,AccountingPackageID:Int32,EX_CrewTravelOvertime:Decimal",
+                          {2, "Standard", 1, New Date(2025, 1, 1), New Byte() {1}, 0, -1}))
+                db.Answer("rptPriceList", T.Table("AccountItemID,DefaultPrice:Decimal,AttachmentName,MachineName", {"I1", 900D, "Bucket", "Excavator day rate"}))
+            Case "JobCostingReport"
+                db.Answer("Customer_SelectAll", T.Table("CustomerID:Int32,Name", {4, "Acme"}))
+                db.Answer("rptJobCostReport.run", T.Table("DocketNum,SupplierName,MachineName,CostCode,PayTotal:Decimal,ChargeTotal:Decimal", {"D-11", "Hire Co", "Excavator", "C1", 320D, 500D}))
+            Case "MonthlyAssetUtilisation"
+                db.Answer("Machine_SelectAll_NameAndId", T.Table("MachineID:Int32,MachineName", {2, "Excavator"}))
+                db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}))
+                db.Answer("rpt_MonthlyAssetUtilisation.get_asset", T.Table("SupplierMachineConfigID:Int64,AssetID", {7L, "U-3"}))
+                db.Answer("rpt_MonthlyAssetUtilisation.run", T.Table("AssetID", {"Utilised asset U-3"}))
+            Case "AssetPortfolioExpiring" : db.Answer("rpt_AssetPortfolioExpiring", T.Table("Portfolio", {"Registration expiring"}))
+            Case "AssetPortfolioMatrix"
+                db.Answer("Machine_SelectAll_NameAndId", T.Table("MachineID:Int32,MachineName", {2, "Excavator"}))
+                db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}))
+                db.Answer("rptAssetPortfolioItemsMatrix", T.Table("SupplierMachineConfigID:Int32,MachineName,AssetID,SupplierName", {7, "Excavator", "Matrix asset M-2", "Hire Co"}), T.Table("id:Int32,name", {1, "Registration"}), T.Table("SupplierMachineConfigID:Int32,PortfolioTypeID:Int32,isExpired:Boolean", {7, 1, False}))
+            Case "PlantMovement"
+                db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}))
+                db.Answer("rptPlantMovement.machine_by_supplier", T.Table("MachineID:Int64,MachineName", {2L, "Excavator"}))
+                db.Answer("rptPlantMovement.Asset", T.Table("SupplierMachineID:Int64,AssetID", {7L, "A-7"}))
+                db.Answer("rptPlantMovement.report", T.Table("CustomerName,SiteName,StartDate:DateTime,EndDate:DateTime,DaysOfWork:Int32,StandDown:Int32", {"Acme", "Moved to Site 6", New Date(2025, 3, 3), New Date(2025, 3, 7), 5, 0}),
+                          T.Table(Moves), T.Table(Moves), T.Table(Moves))
+            Case "ComplianceRegister"
+                db.Answer("SupplierType_SelectAll", T.Table(SupplierTypes, {1, "Crane"}))
+                db.Answer("rptAssetRegister", T.Table("AssetID", {"Registered asset R-1"}))
+            Case "AssetRegisterTraining"
+                db.Answer("SupplierType_SelectAll", T.Table(SupplierTypes, {1, "Crane"}))
+                db.Answer("rptTrainingAndComplienceRegister", T.Table("SupplierContactID:Int32,ContactName,SupplierName", {8, "Trained Op Ng", "Hire Co"}), T.Table("id:Int32,name", {1, "Licence"}), T.Table("SupplierContactID:Int32,PortfolioTypeID:Int32,isExpired:Boolean", {8, 1, False}))
+            Case "FiscalYearByAsset"
+                db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}))
+                db.Answer("rptTurnOverReport.current_fiscal_year", FiscalYear)
+                db.Answer("rptFiscalYearByAsset", T.Table("AssetID", {"Asset F-5 year"}))
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Picks the first choice of each list a parameter control asks from, as a user does before Run.
+    ''' </summary>
+    Private Shared Function ChooseFirst(parent As Control) As Boolean
+        Dim chosen As Boolean = False
+        For Each c As Control In parent.Controls
+            If TypeOf c Is CheckedComboBoxEdit OrElse c.GetType().Name.EndsWith("LookUpEdit") Then
+                Dim edit As Object = c
+                Dim choices = TryCast(edit.Properties.DataSource, DataTable)
+                If choices Is Nothing OrElse choices.Rows.Count = 0 Then
+                ElseIf TypeOf c Is CheckedComboBoxEdit Then
+                    chosen = chosen OrElse edit.Properties.GetItems().GetCheckedValues().Count = 0
+                    edit.CheckAll()
+                ElseIf edit.EditValue Is Nothing Then
+                    edit.EditValue = choices.Rows(0)(edit.Properties.ValueMember)
+                    chosen = True
+                End If
+            End If
+            chosen = ChooseFirst(c) OrElse chosen
+        Next
+        Return chosen
+    End Function
+
+    ''' <summary>
+    ''' One of a parameter control's editors, which the control keeps to itself.
+    ''' </summary>
+    Private Shared Function Part(ctl As Control, name As String) As Object
+        Return ctl.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(ctl)
+    End Function
+
+    <Theory>
+    <InlineData("OffHireReport", "Off hired at Main St")>
+    <InlineData("StandDownReport", "Stood down for rain")>
+    <InlineData("CODPaymentsOutstandingReport", "Cash customer owing")>
+    <InlineData("MontlyJobsReport", "Busiest excavator")>
+    <InlineData("WorkOrderByMonthReport", "Work order W-12")>
+    <InlineData("JobSheet", "Job for today")>
+    <InlineData("JobAllocatedWithExpiredItem", "Expired ticket")>
+    <InlineData("PreStartsCompleted", "Pre-start by Jo")>
+    <InlineData("ExpiringRental", "Rental ending soon")>
+    <InlineData("DeclinedJob", "Declined, no truck")>
+    <InlineData("SupplierRatesReport", "Rate per hour 95")>
+    <InlineData("SupplierFleetReport", "Fleet asset F-1")>
+    <InlineData("AccumulatedSupplierHoursReport", "Hours 120")>
+    <InlineData("SupplierReconciliationReport", "Reconciled 300")>
+    <InlineData("MonthlySummaryReport", "Summary value 42")>
+    <InlineData("MonthlyCartageReport", "Cartage 18 loads")>
+    <InlineData("SupplierAvailabilityByRangeDateReport", "Away on leave")>
+    <InlineData("SupplierPortfolioExpiring", "Insurance expiring")>
+    <InlineData("SupplierByDateRangeReport", "Free Hire Co")>
+    <InlineData("Expenditure", "Spent 500")>
+    <InlineData("TotalHires", "Hires 9")>
+    <InlineData("SupplierPortfolioItemsMatrix", "Matrix Hire Co")>
+    <InlineData("OperatorPortfolioExpiringReport", "Licence expiring")>
+    <InlineData("OperatorSkillsMatrixReport", "Skilled Op Lee")>
+    <InlineData("OperatorSkillsMatrixFull", "Full Op Kim")>
+    <InlineData("OperatorForwardExpiration", "Ticket due")>
+    <InlineData("OperatorWorkedHours", "Operator Sam worked")>
+    <InlineData("TipReconciliationByMonthReport", "Tip at North pit")>
+    <InlineData("TipRunSchedule", "Clean fill")>
+    <InlineData("CustomerReport", "Customer Acme")>
+    <InlineData("CustomerPortfolioExpiring", "Induction expiring")>
+    <InlineData("EquipmentRequirementForecastReport", "Needs 2 cranes")>
+    <InlineData("OnHireReport", "Crane on hire")>
+    <InlineData("NewCustomerReport", "Newly added customer")>
+    <InlineData("ProcessedDocket", "Docket D-55")>
+    <InlineData("OutstandingDockets", "Docket D-77")>
+    <InlineData("OutstandingInvoices", "Invoice I-88")>
+    <InlineData("InvoiceDetails", "Invoice line I-99")>
+    <InlineData("TurnoverByMachineTypes", "Excavators turnover")>
+    <InlineData("TurnoverByAssetId", "Asset A-9 turnover")>
+    <InlineData("YDTurnoverByCustomersReport", "Acme turnover")>
+    <InlineData("PriceListReport", "Excavator day rate")>
+    <InlineData("JobCostingReport", "D-11")>
+    <InlineData("MonthlyAssetUtilisation", "Utilised asset U-3")>
+    <InlineData("AssetPortfolioExpiring", "Registration expiring")>
+    <InlineData("AssetPortfolioMatrix", "Matrix asset M-2")>
+    <InlineData("PlantMovement", "Moved to Site 6")>
+    <InlineData("ComplianceRegister", "Registered asset R-1")>
+    <InlineData("AssetRegisterTraining", "Trained Op Ng")>
+    <InlineData("FiscalYearByAsset", "Asset F-5 year")>
+    Public Sub ReportRunsFromItsParameterControlToPreviewAndPdf(reportId As String, printed As String)
+        Using db As New T()
+            Arrange(db, reportId)
+            Dim viewer = db.Centre.ctrPreview1
+            db.Run(Sub() viewer.showreport(reportId))
+            If viewer.PanelControl1.Controls.Count > 0 Then
+                Dim ctl = viewer.PanelControl1.Controls(0)
+                Assert.Equal(reportId, DirectCast(ctl, IReport).reportId)
+                If Not viewer.DocumentViewer1.Controls(0).Text.Contains(printed) AndAlso TypeOf ctl IsNot ctlTableReport Then
+                    For i = 1 To 3
+                        If Not ChooseFirst(ctl) Then Exit For
+                    Next
+                    Select Case reportId
+                        Case "PriceListReport" : Part(ctl, "cmbParentPriceList").SelectedIndex = 1
+                        Case "ProcessedDocket" : Part(ctl, "txtDocketNumber").Text = "D-55"
+                    End Select
+                    db.Run(Sub() DirectCast(Part(ctl, "btnLoadReport"), SimpleButton).PerformClick())
+                End If
+            End If
+            Assert.Empty(db.Dialogs)
+            Assert.Contains(printed, viewer.DocumentViewer1.Controls(0).Text)
+
+            Dim pdf = Path.Combine(db.Folder, "report.pdf")
+            DirectCast(viewer.DocumentViewer1.DocumentSource, XtraReport).ExportToPdf(pdf)
+            Using doc = PdfDocument.Open(pdf)
+                Assert.Contains(printed, String.Join(" ", doc.GetPages().Select(Function(p) p.Text)))
+            End Using
+        End Using
+    End Sub
+
+End Class

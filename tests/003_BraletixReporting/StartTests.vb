@@ -1,0 +1,47 @@
+Imports System.Diagnostics
+Imports T = Braletix.Tests.ReportsStandIn
+
+<Collection("SQL stand-in")>
+Public Class StartTests
+
+    <Fact>
+    Public Sub ReportsCentreListsTheReportsOfTheStandIn()
+        Using db As New T()
+            db.Answer("spReport2020.reportlist", T.Table(T.ReportList, {"Jobs", "Job Sheet", "The jobs of one day.", "JobSheet"}, {"Finance", "Invoice Details", "Invoice lines.", "InvoiceDetails"}))
+            Dim list = DirectCast(db.Centre.griReports.DataSource, DataTable)
+            Assert.Equal({"JobSheet", "InvoiceDetails"}, list.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("reportid"))))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Braletix.exe reads AppConfigFiles/ConfigFile.xml beside it, whose connection names the
+    ''' stand-in folder StandIn of the working folder, starts the shared module on it (which adds
+    ''' the missing settings row) and keeps its Reports Centre open.
+    ''' </summary>
+    <Fact>
+    Public Sub BraletixExeStartsOnTheConnectionOfItsConfigFile()
+        Dim work = Path.Combine(Path.GetTempPath(), "p003-start-" & Guid.NewGuid().ToString("N"))
+        Dim standIn = Path.Combine(work, "StandIn")
+        Directory.CreateDirectory(standIn)
+        Dim ds As New DataSet()
+        ds.Tables.Add(T.Table("SystemSettingID:Int32"))
+        ds.WriteXml(Path.Combine(standIn, "SystemSetting.xml"), XmlWriteMode.WriteSchema)
+        Dim log = Path.Combine(standIn, "executed.log")
+        Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Braletix.exe")
+        Using p = Process.Start(New ProcessStartInfo("mono", """" & exe & """") With {.WorkingDirectory = work, .UseShellExecute = False})
+            Try
+                Dim until = DateTime.Now.AddSeconds(30)
+                While Not File.Exists(log) AndAlso DateTime.Now < until AndAlso Not p.HasExited
+                    Threading.Thread.Sleep(100)
+                End While
+                Threading.Thread.Sleep(2000)
+                Assert.False(p.HasExited)
+                Assert.Contains("insert into SystemSetting", File.ReadAllText(log))
+            Finally
+                If Not p.HasExited Then p.Kill()
+            End Try
+        End Using
+        Directory.Delete(work, True)
+    End Sub
+
+End Class
