@@ -2,7 +2,7 @@ Imports System.Diagnostics
 Imports T = Braletix.Tests.ReportsStandIn
 
 <Collection("SQL stand-in")>
-Public Class StartTests
+Public Class ReportsCentreStartTests
 
     <Fact>
     Public Sub ReportsCentreListsTheReportsOfTheStandIn()
