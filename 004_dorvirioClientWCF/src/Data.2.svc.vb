@@ -11,7 +11,7 @@ Imports System.Net.Mail
 Public Partial Class Data
     Implements IService1
 
-    Public Function GetWebDocket(ByVal DocketID As Integer) As Byte()
+    Public Function GetWebDocket(ByVal DocketID As Integer) As Byte() Implements IService1.GetWebDocket
 
         Try
             Dim ds As DataSet = Braletix.Library.DAL.webExtended.GetWebDocketByID(DocketID)
@@ -135,7 +135,7 @@ Public Partial Class Data
             Return ex.ToString
         End Try
     End Function
-    Public Function GetJSASteps(BookingID As Integer) As Byte()
+    Public Function GetJSASteps(BookingID As Integer) As Byte() Implements IService1.GetJSASteps
 
         Try
             Dim ds As DataSet = Braletix.Library.DAL.webExtended.GetJSASteps(BookingID)
@@ -154,7 +154,7 @@ Public Partial Class Data
 
     End Function
 
-    Public Function GetQuoteSearch(UserID As Integer, SearchTerm As String) As Byte()
+    Public Function GetQuoteSearch(UserID As Integer, SearchTerm As String) As Byte() Implements IService1.GetQuoteSearch
 
         Try
             Dim ds As DataSet = Braletix.Library.DAL.webExtended.GetQuotesSearch(UserID, SearchTerm)
@@ -173,7 +173,7 @@ Public Partial Class Data
 
     End Function
 
-    Public Function GetDocketsByOperator(SupplierContactID As Integer, JobDate As Date) As Byte()
+    Public Function GetDocketsByOperator(SupplierContactID As Integer, JobDate As Date) As Byte() Implements IService1.GetDocketsByOperator
 
         Try
             Dim ds As DataSet = Braletix.Library.DAL.webExtended.GetDocketsByOperator(SupplierContactID, JobDate)
@@ -202,7 +202,7 @@ Public Partial Class Data
         End Try
 
     End Function
-    Public Function GetQuoteDefault(UserID As Integer) As Byte()
+    Public Function GetQuoteDefault(UserID As Integer) As Byte() Implements IService1.GetQuoteDefault
 
         Try
             Dim ds As DataSet = Braletix.Library.DAL.webExtended.GetQuotesDefault(UserID)
@@ -343,7 +343,7 @@ Public Partial Class Data
                                         dumpRef = ""
                                     End Try
 
-                                    Dim dumpName As String = Braletix.Library.DAL.webExtended.GetDumpSiteName(DumpSiteID)
+                                    Dim dumpName As String = Braletix.Library.DAL.DumpSite.SelectDumpSite(DumpSiteID).DumpSiteName
                                     Dim dsm As Braletix.Library.DAL.DumpSiteMaterial = Braletix.Library.DAL.DumpSiteMaterial.SelectDumpSiteMaterial(DumpSiteMaterialID)
                                     If Not dsm Is Nothing Then
                                         Dim mt As Braletix.Library.DAL.MaterialType = Braletix.Library.DAL.MaterialType.SelectMaterialType(dsm.MaterialTypeID)

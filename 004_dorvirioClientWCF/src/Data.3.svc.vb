@@ -111,14 +111,14 @@ Partial Public Class Data
             mymessage.EmailSubject = "Braletix - Job Notification"
             mymessage.SentFrom = New MailboxAddress("Remote", "Remote")
 
-            If contact.Preference = Braletix.Library.DAL.SupplierContactExtended.MessagingPreference.sms Then
+            If contact.Preference = Braletix.Library.DAL.OperatorComunicationPreference.PUSHNotificationOnly Then
                 'SMS
                 Utils.SendOneSignalMessage(str_Contact, sms_message)
-                DAL.BookingSMSExtended.saveSentResult(mymessage, "Sent Via Remote", Braletix.Library.SMSUtils.SMSLogMsgType.Sent, DateTime.Now)
-            ElseIf contact.Preference = Braletix.Library.DAL.SupplierContactExtended.MessagingPreference.smsandemail Then
+                DAL.BookingSMSExtended.saveSentResult(mymessage, "Sent Via Remote", Braletix.Library.SMSUtils.SMSLogMsgType.Push, DateTime.Now)
+            ElseIf contact.Preference = Braletix.Library.DAL.OperatorComunicationPreference.SMSAndPush Then
                 'BOTH SMS/EMAIL
                 Utils.SendOneSignalMessage(str_Contact, sms_message)
-                DAL.BookingSMSExtended.saveSentResult(mymessage, "Sent Via Remote", Braletix.Library.SMSUtils.SMSLogMsgType.Sent, DateTime.Now)
+                DAL.BookingSMSExtended.saveSentResult(mymessage, "Sent Via Remote", Braletix.Library.SMSUtils.SMSLogMsgType.Push, DateTime.Now)
 
                 Dim cancellationMessage As String = Braletix.Library.DAL.webExtended.AH_SendCancellationMessage(jobID)
             Else
@@ -375,7 +375,7 @@ Partial Public Class Data
 
                 'get customer email 
                 Dim CustomerEmail As String = ""
-                CustomerEmail = Braletix.Library.DAL.webExtended.GetCustomerEmail(DocketID)
+                CustomerEmail = Braletix.Library.DAL.BookingExtended.getBookingCustomerEmail(webDoc.JobID)
 
                 'create PDF and EMAIL 
                 Dim docketPDF As String = GetWebDocketPDF(DocketID, webDoc.JobID)
@@ -584,7 +584,7 @@ Partial Public Class Data
 
     Public Function PO_SubmitJobRequest(customerContactID As Integer, requestJSON As String) As Integer Implements IService1.PO_SubmitJobRequest
         Try
-            Dim res As Integer = DAL.webExtended.SubmitJobRequest(customerContactID, requestJSON)
+            Dim res As Integer = DAL.ClientApp.SubmitJobRequest(customerContactID, requestJSON)
 
 
             Return res

@@ -25,7 +25,7 @@ Partial Public Class Data
 
             If Not cust Is Nothing Then
                 Dim BookingID As Integer
-                Dim CreatedOK As Boolean = CreateBooking(False, String.Empty, CInt(_customerID), cust.CustomerAbbreviation, -1, -1, String.Empty, _ponumber, String.Empty, BookDate, SortDate, _
+                Dim CreatedOK As Boolean = Utils.CreateBooking(False, String.Empty, CInt(_customerID), cust.CustomerAbbreviation, -1, -1, String.Empty, _ponumber, String.Empty, BookDate, SortDate, _
                                                False, _no, _address, _
                                                "ST", _suburb, 1, String.Empty, -1, _
                                                Double.Parse(_estDur), 0, 1, String.Empty, _
@@ -50,7 +50,7 @@ Partial Public Class Data
     End Function
 
     Public Function GetBookingAttachments(BookingID As Integer) As Byte() Implements IService1.GetBookingAttachments
-        Dim ds As DataSet = webExtended.SelectAllBookingAttachmentsByBookingID(BookingID)
+        Dim ds As DataSet = BookingExtended.SelectAllBookingAttachmentsByBookingID(BookingID)
         If Not ds Is Nothing Then
             If ds.Tables(0).Rows.Count > 0 Then
                 Return Utils.CompressDataSet(ds)
@@ -507,7 +507,7 @@ Partial Public Class Data
 
     Public Function GetServiceSchedule(SupplierContactID As Integer) As Byte() Implements IService1.GetServiceSchedule
         Try
-            Dim ds As DataSet = Maintain365.Library.DAL.webExtended.GetServiceSchedule(SupplierContactID)
+            Dim ds As DataSet = Braletix.Library.DAL.webExtended.GetServiceSchedule(SupplierContactID)
             If Not ds Is Nothing Then
                 If ds.Tables(0).Rows.Count > 0 Then
                     Return Utils.CompressDataSet(ds)
@@ -523,7 +523,7 @@ Partial Public Class Data
 
     Public Function GetServiceScheduleInstructions(JobID As Integer) As Byte() Implements IService1.GetServiceScheduleInstructions
         Try
-            Dim ds As DataSet = Maintain365.Library.DAL.webExtended.GetServiceScheduleInstructions(JobID)
+            Dim ds As DataSet = Braletix.Library.DAL.webExtended.GetServiceScheduleInstructions(JobID)
             If Not ds Is Nothing Then
                 If ds.Tables(0).Rows.Count > 0 Then
                     Return Utils.CompressDataSet(ds)
@@ -539,7 +539,7 @@ Partial Public Class Data
 
     Public Function StartService(JobID As Integer) As Boolean Implements IService1.StartService
         Try
-            Maintain365.Library.DAL.webExtended.StartService(JobID)
+            Braletix.Library.DAL.webExtended.StartService(JobID)
             Return True
         Catch ex As Exception
             m_log.Error("StartService :: ", ex)
@@ -550,7 +550,7 @@ Partial Public Class Data
     Public Function CompleteService(ServiceJSON As String) As Boolean Implements IService1.CompleteService
         Try
             m_log.Error("SERVICE JSON :: " & ServiceJSON)
-            If Maintain365.Library.DAL.webExtended.CompleteService(ServiceJSON) > 0 Then
+            If Braletix.Library.DAL.webExtended.CompleteService(ServiceJSON) > 0 Then
                 Return True
             End If
             Return False
@@ -563,7 +563,7 @@ Partial Public Class Data
     Public Function RequestMaintenance(RequestJSON As String) As Boolean Implements IService1.RequestMaintenance
         Try
             m_log.Error("REQUEST JSON :: " & RequestJSON)
-            If Maintain365.Library.DAL.webExtended.RequestMaintenace(RequestJSON) Then
+            If Braletix.Library.DAL.webExtended.RequestMaintenace(RequestJSON) Then
                 Return True
             End If
             Return False

@@ -91,7 +91,7 @@ Partial Public Class Data : Implements IService1
 
     Public Function PO_UpdateSupplierAsset(SupplierMachineID As Integer, UserID As Integer, MachineConfigJSON As String) As Boolean Implements IService1.PO_UpdateSupplierAsset
         Try
-            Return DAL.webExtended.UpdateSupplierAsset(SupplierMachineID, UserID, MachineConfigJSON)
+            Return DAL.ClientApp.UpdateSupplierAsset(SupplierMachineID, UserID, MachineConfigJSON)
         Catch ex As Exception
             m_log.Error("PO_UpdateSupplierAsset :: ", ex)
             Return False
@@ -391,12 +391,12 @@ Partial Public Class Data : Implements IService1
 
     Public Function PO_AddSupplierMachineConfigVerify() As String Implements IService1.PO_AddSupplierMachineConfigVerify
         Dim FILE_NAME As String = "C:\CP365\"
-        Dim connectionString As String = "Data Source=203.0.113.10\SQL20017DEV;Initial Catalog=Braletix-Dev;User ID=sa;Password=<DB_PASSWORD>"
+        Dim connectionString As String = Braletix.Library.Utils.ConnectionString
         Dim sqlQuery As String = "select * from Attachment"
 
         Dim ds As DataSet = New DataSet()
         m_log.Info("Start")
-        connectionString = "Data Source=203.0.113.10\SQL20017DEV;Initial Catalog=Braletix-Dev;User ID=sa;Password=<DB_PASSWORD>"
+        connectionString = Braletix.Library.Utils.ConnectionString
         sqlQuery = "select * from Attachment"
 
         Dim connection As SqlConnection = New SqlConnection(connectionString)
@@ -500,10 +500,10 @@ Partial Public Class Data : Implements IService1
             msg.isSent = False
             msg.EmailSubject = "Braletix - Job Notification"
             msg.SentFrom = New MimeKit.MailboxAddress("Remote", "Remote")
-            If sc.Preference = Braletix.Library.DAL.SupplierContact.ContactPreference.AllocateLive Then
+            If sc.Preference = Braletix.Library.DAL.OperatorComunicationPreference.PUSHNotificationOnly Then
                 Utils.SendOneSignalMessage(cellPhoneNumber, body)
 
-                DAL.BookingSMSExtended.saveSentResult(msg, "Sent Via Remote", Braletix.Library.SMSUtils.SMSLogMsgType.Outgoing, Date.Now)
+                DAL.BookingSMSExtended.saveSentResult(msg, "Sent Via Remote", Braletix.Library.SMSUtils.SMSLogMsgType.Push, Date.Now)
 
             Else
                 result = DAL.webExtended.AH_SendJobDetails(BookingID)
@@ -547,7 +547,9 @@ Partial Public Class Data : Implements IService1
             m_log.Info("AH_ExtendJob :: TO :: " & CStr(DateTo))
             DateFrom = Date.ParseExact(DateFrom, "d/M/yyyy", System.Globalization.CultureInfo.InvariantCulture).ToString("d/M/yyyy")
             DateTo = Date.ParseExact(DateTo, "d/M/yyyy", System.Globalization.CultureInfo.InvariantCulture).ToString("d/M/yyyy")
-            Dim result As Boolean = DAL.webExtended.ExtendJob(BookingiD, CDate(DateFrom), CDate(DateTo), 1)
+            Dim extendedDates As Date() = Enumerable.Range(0, (CDate(DateTo) - CDate(DateFrom)).Days + 1).Select(Function(day) CDate(DateFrom).AddDays(day)).ToArray()
+            DAL.BookingExtended.ExtendJob(DAL.Booking.SelectBooking(BookingiD), extendedDates, True)
+            Dim result As Boolean = True
             Return result
         Catch ex As Exception
             m_log.Error("AH_ExtendJob :: ", ex)

@@ -9,7 +9,7 @@ Partial Public Class Data
 
     Private m_log As log4net.ILog = log4net.LogManager.GetLogger("WCF")
 
-    Public Function ValidateClientID(ClientID As String) As String
+    Public Function ValidateClientID(ClientID As String) As String Implements IService1.ValidateClientID
         Try
             log4net.Config.XmlConfigurator.Configure()
             m_log.Debug("CLIENT VALIDATION :: " & ClientID)
@@ -198,7 +198,7 @@ Partial Public Class Data
 
             For Each object_id In WHSObjects
                 m_log.Info("GENERATING PDF :: " & object_id)
-                DAL.webExtended.DoProcessWSH(CLng(object_id), BookingID)
+                DAL.WHS.DoProcessWSH(CLng(object_id), BookingID, False)
             Next
 
             Dim FolderPath As String = System.Web.HttpContext.Current.Server.MapPath("~") & "WHS\" & BookingID.ToString & "\"
@@ -228,7 +228,7 @@ Partial Public Class Data
                 _sub_email = Braletix.Library.DAL.webExtended.GetSubbyEmail(_docket.SupplierContactID)
 
                 Dim _customer_email As String = ""
-                _customer_email = Braletix.Library.DAL.webExtended.GetCustomerEmail(_docket.DocketID)
+                _customer_email = Braletix.Library.DAL.BookingExtended.getBookingCustomerEmail(_docket.JobID)
 
                 Dim FileName As String = GetWebDocketPDF(DocketID, CStr(_docket.JobID))
 

@@ -101,7 +101,7 @@ Partial Public Class Data
                                         CostValue = ""
                                     End Try
                                     'get dumpsite name
-                                    Dim dumpSiteName As String = DAL.webExtended.GetDumpSiteName(DumpSiteID)
+                                    Dim dumpSiteName As String = DAL.DumpSite.SelectDumpSite(DumpSiteID).DumpSiteName
 
                                     'get the dumpsite material 
                                     Dim dsm As DAL.DumpSiteMaterial = DAL.DumpSiteMaterial.SelectDumpSiteMaterial(MaterialTypeID)
@@ -216,7 +216,7 @@ Partial Public Class Data
                             Filename = webExtended.getFileLocation
                         End If
                         If Filename = "" Then
-                            Filename = Utils.getTMPFolder()
+                            Filename = Braletix.Library.Utils.getTMPFolder()
                         End If
                         If Client = "C2C577" Or Client = "EAG123" Then
                             Filename = Filename & JobID & ".pdf"

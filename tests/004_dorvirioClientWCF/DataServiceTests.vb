@@ -1,0 +1,101 @@
+Imports System.IO.Compression
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.ServiceModel
+Imports _dorvirio.ClientWCF
+
+''' <summary>
+''' The data service as its clients reach it: the host program opens it on a free loopback port,
+''' a client channel of the contract calls it over SOAP, and the SQL Server stand-in answers from a
+''' folder the test writes. Each reply is the DataSet that Utils.CompressDataSet gzips.
+''' </summary>
+<Collection("SQL stand-in")>
+Public Class DataServiceTests
+    Implements IDisposable
+
+    Private ReadOnly db As New StandInDatabase()
+    Private ReadOnly host As ServiceHost
+    Private ReadOnly factory As ChannelFactory(Of IService1)
+    Private ReadOnly service As IService1
+
+    Public Sub New()
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim address As New Uri("http://127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port & "/Data.svc")
+        listener.Stop()
+        host = DataServiceHost.Program.Open(address)
+        factory = New ChannelFactory(Of IService1)(New BasicHttpBinding() With {.MaxReceivedMessageSize = Integer.MaxValue}, New EndpointAddress(address))
+        service = factory.CreateChannel()
+    End Sub
+
+    Private Shared Function Decompress(reply As Byte()) As DataSet
+        Dim ds As New DataSet()
+        Using zip As New GZipStream(New MemoryStream(reply), CompressionMode.Decompress)
+            ds.ReadXml(zip, XmlReadMode.ReadSchema)
+        End Using
+        Return ds
+    End Function
+
+    <Fact>
+    Public Sub JobsByDateComeFromTheBookingsOfTheDay()
+        db.Answer("Booking_SelectAll_ByDate", "BookingID,CustomerName", {1001, "Acme Civil"})
+        Dim jobs = Decompress(service.GetJobsByDate(New Date(2024, 3, 5)))
+        Assert.Equal("Acme Civil", jobs.Tables(0).Rows(0)("CustomerName"))
+    End Sub
+
+    <Fact>
+    Public Sub PreStartQuestionsAreListed()
+        db.Answer("web_PreStartQuestions_SelectAll", "QuestionID,Question", {4, "Brakes checked?"})
+        Dim questions = Decompress(service.GetPreStartQuestions())
+        Assert.Equal("Brakes checked?", questions.Tables(0).Rows(0)("Question"))
+    End Sub
+
+    <Fact>
+    Public Sub CustomersAreListedAndNoRowsGiveTheEmptySet()
+        Dim empty As New DataSet("NewDataSet")
+        empty.Tables.Add("Table").Columns.Add("CustomerName")
+        empty.WriteXml(Path.Combine(db.Folder, "Customer_SelectAll_Active_NameAndId.xml"), XmlWriteMode.WriteSchema)
+        Assert.Equal("EMPTY", Decompress(service.GetCustomers()).DataSetName)
+
+        db.Answer("Customer_SelectAll_Active_NameAndId", "CustomerID,CustomerName", {7, "Harbour Builders"})
+        Assert.Equal("Harbour Builders", Decompress(service.GetCustomers()).Tables(0).Rows(0)("CustomerName"))
+    End Sub
+
+    <Fact>
+    Public Sub SubcontractorBoardShowsTheScheduleRows()
+        db.Answer("ProcSchedule2017", "SupplierName,Day1", {"Hire Co", "Booked"})
+        Dim board = Decompress(service.AH_SubcontractorBoard("5", "", New Date(2024, 3, 4), New Date(2024, 3, 10), 0, False, 0, 0, False, False, "CellWhite", "", ""))
+        Assert.Equal("Booked", board.Tables(0).Rows(0)("Day1"))
+    End Sub
+
+    <Fact>
+    Public Sub FileAttachmentIsFoundByTheIdInTheJson()
+        db.Answer("web_GetFileAttachment", "FileAttachmentID,FileName", {12, "site-plan.pdf"})
+        Dim files = Decompress(service.GetFileAttachment("{""FileAttachmentID"":12}"))
+        Assert.Equal("site-plan.pdf", files.Tables(0).Rows(0)("FileName"))
+    End Sub
+
+    <Fact>
+    Public Sub DocketPdfIsTheDocketReportOfItsBooking()
+        db.Answer("webDocket_Select", "DocketID,SupplierContactID,JobID,MachineID,StartTime,FinishTime,DownTime,TravelTime,PONumber,WorkDescription,ContactName,Email,Signature,DateAdded,DateUpdated,DocketCreated,DocketNum,DateSubmitted,Latitude,Longitude,JobNotes",
+                  {1038, 3, 2001, 9, "07:00", "15:30", 0.5, 1.0, "PO-77", "Trenching", "Sam Site", "sam@site.example", "", Date.Today, Date.Today, True, "D-1038", Date.Today, 0.0, 0.0, ""})
+        Dim summary As New DataSet("NewDataSet")
+        For Each columns In {"ContactName,WorkDescription,isShowToll,ShowInternalJobNumber,Signature", "AttachmentName", "Question", "DumpSiteName", "TollName"}
+            Dim table = summary.Tables.Add("Table" & If(summary.Tables.Count = 0, "", CStr(summary.Tables.Count)))
+            For Each name In columns.Split(","c)
+                table.Columns.Add(name, If(name.StartsWith("is") OrElse name.StartsWith("Show"), GetType(Boolean), GetType(String)))
+            Next
+        Next
+        summary.Tables(0).Rows.Add("Sam Site", "Trenching", False, False, "")
+        summary.WriteXml(Path.Combine(db.Folder, "rptWebDocketSummary.print.xml"), XmlWriteMode.WriteSchema)
+
+        Dim pdf = service.GetDocketPDF(1038)
+        Assert.Equal("%PDF", Text.Encoding.ASCII.GetString(pdf, 0, 4))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        factory.Abort()
+        host.Close()
+    End Sub
+
+End Class
