@@ -75,10 +75,35 @@ Public Class DataServiceTests
         Assert.Equal("site-plan.pdf", files.Tables(0).Rows(0)("FileName"))
     End Sub
 
+    Private Const DocketColumns As String = "DocketID,SupplierContactID,JobID,MachineID,StartTime,FinishTime,DownTime,TravelTime,PONumber,WorkDescription,ContactName,Email,Signature,DateAdded,DateUpdated,DocketCreated,DocketNum,DateSubmitted,Latitude,Longitude,JobNotes"
+
+    Private Shared Function Docket(docketId As Integer, bookingId As Integer) As Object()
+        Return {docketId, 3, bookingId, 9, "07:00", "15:30", 0.5, 1.0, "PO-77", "Trenching", "Sam Site", "sam@site.example", "", Date.Today, Date.Today, True, "D-1", Date.Today, 0.0, 0.0, ""}
+    End Function
+
+    <Fact>
+    Public Sub CartageDocketUpdatesTheBookingsDocketWithItsLoadsTollsAndBreaks()
+        db.Answer("webDocket", DocketColumns, Docket(55, 2001))
+        Dim docketId = service.SubmitCartageDocket("{""jobID"":""2001"",""supplierContactID"":""3"",""lunch"":""0:30"",""tolls"":""14,07:30|22,16:05"",""loadsDetails"":""4,9,2.5,07:00,5,08:00,5""," &
+                                                   """breaks"":[{""start"":""2024-03-05 10:00"",""finish"":""2024-03-05 10:15"",""notes"":""smoko""}]}")
+        Assert.Equal(55, docketId)
+        Assert.Contains("save_webDocketToll @DocketID=55 @TollID=14 @TollTime=07:30", db.Executed)
+        Assert.Contains("save_webDocketToll @DocketID=55 @TollID=22 @TollTime=16:05", db.Executed)
+        Assert.Contains("save_WebDocketDumpSiteLoads @DocketID=55", db.Executed)
+        Assert.Contains("@Notes=smoko", db.Executed)
+    End Sub
+
+    <Fact>
+    Public Sub JobDocketUpdatesTheBookingsDocketWithItsDumpSiteLoads()
+        db.Answer("webDocket", DocketColumns, Docket(56, 2002))
+        Dim docketId = service.SubmitJobDocket("{""bookingId"":2002,""supplierContactID"":3,""dumpSiteList"":[{""jobId"":""2002"",""LoadData"":[{""dumpid"":4,""Material"":[{""materialid"":""9"",""qty"":""3""}]}]}]}")
+        Assert.Equal(56, docketId)
+        Assert.Contains("save_webDocketDumpSite @DocketID=56 @DumpSiteID=4 @MaterialID=9 @Units=3", db.Executed)
+    End Sub
+
     <Fact>
     Public Sub DocketPdfIsTheDocketReportOfItsBooking()
-        db.Answer("webDocket_Select", "DocketID,SupplierContactID,JobID,MachineID,StartTime,FinishTime,DownTime,TravelTime,PONumber,WorkDescription,ContactName,Email,Signature,DateAdded,DateUpdated,DocketCreated,DocketNum,DateSubmitted,Latitude,Longitude,JobNotes",
-                  {1038, 3, 2001, 9, "07:00", "15:30", 0.5, 1.0, "PO-77", "Trenching", "Sam Site", "sam@site.example", "", Date.Today, Date.Today, True, "D-1038", Date.Today, 0.0, 0.0, ""})
+        db.Answer("webDocket_Select", DocketColumns, Docket(1038, 2001))
         Dim summary As New DataSet("NewDataSet")
         For Each columns In {"ContactName,WorkDescription,isShowToll,ShowInternalJobNumber,Signature", "AttachmentName", "Question", "DumpSiteName", "TollName"}
             Dim table = summary.Tables.Add("Table" & If(summary.Tables.Count = 0, "", CStr(summary.Tables.Count)))
