@@ -10,6 +10,7 @@ using System.Globalization;
 using System.Linq;
 using System.Windows.Forms;
 using DevExpress.Utils;
+using Timer = System.Windows.Forms.Timer;
 using DevExpress.XtraEditors.Controls;
 using DevExpress.XtraEditors.Repository;
 
@@ -58,6 +59,7 @@ namespace DevExpress.XtraEditors
         }
         protected virtual void OnEditValueChanged()
         {
+            if (item.IsLoading) return;
             IsModified = true;
             EditValueChanged?.Invoke(this, EventArgs.Empty);
             item.RaiseEditValueChanged(this, EventArgs.Empty);
@@ -69,7 +71,8 @@ namespace DevExpress.XtraEditors
             settingText = true;
             try { base.Text = GetDisplayText(); } finally { settingText = false; }
         }
-        protected virtual string GetDisplayText() => Focused && editValue is string s ? s : item.GetDisplayText(editValue);
+        /// <summary>The text shown for the value; an empty value shows nothing (NullText is only a prompt).</summary>
+        protected virtual string GetDisplayText() => editValue == null || editValue is DBNull ? "" : Focused && editValue is string s ? s : item.GetDisplayText(editValue);
         /// <summary>The value typed text stands for (for a plain text editor, the text itself).</summary>
         protected virtual object ParseText(string text) => text;
         protected virtual bool ParsesWhileTyping => true;
@@ -82,10 +85,20 @@ namespace DevExpress.XtraEditors
                 {
                     var changing = new ChangingEventArgs(editValue, v);
                     EditValueChanging?.Invoke(this, changing);
-                    if (!changing.Cancel) { editValue = v; OnEditValueChanged(); }
+                    if (!changing.Cancel) { editValue = v; if (Buffered) RestartBuffer(); else OnEditValueChanged(); }
                 }
             }
             base.OnTextChanged(e);
+        }
+        /// <summary>Typing in a Buffered editor raises EditValueChanged once the delay has passed without typing.</summary>
+        bool Buffered => item is RepositoryItemTextEdit t && t.EditValueChangedFiringMode == EditValueChangedFiringMode.Buffered && t.EditValueChangedDelay > 0;
+        Timer buffer;
+        void RestartBuffer()
+        {
+            if (buffer == null) { buffer = new Timer(); buffer.Tick += (s, e) => { buffer.Stop(); OnEditValueChanged(); }; }
+            buffer.Stop();
+            buffer.Interval = ((RepositoryItemTextEdit)item).EditValueChangedDelay;
+            buffer.Start();
         }
         protected override void OnLeave(EventArgs e)
         {
@@ -353,6 +366,7 @@ namespace DevExpress.XtraEditors
         {
             base.OnEditValueChanged();
             int i = SelectedIndex;
+            if (Item.IsLoading) lastIndex = i;
             if (i != lastIndex) { lastIndex = i; SelectedIndexChanged?.Invoke(this, EventArgs.Empty); SelectedValueChanged?.Invoke(this, EventArgs.Empty); }
         }
         protected override Control CreatePopupContent()
@@ -685,9 +699,11 @@ namespace DevExpress.XtraEditors
                 else Checked = RepositoryItemLookUpEditBase.SameValue(value, item.ValueChecked) || (item.ValueChecked is bool && value is bool b && b);
             }
         }
+        protected override void OnCheckedChanged(EventArgs e) { if (!item.IsLoading) base.OnCheckedChanged(e); }
         protected override void OnCheckStateChanged(EventArgs e)
         {
             base.OnCheckStateChanged(e);
+            if (item.IsLoading) return;
             IsModified = true;
             EditValueChanged?.Invoke(this, EventArgs.Empty);
             item.RaiseEditValueChanged(this, EventArgs.Empty);
@@ -725,7 +741,7 @@ namespace DevExpress.XtraEditors
                 editValue = value;
                 if (value is byte[] bytes && bytes.Length > 0) using (var ms = new System.IO.MemoryStream(bytes)) base.Image = new Bitmap(Image.FromStream(ms));
                 else base.Image = value as Image;
-                EditValueChanged?.Invoke(this, EventArgs.Empty);
+                if (!item.IsLoading) EditValueChanged?.Invoke(this, EventArgs.Empty);
             }
         }
         public new Image Image { get => base.Image; set { editValue = null; base.Image = value; EditValueChanged?.Invoke(this, EventArgs.Empty); } }
@@ -758,6 +774,7 @@ namespace DevExpress.XtraEditors
                 building = true;
                 for (int i = 0; i < Controls.Count; i++) ((RadioButton)Controls[i]).Checked = i == value;
                 building = false;
+                if (item.IsLoading) return;
                 SelectedIndexChanged?.Invoke(this, EventArgs.Empty);
                 EditValueChanged?.Invoke(this, EventArgs.Empty);
             }

@@ -300,8 +300,11 @@ namespace DevExpress.XtraEditors.Repository
         public virtual string GetDisplayText(object editValue) => DisplayFormat.GetDisplayText(editValue);
         public void BeginUpdate() { }
         public void EndUpdate() => OnPropertiesChanged();
-        public void BeginInit() { }
-        public void EndInit() => OnPropertiesChanged();
+        int initCount;
+        /// <summary>True between BeginInit and EndInit: the owning editor raises no value events then.</summary>
+        public bool IsLoading => initCount > 0;
+        public void BeginInit() => initCount++;
+        public void EndInit() { if (initCount > 0) initCount--; OnPropertiesChanged(); }
         public virtual RepositoryItem CreateEditorCopy() { var c = (RepositoryItem)Activator.CreateInstance(GetType()); c.Assign(this); return c; }
         public event EventHandler EditValueChanged;
         public event ChangingEventHandler EditValueChanging;
