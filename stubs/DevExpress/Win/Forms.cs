@@ -220,7 +220,7 @@ namespace DevExpress.XtraEditors.DXErrorProvider
         public void SetError(Control control, string errorText, ErrorType errorType)
         {
             if (control == null) return;
-            if (string.IsNullOrEmpty(errorText) || errorType == ErrorType.None && string.IsNullOrEmpty(errorText)) withErrors.Remove(control); else withErrors.Add(control);
+            if (string.IsNullOrEmpty(errorText)) withErrors.Remove(control); else withErrors.Add(control);
             base.SetError(control, errorText ?? "");
         }
         public bool HasErrors => withErrors.Count > 0;
