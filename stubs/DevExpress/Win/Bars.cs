@@ -204,6 +204,7 @@ namespace DevExpress.XtraBars
                 ce.EditValueChanged += (s, e) => EditValue = ce.EditValue;
             }
             editor.Width = EditWidth;
+            editor.MinimumSize = new Size(EditWidth, 0);
             var host = new ToolStripControlHost(editor) { AutoSize = false, Width = EditWidth };
             if (!string.IsNullOrEmpty(Caption) && !(editor is CheckEdit)) host.ToolTipText = Caption;
             return Track(host);
