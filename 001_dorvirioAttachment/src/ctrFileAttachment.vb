@@ -499,7 +499,7 @@ Public Class ctrFileAttachment
                             bbiSignable.Visibility = BarItemVisibility.Never
                         End If
                         ' Local files are opened in place; other locations are downloaded first.
-                        If mLocationType = DAL.FileLocations.FileLocationTypes.LocalFileSystem Then
+                        If mLocationType = DAL.FileLocations.FileLocationTypes.SharedServerFolder Then
                             cmdDownload.Caption = "Open file ..."
                         Else
                             cmdDownload.Caption = "Download file ..."
@@ -610,7 +610,7 @@ Public Class ctrFileAttachment
             mDragFileName = ""
             ' Dragging files out only works when attachments sit on the local file system, since
             ' the path built below must be a real file.
-            If e.Button = MouseButtons.Left AndAlso mLocationType = DAL.FileLocations.FileLocationTypes.LocalFileSystem Then
+            If e.Button = MouseButtons.Left AndAlso mLocationType = DAL.FileLocations.FileLocationTypes.SharedServerFolder Then
                 Dim p As Point = New Point(e.X, e.Y)
                 Dim info As GridHitInfo = DirectCast(CType(sender, GridControl).DefaultView, GridView).CalcHitInfo(p)
                 ' Any modifier key cancels the drag, so Ctrl- and Shift-clicks keep selecting

@@ -50,7 +50,7 @@ Partial Public Class frmFileExplorer
 
 
         Catch ex As Exception
-            RaiseEvent WriteLog(ex)
+            If writeLog IsNot Nothing Then writeLog(ex)
             DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         mIsLoading = False
@@ -128,19 +128,20 @@ Partial Public Class frmFileExplorer
             End If
 
 
-            ' The search runs on the thread pool, and finalaction runs as its continuation whether
-            ' the search succeeded or threw.
+            ' The search runs on the thread pool, and finalaction runs on the form's thread as its
+            ' continuation whether the search succeeded or threw.
             Task.Factory.StartNew(Sub()
 
-                                      mDetails = DAL.FileAttachmentExtended.FileExpolerSearch(sourceId:=sourceID, searchType:=0, status:=statusid, DateFrom:=DateFrom, DateTo:=DateTo, ownerRef:=strRef, strSuppliers:=strSuppliers, strAssets:=strAssets, strOperators:=strOperators, strCustomers:=strCustomer, portfolioId:=portfolioId)
+                                      mDetails = New FileAttachment.FileDetails()
+                                      mDetails.Merge(DAL.FileAttachmentExtended.FileExpoler_Search(sourceID, statusid, DateFrom, DateTo, strRef, portfolioId, strSuppliers, strOperators, strCustomer, strAssets))
 
 
-                                  End Sub, CancellationToken.None, TaskCreationOptions.DenyChildAttach, TaskScheduler.Default).ContinueWith(Sub() finalaction(0))
+                                  End Sub, CancellationToken.None, TaskCreationOptions.DenyChildAttach, TaskScheduler.Default).ContinueWith(Sub() Me.Invoke(CType(Sub() finalaction(0), MethodInvoker)))
 
         Catch ex As Exception
 
 
-            RaiseEvent WriteLog(ex)
+            If writeLog IsNot Nothing Then writeLog(ex)
             controlMode(False)
             vwAttachments.HideLoadingPanel()
 
@@ -166,6 +167,9 @@ Partial Public Class frmFileExplorer
 
         End If
 
+        griAttachments.DataSource = mDetails
+        m_isInprogress = False
+        controlMode(False)
         vwAttachments.BestFitColumns()
     End Sub
     Private Sub ViewAttachment()
@@ -180,7 +184,7 @@ Partial Public Class frmFileExplorer
             ' other row is opened from the local path in FullSourceFile.
             If ldr.Item("FileAttachmentId") > 0 Then
                 showWf(String.Format("Download file {0}...", ldr.Item("Name")))
-                Dim strSave As String = Utils.downloadFile(CLng(ldr("sourceId")), ldr.Item("Name").ToString, ldr.Item("SourceType"), Me.mLocationType, WriteLogEvent)
+                Dim strSave As String = Utils.downloadFile(CLng(ldr("sourceId")), ldr.Item("Name").ToString, ldr.Item("SourceType"), Me.mLocationType, writeLog)
                 closewf()
                 ' downloadFile returns either a local path or a message starting with "Error";
                 ' anything that is not an existing file is shown to the user as is.
@@ -194,7 +198,7 @@ Partial Public Class frmFileExplorer
                             ldr.Item("SizeInKB") = dblSize
                             DAL.FileAttachmentExtended.UpdateFileSize(CLng(ldr.Item("FileAttachmentId")), dblSize, CInt(DAL.FileAttachment.g_UserID))
                         Catch ex As Exception
-                            RaiseEvent WriteLog(ex)
+                            If writeLog IsNot Nothing Then writeLog(ex)
                         End Try
 
                     End If
@@ -217,7 +221,7 @@ Partial Public Class frmFileExplorer
         Catch ex As Exception
 
             closewf()
-            RaiseEvent WriteLog(ex)
+            If writeLog IsNot Nothing Then writeLog(ex)
             DevExpress.XtraEditors.XtraMessageBox.Show("Cannot view this file! " & vbCrLf & "Error: " & ex.ToString, "Invalid", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
@@ -256,7 +260,7 @@ Partial Public Class frmFileExplorer
                         ' The database record is removed before the stored file; if deleteFile
                         ' reports a message, the row is still removed from the grid.
                         DAL.FileAttachment.DeleteFileAttachment(CInt(ldr.Item("FileAttachmentId")))
-                        Dim strResult As String = Utils.deleteFile(CLng(ldr("sourceId")), ldr.Item("Name").ToString, ldr.Item("SourceType"), mLocationType, WriteLogEvent)
+                        Dim strResult As String = Utils.deleteFile(CLng(ldr("sourceId")), ldr.Item("Name").ToString, ldr.Item("SourceType"), mLocationType, writeLog)
                         If strResult IsNot Nothing AndAlso strResult.Length > 0 Then
                             DevExpress.XtraEditors.XtraMessageBox.Show(strResult, "Delete Attachment Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End If
@@ -281,7 +285,7 @@ Partial Public Class frmFileExplorer
             mDetails.AcceptChanges()
         Catch ex As Exception
 
-            RaiseEvent WriteLog(ex)
+            If writeLog IsNot Nothing Then writeLog(ex)
             DevExpress.XtraEditors.XtraMessageBox.Show("DELETE ATTACHMENT ERROR: " & vbCrLf & ex.ToString, "Delete Attachment Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
@@ -412,7 +416,7 @@ Partial Public Class frmFileExplorer
             End If
         Catch ex As Exception
 
-            RaiseEvent WriteLog(ex)
+            If writeLog IsNot Nothing Then writeLog(ex)
             DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
@@ -432,7 +436,7 @@ Partial Public Class frmFileExplorer
             Dim strSave As String = ""
             If ldr.Item("FileAttachmentId") > 0 Then
                 showWf(String.Format("Download file {0}...", ldr.Item("Name")))
-                strSave = Utils.downloadFile(CLng(ldr("SourceId")), ldr.Item("Name").ToString(), ldr.Item("SourceType"), mLocationType, WriteLogEvent)
+                strSave = Utils.downloadFile(CLng(ldr("SourceId")), ldr.Item("Name").ToString(), ldr.Item("SourceType"), mLocationType, writeLog)
                 If strSave.Length > 0 AndAlso strSave.StartsWith("Error") = False AndAlso IO.File.Exists(strSave) Then
                     Dim strExt As String = IO.Path.GetExtension(strSave)
                     showImage(strExt, strSave)
@@ -453,7 +457,7 @@ Partial Public Class frmFileExplorer
             ' Preview errors are logged only; no message is shown.
             closewf()
 
-            RaiseEvent WriteLog(ex)
+            If writeLog IsNot Nothing Then writeLog(ex)
 
         Finally
             closewf()
@@ -525,7 +529,7 @@ Partial Public Class frmFileExplorer
             vwAttachments.RefreshData()
 
         Catch ex As Exception
-            RaiseEvent WriteLog(ex)
+            If writeLog IsNot Nothing Then writeLog(ex)
             DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
@@ -558,7 +562,7 @@ Partial Public Class frmFileExplorer
             vwAttachments.RefreshData()
 
         Catch ex As Exception
-            RaiseEvent WriteLog(ex)
+            If writeLog IsNot Nothing Then writeLog(ex)
 
 
             DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
