@@ -111,14 +111,29 @@ namespace DevExpress.Utils
     /// <summary>A named list of images (the designers fill it from a resource stream that is not shipped).</summary>
     public partial class ImageCollection : Component, ISupportInitialize
     {
-        public ImageCollection() { }
-        public ImageCollection(IContainer container) { container?.Add(this); }
-        public ImageList.ImageCollection Images => list.Images;
-        readonly ImageList list = new ImageList();
-        public Size ImageSize { get => list.ImageSize; set => list.ImageSize = value; }
+        public ImageCollection() : this(false) { }
+        public ImageCollection(IContainer container) : this(false) { container?.Add(this); }
+        public ImageCollectionImages Images { get; }
+        public Size ImageSize { get; set; } = new Size(16, 16);
+        public ImageCollection(bool unused = false) { Images = new ImageCollectionImages(this); }
         public ImageCollectionStreamer ImageStream { get; set; }
         public void BeginInit() { }
         public void EndInit() { }
+    }
+    /// <summary>The images by index and key name. The designers' images are not in the repo, so naming an index that
+    /// holds no image puts a blank image of the collection's size there.</summary>
+    public partial class ImageCollectionImages : System.Collections.Generic.List<Image>
+    {
+        readonly ImageCollection owner;
+        readonly System.Collections.Generic.List<string> keys = new System.Collections.Generic.List<string>();
+        internal ImageCollectionImages(ImageCollection owner) { this.owner = owner; }
+        public void SetKeyName(int index, string name)
+        {
+            while (Count <= index) Add(new Bitmap(owner.ImageSize.Width, owner.ImageSize.Height));
+            while (keys.Count <= index) keys.Add(null);
+            keys[index] = name;
+        }
+        public Image this[string key] { get { int i = keys.IndexOf(key); return i >= 0 && i < Count ? base[i] : null; } }
     }
     public partial class ImageCollectionStreamer
     {
