@@ -293,7 +293,7 @@ Public Class Utils
     Public Shared Sub SaveToFileSystem(sourceFileName As String, DestFileName As String, Destfolder As String, LocationType As DAL.FileLocations.FileLocationTypes, writeLog As WriteLogDelegate)
 
         DestFileName = IO.Path.GetFileName(DestFileName)
-        Dim strConn = String.Empty
+        Dim strConn = DAL.FileAttachment.g_ConnectionString
 
         Try
             Dim sFolder = Destfolder
