@@ -12,4 +12,8 @@ Public Class BaseButton
         MyBase.New()
     End Sub
 
+    <System.ComponentModel.Description("Translation Name used to get the translation from XML")>
+    <System.ComponentModel.DefaultValue("")>
+    Public Property TranslationName As String = String.Empty
+
 End Class

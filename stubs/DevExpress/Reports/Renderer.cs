@@ -163,6 +163,7 @@ namespace DevExpress.XtraReports.UI
             if (print)
             {
                 var rows = report.DataSource == null ? new List<object> { null } : Sort(report.Rows());
+                if (rows.Count == 0) rows.Add(null); // an empty data source prints the detail band once
                 report.CurrentRow = rows.FirstOrDefault();
                 Emit(BandOf<ReportHeaderBand>());
                 string[] previous = null;

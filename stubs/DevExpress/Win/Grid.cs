@@ -875,6 +875,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             }
             finally { rebuilding = false; }
             if (prevFocus >= 0 && prevFocus < RowCount) FocusedRowHandle = prevFocus;
+            else if (GroupCount > 0) try { g.CurrentCell = null; } catch (InvalidOperationException) { } // a grouped view starts on its top group row, no data row
             if (RowCount != prevCount) RowCountChanged?.Invoke(this, EventArgs.Empty);
             int now = FocusedRowHandle;
             if (now != lastFocused) { var old = lastFocused; lastFocused = now; FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs(old, now)); }
