@@ -70,6 +70,26 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub AnAddedConnectionIsStoredEncryptedAndReadBackOnceSelected()
+        Dim file = Path.Combine(GlobalApp.XmlConnectionFilePath, GlobalApp.XmlConnectionFileName)
+        IO.File.Delete(file)
+        Try
+            Dim config As New ConfigFileMethods()
+            config.addConnection(New BraletixConnection With {.ClientID = "A", .ConnectionString = "Data Source=stand-in;Initial Catalog=a;Connection Timeout=30", .isSelected = True})
+            Dim added As New BraletixConnection With {.ClientID = "B", .ConnectionString = "Data Source=stand-in;Initial Catalog=b;Connection Timeout=30"}
+            config.addConnection(added)
+            config.saveActiveConnection(added)
+            Assert.DoesNotContain("stand-in", IO.File.ReadAllText(file))
+
+            GlobalApp.ActiveConnection = Nothing
+            config.LoadSettings()
+            Assert.Equal("Data Source=stand-in;Initial Catalog=b;Connection Timeout=30", Utils.ConnectionString)
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ANewConfigFileGetsDefaultsThatAreReadBack()
         Dim file = Path.Combine(GlobalApp.XmlConnectionFilePath, GlobalApp.XmlConnectionFileName)
         IO.File.Delete(file)

@@ -19,18 +19,22 @@ Friend Class StandInDatabase
     ''' of values, columns named by the comma-separated list and typed by the first row.
     ''' </summary>
     Public Sub Answer(ByVal name As String, ByVal columns As String, ParamArray rows()() As Object)
-        Dim table As New DataTable("Table")
-        Dim names = columns.Split(","c)
-        For i As Integer = 0 To names.Length - 1
-            table.Columns.Add(names(i).Trim, If(rows(0)(i) Is Nothing OrElse rows(0)(i) Is DBNull.Value, GetType(String), rows(0)(i).GetType))
-        Next
-        For Each values In rows
-            table.Rows.Add(values)
-        Next
         Dim data As New DataSet("NewDataSet")
-        data.Tables.Add(table)
+        data.Tables.Add(Table(columns, rows))
         data.WriteXml(Path.Combine(Folder, name & ".xml"), XmlWriteMode.WriteSchema)
     End Sub
+
+    Public Shared Function Table(ByVal columns As String, ParamArray rows()() As Object) As DataTable
+        Dim result As New DataTable("Table")
+        Dim names = columns.Split(","c)
+        For i As Integer = 0 To names.Length - 1
+            result.Columns.Add(names(i).Trim, If(rows(0)(i) Is Nothing OrElse rows(0)(i) Is DBNull.Value, GetType(String), rows(0)(i).GetType))
+        Next
+        For Each values In rows
+            result.Rows.Add(values)
+        Next
+        Return result
+    End Function
 
     Public ReadOnly Property Executed As String
         Get

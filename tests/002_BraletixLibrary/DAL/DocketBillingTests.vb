@@ -1,0 +1,42 @@
+Imports Braletix.Library
+Imports Braletix.Library.DAL
+
+<Collection("SQL stand-in")>
+Public Class DocketBillingTests
+    ''' <summary>
+    ''' Writes the answer to a procedure as the one row that the class's DataRow constructor make reads.
+    ''' </summary>
+    Private Shared Sub AnswerRow(ByVal db As StandInDatabase, ByVal name As String, ByVal make As Action(Of DataRow), ByVal columns As String, ParamArray values As Object())
+        Dim answer As New DataSet()
+        answer.Tables.Add(StartTests.RowFor(make, columns, values))
+        answer.WriteXml(Path.Combine(db.Folder, name & ".xml"), XmlWriteMode.WriteSchema)
+    End Sub
+
+    <Fact>
+    Public Sub MonthlyRunMakesADocketForACompletedDayJob()
+        Dim db As New StandInDatabase()
+        GlobalApp.Settings = New SystemSetting(StartTests.SettingsRow("GSTPercent", 10D).Rows(0))
+        GlobalApp.currentUser = New User With {.UserID = 5}
+        AnswerRow(db, "Customer_Select", Function(r) New Customer(r), "CustomerID,Name,IsIndividual,LastName,LastUpdated,UpdatedBy,UpdateVer,PriceListID", 4, "Acme", False, "", Date.Now, 1, New Byte() {1}, 8)
+        db.Answer("BookingMachine_Select_By_BookingID", "MachineID", {6})
+        AnswerRow(db, "Machine_Select", Function(r) New Machine(r), "MachineID,MachineName,Abbreviation,HasSizes,DisplayOrder,LastUpdated,UpdatedBy,UpdateVer", 6, "Excavator", "EX", False, 1, Date.Now, 1, New Byte() {1})
+        AnswerRow(db, "PriceList_Select", Function(r) New PriceList(r), "PriceListID,ListName,UpdatedBy,LastUpdated,UpdateVer,PriceListType,ParentID", 8, "Standard", 1, Date.Now, New Byte() {1}, 2, 0)
+        db.Answer("SupplierMachineGetAssetIDByBookingID", "AssetID", {"A-7"})
+        db.Answer("PriceListItem_SelectAll_By_MachineIDAndPriceListID", "PriceListItemID,PriceListID,MachineID,AttachmentID,DefaultPrice,AccountItemID,UpdatedBy,LastUpdated,UpdateVer,PayRate,MinHire",
+                  {1, 8, 6, -1, 250D, "HIRE", 1, Date.Now, New Byte() {1}, DBNull.Value, DBNull.Value})
+        db.Answer("Booking_Select", "BookingID,CustomerID,MachineID,WorkCompleted,InvNum,DocketNum,CustOrderNum", {21, 4, 6, True, "", "", "PO-3"})
+        db.Answer("save_Docket", "ID", {70})
+
+        Dim day As New Date(2025, 5, 6)
+        Dim jobs As New DataSet()
+        jobs.Tables.Add(StandInDatabase.Table("BookingID,CustomerID,BookingDate,StartDate,EndDate,OffHireDate,InvNum,DocketNum,StreetNum,StreetName,StreetType,Suburb,SiteAddressID,SupplierMachineID",
+                                              {21, 4, day, day, day, day, "", "", "3", "Main", "St", "Kew", DBNull.Value, 15}))
+        Dim result As DocketExtended.DocketSilentCreationProcessResult = Nothing
+        Dim messages As New List(Of String)
+        Assert.True(DocketExtended.CreateDocketsForBilling(5, 2025, jobs, DocketExtended.DataType.Daily, result, Sub(m) messages.Add(m)))
+        Assert.Equal("Job ID:21. Docket created successfully.", String.Join(" | ", messages))
+        Assert.True(result.GetJobResultByJobID(21).Success)
+        Assert.Equal("21", jobs.Tables(0).Rows(0)("DocketNum"))
+        Assert.Contains("StoredProcedure Booking_UpdateDocketNumber_ByBookingID @BookingID=21 @DocketNumber=21 @userId=5", db.Executed)
+    End Sub
+End Class
