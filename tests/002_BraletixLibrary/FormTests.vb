@@ -16,6 +16,22 @@ Public Class FormTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' Answers each message box that opens on this thread while the timer runs, as a user closing
+    ''' it would, and keeps its text.
+    ''' </summary>
+    Private Shared Function AnswerMessageBoxes(ByVal texts As List(Of String)) As Timer
+        Dim answer As New Timer With {.Interval = 100}
+        AddHandler answer.Tick, Sub()
+                                    For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                        texts.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)))
+                                        box.Close()
+                                    Next
+                                End Sub
+        answer.Start()
+        Return answer
+    End Function
+
     <Fact>
     Public Sub EditedSmsTextGoesBackIntoEveryMessageItStandsFor()
         Dim msgs As New List(Of MyMessage) From {Message(12, "0400111222", "Start 7am"), Message(12, "0400333444", "Start 7am"), Message(15, "0400555666", "Start 8am")}
@@ -147,8 +163,8 @@ Public Class FormTests
     Public Sub ASuppliersActiveComplianceItemsAreListed()
         Dim db = New StandInDatabase()
         GlobalApp.currentUser = New DAL.User With {.UserID = 5, .IsAdministrator = True}
-        db.Answer("spPortfolio.suppliers", "OperatorPortfolioID,proftfoliotype,Name,Identifier,ExpiryDate,isArchive,PortfolioTags",
-                  {31, "Insurance", "Public liability", "PL-1", New Date(2026, 1, 31), False, ""}, {32, "Licence", "EPA licence", "EPA-9", New Date(2025, 12, 1), False, ""})
+        db.Answer("spPortfolio.suppliers", "OperatorPortfolioID,proftfoliotype,Name,Identifier,ExpiryDate,isArchive,PortfolioTags,isLinked",
+                  {31, "Insurance", "Public liability", "PL-1", New Date(2026, 1, 31), False, "", False}, {32, "Licence", "EPA licence", "EPA-9", New Date(2025, 12, 1), False, "", True})
 
         Using host As New Form(), ctr As New ctrPortfolio() With {.Dock = DockStyle.Fill}
             host.Controls.Add(ctr)
@@ -164,5 +180,86 @@ Public Class FormTests
             Assert.False(ctr.vwPortfolio.Columns("isArchive").Visible)
             Assert.True(ctr.cmdAdd.Enabled)
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' The stand-in with what a supplier's PortfolioForm reads as it opens: one item type, a broker,
+    ''' two users and no attachments.
+    ''' </summary>
+    Private Shared Function PortfolioStandIn() As StandInDatabase
+        Dim db = New StandInDatabase()
+        GlobalApp.currentUser = New DAL.User With {.UserID = 5, .IsAdministrator = True}
+        GlobalApp.Settings = New DAL.SystemSetting(StartTests.SettingsRow("AttachmentLocation", db.Folder).Rows(0))
+        db.Answer("spLabels", "Label", {"Annual"})
+        db.Answer("PortfolioType_SelectAll_By_PortfolioSource", "PortfolioTypeID,TypeName,ShowBroker,Notes,DisplayOrder", {4, "Insurance", False, "Certificate of currency", 1})
+        db.Answer("PortfolioType_Select", "PortfolioTypeID,TypeName,ShowBroker,Notes,DisplayOrder", {4, "Insurance", False, "Certificate of currency", 1})
+        db.Answer("Broker", "BrokerId,BrokerCompanyName", {1, "Acme Brokers"})
+        db.Answer("spCompliance", "SupplierID,Name", {9, "Bayside Plant"})
+        db.Answer("spOperatorPortfolioUser", "userid,FullName,isSelected", {5, "Depot Office", True}, {6, "Yard", False})
+        db.Answer("spPortfolioRequirement.Competencies_byPortfoliotype", "Id,Name", {3, "Working at heights"}, {8, "Confined space"})
+        db.Answer("spPortfolioRequirement.get_competencies_portfolio", "competencies", {"8"})
+        Dim noAttachments As New DataSet()
+        noAttachments.Tables.Add("Table").Columns.Add("FileAttachmentId", GetType(Integer))
+        noAttachments.WriteXml(Path.Combine(db.Folder, "FileAttachment_SelectAll_BySourceTypeAndSourceID.xml"), XmlWriteMode.WriteSchema)
+        Return db
+    End Function
+
+    ''' <summary>
+    ''' Opens supplier 9's PortfolioForm on the item (0 for a new one), lets fill change it, saves
+    ''' and gives the texts of the message boxes that were shown.
+    ''' </summary>
+    Private Shared Function SavePortfolio(ByVal portfolioID As Long, ByVal fill As Action(Of PortfolioForm)) As List(Of String)
+        Dim texts As New List(Of String)
+        Using form As New PortfolioForm(0, 9, portfolioID, 0, DAL.PortfolioSource.SupplierPortfolio, 0), answer = AnswerMessageBoxes(texts)
+            form.Show()
+            Dim until = Date.Now.AddSeconds(10)
+            While form.FileAttachment1.griAttachments.DataSource Is Nothing AndAlso Date.Now < until
+                Pump()
+            End While
+            fill(form)
+            form.cmdSave.PerformClick()
+            Assert.Equal(DialogResult.OK, form.DialogResult)
+        End Using
+        Return texts
+    End Function
+
+    <Fact>
+    Public Sub AComplianceItemAddedThroughThePortfolioFormIsSaved()
+        Dim db = PortfolioStandIn()
+
+        Dim texts = SavePortfolio(0, Sub(form)
+                                         form.cboPortfolioType.SelectedIndex = 1
+                                         form.txtName.Text = "Public liability"
+                                         form.txtIdentifier.Text = "PL-1"
+                                         form.dateExpiry.EditValue = New Date(2026, 1, 31)
+                                     End Sub)
+
+        Assert.Equal({"Portfolio item saved successfully."}, texts)
+        Dim log = db.Executed
+        Assert.Contains("StoredProcedure OperatorPortfolio_Insert @SupplierContactID=NULL @PortfolioTypeID=4 @Name=Public liability @Identifier=PL-1 @Description= @ExpiryDate=01/31/2026 00:00:00 ", log)
+        Assert.Contains("@GeneralNotes=Certificate of currency @AddedBy=5 ", log)
+        Assert.Contains("@SupplierID=9 ", log)
+        Assert.Contains("@mode=save @selectedIds=5", log)
+    End Sub
+
+    <Fact>
+    Public Sub AnEditedComplianceItemIsUpdatedInPlace()
+        Dim db = PortfolioStandIn()
+        Dim item As New DataSet()
+        item.Tables.Add(StartTests.RowFor(Function(r) New DAL.OperatorPortfolio(r), "OperatorPortfolioID,SupplierID,PortfolioTypeID,Name,Identifier,ExpiryDate,SMSExpiryReminder,BookingReminder,GeneralNotes,AddedBy,LastUpdated,UpdatedBy,UpdateVer",
+                                          31L, 9L, 4, "Public liability", "PL-1", New Date(2026, 1, 31), False, True, "", 2, Date.Now, 2, New Byte() {7}))
+        item.WriteXml(Path.Combine(db.Folder, "OperatorPortfolio_Select.xml"), XmlWriteMode.WriteSchema)
+
+        Dim texts = SavePortfolio(31, Sub(form)
+                                          Assert.Equal("Public liability", form.txtName.Text)
+                                          form.txtIdentifier.Text = "PL-2"
+                                      End Sub)
+
+        Assert.Equal({"Portfolio item updated successfully."}, texts)
+        Dim log = db.Executed
+        Assert.Contains("StoredProcedure OperatorPortfolio_Update @OperatorPortfolioID=31 ", log)
+        Assert.Contains("@Identifier=PL-2 ", log)
+        Assert.DoesNotContain("OperatorPortfolio_Insert", log)
+        Assert.Contains("StoredProcedure spPortfolioRequirement @id=31 @mode=save_competencies_portfolio @competencies=8", log)
     End Sub
 End Class

@@ -8,7 +8,8 @@
 //   (DataSet.WriteXml(path, XmlWriteMode.WriteSchema)); <name>.<@mode value>.xml first when the call passes @mode.
 //   <name> is the stored procedure, or for a text command the first table (or procedure) it names, without
 //   schema and brackets. A missing file gives an empty DataSet, so ExecuteScalar gives Nothing.
-// - ExecuteNonQuery appends the command and its parameters to <folder>/executed.log and returns 1.
+// - ExecuteNonQuery appends the command and its parameters to <folder>/executed.log and returns 1; ExecuteScalar
+//   appends them too (the callers insert and update through it) before it answers.
 // - ExecuteReader gives an empty reader: a SqlDataReader has no public constructor, so no rows can be handed out
 //   through one; it is made through its internal constructor and reads no row.
 // - The SqlTransaction overloads choose the stand-in by the transaction's connection string. No caller in 001-004
@@ -75,7 +76,7 @@ namespace Microsoft.ApplicationBlocks.Data
         public static object ExecuteScalar(string connectionString, CommandType commandType, string commandText, params SqlParameter[] commandParameters)
         {
             string folder = StandInFolder(connectionString);
-            if (folder != null) return FirstValue(Answer(folder, commandType, commandText, commandParameters));
+            if (folder != null) return Scalar(folder, commandType, commandText, commandParameters);
             using (var cn = new SqlConnection(connectionString))
             {
                 cn.Open();
@@ -86,7 +87,7 @@ namespace Microsoft.ApplicationBlocks.Data
         public static object ExecuteScalar(SqlTransaction transaction, CommandType commandType, string commandText, params SqlParameter[] commandParameters)
         {
             string folder = StandInFolder(transaction.Connection?.ConnectionString);
-            if (folder != null) return FirstValue(Answer(folder, commandType, commandText, commandParameters));
+            if (folder != null) return Scalar(folder, commandType, commandText, commandParameters);
             return ExecuteScalar(transaction.Connection, transaction, commandType, commandText, commandParameters);
         }
 
@@ -212,8 +213,11 @@ namespace Microsoft.ApplicationBlocks.Data
             return name.Substring(name.LastIndexOf('.') + 1);
         }
 
-        private static object FirstValue(DataSet ds)
+        // The callers run inserts and updates through ExecuteScalar too, so the call is logged before it is answered.
+        private static object Scalar(string folder, CommandType commandType, string commandText, SqlParameter[] commandParameters)
         {
+            Log(folder, commandType, commandText, commandParameters);
+            DataSet ds = Answer(folder, commandType, commandText, commandParameters);
             return ds.Tables.Count > 0 && ds.Tables[0].Rows.Count > 0 && ds.Tables[0].Columns.Count > 0 ? ds.Tables[0].Rows[0][0] : null;
         }
 

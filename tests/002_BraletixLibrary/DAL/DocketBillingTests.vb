@@ -37,6 +37,9 @@ Public Class DocketBillingTests
         Assert.Equal("Job ID:21. Docket created successfully.", String.Join(" | ", messages))
         Assert.True(result.GetJobResultByJobID(21).Success)
         Assert.Equal("21", jobs.Tables(0).Rows(0)("DocketNum"))
-        Assert.Contains("StoredProcedure Booking_UpdateDocketNumber_ByBookingID @BookingID=21 @DocketNumber=21 @userId=5", db.Executed)
+        Dim log = db.Executed
+        Assert.Contains("StoredProcedure DocketItem_Insert @DocketID=70 ", log)
+        Assert.Contains("@Description=A-7 - Excavator, From: 06/May/2025 To: 06/May/2025 at 3 Main St, Kew @Unit=1 @Price=50 @AccountID=HIRE ", log)
+        Assert.Contains("StoredProcedure Booking_UpdateDocketNumber_ByBookingID @BookingID=21 @DocketNumber=21 @userId=5", log)
     End Sub
 End Class
