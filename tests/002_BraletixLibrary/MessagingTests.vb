@@ -8,23 +8,39 @@ Public Class MessagingTests
             .SentTo = New List(Of MailboxAddress) From {New MailboxAddress(mobile, mobile)}}
     End Function
 
-    <Fact>
-    Public Sub SendEmailGoesOutThroughTheStoredSmtpServer()
+    ''' <summary>
+    ''' Sends through EmailUtils.SendEmail, without a user, to a local SMTP server stored with the given
+    ''' sender user, and gives what the server was told.
+    ''' </summary>
+    Private Shared Function SendWithoutUser(ByVal sentFromUserId As Object) As String
         Dim db As New StandInDatabase()
         Dim smtp As New LocalSmtp()
         db.Answer("SMTPSetting", "ServerName,Port,isAuthenticated,BCCCustomer,BCCCustomerContact,SentFromUserId,SentFromDocketUserId,SentFromWHSUserId,InvoicingUserId,ssl,DeliveryMethod",
-                  {"127.0.0.1", smtp.Port, True, False, False, 5, DBNull.Value, DBNull.Value, DBNull.Value, 0, 0})
+                  {"127.0.0.1", smtp.Port, True, False, False, sentFromUserId, DBNull.Value, DBNull.Value, DBNull.Value, 0, 0})
         db.Answer("spUserSetting.smtp_setting", "SmtpUsername,SmtpPassword", {"depot", "secret"})
 
-        Dim result = EmailUtils.SendEmail("Your docket", "site@mail.test; office@mail.test", "Docket 12", SendFromEmail:="depot@mail.test", useEmailFromThisUser:=5, BookingId:=12)
-
-        Assert.Equal("", result)
+        Assert.Equal("", EmailUtils.SendEmail("Your docket", "site@mail.test; office@mail.test", "Docket 12", SendFromEmail:="depot@mail.test", BookingId:=12))
         smtp.Session.Wait(10000)
-        Dim text = smtp.Transcript.ToString()
+        Return smtp.Transcript.ToString()
+    End Function
+
+    <Fact>
+    Public Sub SendEmailGoesOutThroughTheStoredSmtpServerWithItsSendersLogin()
+        Dim text = SendWithoutUser(5)
+
+        Assert.Contains("AUTH PLAIN " & Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes(vbNullChar & "depot" & vbNullChar & "secret")), text)
         Assert.Contains("MAIL FROM:<depot@mail.test>", text)
         Assert.Contains("RCPT TO:<site@mail.test>", text)
         Assert.Contains("RCPT TO:<office@mail.test>", text)
         Assert.Contains("Subject: Docket 12", text)
+    End Sub
+
+    <Fact>
+    Public Sub AServerStoredWithoutASenderIsUsedWithoutALogin()
+        Dim text = SendWithoutUser(DBNull.Value)
+
+        Assert.DoesNotContain("AUTH", text)
+        Assert.Contains("RCPT TO:<site@mail.test>", text)
     End Sub
 
     <Fact>

@@ -19,14 +19,16 @@ Namespace DAL.EmailClients
         Private _useEmailFromThisUser As Integer
 
         ''' <summary>
-        ''' The per-user SMTP login replaces the default only when useEmailFromThisUser &gt; 0 and a
-        ''' settings row exists; DBNull columns leave userName or Password as Nothing.
+        ''' The per-user SMTP login replaces the default (the stored sender's login in setting) only
+        ''' when useEmailFromThisUser &gt; 0 and a settings row exists; DBNull columns keep the default.
         ''' </summary>
         Public Sub New(setting As SMTPSetting, ByVal useEmailFromThisUser As Integer)
             Server = setting.ServerName
             Port = setting.Port
             Me.useEmailFromThisUser = useEmailFromThisUser
             ssl = setting.SSL
+            userName = setting.UserName
+            Password = setting.Password
             If useEmailFromThisUser > 0 Then
                 Dim rw As DataRow = UserSettingExtended.getSMTPSetting(useEmailFromThisUser)
                 If rw IsNot Nothing Then
@@ -219,13 +221,14 @@ Namespace DAL.EmailClients
                 ' None, 1 Auto, 2 SslOnConnect, 3 StartTls, 4 StartTlsWhenAvailable.
                 Dim ssl As SecureSocketOptions = CType(Me.ssl, SecureSocketOptions)
                 Dim creds As ICredentials = Nothing
-                ' Credentials are built only when the password is non-blank.
+                ' Credentials are built only when the password is non-blank; without them the
+                ' server is used without a login.
                 If Password IsNot Nothing AndAlso Password.Trim.Length > 0 Then
                     creds = New System.Net.NetworkCredential(userName, Password)
                 End If
                 Using smtp As SmtpClient = New SmtpClient()
                     Await smtp.ConnectAsync(Server.Trim, Port, ssl)
-                    Await smtp.AuthenticateAsync(creds, cancelToken)
+                    If creds IsNot Nothing Then Await smtp.AuthenticateAsync(creds, cancelToken)
                     Await smtp.SendAsync(mimMessage, cancelToken)
                     Await smtp.DisconnectAsync(True, cancelToken)
                 End Using
