@@ -1,6 +1,10 @@
 Imports System.Data
 Imports Braletix.Library
 
+' Windows Forms under Mono breaks when forms are made on several threads at once, and test classes
+' outside the "SQL stand-in" collection open forms too, so the collections run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' The SQL Server stand-in for the DAL tests: a fresh folder that the connection points at, the
 ''' answers written as DataSet XML, and the log of the commands that were run.
