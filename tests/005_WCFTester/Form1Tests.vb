@@ -1,3 +1,8 @@
+Imports System.Configuration
+Imports System.Reflection
+Imports System.Windows.Forms
+
+<Collection("SQL stand-in")>
 Public Class Form1Tests
 
     <Fact>
@@ -6,6 +11,43 @@ Public Class Form1Tests
             Assert.Equal("5804B98ZASSFDF", form.EncrpyString1("4085"))
             Assert.Equal("B98ZASSFDF", form.EncrpyString1(""))
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' The equipment button calls the 004 host (at the ServiceAddress setting) through the tester's
+    ''' Service1Client and shows the first cell of the decompressed reply, then the reply itself.
+    ''' It runs in a domain of its own: once System.Web is used, Mono's test host reads no appSettings.
+    ''' </summary>
+    <Fact>
+    Public Sub EquipmentButtonShowsTheFirstCellOfTheServicesDecompressedReply()
+        Dim domain = AppDomain.CreateDomain("tester", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        Try
+            domain.DoCallBack(AddressOf ClickEquipmentButton)
+            Assert.Equal({"Excavator 20t", "System.Byte[]"}, DirectCast(domain.GetData("shown"), String()))
+        Finally
+            AppDomain.Unload(domain)
+        End Try
+    End Sub
+
+    Private Shared Sub ClickEquipmentButton()
+        Dim db As New StandInDatabase()
+        db.Answer("web_GetEquipment_ByEquipmentTypeAndSupplierID", "EquipmentName,SupplierMachineID", {"Excavator 20t", 31})
+        Dim host = DataServiceHost.Program.Open(New Uri(ConfigurationManager.AppSettings("ServiceAddress")))
+        Dim shown As New List(Of String)
+        Using form As New WCFTester.Form1(), t As New Timer() With {.Interval = 50}
+            ' Mono's message box keeps its text in the field msgbox_text.
+            AddHandler t.Tick, Sub()
+                                   For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+                                       shown.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
+                                       box.Close()
+                                   Next
+                               End Sub
+            form.Show()
+            t.Start()
+            DirectCast(form.Controls("Button13"), Button).PerformClick()
+        End Using
+        host.Close()
+        AppDomain.CurrentDomain.SetData("shown", shown.ToArray())
     End Sub
 
 End Class
