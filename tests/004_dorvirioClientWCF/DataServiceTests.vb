@@ -118,6 +118,39 @@ Public Class DataServiceTests
         Assert.Equal("%PDF", Text.Encoding.ASCII.GetString(pdf, 0, 4))
     End Sub
 
+    ''' <summary>
+    ''' The APP docket is copied to the folder of the DayWorksFolder setting. Once System.Web is used,
+    ''' Mono's test host reads no appSettings, so the call runs in a domain of its own.
+    ''' </summary>
+    <Fact>
+    Public Sub AppDocketFromFormDataIsFiledAsPdfWithItsTimesheets()
+        Dim domain = AppDomain.CreateDomain("app docket", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        Try
+            domain.DoCallBack(AddressOf FileAppDocket)
+            Dim result = DirectCast(domain.GetData("result"), String())
+            Assert.EndsWith("05-03-2024 - APPS Dayworks - J-42 - D-900.pdf", result(0))
+            Assert.Equal("%PDF", result(1))
+            Assert.Contains("spCreateTimeSheetFromFormData @BookingDate=03/05/2024 00:00:00 @OperatorName=Alex Op @Hours=8 @Breaks=0.5 @Project=J-42 @Travel=1.5", result(2))
+            Assert.Contains("Forms_Update_JobForm @FormSubmissionID=5001", result(2))
+        Finally
+            AppDomain.Unload(domain)
+        End Try
+    End Sub
+
+    Private Shared Sub FileAppDocket()
+        Using test As New DataServiceTests()
+            test.db.Answer("createJobAndDocketFromFormData", "DocketNumber", {"D-900"})
+            Dim folder = System.Configuration.ConfigurationManager.AppSettings("DayWorksFolder")
+            Directory.CreateDirectory(folder)
+            Dim filed = Path.Combine(folder, "05-03-2024 - APPS Dayworks - J-42 - D-900.pdf")
+            File.Delete(filed)
+            Dim pdf = test.service.APP_CreateDocketFromFormData("{""id"":""5001"",""answers"":{""46"":{""answer"":""J-42 - Main St relining""},""19"":{""prettyFormat"":""05-03-2024""}," &
+                                                                """49"":{""answer"":""[{\""Employee\"":\""Alex Op\"",\""Total Hours\"":\""8\"",\""Breaks (hours)\"":\""0.5\"",\""Travel (hours)\"":\""1.5\""}]""}}}")
+            Dim header = If(File.Exists(filed), Text.Encoding.ASCII.GetString(File.ReadAllBytes(filed), 0, 4), "")
+            AppDomain.CurrentDomain.SetData("result", {pdf, header, test.db.Executed})
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         factory.Abort()
         host.Close()

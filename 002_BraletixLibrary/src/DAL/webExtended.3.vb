@@ -473,8 +473,9 @@ Partial Public Class webExtended
                             End If
 
 
-                            DestinationDirectory = Path.Combine("P:\SOLMETIA\APP455\DayWorks\", String.Format("{0} - APPS Dayworks - {1} - {2}.pdf", BookingDateString, JobNumber, DocketNumber))
-                            If Not IsPathInsideFolder("P:\SOLMETIA\APP455\DayWorks\", DestinationDirectory) Then Throw New Exception("Invalid file name:" & DestinationDirectory)
+                            Dim DayWorksFolder As String = If(System.Configuration.ConfigurationManager.AppSettings("DayWorksFolder"), "P:\SOLMETIA\APP455\DayWorks\")
+                            DestinationDirectory = Path.Combine(DayWorksFolder, String.Format("{0} - APPS Dayworks - {1} - {2}.pdf", BookingDateString, JobNumber, DocketNumber))
+                            If Not IsPathInsideFolder(DayWorksFolder, DestinationDirectory) Then Throw New Exception("Invalid file name:" & DestinationDirectory)
 
                             Dim userListFileExists As Boolean = File.Exists(DestinationDirectory)
                             If Not userListFileExists Then
