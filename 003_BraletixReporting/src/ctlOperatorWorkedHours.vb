@@ -6,22 +6,19 @@ Imports DevExpress.XtraEditors
 Public Class ctlOperatorWorkedHours
     Inherits ctlTableReport
 
-    Private ReadOnly dtFrom As DateEdit
-    Private ReadOnly dtTo As DateEdit
     Private ReadOnly spJobRole As SpinEdit
     Private ReadOnly chkShowAsset As CheckEdit
 
     Public Sub New()
         MyBase.New("OperatorWorkedHours", New rptTableReport("Operator Worked Hours"))
-        dtFrom = AddDate("From", New Date(Now.Year, Now.Month, 1))
-        dtTo = AddDate("To", Now.Date)
+        AddDateRange()
         spJobRole = AddEditor("Job Role", New SpinEdit)
         chkShowAsset = AddEditor("", New CheckEdit)
         chkShowAsset.Text = "Show the asset of other workers"
     End Sub
 
     Protected Overrides Function GetData() As DataTable
-        Return DAL.SupplierContactExtended.rptOperatorWorkedHours(dtFrom.DateTime.Date, dtTo.DateTime.Date, CInt(spJobRole.Value), chkShowAsset.Checked)
+        Return DAL.SupplierContactExtended.rptOperatorWorkedHours(FromDate, ToDate, CInt(spJobRole.Value), chkShowAsset.Checked)
     End Function
 
 End Class

@@ -1,22 +1,16 @@
-Imports DevExpress.XtraEditors
-
 ''' <summary>
 ''' Asks for the date range of the outstanding dockets report.
 ''' </summary>
 Public Class ctlOutstandingDockets
     Inherits ctlTableReport
 
-    Private ReadOnly dtFrom As DateEdit
-    Private ReadOnly dtTo As DateEdit
-
     Public Sub New()
         MyBase.New("OutstandingDockets", New rptTableReport("Outstanding Dockets"))
-        dtFrom = AddDate("From", New Date(Now.Year, Now.Month, 1))
-        dtTo = AddDate("To", Now.Date)
+        AddDateRange()
     End Sub
 
     Protected Overrides Function GetData() As DataTable
-        Return SelectByDateRange("rptOutstandingDockets", dtFrom.DateTime.Date, dtTo.DateTime.Date)
+        Return SelectByDateRange("rptOutstandingDockets")
     End Function
 
 End Class

@@ -15,6 +15,8 @@ Public MustInherit Class ctlTableReport
     Private ReadOnly mReportId As String
     Private ReadOnly mReport As DevExpress.XtraReports.UI.XtraReport
     Private mData As DataTable
+    Private dtFrom As DateEdit
+    Private dtTo As DateEdit
     Private WithEvents btnLoadReport As New SimpleButton
     Private WithEvents btnExport As New SimpleButton
     Private mTop As Integer = 40
@@ -69,15 +71,36 @@ Public MustInherit Class ctlTableReport
     End Function
 
     ''' <summary>
-    ''' Runs a report procedure that takes a date range, for the reports that the DAL has no call
+    ''' Puts the From and To editors of a date range under the ones added before: from the first
+    ''' of this month to today.
+    ''' </summary>
+    Protected Sub AddDateRange()
+        dtFrom = AddDate("From", New Date(Now.Year, Now.Month, 1))
+        dtTo = AddDate("To", Now.Date)
+    End Sub
+
+    Protected ReadOnly Property FromDate() As Date
+        Get
+            Return dtFrom.DateTime.Date
+        End Get
+    End Property
+
+    Protected ReadOnly Property ToDate() As Date
+        Get
+            Return dtTo.DateTime.Date
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Runs a report procedure that takes the date range, for the reports that the DAL has no call
     ''' for.
     ''' </summary>
-    Protected Shared Function SelectByDateRange(ByVal procedure As String, ByVal fromDate As Date, ByVal toDate As Date) As DataTable
+    Protected Function SelectByDateRange(ByVal procedure As String) As DataTable
         Dim params(1) As SqlParameter
         params(0) = New SqlParameter("@fromDate", SqlDbType.DateTime)
-        params(0).Value = fromDate
+        params(0).Value = FromDate
         params(1) = New SqlParameter("@toDate", SqlDbType.DateTime)
-        params(1).Value = toDate
+        params(1).Value = ToDate
         Return SqlHelper.ExecuteDataset(Library.Utils.ConnectionString, CommandType.StoredProcedure, procedure, params).Tables(0)
     End Function
 
