@@ -1,15 +1,8 @@
 ''' <summary>
-''' The month's values of a supplier outside the fleet; ctlMonthlySummary binds the rows.
+''' The month's values of a supplier outside the fleet; ctlMonthlySummary binds the rows. It prints
+''' as the fleet's rptMonthlySummary1 does.
 ''' </summary>
 Public Class rptMonthlySummaryNonFleet
-    Inherits rptTableReport
-
-    Public Sub New()
-        MyBase.New("Monthly Summary")
-    End Sub
-
-    Public Sub setDate(ByVal year As Integer, ByVal month As Integer)
-        setTitle(String.Format("Monthly Summary - {0:00}/{1:0000}", month, year))
-    End Sub
+    Inherits rptMonthlySummary1
 
 End Class
