@@ -92,8 +92,5 @@ namespace OneSignal.RestAPIv3.Client.Resources.Notifications
     {
         [JsonProperty("id")]
         public string Id { get; set; }
-
-        [JsonProperty("recipients")]
-        public int Recipients { get; set; }
     }
 }
