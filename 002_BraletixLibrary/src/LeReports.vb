@@ -35,26 +35,15 @@ Partial Public Class LeReports
     Private tableProcessDocket As ProcessDocketDataTable
     Private tablePriceList As PriceListDataTable
     Private tableFiscalYearByAsset As FiscalYearByAssetDataTable
-    Private tableAssetQRCode As AssetQRCodeDataTable
-    Private tableEquipmentQR As EquipmentQRDataTable
-    Private tableOperatorQRCode As OperatorQRCodeDataTable
-    Private tablewebDocket As webDocketDataTable
-    Private tableTruckQuote As TruckQuoteDataTable
 
     Public Sub New()
         MyBase.New()
         Me.BeginInit()
         Me.InitClass()
-        Me.tableAssetQRCode = New AssetQRCodeDataTable()
-        MyBase.Tables.Add(Me.tableAssetQRCode)
-        Me.tableEquipmentQR = New EquipmentQRDataTable()
-        MyBase.Tables.Add(Me.tableEquipmentQR)
-        Me.tableOperatorQRCode = New OperatorQRCodeDataTable()
-        MyBase.Tables.Add(Me.tableOperatorQRCode)
-        Me.tablewebDocket = New webDocketDataTable()
-        MyBase.Tables.Add(Me.tablewebDocket)
-        Me.tableTruckQuote = New TruckQuoteDataTable()
-        MyBase.Tables.Add(Me.tableTruckQuote)
+        ' The tables of the library's own reports, which the designed set does not hold.
+        For Each name As String In {"AssetQRCode", "EquipmentQR", "OperatorQRCode", "webDocket", "TruckQuote"}
+            MyBase.Tables.Add(New ReportDataTable(name))
+        Next
         Me.EndInit()
     End Sub
 
@@ -478,66 +467,6 @@ Partial Public Class LeReports
 
         Public Sub New()
             MyBase.New("FiscalYearByAsset")
-        End Sub
-
-        Friend Sub New(ByVal table As Global.System.Data.DataTable)
-            MyBase.New(table)
-        End Sub
-    End Class
-
-    Public Class AssetQRCodeDataTable
-        Inherits ReportDataTable
-
-        Public Sub New()
-            MyBase.New("AssetQRCode")
-        End Sub
-
-        Friend Sub New(ByVal table As Global.System.Data.DataTable)
-            MyBase.New(table)
-        End Sub
-    End Class
-
-    Public Class EquipmentQRDataTable
-        Inherits ReportDataTable
-
-        Public Sub New()
-            MyBase.New("EquipmentQR")
-        End Sub
-
-        Friend Sub New(ByVal table As Global.System.Data.DataTable)
-            MyBase.New(table)
-        End Sub
-    End Class
-
-    Public Class OperatorQRCodeDataTable
-        Inherits ReportDataTable
-
-        Public Sub New()
-            MyBase.New("OperatorQRCode")
-        End Sub
-
-        Friend Sub New(ByVal table As Global.System.Data.DataTable)
-            MyBase.New(table)
-        End Sub
-    End Class
-
-    Public Class webDocketDataTable
-        Inherits ReportDataTable
-
-        Public Sub New()
-            MyBase.New("webDocket")
-        End Sub
-
-        Friend Sub New(ByVal table As Global.System.Data.DataTable)
-            MyBase.New(table)
-        End Sub
-    End Class
-
-    Public Class TruckQuoteDataTable
-        Inherits ReportDataTable
-
-        Public Sub New()
-            MyBase.New("TruckQuote")
         End Sub
 
         Friend Sub New(ByVal table As Global.System.Data.DataTable)
