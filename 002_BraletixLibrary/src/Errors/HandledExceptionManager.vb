@@ -7,9 +7,6 @@ Public Class HandledExceptionManager
 
     Public Enum UserErrorDefaultButton
         [Default]
-        Button1
-        Button2
-        Button3
     End Enum
 
     Public Shared Function ShowDialog(ByVal strWhatHappened As String, ByVal strHowUserAffected As String, ByVal strWhatUserCanDo As String, ByVal exceptionCaught As Exception, ByVal Buttons As MessageBoxButtons, ByVal Icon As MessageBoxIcon, ByVal DefaultButton As UserErrorDefaultButton) As DialogResult
@@ -17,11 +14,8 @@ Public Class HandledExceptionManager
         If exceptionCaught IsNot Nothing Then
             text &= vbCrLf & vbCrLf & exceptionCaught.Message
         End If
-        ' Default and Button1 both make the first button the default one.
-        Dim button As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1
-        If DefaultButton = UserErrorDefaultButton.Button2 Then button = MessageBoxDefaultButton.Button2
-        If DefaultButton = UserErrorDefaultButton.Button3 Then button = MessageBoxDefaultButton.Button3
-        Return MessageBox.Show(text, Application.ProductName, Buttons, Icon, button)
+        ' Default makes the first button the default one.
+        Return MessageBox.Show(text, Application.ProductName, Buttons, Icon, MessageBoxDefaultButton.Button1)
     End Function
 
 End Class
