@@ -21,7 +21,6 @@ Public Class DataTableReport
     Private Sub BuildBands() Handles MyBase.BeforePrint
         If m_Built Then Return
         Dim table As DataTable = TryCast(DataSource, DataTable)
-        If table Is Nothing AndAlso TypeOf DataSource Is DataSet Then table = CType(DataSource, DataSet).Tables(DataMember)
         If table Is Nothing Then Return
         m_Built = True
         Dim width As Single = PageWidth - Margins.Left - Margins.Right
