@@ -96,17 +96,7 @@ Public Class rptTableReport
         If TypeOf DataSource Is DataSet Then DataMember = table.TableName
         ' Bindings name the table first when the report is bound to a table through DataMember.
         Dim prefix As String = If(TypeOf DataSource Is BindingSource OrElse String.IsNullOrEmpty(DataMember), "", DataMember & ".")
-        For Each column As DataColumn In table.Columns
-            Dim caption As New XRTableCell
-            caption.Text = column.ColumnName
-            caption.Weight = 1
-            rowCaptions.Cells.Add(caption)
-            Dim value As New XRTableCell
-            Dim format As String = If(column.DataType Is GetType(DateTime), "{0:dd/MM/yyyy}", "")
-            value.DataBindings.AddRange(New XRBinding() {New XRBinding("Text", Nothing, prefix & column.ColumnName, format)})
-            value.Weight = 1
-            rowValues.Cells.Add(value)
-        Next
+        DAL.DataTableReport.AddColumnCells(table, rowCaptions, rowValues, prefix, "{0:dd/MM/yyyy}")
     End Sub
 
 End Class

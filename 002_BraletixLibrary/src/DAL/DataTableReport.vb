@@ -26,28 +26,33 @@ Public Class DataTableReport
         Dim width As Single = PageWidth - Margins.Left - Margins.Right
         Dim header As New ReportHeaderBand With {.HeightF = 50}
         header.Controls.Add(New XRLabel With {.Text = m_Title, .WidthF = width, .HeightF = 25})
-        Dim captions As XRTable = NewRow(table, width, True)
+        Dim captionRow As New XRTableRow
+        Dim valueRow As New XRTableRow
+        AddColumnCells(table, captionRow, valueRow, "", "")
+        Dim captions As XRTable = NewTable(captionRow, width)
         captions.LocationFloat = New DevExpress.Utils.PointFloat(0, 25)
         header.Controls.Add(captions)
         Dim detail As New DetailBand With {.HeightF = 25}
-        detail.Controls.Add(NewRow(table, width, False))
+        detail.Controls.Add(NewTable(valueRow, width))
         Bands.AddRange(New Band() {header, detail})
     End Sub
 
     ''' <summary>
-    ''' A one-row table with a cell per column: the column names, or the current row's values.
+    ''' Adds a cell per column of the table to each row: the column names to the captions, and
+    ''' the current row's values, bound through prefix and column name, to the values. Dates take
+    ''' dateFormat. 003's table reports build their rows through this too.
     ''' </summary>
-    Private Shared Function NewRow(ByVal table As DataTable, ByVal width As Single, ByVal captions As Boolean) As XRTable
-        Dim row As New XRTableRow
+    Public Shared Sub AddColumnCells(ByVal table As DataTable, ByVal captions As XRTableRow, ByVal values As XRTableRow, ByVal prefix As String, ByVal dateFormat As String)
         For Each column As DataColumn In table.Columns
+            captions.Cells.Add(New XRTableCell With {.Text = column.ColumnName})
+            Dim format As String = If(column.DataType Is GetType(DateTime), dateFormat, "")
             Dim cell As New XRTableCell
-            If captions Then
-                cell.Text = column.ColumnName
-            Else
-                cell.DataBindings.Add(New XRBinding("Text", Nothing, column.ColumnName))
-            End If
-            row.Cells.Add(cell)
+            cell.DataBindings.Add(New XRBinding("Text", Nothing, prefix & column.ColumnName, format))
+            values.Cells.Add(cell)
         Next
+    End Sub
+
+    Private Shared Function NewTable(ByVal row As XRTableRow, ByVal width As Single) As XRTable
         Dim result As New XRTable With {.WidthF = width, .HeightF = 25}
         result.Rows.Add(row)
         Return result
