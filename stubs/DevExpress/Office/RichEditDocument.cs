@@ -50,8 +50,6 @@ namespace DevExpress.XtraRichEdit.API.Native
         internal readonly SubDocument Doc;
         internal readonly DocElem Before;
         internal DocumentPosition(SubDocument doc, DocElem before) { Doc = doc; Before = before; }
-        public int ToInt() => Doc.Elems.IndexOf(Before);
-        public override string ToString() => ToInt().ToString();
     }
 
     public partial class DocumentRange
@@ -64,8 +62,6 @@ namespace DevExpress.XtraRichEdit.API.Native
             Doc = doc; First = first; Last = last; After = after;
         }
         public DocumentPosition Start => new DocumentPosition(Doc, First ?? After);
-        public DocumentPosition End => new DocumentPosition(Doc, After);
-        public int Length => First == null ? 0 : Doc.Elems.IndexOf(Last) - Doc.Elems.IndexOf(First) + 1;
     }
 
     public partial class CharacterProperties
@@ -185,12 +181,6 @@ namespace DevExpress.XtraRichEdit.API.Native
             return InsertElems(pos, elems);
         }
 
-        public string GetText(DocumentRange range)
-        {
-            int a = range.First == null ? 0 : Elems.IndexOf(range.First);
-            return TextOf(a, range.Length);
-        }
-
         internal string TextOf(int start, int count)
         {
             var sb = new StringBuilder();
@@ -240,9 +230,6 @@ namespace DevExpress.XtraRichEdit.API.Native
         public TableCollection Tables => new TableCollection(this);
         public DocumentImageCollection Images => new DocumentImageCollection(this);
         public ShapeCollection Shapes => new ShapeCollection(this);
-
-        public void BeginUpdate() { }
-        public void EndUpdate() { }
     }
 
     public partial class Document : SubDocument
@@ -258,10 +245,8 @@ namespace DevExpress.XtraRichEdit.API.Native
         public bool HasHeader(HeaderFooterType type) => Header != null;
         public bool HasFooter(HeaderFooterType type) => Footer != null;
         public SubDocument BeginUpdateHeader() => Header ?? (Header = new SubDocument());
-        public SubDocument BeginUpdateHeader(HeaderFooterType type) => BeginUpdateHeader();
         public void EndUpdateHeader(SubDocument document) { }
         public SubDocument BeginUpdateFooter() => Footer ?? (Footer = new SubDocument());
-        public SubDocument BeginUpdateFooter(HeaderFooterType type) => BeginUpdateFooter();
         public void EndUpdateFooter(SubDocument document) { }
     }
 
@@ -269,8 +254,6 @@ namespace DevExpress.XtraRichEdit.API.Native
     {
         readonly List<Section> list;
         internal SectionCollection(List<Section> sections) { list = sections; }
-        public int Count => list.Count;
-        public Section this[int index] => list[index];
         public IEnumerator<Section> GetEnumerator() => list.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
@@ -291,7 +274,6 @@ namespace DevExpress.XtraRichEdit.API.Native
             doc.InsertElems(pos, new List<DocElem> { e });
             return new DocumentImage { Elem = e };
         }
-        public int Count => doc.Elems.Count(e => e.Image != null);
     }
 
     public partial class TextBox
@@ -313,7 +295,6 @@ namespace DevExpress.XtraRichEdit.API.Native
     {
         readonly SubDocument doc;
         internal ShapeCollection(SubDocument d) { doc = d; }
-        public int Count => doc.Elems.Count(e => e.Shape != null);
         public IEnumerator<Shape> GetEnumerator() => doc.Elems.Where(e => e.Shape != null).Select(e => e.Shape).ToList().GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
@@ -322,7 +303,6 @@ namespace DevExpress.XtraRichEdit.API.Native
     {
         public TableBorderLineStyle LineStyle { get; set; } = TableBorderLineStyle.Single;
         public float LineThickness { get; set; } = 0.5f;
-        public Color LineColor { get; set; } = Color.Black;
     }
 
     public partial class TableBorders
@@ -359,7 +339,6 @@ namespace DevExpress.XtraRichEdit.API.Native
         public float PreferredWidth { get; set; }
         public TableCellVerticalAlignment VerticalAlignment { get; set; }
         public bool WordWrap { get; set; } = true;
-        public Color BackgroundColor { get; set; } = Color.Empty;
     }
 
     public partial class TableCellCollection : IEnumerable<TableCell>
@@ -368,8 +347,6 @@ namespace DevExpress.XtraRichEdit.API.Native
         internal TableCellCollection(TableRow r) { row = r; }
         public int Count => row.CellList.Count;
         public TableCell this[int index] => row.CellList[index];
-        public TableCell First => row.CellList.FirstOrDefault();
-        public TableCell Last => row.CellList.LastOrDefault();
         public IEnumerator<TableCell> GetEnumerator() => row.CellList.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
@@ -406,7 +383,6 @@ namespace DevExpress.XtraRichEdit.API.Native
         public int Count => table.RowList.Count;
         public TableRow this[int index] => table.RowList[index];
         public TableRow First => table.RowList.FirstOrDefault();
-        public TableRow Last => table.RowList.LastOrDefault();
         public IEnumerator<TableRow> GetEnumerator() => table.RowList.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
@@ -468,7 +444,6 @@ namespace DevExpress.XtraRichEdit.API.Native
         internal TableCollection(SubDocument d) { doc = d; }
         public int Count => doc.TableList.Count;
         public Table this[int index] => doc.TableList[index];
-        public Table First => doc.TableList.FirstOrDefault();
         public IEnumerator<Table> GetEnumerator() => doc.TableList.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
 
@@ -499,7 +474,5 @@ namespace DevExpress.XtraRichEdit.API.Native
             doc.TableList.Add(t);
             return t;
         }
-
-        public Table Create(DocumentPosition pos, int rowCount, int columnCount) => Create(pos, rowCount, columnCount, AutoFitBehaviorType.AutoFitToContents);
     }
 }
