@@ -125,19 +125,19 @@ namespace DevExpress.Office
     internal static partial class OfficeFormats
     {
         /// <summary>Reads a file by its content (RTF, a .docx package, HTML) or else as plain text.</summary>
-        public static void Read(Document doc, byte[] data, string extension, XtraRichEdit.DocumentFormat format)
+        public static void Read(Document doc, byte[] data, string extension)
         {
             string head = Encoding.ASCII.GetString(data, 0, Math.Min(data.Length, 16)).TrimStart('\uFEFF', ' ', '\r', '\n', '\t', '\u00EF', '\u00BB', '\u00BF');
             extension = (extension ?? "").ToLowerInvariant();
             doc.SectionList.Clear();
             doc.SectionList.Add(new Section());
-            if (head.StartsWith("{\\rtf") || format == XtraRichEdit.DocumentFormat.Rtf)
+            if (head.StartsWith("{\\rtf"))
                 ReadRtf(doc, Encoding.GetEncoding(28591).GetString(data));
             else if (head.StartsWith("PK"))
                 using (var ms = new MemoryStream(data)) ReadDocx(doc, ms);
             else if (data.Length > 8 && data[0] == 0xD0 && data[1] == 0xCF && data[2] == 0x11 && data[3] == 0xE0)
                 throw new NotSupportedException("Word 97-2003 (.doc) documents cannot be opened here; save the file as .docx or .rtf.");
-            else if (format == XtraRichEdit.DocumentFormat.Html || extension == ".html" || extension == ".htm" || head.StartsWith("<"))
+            else if (extension == ".html" || extension == ".htm" || head.StartsWith("<"))
                 ReadHtml(doc, Decode(data));
             else
                 ReadText(doc, Decode(data));

@@ -4,6 +4,5 @@ namespace DevExpress.Office.Utils
     public static partial class Units
     {
         public static float InchesToDocumentsF(float value) => value * 300f;
-        public static float DocumentsToInchesF(float value) => value / 300f;
     }
 }

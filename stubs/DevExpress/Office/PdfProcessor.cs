@@ -50,11 +50,10 @@ namespace DevExpress.Pdf
     {
         public PdfXYZDestination(PdfPage page, double? left, double? top, double? zoom)
         {
-            Page = page; Left = left; Top = top; Zoom = zoom;
+            Page = page; Left = left; Top = top;
         }
         public double? Left { get; }
         public double? Top { get; }
-        public double? Zoom { get; }
     }
 
     public partial class PdfBookmark
@@ -91,8 +90,6 @@ namespace DevExpress.Pdf
             texts.Add((text ?? "", font.SizeInPoints, font.Bold, font.Italic, mono, location));
         }
 
-        public void DrawString(string text, Font font, Brush brush, float x, float y) => DrawString(text, font, brush, new PointF(x, y));
-
         /// <summary>Puts the text drawn so far on the page, in points from its top-left corner.</summary>
         public void AddToPageForeground(PdfPage page)
         {
@@ -128,8 +125,6 @@ namespace DevExpress.Pdf
             target = path;
         }
 
-        public void LoadDocument(string path) => LoadDocument(path, false);
-
         /// <summary>The file is read whole, so it is never held open.</summary>
         public void LoadDocument(string path, bool detachStreamAfterLoadComplete)
         {
@@ -137,26 +132,11 @@ namespace DevExpress.Pdf
             AppendDocument(path);
         }
 
-        public void LoadDocument(Stream stream)
-        {
-            CreateEmptyDocument();
-            AppendDocument(stream);
-        }
-
-        public void AppendDocument(string path) => Append(File.ReadAllBytes(path));
-
-        public void AppendDocument(Stream stream)
-        {
-            var ms = new MemoryStream();
-            stream.CopyTo(ms);
-            Append(ms.ToArray());
-        }
-
-        // Adds every page of the file and its top-level bookmarks, pointed at the added pages.
-        void Append(byte[] data)
+        /// <summary>Adds every page of the file and its top-level bookmarks, pointed at the added pages.</summary>
+        public void AppendDocument(string path)
         {
             if (Document == null) CreateEmptyDocument();
-            var src = Pig.PdfDocument.Open(data);
+            var src = Pig.PdfDocument.Open(File.ReadAllBytes(path));
             sources.Add(src);
             var added = new List<PdfPage>();
             for (int n = 1; n <= src.NumberOfPages; n++)
@@ -193,12 +173,6 @@ namespace DevExpress.Pdf
         {
             var bytes = Build();
             File.WriteAllBytes(path, bytes);
-        }
-
-        public void SaveDocument(Stream stream)
-        {
-            var bytes = Build();
-            stream.Write(bytes, 0, bytes.Length);
         }
 
         byte[] Build()

@@ -24,37 +24,21 @@ namespace DevExpress.XtraPdfViewer
         public bool AllowCommentReplies { get; set; } = true;
         public bool AllowCommentSorting { get; set; } = true;
         public bool ReadOnly { get; set; }
-        public string DocumentFilePath { get; private set; } = "";
-        public int PageCount { get; private set; }
 
         public void LoadDocument(string path)
         {
-            LoadDocument(new MemoryStream(File.ReadAllBytes(path)));
-            DocumentFilePath = path;
-        }
-
-        public void LoadDocument(Stream stream)
-        {
-            var ms = new MemoryStream();
-            stream.CopyTo(ms);
             var sb = new StringBuilder();
-            using (var doc = UglyToad.PdfPig.PdfDocument.Open(ms.ToArray()))
+            using (var doc = UglyToad.PdfPig.PdfDocument.Open(File.ReadAllBytes(path)))
             {
-                PageCount = doc.NumberOfPages;
                 foreach (var page in doc.GetPages())
                 {
-                    sb.Append("--- Page ").Append(page.Number).Append(" of ").Append(PageCount).Append(" ---\r\n");
+                    sb.Append("--- Page ").Append(page.Number).Append(" of ").Append(doc.NumberOfPages).Append(" ---\r\n");
                     sb.Append(ContentOrderTextExtractor.GetText(page).Replace("\r\n", "\n").Replace("\n", "\r\n")).Append("\r\n\r\n");
                 }
             }
             view.Text = sb.ToString();
         }
 
-        public void CloseDocument()
-        {
-            view.Text = "";
-            DocumentFilePath = "";
-            PageCount = 0;
-        }
+        public void CloseDocument() => view.Text = "";
     }
 }

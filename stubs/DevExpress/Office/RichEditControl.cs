@@ -20,7 +20,6 @@ namespace DevExpress.XtraRichEdit
     public partial class DocumentSaveOptions
     {
         public DocumentFormat CurrentFormat { get; set; } = DocumentFormat.Rtf;
-        public string CurrentFileName { get; set; } = "";
     }
 
     public partial class RulerOptions
@@ -87,26 +86,9 @@ namespace DevExpress.XtraRichEdit
             Show();
         }
 
-        public void CreateNewDocument()
+        public void LoadDocument(string fileName)
         {
-            OfficeFormats.ReadText(Document, "");
-            Show();
-        }
-
-        public void LoadDocument(string fileName) => LoadDocument(fileName, DocumentFormat.Undefined);
-
-        public void LoadDocument(string fileName, DocumentFormat documentFormat)
-        {
-            OfficeFormats.Read(Document, File.ReadAllBytes(fileName), Path.GetExtension(fileName), documentFormat);
-            Options.DocumentSaveOptions.CurrentFileName = fileName;
-            Show();
-        }
-
-        public void LoadDocument(Stream stream, DocumentFormat documentFormat)
-        {
-            var ms = new MemoryStream();
-            stream.CopyTo(ms);
-            OfficeFormats.Read(Document, ms.ToArray(), "", documentFormat);
+            OfficeFormats.Read(Document, File.ReadAllBytes(fileName), Path.GetExtension(fileName));
             Show();
         }
 
@@ -133,10 +115,6 @@ namespace DevExpress.XtraRichEdit
         {
             using (var fs = File.Create(fileName)) OfficeFormats.WritePdf(Document, fs);
         }
-
-        public void ExportToPdf(Stream stream) => OfficeFormats.WritePdf(Document, stream);
-
-        public void ExportToPdf(Stream stream, PdfExportOptions options) => OfficeFormats.WritePdf(Document, stream);
 
         public string HtmlText
         {

@@ -22,8 +22,6 @@ namespace DevExpress.Spreadsheet
         internal Image Image;
         public static SpreadsheetImageSource FromFile(string fileName) =>
             new SpreadsheetImageSource { Image = Image.FromStream(new MemoryStream(File.ReadAllBytes(fileName))) };
-        public static SpreadsheetImageSource FromImage(Image image) => new SpreadsheetImageSource { Image = image };
-        public static SpreadsheetImageSource FromStream(Stream stream) => new SpreadsheetImageSource { Image = Image.FromStream(stream) };
     }
 
     /// <summary>A picture keeps its aspect ratio: setting one side scales the other.</summary>
@@ -111,7 +109,6 @@ namespace DevExpress.Spreadsheet
         public int Count => List.Count;
         public Worksheet this[int index] => List[index];
         public Worksheet this[string name] => List.First(w => string.Equals(w.Name, name, StringComparison.OrdinalIgnoreCase));
-        public Worksheet ActiveWorksheet => List.FirstOrDefault();
         public Worksheet Add(string name) { var w = new Worksheet(name); List.Add(w); return w; }
         public IEnumerator<Worksheet> GetEnumerator() => List.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
@@ -123,17 +120,11 @@ namespace DevExpress.Spreadsheet
 
         public WorksheetCollection Worksheets { get; private set; } = new WorksheetCollection();
 
-        public void LoadDocument(string fileName) => LoadDocument(fileName, DocumentFormat.Undefined);
-
+        /// <summary>Reads every sheet's cell values; xls and the OpenXml formats are told apart by content.</summary>
         public void LoadDocument(string fileName, DocumentFormat format)
         {
-            using (var fs = new MemoryStream(File.ReadAllBytes(fileName))) LoadDocument(fs, format);
-        }
-
-        /// <summary>Reads every sheet's cell values; xls and the OpenXml formats are told apart by content.</summary>
-        public void LoadDocument(Stream stream, DocumentFormat format)
-        {
             var sheets = new WorksheetCollection();
+            using (var stream = new MemoryStream(File.ReadAllBytes(fileName)))
             using (var reader = format == DocumentFormat.Csv ? ExcelReaderFactory.CreateCsvReader(stream) : ExcelReaderFactory.CreateReader(stream))
             {
                 do
@@ -157,14 +148,10 @@ namespace DevExpress.Spreadsheet
         public void BeginUpdate() { }
         public void EndUpdate() { }
 
+        /// <summary>Each sheet with content becomes a grid of its used range, pictures in their cells.</summary>
         public void ExportToPdf(string fileName)
         {
-            using (var fs = File.Create(fileName)) ExportToPdf(fs);
-        }
-
-        /// <summary>Each sheet with content becomes a grid of its used range, pictures in their cells.</summary>
-        public void ExportToPdf(Stream stream)
-        {
+            using (var stream = File.Create(fileName))
             using (var w = new OfficePdfWriter { Margin = 36 })
             {
                 var blocks = new List<PdfBlock>();
@@ -218,11 +205,9 @@ namespace DevExpress.XtraSpreadsheet
         public Workbook Document { get; } = new Workbook();
         public bool ReadOnly { get; set; }
 
-        public void LoadDocument(string fileName) => LoadDocument(fileName, DocumentFormat.Undefined);
-
-        public void LoadDocument(string fileName, DocumentFormat format)
+        public void LoadDocument(string fileName)
         {
-            Document.LoadDocument(fileName, format);
+            Document.LoadDocument(fileName, DocumentFormat.Undefined);
             var sheet = Document.Worksheets[0];
             int rows = sheet.Cells.RowCount, cols = sheet.Cells.ColumnCount;
             grid.Rows.Clear();
@@ -233,6 +218,5 @@ namespace DevExpress.XtraSpreadsheet
         }
 
         public void ExportToPdf(string fileName) => Document.ExportToPdf(fileName);
-        public void ExportToPdf(Stream stream) => Document.ExportToPdf(stream);
     }
 }
