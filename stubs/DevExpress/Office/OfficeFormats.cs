@@ -751,11 +751,10 @@ namespace DevExpress.Office
                 {
                     var last = cur.Runs.Count > 0 ? cur.Runs[cur.Runs.Count - 1] : null;
                     float size = e.Size > 0 ? e.Size : 11;
-                    bool mono = e.FontName != null && (e.FontName.Contains("Courier") || e.FontName.Contains("Consolas") || e.FontName.Contains("Mono"));
-                    if (last != null && last.Image == null && last.Bold == e.Bold && last.Italic == e.Italic && last.Size == size && last.Mono == mono)
+                    if (last != null && last.Image == null && last.Bold == e.Bold && last.Italic == e.Italic && last.Size == size)
                         last.Text += e.Ch;
                     else
-                        cur.Runs.Add(new PdfRun { Text = e.Ch.ToString(), Bold = e.Bold, Italic = e.Italic, Size = size, Mono = mono });
+                        cur.Runs.Add(new PdfRun { Text = e.Ch.ToString(), Bold = e.Bold, Italic = e.Italic, Size = size });
                 }
             }
             if (cur.Runs.Count > 0 || to > from && d.Elems[to - 1].TableEnd == null && !(d.Elems[to - 1].Ch == '\n' && d.Elems[to - 1].IsText))

@@ -17,7 +17,7 @@ namespace DevExpress.Office
     internal sealed partial class PdfRun
     {
         public string Text = "";
-        public bool Bold, Italic, Mono;
+        public bool Bold, Italic;
         public double Size = 11;
         public Image Image;
         public double ImageWidth, ImageHeight;
@@ -105,9 +105,9 @@ namespace DevExpress.Office
             return sb.ToString();
         }
 
-        public double TextWidth(string text, double size, bool bold, bool italic, bool mono)
+        public double TextWidth(string text, double size, bool bold, bool italic)
         {
-            int key = (bold ? 1 : 0) + (italic ? 2 : 0) + (mono ? 4 : 0);
+            int key = (bold ? 1 : 0) + (italic ? 2 : 0);
             double w = 0;
             foreach (char c in text)
             {
@@ -118,7 +118,7 @@ namespace DevExpress.Office
                     if (measurePage == null) { measureBuilder = new PdfDocumentBuilder(); measurePage = measureBuilder.AddPage(100, 100); }
                     if (!measureFonts.TryGetValue(key, out var f))
                     {
-                        f = measureBuilder.AddStandard14Font((key & 4) != 0 ? Standard14Font.Courier : key == 3 ? Standard14Font.HelveticaBoldOblique : key == 1 ? Standard14Font.HelveticaBold : key == 2 ? Standard14Font.HelveticaOblique : Standard14Font.Helvetica);
+                        f = measureBuilder.AddStandard14Font(key == 3 ? Standard14Font.HelveticaBoldOblique : key == 1 ? Standard14Font.HelveticaBold : key == 2 ? Standard14Font.HelveticaOblique : Standard14Font.Helvetica);
                         measureFonts[key] = f;
                     }
                     var letters = measurePage.MeasureText(c.ToString(), 1000, new PdfPoint(0, 0), f);
@@ -267,7 +267,7 @@ namespace DevExpress.Office
                 if (it.Run.Image != null)
                     DrawImage(page, it.Run.Image, x + it.X, top + line.Ascent - it.Run.ImageHeight, it.Run.ImageWidth, it.Run.ImageHeight);
                 else
-                    DrawText(page, it.Text, x + it.X, top + line.Ascent, it.Run.Size, it.Run.Bold, it.Run.Italic, it.Run.Mono);
+                    DrawText(page, it.Text, x + it.X, top + line.Ascent, it.Run.Size, it.Run.Bold, it.Run.Italic, false);
             }
         }
 
@@ -308,17 +308,17 @@ namespace DevExpress.Office
                     foreach (string word in SplitKeepingSpaces(parts[pi]))
                     {
                         string wd = word;
-                        double w = TextWidth(wd, r.Size, r.Bold, r.Italic, r.Mono);
+                        double w = TextWidth(wd, r.Size, r.Bold, r.Italic);
                         if (cur.Width + w > width && cur.Items.Count > 0 && wd.Trim().Length > 0) Finish();
                         if (cur.Items.Count == 0 && wd.Trim().Length == 0 && lines.Count > 0 && pi == 0) continue;
                         while (w > width && wd.Length > 1)
                         {
                             int n = wd.Length;
-                            while (n > 1 && TextWidth(wd.Substring(0, n), r.Size, r.Bold, r.Italic, r.Mono) > width - cur.Width) n--;
-                            Place(r, wd.Substring(0, n), TextWidth(wd.Substring(0, n), r.Size, r.Bold, r.Italic, r.Mono), r.Size * 1.25, r.Size * 0.95);
+                            while (n > 1 && TextWidth(wd.Substring(0, n), r.Size, r.Bold, r.Italic) > width - cur.Width) n--;
+                            Place(r, wd.Substring(0, n), TextWidth(wd.Substring(0, n), r.Size, r.Bold, r.Italic), r.Size * 1.25, r.Size * 0.95);
                             Finish();
                             wd = wd.Substring(n);
-                            w = TextWidth(wd, r.Size, r.Bold, r.Italic, r.Mono);
+                            w = TextWidth(wd, r.Size, r.Bold, r.Italic);
                         }
                         Place(r, wd, w, r.Size * 1.25, r.Size * 0.95);
                     }

@@ -31,7 +31,6 @@ namespace DevExpress.XtraRichEdit.API.Native
         public char Ch;
         public bool Bold, Italic;
         public float Size;
-        public string FontName;
         public ParagraphAlignment Align;
         public Image Image;
         public float ImageWidth, ImageHeight;
@@ -42,7 +41,7 @@ namespace DevExpress.XtraRichEdit.API.Native
         public bool IsText => Image == null && Shape == null && TableStart == null && TableEnd == null && CellStart == null && CellEnd == null;
         public bool EndsParagraph => Ch == '\n' || CellEnd != null;
         public char SearchChar => IsText ? Ch : '\u0001';
-        public DocElem Like(char c) => new DocElem { Ch = c, Bold = Bold, Italic = Italic, Size = Size, FontName = FontName };
+        public DocElem Like(char c) => new DocElem { Ch = c, Bold = Bold, Italic = Italic, Size = Size };
     }
 
     public partial class DocumentPosition
@@ -70,8 +69,6 @@ namespace DevExpress.XtraRichEdit.API.Native
         public bool? Bold { get; set; }
         public bool? Italic { get; set; }
         public float? FontSize { get; set; }
-        public string FontName { get; set; }
-        public Color? ForeColor { get; set; }
     }
 
     public partial class ParagraphProperties
@@ -208,7 +205,6 @@ namespace DevExpress.XtraRichEdit.API.Native
                 if (cp.Bold.HasValue) e.Bold = cp.Bold.Value;
                 if (cp.Italic.HasValue) e.Italic = cp.Italic.Value;
                 if (cp.FontSize.HasValue) e.Size = cp.FontSize.Value;
-                if (cp.FontName != null) e.FontName = cp.FontName;
             }
         }
 
