@@ -64,15 +64,16 @@ namespace DevExpress.Office
             public double Width, Height, Ascent;
         }
 
+        static Standard14Font StandardFont(bool bold, bool italic, bool mono) => mono
+            ? (bold ? (italic ? Standard14Font.CourierBoldOblique : Standard14Font.CourierBold) : (italic ? Standard14Font.CourierOblique : Standard14Font.Courier))
+            : (bold ? (italic ? Standard14Font.HelveticaBoldOblique : Standard14Font.HelveticaBold) : (italic ? Standard14Font.HelveticaOblique : Standard14Font.Helvetica));
+
         public PdfDocumentBuilder.AddedFont Font(bool bold, bool italic, bool mono)
         {
             int key = (bold ? 1 : 0) + (italic ? 2 : 0) + (mono ? 4 : 0);
             if (!fonts.TryGetValue(key, out var f))
             {
-                Standard14Font sf = mono
-                    ? (bold ? (italic ? Standard14Font.CourierBoldOblique : Standard14Font.CourierBold) : (italic ? Standard14Font.CourierOblique : Standard14Font.Courier))
-                    : (bold ? (italic ? Standard14Font.HelveticaBoldOblique : Standard14Font.HelveticaBold) : (italic ? Standard14Font.HelveticaOblique : Standard14Font.Helvetica));
-                f = Builder.AddStandard14Font(sf);
+                f = Builder.AddStandard14Font(StandardFont(bold, italic, mono));
                 fonts[key] = f;
             }
             return f;
@@ -118,7 +119,7 @@ namespace DevExpress.Office
                     if (measurePage == null) { measureBuilder = new PdfDocumentBuilder(); measurePage = measureBuilder.AddPage(100, 100); }
                     if (!measureFonts.TryGetValue(key, out var f))
                     {
-                        f = measureBuilder.AddStandard14Font(key == 3 ? Standard14Font.HelveticaBoldOblique : key == 1 ? Standard14Font.HelveticaBold : key == 2 ? Standard14Font.HelveticaOblique : Standard14Font.Helvetica);
+                        f = measureBuilder.AddStandard14Font(StandardFont(bold, italic, false));
                         measureFonts[key] = f;
                     }
                     var letters = measurePage.MeasureText(c.ToString(), 1000, new PdfPoint(0, 0), f);
