@@ -25,28 +25,18 @@ namespace DevExpress.XtraReports.UI
 
         public void ExportToPdf(string path, PdfExportOptions options)
         {
-            using (var stream = File.Create(path)) ExportToPdf(stream, options);
+            using (var stream = File.Create(path))
+            {
+                var bytes = EnsureDocument().ToPdf();
+                stream.Write(bytes, 0, bytes.Length);
+            }
         }
-
-        public void ExportToPdf(Stream stream) => ExportToPdf(stream, null);
-
-        public void ExportToPdf(Stream stream, PdfExportOptions options)
-        {
-            var bytes = EnsureDocument().ToPdf();
-            stream.Write(bytes, 0, bytes.Length);
-        }
-
-        public void ExportToXlsx(string path) => ExportToXlsx(path, null);
 
         public void ExportToXlsx(string path, XlsxExportOptions options)
         {
-            using (var stream = File.Create(path)) ExportToXlsx(stream, options);
+            using (var stream = File.Create(path))
+                MiniExcel.SaveAs(stream, EnsureDocument().ToTable(), printHeader: false, excelType: ExcelType.XLSX);
         }
-
-        public void ExportToXlsx(Stream stream) => ExportToXlsx(stream, null);
-
-        public void ExportToXlsx(Stream stream, XlsxExportOptions options) =>
-            MiniExcel.SaveAs(stream, EnsureDocument().ToTable(), printHeader: false, excelType: ExcelType.XLSX);
 
         public void ShowPreview()
         {
