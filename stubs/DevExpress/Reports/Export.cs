@@ -13,6 +13,7 @@ using System.Windows.Forms;
 using DevExpress.XtraPrinting;
 using DevExpress.XtraReports.UI;
 using MiniExcelLibs;
+using UglyToad.PdfPig.Content;
 using UglyToad.PdfPig.Core;
 using UglyToad.PdfPig.Fonts.Standard14Fonts;
 using UglyToad.PdfPig.Writer;
@@ -134,33 +135,36 @@ namespace DevExpress.XtraReports.UI
                     page.SetTextAndFillColor(item.ForeColor.R, item.ForeColor.G, item.ForeColor.B);
                     for (int i = 0; i < item.Lines.Length; i++)
                     {
-                        var text = Printable(page, item.Lines[i], item.FontSize, font);
+                        var text = Printable(page, item.Lines[i], item.FontSize, font, out double width);
                         if (text.Length == 0) continue;
-                        var baseline = new PdfPoint(0, height - (top + i * item.LineHeight + item.FontSize));
-                        var letters = page.MeasureText(text, item.FontSize, baseline, font);
-                        double width = letters.Count == 0 ? 0 : letters[letters.Count - 1].EndBaseLine.X - letters[0].StartBaseLine.X;
                         double x = (align & 0x222) != 0 ? item.X + (item.W - width) / 2
                                  : (align & 0x444) != 0 ? item.X + item.W - item.PadRight - width : item.X + item.PadLeft;
-                        page.AddText(text, item.FontSize, new PdfPoint(x, baseline.Y), font);
+                        page.AddText(text, item.FontSize, new PdfPoint(x, height - (top + i * item.LineHeight + item.FontSize)), font);
                     }
                 }
             }
             return builder.Build();
         }
 
-        /// <summary>The text with each character the standard font cannot write replaced by '?'.</summary>
-        static string Printable(PdfPageBuilder page, string text, float size, PdfDocumentBuilder.AddedFont font)
+        /// <summary>The text with each character the standard font cannot write replaced by '?', and its width.</summary>
+        static string Printable(PdfPageBuilder page, string text, float size, PdfDocumentBuilder.AddedFont font, out double width)
         {
             text = text.Replace('\t', ' ');
-            try { page.MeasureText(text, size, new PdfPoint(0, 0), font); return text; }
-            catch (Exception) { }
-            var result = new StringBuilder();
-            foreach (char c in text)
+            IReadOnlyList<Letter> letters;
+            try { letters = page.MeasureText(text, size, new PdfPoint(0, 0), font); }
+            catch (Exception)
             {
-                try { page.MeasureText(c.ToString(), size, new PdfPoint(0, 0), font); result.Append(c); }
-                catch (Exception) { result.Append('?'); }
+                var result = new StringBuilder();
+                foreach (char c in text)
+                {
+                    try { page.MeasureText(c.ToString(), size, new PdfPoint(0, 0), font); result.Append(c); }
+                    catch (Exception) { result.Append('?'); }
+                }
+                text = result.ToString();
+                letters = page.MeasureText(text, size, new PdfPoint(0, 0), font);
             }
-            return result.ToString();
+            width = letters.Count == 0 ? 0 : letters[letters.Count - 1].EndBaseLine.X - letters[0].StartBaseLine.X;
+            return text;
         }
     }
 }
