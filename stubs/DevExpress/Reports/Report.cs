@@ -121,9 +121,6 @@ namespace DevExpress.XtraReports.UI
         public XRControlCollection Controls { get; }
         public XRControl Parent { get; internal set; }
 
-        /// <summary>The report this control prints in.</summary>
-        internal XtraReport OwnerReport => this as XtraReport ?? Parent?.OwnerReport;
-
         public event CancelEventHandler BeforePrint;
 
         /// <summary>Raises BeforePrint; false when a handler cancels the print.</summary>

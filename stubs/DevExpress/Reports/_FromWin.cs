@@ -1,5 +1,4 @@
 // Stand-in for DevExpress.Utils.PointFloat (a Utils type, written here because report layouts place every control with it).
-// To reconcile with the Win folder's DevExpress.Utils at merge.
 namespace DevExpress.Utils
 {
     public partial struct PointFloat
