@@ -125,19 +125,19 @@ namespace DevExpress.Office
     internal static partial class OfficeFormats
     {
         /// <summary>Reads a file by its content (RTF, a .docx package, HTML) or else as plain text.</summary>
-        public static void Read(Document doc, byte[] data, string extension, XtraRichEdit.DocumentFormat format)
+        public static void Read(Document doc, byte[] data, string extension)
         {
             string head = Encoding.ASCII.GetString(data, 0, Math.Min(data.Length, 16)).TrimStart('\uFEFF', ' ', '\r', '\n', '\t', '\u00EF', '\u00BB', '\u00BF');
             extension = (extension ?? "").ToLowerInvariant();
             doc.SectionList.Clear();
             doc.SectionList.Add(new Section());
-            if (head.StartsWith("{\\rtf") || format == XtraRichEdit.DocumentFormat.Rtf)
+            if (head.StartsWith("{\\rtf"))
                 ReadRtf(doc, Encoding.GetEncoding(28591).GetString(data));
             else if (head.StartsWith("PK"))
                 using (var ms = new MemoryStream(data)) ReadDocx(doc, ms);
             else if (data.Length > 8 && data[0] == 0xD0 && data[1] == 0xCF && data[2] == 0x11 && data[3] == 0xE0)
                 throw new NotSupportedException("Word 97-2003 (.doc) documents cannot be opened here; save the file as .docx or .rtf.");
-            else if (format == XtraRichEdit.DocumentFormat.Html || extension == ".html" || extension == ".htm" || head.StartsWith("<"))
+            else if (extension == ".html" || extension == ".htm" || head.StartsWith("<"))
                 ReadHtml(doc, Decode(data));
             else
                 ReadText(doc, Decode(data));
@@ -751,11 +751,10 @@ namespace DevExpress.Office
                 {
                     var last = cur.Runs.Count > 0 ? cur.Runs[cur.Runs.Count - 1] : null;
                     float size = e.Size > 0 ? e.Size : 11;
-                    bool mono = e.FontName != null && (e.FontName.Contains("Courier") || e.FontName.Contains("Consolas") || e.FontName.Contains("Mono"));
-                    if (last != null && last.Image == null && last.Bold == e.Bold && last.Italic == e.Italic && last.Size == size && last.Mono == mono)
+                    if (last != null && last.Image == null && last.Bold == e.Bold && last.Italic == e.Italic && last.Size == size)
                         last.Text += e.Ch;
                     else
-                        cur.Runs.Add(new PdfRun { Text = e.Ch.ToString(), Bold = e.Bold, Italic = e.Italic, Size = size, Mono = mono });
+                        cur.Runs.Add(new PdfRun { Text = e.Ch.ToString(), Bold = e.Bold, Italic = e.Italic, Size = size });
                 }
             }
             if (cur.Runs.Count > 0 || to > from && d.Elems[to - 1].TableEnd == null && !(d.Elems[to - 1].Ch == '\n' && d.Elems[to - 1].IsText))

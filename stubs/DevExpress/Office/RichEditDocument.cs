@@ -31,7 +31,6 @@ namespace DevExpress.XtraRichEdit.API.Native
         public char Ch;
         public bool Bold, Italic;
         public float Size;
-        public string FontName;
         public ParagraphAlignment Align;
         public Image Image;
         public float ImageWidth, ImageHeight;
@@ -42,7 +41,7 @@ namespace DevExpress.XtraRichEdit.API.Native
         public bool IsText => Image == null && Shape == null && TableStart == null && TableEnd == null && CellStart == null && CellEnd == null;
         public bool EndsParagraph => Ch == '\n' || CellEnd != null;
         public char SearchChar => IsText ? Ch : '\u0001';
-        public DocElem Like(char c) => new DocElem { Ch = c, Bold = Bold, Italic = Italic, Size = Size, FontName = FontName };
+        public DocElem Like(char c) => new DocElem { Ch = c, Bold = Bold, Italic = Italic, Size = Size };
     }
 
     public partial class DocumentPosition
@@ -50,8 +49,6 @@ namespace DevExpress.XtraRichEdit.API.Native
         internal readonly SubDocument Doc;
         internal readonly DocElem Before;
         internal DocumentPosition(SubDocument doc, DocElem before) { Doc = doc; Before = before; }
-        public int ToInt() => Doc.Elems.IndexOf(Before);
-        public override string ToString() => ToInt().ToString();
     }
 
     public partial class DocumentRange
@@ -64,8 +61,6 @@ namespace DevExpress.XtraRichEdit.API.Native
             Doc = doc; First = first; Last = last; After = after;
         }
         public DocumentPosition Start => new DocumentPosition(Doc, First ?? After);
-        public DocumentPosition End => new DocumentPosition(Doc, After);
-        public int Length => First == null ? 0 : Doc.Elems.IndexOf(Last) - Doc.Elems.IndexOf(First) + 1;
     }
 
     public partial class CharacterProperties
@@ -74,8 +69,6 @@ namespace DevExpress.XtraRichEdit.API.Native
         public bool? Bold { get; set; }
         public bool? Italic { get; set; }
         public float? FontSize { get; set; }
-        public string FontName { get; set; }
-        public Color? ForeColor { get; set; }
     }
 
     public partial class ParagraphProperties
@@ -185,12 +178,6 @@ namespace DevExpress.XtraRichEdit.API.Native
             return InsertElems(pos, elems);
         }
 
-        public string GetText(DocumentRange range)
-        {
-            int a = range.First == null ? 0 : Elems.IndexOf(range.First);
-            return TextOf(a, range.Length);
-        }
-
         internal string TextOf(int start, int count)
         {
             var sb = new StringBuilder();
@@ -218,7 +205,6 @@ namespace DevExpress.XtraRichEdit.API.Native
                 if (cp.Bold.HasValue) e.Bold = cp.Bold.Value;
                 if (cp.Italic.HasValue) e.Italic = cp.Italic.Value;
                 if (cp.FontSize.HasValue) e.Size = cp.FontSize.Value;
-                if (cp.FontName != null) e.FontName = cp.FontName;
             }
         }
 
@@ -240,9 +226,6 @@ namespace DevExpress.XtraRichEdit.API.Native
         public TableCollection Tables => new TableCollection(this);
         public DocumentImageCollection Images => new DocumentImageCollection(this);
         public ShapeCollection Shapes => new ShapeCollection(this);
-
-        public void BeginUpdate() { }
-        public void EndUpdate() { }
     }
 
     public partial class Document : SubDocument
@@ -258,10 +241,8 @@ namespace DevExpress.XtraRichEdit.API.Native
         public bool HasHeader(HeaderFooterType type) => Header != null;
         public bool HasFooter(HeaderFooterType type) => Footer != null;
         public SubDocument BeginUpdateHeader() => Header ?? (Header = new SubDocument());
-        public SubDocument BeginUpdateHeader(HeaderFooterType type) => BeginUpdateHeader();
         public void EndUpdateHeader(SubDocument document) { }
         public SubDocument BeginUpdateFooter() => Footer ?? (Footer = new SubDocument());
-        public SubDocument BeginUpdateFooter(HeaderFooterType type) => BeginUpdateFooter();
         public void EndUpdateFooter(SubDocument document) { }
     }
 
@@ -269,8 +250,6 @@ namespace DevExpress.XtraRichEdit.API.Native
     {
         readonly List<Section> list;
         internal SectionCollection(List<Section> sections) { list = sections; }
-        public int Count => list.Count;
-        public Section this[int index] => list[index];
         public IEnumerator<Section> GetEnumerator() => list.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
@@ -291,7 +270,6 @@ namespace DevExpress.XtraRichEdit.API.Native
             doc.InsertElems(pos, new List<DocElem> { e });
             return new DocumentImage { Elem = e };
         }
-        public int Count => doc.Elems.Count(e => e.Image != null);
     }
 
     public partial class TextBox
@@ -313,7 +291,6 @@ namespace DevExpress.XtraRichEdit.API.Native
     {
         readonly SubDocument doc;
         internal ShapeCollection(SubDocument d) { doc = d; }
-        public int Count => doc.Elems.Count(e => e.Shape != null);
         public IEnumerator<Shape> GetEnumerator() => doc.Elems.Where(e => e.Shape != null).Select(e => e.Shape).ToList().GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
@@ -322,7 +299,6 @@ namespace DevExpress.XtraRichEdit.API.Native
     {
         public TableBorderLineStyle LineStyle { get; set; } = TableBorderLineStyle.Single;
         public float LineThickness { get; set; } = 0.5f;
-        public Color LineColor { get; set; } = Color.Black;
     }
 
     public partial class TableBorders
@@ -359,7 +335,6 @@ namespace DevExpress.XtraRichEdit.API.Native
         public float PreferredWidth { get; set; }
         public TableCellVerticalAlignment VerticalAlignment { get; set; }
         public bool WordWrap { get; set; } = true;
-        public Color BackgroundColor { get; set; } = Color.Empty;
     }
 
     public partial class TableCellCollection : IEnumerable<TableCell>
@@ -368,8 +343,6 @@ namespace DevExpress.XtraRichEdit.API.Native
         internal TableCellCollection(TableRow r) { row = r; }
         public int Count => row.CellList.Count;
         public TableCell this[int index] => row.CellList[index];
-        public TableCell First => row.CellList.FirstOrDefault();
-        public TableCell Last => row.CellList.LastOrDefault();
         public IEnumerator<TableCell> GetEnumerator() => row.CellList.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
@@ -406,7 +379,6 @@ namespace DevExpress.XtraRichEdit.API.Native
         public int Count => table.RowList.Count;
         public TableRow this[int index] => table.RowList[index];
         public TableRow First => table.RowList.FirstOrDefault();
-        public TableRow Last => table.RowList.LastOrDefault();
         public IEnumerator<TableRow> GetEnumerator() => table.RowList.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
@@ -468,7 +440,6 @@ namespace DevExpress.XtraRichEdit.API.Native
         internal TableCollection(SubDocument d) { doc = d; }
         public int Count => doc.TableList.Count;
         public Table this[int index] => doc.TableList[index];
-        public Table First => doc.TableList.FirstOrDefault();
         public IEnumerator<Table> GetEnumerator() => doc.TableList.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
 
@@ -499,7 +470,5 @@ namespace DevExpress.XtraRichEdit.API.Native
             doc.TableList.Add(t);
             return t;
         }
-
-        public Table Create(DocumentPosition pos, int rowCount, int columnCount) => Create(pos, rowCount, columnCount, AutoFitBehaviorType.AutoFitToContents);
     }
 }
