@@ -37,11 +37,7 @@ namespace DevExpress.XtraEditors
         public object MenuManager { get; set; }
         public bool EnterMoveNextControl { get; set; }
         public bool IsModified { get; set; }
-        public string ErrorText { get; set; }
-        public virtual string EditorTypeName => GetType().Name;
-        public bool IsEditorActive => Focused;
         public event EventHandler EditValueChanged;
-        public event ChangingEventHandler EditValueChanging;
 
         public virtual object EditValue
         {
@@ -49,10 +45,7 @@ namespace DevExpress.XtraEditors
             set
             {
                 if (RepositoryItemLookUpEditBase.SameValue(editValue, value) && (editValue == null) == (value == null)) { ShowDisplayText(); return; }
-                var changing = new ChangingEventArgs(editValue, value);
-                EditValueChanging?.Invoke(this, changing);
-                if (changing.Cancel || !item.RaiseEditValueChanging(this, changing)) return;
-                editValue = changing.NewValue;
+                editValue = value;
                 ShowDisplayText();
                 OnEditValueChanged();
             }
@@ -62,7 +55,6 @@ namespace DevExpress.XtraEditors
             if (item.IsLoading) return;
             IsModified = true;
             EditValueChanged?.Invoke(this, EventArgs.Empty);
-            item.RaiseEditValueChanged(this, EventArgs.Empty);
         }
         /// <summary>Sets the value without raising events (for derived editors).</summary>
         protected void SetEditValueSilently(object value) { editValue = value; ShowDisplayText(); }
@@ -81,12 +73,7 @@ namespace DevExpress.XtraEditors
             if (!settingText && ParsesWhileTyping && !ReadOnly)
             {
                 var v = ParseText(base.Text);
-                if (!RepositoryItemLookUpEditBase.SameValue(editValue, v))
-                {
-                    var changing = new ChangingEventArgs(editValue, v);
-                    EditValueChanging?.Invoke(this, changing);
-                    if (!changing.Cancel) { editValue = v; if (Buffered) RestartBuffer(); else OnEditValueChanged(); }
-                }
+                if (!RepositoryItemLookUpEditBase.SameValue(editValue, v)) { editValue = v; if (Buffered) RestartBuffer(); else OnEditValueChanged(); }
             }
             base.OnTextChanged(e);
         }
@@ -114,9 +101,6 @@ namespace DevExpress.XtraEditors
             }
             base.OnKeyDown(e);
         }
-        public void DoValidate() { if (!ParsesWhileTyping && !ReadOnly) EditValue = ParseText(base.Text); }
-        public void Reset() => EditValue = null;
-        public void SendKey(object message, KeyEventArgs e) { }
 
         /// <summary>Brings the settings (read-only, length, buttons) to the text box.</summary>
         protected virtual void OnPropertiesChanged()
@@ -207,14 +191,12 @@ namespace DevExpress.XtraEditors
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemButtonEdit();
         public new RepositoryItemButtonEdit Properties => (RepositoryItemButtonEdit)Item;
         public event ButtonPressedEventHandler ButtonClick;
-        public event ButtonPressedEventHandler ButtonPressed;
         protected override EditorButton DefaultButton => defaultButton ?? (defaultButton = new EditorButton(GetType() == typeof(ButtonEdit) ? ButtonPredefines.Ellipsis : ButtonPredefines.Combo));
         EditorButton defaultButton;
         protected override void OnButtonClick(EditorButton button) => PerformClick(button);
         public void PerformClick(EditorButton button)
         {
             var e = new ButtonPressedEventArgs(button);
-            ButtonPressed?.Invoke(this, e);
             ButtonClick?.Invoke(this, e);
             Properties.RaiseButtonClick(this, e);
         }
@@ -283,7 +265,6 @@ namespace DevExpress.XtraEditors
         public new RepositoryItemPopupBase Properties => (RepositoryItemPopupBase)Item;
         public bool IsPopupOpen => popup.IsOpen;
         public event EventHandler Popup;
-        public event CancelEventHandler QueryPopUp;
         public event CloseUpEventHandler CloseUp;
         public event ClosedEventHandler Closed;
         protected override void OnButtonClick(EditorButton button)
@@ -309,9 +290,6 @@ namespace DevExpress.XtraEditors
         public virtual void ShowPopup()
         {
             if (Properties.ReadOnly || !Enabled) return;
-            var q = new CancelEventArgs();
-            QueryPopUp?.Invoke(this, q);
-            if (q.Cancel) return;
             var content = CreatePopupContent();
             if (content == null) return;
             accept = false;
@@ -320,24 +298,17 @@ namespace DevExpress.XtraEditors
             if (size.Height <= 0) size.Height = content.Height > 0 && content.Height != 100 ? content.Height : Math.Min(300, 18 * Math.Max(Properties.DropDownRows, 3) + 4);
             popup.Show(this, content, size);
             Popup?.Invoke(this, EventArgs.Empty);
-            Properties.RaisePopup(this);
         }
         /// <summary>Closes the popup and takes its value.</summary>
         public void ClosePopup() { accept = true; popup.Close(); }
-        public void CancelPopup() { accept = false; popup.Close(); }
-        /// <summary>Called by popup content when a choice is made.</summary>
-        internal void AcceptAndClose() => ClosePopup();
         internal void AcceptOnClose() => accept = true;
         void OnPopupClosed()
         {
             OnPopupClosing();
             var e = new CloseUpEventArgs(accept ? GetPopupValue() : EditValue, accept);
             CloseUp?.Invoke(this, e);
-            Properties.RaiseCloseUp(this, e);
             if (e.AcceptValue) EditValue = e.Value;
-            var c = new ClosedEventArgs(accept ? PopupCloseMode.Normal : PopupCloseMode.Cancel);
-            Closed?.Invoke(this, c);
-            Properties.RaiseClosed(this, c);
+            Closed?.Invoke(this, new ClosedEventArgs());
             accept = false;
         }
     }
@@ -349,7 +320,6 @@ namespace DevExpress.XtraEditors
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemComboBox();
         public new RepositoryItemComboBox Properties => (RepositoryItemComboBox)Item;
         public event EventHandler SelectedIndexChanged;
-        public event EventHandler SelectedValueChanged;
         public int SelectedIndex
         {
             get => IndexOfValue(EditValue);
@@ -367,24 +337,19 @@ namespace DevExpress.XtraEditors
             base.OnEditValueChanged();
             int i = SelectedIndex;
             if (Item.IsLoading) lastIndex = i;
-            if (i != lastIndex) { lastIndex = i; SelectedIndexChanged?.Invoke(this, EventArgs.Empty); SelectedValueChanged?.Invoke(this, EventArgs.Empty); }
+            if (i != lastIndex) { lastIndex = i; SelectedIndexChanged?.Invoke(this, EventArgs.Empty); }
         }
         protected override Control CreatePopupContent()
         {
             list = new ListBox { IntegralHeight = false, BorderStyle = BorderStyle.None };
             foreach (var i in Properties.Items) list.Items.Add(i);
             list.SelectedIndex = SelectedIndex;
-            list.Click += (s, e) => { if (list.SelectedIndex >= 0) AcceptAndClose(); };
-            list.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) AcceptAndClose(); };
+            list.Click += (s, e) => { if (list.SelectedIndex >= 0) ClosePopup(); };
+            list.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) ClosePopup(); };
             list.Height = Math.Min(Properties.DropDownRows, Math.Max(1, list.Items.Count)) * list.ItemHeight + 4;
             return list;
         }
         protected override object GetPopupValue() => list != null && list.SelectedIndex >= 0 ? Properties.Items[list.SelectedIndex] : EditValue;
-    }
-    public partial class ImageComboBoxEdit : ComboBoxEdit
-    {
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemImageComboBox();
-        public new RepositoryItemImageComboBox Properties => (RepositoryItemImageComboBox)Item;
     }
 
     public partial class DateEdit : PopupBaseEdit
@@ -399,7 +364,6 @@ namespace DevExpress.XtraEditors
             get => EditValue is DateTime d ? d : (EditValue == null || EditValue is DBNull ? DateTime.MinValue : Convert.ToDateTime(EditValue));
             set => EditValue = value;
         }
-        public DateTime DateTimeOffset => DateTime;
         protected override object ParseText(string text)
         {
             if (string.IsNullOrWhiteSpace(text)) return null;
@@ -411,13 +375,12 @@ namespace DevExpress.XtraEditors
         {
             calendar = new MonthCalendar { MaxSelectionCount = 1 };
             if (EditValue is DateTime d) calendar.SetDate(d);
-            calendar.DateSelected += (s, e) => AcceptAndClose();
+            calendar.DateSelected += (s, e) => ClosePopup();
             Properties.PopupFormSize = calendar.Size + new Size(2, 2);
             return calendar;
         }
         protected override object GetPopupValue() => calendar == null ? EditValue : (object)(calendar.SelectionStart.Date + (EditValue is DateTime d ? d.TimeOfDay : TimeSpan.Zero));
     }
-    public partial class TimeEdit : DateEdit { }
 
     /// <summary>The lookup editors: EditValue is the ValueMember of a row of DataSource, the text its DisplayMember.</summary>
     public partial class LookUpEditBase : PopupBaseEdit
@@ -427,8 +390,7 @@ namespace DevExpress.XtraEditors
         protected override bool ForceReadOnlyText => true;
         public object GetSelectedDataRow() => Properties.GetDataSourceRowByKeyValue(EditValue);
         public object GetColumnValue(string fieldName) => RepositoryItemLookUpEditBase.Field(GetSelectedDataRow(), fieldName);
-        public int ItemIndex { get => Properties.GetDataSourceRowIndex(EditValue); set => EditValue = Properties.GetKeyValue(value); }
-        public void RefreshEditValue() => ShowDisplayText();
+        public int ItemIndex => Properties.GetDataSourceRowIndex(EditValue);
         protected override void OnKeyDown(KeyEventArgs e)
         {
             if ((e.KeyCode == Keys.Delete || e.KeyCode == Keys.Back) && !Properties.ReadOnly) { EditValue = null; e.Handled = true; }
@@ -456,8 +418,8 @@ namespace DevExpress.XtraEditors
             int sel = ItemIndex;
             if (sel >= 0 && sel < rowsView.Rows.Count) rowsView.CurrentCell = rowsView.Rows[sel].Cells[0];
             else rowsView.ClearSelection();
-            rowsView.CellClick += (s, e) => { if (e.RowIndex >= 0) AcceptAndClose(); };
-            rowsView.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) { e.Handled = true; AcceptAndClose(); } };
+            rowsView.CellClick += (s, e) => { if (e.RowIndex >= 0) ClosePopup(); };
+            rowsView.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) { e.Handled = true; ClosePopup(); } };
             rowsView.Height = Math.Min(Properties.DropDownRows, Math.Max(1, rows.Count)) * rowsView.RowTemplate.Height + (rowsView.ColumnHeadersVisible ? rowsView.ColumnHeadersHeight : 0) + 4;
             return rowsView;
         }
@@ -486,8 +448,8 @@ namespace DevExpress.XtraEditors
             }
             var row = GetSelectedDataRow();
             if (row != null) Properties.PopupView.FocusedRowHandle = Properties.PopupView.FindRow(row);
-            grid.CellClick += (s, e) => { if (e.RowIndex >= 0) AcceptAndClose(); };
-            grid.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) { e.Handled = true; AcceptAndClose(); } };
+            grid.CellClick += (s, e) => { if (e.RowIndex >= 0) ClosePopup(); };
+            grid.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) { e.Handled = true; ClosePopup(); } };
             return panel;
         }
         protected override object GetPopupValue()
@@ -514,8 +476,6 @@ namespace DevExpress.XtraEditors
     {
         public PopupContainerControl() { Visible = false; BorderStyle = BorderStyles.Simple; }
         public PopupContainerEdit OwnerEdit { get; internal set; }
-        public bool ShowSizeGrip { get; set; }
-        public bool AutoScaleMode { get; set; }
     }
 
     public partial class PopupContainerEdit : PopupBaseEdit
@@ -543,8 +503,6 @@ namespace DevExpress.XtraEditors
             parentBefore.Controls.Add(pc);
             parentBefore = null;
         }
-        protected override object GetPopupValue() => Properties.RaiseQueryResultValue(this, EditValue);
-        protected override string GetDisplayText() => Properties.RaiseQueryDisplayText(this, EditValue, base.GetDisplayText());
     }
 
     /// <summary>A drop-down list of check boxes; EditValue is the checked values joined by the separator.</summary>
@@ -575,21 +533,15 @@ namespace DevExpress.XtraEditors
         /// <summary>Sets the edit value and checks the items it names.</summary>
         public void SetEditValue(object value) { Properties.SetChecked(value); EditValue = value; }
         public void CheckAll() { foreach (CheckedListBoxItem i in Properties.Items) i.CheckState = CheckState.Checked; EditValue = Properties.CheckedValueText(); }
-        public void UnCheckAll() { foreach (CheckedListBoxItem i in Properties.Items) i.CheckState = CheckState.Unchecked; EditValue = Properties.CheckedValueText(); }
-        public void RefreshEditValue() => EditValue = Properties.CheckedValueText();
     }
 
     public enum TokenEditHitTest { None, Token, Glyph, TextArea, Button }
     public partial class TokenEditHitInfo
     {
         public TokenEditHitTest HitTest { get; internal set; }
-        public TokenEditToken Token { get; internal set; }
-        public bool InToken => HitTest == TokenEditHitTest.Token;
     }
     public partial class TokenEditToken
     {
-        public TokenEditToken() { }
-        public TokenEditToken(object value) { Value = value; Description = Convert.ToString(value); }
         public TokenEditToken(string description, object value) { Description = description; Value = value; }
         public string Description { get; set; }
         public object Value { get; set; }
@@ -597,19 +549,14 @@ namespace DevExpress.XtraEditors
     }
     public partial class TokenEditTokenCollection : List<TokenEditToken>
     {
-        public TokenEditToken AddToken(object value) { var t = new TokenEditToken(value); Add(t); return t; }
         public TokenEditToken AddToken(string description, object value) { var t = new TokenEditToken(description, value); Add(t); return t; }
         public void BeginUpdate() { }
         public void EndUpdate() { }
     }
-    public partial class TokenEditSeparatorCollection : List<string>
-    {
-        public void AddRange(string[] items) => base.AddRange(items);
-    }
+    public partial class TokenEditSeparatorCollection : List<string> { }
     public partial class TokenEditValidateTokenEventArgs : EventArgs
     {
-        public TokenEditValidateTokenEventArgs(string description) { Description = description; Value = description; }
-        public string Description { get; }
+        public TokenEditValidateTokenEventArgs(string description) { Value = description; }
         public object Value { get; set; }
         public bool IsValid { get; set; }
     }
@@ -659,7 +606,6 @@ namespace DevExpress.XtraEditors
             foreach (var t in Properties.Tokens) list.Items.Add(t, chosen.Contains(Convert.ToString(t.Value)));
             popup.Show(this, list, new Size(Width, Math.Min(10, list.Items.Count) * list.ItemHeight + 6));
         }
-        public void ClosePopup() => popup.Close();
         void OnTokensPicked()
         {
             if (list == null) return;
@@ -671,28 +617,24 @@ namespace DevExpress.XtraEditors
         }
     }
 
-    /// <summary>A check box whose EditValue is Checked (or the ValueChecked/ValueUnchecked settings).</summary>
+    /// <summary>A check box that EditValue ticks (ValueChecked, or true).</summary>
     public partial class CheckEdit : CheckBox
     {
-        readonly RepositoryItemCheckEdit item;
+        readonly RepositoryItemCheckEdit item = new RepositoryItemCheckEdit();
         public CheckEdit()
         {
-            item = CreateRepositoryItem();
             item.OwnerEdit = this;
             item.PropertiesChanged += (s, e) => { if (!string.IsNullOrEmpty(item.Caption)) base.Text = item.Caption; AutoCheck = !item.ReadOnly; };
             item.Appearance.Bind(this);
             AutoSize = false;
         }
-        protected virtual RepositoryItemCheckEdit CreateRepositoryItem() => new RepositoryItemCheckEdit();
         public RepositoryItemCheckEdit Properties => item;
         public object StyleController { get; set; }
         public object MenuManager { get; set; }
         public bool IsModified { get; set; }
-        public event EventHandler EditValueChanged;
-        public override string Text { get => base.Text; set { base.Text = value; } }
+        /// <summary>Ticks the box for ValueChecked (or true); an empty value leaves it grayed or clear.</summary>
         public object EditValue
         {
-            get => CheckState == CheckState.Indeterminate ? item.ValueGrayed : Checked ? item.ValueChecked : item.ValueUnchecked;
             set
             {
                 if (value == null || value is DBNull) CheckState = item.AllowGrayed ? CheckState.Indeterminate : CheckState.Unchecked;
@@ -705,22 +647,13 @@ namespace DevExpress.XtraEditors
             base.OnCheckStateChanged(e);
             if (item.IsLoading) return;
             IsModified = true;
-            EditValueChanged?.Invoke(this, EventArgs.Empty);
-            item.RaiseEditValueChanged(this, EventArgs.Empty);
             item.RaiseCheckedChanged(this, EventArgs.Empty);
         }
-    }
-    public partial class ToggleSwitch : CheckEdit
-    {
-        protected override RepositoryItemCheckEdit CreateRepositoryItem() => new RepositoryItemToggleSwitch();
-        public bool IsOn { get => Checked; set => Checked = value; }
-        public event EventHandler Toggled { add => CheckedChanged += value; remove => CheckedChanged -= value; }
     }
 
     public partial class PictureEdit : PictureBox
     {
         readonly RepositoryItemPictureEdit item = new RepositoryItemPictureEdit();
-        object editValue;
         public PictureEdit()
         {
             item.OwnerEdit = this;
@@ -729,22 +662,6 @@ namespace DevExpress.XtraEditors
         static PictureBoxSizeMode ToSizeMode(PictureSizeMode m) =>
             m == PictureSizeMode.Stretch ? PictureBoxSizeMode.StretchImage : m == PictureSizeMode.Zoom || m == PictureSizeMode.Squeeze ? PictureBoxSizeMode.Zoom : PictureBoxSizeMode.Normal;
         public RepositoryItemPictureEdit Properties => item;
-        public object StyleController { get; set; }
-        public object MenuManager { get; set; }
-        public event EventHandler EditValueChanged;
-        /// <summary>The picture: an Image, or its bytes.</summary>
-        public object EditValue
-        {
-            get => editValue ?? Image;
-            set
-            {
-                editValue = value;
-                if (value is byte[] bytes && bytes.Length > 0) using (var ms = new System.IO.MemoryStream(bytes)) base.Image = new Bitmap(Image.FromStream(ms));
-                else base.Image = value as Image;
-                if (!item.IsLoading) EditValueChanged?.Invoke(this, EventArgs.Empty);
-            }
-        }
-        public new Image Image { get => base.Image; set { editValue = null; base.Image = value; EditValueChanged?.Invoke(this, EventArgs.Empty); } }
     }
 
     public partial class RadioGroup : Panel
@@ -760,10 +677,7 @@ namespace DevExpress.XtraEditors
         }
         public RepositoryItemRadioGroup Properties => item;
         public object StyleController { get; set; }
-        public object MenuManager { get; set; }
         public event EventHandler SelectedIndexChanged;
-        public event EventHandler EditValueChanged;
-        public new BorderStyles BorderStyle { get; set; }
         public int SelectedIndex
         {
             get => selectedIndex;
@@ -776,12 +690,10 @@ namespace DevExpress.XtraEditors
                 building = false;
                 if (item.IsLoading) return;
                 SelectedIndexChanged?.Invoke(this, EventArgs.Empty);
-                EditValueChanged?.Invoke(this, EventArgs.Empty);
             }
         }
         public object EditValue
         {
-            get => selectedIndex >= 0 && selectedIndex < item.Items.Count ? item.Items[selectedIndex].Value : null;
             set => SelectedIndex = item.Items.GetItemIndexByValue(value);
         }
         void Build()
@@ -818,83 +730,31 @@ namespace DevExpress.XtraEditors
         public int Position { get => Value; set => Value = Math.Max(Minimum, Math.Min(Maximum, value)); }
         public new int Maximum { get => base.Maximum; set { base.Maximum = value; if (item.Maximum != value) item.Maximum = value; } }
         public new void Increment(int value) => Position = Position + value;
-        public void Reset() => Position = Minimum;
-    }
-    public partial class MarqueeProgressBarControl : ProgressBar
-    {
-        public MarqueeProgressBarControl() { Style = ProgressBarStyle.Marquee; }
-        public RepositoryItemMarqueeProgressBar Properties { get; } = new RepositoryItemMarqueeProgressBar();
     }
 
     public partial class ListBoxDrawItemEventArgs : EventArgs
     {
-        public ListBoxDrawItemEventArgs(Graphics graphics, AppearanceObject appearance, Rectangle bounds, object item, int index, DrawItemState state)
-        { Graphics = graphics; Appearance = appearance; Bounds = bounds; Item = item; Index = index; State = state; }
-        public Graphics Graphics { get; }
+        public ListBoxDrawItemEventArgs(AppearanceObject appearance, object item) { Appearance = appearance; Item = item; }
         public AppearanceObject Appearance { get; }
-        public Rectangle Bounds { get; }
         public object Item { get; }
-        public int Index { get; }
-        public DrawItemState State { get; }
-        public bool Handled { get; set; }
-        public DevExpress.Utils.GraphicsCache Cache => new DevExpress.Utils.GraphicsCache(Graphics);
     }
     public delegate void ListBoxDrawItemEventHandler(object sender, ListBoxDrawItemEventArgs e);
 
     /// <summary>A checked list; its DrawItem lets the code colour each item.</summary>
     public partial class CheckedListBoxControl : CheckedListBox
     {
-        public CheckedListBoxControl() { CheckOnClick = true; }
-        public object StyleController { get; set; }
         public new event ListBoxDrawItemEventHandler DrawItem;
-        public new CheckedListBoxControlItems Items => new CheckedListBoxControlItems(this);
-        internal ObjectCollection BaseItems => base.Items;
-        public CheckedListBoxItem[] CheckedItemsValues => base.CheckedItems.OfType<CheckedListBoxItem>().ToArray();
-        public List<object> GetCheckedValues => base.CheckedItems.Cast<object>().Select(o => o is CheckedListBoxItem c ? c.Value : o).ToList();
-        public void CheckAll() { for (int i = 0; i < base.Items.Count; i++) SetItemChecked(i, true); }
-        public void UnCheckAll() { for (int i = 0; i < base.Items.Count; i++) SetItemChecked(i, false); }
         protected override void OnDrawItem(DrawItemEventArgs e)
         {
             if (DrawItem != null && e.Index >= 0)
             {
                 var a = new AppearanceObject();
-                DrawItem(this, new ListBoxDrawItemEventArgs(e.Graphics, a, e.Bounds, base.Items[e.Index], e.Index, e.State));
+                DrawItem(this, new ListBoxDrawItemEventArgs(a, Items[e.Index]));
                 if (!a.ForeColor.IsEmpty) { base.OnDrawItem(new DrawItemEventArgs(e.Graphics, e.Font, e.Bounds, e.Index, e.State, a.ForeColor, e.BackColor)); return; }
             }
             base.OnDrawItem(e);
         }
     }
-    /// <summary>The items of a CheckedListBoxControl, added as CheckedListBoxItem (value, description, state).</summary>
-    public partial class CheckedListBoxControlItems : IEnumerable
-    {
-        readonly CheckedListBoxControl owner;
-        internal CheckedListBoxControlItems(CheckedListBoxControl owner) { this.owner = owner; }
-        public int Count => owner.BaseItems.Count;
-        public CheckedListBoxItem this[int index] => owner.BaseItems[index] as CheckedListBoxItem ?? new CheckedListBoxItem(owner.BaseItems[index]);
-        public int Add(CheckedListBoxItem item) { int i = owner.BaseItems.Add(item); owner.SetItemCheckState(i, item.CheckState); return i; }
-        public int Add(object value) => Add(value as CheckedListBoxItem ?? new CheckedListBoxItem(value));
-        public int Add(object value, string description) => Add(new CheckedListBoxItem(value, description));
-        public int Add(object value, bool isChecked) => Add(new CheckedListBoxItem(value, isChecked));
-        public int Add(object value, string description, CheckState state, bool enabled) => Add(new CheckedListBoxItem(value, description, state, enabled));
-        public void AddRange(CheckedListBoxItem[] items) { foreach (var i in items) Add(i); }
-        public void Clear() => owner.BaseItems.Clear();
-        public void BeginUpdate() => owner.BeginUpdate();
-        public void EndUpdate() => owner.EndUpdate();
-        public IEnumerator GetEnumerator() => owner.BaseItems.GetEnumerator();
-    }
-}
-
-namespace DevExpress.XtraEditors.Controls
-{
-    public partial class QueryResultValueEventArgs : EventArgs { public object Value { get; set; } }
-    public delegate void QueryResultValueEventHandler(object sender, QueryResultValueEventArgs e);
-    public partial class QueryDisplayTextEventArgs : EventArgs
-    {
-        public QueryDisplayTextEventArgs(object editValue, string displayText) { EditValue = editValue; DisplayText = displayText; }
-        public object EditValue { get; }
-        public string DisplayText { get; set; }
-    }
-    public delegate void QueryDisplayTextEventHandler(object sender, QueryDisplayTextEventArgs e);
 }
 
 namespace DevExpress.Utils
@@ -906,14 +766,5 @@ namespace DevExpress.Utils
         public Graphics Graphics { get; }
         public void DrawImage(Image image, Point pt) { if (image != null) Graphics.DrawImage(image, pt); }
         public void DrawImage(Image image, int x, int y, int width, int height) { if (image != null) Graphics.DrawImage(image, x, y, width, height); }
-        public void DrawImage(Image image, Rectangle rect) { if (image != null) Graphics.DrawImage(image, rect); }
-        public void DrawString(string s, Font font, Brush brush, Rectangle rect, StringFormat format) => Graphics.DrawString(s, font, brush, rect, format);
-        public void DrawString(string s, Font font, Brush brush, Rectangle rect) => Graphics.DrawString(s, font, brush, rect);
-        public void FillRectangle(Brush brush, Rectangle rect) => Graphics.FillRectangle(brush, rect);
-        public void FillRectangle(Color color, Rectangle rect) { using (var b = new SolidBrush(color)) Graphics.FillRectangle(b, rect); }
-        public void DrawRectangle(Pen pen, Rectangle rect) => Graphics.DrawRectangle(pen, rect);
-        public Brush GetSolidBrush(Color color) => new SolidBrush(color);
-        public Pen GetPen(Color color) => new Pen(color);
-        public Font GetFont(Font font, FontStyle style) => new Font(font, style);
     }
 }

@@ -21,21 +21,18 @@ namespace DevExpress.XtraGrid
 {
     public partial class ViewCollection : CollectionBase
     {
-        public BaseView this[int index] => (BaseView)List[index];
         public int Add(BaseView view) => List.Add(view);
         public void AddRange(BaseView[] views) { foreach (var v in views) if (!List.Contains(v)) List.Add(v); }
     }
     public partial class EmbeddedNavigatorOptions
     {
         public Padding Margin { get; set; }
-        public bool Visible { get; set; }
     }
 
     /// <summary>The grid: a DataGridView whose columns, rows and events come from its MainView.</summary>
     public partial class GridControl : DataGridView, ISupportInitialize
     {
         public const int InvalidRowHandle = int.MinValue;
-        public const int NewItemRowHandle = int.MinValue + 1;
         BaseView mainView;
         object dataSource;
         string dataMember = "";
@@ -65,16 +62,11 @@ namespace DevExpress.XtraGrid
             }
         }
         public BaseView DefaultView => mainView;
-        public BaseView FocusedView { get => mainView; set { } }
         public ViewCollection ViewCollection { get; } = new ViewCollection();
         public RepositoryItemCollection RepositoryItems { get; } = new RepositoryItemCollection();
         public EmbeddedNavigatorOptions EmbeddedNavigator { get; } = new EmbeddedNavigatorOptions();
-        public bool UseEmbeddedNavigator { get; set; }
         public DefaultBoolean UseDirectXPaint { get; set; }
         public object MenuManager { get; set; }
-        public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
-        public bool ShowOnlyPredefinedDetails { get; set; }
-        public object LevelTree { get; set; }
         /// <summary>The rows shown: a DataTable, DataView, DataSet (with DataMember), BindingSource or list.</summary>
         public new object DataSource
         {
@@ -85,62 +77,35 @@ namespace DevExpress.XtraGrid
         public void BeginUpdate() => updating++;
         public void EndUpdate() { if (--updating <= 0) { updating = 0; Rebind(); } }
         public void ForceInitialize() => Rebind();
-        public void RefreshDataSource() => Rebind();
         public void BeginInit() => initializing = true;
         public void EndInit() { initializing = false; Rebind(); }
         internal void Rebind() { if (updating == 0 && !initializing) (mainView as GridView)?.Rebuild(); }
         internal object BaseDataSource { get => base.DataSource; set => base.DataSource = value; }
         public void ExportToXlsx(string path) => (mainView as ColumnView)?.ExportToXlsx(path);
-        public void ExportToXls(string path) => (mainView as ColumnView)?.ExportToXls(path);
-        public void ExportToPdf(string path) => (mainView as ColumnView)?.ExportToPdf(path);
-        public void ExportToCsv(string path) => (mainView as ColumnView)?.ExportToCsv(path);
-        public void ExportToHtml(string path) => (mainView as ColumnView)?.ExportToHtml(path);
-        public void ExportToText(string path) => (mainView as ColumnView)?.ExportToText(path);
-        public void ShowPrintPreview() { }
-        public void Print() { }
-        public bool IsPrintingAvailable => false;
     }
 
     public partial class GridSummaryItem
     {
-        public GridSummaryItem() { }
         public GridSummaryItem(SummaryItemType summaryType, string fieldName, string displayFormat) { SummaryType = summaryType; FieldName = fieldName; DisplayFormat = displayFormat; }
         public SummaryItemType SummaryType { get; set; } = SummaryItemType.None;
         public string FieldName { get; set; }
         public string DisplayFormat { get; set; }
-        public object Tag { get; set; }
         public object SummaryValue { get; internal set; }
-        public GridColumn ShowInGroupColumnFooter { get; set; }
         public string GetDisplayText(object value) =>
             string.IsNullOrEmpty(DisplayFormat) ? Convert.ToString(value) : (DisplayFormat.Contains("{") ? string.Format(DisplayFormat, value) : (value is IFormattable f ? f.ToString(DisplayFormat, null) : Convert.ToString(value)));
     }
     public partial class GridColumnSummaryItem : GridSummaryItem
     {
-        public GridColumnSummaryItem() { }
-        public GridColumnSummaryItem(SummaryItemType summaryType) { SummaryType = summaryType; }
         public GridColumnSummaryItem(SummaryItemType summaryType, string fieldName, string displayFormat) : base(summaryType, fieldName, displayFormat) { }
-        public GridColumnSummaryItem(SummaryItemType summaryType, string fieldName, string displayFormat, object tag) : base(summaryType, fieldName, displayFormat) { Tag = tag; }
-    }
-    public partial class GridGroupSummaryItem : GridSummaryItem
-    {
-        public GridGroupSummaryItem() { }
-        public GridGroupSummaryItem(SummaryItemType summaryType, string fieldName, GridColumn showInColumn, string displayFormat) : base(summaryType, fieldName, displayFormat) { ShowInGroupColumnFooter = showInColumn; }
     }
     public partial class GridSummaryItemCollection : CollectionBase
     {
-        public GridSummaryItem this[int index] => (GridSummaryItem)List[index];
-        public int Add(GridSummaryItem item) => List.Add(item);
-        public GridSummaryItem Add(SummaryItemType type, string fieldName, string displayFormat = null) { var i = new GridColumnSummaryItem(type, fieldName, displayFormat); List.Add(i); return i; }
         public void AddRange(GridSummaryItem[] items) { foreach (var i in items) List.Add(i); }
     }
-    public partial class GridGroupSummaryItemCollection : GridSummaryItemCollection { }
-    public partial class GridFormatRule { public string Name { get; set; } public GridColumn Column { get; set; } public object Rule { get; set; } public bool ApplyToRow { get; set; } }
-    public partial class GridFormatRuleCollection : List<GridFormatRule> { }
 }
 
 namespace DevExpress.XtraGrid.Columns
 {
-    public enum FixedStyle { None, Left, Right }
     public partial class OptionsColumn
     {
         public bool AllowEdit { get; set; } = true;
@@ -150,27 +115,20 @@ namespace DevExpress.XtraGrid.Columns
         public DefaultBoolean AllowMerge { get; set; }
         public bool AllowMove { get; set; } = true;
         public DefaultBoolean AllowSort { get; set; }
-        public bool AllowSize { get; set; } = true;
         public bool AllowShowHide { get; set; } = true;
         public bool AllowIncrementalSearch { get; set; } = true;
         public bool FixedWidth { get; set; }
         public bool ShowCaption { get; set; } = true;
         public bool ShowInCustomizationForm { get; set; } = true;
-        public bool ShowInExpressionEditor { get; set; } = true;
         public DefaultBoolean Printable { get; set; }
-        public bool TabStop { get; set; } = true;
-        public bool ImmediateUpdateRowPosition { get; set; }
     }
     public partial class OptionsColumnFilter
     {
         public bool AllowFilter { get; set; } = true;
         public bool AllowAutoFilter { get; set; } = true;
-        public bool ImmediateUpdateAutoFilter { get; set; } = true;
-        public DefaultBoolean AllowFilterModeChanging { get; set; }
     }
     public partial class GridColumnSortInfo
     {
-        public GridColumnSortInfo() { }
         public GridColumnSortInfo(GridColumn column, ColumnSortOrder sortOrder) { Column = column; SortOrder = sortOrder; }
         public GridColumn Column { get; set; }
         public ColumnSortOrder SortOrder { get; set; }
@@ -179,10 +137,7 @@ namespace DevExpress.XtraGrid.Columns
     {
         internal GridView View;
         public GridColumnSortInfo this[int index] => (GridColumnSortInfo)List[index];
-        public int Add(GridColumnSortInfo info) { int i = List.Add(info); Apply(); return i; }
         public void AddRange(GridColumnSortInfo[] infos) { foreach (var s in infos) List.Add(s); Apply(); }
-        public void ClearAndAddRange(GridColumnSortInfo[] infos) { List.Clear(); AddRange(infos); }
-        public void ClearAndAddRange(GridColumnSortInfo[] infos, int groupCount) { ClearAndAddRange(infos); for (int i = 0; i < groupCount && i < infos.Length; i++) infos[i].Column.GroupIndex = i; }
         void Apply()
         {
             int n = 0;
@@ -191,10 +146,7 @@ namespace DevExpress.XtraGrid.Columns
             View?.RebuildSoon();
         }
     }
-    public partial class GridColumnSummaryItemCollection : DevExpress.XtraGrid.GridSummaryItemCollection
-    {
-        public new GridColumnSummaryItem this[int index] => (GridColumnSummaryItem)base[index];
-    }
+    public partial class GridColumnSummaryItemCollection : DevExpress.XtraGrid.GridSummaryItemCollection { }
 
     /// <summary>A column of a grid view: the field it shows and how.</summary>
     public partial class GridColumn : Component
@@ -204,9 +156,7 @@ namespace DevExpress.XtraGrid.Columns
         public GridColumn() { }
         public string Name { get; set; }
         public string Caption { get => caption; set { caption = value ?? ""; View?.LayoutChangedSoon(); } }
-        public string CustomizationCaption { get; set; }
         public string FieldName { get => fieldName; set { fieldName = value ?? ""; View?.LayoutChangedSoon(); } }
-        public string FieldNameSortGroup { get; set; }
         public bool Visible
         {
             get => visible;
@@ -226,9 +176,7 @@ namespace DevExpress.XtraGrid.Columns
         }
         public int Width { get => width; set { width = value; View?.LayoutChangedSoon(); } }
         public int MinWidth { get; set; } = 20;
-        public int MaxWidth { get; set; }
         public RepositoryItem ColumnEdit { get => columnEdit; set { columnEdit = value; View?.LayoutChangedSoon(); } }
-        public RepositoryItem RealColumnEdit => columnEdit;
         public OptionsColumn OptionsColumn { get; } = new OptionsColumn();
         public OptionsColumnFilter OptionsFilter { get; } = new OptionsColumnFilter();
         public FormatInfo DisplayFormat { get; } = new FormatInfo();
@@ -237,47 +185,24 @@ namespace DevExpress.XtraGrid.Columns
         public int GroupIndex { get; set; } = -1;
         public ColumnSortOrder SortOrder { get; set; }
         public int SortIndex { get; set; } = -1;
-        public ColumnSortMode SortMode { get; set; }
-        public UnboundColumnType UnboundType { get; set; }
-        public string UnboundExpression { get; set; }
         public ShowButtonModeEnum ShowButtonMode { get; set; }
         public GridColumnSummaryItemCollection Summary { get; } = new GridColumnSummaryItemCollection();
-        public GridColumnSummaryItem SummaryItem { get { if (Summary.Count == 0) Summary.Add(new GridColumnSummaryItem { FieldName = fieldName }); return (GridColumnSummaryItem)Summary[0]; } }
-        public string ToolTip { get; set; }
-        public object Tag { get; set; }
-        public FixedStyle Fixed { get; set; }
-        public ColumnGroupInterval GroupInterval { get; set; }
         public GridView View { get; internal set; }
-        public int AbsoluteIndex => View?.Columns.IndexOf(this) ?? -1;
-        public Type ColumnType => View?.FieldType(fieldName) ?? typeof(object);
-        public object ImageOptions { get; set; }
         public string GetCaption() => string.IsNullOrEmpty(caption) ? GridView.SplitCamel(fieldName) : caption;
         public string GetTextCaption() => GetCaption();
-        public void BestFit() => View?.BestFitColumn(this);
         public override string ToString() => GetCaption();
     }
-    public enum ColumnSortMode { Default, Value, DisplayText, Custom }
-    public enum ColumnGroupInterval { Default, Value, Date, DateMonth, DateYear, DateRange, Alphabetical, DisplayText }
 
     public partial class GridColumnCollection : CollectionBase
     {
         readonly GridView view;
         public GridColumnCollection(GridView view) { this.view = view; }
-        public GridColumn this[int index] => (GridColumn)List[index];
         /// <summary>The column with this field name (or, failing that, this name).</summary>
         public GridColumn this[string fieldName] => ColumnByFieldName(fieldName) ?? ColumnByName(fieldName);
         public GridColumn ColumnByFieldName(string fieldName) => List.Cast<GridColumn>().FirstOrDefault(c => string.Equals(c.FieldName, fieldName, StringComparison.OrdinalIgnoreCase));
         public GridColumn ColumnByName(string name) => List.Cast<GridColumn>().FirstOrDefault(c => string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase));
         public int Add(GridColumn column) { column.View = view; int i = List.Add(column); view?.LayoutChangedSoon(); return i; }
-        public GridColumn Add() { var c = new GridColumn(); Add(c); return c; }
         public void AddRange(GridColumn[] columns) { foreach (var c in columns) { c.View = view; List.Add(c); } view?.LayoutChangedSoon(); }
-        public GridColumn AddField(string fieldName) { var c = new GridColumn { FieldName = fieldName, Name = "col" + fieldName }; Add(c); return c; }
-        public GridColumn AddVisible(string fieldName) => AddVisible(fieldName, GridView.SplitCamel(fieldName));
-        public GridColumn AddVisible(string fieldName, string caption) { var c = AddField(fieldName); c.Caption = caption; c.Visible = true; return c; }
-        public void Insert(int index, GridColumn column) { column.View = view; List.Insert(index, column); view?.LayoutChangedSoon(); }
-        public int IndexOf(GridColumn column) => List.IndexOf(column);
-        public bool Contains(GridColumn column) => List.Contains(column);
-        public void Remove(GridColumn column) { List.Remove(column); view?.LayoutChangedSoon(); }
         protected override void OnClearComplete() => view?.LayoutChangedSoon();
     }
 }
@@ -285,30 +210,17 @@ namespace DevExpress.XtraGrid.Columns
 namespace DevExpress.XtraGrid.Views.Base
 {
     public enum ShowFilterPanelMode { Default, ShowAlways, Never }
-    public enum ShowButtonModeEnum { Default, ShowAlways, ShowForFocusedRow, ShowForFocusedCell, ShowOnlyInEditor }
+    public enum ShowButtonModeEnum { Default, ShowAlways, ShowOnlyInEditor }
 
     public partial class CellValueChangedEventArgs : EventArgs
     {
-        public CellValueChangedEventArgs(int rowHandle, GridColumn column, object value) { RowHandle = rowHandle; Column = column; Value = value; }
+        public CellValueChangedEventArgs(int rowHandle, GridColumn column) { RowHandle = rowHandle; Column = column; }
         public int RowHandle { get; }
         public GridColumn Column { get; }
-        public object Value { get; }
     }
     public delegate void CellValueChangedEventHandler(object sender, CellValueChangedEventArgs e);
-    public partial class FocusedRowChangedEventArgs : EventArgs
-    {
-        public FocusedRowChangedEventArgs(int prevFocusedRowHandle, int focusedRowHandle) { PrevFocusedRowHandle = prevFocusedRowHandle; FocusedRowHandle = focusedRowHandle; }
-        public int PrevFocusedRowHandle { get; }
-        public int FocusedRowHandle { get; }
-    }
+    public partial class FocusedRowChangedEventArgs : EventArgs { }
     public delegate void FocusedRowChangedEventHandler(object sender, FocusedRowChangedEventArgs e);
-    public partial class FocusedColumnChangedEventArgs : EventArgs
-    {
-        public FocusedColumnChangedEventArgs(GridColumn prev, GridColumn focused) { PrevFocusedColumn = prev; FocusedColumn = focused; }
-        public GridColumn PrevFocusedColumn { get; }
-        public GridColumn FocusedColumn { get; }
-    }
-    public delegate void FocusedColumnChangedEventHandler(object sender, FocusedColumnChangedEventArgs e);
     public partial class RowFilterEventArgs : EventArgs
     {
         public RowFilterEventArgs(int listSourceRow, bool visible) { ListSourceRow = listSourceRow; Visible = visible; }
@@ -319,66 +231,25 @@ namespace DevExpress.XtraGrid.Views.Base
     public delegate void RowFilterEventHandler(object sender, RowFilterEventArgs e);
     public partial class RowCellCustomDrawEventArgs : EventArgs
     {
-        public RowCellCustomDrawEventArgs(GraphicsCache cache, Rectangle bounds, AppearanceObject appearance, int rowHandle, GridColumn column, object cellValue, string displayText)
-        { Cache = cache; Bounds = bounds; Appearance = appearance; RowHandle = rowHandle; Column = column; CellValue = cellValue; DisplayText = displayText; }
+        public RowCellCustomDrawEventArgs(GraphicsCache cache, Rectangle bounds, int rowHandle, GridColumn column, string displayText)
+        { Cache = cache; Bounds = bounds; RowHandle = rowHandle; Column = column; DisplayText = displayText; }
         public GraphicsCache Cache { get; }
-        public Graphics Graphics => Cache.Graphics;
         public Rectangle Bounds { get; }
-        public AppearanceObject Appearance { get; }
         public int RowHandle { get; }
         public GridColumn Column { get; }
-        public object CellValue { get; }
         public string DisplayText { get; set; }
         public bool Handled { get; set; }
-        internal Action DefaultDrawAction;
-        public void DefaultDraw() => DefaultDrawAction?.Invoke();
     }
     public delegate void RowCellCustomDrawEventHandler(object sender, RowCellCustomDrawEventArgs e);
-    public partial class CustomColumnDisplayTextEventArgs : EventArgs
-    {
-        public GridColumn Column { get; internal set; }
-        public object Value { get; internal set; }
-        public string DisplayText { get; set; }
-        public int ListSourceRowIndex { get; internal set; }
-    }
-    public delegate void CustomColumnDisplayTextEventHandler(object sender, CustomColumnDisplayTextEventArgs e);
-    public partial class ValidateRowEventArgs : EventArgs
-    {
-        public ValidateRowEventArgs(int rowHandle, object row) { RowHandle = rowHandle; Row = row; }
-        public int RowHandle { get; }
-        public object Row { get; }
-        public bool Valid { get; set; } = true;
-        public string ErrorText { get; set; }
-    }
-    public delegate void ValidateRowEventHandler(object sender, ValidateRowEventArgs e);
-    public partial class BaseContainerValidateEditorEventArgs : CancelEventArgs
-    {
-        public object Value { get; set; }
-        public bool Valid { get; set; } = true;
-        public string ErrorText { get; set; }
-    }
-    public delegate void BaseContainerValidateEditorEventHandler(object sender, BaseContainerValidateEditorEventArgs e);
-    public partial class InitNewRowEventArgs : EventArgs { public InitNewRowEventArgs(int rowHandle) { RowHandle = rowHandle; } public int RowHandle { get; } }
-    public delegate void InitNewRowEventHandler(object sender, InitNewRowEventArgs e);
 
     /// <summary>A view of a grid: the base of the column views.</summary>
     public partial class BaseView : Component, ISupportInitialize
     {
         public GridControl GridControl { get; set; }
         public string Name { get; set; }
-        public string ViewCaption { get; set; }
-        public object Tag { get; set; }
         public bool IsLoading { get; protected set; }
         public virtual void BeginInit() => IsLoading = true;
         public virtual void EndInit() { IsLoading = false; GridControl?.Rebind(); }
-        public void BeginUpdate() => GridControl?.BeginUpdate();
-        public void EndUpdate() => GridControl?.EndUpdate();
-        public void BeginDataUpdate() => BeginUpdate();
-        public void EndDataUpdate() => EndUpdate();
-        public void LayoutChanged() => GridControl?.Rebind();
-        public void Invalidate() => GridControl?.Invalidate();
-        public bool IsDetailView => false;
-        public BaseView ParentView => null;
     }
 
     public partial class ColumnViewOptionsBehavior
@@ -391,61 +262,28 @@ namespace DevExpress.XtraGrid.Views.Base
         public bool AutoExpandAllGroups { get; set; }
         public EditorShowMode EditorShowMode { get; set; }
         public bool AutoPopulateColumns { get; set; } = true;
-        public bool AutoSelectAllInEditor { get; set; } = true;
-        public bool ImmediateUpdateRowPosition { get; set; } = true;
-        public bool FocusLeaveOnTab { get; set; }
-        public bool AllowPartialGroups { get; set; }
-        public bool KeepFocusedRowOnUpdate { get; set; } = true;
-        public bool CopyToClipboardWithColumnHeaders { get; set; } = true;
-        public bool AllowFixedGroups { get; set; }
-        public DevExpress.Utils.DefaultBoolean AllowValidationErrors { get; set; }
-        public bool CacheValuesOnRowUpdating { get; set; }
     }
     public partial class ColumnViewOptionsSelection
     {
         public bool MultiSelect { get; set; }
-        public GridMultiSelectMode MultiSelectMode { get; set; }
         public bool EnableAppearanceFocusedCell { get; set; } = true;
-        public bool EnableAppearanceFocusedRow { get; set; } = true;
         public bool EnableAppearanceHideSelection { get; set; } = true;
         public bool InvertSelection { get; set; }
-        public DefaultBoolean ShowCheckBoxSelectorInColumnHeader { get; set; }
-        public bool UseIndicatorForSelection { get; set; } = true;
     }
-    public enum GridMultiSelectMode { RowSelect, CellSelect, CheckBoxRowSelect }
     public partial class ColumnViewOptionsFind
     {
         public bool AlwaysVisible { get; set; }
         public bool ShowFindButton { get; set; } = true;
-        public bool ShowClearButton { get; set; } = true;
-        public bool ShowCloseButton { get; set; } = true;
         public DefaultBoolean AllowFindPanel { get; set; }
-        public string FindNullPrompt { get; set; }
-        public int FindDelay { get; set; } = 1000;
-        public FindMode FindMode { get; set; }
-        public string FindFilterColumns { get; set; } = "*";
-        public bool HighlightFindResults { get; set; } = true;
     }
-    public enum FindMode { Default, Always, FindClick }
     public partial class ColumnViewOptionsView
     {
         public ShowFilterPanelMode ShowFilterPanelMode { get; set; }
-        public bool ShowViewCaption { get; set; }
     }
     public partial class ViewPrintOptionsBase
     {
         public bool AutoWidth { get; set; } = true;
         public bool ShowPrintExportProgress { get; set; } = true;
-        public bool PrintHeader { get; set; } = true;
-        public bool PrintFooter { get; set; } = true;
-        public bool PrintGroupFooter { get; set; } = true;
-        public bool PrintHorzLines { get; set; } = true;
-        public bool PrintVertLines { get; set; } = true;
-        public bool EnableAppearanceEvenRow { get; set; }
-        public bool PrintDetails { get; set; }
-        public bool ExpandAllDetails { get; set; }
-        public bool PrintPreview { get; set; }
-        public bool UsePrintStyles { get; set; } = true;
     }
 
     /// <summary>A view with columns; GridView does the work.</summary>
@@ -463,7 +301,7 @@ namespace DevExpress.XtraGrid.Views.Base
 
 namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
 {
-    public enum GridHitTest { None, Row, RowCell, RowIndicator, Column, ColumnButton, ColumnEdge, EmptyRow, GroupPanel, Footer, RowFooter, RowPreview, FilterPanel, VScrollBar, HScrollBar, ColumnPanel, RowEdge, RowGroupButton, RowDetail, Caption, FixedLeftDiv, FixedRightDiv }
+    public enum GridHitTest { None, Row, RowCell, RowIndicator, Column, EmptyRow, Footer, VScrollBar, HScrollBar, ColumnPanel, RowEdge, Caption }
     public partial class GridHitInfo
     {
         public GridHitTest HitTest { get; internal set; }
@@ -473,29 +311,21 @@ namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
         public BaseView View { get; internal set; }
         public bool InRow => HitTest == GridHitTest.Row || HitTest == GridHitTest.RowCell || HitTest == GridHitTest.RowIndicator || HitTest == GridHitTest.RowEdge;
         public bool InRowCell => HitTest == GridHitTest.RowCell;
-        public bool InColumn => HitTest == GridHitTest.Column;
-        public bool InColumnPanel => HitTest == GridHitTest.Column || HitTest == GridHitTest.ColumnPanel;
-        public bool InGroupPanel => HitTest == GridHitTest.GroupPanel;
-        public bool InGroupColumn => false;
-        public bool IsValid => HitTest != GridHitTest.None;
     }
     public partial class IndicatorObjectInfoArgs
     {
         public bool IsRowIndicator { get; internal set; } = true;
         public int ImageIndex { get; set; } = -1;
-        public string DisplayText { get; set; }
         public Rectangle Bounds { get; internal set; }
         public int RowHandle { get; internal set; }
     }
-    public partial class GridViewInfo { }
 }
 
 namespace DevExpress.XtraGrid.Views.Grid
 {
     public enum NewItemRowPosition { None, Top, Bottom }
-    public enum DrawFocusRectStyle { None, CellFocus, RowFocus, RowFullFocus }
+    public enum DrawFocusRectStyle { None, RowFocus }
     public enum CustomizationFormSortMode { Default, Alphabetically }
-    public enum GridMenuType { User, Summary, Column, Group, Row }
 
     public partial class GridOptionsView : ColumnViewOptionsView
     {
@@ -509,69 +339,24 @@ namespace DevExpress.XtraGrid.Views.Grid
         public NewItemRowPosition NewItemRowPosition { get; set; }
         public DefaultBoolean ShowHorizontalLines { get; set; }
         public DefaultBoolean ShowVerticalLines { get; set; }
-        public bool ShowHorzLines { get; set; } = true;
-        public bool ShowVertLines { get; set; } = true;
-        public bool ShowAutoFilterRow { get; set; }
         public bool ShowGroupedColumns { get; set; }
-        public bool ShowPreview { get; set; }
-        public bool ShowDetailButtons { get; set; } = true;
-        public bool EnableAppearanceEvenRow { get; set; }
-        public bool EnableAppearanceOddRow { get; set; }
-        public bool AllowCellMerge { get; set; }
-        public bool ShowGroupExpandCollapseButtons { get; set; } = true;
-        public GridGroupDrawMode GroupDrawMode { get; set; }
-        public bool ShowChildrenInGroupPanel { get; set; }
-        public bool ShowPreviewRowLines { get; set; }
-        public bool ShowButtonMode { get; set; }
-        public DevExpress.Utils.DefaultBoolean BestFitMaxRowCount { get; set; }
-        public bool AutoCalcPreviewLineCount { get; set; }
     }
-    public enum GridGroupDrawMode { Default, Standard, Office2003, Office }
     public partial class GridOptionsCustomization
     {
         public bool AllowRowSizing { get; set; }
         public bool AllowSort { get; set; } = true;
-        public bool AllowFilter { get; set; } = true;
-        public bool AllowGroup { get; set; } = true;
-        public bool AllowColumnMoving { get; set; } = true;
-        public bool AllowColumnResizing { get; set; } = true;
-        public bool AllowQuickHideColumns { get; set; } = true;
         public DefaultBoolean CustomizationFormSearchBoxVisible { get; set; }
-        public bool CustomizationFormSearchBoxVisibleBool { get; set; }
         public CustomizationFormSortMode AdvancedCustomizationFormSortMode { get; set; }
     }
     public partial class GridOptionsDetail
     {
         public bool ShowDetailTabs { get; set; } = true;
-        public bool EnableMasterViewMode { get; set; } = true;
-        public bool AllowExpandEmptyDetails { get; set; }
-        public bool SmartDetailExpand { get; set; } = true;
     }
     public partial class GridOptionsEditForm { public int PopupEditFormWidth { get; set; } = 500; }
-    public partial class GridOptionsMenu { public bool EnableColumnMenu { get; set; } = true; public bool EnableFooterMenu { get; set; } = true; public bool EnableGroupPanelMenu { get; set; } = true; public bool ShowAutoFilterRowItem { get; set; } = true; }
-    public partial class GridOptionsNavigation { public bool AutoFocusNewRow { get; set; } public bool EnterMoveNextColumn { get; set; } public bool AutoMoveRowFocus { get; set; } = true; }
-    public partial class GridOptionsFilter { public bool AllowFilterEditor { get; set; } = true; public bool AllowColumnMRUFilterList { get; set; } = true; public DefaultBoolean ShowCustomFunctions { get; set; } }
-    public partial class GridOptionsClipboard { public DefaultBoolean CopyColumnHeaders { get; set; } }
 
     public partial class GridViewAppearances
     {
         public AppearanceObject HeaderPanel { get; } = new AppearanceObject();
-        public AppearanceObject Row { get; } = new AppearanceObject();
-        public AppearanceObject FocusedRow { get; } = new AppearanceObject();
-        public AppearanceObject FocusedCell { get; } = new AppearanceObject();
-        public AppearanceObject SelectedRow { get; } = new AppearanceObject();
-        public AppearanceObject HideSelectionRow { get; } = new AppearanceObject();
-        public AppearanceObject EvenRow { get; } = new AppearanceObject();
-        public AppearanceObject OddRow { get; } = new AppearanceObject();
-        public AppearanceObject GroupRow { get; } = new AppearanceObject();
-        public AppearanceObject GroupPanel { get; } = new AppearanceObject();
-        public AppearanceObject FooterPanel { get; } = new AppearanceObject();
-        public AppearanceObject GroupFooter { get; } = new AppearanceObject();
-        public AppearanceObject Empty { get; } = new AppearanceObject();
-        public AppearanceObject Preview { get; } = new AppearanceObject();
-        public AppearanceObject ViewCaption { get; } = new AppearanceObject();
-        public AppearanceObject HorzLine { get; } = new AppearanceObject();
-        public AppearanceObject VertLine { get; } = new AppearanceObject();
     }
 
     public partial class RowCellStyleEventArgs : EventArgs
@@ -581,7 +366,6 @@ namespace DevExpress.XtraGrid.Views.Grid
         public GridColumn Column { get; }
         public AppearanceObject Appearance { get; }
         public object CellValue { get; internal set; }
-        public DataGridViewElementStates State { get; internal set; }
     }
     public delegate void RowCellStyleEventHandler(object sender, RowCellStyleEventArgs e);
     public partial class RowStyleEventArgs : EventArgs
@@ -589,7 +373,6 @@ namespace DevExpress.XtraGrid.Views.Grid
         public RowStyleEventArgs(int rowHandle, AppearanceObject appearance) { RowHandle = rowHandle; Appearance = appearance; }
         public int RowHandle { get; }
         public AppearanceObject Appearance { get; }
-        public bool HighPriority { get; set; }
     }
     public delegate void RowStyleEventHandler(object sender, RowStyleEventArgs e);
     public partial class CustomRowCellEditEventArgs : EventArgs
@@ -605,47 +388,13 @@ namespace DevExpress.XtraGrid.Views.Grid
     {
         public RowIndicatorCustomDrawEventArgs(GraphicsCache cache, int rowHandle, IndicatorObjectInfoArgs info) { Cache = cache; RowHandle = rowHandle; Info = info; }
         public GraphicsCache Cache { get; }
-        public Graphics Graphics => Cache.Graphics;
         public int RowHandle { get; }
         public IndicatorObjectInfoArgs Info { get; }
         public Rectangle Bounds => Info.Bounds;
         public ObjectPainter Painter { get; } = new ObjectPainter();
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
         public bool Handled { get; set; }
-        public void DefaultDraw() { }
     }
     public delegate void RowIndicatorCustomDrawEventHandler(object sender, RowIndicatorCustomDrawEventArgs e);
-    public partial class GridViewMenu : DevExpress.Utils.Menu.DXPopupMenu
-    {
-        public GridViewMenu(GridView view) { View = view; }
-        public GridView View { get; }
-    }
-    public partial class PopupMenuShowingEventArgs : EventArgs
-    {
-        public PopupMenuShowingEventArgs(GridMenuType menuType, GridViewMenu menu, GridHitInfo hitInfo, Point point) { MenuType = menuType; Menu = menu; HitInfo = hitInfo; Point = point; }
-        public GridMenuType MenuType { get; }
-        public GridViewMenu Menu { get; set; }
-        public GridHitInfo HitInfo { get; }
-        public Point Point { get; }
-        public bool Allow { get; set; } = true;
-    }
-    public delegate void PopupMenuShowingEventHandler(object sender, PopupMenuShowingEventArgs e);
-    public partial class RowClickEventArgs : MouseEventArgs
-    {
-        public RowClickEventArgs(MouseEventArgs e, int rowHandle) : base(e.Button, e.Clicks, e.X, e.Y, e.Delta) { RowHandle = rowHandle; }
-        public int RowHandle { get; }
-        public bool Handled { get; set; }
-    }
-    public delegate void RowClickEventHandler(object sender, RowClickEventArgs e);
-    public partial class RowCellClickEventArgs : MouseEventArgs
-    {
-        public RowCellClickEventArgs(MouseEventArgs e, int rowHandle, GridColumn column, object value) : base(e.Button, e.Clicks, e.X, e.Y, e.Delta) { RowHandle = rowHandle; Column = column; CellValue = value; }
-        public int RowHandle { get; }
-        public GridColumn Column { get; }
-        public object CellValue { get; }
-        public bool Handled { get; set; }
-    }
-    public delegate void RowCellClickEventHandler(object sender, RowCellClickEventArgs e);
 
     /// <summary>The rows a grid shows: items of the data source, with the source's columns as properties.</summary>
     internal sealed class RowList : BindingList<object>, ITypedList
@@ -675,79 +424,39 @@ namespace DevExpress.XtraGrid.Views.Grid
         IBindingList watched;
         Label footer;
         public GridView() { columns = new GridColumnCollection(this); SortInfo.View = this; }
-        public GridView(GridControl grid) : this() { grid.MainView = this; }
         public override GridColumnCollection Columns => columns;
         public GridOptionsView OptionsView { get; } = new GridOptionsView();
         public GridOptionsCustomization OptionsCustomization { get; } = new GridOptionsCustomization();
         public GridOptionsDetail OptionsDetail { get; } = new GridOptionsDetail();
         public GridOptionsEditForm OptionsEditForm { get; } = new GridOptionsEditForm();
-        public GridOptionsMenu OptionsMenu { get; } = new GridOptionsMenu();
-        public GridOptionsNavigation OptionsNavigation { get; } = new GridOptionsNavigation();
-        public GridOptionsFilter OptionsFilter { get; } = new GridOptionsFilter();
-        public GridOptionsClipboard OptionsClipboard { get; } = new GridOptionsClipboard();
         public GridViewAppearances Appearance { get; } = new GridViewAppearances();
-        public GridViewAppearances AppearancePrint { get; } = new GridViewAppearances();
         public GridColumnSortInfoCollection SortInfo { get; } = new GridColumnSortInfoCollection();
-        public GridGroupSummaryItemCollection GroupSummary { get; } = new GridGroupSummaryItemCollection();
-        public GridFormatRuleCollection FormatRules { get; } = new GridFormatRuleCollection();
         public string GroupFormat { get; set; } = "{0}: [#image]{1} {2}";
         public string PreviewFieldName { get; set; }
         public string NewItemRowText { get; set; }
         public DrawFocusRectStyle FocusRectStyle { get; set; }
         public int DetailHeight { get; set; } = 350;
         public int ColumnPanelRowHeight { get; set; } = -1;
-        public int RowHeight { get; set; } = -1;
-        public int IndicatorWidth { get; set; } = -1;
-        public int LevelIndent { get; set; } = -1;
-        public string GroupPanelText { get; set; }
-        public string ActiveFilterString { get; set; } = "";
-        public bool ActiveFilterEnabled { get; set; } = true;
-        public string FindFilterText => findText;
-        public object DataSource => grid?.DataSource;
         int groupCount;
         /// <summary>Setting it groups by the first sorted columns (SortInfo), as the designers do.</summary>
         public int GroupCount { get => columns.Cast<GridColumn>().Count(c => c.GroupIndex >= 0); set { groupCount = value; ApplyGroupCount(); } }
         internal void ApplyGroupCount() { for (int i = 0; i < SortInfo.Count; i++) if (SortInfo[i].Column != null && groupCount > 0) SortInfo[i].Column.GroupIndex = i < groupCount ? i : -1; }
-        public object ActiveEditor => grid?.EditingControl;
-        public object EditingValue { get => grid?.CurrentCell?.EditedFormattedValue; set { if (grid?.CurrentCell != null) grid.CurrentCell.Value = value; } }
 
         public event FocusedRowChangedEventHandler FocusedRowChanged;
-        public event FocusedColumnChangedEventHandler FocusedColumnChanged;
         public event CellValueChangedEventHandler CellValueChanged;
-        public event CellValueChangedEventHandler CellValueChanging;
         public event CancelEventHandler ShowingEditor;
-        public event EventHandler ShownEditor;
-        public event EventHandler HiddenEditor;
-        public event BaseContainerValidateEditorEventHandler ValidatingEditor;
-        public event ValidateRowEventHandler ValidateRow;
-        public event EventHandler RowUpdated;
-        public event InitNewRowEventHandler InitNewRow;
         public event RowCellStyleEventHandler RowCellStyle;
         public event RowStyleEventHandler RowStyle;
         public event RowCellCustomDrawEventHandler CustomDrawCell;
         public event RowIndicatorCustomDrawEventHandler CustomDrawRowIndicator;
         public event CustomRowCellEditEventHandler CustomRowCellEdit;
-        public event CustomRowCellEditEventHandler CustomRowCellEditForEditing;
-        public event CustomColumnDisplayTextEventHandler CustomColumnDisplayText;
         public event RowFilterEventHandler CustomRowFilter;
         public event CustomSummaryEventHandler CustomSummaryCalculate;
         public event EventHandler RowCountChanged;
         public event EventHandler DataSourceChanged;
         public event EventHandler ColumnFilterChanged;
-        public event EventHandler SelectionChanged;
         public event EventHandler DoubleClick;
-        public event EventHandler Click;
         public event MouseEventHandler MouseDown;
-        public event MouseEventHandler MouseUp;
-        public event MouseEventHandler MouseMove;
-        public event KeyEventHandler KeyDown;
-        public event KeyPressEventHandler KeyPress;
-        public event PopupMenuShowingEventHandler PopupMenuShowing;
-        public event RowClickEventHandler RowClick;
-        public event RowCellClickEventHandler RowCellClick;
-        public event EventHandler EndSorting;
-        public event EventHandler GotFocus;
-        public event EventHandler LostFocus;
 
         internal void RaiseDataSourceChanged() => DataSourceChanged?.Invoke(this, EventArgs.Empty);
         internal static string SplitCamel(string s) => string.IsNullOrEmpty(s) ? "" : System.Text.RegularExpressions.Regex.Replace(s, "(?<=[a-z0-9])(?=[A-Z])", " ");
@@ -762,27 +471,14 @@ namespace DevExpress.XtraGrid.Views.Grid
             g.CurrentCellChanged += OnCurrentCellChanged;
             g.CellValueChanged += OnCellValueChanged;
             g.CellBeginEdit += OnCellBeginEdit;
-            g.CellEndEdit += OnCellEndEdit;
-            g.CellValidating += OnCellValidating;
-            g.RowValidating += OnRowValidating;
             g.CurrentCellDirtyStateChanged += OnDirtyStateChanged;
             g.CellFormatting += OnCellFormatting;
             g.CellPainting += OnCellPainting;
             g.RowPostPaint += OnRowPostPaint;
             g.CellClick += OnCellClick;
-            g.CellMouseClick += OnCellMouseClick;
             g.ColumnHeaderMouseClick += OnHeaderClick;
-            g.DefaultValuesNeeded += OnDefaultValuesNeeded;
-            g.SelectionChanged += OnSelectionChanged;
             g.DoubleClick += OnDoubleClick;
-            g.Click += OnClick;
             g.MouseDown += OnMouseDown;
-            g.MouseUp += OnMouseUp;
-            g.MouseMove += OnMouseMove;
-            g.KeyDown += OnKeyDown;
-            g.KeyPress += OnKeyPress;
-            g.GotFocus += OnGotFocus;
-            g.LostFocus += OnLostFocus;
             g.EditingControlShowing += OnEditingControlShowing;
         }
         internal void Detach()
@@ -792,27 +488,14 @@ namespace DevExpress.XtraGrid.Views.Grid
             g.CurrentCellChanged -= OnCurrentCellChanged;
             g.CellValueChanged -= OnCellValueChanged;
             g.CellBeginEdit -= OnCellBeginEdit;
-            g.CellEndEdit -= OnCellEndEdit;
-            g.CellValidating -= OnCellValidating;
-            g.RowValidating -= OnRowValidating;
             g.CurrentCellDirtyStateChanged -= OnDirtyStateChanged;
             g.CellFormatting -= OnCellFormatting;
             g.CellPainting -= OnCellPainting;
             g.RowPostPaint -= OnRowPostPaint;
             g.CellClick -= OnCellClick;
-            g.CellMouseClick -= OnCellMouseClick;
             g.ColumnHeaderMouseClick -= OnHeaderClick;
-            g.DefaultValuesNeeded -= OnDefaultValuesNeeded;
-            g.SelectionChanged -= OnSelectionChanged;
             g.DoubleClick -= OnDoubleClick;
-            g.Click -= OnClick;
             g.MouseDown -= OnMouseDown;
-            g.MouseUp -= OnMouseUp;
-            g.MouseMove -= OnMouseMove;
-            g.KeyDown -= OnKeyDown;
-            g.KeyPress -= OnKeyPress;
-            g.GotFocus -= OnGotFocus;
-            g.LostFocus -= OnLostFocus;
             g.EditingControlShowing -= OnEditingControlShowing;
             if (footer != null) { g.Controls.Remove(footer); footer = null; }
             Unwatch();
@@ -878,7 +561,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             else if (GroupCount > 0) try { g.CurrentCell = null; } catch (InvalidOperationException) { } // a grouped view starts on its top group row, no data row
             if (RowCount != prevCount) RowCountChanged?.Invoke(this, EventArgs.Empty);
             int now = FocusedRowHandle;
-            if (now != lastFocused) { var old = lastFocused; lastFocused = now; FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs(old, now)); }
+            if (now != lastFocused) { lastFocused = now; FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs()); }
         }
         List<GridColumn> VisibleColumns() => columns.Cast<GridColumn>().Where(c => c.Visible && (c.GroupIndex < 0 || OptionsView.ShowGroupedColumns)).OrderBy(c => c.VisibleIndex).ToList();
         DataGridViewColumn MakeColumn(GridColumn c)
@@ -967,20 +650,10 @@ namespace DevExpress.XtraGrid.Views.Grid
 
         // --- rows by handle -------------------------------------------------------------------------------------------
         public int RowCount => rows?.Count ?? 0;
-        public int DataRowCount => RowCount;
         public bool IsValidRowHandle(int rowHandle) => rowHandle >= 0 && rowHandle < RowCount;
-        public bool IsDataRow(int rowHandle) => IsValidRowHandle(rowHandle);
         public bool IsGroupRow(int rowHandle) => false;
-        public bool IsNewItemRow(int rowHandle) => rowHandle == GridControl.NewItemRowHandle;
-        public bool IsRowVisible(int rowHandle) => IsValidRowHandle(rowHandle);
         public object GetRow(int rowHandle) => IsValidRowHandle(rowHandle) ? rows[rowHandle] : null;
         public DataRow GetDataRow(int rowHandle) => (GetRow(rowHandle) as DataRowView)?.Row ?? GetRow(rowHandle) as DataRow;
-        public DataRow GetFocusedDataRow() => GetDataRow(FocusedRowHandle);
-        public object GetFocusedRow() => GetRow(FocusedRowHandle);
-        public int GetDataSourceRowIndex(int rowHandle) { var r = GetRow(rowHandle); return r == null || source == null ? -1 : source.IndexOf(r); }
-        public int GetRowHandle(int dataSourceIndex) => source == null || dataSourceIndex < 0 || dataSourceIndex >= source.Count ? GridControl.InvalidRowHandle : FindRow(source[dataSourceIndex]);
-        public int GetVisibleRowHandle(int visibleIndex) => IsValidRowHandle(visibleIndex) ? visibleIndex : GridControl.InvalidRowHandle;
-        public int GetVisibleIndex(int rowHandle) => rowHandle;
         internal int FindRow(object row)
         {
             if (rows == null || row == null) return GridControl.InvalidRowHandle;
@@ -990,16 +663,8 @@ namespace DevExpress.XtraGrid.Views.Grid
         }
         public object GetListSourceRowCellValue(int listSourceRow, string fieldName) =>
             source != null && listSourceRow >= 0 && listSourceRow < source.Count ? RepositoryItemLookUpEditBase.Field(source[listSourceRow], fieldName) : null;
-        public object GetListSourceRowCellValue(int listSourceRow, GridColumn column) => GetListSourceRowCellValue(listSourceRow, column?.FieldName);
         public object GetRowCellValue(int rowHandle, string fieldName) => RepositoryItemLookUpEditBase.Field(GetRow(rowHandle), fieldName);
         public object GetRowCellValue(int rowHandle, GridColumn column) => GetRowCellValue(rowHandle, column?.FieldName);
-        public string GetRowCellDisplayText(int rowHandle, GridColumn column) => DisplayText(column, GetRowCellValue(rowHandle, column), rowHandle);
-        public string GetRowCellDisplayText(int rowHandle, string fieldName) => GetRowCellDisplayText(rowHandle, columns.ColumnByFieldName(fieldName) ?? new GridColumn { FieldName = fieldName });
-        public object GetFocusedRowCellValue(string fieldName) => GetRowCellValue(FocusedRowHandle, fieldName);
-        public object GetFocusedRowCellValue(GridColumn column) => GetRowCellValue(FocusedRowHandle, column);
-        public string GetFocusedRowCellDisplayText(string fieldName) => GetRowCellDisplayText(FocusedRowHandle, fieldName);
-        public string GetFocusedDisplayText() => FocusedColumn == null ? "" : GetRowCellDisplayText(FocusedRowHandle, FocusedColumn);
-        public object FocusedValue => FocusedColumn == null ? null : GetFocusedRowCellValue(FocusedColumn);
         /// <summary>Writes a cell of the row's data item and raises CellValueChanged.</summary>
         public void SetRowCellValue(int rowHandle, string fieldName, object value)
         {
@@ -1008,26 +673,12 @@ namespace DevExpress.XtraGrid.Views.Grid
             if (row is DataRowView rv) rv[fieldName] = value ?? DBNull.Value;
             else TypeDescriptor.GetProperties(row).Find(fieldName, true)?.SetValue(row, value);
             grid?.InvalidateRow(rowHandle);
-            CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(rowHandle, columns.ColumnByFieldName(fieldName), value));
+            CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(rowHandle, columns.ColumnByFieldName(fieldName)));
         }
-        public void SetRowCellValue(int rowHandle, GridColumn column, object value) => SetRowCellValue(rowHandle, column.FieldName, value);
-        public void SetFocusedRowCellValue(string fieldName, object value) => SetRowCellValue(FocusedRowHandle, fieldName, value);
-        public void SetFocusedRowCellValue(GridColumn column, object value) => SetRowCellValue(FocusedRowHandle, column, value);
-        public void SetFocusedValue(object value) { if (FocusedColumn != null) SetFocusedRowCellValue(FocusedColumn, value); }
         /// <summary>The handle of the first row whose field equals the value.</summary>
         public int LocateByValue(string fieldName, object value, params object[] args)
         {
             for (int i = 0; i < RowCount; i++) if (RepositoryItemLookUpEditBase.SameValue(GetRowCellValue(i, fieldName), value)) return i;
-            return GridControl.InvalidRowHandle;
-        }
-        public int LocateByValue(int startRowHandle, GridColumn column, object value)
-        {
-            for (int i = Math.Max(0, startRowHandle); i < RowCount; i++) if (RepositoryItemLookUpEditBase.SameValue(GetRowCellValue(i, column), value)) return i;
-            return GridControl.InvalidRowHandle;
-        }
-        public int LocateByDisplayText(int startRowHandle, GridColumn column, string text)
-        {
-            for (int i = Math.Max(0, startRowHandle); i < RowCount; i++) if (GetRowCellDisplayText(i, column) == text) return i;
             return GridControl.InvalidRowHandle;
         }
 
@@ -1044,25 +695,8 @@ namespace DevExpress.XtraGrid.Views.Grid
                 try { grid.CurrentCell = grid.Rows[value].Cells[col]; } catch (InvalidOperationException) { }
             }
         }
-        public GridColumn FocusedColumn
-        {
-            get => grid?.CurrentCell?.OwningColumn?.Tag as GridColumn;
-            set
-            {
-                if (grid == null || value == null) return;
-                var col = grid.Columns.Cast<DataGridViewColumn>().FirstOrDefault(c => c.Tag == value);
-                int row = grid.CurrentCell?.RowIndex ?? (RowCount > 0 ? 0 : -1);
-                if (col != null && row >= 0) try { grid.CurrentCell = grid.Rows[row].Cells[col.Index]; } catch (InvalidOperationException) { }
-            }
-        }
-        public int TopRowIndex { get => grid?.FirstDisplayedScrollingRowIndex ?? 0; set { if (IsValidRowHandle(value)) grid.FirstDisplayedScrollingRowIndex = value; } }
+        public GridColumn FocusedColumn => grid?.CurrentCell?.OwningColumn?.Tag as GridColumn;
         public void MakeRowVisible(int rowHandle) { if (IsValidRowHandle(rowHandle) && grid.Rows[rowHandle].Visible) try { grid.FirstDisplayedScrollingRowIndex = rowHandle; } catch (InvalidOperationException) { } }
-        public void MakeRowVisible(int rowHandle, bool invalidate) => MakeRowVisible(rowHandle);
-        public void MoveFirst() => FocusedRowHandle = 0;
-        public void MoveLast() => FocusedRowHandle = RowCount - 1;
-        public void MoveNext() => FocusedRowHandle = FocusedRowHandle + 1;
-        public void MovePrev() => FocusedRowHandle = FocusedRowHandle - 1;
-        public void MoveBy(int delta) => FocusedRowHandle = FocusedRowHandle + delta;
         public int[] GetSelectedRows()
         {
             if (grid == null) return new int[0];
@@ -1071,18 +705,8 @@ namespace DevExpress.XtraGrid.Views.Grid
             if (set.Count == 0 && FocusedRowHandle >= 0) set.Add(FocusedRowHandle);
             return set.Where(IsValidRowHandle).ToArray();
         }
-        public int SelectedRowsCount => GetSelectedRows().Length;
-        public void SelectRow(int rowHandle) { if (IsValidRowHandle(rowHandle)) grid.Rows[rowHandle].Selected = true; }
-        public void UnselectRow(int rowHandle) { if (IsValidRowHandle(rowHandle)) grid.Rows[rowHandle].Selected = false; }
-        public void SelectAll() => grid?.SelectAll();
-        public void ClearSelection() => grid?.ClearSelection();
-        public bool IsRowSelected(int rowHandle) => IsValidRowHandle(rowHandle) && grid.Rows[rowHandle].Selected;
-        public void SelectRange(int startRowHandle, int endRowHandle) { for (int i = Math.Min(startRowHandle, endRowHandle); i <= Math.Max(startRowHandle, endRowHandle); i++) SelectRow(i); }
 
         // --- editing --------------------------------------------------------------------------------------------------
-        public bool IsEditing => grid?.IsCurrentCellInEditMode ?? false;
-        public void ShowEditor() => grid?.BeginEdit(true);
-        public void HideEditor() => grid?.CancelEdit();
         /// <summary>Saves the open editor's value to the row; the editor stays open.</summary>
         public bool PostEditor()
         {
@@ -1094,17 +718,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         {
             CloseEditor();
             if (grid?.BaseDataSource != null) grid.BindingContext?[grid.BaseDataSource]?.EndCurrentEdit();
-            RowUpdated?.Invoke(this, EventArgs.Empty);
             return true;
-        }
-        public void CancelUpdateCurrentRow() { if (grid?.BaseDataSource != null) grid.BindingContext?[grid.BaseDataSource]?.CancelCurrentEdit(); }
-        public void AddNewRow()
-        {
-            if (rows == null || !(source is DataView)) return;
-            rows.AllowNew = true;
-            rows.AddNew();
-            FocusedRowHandle = RowCount - 1;
-            InitNewRow?.Invoke(this, new InitNewRowEventArgs(FocusedRowHandle));
         }
         /// <summary>Deletes the row's data item (a table row is marked deleted).</summary>
         public void DeleteRow(int rowHandle)
@@ -1120,7 +734,6 @@ namespace DevExpress.XtraGrid.Views.Grid
             finally { rebuilding = false; }
             RowCountChanged?.Invoke(this, EventArgs.Empty);
         }
-        public void DeleteSelectedRows() { foreach (var h in GetSelectedRows().OrderByDescending(h => h)) DeleteRow(h); }
 
         // --- columns, groups, filters, data ---------------------------------------------------------------------------
         /// <summary>Makes one visible column for each field of the data source.</summary>
@@ -1138,31 +751,14 @@ namespace DevExpress.XtraGrid.Views.Grid
         public void PopulateColumns(object dataSource) { if (GridControl != null) GridControl.DataSource = dataSource; PopulateColumns(); }
         public void BestFitColumns() { if (grid != null && !OptionsView.ColumnAutoWidth) grid.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells); }
         public void BestFitColumns(bool fast) => BestFitColumns();
-        internal void BestFitColumn(GridColumn c) { var col = grid?.Columns.Cast<DataGridViewColumn>().FirstOrDefault(x => x.Tag == c); if (col != null) grid.AutoResizeColumn(col.Index); }
         public void RefreshData() => Rebuild();
-        public void RefreshRow(int rowHandle) { if (IsValidRowHandle(rowHandle)) grid.InvalidateRow(rowHandle); }
         public void ExpandAllGroups() { }
-        public void CollapseAllGroups() { }
-        public void ExpandGroupRow(int rowHandle) { }
-        public void CollapseGroupRow(int rowHandle) { }
-        public void ClearGrouping() { foreach (GridColumn c in columns) c.GroupIndex = -1; Rebuild(); }
-        public void ClearSorting() { foreach (GridColumn c in columns) c.SortOrder = ColumnSortOrder.None; SortInfo.Clear(); Rebuild(); }
-        public void ClearColumnsFilter() { ActiveFilterString = ""; ColumnFilterChanged?.Invoke(this, EventArgs.Empty); }
         /// <summary>Shows only the rows that have the text in a visible column.</summary>
         public void ApplyFindFilter(string text) { findText = text ?? ""; Rebuild(); ColumnFilterChanged?.Invoke(this, EventArgs.Empty); }
         public void ClearFindFilter() => ApplyFindFilter("");
-        public void ShowFindPanel() { }
-        public void HideFindPanel() { }
         public void ShowLoadingPanel() { if (grid != null) grid.UseWaitCursor = true; }
         public void HideLoadingPanel() { if (grid != null) grid.UseWaitCursor = false; }
-        public void ShowCustomization() { }
-        public void HideCustomization() { }
-        public void CopyToClipboard() { var d = grid?.GetClipboardContent(); if (d != null) Clipboard.SetDataObject(d); }
-        public void SaveLayoutToXml(string path) { }
-        public void RestoreLayoutFromXml(string path) { }
         public void UpdateTotalSummary() => UpdateFooter();
-        public void UpdateSummary() => UpdateFooter();
-        public void UpdateGroupSummary() { }
 
         /// <summary>Hit test at a point of the grid.</summary>
         public GridHitInfo CalcHitInfo(Point pt)
@@ -1187,20 +783,12 @@ namespace DevExpress.XtraGrid.Views.Grid
             if (info.RowHandle >= RowCount) { info.HitTest = GridHitTest.EmptyRow; info.RowHandle = GridControl.InvalidRowHandle; }
             return info;
         }
-        public GridHitInfo CalcHitInfo(int x, int y) => CalcHitInfo(new Point(x, y));
 
         string DisplayText(GridColumn column, object value, int rowHandle)
         {
             if (column == null) return Convert.ToString(value);
             var item = CellItem(rowHandle, column);
-            string text = item != null ? item.GetDisplayText(value) : column.DisplayFormat.GetDisplayText(value);
-            if (CustomColumnDisplayText != null)
-            {
-                var e = new CustomColumnDisplayTextEventArgs { Column = column, Value = value, DisplayText = text, ListSourceRowIndex = GetDataSourceRowIndex(rowHandle) };
-                CustomColumnDisplayText(this, e);
-                text = e.DisplayText;
-            }
-            return text;
+            return item != null ? item.GetDisplayText(value) : column.DisplayFormat.GetDisplayText(value);
         }
         /// <summary>The editor settings of a cell: the column's, or the one CustomRowCellEdit picks for the row.</summary>
         RepositoryItem CellItem(int rowHandle, GridColumn column)
@@ -1217,20 +805,16 @@ namespace DevExpress.XtraGrid.Views.Grid
 
         // --- grid events to view events -------------------------------------------------------------------------------
         GridColumn ColumnAt(int index) => index >= 0 && grid != null && index < grid.Columns.Count ? grid.Columns[index].Tag as GridColumn : null;
-        GridColumn lastColumn;
         void OnCurrentCellChanged(object sender, EventArgs e)
         {
             if (rebuilding) return;
             int now = FocusedRowHandle;
-            if (now != lastFocused) { var old = lastFocused; lastFocused = now; FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs(old, now)); }
-            var col = FocusedColumn;
-            if (col != lastColumn) { var old = lastColumn; lastColumn = col; FocusedColumnChanged?.Invoke(this, new FocusedColumnChangedEventArgs(old, col)); }
+            if (now != lastFocused) { lastFocused = now; FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs()); }
         }
         void OnCellValueChanged(object sender, DataGridViewCellEventArgs e)
         {
             if (rebuilding || e.RowIndex < 0 || e.RowIndex >= RowCount) return;
-            var value = grid.Rows[e.RowIndex].Cells[e.ColumnIndex].Value;
-            CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(e.RowIndex, ColumnAt(e.ColumnIndex), value));
+            CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(e.RowIndex, ColumnAt(e.ColumnIndex)));
             if (OptionsView.ShowFooter) UpdateFooter();
         }
         void OnCellBeginEdit(object sender, DataGridViewCellCancelEventArgs e)
@@ -1249,7 +833,6 @@ namespace DevExpress.XtraGrid.Views.Grid
                     return;
                 }
             }
-            ShownEditor?.Invoke(this, EventArgs.Empty);
         }
         /// <summary>A button editor in a cell offers its buttons as a small menu at the cell.</summary>
         void ShowCellButtons(RepositoryItemButtonEdit item, List<DevExpress.XtraEditors.Controls.EditorButton> buttons)
@@ -1264,23 +847,6 @@ namespace DevExpress.XtraGrid.Views.Grid
             var r = grid.GetCellDisplayRectangle(grid.CurrentCell.ColumnIndex, grid.CurrentCell.RowIndex, false);
             menu.Show(grid, new Point(r.Left, r.Bottom));
         }
-        void OnCellEndEdit(object sender, DataGridViewCellEventArgs e) => HiddenEditor?.Invoke(this, EventArgs.Empty);
-        void OnCellValidating(object sender, DataGridViewCellValidatingEventArgs e)
-        {
-            if (ValidatingEditor == null || !grid.IsCurrentCellDirty) return;
-            var a = new BaseContainerValidateEditorEventArgs { Value = e.FormattedValue };
-            ValidatingEditor(this, a);
-            if (!a.Valid) { e.Cancel = true; grid.Rows[e.RowIndex].ErrorText = a.ErrorText; }
-            else grid.Rows[e.RowIndex].ErrorText = "";
-        }
-        void OnRowValidating(object sender, DataGridViewCellCancelEventArgs e)
-        {
-            if (ValidateRow == null || !IsValidRowHandle(e.RowIndex) || !grid.IsCurrentRowDirty) return;
-            var a = new ValidateRowEventArgs(e.RowIndex, GetRow(e.RowIndex));
-            ValidateRow(this, a);
-            if (!a.Valid) { e.Cancel = true; grid.Rows[e.RowIndex].ErrorText = a.ErrorText; }
-        }
-        void OnDefaultValuesNeeded(object sender, DataGridViewRowEventArgs e) => InitNewRow?.Invoke(this, new InitNewRowEventArgs(e.Row.Index));
         /// <summary>A ticked check box is reported at once, as the in-place check editor does.</summary>
         void OnDirtyStateChanged(object sender, EventArgs e)
         {
@@ -1323,8 +889,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         {
             if (CustomDrawCell == null || e.RowIndex < 0 || e.ColumnIndex < 0 || e.RowIndex >= RowCount) return;
             var column = ColumnAt(e.ColumnIndex);
-            var a = new RowCellCustomDrawEventArgs(new GraphicsCache(e.Graphics), e.CellBounds, new AppearanceObject(), e.RowIndex, column, GetRowCellValue(e.RowIndex, column), Convert.ToString(e.FormattedValue));
-            a.DefaultDrawAction = () => e.Paint(e.ClipBounds, DataGridViewPaintParts.All);
+            var a = new RowCellCustomDrawEventArgs(new GraphicsCache(e.Graphics), e.CellBounds, e.RowIndex, column, Convert.ToString(e.FormattedValue));
             e.PaintBackground(e.ClipBounds, (e.State & DataGridViewElementStates.Selected) != 0);
             CustomDrawCell(this, a);
             e.Handled = a.Handled;
@@ -1341,12 +906,6 @@ namespace DevExpress.XtraGrid.Views.Grid
             var item = CellItem(e.RowIndex, ColumnAt(e.ColumnIndex));
             if (item is RepositoryItemButtonEdit && !(item is RepositoryItemPopupBase) && !grid.Columns[e.ColumnIndex].ReadOnly && !grid.ReadOnly) grid.BeginEdit(false);
         }
-        void OnCellMouseClick(object sender, DataGridViewCellMouseEventArgs e)
-        {
-            if (e.RowIndex < 0) return;
-            RowClick?.Invoke(this, new RowClickEventArgs(e, e.RowIndex));
-            if (e.ColumnIndex >= 0) RowCellClick?.Invoke(this, new RowCellClickEventArgs(e, e.RowIndex, ColumnAt(e.ColumnIndex), GetRowCellValue(e.RowIndex, ColumnAt(e.ColumnIndex))));
-        }
         /// <summary>A header click sorts by that column (ascending, descending, none), as the grid does.</summary>
         void OnHeaderClick(object sender, DataGridViewCellMouseEventArgs e)
         {
@@ -1357,31 +916,9 @@ namespace DevExpress.XtraGrid.Views.Grid
             c.SortOrder = c.SortOrder == ColumnSortOrder.Ascending ? ColumnSortOrder.Descending : ColumnSortOrder.Ascending;
             c.SortIndex = columns.Cast<GridColumn>().Max(x => x.SortIndex) + 1;
             Rebuild();
-            EndSorting?.Invoke(this, EventArgs.Empty);
         }
-        void OnSelectionChanged(object sender, EventArgs e) { if (!rebuilding) SelectionChanged?.Invoke(this, EventArgs.Empty); }
-        void OnDoubleClick(object sender, EventArgs e) => DoubleClick?.Invoke(this, DXArgs(e));
-        void OnClick(object sender, EventArgs e) => Click?.Invoke(this, DXArgs(e));
-        EventArgs DXArgs(EventArgs e) => e is MouseEventArgs m ? DXMouseEventArgs.GetMouseArgs(m) : (EventArgs)DXMouseEventArgs.GetMouseArgs(grid, e);
+        void OnDoubleClick(object sender, EventArgs e) => DoubleClick?.Invoke(this, DXMouseEventArgs.GetMouseArgs(grid, e));
         void OnMouseDown(object sender, MouseEventArgs e) => MouseDown?.Invoke(this, DXMouseEventArgs.GetMouseArgs(e));
-        void OnMouseUp(object sender, MouseEventArgs e)
-        {
-            MouseUp?.Invoke(this, DXMouseEventArgs.GetMouseArgs(e));
-            if (e.Button == MouseButtons.Right && PopupMenuShowing != null)
-            {
-                var hit = CalcHitInfo(e.Location);
-                if (hit.InRow) FocusedRowHandle = hit.RowHandle;
-                var menu = new GridViewMenu(this);
-                var a = new PopupMenuShowingEventArgs(hit.InColumn ? GridMenuType.Column : hit.InRow ? GridMenuType.Row : GridMenuType.User, menu, hit, e.Location);
-                PopupMenuShowing(this, a);
-                if (a.Allow && a.Menu != null && a.Menu.Items.Count > 0) a.Menu.ShowPopup(grid, e.Location);
-            }
-        }
-        void OnMouseMove(object sender, MouseEventArgs e) => MouseMove?.Invoke(this, DXMouseEventArgs.GetMouseArgs(e));
-        void OnKeyDown(object sender, KeyEventArgs e) => KeyDown?.Invoke(this, e);
-        void OnKeyPress(object sender, KeyPressEventArgs e) => KeyPress?.Invoke(this, e);
-        void OnGotFocus(object sender, EventArgs e) => GotFocus?.Invoke(this, e);
-        void OnLostFocus(object sender, EventArgs e) => LostFocus?.Invoke(this, e);
         void OnEditingControlShowing(object sender, DataGridViewEditingControlShowingEventArgs e)
         {
             var item = ColumnAt(grid.CurrentCell.ColumnIndex)?.ColumnEdit as RepositoryItemTextEdit;
@@ -1441,7 +978,7 @@ namespace DevExpress.XtraGrid.Views.Grid
                 data.Add(cols.Select(c =>
                 {
                     var v = GetRowCellValue(h, c);
-                    bool plain = c.ColumnEdit == null && string.IsNullOrEmpty(c.DisplayFormat.FormatString) && CustomColumnDisplayText == null;
+                    bool plain = c.ColumnEdit == null && string.IsNullOrEmpty(c.DisplayFormat.FormatString);
                     return plain || v is bool ? (v is DBNull ? null : v) : DisplayText(c, v, h);
                 }).ToArray());
             return (cols, data);

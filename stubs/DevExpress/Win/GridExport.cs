@@ -1,6 +1,6 @@
 // Stand-in for DevExpress (WinForms part): the grid views' exports. Each writes the view's visible columns and shown rows:
 // xlsx (and xls, which is written as an xlsx workbook) through MiniExcel, pdf through PdfPig with a standard font, and
-// text, csv, html, mht and rtf as plain text. The export options are accepted and not read.
+// text (tab-separated), html, mht and rtf as plain text. The export options are accepted and not read.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -18,23 +18,14 @@ namespace DevExpress.XtraGrid.Views.Base
 {
     public partial class ColumnView
     {
-        public void ExportToXlsx(string filePath) => ExportToXlsx(filePath, null);
+        public void ExportToXlsx(string filePath) => GridExporter.Xlsx(this, filePath);
         public void ExportToXlsx(string filePath, object options) => GridExporter.Xlsx(this, filePath);
-        public void ExportToXls(string filePath) => ExportToXls(filePath, null);
         public void ExportToXls(string filePath, object options) => GridExporter.Xlsx(this, filePath);
-        public void ExportToCsv(string filePath) => ExportToCsv(filePath, null);
-        public void ExportToCsv(string filePath, object options) => GridExporter.Text(this, filePath, ",");
-        public void ExportToText(string filePath) => ExportToText(filePath, null);
-        public void ExportToText(string filePath, object options) => GridExporter.Text(this, filePath, "\t");
-        public void ExportToHtml(string filePath) => ExportToHtml(filePath, null);
-        public void ExportToHtml(string filePath, object options) => File.WriteAllText(filePath, GridExporter.Html(this), Encoding.UTF8);
-        public void ExportToMht(string filePath) => ExportToMht(filePath, null);
-        public void ExportToMht(string filePath, object options) => GridExporter.Mht(this, filePath);
-        public void ExportToRtf(string filePath) => ExportToRtf(filePath, null);
-        public void ExportToRtf(string filePath, object options) => GridExporter.Rtf(this, filePath);
-        public void ExportToPdf(string filePath) => ExportToPdf(filePath, null);
-        public void ExportToPdf(string filePath, object options) => GridExporter.Pdf(this, filePath);
-        public void ExportToXlsx(Stream stream) => GridExporter.XlsxStream(this, stream);
+        public void ExportToText(string filePath) => GridExporter.Text(this, filePath);
+        public void ExportToHtml(string filePath) => File.WriteAllText(filePath, GridExporter.Html(this), Encoding.UTF8);
+        public void ExportToMht(string filePath) => GridExporter.Mht(this, filePath);
+        public void ExportToRtf(string filePath) => GridExporter.Rtf(this, filePath);
+        public void ExportToPdf(string filePath) => GridExporter.Pdf(this, filePath);
     }
 
     internal static class GridExporter
@@ -55,18 +46,13 @@ namespace DevExpress.XtraGrid.Views.Base
             return t;
         }
         public static void Xlsx(ColumnView view, string path) => MiniExcelLibs.MiniExcel.SaveAs(path, Table(view), excelType: MiniExcelLibs.ExcelType.XLSX, overwriteFile: true);
-        public static void XlsxStream(ColumnView view, Stream stream) => MiniExcelLibs.MiniExcel.SaveAs(stream, Table(view), excelType: MiniExcelLibs.ExcelType.XLSX);
         static IEnumerable<string[]> Lines(ColumnView view)
         {
             var (cols, rows) = view.ExportData();
             yield return cols.Select(c => c.GetCaption()).ToArray();
             foreach (var r in rows) yield return r.Select(Text).ToArray();
         }
-        public static void Text(ColumnView view, string path, string separator)
-        {
-            string Quote(string s) => separator == "," && (s.Contains(",") || s.Contains("\"") || s.Contains("\n")) ? "\"" + s.Replace("\"", "\"\"") + "\"" : s;
-            File.WriteAllLines(path, Lines(view).Select(l => string.Join(separator, l.Select(Quote))), Encoding.UTF8);
-        }
+        public static void Text(ColumnView view, string path) => File.WriteAllLines(path, Lines(view).Select(l => string.Join("\t", l)), Encoding.UTF8);
         public static string Html(ColumnView view)
         {
             var sb = new StringBuilder("<html><head><meta charset=\"utf-8\"></head><body><table border=\"1\" cellspacing=\"0\" cellpadding=\"3\">");

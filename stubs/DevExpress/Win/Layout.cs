@@ -14,7 +14,6 @@ using DevExpress.XtraLayout.Utils;
 namespace DevExpress.XtraLayout.Utils
 {
     public enum LayoutVisibility { Always, Never, OnlyInCustomization, OnlyInRuntime }
-    public enum LayoutType { Horizontal, Vertical }
     public partial struct Padding
     {
         public Padding(int all) : this(all, all, all, all) { }
@@ -23,41 +22,26 @@ namespace DevExpress.XtraLayout.Utils
         public int Right { get; set; }
         public int Top { get; set; }
         public int Bottom { get; set; }
-        public int All { get => Left; set { Left = Right = Top = Bottom = value; } }
-        public static Padding Empty => new Padding(0);
     }
 }
 
 namespace DevExpress.XtraLayout
 {
-    public enum SizeConstraintsType { Default, SupportHorzAlignment, Custom }
-    public enum TextAlignModeItem { UseParentOptions, AutoSize, CustomSize, UseParentOptionsAndCustomSize }
-    public enum TextAlignModeGroup { UseParentOptions, AlignLocal, AlignWithChildren, AutoSize, CustomSize }
+    public enum SizeConstraintsType { Default, Custom }
+    public enum TextAlignModeItem { UseParentOptions, AutoSize, CustomSize }
 
-    public partial class OptionsTableLayoutItem { public int ColumnIndex { get; set; } public int RowIndex { get; set; } public int ColumnSpan { get; set; } = 1; public int RowSpan { get; set; } = 1; }
+    public partial class OptionsTableLayoutItem { public int ColumnIndex { get; set; } public int RowIndex { get; set; } }
     public partial class OptionsCustomizationForm
     {
         public Rectangle DesignTimeCustomizationFormPositionAndSize { get; set; }
-        public bool ShowPropertyGrid { get; set; }
-        public bool ShowLoadButton { get; set; } = true;
-        public bool ShowSaveButton { get; set; } = true;
     }
     public partial class LayoutOptionsView
     {
         public bool HighlightFocusedItem { get; set; }
-        public bool UseDefaultDragAndDropRendering { get; set; } = true;
-        public bool AlwaysScrollActiveControlIntoView { get; set; } = true;
-        public bool ShareLookAndFeelWithChildren { get; set; } = true;
-        public bool EnableIndentsInGroupsWithoutBorders { get; set; }
-        public bool UseParentAutoScaleFactor { get; set; }
-        public bool AllowItemSkinning { get; set; } = true;
     }
-    public partial class OptionsItemText { public int TextToControlDistance { get; set; } = 5; public TextAlignModeGroup TextAlignMode { get; set; } }
     public partial class TabAppearance
     {
         public AppearanceObject HeaderActive { get; } = new AppearanceObject();
-        public AppearanceObject Header { get; } = new AppearanceObject();
-        public AppearanceObject PageClient { get; } = new AppearanceObject();
     }
 
     /// <summary>An item of a layout: its place in its group (Location, Size as designed) and visibility.</summary>
@@ -70,8 +54,6 @@ namespace DevExpress.XtraLayout
         public Point Location { get; set; }
         public Size Size { get; set; }
         public int Width { get => Size.Width; set => Size = new Size(value, Size.Height); }
-        public int Height { get => Size.Height; set => Size = new Size(Size.Width, value); }
-        public Rectangle Bounds => new Rectangle(Location, Size);
         public LayoutVisibility Visibility { get => visibility; set { visibility = value; Relayout(); } }
         public bool Visible => visibility != LayoutVisibility.Never && visibility != LayoutVisibility.OnlyInCustomization;
         public bool TextVisible { get; set; } = true;
@@ -80,25 +62,15 @@ namespace DevExpress.XtraLayout
         public int TextToControlDistance { get; set; } = 5;
         public TextAlignModeItem TextAlignMode { get; set; }
         public DevExpress.XtraLayout.Utils.Padding Padding { get; set; } = new DevExpress.XtraLayout.Utils.Padding(2);
-        public DevExpress.XtraLayout.Utils.Padding Spacing { get; set; }
         public AppearanceObject AppearanceItemCaption { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceItemCaptionDisabled { get; } = new AppearanceObject();
         public bool AllowHotTrack { get; set; } = true;
-        public bool AllowHtmlStringInCaption { get; set; }
         public object Tag { get; set; }
-        public object Image { get; set; }
-        public object ImageOptions { get; set; }
-        public object OptionsToolTip { get; set; }
         public OptionsTableLayoutItem OptionsTableLayoutItem { get; } = new OptionsTableLayoutItem();
         public LayoutControlGroup Parent { get; internal set; }
         public virtual LayoutControl Owner => Parent?.Owner;
-        public bool IsHidden => !Visible;
         protected void Relayout() => Owner?.RequestLayout();
         public void BeginInit() { }
         public void EndInit() { }
-        public void HideToCustomization() => Visibility = LayoutVisibility.Never;
-        public void RestoreFromCustomization() => Visibility = LayoutVisibility.Always;
-        internal virtual IEnumerable<BaseLayoutItem> Children => Enumerable.Empty<BaseLayoutItem>();
         internal virtual bool FixedWidth => false;
         internal virtual bool FixedHeight => false;
     }
@@ -107,15 +79,10 @@ namespace DevExpress.XtraLayout
     {
         Control control;
         public LayoutControlItem() { }
-        public LayoutControlItem(LayoutControl layoutControl, Control control) { this.control = control; layoutControl?.Root?.AddItem(this); }
         public Control Control { get => control; set { control = value; Relayout(); } }
         public Size MinSize { get; set; }
         public Size MaxSize { get; set; }
         public SizeConstraintsType SizeConstraintsType { get; set; }
-        public ContentAlignment ContentHorzAlignment { get; set; }
-        public ContentAlignment ContentVertAlignment { get; set; }
-        public bool ContentVisible { get; set; } = true;
-        public LayoutType TextLocationType { get; set; }
         internal Label CaptionLabel;
         internal bool? Shown;
         internal override bool FixedWidth =>
@@ -148,13 +115,7 @@ namespace DevExpress.XtraLayout
     {
         readonly LayoutControlGroup owner;
         internal LayoutGroupItemCollection(LayoutControlGroup owner) { this.owner = owner; }
-        public BaseLayoutItem this[int index] => (BaseLayoutItem)List[index];
-        public int Add(BaseLayoutItem item) { item.Parent = owner; int i = List.Add(item); owner.Owner?.RequestLayout(); return i; }
         public void AddRange(BaseLayoutItem[] items) { foreach (var i in items) { i.Parent = owner; List.Add(i); } owner.Owner?.RequestLayout(); }
-        public void Remove(BaseLayoutItem item) { List.Remove(item); owner.Owner?.RequestLayout(); }
-        public bool Contains(BaseLayoutItem item) => List.Contains(item);
-        public int IndexOf(BaseLayoutItem item) => List.IndexOf(item);
-        public BaseLayoutItem FindByName(string name) => List.Cast<BaseLayoutItem>().FirstOrDefault(i => i.Name == name);
     }
 
     public partial class LayoutControlGroup : BaseLayoutItem
@@ -168,47 +129,19 @@ namespace DevExpress.XtraLayout
         public DefaultBoolean EnableIndentsWithoutBorders { get; set; }
         public TabAppearance AppearanceTabPage { get; } = new TabAppearance();
         public AppearanceObject AppearanceGroup { get; } = new AppearanceObject();
-        public OptionsItemText OptionsItemText { get; } = new OptionsItemText();
-        public LayoutType DefaultLayoutType { get; set; }
-        public bool Expanded { get; set; } = true;
-        public bool ExpandButtonVisible { get; set; }
-        public int TabPageWidth { get; set; }
-        public LayoutMode LayoutMode { get; set; }
-        public object OptionsTableLayoutGroup { get; set; }
-        public LayoutControlItem AddItem() { var i = new LayoutControlItem(); AddItem(i); return i; }
-        public LayoutControlItem AddItem(string text, Control control) { var i = new LayoutControlItem { Text = text, Control = control, Size = control.Size, Location = new Point(0, Items.Cast<BaseLayoutItem>().Select(x => x.Location.Y + x.Size.Height).DefaultIfEmpty(0).Max()) }; AddItem(i); if (control.Parent == null) Owner?.Controls.Add(control); return i; }
-        public BaseLayoutItem AddItem(BaseLayoutItem item) { Items.Add(item); return item; }
-        public LayoutControlGroup AddGroup(string text = "") { var g = new LayoutControlGroup { Text = text }; Items.Add(g); return g; }
-        public TabbedControlGroup AddTabbedGroup() { var t = new TabbedControlGroup(); Items.Add(t); return t; }
-        public void AppendChild(BaseLayoutItem item) => Items.Add(item);
-        public void RemoveChild(BaseLayoutItem item) { Items.Remove(item); if (item is LayoutControlItem li && li.Control != null) li.Control.Visible = false; }
-        public void Remove(BaseLayoutItem item) => RemoveChild(item);
-        public void BeginUpdate() { }
-        public void EndUpdate() => Owner?.RequestLayout();
-        internal override IEnumerable<BaseLayoutItem> Children => Items.Cast<BaseLayoutItem>();
         internal override bool FixedWidth => Items.Count > 0 && Items.Cast<BaseLayoutItem>().All(i => i.FixedWidth);
         internal override bool FixedHeight => Items.Count > 0 && Items.Cast<BaseLayoutItem>().All(i => i.FixedHeight);
     }
-    public enum LayoutMode { Regular, Flow, Table }
 
-    public partial class LayoutTabPageChangedEventArgs : EventArgs
-    {
-        public LayoutTabPageChangedEventArgs(LayoutGroup prevPage, LayoutGroup page) { PrevPage = prevPage; Page = page; }
-        public LayoutGroup PrevPage { get; }
-        public LayoutGroup Page { get; }
-    }
+    public partial class LayoutTabPageChangedEventArgs : EventArgs { }
     public delegate void LayoutTabPageChangedEventHandler(object sender, LayoutTabPageChangedEventArgs e);
-    public partial class LayoutGroup : LayoutControlGroup { }
 
     public partial class TabbedGroupPageCollection : CollectionBase
     {
         readonly TabbedControlGroup owner;
         internal TabbedGroupPageCollection(TabbedControlGroup owner) { this.owner = owner; }
         public LayoutControlGroup this[int index] => (LayoutControlGroup)List[index];
-        public int Add(LayoutControlGroup page) { page.OwnerTab = owner; int i = List.Add(page); owner.Owner?.RequestLayout(); return i; }
         public void AddRange(BaseLayoutItem[] pages) { foreach (LayoutControlGroup p in pages) { p.OwnerTab = owner; List.Add(p); } owner.Owner?.RequestLayout(); }
-        public int IndexOf(LayoutControlGroup page) => List.IndexOf(page);
-        public void Remove(LayoutControlGroup page) => List.Remove(page);
     }
 
     /// <summary>Pages of layout groups under a tab strip; only the selected page's items show.</summary>
@@ -220,7 +153,6 @@ namespace DevExpress.XtraLayout
         public TabbedGroupPageCollection TabPages { get; }
         public TabAppearance AppearanceTabPage { get; } = new TabAppearance();
         public event LayoutTabPageChangedEventHandler SelectedPageChanged;
-        public event LayoutTabPageChangingEventHandler SelectedPageChanging;
         public LayoutControlGroup SelectedTabPage
         {
             get => selected ?? (TabPages.Count > 0 ? TabPages[0] : null);
@@ -228,27 +160,15 @@ namespace DevExpress.XtraLayout
             {
                 var prev = SelectedTabPage;
                 if (value == prev && selected != null) return;
-                var changing = new LayoutTabPageChangingEventArgs(prev, value);
-                SelectedPageChanging?.Invoke(this, changing);
-                if (changing.Cancel) return;
                 selected = value;
                 Relayout();
-                if (value != prev) SelectedPageChanged?.Invoke(this, new LayoutTabPageChangedEventArgs(prev as LayoutGroup, value as LayoutGroup));
+                if (value != prev) SelectedPageChanged?.Invoke(this, new LayoutTabPageChangedEventArgs());
             }
         }
-        public int SelectedTabPageIndex { get => TabPages.IndexOf(SelectedTabPage); set { if (value >= 0 && value < TabPages.Count) SelectedTabPage = TabPages[value]; } }
         public bool ShowTabHeader { get; set; } = true;
-        internal override IEnumerable<BaseLayoutItem> Children => TabPages.Cast<BaseLayoutItem>();
         internal override bool FixedWidth => false;
         internal override bool FixedHeight => TabPages.Count > 0 && TabPages.Cast<BaseLayoutItem>().All(p => p.FixedHeight);
     }
-    public partial class LayoutTabPageChangingEventArgs : CancelEventArgs
-    {
-        public LayoutTabPageChangingEventArgs(LayoutControlGroup prevPage, LayoutControlGroup page) { PrevPage = prevPage; Page = page; }
-        public LayoutControlGroup PrevPage { get; }
-        public LayoutControlGroup Page { get; }
-    }
-    public delegate void LayoutTabPageChangingEventHandler(object sender, LayoutTabPageChangingEventArgs e);
 
     /// <summary>The container: places the items of Root over its client area.</summary>
     public partial class LayoutControl : ContainerControl, ISupportInitialize
@@ -259,28 +179,13 @@ namespace DevExpress.XtraLayout
         public LayoutControl() { SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); }
         public LayoutControlGroup Root
         {
-            get => root ?? (root = new LayoutControlGroup { RootOwner = this, GroupBordersVisible = false, TextVisible = false });
             set { root = value; if (value != null) value.RootOwner = this; RequestLayout(); }
         }
         public bool AllowCustomization { get; set; } = true;
         public LayoutOptionsView OptionsView { get; } = new LayoutOptionsView();
         public OptionsCustomizationForm OptionsCustomizationForm { get; } = new OptionsCustomizationForm();
-        public OptionsItemText OptionsItemText { get; } = new OptionsItemText();
-        public object OptionsFocus { get; set; }
-        public object OptionsSerialization { get; set; }
-        public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public bool IsUpdateLocked => initializing;
         public void BeginInit() => initializing = true;
         public void EndInit() { initializing = false; RequestLayout(); }
-        public void BeginUpdate() => initializing = true;
-        public void EndUpdate() => EndInit();
-        public void BestFit() => RequestLayout();
-        public void Refresh(bool layout) => RequestLayout();
-        public LayoutControlItem GetItemByControl(Control control) => AllItems(Root).OfType<LayoutControlItem>().FirstOrDefault(i => i.Control == control);
-        public void ShowCustomizationForm() { }
-        public void HideCustomizationForm() { }
-        static IEnumerable<BaseLayoutItem> AllItems(BaseLayoutItem item) => new[] { item }.Concat(item.Children.SelectMany(AllItems));
 
         internal void RequestLayout() { if (!initializing && !layingOut && IsHandleCreated) PerformLayout(); }
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); PerformLayout(); }

@@ -15,15 +15,14 @@ using DevExpress.XtraEditors.Mask;
 
 namespace DevExpress.XtraEditors.Controls
 {
-    public enum ButtonPredefines { Glyph, Ellipsis, Combo, DropDown, SpinUp, SpinDown, SpinLeft, SpinRight, Close, OK, Delete, Plus, Minus, Redo, Undo, Down, Up, Left, Right, Clear, Search, Separator, OpenRead }
+    public enum ButtonPredefines { Glyph, Ellipsis, Combo, DropDown, SpinUp, SpinDown, Close, OK, Delete, Plus, Minus, Undo, Down, Up, Left, Right, Clear, Search, Separator, OpenRead }
     public enum TextEditStyles { Standard, DisableTextEditor, HideTextEditor }
-    public enum BorderStyles { Default, NoBorder, Simple, Flat, HotFlat, UltraFlat, Style3D, Office2003 }
-    public enum SearchMode { AutoFilter, AutoComplete, OnlyInPopup, AutoSearch }
-    public enum BestFitMode { None, BestFit, BestFitResizePopup }
+    public enum BorderStyles { Default, NoBorder, Simple, Flat, Office2003 }
+    public enum SearchMode { AutoFilter, AutoComplete }
+    public enum BestFitMode { None, BestFitResizePopup }
     public enum EditValueChangedFiringMode { Default, Buffered }
-    public enum PictureSizeMode { Clip, Stretch, Zoom, StretchHorizontal, StretchVertical, Squeeze }
+    public enum PictureSizeMode { Clip, Stretch, Zoom, Squeeze }
     public enum CameraMenuItemVisibility { Auto, Always, Never }
-    public enum PopupCloseMode { Normal, Cancel, Immediate, ButtonClick, CloseUpKey }
 
     /// <summary>A button shown beside an editor's text; a click raises the editor's ButtonClick.</summary>
     public partial class EditorButton
@@ -45,19 +44,16 @@ namespace DevExpress.XtraEditors.Controls
         public bool Enabled { get => enabled; set { enabled = value; Collection?.OnChanged(); } }
         public bool Visible { get => visible; set { visible = value; Collection?.OnChanged(); } }
         public bool IsLeft { get; set; }
-        public bool IsDefaultButton { get; set; }
         public EditorButtonImageOptions ImageOptions { get; set; } = new EditorButtonImageOptions();
         public KeyShortcut Shortcut { get; set; }
         public string ToolTip { get; set; }
         public object Tag { get; set; }
-        public int Index => Collection?.IndexOf(this) ?? -1;
     }
     public partial class EditorButtonImageOptions
     {
         public Image Image { get; set; }
         public DevExpress.Utils.Svg.SvgImage SvgImage { get; set; }
         public Size SvgImageSize { get; set; }
-        public ImageAlignToText ImageToTextAlignment { get; set; }
     }
     public partial class EditorButtonCollection : CollectionBase
     {
@@ -66,9 +62,6 @@ namespace DevExpress.XtraEditors.Controls
         public EditorButton this[int index] => (EditorButton)List[index];
         public int Add(EditorButton button) { button.Collection = this; int i = List.Add(button); return i; }
         public void AddRange(EditorButton[] buttons) { foreach (var b in buttons) Add(b); }
-        public void Insert(int index, EditorButton button) { button.Collection = this; List.Insert(index, button); }
-        public int IndexOf(EditorButton button) => List.IndexOf(button);
-        public void Remove(EditorButton button) => List.Remove(button);
         internal void Assign(EditorButtonCollection source)
         {
             Clear();
@@ -86,39 +79,24 @@ namespace DevExpress.XtraEditors.Controls
     }
     public delegate void ButtonPressedEventHandler(object sender, ButtonPressedEventArgs e);
 
-    public partial class ClosedEventArgs : EventArgs
-    {
-        public ClosedEventArgs(PopupCloseMode closeMode) { CloseMode = closeMode; }
-        public PopupCloseMode CloseMode { get; }
-    }
+    public partial class ClosedEventArgs : EventArgs { }
     public delegate void ClosedEventHandler(object sender, ClosedEventArgs e);
     public partial class CloseUpEventArgs : EventArgs
     {
-        public CloseUpEventArgs(object value, bool acceptValue, PopupCloseMode closeMode = PopupCloseMode.Normal) { Value = value; AcceptValue = acceptValue; CloseMode = closeMode; }
+        public CloseUpEventArgs(object value, bool acceptValue) { Value = value; AcceptValue = acceptValue; }
         public object Value { get; set; }
         public bool AcceptValue { get; set; }
-        public PopupCloseMode CloseMode { get; }
     }
     public delegate void CloseUpEventHandler(object sender, CloseUpEventArgs e);
-    public partial class ChangingEventArgs : CancelEventArgs
-    {
-        public ChangingEventArgs(object oldValue, object newValue) { OldValue = oldValue; NewValue = newValue; }
-        public object OldValue { get; }
-        public object NewValue { get; set; }
-    }
-    public delegate void ChangingEventHandler(object sender, ChangingEventArgs e);
 
     /// <summary>A column the lookup's drop-down shows.</summary>
     public partial class LookUpColumnInfo
     {
-        public LookUpColumnInfo() { }
-        public LookUpColumnInfo(string fieldName) { FieldName = fieldName; Caption = fieldName; }
         public LookUpColumnInfo(string fieldName, string caption) { FieldName = fieldName; Caption = caption; }
         public LookUpColumnInfo(string fieldName, string caption, int width) : this(fieldName, caption) { Width = width; }
         public LookUpColumnInfo(string fieldName, string caption, int width, FormatType formatType, string formatString, bool visible,
             HorzAlignment alignment, DevExpress.Data.ColumnSortOrder sortOrder, DefaultBoolean allowSort) : this(fieldName, caption, width)
         { FormatType = formatType; FormatString = formatString; Visible = visible; Alignment = alignment; SortOrder = sortOrder; }
-        public LookUpColumnInfo(string fieldName, int width, string caption) : this(fieldName, caption, width) { }
         public string FieldName { get; set; }
         public string Caption { get; set; }
         public int Width { get; set; } = 20;
@@ -130,11 +108,9 @@ namespace DevExpress.XtraEditors.Controls
     }
     public partial class LookUpColumnInfoCollection : CollectionBase
     {
-        public LookUpColumnInfo this[int index] => (LookUpColumnInfo)List[index];
         public LookUpColumnInfo this[string fieldName] => List.Cast<LookUpColumnInfo>().FirstOrDefault(c => string.Equals(c.FieldName, fieldName, StringComparison.OrdinalIgnoreCase));
         public int Add(LookUpColumnInfo column) => List.Add(column);
         public void AddRange(LookUpColumnInfo[] columns) { foreach (var c in columns) Add(c); }
-        public void Remove(LookUpColumnInfo column) => List.Remove(column);
     }
 
     /// <summary>The items of a combo box.</summary>
@@ -144,60 +120,26 @@ namespace DevExpress.XtraEditors.Controls
         public object this[int index] { get => List[index]; set => List[index] = value; }
         public int Add(object item) => List.Add(item);
         public void AddRange(object[] items) { foreach (var i in items) List.Add(i); }
-        public void AddRange(ICollection items) { foreach (var i in items) List.Add(i); }
-        public void Insert(int index, object item) => List.Insert(index, item);
         public int IndexOf(object item) => List.IndexOf(item);
-        public bool Contains(object item) => List.Contains(item);
-        public void Remove(object item) => List.Remove(item);
-        public void BeginUpdate() { }
-        public void EndUpdate() { }
         protected override void OnClearComplete() => Changed?.Invoke(this, EventArgs.Empty);
         protected override void OnInsertComplete(int index, object value) => Changed?.Invoke(this, EventArgs.Empty);
         protected override void OnRemoveComplete(int index, object value) => Changed?.Invoke(this, EventArgs.Empty);
     }
-    public partial class ImageComboBoxItem
-    {
-        public ImageComboBoxItem() { }
-        public ImageComboBoxItem(string description, object value, int imageIndex) { Description = description; Value = value; ImageIndex = imageIndex; }
-        public ImageComboBoxItem(string description, object value) : this(description, value, -1) { }
-        public ImageComboBoxItem(object value) : this(Convert.ToString(value), value, -1) { }
-        public string Description { get; set; }
-        public object Value { get; set; }
-        public int ImageIndex { get; set; }
-        public override string ToString() => Description;
-    }
-    public partial class ImageComboBoxItemCollection : ComboBoxItemCollection { }
 
     /// <summary>An item of a checked list (check box list or checked combo box).</summary>
     public partial class CheckedListBoxItem
     {
-        public CheckedListBoxItem() { }
-        public CheckedListBoxItem(object value) { Value = value; }
         public CheckedListBoxItem(object value, string description) { Value = value; Description = description; }
-        public CheckedListBoxItem(object value, string description, CheckState checkState) : this(value, description) { CheckState = checkState; }
-        public CheckedListBoxItem(object value, string description, CheckState checkState, bool enabled) : this(value, description, checkState) { Enabled = enabled; }
-        public CheckedListBoxItem(object value, bool isChecked) : this(value) { CheckState = isChecked ? CheckState.Checked : CheckState.Unchecked; }
         public object Value { get; set; }
         public string Description { get; set; }
         public CheckState CheckState { get; set; }
-        public bool Enabled { get; set; } = true;
-        public object Tag { get; set; }
         public override string ToString() => Description ?? Convert.ToString(Value);
     }
     public partial class CheckedListBoxItemCollection : CollectionBase
     {
         internal event EventHandler Changed;
-        public CheckedListBoxItem this[int index] => (CheckedListBoxItem)List[index];
-        public CheckedListBoxItem this[object value] => List.Cast<CheckedListBoxItem>().FirstOrDefault(i => Equals(i.Value, value));
         public int Add(CheckedListBoxItem item) => List.Add(item);
-        public int Add(object value) => Add(value as CheckedListBoxItem ?? new CheckedListBoxItem(value));
         public int Add(object value, string description) => Add(new CheckedListBoxItem(value, description));
-        public int Add(object value, string description, CheckState checkState, bool enabled) => Add(new CheckedListBoxItem(value, description, checkState, enabled));
-        public int Add(object value, bool isChecked) => Add(new CheckedListBoxItem(value, isChecked));
-        public void AddRange(CheckedListBoxItem[] items) { foreach (var i in items) Add(i); }
-        public void Remove(CheckedListBoxItem item) => List.Remove(item);
-        public void BeginUpdate() { }
-        public void EndUpdate() => Changed?.Invoke(this, EventArgs.Empty);
         public List<object> GetCheckedValues() => List.Cast<CheckedListBoxItem>().Where(i => i.CheckState == CheckState.Checked).Select(i => i.Value).ToList();
         protected override void OnClearComplete() => Changed?.Invoke(this, EventArgs.Empty);
         protected override void OnInsertComplete(int index, object value) => Changed?.Invoke(this, EventArgs.Empty);
@@ -205,20 +147,15 @@ namespace DevExpress.XtraEditors.Controls
 
     public partial class RadioGroupItem
     {
-        public RadioGroupItem() { }
         public RadioGroupItem(object value, string description) { Value = value; Description = description; }
-        public RadioGroupItem(object value, string description, bool enabled) : this(value, description) { Enabled = enabled; }
-        public RadioGroupItem(object value, string description, bool enabled, object tag) : this(value, description, enabled) { Tag = tag; }
         public object Value { get; set; }
         public string Description { get; set; }
         public bool Enabled { get; set; } = true;
-        public object Tag { get; set; }
     }
     public partial class RadioGroupItemCollection : CollectionBase
     {
         internal event EventHandler Changed;
         public RadioGroupItem this[int index] => (RadioGroupItem)List[index];
-        public int Add(RadioGroupItem item) => List.Add(item);
         public void AddRange(RadioGroupItem[] items) { foreach (var i in items) List.Add(i); }
         public int GetItemIndexByValue(object value) { for (int i = 0; i < Count; i++) if (Equals(this[i].Value, value) || Convert.ToString(this[i].Value) == Convert.ToString(value)) return i; return -1; }
         protected override void OnClearComplete() => Changed?.Invoke(this, EventArgs.Empty);
@@ -228,44 +165,31 @@ namespace DevExpress.XtraEditors.Controls
 
 namespace DevExpress.XtraEditors.Mask
 {
-    public enum MaskType { None, DateTime, DateTimeAdvancingCaret, Numeric, RegEx, Regular, Simple, Custom, DateTimeOffset, TimeSpan }
     public partial class MaskProperties
     {
         public string EditMask { get; set; } = "";
-        public MaskType MaskType { get; set; }
         public bool UseMaskAsDisplayFormat { get; set; }
-        public bool SaveLiteral { get; set; } = true;
-        public bool ShowPlaceHolders { get; set; } = true;
-        public char PlaceHolder { get; set; } = '_';
-        public bool IgnoreMaskBlank { get; set; } = true;
-        public bool BeepOnError { get; set; }
-        public System.Globalization.CultureInfo Culture { get; set; }
-        public AutoCompleteType AutoComplete { get; set; }
     }
-    public enum AutoCompleteType { Default, None, Strong, Optimistic }
     /// <summary>The newer mask settings: named values (the code sets "mask").</summary>
     public partial class MaskSettings
     {
         readonly Dictionary<string, object> values = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
         public void Set(string name, object value) => values[name] = value;
         public object Get(string name) => values.TryGetValue(name, out var v) ? v : null;
-        public string MaskExpression { get => Convert.ToString(Get("mask")); set => Set("mask", value); }
     }
 }
 
 namespace DevExpress.XtraEditors
 {
-    public enum ImageAlignToText { None, LeftTop, LeftCenter, LeftBottom, RightTop, RightCenter, RightBottom, TopLeft, TopCenter, TopRight, BottomLeft, BottomCenter, BottomRight }
-    public enum PopupWidthMode { Default, ContentWidth, UseEditorWidth }
-    public enum TokenEditMode { Default, Manual, TokenList }
+    public enum ImageAlignToText { None, LeftCenter, TopLeft, TopCenter, TopRight, BottomLeft, BottomCenter, BottomRight }
+    public enum PopupWidthMode { Default, UseEditorWidth }
+    public enum TokenEditMode { Default, Manual }
     public enum LabelAutoSizeMode { Default, None, Horizontal, Vertical }
-    public enum ProgressViewStyle { Broken, Solid }
-    public enum ShowButtonModeEnum { Default, ShowAlways, ShowForFocusedRow, ShowForFocusedCell, ShowOnlyInEditor }
 }
 
 namespace DevExpress.XtraEditors.Repository
 {
-    public enum ZoomingOperationMode { Default, MouseWheel, ControlMouseWheel }
+    public enum ZoomingOperationMode { Default, MouseWheel }
 
     /// <summary>Settings shared by all editors; editors and grid columns read them.</summary>
     public partial class RepositoryItem : Component, ISupportInitialize
@@ -281,13 +205,8 @@ namespace DevExpress.XtraEditors.Repository
         public object Tag { get; set; }
         public BorderStyles BorderStyle { get; set; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceReadOnly { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceFocused { get; } = new AppearanceObject();
         public FormatInfo DisplayFormat { get; } = new FormatInfo();
         public FormatInfo EditFormat { get; } = new FormatInfo();
-        public Control OwnerControl => OwnerEdit;
-        public string EditorTypeName => GetType().Name.Replace("RepositoryItem", "");
         /// <summary>Copies the settings of another item of the same kind.</summary>
         public virtual void Assign(RepositoryItem item)
         {
@@ -305,11 +224,6 @@ namespace DevExpress.XtraEditors.Repository
         public bool IsLoading => initCount > 0;
         public void BeginInit() => initCount++;
         public void EndInit() { if (initCount > 0) initCount--; OnPropertiesChanged(); }
-        public virtual RepositoryItem CreateEditorCopy() { var c = (RepositoryItem)Activator.CreateInstance(GetType()); c.Assign(this); return c; }
-        public event EventHandler EditValueChanged;
-        public event ChangingEventHandler EditValueChanging;
-        internal void RaiseEditValueChanged(object sender, EventArgs e) => EditValueChanged?.Invoke(sender, e);
-        internal bool RaiseEditValueChanging(object sender, ChangingEventArgs e) { EditValueChanging?.Invoke(sender, e); return !e.Cancel; }
     }
 
     public partial class RepositoryItemTextEdit : RepositoryItem
@@ -320,14 +234,9 @@ namespace DevExpress.XtraEditors.Repository
         public MaskSettings MaskSettings { get; } = new MaskSettings();
         public string NullText { get; set; } = "";
         public string NullValuePrompt { get; set; } = "";
-        public bool NullValuePromptShowForEmptyValue { get; set; }
         public DefaultBoolean AllowNullInput { get; set; }
         public int EditValueChangedDelay { get; set; }
         public EditValueChangedFiringMode EditValueChangedFiringMode { get; set; }
-        public CharacterCasing CharacterCasing { get; set; }
-        public char PasswordChar { get; set; }
-        public bool UseSystemPasswordChar { get; set; }
-        public bool AllowHtmlDraw { get; set; }
         public override void Assign(RepositoryItem item)
         {
             base.Assign(item);
@@ -349,14 +258,7 @@ namespace DevExpress.XtraEditors.Repository
             return Convert.ToString(editValue);
         }
     }
-    public partial class RepositoryItemMemoEdit : RepositoryItemTextEdit
-    {
-        public ScrollBars ScrollBars { get; set; } = ScrollBars.Vertical;
-        public bool WordWrap { get; set; } = true;
-        public bool AcceptsReturn { get; set; } = true;
-        public bool AcceptsTab { get; set; }
-        public int LinesCount { get; set; }
-    }
+    public partial class RepositoryItemMemoEdit : RepositoryItemTextEdit { }
     public partial class RepositoryItemButtonEdit : RepositoryItemTextEdit
     {
         TextEditStyles textEditStyle;
@@ -365,8 +267,7 @@ namespace DevExpress.XtraEditors.Repository
         public TextEditStyles TextEditStyle { get => textEditStyle; set { textEditStyle = value; OnPropertiesChanged(); } }
         public BorderStyles ButtonsStyle { get; set; }
         public event ButtonPressedEventHandler ButtonClick;
-        public event ButtonPressedEventHandler ButtonPressed;
-        internal void RaiseButtonClick(object sender, ButtonPressedEventArgs e) { ButtonPressed?.Invoke(sender, e); ButtonClick?.Invoke(sender, e); }
+        internal void RaiseButtonClick(object sender, ButtonPressedEventArgs e) => ButtonClick?.Invoke(sender, e);
         public override void Assign(RepositoryItem item)
         {
             base.Assign(item);
@@ -376,55 +277,27 @@ namespace DevExpress.XtraEditors.Repository
     public partial class RepositoryItemPopupBase : RepositoryItemButtonEdit
     {
         public Size PopupFormSize { get; set; }
-        public Size PopupFormMinSize { get; set; }
         public bool CloseOnLostFocus { get; set; } = true;
-        public bool CloseOnOuterMouseClick { get; set; } = true;
-        public bool ShowPopupCloseButton { get; set; }
         public PopupWidthMode PopupWidthMode { get; set; }
-        public int PopupWidth { get; set; }
         public int DropDownRows { get; set; } = 7;
-        public bool ShowDropDown { get; set; } = true;
         public AppearanceObject AppearanceDropDown { get; } = new AppearanceObject();
-        public event EventHandler Popup;
-        public event CloseUpEventHandler CloseUp;
-        public event ClosedEventHandler Closed;
-        internal void RaisePopup(object s) => Popup?.Invoke(s, EventArgs.Empty);
-        internal void RaiseCloseUp(object s, CloseUpEventArgs e) => CloseUp?.Invoke(s, e);
-        internal void RaiseClosed(object s, ClosedEventArgs e) => Closed?.Invoke(s, e);
     }
     public partial class RepositoryItemComboBox : RepositoryItemPopupBase
     {
         public RepositoryItemComboBox() { Items.Changed += (s, e) => OnPropertiesChanged(); }
         public ComboBoxItemCollection Items { get; } = new ComboBoxItemCollection();
-        public bool Sorted { get; set; }
-        public bool AutoComplete { get; set; } = true;
         public override void Assign(RepositoryItem item)
         {
             base.Assign(item);
             if (item is RepositoryItemComboBox c) { Items.Clear(); foreach (var i in c.Items) Items.Add(i); }
         }
     }
-    public partial class RepositoryItemImageComboBox : RepositoryItemComboBox
-    {
-        public object SmallImages { get; set; }
-        public object LargeImages { get; set; }
-        public HorzAlignment GlyphAlignment { get; set; }
-        public override string GetDisplayText(object editValue)
-        {
-            foreach (var i in Items) if (i is ImageComboBoxItem ic && Equals(ic.Value, editValue)) return ic.Description;
-            return base.GetDisplayText(editValue);
-        }
-    }
+    public partial class RepositoryItemImageComboBox : RepositoryItemComboBox { }
     public partial class RepositoryItemDateEdit : RepositoryItemPopupBase
     {
         public RepositoryItemDateEdit() { DisplayFormat.FormatType = FormatType.DateTime; DisplayFormat.FormatString = "d"; }
         public RepositoryItemDateEdit CalendarTimeProperties => calendarTime ?? (calendarTime = new RepositoryItemTimeEdit());
         RepositoryItemDateEdit calendarTime;
-        public DateTime MinValue { get; set; }
-        public DateTime MaxValue { get; set; }
-        public DefaultBoolean ShowClear { get; set; }
-        public DefaultBoolean ShowToday { get; set; }
-        public bool CalendarTimeEditing { get; set; }
         public override string GetDisplayText(object editValue)
         {
             if (editValue is DateTime d) { var f = FormatFor(); return d.ToString(string.IsNullOrEmpty(f) ? "d" : f); }
@@ -438,7 +311,6 @@ namespace DevExpress.XtraEditors.Repository
         public decimal MaxValue { get; set; }
         public decimal Increment { get; set; } = 1;
         public bool IsFloatValue { get; set; } = true;
-        public bool AllowMouseWheel { get; set; } = true;
         /// <summary>Keeps a value inside MinValue..MaxValue (no limit while both are 0).</summary>
         internal decimal Clamp(decimal v)
         {
@@ -453,17 +325,8 @@ namespace DevExpress.XtraEditors.Repository
         public bool AutoWidth { get; set; }
         public bool AllowGrayed { get; set; }
         public object ValueChecked { get; set; } = true;
-        public object ValueUnchecked { get; set; } = false;
-        public object ValueGrayed { get; set; }
-        public HorzAlignment GlyphAlignment { get; set; }
-        public int CheckStyle { get; set; }
         public event EventHandler CheckedChanged;
         internal void RaiseCheckedChanged(object sender, EventArgs e) => CheckedChanged?.Invoke(sender, e);
-        public override void Assign(RepositoryItem item)
-        {
-            base.Assign(item);
-            if (item is RepositoryItemCheckEdit c) { caption = c.Caption; ValueChecked = c.ValueChecked; ValueUnchecked = c.ValueUnchecked; }
-        }
     }
     public partial class RepositoryItemLookUpEditBase : RepositoryItemPopupBase
     {
@@ -475,13 +338,6 @@ namespace DevExpress.XtraEditors.Repository
         public SearchMode SearchMode { get; set; }
         public bool ShowFooter { get; set; } = true;
         public bool ShowHeader { get; set; } = true;
-        public bool ImmediatePopup { get; set; }
-        public int PopupWidth2 { get; set; }
-        public override void Assign(RepositoryItem item)
-        {
-            base.Assign(item);
-            if (item is RepositoryItemLookUpEditBase l) { dataSource = l.DataSource; displayMember = l.DisplayMember; valueMember = l.ValueMember; }
-        }
         /// <summary>The rows of the data source, as row objects (DataRowView for a table).</summary>
         internal IList Rows()
         {
@@ -509,7 +365,6 @@ namespace DevExpress.XtraEditors.Repository
         /// <summary>The data-source row whose ValueMember equals the value.</summary>
         public object GetDataSourceRowByKeyValue(object keyValue) => Rows().Cast<object>().FirstOrDefault(r => SameValue(Field(r, valueMember), keyValue));
         public object GetDataSourceValue(string fieldName, int rowIndex) { var rows = Rows(); return rowIndex >= 0 && rowIndex < rows.Count ? Field(rows[rowIndex], fieldName) : null; }
-        public object GetDataSourceValue(object keyValue, string fieldName) => Field(GetDataSourceRowByKeyValue(keyValue), fieldName);
         public object GetKeyValue(int rowIndex) => GetDataSourceValue(valueMember, rowIndex);
         public int GetDataSourceRowIndex(object keyValue) { var rows = Rows(); for (int i = 0; i < rows.Count; i++) if (SameValue(Field(rows[i], valueMember), keyValue)) return i; return -1; }
         internal string GetDisplayTextOf(object row, LookUpColumnInfo column)
@@ -517,7 +372,6 @@ namespace DevExpress.XtraEditors.Repository
             var v = Field(row, column.FieldName);
             return !string.IsNullOrEmpty(column.FormatString) && v is IFormattable f ? f.ToString(column.FormatString, null) : Convert.ToString(v);
         }
-        public object GetDisplayValueByKeyValue(object keyValue) => Field(GetDataSourceRowByKeyValue(keyValue), displayMember);
         public override string GetDisplayText(object editValue)
         {
             if (editValue == null || editValue is DBNull) return NullText ?? "";
@@ -528,30 +382,17 @@ namespace DevExpress.XtraEditors.Repository
     public partial class RepositoryItemLookUpEdit : RepositoryItemLookUpEditBase
     {
         public LookUpColumnInfoCollection Columns { get; } = new LookUpColumnInfoCollection();
-        public bool AutoSearchColumnIndex { get; set; }
-        public bool ThrowExceptionOnInvalidLookUpEditValueType { get; set; }
-        public override void Assign(RepositoryItem item)
-        {
-            base.Assign(item);
-            if (item is RepositoryItemLookUpEdit l) { Columns.Clear(); foreach (LookUpColumnInfo c in l.Columns) Columns.Add(c); }
-        }
     }
     public partial class RepositoryItemGridLookUpEditBase : RepositoryItemLookUpEditBase
     {
         DevExpress.XtraGrid.Views.Grid.GridView popupView;
         public DevExpress.XtraGrid.Views.Grid.GridView PopupView { get => popupView ?? (popupView = new DevExpress.XtraGrid.Views.Grid.GridView()); set => popupView = value; }
-        public LookUpColumnInfoCollection Columns { get; } = new LookUpColumnInfoCollection();
     }
     public partial class RepositoryItemGridLookUpEdit : RepositoryItemGridLookUpEditBase { }
     public partial class RepositoryItemSearchLookUpEdit : RepositoryItemGridLookUpEditBase { }
     public partial class RepositoryItemPopupContainerEdit : RepositoryItemPopupBase
     {
         public PopupContainerControl PopupControl { get; set; }
-        public bool PopupSizeable { get; set; } = true;
-        public event DevExpress.XtraEditors.Controls.QueryResultValueEventHandler QueryResultValue;
-        public event DevExpress.XtraEditors.Controls.QueryDisplayTextEventHandler QueryDisplayText;
-        internal object RaiseQueryResultValue(object s, object value) { var e = new DevExpress.XtraEditors.Controls.QueryResultValueEventArgs { Value = value }; QueryResultValue?.Invoke(s, e); return e.Value; }
-        internal string RaiseQueryDisplayText(object s, object value, string text) { var e = new DevExpress.XtraEditors.Controls.QueryDisplayTextEventArgs(value, text); QueryDisplayText?.Invoke(s, e); return e.DisplayText; }
     }
     public partial class RepositoryItemCheckedComboBoxEdit : RepositoryItemPopupContainerEdit
     {
@@ -562,12 +403,6 @@ namespace DevExpress.XtraEditors.Repository
         public string DisplayMember { get => displayMember; set { displayMember = value ?? ""; LoadItems(); } }
         public string ValueMember { get => valueMember; set { valueMember = value ?? ""; LoadItems(); } }
         public char SeparatorChar { get; set; } = ',';
-        public bool SelectAllItemVisible { get; set; } = true;
-        public string SelectAllItemCaption { get; set; } = "(Select All)";
-        public bool ShowButtons { get; set; } = true;
-        public bool AllowMultiSelect { get; set; }
-        public DevExpress.XtraGrid.Views.Grid.GridView PopupView { get; set; }
-        public LookUpColumnInfoCollection Columns { get; } = new LookUpColumnInfoCollection();
         public CheckedListBoxItemCollection GetItems() => Items;
         /// <summary>Fills the items from DataSource (ValueMember, DisplayMember).</summary>
         void LoadItems()
@@ -596,18 +431,12 @@ namespace DevExpress.XtraEditors.Repository
         public ZoomingOperationMode ZoomingOperationMode { get; set; }
         public CameraMenuItemVisibility ShowCameraMenuItem { get; set; }
         public System.Drawing.Drawing2D.InterpolationMode PictureInterpolationMode { get; set; }
-        public bool ShowMenu { get; set; } = true;
-        public string NullText { get; set; }
-        public DefaultBoolean ShowZoomSubMenu { get; set; }
-        public bool AllowFocused { get; set; } = true;
-        public ContentAlignment PictureAlignment { get; set; } = ContentAlignment.MiddleCenter;
     }
     public partial class RepositoryItemRadioGroup : RepositoryItem
     {
         public RepositoryItemRadioGroup() { Items.Changed += (s, e) => OnPropertiesChanged(); }
         public RadioGroupItemCollection Items { get; } = new RadioGroupItemCollection();
         public int Columns { get; set; }
-        public bool EnableFocusRect { get; set; }
         public override string GetDisplayText(object editValue)
         {
             int i = Items.GetItemIndexByValue(editValue);
@@ -621,11 +450,7 @@ namespace DevExpress.XtraEditors.Repository
         public int Step { get; set; } = 10;
         public bool PercentView { get; set; } = true;
         public bool ShowTitle { get; set; }
-        public ProgressViewStyle ProgressViewStyle { get; set; }
-        public Color StartColor { get; set; }
-        public Color EndColor { get; set; }
     }
-    public partial class RepositoryItemMarqueeProgressBar : RepositoryItemProgressBar { }
     public partial class RepositoryItemTokenEdit : RepositoryItemTextEdit
     {
         public TokenEditTokenCollection Tokens { get; } = new TokenEditTokenCollection();
@@ -633,20 +458,8 @@ namespace DevExpress.XtraEditors.Repository
         public char EditValueSeparatorChar { get; set; } = ',';
         public TokenEditSeparatorCollection Separators { get; } = new TokenEditSeparatorCollection();
         public bool DeleteTokenOnGlyphClick { get; set; } = true;
-        public DefaultBoolean ShowDropDown { get; set; }
-        public int MaxExpandLines { get; set; }
         public event TokenEditValidateTokenEventHandler ValidateToken;
         internal bool RaiseValidateToken(object sender, TokenEditValidateTokenEventArgs e) { ValidateToken?.Invoke(sender, e); return e.IsValid; }
-        public override void Assign(RepositoryItem item)
-        {
-            base.Assign(item);
-            if (item is RepositoryItemTokenEdit t)
-            {
-                EditMode = t.EditMode; EditValueSeparatorChar = t.EditValueSeparatorChar; ValidateToken += t.ValidateToken;
-                Tokens.Clear(); foreach (var k in t.Tokens) Tokens.Add(k);
-                Separators.Clear(); Separators.AddRange(t.Separators.ToArray());
-            }
-        }
     }
     public partial class RepositoryItemColorEdit : RepositoryItemPopupBase
     {
@@ -654,22 +467,9 @@ namespace DevExpress.XtraEditors.Repository
         public Color AutomaticColor { get; set; }
     }
     public partial class RepositoryItemColorPickEdit : RepositoryItemColorEdit { }
-    public partial class RepositoryItemHyperLinkEdit : RepositoryItemButtonEdit { }
-    public partial class RepositoryItemTrackBar : RepositoryItem { public int Minimum { get; set; } public int Maximum { get; set; } = 10; }
-    public partial class RepositoryItemRichTextEdit : RepositoryItem { }
-    public partial class RepositoryItemToggleSwitch : RepositoryItemCheckEdit { public string OnText { get; set; } public string OffText { get; set; } }
 
     public partial class RepositoryItemCollection : CollectionBase
     {
-        public RepositoryItem this[int index] => (RepositoryItem)List[index];
-        public int Add(RepositoryItem item) => List.Add(item);
         public void AddRange(RepositoryItem[] items) { foreach (var i in items) List.Add(i); }
-        public void Remove(RepositoryItem item) => List.Remove(item);
-    }
-    public partial class PersistentRepository : Component
-    {
-        public PersistentRepository() { }
-        public PersistentRepository(IContainer container) { container?.Add(this); }
-        public RepositoryItemCollection Items { get; } = new RepositoryItemCollection();
     }
 }

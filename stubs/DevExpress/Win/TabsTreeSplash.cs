@@ -13,85 +13,44 @@ using DevExpress.XtraTreeList.Nodes;
 
 namespace DevExpress.XtraTab
 {
-    public enum ClosePageButtonShowMode { Default, InActiveTabPageHeader, InAllTabPageHeaders, InActiveTabPageHeaderAndOnMouseHover, InAllTabPagesAndTabControlHeader, InTabControlHeader }
+    public enum ClosePageButtonShowMode { Default, InActiveTabPageHeaderAndOnMouseHover }
     public partial class XtraTabPage : TabPage
     {
-        public XtraTabPage() { }
-        public XtraTabPage(string text) : base(text) { }
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public bool PageVisible { get; set; } = true;
-        public bool PageEnabled { get => Enabled; set => Enabled = value; }
-        public DefaultBoolean ShowCloseButton { get; set; }
-        public object ImageOptions { get; set; }
-        public string Tooltip { get; set; }
     }
     public partial class XtraTabPageCollection : IEnumerable
     {
         readonly XtraTabControl owner;
         internal XtraTabPageCollection(XtraTabControl owner) { this.owner = owner; }
         TabControl.TabPageCollection Pages => owner.BasePages;
-        public int Count => Pages.Count;
         public XtraTabPage this[int index] => (XtraTabPage)Pages[index];
-        public XtraTabPage Add() { var p = new XtraTabPage(); Pages.Add(p); return p; }
-        public XtraTabPage Add(string text) { var p = new XtraTabPage(text); Pages.Add(p); return p; }
         public void Add(XtraTabPage page) => Pages.Add(page);
-        public void AddRange(XtraTabPage[] pages) { foreach (var p in pages) Pages.Add(p); }
-        public void Insert(int index, XtraTabPage page) => Pages.Insert(index, page);
         public void Remove(XtraTabPage page) => Pages.Remove(page);
-        public void RemoveAt(int index) => Pages.RemoveAt(index);
-        public bool Contains(XtraTabPage page) => Pages.Contains(page);
-        public int IndexOf(XtraTabPage page) => Pages.IndexOf(page);
         public void Clear() => Pages.Clear();
         public IEnumerator GetEnumerator() => Pages.GetEnumerator();
     }
-    public partial class TabPageChangedEventArgs : EventArgs
-    {
-        public TabPageChangedEventArgs(XtraTabPage prevPage, XtraTabPage page) { PrevPage = prevPage; Page = page; }
-        public XtraTabPage PrevPage { get; }
-        public XtraTabPage Page { get; }
-    }
-    public delegate void TabPageChangedEventHandler(object sender, TabPageChangedEventArgs e);
 
     /// <summary>Tab pages; a middle click (or the page's context menu) on a header raises CloseButtonClick.</summary>
     public partial class XtraTabControl : TabControl, ISupportInitialize
     {
-        DefaultBoolean showTabHeader;
-        XtraTabPage lastPage;
         public XtraTabControl() { TabPages = new XtraTabPageCollection(this); }
         internal TabPageCollection BasePages => base.TabPages;
         public new XtraTabPageCollection TabPages { get; }
         public new XtraTabPage SelectedTabPage { get => (XtraTabPage)base.SelectedTab; set => base.SelectedTab = value; }
-        public int SelectedTabPageIndex { get => SelectedIndex; set => SelectedIndex = value; }
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
         public ClosePageButtonShowMode ClosePageButtonShowMode { get; set; }
-        public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
-        public object HeaderLocation { get; set; }
-        public object HeaderOrientation { get; set; }
         /// <summary>False hides the tab headers (the pages stay).</summary>
         public DefaultBoolean ShowTabHeader
         {
-            get => showTabHeader;
             set
             {
-                showTabHeader = value;
-                if (value == DefaultBoolean.False) { Appearance2 = TabAppearance.FlatButtons; ItemSize = new Size(0, 1); SizeMode = TabSizeMode.Fixed; }
-                else { Appearance2 = TabAppearance.Normal; SizeMode = TabSizeMode.Normal; }
+                if (value == DefaultBoolean.False) { Appearance = TabAppearance.FlatButtons; ItemSize = new Size(0, 1); SizeMode = TabSizeMode.Fixed; }
+                else { Appearance = TabAppearance.Normal; SizeMode = TabSizeMode.Normal; }
             }
         }
-        TabAppearance Appearance2 { set => base.Appearance = value; }
-        public event TabPageChangedEventHandler SelectedPageChanged;
         public event EventHandler CloseButtonClick;
         public void BeginUpdate() => SuspendLayout();
         public void EndUpdate() => ResumeLayout();
         public void BeginInit() { }
         public void EndInit() { }
-        protected override void OnSelectedIndexChanged(EventArgs e)
-        {
-            base.OnSelectedIndexChanged(e);
-            var page = SelectedTabPage;
-            SelectedPageChanged?.Invoke(this, new TabPageChangedEventArgs(lastPage, page));
-            lastPage = page;
-        }
         protected override void OnMouseUp(MouseEventArgs e)
         {
             base.OnMouseUp(e);
@@ -106,15 +65,14 @@ namespace DevExpress.XtraTab.ViewInfo
 {
     public partial class ClosePageButtonEventArgs : EventArgs
     {
-        public ClosePageButtonEventArgs(DevExpress.XtraTab.XtraTabPage page) { Page = page; PrevPage = page; }
+        public ClosePageButtonEventArgs(DevExpress.XtraTab.XtraTabPage page) { Page = page; }
         public object Page { get; }
-        public object PrevPage { get; }
     }
 }
 
 namespace DevExpress.XtraTreeList.Columns
 {
-    public partial class TreeListOptionsColumn { public bool AllowEdit { get; set; } = true; public bool ReadOnly { get; set; } public bool AllowSort { get; set; } = true; public bool AllowFocus { get; set; } = true; public bool AllowMove { get; set; } = true; public bool AllowSize { get; set; } = true; public bool FixedWidth { get; set; } public bool ShowInCustomizationForm { get; set; } = true; }
+    public partial class TreeListOptionsColumn { public bool AllowEdit { get; set; } = true; public bool ReadOnly { get; set; } }
     public partial class TreeListColumn : Component
     {
         public string Name { get; set; }
@@ -123,25 +81,17 @@ namespace DevExpress.XtraTreeList.Columns
         public bool Visible { get; set; }
         public int VisibleIndex { get; set; } = -1;
         public int Width { get; set; } = 75;
-        public int MinWidth { get; set; }
         public FormatInfo Format { get; } = new FormatInfo();
         public AppearanceObject AppearanceCell { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceHeader { get; } = new AppearanceObject();
         public TreeListOptionsColumn OptionsColumn { get; } = new TreeListOptionsColumn();
         public DevExpress.XtraTreeList.Data.UnboundColumnType UnboundType { get; set; }
-        public DevExpress.XtraEditors.Repository.RepositoryItem ColumnEdit { get; set; }
         public int AbsoluteIndex { get; internal set; }
-        public DevExpress.Data.ColumnSortOrder SortOrder { get; set; }
-        public object Tag { get; set; }
     }
     public partial class TreeListColumnCollection : CollectionBase
     {
-        public TreeListColumn this[int index] => (TreeListColumn)List[index];
         public TreeListColumn this[string fieldName] => List.Cast<TreeListColumn>().FirstOrDefault(c => c.FieldName == fieldName || c.Name == fieldName);
         public int Add(TreeListColumn column) { column.AbsoluteIndex = List.Count; return List.Add(column); }
-        public TreeListColumn Add() { var c = new TreeListColumn(); Add(c); return c; }
         public void AddRange(TreeListColumn[] columns) { foreach (var c in columns) Add(c); }
-        public TreeListColumn ColumnByFieldName(string fieldName) => this[fieldName];
         public int IndexOf(TreeListColumn column) => List.IndexOf(column);
     }
 }
@@ -161,32 +111,17 @@ namespace DevExpress.XtraTreeList.Nodes
         readonly TreeList tree;
         internal TreeListNode(TreeList tree, object[] values) { this.tree = tree; Values = values; Node = new TreeNode { Tag = this }; Nodes = new TreeListNodes(tree, Node.Nodes); }
         public TreeListNodes Nodes { get; }
-        public TreeListNode ParentNode => Node.Parent?.Tag as TreeListNode;
-        public TreeList TreeList => tree;
         public int Level => Node.Level;
-        public int Id { get; internal set; }
         public object Tag { get; set; }
-        public bool Expanded { get => Node.IsExpanded; set { if (value) Node.Expand(); else Node.Collapse(); } }
-        public bool Checked { get => Node.Checked; set => Node.Checked = value; }
-        public bool Selected { get => Node.IsSelected; set { if (value) tree.SelectedNode = Node; } }
-        public bool HasChildren => Node.Nodes.Count > 0;
-        public object this[object column] { get => GetValue(column); set => SetValue(column, value); }
+        public object this[object column] => GetValue(column);
         int Index(object column) => column is int i ? i : column is TreeListColumn c ? tree.Columns.IndexOf(c) : tree.Columns.IndexOf(tree.Columns[Convert.ToString(column)]);
         public object GetValue(object column) { int i = Index(column); return i >= 0 && i < Values.Length ? Values[i] : null; }
-        public void SetValue(object column, object value) { int i = Index(column); if (i >= 0 && i < Values.Length) { Values[i] = value; tree.ShowNode(this); } }
-        public string GetDisplayText(object column) => Convert.ToString(GetValue(column));
-        public void ExpandAll() => Node.ExpandAll();
     }
     public partial class TreeListNodes : IEnumerable
     {
         readonly TreeList tree; readonly TreeNodeCollection nodes;
         internal TreeListNodes(TreeList tree, TreeNodeCollection nodes) { this.tree = tree; this.nodes = nodes; }
-        public int Count => nodes.Count;
-        public TreeListNode this[int index] => (TreeListNode)nodes[index].Tag;
-        public TreeListNode FirstNode => Count > 0 ? this[0] : null;
-        public TreeListNode LastNode => Count > 0 ? this[Count - 1] : null;
         internal void Add(TreeListNode node) => nodes.Add(node.Node);
-        public void Remove(TreeListNode node) => nodes.Remove(node.Node);
         public void Clear() => nodes.Clear();
         public IEnumerator GetEnumerator() => nodes.Cast<TreeNode>().Select(n => n.Tag).GetEnumerator();
     }
@@ -194,25 +129,20 @@ namespace DevExpress.XtraTreeList.Nodes
 
 namespace DevExpress.XtraTreeList
 {
-    public enum HitInfoType { None, Empty, Cell, Column, Button, RowIndicator, Row, StateImage, SelectImage, ColumnEdge, BehindColumn, Band }
+    public enum HitInfoType { None, Empty, Cell, Column, Button, RowIndicator, Row, Band }
     public partial class TreeListHitInfo
     {
         public HitInfoType HitInfoType { get; internal set; }
         public TreeListNode Node { get; internal set; }
         public TreeListColumn Column { get; internal set; }
         public Point MousePoint { get; internal set; }
-        public bool InRow => Node != null;
-        public bool InRowCell => HitInfoType == HitInfoType.Cell;
     }
     public partial class CustomDrawNodeCellEventArgs : EventArgs
     {
-        public CustomDrawNodeCellEventArgs(TreeListNode node, TreeListColumn column, AppearanceObject appearance, string cellText) { Node = node; Column = column; Appearance = appearance; CellText = cellText; }
+        public CustomDrawNodeCellEventArgs(TreeListNode node, AppearanceObject appearance, string cellText) { Node = node; Appearance = appearance; CellText = cellText; }
         public TreeListNode Node { get; }
-        public TreeListColumn Column { get; }
         public AppearanceObject Appearance { get; }
         public string CellText { get; set; }
-        public object CellValue => Node.GetValue(Column);
-        public bool Handled { get; set; }
     }
     public delegate void CustomDrawNodeCellEventHandler(object sender, CustomDrawNodeCellEventArgs e);
     public partial class TreeListMenu : DevExpress.Utils.Menu.DXPopupMenu { }
@@ -222,57 +152,35 @@ namespace DevExpress.XtraTreeList
         public TreeListMenu Menu { get; }
         public Point Point { get; }
         public bool Allow { get; set; } = true;
-        public TreeListMenuType MenuType { get; set; }
     }
-    public enum TreeListMenuType { User, Column, Summary, Node }
     public delegate void PopupMenuShowingEventHandler(object sender, PopupMenuShowingEventArgs e);
-    public partial class FocusedNodeChangedEventArgs : EventArgs
-    {
-        public FocusedNodeChangedEventArgs(TreeListNode oldNode, TreeListNode node) { OldNode = oldNode; Node = node; }
-        public TreeListNode OldNode { get; }
-        public TreeListNode Node { get; }
-    }
-    public delegate void FocusedNodeChangedEventHandler(object sender, FocusedNodeChangedEventArgs e);
-    public partial class TreeListOptionsBehavior { public bool Editable { get; set; } = true; public bool ReadOnly { get; set; } public bool PopulateServiceColumns { get; set; } public bool AllowExpandOnDblClick { get; set; } = true; }
-    public partial class TreeListOptionsView { public bool ShowColumns { get; set; } = true; public bool ShowHorzLines { get; set; } = true; public bool ShowVertLines { get; set; } = true; public bool ShowIndicator { get; set; } = true; public bool ShowRoot { get; set; } = true; public bool ShowCheckBoxes { get; set; } public bool ShowSummaryFooter { get; set; } public bool AutoWidth { get; set; } = true; }
-    public partial class TreeListOptionsSelection { public bool EnableAppearanceFocusedCell { get; set; } = true; public bool EnableAppearanceFocusedRow { get; set; } = true; public bool MultiSelect { get; set; } }
+    public partial class TreeListOptionsBehavior { public bool Editable { get; set; } = true; }
+    public partial class TreeListOptionsView { public bool ShowColumns { get; set; } = true; public bool ShowHorzLines { get; set; } = true; public bool ShowVertLines { get; set; } = true; public bool ShowIndicator { get; set; } = true; }
+    public partial class TreeListOptionsSelection { public bool EnableAppearanceFocusedCell { get; set; } = true; }
 
     /// <summary>A tree of nodes with column values; each node shows its visible columns' values side by side.</summary>
     public partial class TreeList : TreeView, ISupportInitialize
     {
-        int nextId;
         public TreeList() { Nodes = new TreeListNodes(this, base.Nodes); HideSelection = false; FullRowSelect = true; }
         public new TreeListNodes Nodes { get; }
         public TreeListColumnCollection Columns { get; } = new TreeListColumnCollection();
         public TreeListOptionsBehavior OptionsBehavior { get; } = new TreeListOptionsBehavior();
         public TreeListOptionsView OptionsView { get; } = new TreeListOptionsView();
         public TreeListOptionsSelection OptionsSelection { get; } = new TreeListOptionsSelection();
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public object DataSource { get; set; }
-        public string KeyFieldName { get; set; }
-        public string ParentFieldName { get; set; }
-        public object MenuManager { get; set; }
         public event CustomDrawNodeCellEventHandler CustomDrawNodeCell;
         public event PopupMenuShowingEventHandler PopupMenuShowing;
-        public event FocusedNodeChangedEventHandler FocusedNodeChanged;
-        public TreeListNode FocusedNode { get => SelectedNode?.Tag as TreeListNode; set => SelectedNode = value?.Node; }
         public TreeListNode AppendNode(object nodeData, TreeListNode parentNode)
         {
             var values = nodeData as object[] ?? new[] { nodeData };
-            var node = new TreeListNode(this, values) { Id = nextId++ };
+            var node = new TreeListNode(this, values);
             (parentNode?.Nodes ?? Nodes).Add(node);
             ShowNode(node);
             return node;
         }
-        public TreeListNode AppendNode(object nodeData, int parentNodeId) => AppendNode(nodeData, FindNodeByID(parentNodeId));
-        public TreeListNode AppendNode(object nodeData, TreeListNode parentNode, object tag) { var n = AppendNode(nodeData, parentNode); n.Tag = tag; return n; }
-        public TreeListNode FindNodeByID(int id) => All(base.Nodes).FirstOrDefault(n => n.Id == id);
         static IEnumerable<TreeListNode> All(TreeNodeCollection nodes) => nodes.Cast<TreeNode>().SelectMany(n => new[] { (TreeListNode)n.Tag }.Concat(All(n.Nodes)));
         public void BeginUnboundLoad() => BeginUpdate();
         public void EndUnboundLoad() { foreach (var n in All(base.Nodes)) ShowNode(n); EndUpdate(); }
         public void BestFitColumns() { }
-        public void ClearNodes() => Nodes.Clear();
-        public void DeleteNode(TreeListNode node) => node.Node.Remove();
         public void BeginInit() { }
         public void EndInit() { }
         /// <summary>Shows a node's visible column values and the colours CustomDrawNodeCell gives it.</summary>
@@ -284,7 +192,7 @@ namespace DevExpress.XtraTreeList
             if (CustomDrawNodeCell != null)
             {
                 var a = new AppearanceObject();
-                CustomDrawNodeCell(this, new CustomDrawNodeCellEventArgs(n, cols.FirstOrDefault(), a, n.Node.Text));
+                CustomDrawNodeCell(this, new CustomDrawNodeCellEventArgs(n, a, n.Node.Text));
                 if (!a.ForeColor.IsEmpty) n.Node.ForeColor = a.ForeColor;
                 if (!a.BackColor.IsEmpty) n.Node.BackColor = a.BackColor;
                 if (a.Font != null) n.Node.NodeFont = a.Font;
@@ -295,11 +203,6 @@ namespace DevExpress.XtraTreeList
             var h = HitTest(pt);
             var node = h.Node?.Tag as TreeListNode;
             return new TreeListHitInfo { Node = node, MousePoint = pt, Column = Columns.Cast<TreeListColumn>().FirstOrDefault(c => c.Visible), HitInfoType = node == null ? HitInfoType.Empty : HitInfoType.Cell };
-        }
-        protected override void OnAfterSelect(TreeViewEventArgs e)
-        {
-            base.OnAfterSelect(e);
-            FocusedNodeChanged?.Invoke(this, new FocusedNodeChangedEventArgs(null, e.Node?.Tag as TreeListNode));
         }
         protected override void OnMouseUp(MouseEventArgs e)
         {
@@ -322,43 +225,20 @@ namespace DevExpress.XtraWaitForm
         public WaitForm() { FormBorderStyle = FormBorderStyle.FixedToolWindow; StartPosition = FormStartPosition.CenterParent; ShowInTaskbar = false; ControlBox = false; }
         public virtual void SetCaption(string caption) { Text = caption; }
         public virtual void SetDescription(string description) { }
-        public virtual void ProcessCommand(Enum cmd, object arg) { }
-        public bool ShowOnTopMode { get; set; }
-    }
-    public partial class ProgressPanel : Panel
-    {
-        readonly Label caption = new Label { Dock = DockStyle.Top, Height = 20, Font = new Font(SystemFonts.DefaultFont, FontStyle.Bold) };
-        readonly Label description = new Label { Dock = DockStyle.Fill };
-        public ProgressPanel() { Controls.Add(description); Controls.Add(caption); Caption = "Please Wait"; Description = "Loading ..."; }
-        public string Caption { get => caption.Text; set => caption.Text = value; }
-        public string Description { get => description.Text; set => description.Text = value; }
-        public bool ShowCaption { get => caption.Visible; set => caption.Visible = value; }
-        public bool ShowDescription { get => description.Visible; set => description.Visible = value; }
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceCaption { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceDescription { get; } = new AppearanceObject();
-        public int AnimationToTextDistance { get; set; }
-        public new BorderStyle BorderStyle { get => base.BorderStyle; set => base.BorderStyle = value; }
     }
 }
 
 namespace DevExpress.XtraSplashScreen
 {
-    public enum SplashFormStartPosition { Default, Manual, CenterScreen }
     /// <summary>Shows its wait form (an instance of the given type) over the parent, and closes it.</summary>
     public partial class SplashScreenManager : Component
     {
         readonly Control parent; readonly Type formType;
         Form form;
-        public SplashScreenManager() { }
         public SplashScreenManager(Control parentForm, Type splashFormType, bool useFadeIn, bool useFadeOut) { parent = parentForm; formType = splashFormType; }
         public SplashScreenManager(Control parentControl, Type splashFormType, bool useFadeIn, bool useFadeOut, Type parentType) : this(parentControl, splashFormType, useFadeIn, useFadeOut) { }
         public int ClosingDelay { get; set; }
-        public SplashFormStartPosition SplashFormStartPosition { get; set; }
-        public Point SplashFormLocation { get; set; }
         public bool IsSplashFormVisible => form != null && !form.IsDisposed && form.Visible;
-        public Type ActiveSplashFormTypeInfo => formType;
-        public static SplashScreenManager Default { get; private set; }
         void OnFormThread(Action action) { if (form != null && form.InvokeRequired) form.Invoke(action); else action(); }
         public void ShowWaitForm()
         {
@@ -371,14 +251,9 @@ namespace DevExpress.XtraSplashScreen
             form.TopMost = owner == null;
             if (owner != null && owner.Visible) form.Show(owner); else form.Show();
             form.Refresh();
-            Default = this;
         }
-        public void CloseWaitForm() => OnFormThread(() => { form?.Close(); form?.Dispose(); form = null; if (Default == this) Default = null; });
+        public void CloseWaitForm() => OnFormThread(() => { form?.Close(); form?.Dispose(); form = null; });
         public void SetWaitFormDescription(string description) => OnFormThread(() => { (form as DevExpress.XtraWaitForm.WaitForm)?.SetDescription(description); form?.Refresh(); });
         public void SetWaitFormCaption(string caption) => OnFormThread(() => { (form as DevExpress.XtraWaitForm.WaitForm)?.SetCaption(caption); form?.Refresh(); });
-        public void SendCommand(Enum cmd, object arg) => OnFormThread(() => (form as DevExpress.XtraWaitForm.WaitForm)?.ProcessCommand(cmd, arg));
-        public static void ShowForm(Type type) { Default = new SplashScreenManager(null, type, true, true); Default.ShowWaitForm(); }
-        public static void CloseForm() => Default?.CloseWaitForm();
-        public static void CloseForm(bool throwException) => CloseForm();
     }
 }

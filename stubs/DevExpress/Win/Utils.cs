@@ -1,5 +1,5 @@
-// Stand-in for DevExpress (WinForms part): DevExpress.Utils, DevExpress.Utils.Svg/Menu/Win, DevExpress.LookAndFeel and
-// DevExpress.Data, as the VB parts use them. Appearance objects hold what the designers set and apply font and colours.
+// Stand-in for DevExpress (WinForms part): DevExpress.Utils, DevExpress.Utils.Svg/Menu/Win and DevExpress.Data, as the
+// VB parts use them. Appearance objects hold what the designers set and apply font and colours.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -13,11 +13,10 @@ namespace DevExpress.Utils
     public enum HorzAlignment { Default, Near, Center, Far }
     public enum VertAlignment { Default, Top, Center, Bottom }
     public enum WordWrap { Default, Wrap, NoWrap }
-    public enum Trimming { Default, None, Character, Word, EllipsisCharacter, EllipsisWord, EllipsisPath }
     public enum Locations { Default, Top, Bottom, Left, Right }
     public enum FormatType { None, Numeric, DateTime, Custom }
-    public enum ToolTipAnchor { Default, BoundingBox, Cursor, Object }
-    public enum EditorShowMode { Default, MouseDown, MouseUp, Click, MouseDownFocused }
+    public enum ToolTipAnchor { Default, Cursor, Object }
+    public enum EditorShowMode { Default, MouseDown, MouseUp, Click }
 
     public partial class KeyShortcut
     {
@@ -31,7 +30,6 @@ namespace DevExpress.Utils
     {
         public FormatType FormatType { get; set; }
         public string FormatString { get; set; } = "";
-        public IFormatProvider Format { get; set; }
         /// <summary>Formats a value the way the column or editor shows it.</summary>
         public string GetDisplayText(object value)
         {
@@ -47,9 +45,7 @@ namespace DevExpress.Utils
         public bool UseFont { get; set; }
         public bool UseForeColor { get; set; }
         public bool UseBackColor { get; set; }
-        public bool UseBorderColor { get; set; }
         public bool UseTextOptions { get; set; }
-        public bool UseImage { get; set; }
     }
 
     public partial class TextOptions
@@ -57,7 +53,6 @@ namespace DevExpress.Utils
         public HorzAlignment HAlignment { get; set; }
         public VertAlignment VAlignment { get; set; }
         public WordWrap WordWrap { get; set; }
-        public Trimming Trimming { get; set; }
     }
 
     /// <summary>Font and colours a control, a grid cell or a caption is shown with.</summary>
@@ -70,10 +65,6 @@ namespace DevExpress.Utils
         public Font Font { get => font; set { font = value; Options.UseFont = value != null; OnChanged(); } }
         public Color ForeColor { get => foreColor; set { foreColor = value; Options.UseForeColor = !value.IsEmpty; OnChanged(); } }
         public Color BackColor { get => backColor; set { backColor = value; Options.UseBackColor = !value.IsEmpty; OnChanged(); } }
-        public Color BackColor2 { get; set; }
-        public Color BorderColor { get; set; }
-        public Image Image { get; set; }
-        public void Reset() { font = null; foreColor = backColor = Color.Empty; OnChanged(); }
         void OnChanged() => Changed?.Invoke(this, EventArgs.Empty);
         /// <summary>Applies the set font and colours to a control (and the alignment to a label or text box).</summary>
         internal void ApplyTo(Control c)
@@ -98,10 +89,8 @@ namespace DevExpress.Utils
     }
 
     public partial class SerializableAppearanceObject : AppearanceObject { }
-    public partial class AppearanceObjectEx : AppearanceObject { }
 
     public partial class ToolTipItem { public string Text { get; set; } }
-    public partial class ToolTipTitleItem : ToolTipItem { }
     public partial class SuperToolTip
     {
         public List<ToolTipItem> Items { get; } = new List<ToolTipItem>();
@@ -111,11 +100,9 @@ namespace DevExpress.Utils
     /// <summary>A named list of images (the designers fill it from a resource stream that is not shipped).</summary>
     public partial class ImageCollection : Component, ISupportInitialize
     {
-        public ImageCollection() : this(false) { }
-        public ImageCollection(IContainer container) : this(false) { container?.Add(this); }
+        public ImageCollection(IContainer container) { Images = new ImageCollectionImages(this); container?.Add(this); }
         public ImageCollectionImages Images { get; }
         public Size ImageSize { get; set; } = new Size(16, 16);
-        public ImageCollection(bool unused = false) { Images = new ImageCollectionImages(this); }
         public ImageCollectionStreamer ImageStream { get; set; }
         public void BeginInit() { }
         public void EndInit() { }
@@ -135,17 +122,12 @@ namespace DevExpress.Utils
         }
         public Image this[string key] { get { int i = keys.IndexOf(key); return i >= 0 && i < Count ? base[i] : null; } }
     }
-    public partial class ImageCollectionStreamer
-    {
-        public ImageCollectionStreamer() { }
-        public ImageCollectionStreamer(IComponent owner) { }
-    }
+    public partial class ImageCollectionStreamer { }
 
     /// <summary>A small modeless "please wait" window, shown as soon as it is made.</summary>
     public partial class WaitDialogForm : Form
     {
         readonly Label label = new Label { Dock = DockStyle.Fill, TextAlign = ContentAlignment.MiddleCenter };
-        public WaitDialogForm() : this("Loading Data. Please Wait.") { }
         public WaitDialogForm(string caption) : this(caption, "") { }
         public WaitDialogForm(string caption, string title)
         {
@@ -156,7 +138,6 @@ namespace DevExpress.Utils
             Show(); Refresh();
         }
         public string Caption { get => label.Text; set { label.Text = value; Refresh(); } }
-        public void SetCaption(string caption) => Caption = caption;
     }
 
     public partial class DXMouseEventArgs : MouseEventArgs
@@ -175,15 +156,8 @@ namespace DevExpress.Utils
 
 namespace DevExpress.Utils.Svg
 {
-    /// <summary>A vector image from the designers; no renderer: it only carries its source.</summary>
-    public partial class SvgImage
-    {
-        public SvgImage() { }
-        public SvgImage(Stream stream) { using (var r = new StreamReader(stream)) Source = r.ReadToEnd(); }
-        public string Source { get; set; }
-        public static SvgImage FromFile(string path) { using (var s = File.OpenRead(path)) return new SvgImage(s); }
-        public static SvgImage FromStream(Stream stream) => new SvgImage(stream);
-    }
+    /// <summary>A vector image from the designers; no renderer.</summary>
+    public partial class SvgImage { }
 }
 
 namespace DevExpress.Utils.Menu
@@ -193,7 +167,6 @@ namespace DevExpress.Utils.Menu
         public DXMenuItem() { }
         public DXMenuItem(string caption) { Caption = caption; }
         public DXMenuItem(string caption, EventHandler click) : this(caption) { if (click != null) Click += click; }
-        public DXMenuItem(string caption, EventHandler click, Image image) : this(caption, click) { Image = image; }
         public string Caption { get; set; }
         public Image Image { get; set; }
         public bool Enabled { get; set; } = true;
@@ -208,17 +181,10 @@ namespace DevExpress.Utils.Menu
             return t;
         }
     }
-    public partial class DXMenuCheckItem : DXMenuItem
-    {
-        public DXMenuCheckItem() { }
-        public DXMenuCheckItem(string caption, bool check) : base(caption) { Checked = check; }
-        public bool Checked { get; set; }
-    }
     public partial class DXMenuItemCollection : List<DXMenuItem> { }
     public partial class DXSubMenuItem : DXMenuItem
     {
         public DXSubMenuItem() { }
-        public DXSubMenuItem(string caption) : base(caption) { }
         public DXMenuItemCollection Items { get; } = new DXMenuItemCollection();
         internal override ToolStripItem ToToolStripItem()
         {
@@ -251,33 +217,11 @@ namespace DevExpress.Utils.Win
     }
 }
 
-namespace DevExpress.LookAndFeel
-{
-    public enum LookAndFeelStyle { Flat, UltraFlat, Style3D, Office2003, WindowsXP, Skin }
-    /// <summary>Skins are not rebuilt: the settings are kept and do nothing.</summary>
-    public partial class UserLookAndFeel
-    {
-        public static UserLookAndFeel Default { get; } = new UserLookAndFeel();
-        public string SkinName { get; set; } = "";
-        public LookAndFeelStyle Style { get; set; } = LookAndFeelStyle.Skin;
-        public bool UseDefaultLookAndFeel { get; set; } = true;
-        public bool UseWindowsXPTheme { get; set; }
-        public void SetSkinStyle(string skinName) { SkinName = skinName; }
-    }
-    public partial class DefaultLookAndFeel : Component
-    {
-        public DefaultLookAndFeel() { }
-        public DefaultLookAndFeel(IContainer container) { container?.Add(this); }
-        public UserLookAndFeel LookAndFeel => UserLookAndFeel.Default;
-    }
-}
-
 namespace DevExpress.Data
 {
     public enum ColumnSortOrder { None, Ascending, Descending }
     public enum SummaryItemType { Sum, Min, Max, Count, Average, Custom, None }
     public enum CustomSummaryProcess { Start, Calculate, Finalize }
-    public enum UnboundColumnType { Bound, Integer, Decimal, DateTime, String, Boolean, Object }
 
     public partial class CustomSummaryEventArgs : EventArgs
     {
@@ -286,11 +230,7 @@ namespace DevExpress.Data
         public int RowHandle { get; set; }
         public object FieldValue { get; set; }
         public object TotalValue { get; set; }
-        public bool TotalValueReady { get; set; }
         public object Row { get; set; }
-        public int GroupLevel { get; set; } = -1;
-        public bool IsTotalSummary => GroupLevel < 0;
-        public bool IsGroupSummary => GroupLevel >= 0;
     }
     public delegate void CustomSummaryEventHandler(object sender, CustomSummaryEventArgs e);
 }
