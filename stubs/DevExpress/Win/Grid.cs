@@ -400,7 +400,7 @@ namespace DevExpress.XtraGrid.Views.Grid
     internal sealed class RowList : BindingList<object>, ITypedList
     {
         readonly IList source;
-        public RowList(IList source, IEnumerable<object> rows, bool allowNew) : base(rows.ToList())
+        public RowList(IList source, List<object> rows, bool allowNew) : base(rows)
         {
             this.source = source;
             AllowNew = allowNew && source is DataView;
@@ -460,7 +460,6 @@ namespace DevExpress.XtraGrid.Views.Grid
 
         internal void RaiseDataSourceChanged() => DataSourceChanged?.Invoke(this, EventArgs.Empty);
         internal static string SplitCamel(string s) => string.IsNullOrEmpty(s) ? "" : System.Text.RegularExpressions.Regex.Replace(s, "(?<=[a-z0-9])(?=[A-Z])", " ");
-        internal Type FieldType(string field) => source == null ? null : ListBindingHelper.GetListItemProperties(source).Find(field, true)?.PropertyType;
 
         /// <summary>Hooks the grid's events; the view is then the grid's MainView.</summary>
         void Attach(GridControl g)
@@ -545,7 +544,8 @@ namespace DevExpress.XtraGrid.Views.Grid
                 g.AutoSizeColumnsMode = OptionsView.ColumnAutoWidth ? DataGridViewAutoSizeColumnsMode.Fill : DataGridViewAutoSizeColumnsMode.None;
                 g.AutoSizeRowsMode = OptionsView.RowAutoHeight ? DataGridViewAutoSizeRowsMode.AllCells : DataGridViewAutoSizeRowsMode.None;
                 if (Appearance.HeaderPanel.Font != null) g.ColumnHeadersDefaultCellStyle.Font = Appearance.HeaderPanel.Font;
-                foreach (var c in VisibleColumns()) g.Columns.Add(MakeColumn(c));
+                var fields = source == null ? null : ListBindingHelper.GetListItemProperties(source);
+                foreach (var c in VisibleColumns()) g.Columns.Add(MakeColumn(c, fields?.Find(c.FieldName, true)?.PropertyType));
                 if (source != null)
                 {
                     bool allowNew = OptionsView.NewItemRowPosition != NewItemRowPosition.None && OptionsBehavior.AllowAddRows != DefaultBoolean.False && OptionsBehavior.Editable;
@@ -564,11 +564,11 @@ namespace DevExpress.XtraGrid.Views.Grid
             if (now != lastFocused) { lastFocused = now; FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs()); }
         }
         List<GridColumn> VisibleColumns() => columns.Cast<GridColumn>().Where(c => c.Visible && (c.GroupIndex < 0 || OptionsView.ShowGroupedColumns)).OrderBy(c => c.VisibleIndex).ToList();
-        DataGridViewColumn MakeColumn(GridColumn c)
+        /// <summary>The grid column for a view column over a field of this type (null when the source has no such field).</summary>
+        DataGridViewColumn MakeColumn(GridColumn c, Type type)
         {
             DataGridViewColumn col;
             var item = c.ColumnEdit;
-            var type = FieldType(c.FieldName);
             if (item is RepositoryItemCheckEdit || item == null && (type == typeof(bool) || type == typeof(bool?))) col = new DataGridViewCheckBoxColumn();
             else if (item is RepositoryItemLookUpEditBase lu)
             {
@@ -576,7 +576,7 @@ namespace DevExpress.XtraGrid.Views.Grid
                 if (lu.DataSource != null && !string.IsNullOrEmpty(lu.ValueMember)) { combo.DataSource = lu.Rows(); combo.DisplayMember = lu.DisplayMember; combo.ValueMember = lu.ValueMember; }
                 col = combo;
             }
-            else if (item is RepositoryItemComboBox cb && !(item is RepositoryItemImageComboBox))
+            else if (item is RepositoryItemComboBox cb)
             {
                 var combo = new DataGridViewComboBoxColumn { DisplayStyle = DataGridViewComboBoxDisplayStyle.Nothing, FlatStyle = FlatStyle.Flat };
                 foreach (var i in cb.Items) combo.Items.Add(Convert.ToString(i));
@@ -602,7 +602,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             return col;
         }
         /// <summary>The data-source items shown: sorted by the grouped, then sorted columns, and filtered.</summary>
-        IEnumerable<object> ShownItems()
+        List<object> ShownItems()
         {
             IEnumerable<object> items = source.Cast<object>();
             var order = columns.Cast<GridColumn>().Where(c => c.GroupIndex >= 0).OrderBy(c => c.GroupIndex)
@@ -617,20 +617,20 @@ namespace DevExpress.XtraGrid.Views.Grid
             }
             if (sorted != null) items = sorted;
             var list = new List<object>();
-            int index = -1;
-            var sourceIndex = new Dictionary<object, int>();
-            for (int i = 0; i < source.Count; i++) sourceIndex[source[i]] = i;
+            // The list-source index is only handed to CustomRowFilter, and the find text is matched in the visible columns.
+            Dictionary<object, int> sourceIndex = null;
+            if (CustomRowFilter != null) { sourceIndex = new Dictionary<object, int>(); for (int i = 0; i < source.Count; i++) sourceIndex[source[i]] = i; }
+            var searched = findText.Length > 0 ? VisibleColumns() : null;
             foreach (var r in items)
             {
-                index = sourceIndex.TryGetValue(r, out var k) ? k : -1;
                 if (r is DataRowView rv && rv.Row.RowState == DataRowState.Deleted) continue;
-                if (CustomRowFilter != null)
+                if (sourceIndex != null)
                 {
-                    var e = new RowFilterEventArgs(index, true);
-                    CustomRowFilter(this, e);
+                    var e = new RowFilterEventArgs(sourceIndex.TryGetValue(r, out var k) ? k : -1, true);
+                    CustomRowFilter?.Invoke(this, e);
                     if (e.Handled && !e.Visible) continue;
                 }
-                if (findText.Length > 0 && !VisibleColumns().Any(c => Convert.ToString(RepositoryItemLookUpEditBase.Field(r, c.FieldName)).IndexOf(findText, StringComparison.CurrentCultureIgnoreCase) >= 0)) continue;
+                if (searched != null && !searched.Any(c => Convert.ToString(RepositoryItemLookUpEditBase.Field(r, c.FieldName)).IndexOf(findText, StringComparison.CurrentCultureIgnoreCase) >= 0)) continue;
                 list.Add(r);
             }
             return list;
