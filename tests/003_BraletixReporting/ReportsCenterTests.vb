@@ -257,4 +257,27 @@ Public Class ReportsCenterTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The report screens' supplier filter gives each supplier its type's colour, and its popup
+    ''' hands the suppliers to the list that draws them in those colours.
+    ''' </summary>
+    <Fact>
+    Public Sub SupplierFilterPopupHandsTheSupplierColoursToItsList()
+        Dim saved = GlobalApp.SupplierTypeColours
+        Try
+            Using db As New T(), host As New Form(), cbo As New CheckedComboBoxEdit()
+                db.Answer("Supplier_SelectAll_BySearch", T.Table("SupplierID:Int32,Name,SupplierTypeID:Int32", {4, "Hire Co", 2}))
+                GlobalApp.SupplierTypeColours = New Dictionary(Of String, Drawing.Color) From {{"2", Drawing.Color.Red}}
+                host.Controls.Add(cbo)
+                host.Show()
+                ReportUtils.populateSupplierCombox(cbo)
+                db.Run(Sub() cbo.ShowPopup())
+                Dim list = DirectCast(cbo.PopupWindow.Controls(3).Controls(0), CheckedListBoxControl)
+                Assert.Equal(Drawing.Color.Red.ToArgb(), DirectCast(list.Tag, DataTable).Rows(0)("SupplierColor"))
+            End Using
+        Finally
+            GlobalApp.SupplierTypeColours = saved
+        End Try
+    End Sub
+
 End Class

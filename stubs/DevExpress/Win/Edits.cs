@@ -506,18 +506,24 @@ namespace DevExpress.XtraEditors
     }
 
     /// <summary>A drop-down list of check boxes; EditValue is the checked values joined by the separator.</summary>
-    public partial class CheckedComboBoxEdit : PopupContainerEdit
+    public partial class CheckedComboBoxEdit : PopupContainerEdit, DevExpress.Utils.Win.IPopupControl
     {
-        CheckedListBox list;
+        CheckedListBoxControl list;
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemCheckedComboBoxEdit();
         public new RepositoryItemCheckedComboBoxEdit Properties => (RepositoryItemCheckedComboBoxEdit)Item;
+        /// <summary>The open popup. The callers reach its list as PopupWindow.Controls(3).Controls(0): the first three
+        /// places stand for the popup's footer controls, which this stand-in does not draw.</summary>
+        public Control PopupWindow { get; private set; }
         protected override Control CreatePopupContent()
         {
-            list = new CheckedListBox { CheckOnClick = true, IntegralHeight = false, BorderStyle = BorderStyle.None };
+            list = new CheckedListBoxControl { CheckOnClick = true, IntegralHeight = false, BorderStyle = BorderStyle.None, Dock = DockStyle.Fill };
             foreach (CheckedListBoxItem i in Properties.Items) list.Items.Add(i, i.CheckState);
-            list.Height = Math.Min(Math.Max(Properties.DropDownRows, 7), Math.Max(1, list.Items.Count)) * list.ItemHeight + 6;
             list.ItemCheck += (s, e) => AcceptOnClose();
-            return list;
+            var holder = new Panel { Dock = DockStyle.Fill };
+            holder.Controls.Add(list);
+            PopupWindow = new Panel { Height = Math.Min(Math.Max(Properties.DropDownRows, 7), Math.Max(1, list.Items.Count)) * list.ItemHeight + 6 };
+            PopupWindow.Controls.AddRange(new Control[] { new Panel { Visible = false }, new Panel { Visible = false }, new Panel { Visible = false }, holder });
+            return PopupWindow;
         }
         protected override object GetPopupValue()
         {
@@ -749,7 +755,8 @@ namespace DevExpress.XtraEditors
             if (DrawItem != null && e.Index >= 0)
             {
                 var a = new AppearanceObject();
-                DrawItem(this, new ListBoxDrawItemEventArgs(a, Items[e.Index]));
+                var item = Items[e.Index];
+                DrawItem(this, new ListBoxDrawItemEventArgs(a, item is CheckedListBoxItem c ? c.Value : item));
                 if (!a.ForeColor.IsEmpty) { base.OnDrawItem(new DrawItemEventArgs(e.Graphics, e.Font, e.Bounds, e.Index, e.State, a.ForeColor, e.BackColor)); return; }
             }
             base.OnDrawItem(e);
