@@ -2,43 +2,17 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' A folder for one test: the SQL Server stand-in's catalog (one DataSet XML file per procedure
-''' and mode, see PLAN.md) and the shared attachment folder. Also pumps the test thread's messages,
-''' and answers the modal dialogs that a test's click opens.
+''' and mode, see PLAN.md) and, inside it, the shared attachment folder. Also pumps the test
+''' thread's messages, and answers the modal dialogs that a test's click opens.
 ''' </summary>
 Friend Class AttachmentStandIn
+    Inherits StandInDatabase
     Implements IDisposable
 
-    Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "p001-" & Guid.NewGuid().ToString("N"))
-    Public ReadOnly Catalog As String = Path.Combine(Root, "db")
-    Public ReadOnly SharedFolder As String = Path.Combine(Root, "files")
+    Public ReadOnly SharedFolder As String = Path.Combine(Folder, "files")
 
     Public Sub New()
-        Directory.CreateDirectory(Catalog)
         Directory.CreateDirectory(SharedFolder)
-    End Sub
-
-    Public ReadOnly Property ConnectionString As String
-        Get
-            Return "Data Source=stand-in;Initial Catalog=" & Catalog
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' Writes the answer of one procedure (and mode): columns as "name:Type" (String when no type),
-    ''' then the rows.
-    ''' </summary>
-    Public Sub Answer(fileName As String, columns As String, ParamArray rows As Object()())
-        Dim tb As New DataTable("Table")
-        For Each c In columns.Split(","c)
-            Dim p = c.Split(":"c)
-            tb.Columns.Add(p(0), Type.GetType("System." & If(p.Length > 1, p(1), "String")))
-        Next
-        For Each r In rows
-            tb.Rows.Add(r)
-        Next
-        Dim ds As New DataSet()
-        ds.Tables.Add(tb)
-        ds.WriteXml(Path.Combine(Catalog, fileName & ".xml"), XmlWriteMode.WriteSchema)
     End Sub
 
     Public Const AttachmentColumns As String = "FileAttachmentId:Int64,SourceType:Int32,SourceId:Int64,Name,Description,AttachDate:DateTime,isArchive:Boolean,isViewable:Boolean,AddToInvoice:Boolean,isSignable:Boolean,SignOffTemplateId:Int64,SizeInKB:Decimal,documentType:Int32"
@@ -51,11 +25,6 @@ Friend Class AttachmentStandIn
     Public Sub Log(ex As Exception)
         Logged.Add(ex)
     End Sub
-
-    Public Function Executed() As String
-        Dim log = Path.Combine(Catalog, "executed.log")
-        Return If(File.Exists(log), File.ReadAllText(log), "")
-    End Function
 
     Public Shared Sub Pump(done As Func(Of Boolean))
         Dim until = DateTime.Now.AddSeconds(15)
@@ -85,6 +54,6 @@ Friend Class AttachmentStandIn
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(Root, True)
+        Directory.Delete(Folder, True)
     End Sub
 End Class

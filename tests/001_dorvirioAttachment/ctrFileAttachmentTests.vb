@@ -64,7 +64,7 @@ Public Class ctrFileAttachmentTests
     Public Sub AddStoresTheFileInTheRecordsFolder()
         Using db As New AttachmentStandIn(), host As New Form()
             Dim ctr = Open(db, host, 9)
-            Dim source = Path.Combine(db.Root, "report.pdf")
+            Dim source = Path.Combine(db.Folder, "report.pdf")
             File.WriteAllText(source, "report")
             AddFile(db, ctr, source)
             Assert.Equal("report", File.ReadAllText(Path.Combine(db.SharedFolder, "Portfolio9", "report.pdf")))
@@ -83,7 +83,7 @@ Public Class ctrFileAttachmentTests
             Dim ctr = Open(db, host, 9, Row(5, "old.txt", False))
             ctr.vwAttachments.FocusedRowHandle = 0
             AttachmentStandIn.Click(Sub() ctr.bbiDelete.PerformClick(), Sub(f) f.DialogResult = DialogResult.Yes)
-            Assert.Contains("FileAttachment_Delete", db.Executed())
+            Assert.Contains("FileAttachment_Delete", db.Executed)
             Assert.False(File.Exists(stored))
             Assert.Equal(0, Table(ctr).Rows.Count)
         End Using
@@ -93,7 +93,7 @@ Public Class ctrFileAttachmentTests
     Public Sub FilesAddedToANewRecordWaitForSave()
         Using db As New AttachmentStandIn(), host As New Form()
             Dim ctr = Open(db, host, 0)
-            Dim source = Path.Combine(db.Root, "plan.txt")
+            Dim source = Path.Combine(db.Folder, "plan.txt")
             File.WriteAllText(source, "plan")
             AddFile(db, ctr, source)
             Dim pending = Table(ctr).Rows.Cast(Of DataRow)().Single()
@@ -109,9 +109,9 @@ Public Class ctrFileAttachmentTests
     <Fact>
     Public Sub FileSizeLimitComparesTheUnitFirstThenTheSize()
         Using db As New AttachmentStandIn()
-            Dim twoKB = Path.Combine(db.Root, "2k.bin")
+            Dim twoKB = Path.Combine(db.Folder, "2k.bin")
             File.WriteAllBytes(twoKB, New Byte(2047) {})
-            Dim halfKB = Path.Combine(db.Root, "half.bin")
+            Dim halfKB = Path.Combine(db.Folder, "half.bin")
             File.WriteAllBytes(halfKB, New Byte(511) {})
             Try
                 FileAttachment.AllowedFileSize = 1

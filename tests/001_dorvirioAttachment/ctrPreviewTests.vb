@@ -5,7 +5,7 @@ Public Class ctrPreviewTests
     <Fact>
     Public Sub TextFileShowsItsFirst58LinesAsAPdf()
         Using db As New AttachmentStandIn(), preview As New ctrPreview()
-            Dim log = Path.Combine(db.Root, "import.log")
+            Dim log = Path.Combine(db.Folder, "import.log")
             File.WriteAllLines(log, Enumerable.Range(1, 60).Select(Function(i) String.Format("row {0:000}", i)))
             preview.LoadFile(log)
             Assert.True(preview.PdfViewer1.Visible)

@@ -98,9 +98,7 @@ Public Class FormTests
         Dim customer = StartTests.RowFor(Sub(r)
                                              Dim c As New DAL.Customer(r)
                                          End Sub, "CustomerID,Name,IsIndividual,LastName,LastUpdated,UpdatedBy,UpdateVer,PriceListID", 4, "Bayside Civil", False, "", Date.Now, 1, New Byte() {1}, 8)
-        Dim answer As New DataSet()
-        answer.Tables.Add(customer)
-        answer.WriteXml(Path.Combine(db.Folder, "Customer_Select.xml"), XmlWriteMode.WriteSchema)
+        db.Answer("Customer_Select", customer)
 
         Using form As New frmSelectContact() With {.CustomerID = 4, .AllowMany = True, .ShowEmailTextbox = True, .Emails = "amy@mail.test"}
             form.Show()
@@ -143,9 +141,7 @@ Public Class FormTests
         GlobalApp.currentUser = New DAL.User With {.UserID = 5}
         db.Answer("RateType_SelectAll", "RateTypeID,TypeName", {1, "Hourly"}, {2, "Daily"})
         db.Answer("CivilProjects", "CivilProjectsID,MachineID,SupplierMachineID,SupplierID,StartDate,RateTypeId,Rate", {10, DBNull.Value, DBNull.Value, DBNull.Value, New Date(2025, 7, 1), 2, 850D})
-        Dim noSuppliers As New DataSet()
-        noSuppliers.Tables.Add("Table").Columns.Add("SupplierMachineID", GetType(Integer))
-        noSuppliers.WriteXml(Path.Combine(db.Folder, "SupplierMachineAttachment_SelectByMachineIDWithAttachmentsIDs.xml"), XmlWriteMode.WriteSchema)
+        db.Answer("SupplierMachineAttachment_SelectByMachineIDWithAttachmentsIDs", StandInDatabase.Table("SupplierMachineID:Int32"))
 
         Using form As New frmSetSupplierRate(10)
             form.Show()
@@ -198,9 +194,7 @@ Public Class FormTests
         db.Answer("spOperatorPortfolioUser", "userid,FullName,isSelected", {5, "Depot Office", True}, {6, "Yard", False})
         db.Answer("spPortfolioRequirement.Competencies_byPortfoliotype", "Id,Name", {3, "Working at heights"}, {8, "Confined space"})
         db.Answer("spPortfolioRequirement.get_competencies_portfolio", "competencies", {"8"})
-        Dim noAttachments As New DataSet()
-        noAttachments.Tables.Add("Table").Columns.Add("FileAttachmentId", GetType(Integer))
-        noAttachments.WriteXml(Path.Combine(db.Folder, "FileAttachment_SelectAll_BySourceTypeAndSourceID.xml"), XmlWriteMode.WriteSchema)
+        db.Answer("FileAttachment_SelectAll_BySourceTypeAndSourceID", StandInDatabase.Table("FileAttachmentId:Int32"))
         Return db
     End Function
 
@@ -245,10 +239,8 @@ Public Class FormTests
     <Fact>
     Public Sub AnEditedComplianceItemIsUpdatedInPlace()
         Dim db = PortfolioStandIn()
-        Dim item As New DataSet()
-        item.Tables.Add(StartTests.RowFor(Function(r) New DAL.OperatorPortfolio(r), "OperatorPortfolioID,SupplierID,PortfolioTypeID,Name,Identifier,ExpiryDate,SMSExpiryReminder,BookingReminder,GeneralNotes,AddedBy,LastUpdated,UpdatedBy,UpdateVer",
+        db.Answer("OperatorPortfolio_Select", StartTests.RowFor(Function(r) New DAL.OperatorPortfolio(r), "OperatorPortfolioID,SupplierID,PortfolioTypeID,Name,Identifier,ExpiryDate,SMSExpiryReminder,BookingReminder,GeneralNotes,AddedBy,LastUpdated,UpdatedBy,UpdateVer",
                                           31L, 9L, 4, "Public liability", "PL-1", New Date(2026, 1, 31), False, True, "", 2, Date.Now, 2, New Byte() {7}))
-        item.WriteXml(Path.Combine(db.Folder, "OperatorPortfolio_Select.xml"), XmlWriteMode.WriteSchema)
 
         Dim texts = SavePortfolio(31, Sub(form)
                                           Assert.Equal("Public liability", form.txtName.Text)

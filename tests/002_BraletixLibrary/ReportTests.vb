@@ -12,13 +12,8 @@ Public Class ReportTests
     End Function
 
     Private Shared Function Table(ByVal name As String, ByVal columns As String, ParamArray rows As Object()()) As DataTable
-        Dim t As New DataTable(name)
-        For Each c In columns.Split(","c)
-            t.Columns.Add(c)
-        Next
-        For Each r In rows
-            t.Rows.Add(r)
-        Next
+        Dim t = StandInDatabase.Table(columns, rows)
+        t.TableName = name
         Return t
     End Function
 
@@ -75,9 +70,7 @@ Public Class ReportTests
     <Fact>
     Public Sub TruckQuoteShowsTheCompanyAndOnlyTheChosenColumns()
         Dim db As New StandInDatabase()
-        Dim answer As New DataSet()
-        answer.Tables.Add(StartTests.SettingsRow("CompanyName", "Acme Haulage"))
-        answer.WriteXml(Path.Combine(db.Folder, "SystemSetting_Select.xml"), XmlWriteMode.WriteSchema)
+        db.Answer("SystemSetting_Select", StartTests.SettingsRow("CompanyName", "Acme Haulage"))
         db.Answer("SystemSetting", "TruckQuoteFormat", {"<TruckQuoteFormat><VisibleColumns>Rate;Unit</VisibleColumns></TruckQuoteFormat>"})
         Dim report As New rptTruckQuote(5) With {.DataSource = Table("TruckQuote", "Quote_Number,Customer_Name,d_type,d_material,d_rate,d_unit", {"Q-12", "Bayside Civil", "Tandem", "Fill", "95", "hour"}), .DataMember = "TruckQuote"}
 

@@ -9,12 +9,7 @@ Public Class StartTests
     ''' column it reads left NULL.
     ''' </summary>
     Friend Shared Function RowFor(ByVal make As Action(Of DataRow), ByVal columns As String, ParamArray values As Object()) As DataTable
-        Dim table As New DataTable("Table")
-        Dim names = columns.Split(","c)
-        For i As Integer = 0 To names.Length - 1
-            table.Columns.Add(names(i), values(i).GetType())
-        Next
-        table.Rows.Add(values)
+        Dim table = StandInDatabase.Table(columns, values)
         Do
             Try
                 make(table.Rows(0))

@@ -52,9 +52,7 @@ Public Class DataServiceTests
 
     <Fact>
     Public Sub CustomersAreListedAndNoRowsGiveTheEmptySet()
-        Dim empty As New DataSet("NewDataSet")
-        empty.Tables.Add("Table").Columns.Add("CustomerName")
-        empty.WriteXml(Path.Combine(db.Folder, "Customer_SelectAll_Active_NameAndId.xml"), XmlWriteMode.WriteSchema)
+        db.Answer("Customer_SelectAll_Active_NameAndId", StandInDatabase.Table("CustomerName"))
         Assert.Equal("EMPTY", Decompress(service.GetCustomers()).DataSetName)
 
         db.Answer("Customer_SelectAll_Active_NameAndId", "CustomerID,CustomerName", {7, "Harbour Builders"})
@@ -104,15 +102,8 @@ Public Class DataServiceTests
     <Fact>
     Public Sub DocketPdfIsTheDocketReportOfItsBooking()
         db.Answer("webDocket_Select", DocketColumns, Docket(1038, 2001))
-        Dim summary As New DataSet("NewDataSet")
-        For Each columns In {"ContactName,WorkDescription,isShowToll,ShowInternalJobNumber,Signature", "AttachmentName", "Question", "DumpSiteName", "TollName"}
-            Dim table = summary.Tables.Add("Table" & If(summary.Tables.Count = 0, "", CStr(summary.Tables.Count)))
-            For Each name In columns.Split(","c)
-                table.Columns.Add(name, If(name.StartsWith("is") OrElse name.StartsWith("Show"), GetType(Boolean), GetType(String)))
-            Next
-        Next
-        summary.Tables(0).Rows.Add("Sam Site", "Trenching", False, False, "")
-        summary.WriteXml(Path.Combine(db.Folder, "rptWebDocketSummary.print.xml"), XmlWriteMode.WriteSchema)
+        db.Answer("rptWebDocketSummary.print", StandInDatabase.Table("ContactName,WorkDescription,isShowToll,ShowInternalJobNumber,Signature", {"Sam Site", "Trenching", False, False, ""}),
+                  StandInDatabase.Table("AttachmentName"), StandInDatabase.Table("Question"), StandInDatabase.Table("DumpSiteName"), StandInDatabase.Table("TollName"))
 
         Dim pdf = service.GetDocketPDF(1038)
         Assert.Equal("%PDF", Text.Encoding.ASCII.GetString(pdf, 0, 4))

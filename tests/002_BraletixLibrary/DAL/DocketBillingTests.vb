@@ -3,24 +3,15 @@ Imports Braletix.Library.DAL
 
 <Collection("SQL stand-in")>
 Public Class DocketBillingTests
-    ''' <summary>
-    ''' Writes the answer to a procedure as the one row that the class's DataRow constructor make reads.
-    ''' </summary>
-    Private Shared Sub AnswerRow(ByVal db As StandInDatabase, ByVal name As String, ByVal make As Action(Of DataRow), ByVal columns As String, ParamArray values As Object())
-        Dim answer As New DataSet()
-        answer.Tables.Add(StartTests.RowFor(make, columns, values))
-        answer.WriteXml(Path.Combine(db.Folder, name & ".xml"), XmlWriteMode.WriteSchema)
-    End Sub
-
     <Fact>
     Public Sub MonthlyRunMakesADocketForACompletedDayJob()
         Dim db As New StandInDatabase()
         GlobalApp.Settings = New SystemSetting(StartTests.SettingsRow("GSTPercent", 10D).Rows(0))
         GlobalApp.currentUser = New User With {.UserID = 5}
-        AnswerRow(db, "Customer_Select", Function(r) New Customer(r), "CustomerID,Name,IsIndividual,LastName,LastUpdated,UpdatedBy,UpdateVer,PriceListID", 4, "Acme", False, "", Date.Now, 1, New Byte() {1}, 8)
+        db.Answer("Customer_Select", StartTests.RowFor(Function(r) New Customer(r), "CustomerID,Name,IsIndividual,LastName,LastUpdated,UpdatedBy,UpdateVer,PriceListID", 4, "Acme", False, "", Date.Now, 1, New Byte() {1}, 8))
         db.Answer("BookingMachine_Select_By_BookingID", "MachineID", {6})
-        AnswerRow(db, "Machine_Select", Function(r) New Machine(r), "MachineID,MachineName,Abbreviation,HasSizes,DisplayOrder,LastUpdated,UpdatedBy,UpdateVer", 6, "Excavator", "EX", False, 1, Date.Now, 1, New Byte() {1})
-        AnswerRow(db, "PriceList_Select", Function(r) New PriceList(r), "PriceListID,ListName,UpdatedBy,LastUpdated,UpdateVer,PriceListType,ParentID", 8, "Standard", 1, Date.Now, New Byte() {1}, 2, 0)
+        db.Answer("Machine_Select", StartTests.RowFor(Function(r) New Machine(r), "MachineID,MachineName,Abbreviation,HasSizes,DisplayOrder,LastUpdated,UpdatedBy,UpdateVer", 6, "Excavator", "EX", False, 1, Date.Now, 1, New Byte() {1}))
+        db.Answer("PriceList_Select", StartTests.RowFor(Function(r) New PriceList(r), "PriceListID,ListName,UpdatedBy,LastUpdated,UpdateVer,PriceListType,ParentID", 8, "Standard", 1, Date.Now, New Byte() {1}, 2, 0))
         db.Answer("SupplierMachineGetAssetIDByBookingID", "AssetID", {"A-7"})
         db.Answer("PriceListItem_SelectAll_By_MachineIDAndPriceListID", "PriceListItemID,PriceListID,MachineID,AttachmentID,DefaultPrice,AccountItemID,UpdatedBy,LastUpdated,UpdateVer,PayRate,MinHire",
                   {1, 8, 6, -1, 250D, "HIRE", 1, Date.Now, New Byte() {1}, DBNull.Value, DBNull.Value})

@@ -6,7 +6,7 @@ Imports Braletix.Library
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' The SQL Server stand-in for the DAL tests: a fresh folder that the connection points at, the
+''' The SQL Server stand-in for the tests: a fresh folder that the connection points at, the
 ''' answers written as DataSet XML, and the log of the commands that were run.
 ''' </summary>
 Friend Class StandInDatabase
@@ -14,25 +14,51 @@ Friend Class StandInDatabase
 
     Public Sub New()
         Directory.CreateDirectory(Folder)
-        Dim connection As New BraletixConnection With {.ConnectionString = "Data Source=stand-in;Initial Catalog=" & Folder}
+        Dim connection As New BraletixConnection With {.ConnectionString = ConnectionString}
         GlobalApp.ActiveConnection = connection
     End Sub
 
+    Public ReadOnly Property ConnectionString As String
+        Get
+            Return "Data Source=stand-in;Initial Catalog=" & Folder
+        End Get
+    End Property
+
     ''' <summary>
     ''' Writes the answer to a procedure (or the first table of a text command): one row per array
-    ''' of values, columns named by the comma-separated list and typed by the first row.
+    ''' of values, columns named by the comma-separated list (see Table).
     ''' </summary>
     Public Sub Answer(ByVal name As String, ByVal columns As String, ParamArray rows()() As Object)
+        Answer(name, Table(columns, rows))
+    End Sub
+
+    ''' <summary>
+    ''' Writes the answer of one procedure (and mode), with its result tables in order.
+    ''' </summary>
+    Public Sub Answer(ByVal name As String, ParamArray tables As DataTable())
         Dim data As New DataSet("NewDataSet")
-        data.Tables.Add(Table(columns, rows))
+        For i = 0 To tables.Length - 1
+            tables(i).TableName = "Table" & If(i = 0, "", CStr(i))
+            data.Tables.Add(tables(i))
+        Next
         data.WriteXml(Path.Combine(Folder, name & ".xml"), XmlWriteMode.WriteSchema)
     End Sub
 
+    ''' <summary>
+    ''' A table: columns as "name:Type", or as "name" typed by the first row (String when it has
+    ''' no value there), then its rows.
+    ''' </summary>
     Public Shared Function Table(ByVal columns As String, ParamArray rows()() As Object) As DataTable
         Dim result As New DataTable("Table")
         Dim names = columns.Split(","c)
         For i As Integer = 0 To names.Length - 1
-            result.Columns.Add(names(i).Trim, If(rows(0)(i) Is Nothing OrElse rows(0)(i) Is DBNull.Value, GetType(String), rows(0)(i).GetType))
+            Dim p = names(i).Trim.Split(":"c)
+            Dim first = If(rows.Length > 0 AndAlso i < rows(0).Length, rows(0)(i), Nothing)
+            If p.Length > 1 Then
+                result.Columns.Add(p(0), Type.GetType("System." & p(1)))
+            Else
+                result.Columns.Add(p(0), If(first Is Nothing OrElse first Is DBNull.Value, GetType(String), first.GetType))
+            End If
         Next
         For Each values In rows
             result.Rows.Add(values)
