@@ -1,9 +1,6 @@
-Imports System.Windows.Forms
-
 ''' <summary>
 ''' A folder for one test: the SQL Server stand-in's catalog (one DataSet XML file per procedure
-''' and mode, see PLAN.md) and, inside it, the shared attachment folder. Also pumps the test
-''' thread's messages, and answers the modal dialogs that a test's click opens.
+''' and mode, see PLAN.md) and, inside it, the shared attachment folder.
 ''' </summary>
 Friend Class AttachmentStandIn
     Inherits StandInDatabase
@@ -24,33 +21,6 @@ Friend Class AttachmentStandIn
 
     Public Sub Log(ex As Exception)
         Logged.Add(ex)
-    End Sub
-
-    Public Shared Sub Pump(done As Func(Of Boolean))
-        Dim until = DateTime.Now.AddSeconds(15)
-        While Not done() AndAlso DateTime.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-        Assert.True(done(), "timed out")
-    End Sub
-
-    ''' <summary>
-    ''' Runs click on the test thread; each modal dialog that it opens goes to answer, once, from the
-    ''' dialog's own message loop (so that a dialog the answer opens is answered too).
-    ''' </summary>
-    Public Shared Sub Click(click As Action, answer As Action(Of Form))
-        Dim answered As New HashSet(Of Form)
-        Using t As New Timer() With {.Interval = 50}
-            AddHandler t.Tick, Sub()
-                                   For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.IsHandleCreated AndAlso answered.Add(x)).ToList()
-                                       Dim dialog = f
-                                       f.BeginInvoke(New Action(Sub() answer(dialog)))
-                                   Next
-                               End Sub
-            t.Start()
-            click()
-        End Using
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -21,7 +21,7 @@ Public Class ctrFileAttachmentTests
         ctr.SourceType = SourceType.Portfolio
         ctr.InitMe(db.SharedFolder, 3, db.ConnectionString, FileLocationTypes.SharedServerFolder, AddressOf db.Log)
         ctr.LoadAttachments(sourceId)
-        AttachmentStandIn.Pump(Function() TypeOf ctr.griAttachments.DataSource Is DataTable AndAlso Table(ctr).Columns.Contains("FullSourceFile"))
+        FormSteps.Pump(Function() TypeOf ctr.griAttachments.DataSource Is DataTable AndAlso Table(ctr).Columns.Contains("FullSourceFile"))
         Return ctr
     End Function
 
@@ -37,7 +37,7 @@ Public Class ctrFileAttachmentTests
     ''' Answers the add dialog with a file and OK, and any message box with Cancel.
     ''' </summary>
     Private Shared Sub AddFile(db As AttachmentStandIn, ctr As ctrFileAttachment, fileName As String)
-        AttachmentStandIn.Click(Sub() ctr.bbiAdd.PerformClick(),
+        FormSteps.Click(Sub() ctr.bbiAdd.PerformClick(),
                                 Sub(f)
                                     Dim dlg = TryCast(f, AddAttachmentDialog)
                                     If dlg Is Nothing Then
@@ -82,7 +82,7 @@ Public Class ctrFileAttachmentTests
             File.WriteAllText(stored, "old")
             Dim ctr = Open(db, host, 9, Row(5, "old.txt", False))
             ctr.vwAttachments.FocusedRowHandle = 0
-            AttachmentStandIn.Click(Sub() ctr.bbiDelete.PerformClick(), Sub(f) f.DialogResult = DialogResult.Yes)
+            FormSteps.Click(Sub() ctr.bbiDelete.PerformClick(), Sub(f) f.DialogResult = DialogResult.Yes)
             Assert.Contains("FileAttachment_Delete", db.Executed)
             Assert.False(File.Exists(stored))
             Assert.Equal(0, Table(ctr).Rows.Count)

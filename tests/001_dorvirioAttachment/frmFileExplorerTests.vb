@@ -14,13 +14,13 @@ Public Class frmFileExplorerTests
             db.Answer("spFileExplorer.search", AttachmentStandIn.AttachmentColumns, found, found.Clone())
             Using form As New frmFileExplorer(3, db.SharedFolder, db.ConnectionString, FileLocationTypes.SharedServerFolder, Nothing)
                 form.Show()
-                AttachmentStandIn.Pump(Function() form.cboStatus.Properties.DataSource IsNot Nothing)
+                FormSteps.Pump(Function() form.cboStatus.Properties.DataSource IsNot Nothing)
                 form.LoadFiles()
-                AttachmentStandIn.Pump(Function() TypeOf form.griAttachments.DataSource Is DataTable AndAlso CType(form.griAttachments.DataSource, DataTable).Rows.Count = 2)
+                FormSteps.Pump(Function() TypeOf form.griAttachments.DataSource Is DataTable AndAlso CType(form.griAttachments.DataSource, DataTable).Rows.Count = 2)
 
                 db.Answer("spFileExplorer.search", AttachmentStandIn.AttachmentColumns, found)
                 form.LoadFiles()
-                AttachmentStandIn.Pump(Function() CType(form.griAttachments.DataSource, DataTable).Rows.Count = 1)
+                FormSteps.Pump(Function() CType(form.griAttachments.DataSource, DataTable).Rows.Count = 1)
                 Assert.Equal("a.pdf", CType(form.griAttachments.DataSource, DataTable).Rows(0)("Name"))
             End Using
         End Using

@@ -16,22 +16,6 @@ Public Class FormTests
         Next
     End Sub
 
-    ''' <summary>
-    ''' Answers each message box that opens on this thread while the timer runs, as a user closing
-    ''' it would, and keeps its text.
-    ''' </summary>
-    Private Shared Function AnswerMessageBoxes(ByVal texts As List(Of String)) As Timer
-        Dim answer As New Timer With {.Interval = 100}
-        AddHandler answer.Tick, Sub()
-                                    For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
-                                        texts.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)))
-                                        box.Close()
-                                    Next
-                                End Sub
-        answer.Start()
-        Return answer
-    End Function
-
     <Fact>
     Public Sub EditedSmsTextGoesBackIntoEveryMessageItStandsFor()
         Dim msgs As New List(Of MyMessage) From {Message(12, "0400111222", "Start 7am"), Message(12, "0400333444", "Start 7am"), Message(15, "0400555666", "Start 8am")}
@@ -166,10 +150,7 @@ Public Class FormTests
             host.Controls.Add(ctr)
             host.Show()
             ctr.Init(9, DAL.PortfolioSource.SupplierPortfolio, 9, "")
-            Dim until = Date.Now.AddSeconds(10)
-            While ctr.vwPortfolio.RowCount < 2 AndAlso Date.Now < until
-                Pump()
-            End While
+            FormSteps.Pump(Function() ctr.vwPortfolio.RowCount >= 2)
 
             Assert.Equal("Public liability", ctr.vwPortfolio.GetDataRow(0)("Name"))
             Assert.Equal("EPA-9", ctr.vwPortfolio.GetDataRow(1)("Identifier"))
@@ -200,18 +181,21 @@ Public Class FormTests
 
     ''' <summary>
     ''' Opens supplier 9's PortfolioForm on the item (0 for a new one), lets fill change it, saves
-    ''' and gives the texts of the message boxes that were shown.
+    ''' and gives the texts of the message boxes that were shown, each closed as a user would.
     ''' </summary>
     Private Shared Function SavePortfolio(ByVal portfolioID As Long, ByVal fill As Action(Of PortfolioForm)) As List(Of String)
         Dim texts As New List(Of String)
-        Using form As New PortfolioForm(0, 9, portfolioID, 0, DAL.PortfolioSource.SupplierPortfolio, 0), answer = AnswerMessageBoxes(texts)
-            form.Show()
-            Dim until = Date.Now.AddSeconds(10)
-            While form.FileAttachment1.griAttachments.DataSource Is Nothing AndAlso Date.Now < until
-                Pump()
-            End While
-            fill(form)
-            form.cmdSave.PerformClick()
+        Using form As New PortfolioForm(0, 9, portfolioID, 0, DAL.PortfolioSource.SupplierPortfolio, 0)
+            FormSteps.Click(Sub()
+                                form.Show()
+                                FormSteps.Pump(Function() form.FileAttachment1.griAttachments.DataSource IsNot Nothing)
+                                fill(form)
+                                form.cmdSave.PerformClick()
+                            End Sub,
+                            Sub(box)
+                                texts.Add(FormSteps.MessageText(box))
+                                box.Close()
+                            End Sub)
             Assert.Equal(DialogResult.OK, form.DialogResult)
         End Using
         Return texts

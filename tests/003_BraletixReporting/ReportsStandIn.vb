@@ -43,17 +43,14 @@ Friend Class ReportsStandIn
     ''' Runs a step on the test thread, pumping its messages; each modal dialog it opens is closed.
     ''' </summary>
     Public Sub Run(stepToRun As Action)
-        Using t As New Timer() With {.Interval = 50}
-            AddHandler t.Tick, Sub()
-                                   For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
-                                       Dialogs.Add(f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
-                                       f.Close()
-                                   Next
-                               End Sub
-            t.Start()
-            stepToRun()
-            Application.DoEvents()
-        End Using
+        FormSteps.Click(Sub()
+                            stepToRun()
+                            Application.DoEvents()
+                        End Sub,
+                        Sub(f)
+                            Dialogs.Add(f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                            f.Close()
+                        End Sub)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

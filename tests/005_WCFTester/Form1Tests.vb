@@ -1,5 +1,4 @@
 Imports System.Configuration
-Imports System.Reflection
 Imports System.Windows.Forms
 
 <Collection("SQL stand-in")>
@@ -34,17 +33,13 @@ Public Class Form1Tests
         db.Answer("web_GetEquipment_ByEquipmentTypeAndSupplierID", "EquipmentName,SupplierMachineID", {"Excavator 20t", 31})
         Dim host = DataServiceHost.Program.Open(New Uri(ConfigurationManager.AppSettings("ServiceAddress")))
         Dim shown As New List(Of String)
-        Using form As New WCFTester.Form1(), t As New Timer() With {.Interval = 50}
-            ' Mono's message box keeps its text in the field msgbox_text.
-            AddHandler t.Tick, Sub()
-                                   For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
-                                       shown.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
-                                       box.Close()
-                                   Next
-                               End Sub
+        Using form As New WCFTester.Form1()
             form.Show()
-            t.Start()
-            DirectCast(form.Controls("Button13"), Button).PerformClick()
+            FormSteps.Click(Sub() DirectCast(form.Controls("Button13"), Button).PerformClick(),
+                            Sub(box)
+                                shown.Add(FormSteps.MessageText(box))
+                                box.Close()
+                            End Sub)
         End Using
         host.Close()
         AppDomain.CurrentDomain.SetData("shown", shown.ToArray())

@@ -1,0 +1,44 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' What a user does on the test thread: waits while the forms work, clicks and answers the modal
+''' dialogs that a click opens, and reads a message box.
+''' </summary>
+Friend Module FormSteps
+
+    Public Sub Pump(done As Func(Of Boolean))
+        Dim until = DateTime.Now.AddSeconds(15)
+        While Not done() AndAlso DateTime.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+        Assert.True(done(), "timed out")
+    End Sub
+
+    ''' <summary>
+    ''' Runs click on the test thread; each modal dialog that it opens goes to answer, once, from the
+    ''' dialog's own message loop (so that a dialog the answer opens is answered too).
+    ''' </summary>
+    Public Sub Click(click As Action, answer As Action(Of Form))
+        Dim answered As New HashSet(Of Form)
+        Using t As New Timer() With {.Interval = 50}
+            AddHandler t.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.IsHandleCreated AndAlso answered.Add(x)).ToList()
+                                       Dim dialog = f
+                                       f.BeginInvoke(New Action(Sub() answer(dialog)))
+                                   Next
+                               End Sub
+            t.Start()
+            click()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The text of a message box: Mono's keeps it in the field msgbox_text.
+    ''' </summary>
+    Public Function MessageText(box As Form) As String
+        Return CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
+    End Function
+
+End Module
