@@ -99,10 +99,7 @@ Public Class FormTests
     <Fact>
     Public Sub EmailFormSendsEachBookingsMail()
         Dim db As New StandInDatabase()
-        Dim smtp As New LocalSmtp()
-        db.Answer("SMTPSetting", "ServerName,Port,isAuthenticated,BCCCustomer,BCCCustomerContact,SentFromUserId,SentFromDocketUserId,SentFromWHSUserId,InvoicingUserId,ssl,DeliveryMethod",
-                  {"127.0.0.1", smtp.Port, True, False, False, 5, DBNull.Value, DBNull.Value, DBNull.Value, 0, 0})
-        db.Answer("spUserSetting.smtp_setting", "SmtpUsername,SmtpPassword", {"depot", "secret"})
+        Dim smtp = MessagingTests.StoredSmtpServer(db, 5)
         db.Answer("User_Select", "UserID,FullName,Email,UpdatedBy", {5, "Depot Office", "depot@mail.test", 1})
         GlobalApp.currentUser = New DAL.User With {.UserID = 5}
 

@@ -9,15 +9,23 @@ Public Class MessagingTests
     End Function
 
     ''' <summary>
-    ''' Sends through EmailUtils.SendEmail, without a user, to a local SMTP server stored with the given
-    ''' sender user, and gives what the server was told.
+    ''' A local SMTP server, stored as the SMTP setting with the given sender user, whose SMTP login
+    ''' is depot/secret.
     ''' </summary>
-    Private Shared Function SendWithoutUser(ByVal sentFromUserId As Object) As String
-        Dim db As New StandInDatabase()
+    Friend Shared Function StoredSmtpServer(ByVal db As StandInDatabase, ByVal sentFromUserId As Object) As LocalSmtp
         Dim smtp As New LocalSmtp()
         db.Answer("SMTPSetting", "ServerName,Port,isAuthenticated,BCCCustomer,BCCCustomerContact,SentFromUserId,SentFromDocketUserId,SentFromWHSUserId,InvoicingUserId,ssl,DeliveryMethod",
                   {"127.0.0.1", smtp.Port, True, False, False, sentFromUserId, DBNull.Value, DBNull.Value, DBNull.Value, 0, 0})
         db.Answer("spUserSetting.smtp_setting", "SmtpUsername,SmtpPassword", {"depot", "secret"})
+        Return smtp
+    End Function
+
+    ''' <summary>
+    ''' Sends through EmailUtils.SendEmail, without a user, to a local SMTP server stored with the given
+    ''' sender user, and gives what the server was told.
+    ''' </summary>
+    Private Shared Function SendWithoutUser(ByVal sentFromUserId As Object) As String
+        Dim smtp = StoredSmtpServer(New StandInDatabase(), sentFromUserId)
 
         Assert.Equal("", EmailUtils.SendEmail("Your docket", "site@mail.test; office@mail.test", "Docket 12", SendFromEmail:="depot@mail.test", BookingId:=12))
         smtp.Session.Wait(10000)

@@ -1,5 +1,4 @@
 Imports System.Net
-Imports System.Net.Sockets
 Imports System.Text
 Imports System.Threading.Tasks
 Imports Braletix.Library
@@ -14,56 +13,14 @@ Public Class EmailTests
             .EmailSubject = "Docket 12", .Content = "Line 1" & vbCrLf & "Line 2", .CC = "cc@mail.test;", .BookingID = 12}
     End Function
 
-    ''' <summary>
-    ''' A one-session SMTP server on this machine that takes PLAIN login and keeps what it was told.
-    ''' </summary>
-    Private Shared Function SmtpSession(ByVal listener As TcpListener, ByVal transcript As StringBuilder) As Task
-        Return Task.Run(Sub()
-                            Using client = listener.AcceptTcpClient(), stream = client.GetStream(), reader As New StreamReader(stream), writer As New StreamWriter(stream) With {.AutoFlush = True, .NewLine = vbCrLf}
-                                writer.WriteLine("220 test")
-                                Do
-                                    Dim line = reader.ReadLine()
-                                    If line Is Nothing Then Exit Do
-                                    transcript.AppendLine(line)
-                                    Dim verb = line.Split(" "c)(0).ToUpperInvariant()
-                                    If verb = "EHLO" Then
-                                        writer.WriteLine("250-test" & vbCrLf & "250 AUTH PLAIN")
-                                    ElseIf verb = "AUTH" Then
-                                        writer.WriteLine("235 ok")
-                                    ElseIf verb = "DATA" Then
-                                        writer.WriteLine("354 go")
-                                        Do
-                                            line = reader.ReadLine()
-                                            transcript.AppendLine(line)
-                                        Loop Until line = "."
-                                        writer.WriteLine("250 queued")
-                                    ElseIf verb = "QUIT" Then
-                                        writer.WriteLine("221 bye")
-                                        Exit Do
-                                    Else
-                                        writer.WriteLine("250 ok")
-                                    End If
-                                Loop
-                            End Using
-                        End Sub)
-    End Function
-
     <Fact>
     Public Async Function SmtpSendsWithTheSenderUsersLogin() As Task
-        Dim db As New StandInDatabase()
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim transcript As New StringBuilder
-        Dim session = SmtpSession(listener, transcript)
-        db.Answer("SMTPSetting", "ServerName,Port,isAuthenticated,BCCCustomer,BCCCustomerContact,SentFromUserId,SentFromDocketUserId,SentFromWHSUserId,InvoicingUserId,ssl,DeliveryMethod",
-                  {"127.0.0.1", CType(listener.LocalEndpoint, IPEndPoint).Port, True, False, False, 5, DBNull.Value, DBNull.Value, DBNull.Value, 0, 0})
-        db.Answer("spUserSetting.smtp_setting", "SmtpUsername,SmtpPassword", {"depot", "secret"})
+        Dim smtp = MessagingTests.StoredSmtpServer(New StandInDatabase(), 5)
 
         Dim client As New EmailClients.EmailNormal(SMTPSetting.getSMTPSetting(), 5) With {.Message = NewMessage()}
         Assert.Equal("", Await client.sendEmail())
-        Await session
-        listener.Stop()
-        Dim text = transcript.ToString()
+        Await smtp.Session
+        Dim text = smtp.Transcript.ToString()
         Assert.Contains("AUTH PLAIN " & Convert.ToBase64String(Encoding.ASCII.GetBytes(vbNullChar & "depot" & vbNullChar & "secret")), text)
         Assert.Contains("RCPT TO:<site@mail.test>", text)
         Assert.Contains("RCPT TO:<cc@mail.test>", text)
