@@ -1,4 +1,3 @@
-Imports System.Net
 Imports System.Text
 Imports System.Threading.Tasks
 Imports Braletix.Library
@@ -31,38 +30,23 @@ Public Class EmailTests
     <Fact>
     Public Async Function Microsoft365RefreshesTheTokenAndPostsToGraph() As Task
         Dim db As New StandInDatabase()
-        ' The test project's App.config points both hosts at this listener's address.
-        Dim address = System.Configuration.ConfigurationManager.AppSettings("MicrosoftGraphURL")
         db.Answer("MicrosoftEmailConfig", "ClientId,refreshtoken,RedirectUrl,scopes,TenantId",
                   {EncryptUtils.EncryptString128Bit("client-1"), EncryptUtils.EncryptString128Bit("refresh-1"), "http://localhost/back", "Mail.Send", EncryptUtils.EncryptString128Bit("tenant-1")})
+        LocalWeb.Route(Function(r) If(r.Url.Contains("/token"), "{""access_token"":""access-1"",""expires_in"":3600}", ""),
+                       "https://login.microsoftonline.com/", "https://graph.microsoft.com/")
 
-        Dim requests As New List(Of String)
-        Using server As New HttpListener()
-            server.Prefixes.Add(address & "/")
-            server.Start()
-            Dim serving = Task.Run(Sub()
-                                       For i As Integer = 1 To 2
-                                           Dim context = server.GetContext()
-                                           Using reader As New StreamReader(context.Request.InputStream)
-                                               requests.Add(context.Request.Url.AbsolutePath & " " & context.Request.Headers("Authorization") & " " & reader.ReadToEnd())
-                                           End Using
-                                           Dim answer = Encoding.UTF8.GetBytes(If(i = 1, "{""access_token"":""access-1"",""expires_in"":3600}", ""))
-                                           context.Response.StatusCode = If(i = 1, 200, 202)
-                                           context.Response.OutputStream.Write(answer, 0, answer.Length)
-                                           context.Response.Close()
-                                       Next
-                                   End Sub)
-            Dim client As New EmailClients.Office365() With {.Message = NewMessage()}
-            Assert.Equal("", Await client.sendEmail())
-            Await serving
-        End Using
+        Dim client As New EmailClients.Office365() With {.Message = NewMessage()}
+        Assert.Equal("", Await client.sendEmail())
 
-        Assert.StartsWith("/tenant-1/oauth2/v2.0/token ", requests(0))
-        Assert.Contains("refresh_token=refresh-1", requests(0))
-        Assert.Contains("client_id=client-1", requests(0))
-        Assert.StartsWith("/v1.0/me/sendMail Bearer access-1 ", requests(1))
-        Assert.Contains("""toRecipients"":[{""emailAddress"":{""address"":""site@mail.test""}}]", requests(1))
-        Assert.Contains("""subject"":""Docket 12""", requests(1))
-        Assert.Contains("Line 1<br>Line 2", requests(1))
+        Dim token = LocalWeb.Requests(0)
+        Assert.Equal("/login.microsoftonline.com/tenant-1/oauth2/v2.0/token", token.Url)
+        Assert.Contains("refresh_token=refresh-1", token.Body)
+        Assert.Contains("client_id=client-1", token.Body)
+        Dim mail = LocalWeb.Requests(1)
+        Assert.Equal("/graph.microsoft.com/v1.0/me/sendMail", mail.Url)
+        Assert.Equal("Bearer access-1", mail.Headers("Authorization"))
+        Assert.Contains("""toRecipients"":[{""emailAddress"":{""address"":""site@mail.test""}}]", mail.Body)
+        Assert.Contains("""subject"":""Docket 12""", mail.Body)
+        Assert.Contains("Line 1<br>Line 2", mail.Body)
     End Function
 End Class
