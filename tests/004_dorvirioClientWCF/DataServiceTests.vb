@@ -110,22 +110,29 @@ Public Class DataServiceTests
     End Sub
 
     ''' <summary>
-    ''' The APP docket is copied to the folder of the DayWorksFolder setting. Once System.Web is used,
-    ''' Mono's test host reads no appSettings, so the call runs in a domain of its own.
+    ''' Runs work in an application domain of its own, for a test that reads appSettings: once
+    ''' System.Web is used, Mono's test host reads none. Gives what work left under "result".
     ''' </summary>
-    <Fact>
-    Public Sub AppDocketFromFormDataIsFiledAsPdfWithItsTimesheets()
-        Dim domain = AppDomain.CreateDomain("app docket", Nothing, AppDomain.CurrentDomain.SetupInformation)
+    Friend Shared Function InOwnDomain(work As CrossAppDomainDelegate) As String()
+        Dim domain = AppDomain.CreateDomain(work.Method.Name, Nothing, AppDomain.CurrentDomain.SetupInformation)
         Try
-            domain.DoCallBack(AddressOf FileAppDocket)
-            Dim result = DirectCast(domain.GetData("result"), String())
-            Assert.EndsWith("05-03-2024 - APPS Dayworks - J-42 - D-900.pdf", result(0))
-            Assert.Equal("%PDF", result(1))
-            Assert.Contains("spCreateTimeSheetFromFormData @BookingDate=03/05/2024 00:00:00 @OperatorName=Alex Op @Hours=8 @Breaks=0.5 @Project=J-42 @Travel=1.5", result(2))
-            Assert.Contains("Forms_Update_JobForm @FormSubmissionID=5001", result(2))
+            domain.DoCallBack(work)
+            Return DirectCast(domain.GetData("result"), String())
         Finally
             AppDomain.Unload(domain)
         End Try
+    End Function
+
+    ''' <summary>
+    ''' The APP docket is copied to the folder of the DayWorksFolder setting.
+    ''' </summary>
+    <Fact>
+    Public Sub AppDocketFromFormDataIsFiledAsPdfWithItsTimesheets()
+        Dim result = InOwnDomain(AddressOf FileAppDocket)
+        Assert.EndsWith("05-03-2024 - APPS Dayworks - J-42 - D-900.pdf", result(0))
+        Assert.Equal("%PDF", result(1))
+        Assert.Contains("spCreateTimeSheetFromFormData @BookingDate=03/05/2024 00:00:00 @OperatorName=Alex Op @Hours=8 @Breaks=0.5 @Project=J-42 @Travel=1.5", result(2))
+        Assert.Contains("Forms_Update_JobForm @FormSubmissionID=5001", result(2))
     End Sub
 
     Private Shared Sub FileAppDocket()

@@ -15,17 +15,10 @@ Public Class Form1Tests
     ''' <summary>
     ''' The equipment button calls the 004 host (at the ServiceAddress setting) through the tester's
     ''' Service1Client and shows the first cell of the decompressed reply, then the reply itself.
-    ''' It runs in a domain of its own: once System.Web is used, Mono's test host reads no appSettings.
     ''' </summary>
     <Fact>
     Public Sub EquipmentButtonShowsTheFirstCellOfTheServicesDecompressedReply()
-        Dim domain = AppDomain.CreateDomain("tester", Nothing, AppDomain.CurrentDomain.SetupInformation)
-        Try
-            domain.DoCallBack(AddressOf ClickEquipmentButton)
-            Assert.Equal({"Excavator 20t", "System.Byte[]"}, DirectCast(domain.GetData("shown"), String()))
-        Finally
-            AppDomain.Unload(domain)
-        End Try
+        Assert.Equal({"Excavator 20t", "System.Byte[]"}, DataServiceTests.InOwnDomain(AddressOf ClickEquipmentButton))
     End Sub
 
     Private Shared Sub ClickEquipmentButton()
@@ -42,7 +35,7 @@ Public Class Form1Tests
                             End Sub)
         End Using
         host.Close()
-        AppDomain.CurrentDomain.SetData("shown", shown.ToArray())
+        AppDomain.CurrentDomain.SetData("result", shown.ToArray())
     End Sub
 
 End Class
