@@ -20,10 +20,6 @@ Public Class ReportsCenterTests
     End Property
 
     ''' <summary>
-    ''' Writes what the report's parameter control and report read, and gives the text a row of it
-    ''' prints. Controls whose default run does nothing are run by their Run button.
-    ''' </summary>
-    ''' <summary>
     ''' Writes what the report's parameter control and report read, with a row whose text the report
     ''' prints.
     ''' </summary>
