@@ -16,22 +16,6 @@ Public Class FormTests
         Next
     End Sub
 
-    ''' <summary>
-    ''' Answers each message box that opens on this thread while the timer runs, as a user closing
-    ''' it would, and keeps its text.
-    ''' </summary>
-    Private Shared Function AnswerMessageBoxes(ByVal texts As List(Of String)) As Timer
-        Dim answer As New Timer With {.Interval = 100}
-        AddHandler answer.Tick, Sub()
-                                    For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
-                                        texts.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)))
-                                        box.Close()
-                                    Next
-                                End Sub
-        answer.Start()
-        Return answer
-    End Function
-
     <Fact>
     Public Sub EditedSmsTextGoesBackIntoEveryMessageItStandsFor()
         Dim msgs As New List(Of MyMessage) From {Message(12, "0400111222", "Start 7am"), Message(12, "0400333444", "Start 7am"), Message(15, "0400555666", "Start 8am")}
@@ -98,9 +82,7 @@ Public Class FormTests
         Dim customer = StartTests.RowFor(Sub(r)
                                              Dim c As New DAL.Customer(r)
                                          End Sub, "CustomerID,Name,IsIndividual,LastName,LastUpdated,UpdatedBy,UpdateVer,PriceListID", 4, "Bayside Civil", False, "", Date.Now, 1, New Byte() {1}, 8)
-        Dim answer As New DataSet()
-        answer.Tables.Add(customer)
-        answer.WriteXml(Path.Combine(db.Folder, "Customer_Select.xml"), XmlWriteMode.WriteSchema)
+        db.Answer("Customer_Select", customer)
 
         Using form As New frmSelectContact() With {.CustomerID = 4, .AllowMany = True, .ShowEmailTextbox = True, .Emails = "amy@mail.test"}
             form.Show()
@@ -117,10 +99,7 @@ Public Class FormTests
     <Fact>
     Public Sub EmailFormSendsEachBookingsMail()
         Dim db As New StandInDatabase()
-        Dim smtp As New LocalSmtp()
-        db.Answer("SMTPSetting", "ServerName,Port,isAuthenticated,BCCCustomer,BCCCustomerContact,SentFromUserId,SentFromDocketUserId,SentFromWHSUserId,InvoicingUserId,ssl,DeliveryMethod",
-                  {"127.0.0.1", smtp.Port, True, False, False, 5, DBNull.Value, DBNull.Value, DBNull.Value, 0, 0})
-        db.Answer("spUserSetting.smtp_setting", "SmtpUsername,SmtpPassword", {"depot", "secret"})
+        Dim smtp = MessagingTests.StoredSmtpServer(db, 5)
         db.Answer("User_Select", "UserID,FullName,Email,UpdatedBy", {5, "Depot Office", "depot@mail.test", 1})
         GlobalApp.currentUser = New DAL.User With {.UserID = 5}
 
@@ -143,9 +122,7 @@ Public Class FormTests
         GlobalApp.currentUser = New DAL.User With {.UserID = 5}
         db.Answer("RateType_SelectAll", "RateTypeID,TypeName", {1, "Hourly"}, {2, "Daily"})
         db.Answer("CivilProjects", "CivilProjectsID,MachineID,SupplierMachineID,SupplierID,StartDate,RateTypeId,Rate", {10, DBNull.Value, DBNull.Value, DBNull.Value, New Date(2025, 7, 1), 2, 850D})
-        Dim noSuppliers As New DataSet()
-        noSuppliers.Tables.Add("Table").Columns.Add("SupplierMachineID", GetType(Integer))
-        noSuppliers.WriteXml(Path.Combine(db.Folder, "SupplierMachineAttachment_SelectByMachineIDWithAttachmentsIDs.xml"), XmlWriteMode.WriteSchema)
+        db.Answer("SupplierMachineAttachment_SelectByMachineIDWithAttachmentsIDs", StandInDatabase.Table("SupplierMachineID:Int32"))
 
         Using form As New frmSetSupplierRate(10)
             form.Show()
@@ -170,10 +147,7 @@ Public Class FormTests
             host.Controls.Add(ctr)
             host.Show()
             ctr.Init(9, DAL.PortfolioSource.SupplierPortfolio, 9, "")
-            Dim until = Date.Now.AddSeconds(10)
-            While ctr.vwPortfolio.RowCount < 2 AndAlso Date.Now < until
-                Pump()
-            End While
+            FormSteps.Pump(Function() ctr.vwPortfolio.RowCount >= 2)
 
             Assert.Equal("Public liability", ctr.vwPortfolio.GetDataRow(0)("Name"))
             Assert.Equal("EPA-9", ctr.vwPortfolio.GetDataRow(1)("Identifier"))
@@ -198,26 +172,27 @@ Public Class FormTests
         db.Answer("spOperatorPortfolioUser", "userid,FullName,isSelected", {5, "Depot Office", True}, {6, "Yard", False})
         db.Answer("spPortfolioRequirement.Competencies_byPortfoliotype", "Id,Name", {3, "Working at heights"}, {8, "Confined space"})
         db.Answer("spPortfolioRequirement.get_competencies_portfolio", "competencies", {"8"})
-        Dim noAttachments As New DataSet()
-        noAttachments.Tables.Add("Table").Columns.Add("FileAttachmentId", GetType(Integer))
-        noAttachments.WriteXml(Path.Combine(db.Folder, "FileAttachment_SelectAll_BySourceTypeAndSourceID.xml"), XmlWriteMode.WriteSchema)
+        db.Answer("FileAttachment_SelectAll_BySourceTypeAndSourceID", StandInDatabase.Table("FileAttachmentId:Int32"))
         Return db
     End Function
 
     ''' <summary>
     ''' Opens supplier 9's PortfolioForm on the item (0 for a new one), lets fill change it, saves
-    ''' and gives the texts of the message boxes that were shown.
+    ''' and gives the texts of the message boxes that were shown, each closed as a user would.
     ''' </summary>
     Private Shared Function SavePortfolio(ByVal portfolioID As Long, ByVal fill As Action(Of PortfolioForm)) As List(Of String)
         Dim texts As New List(Of String)
-        Using form As New PortfolioForm(0, 9, portfolioID, 0, DAL.PortfolioSource.SupplierPortfolio, 0), answer = AnswerMessageBoxes(texts)
-            form.Show()
-            Dim until = Date.Now.AddSeconds(10)
-            While form.FileAttachment1.griAttachments.DataSource Is Nothing AndAlso Date.Now < until
-                Pump()
-            End While
-            fill(form)
-            form.cmdSave.PerformClick()
+        Using form As New PortfolioForm(0, 9, portfolioID, 0, DAL.PortfolioSource.SupplierPortfolio, 0)
+            FormSteps.Click(Sub()
+                                form.Show()
+                                FormSteps.Pump(Function() form.FileAttachment1.griAttachments.DataSource IsNot Nothing)
+                                fill(form)
+                                form.cmdSave.PerformClick()
+                            End Sub,
+                            Sub(box)
+                                texts.Add(FormSteps.MessageText(box))
+                                box.Close()
+                            End Sub)
             Assert.Equal(DialogResult.OK, form.DialogResult)
         End Using
         Return texts
@@ -245,10 +220,8 @@ Public Class FormTests
     <Fact>
     Public Sub AnEditedComplianceItemIsUpdatedInPlace()
         Dim db = PortfolioStandIn()
-        Dim item As New DataSet()
-        item.Tables.Add(StartTests.RowFor(Function(r) New DAL.OperatorPortfolio(r), "OperatorPortfolioID,SupplierID,PortfolioTypeID,Name,Identifier,ExpiryDate,SMSExpiryReminder,BookingReminder,GeneralNotes,AddedBy,LastUpdated,UpdatedBy,UpdateVer",
+        db.Answer("OperatorPortfolio_Select", StartTests.RowFor(Function(r) New DAL.OperatorPortfolio(r), "OperatorPortfolioID,SupplierID,PortfolioTypeID,Name,Identifier,ExpiryDate,SMSExpiryReminder,BookingReminder,GeneralNotes,AddedBy,LastUpdated,UpdatedBy,UpdateVer",
                                           31L, 9L, 4, "Public liability", "PL-1", New Date(2026, 1, 31), False, True, "", 2, Date.Now, 2, New Byte() {7}))
-        item.WriteXml(Path.Combine(db.Folder, "OperatorPortfolio_Select.xml"), XmlWriteMode.WriteSchema)
 
         Dim texts = SavePortfolio(31, Sub(form)
                                           Assert.Equal("Public liability", form.txtName.Text)

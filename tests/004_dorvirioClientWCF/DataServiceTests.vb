@@ -52,9 +52,7 @@ Public Class DataServiceTests
 
     <Fact>
     Public Sub CustomersAreListedAndNoRowsGiveTheEmptySet()
-        Dim empty As New DataSet("NewDataSet")
-        empty.Tables.Add("Table").Columns.Add("CustomerName")
-        empty.WriteXml(Path.Combine(db.Folder, "Customer_SelectAll_Active_NameAndId.xml"), XmlWriteMode.WriteSchema)
+        db.Answer("Customer_SelectAll_Active_NameAndId", StandInDatabase.Table("CustomerName"))
         Assert.Equal("EMPTY", Decompress(service.GetCustomers()).DataSetName)
 
         db.Answer("Customer_SelectAll_Active_NameAndId", "CustomerID,CustomerName", {7, "Harbour Builders"})
@@ -104,37 +102,37 @@ Public Class DataServiceTests
     <Fact>
     Public Sub DocketPdfIsTheDocketReportOfItsBooking()
         db.Answer("webDocket_Select", DocketColumns, Docket(1038, 2001))
-        Dim summary As New DataSet("NewDataSet")
-        For Each columns In {"ContactName,WorkDescription,isShowToll,ShowInternalJobNumber,Signature", "AttachmentName", "Question", "DumpSiteName", "TollName"}
-            Dim table = summary.Tables.Add("Table" & If(summary.Tables.Count = 0, "", CStr(summary.Tables.Count)))
-            For Each name In columns.Split(","c)
-                table.Columns.Add(name, If(name.StartsWith("is") OrElse name.StartsWith("Show"), GetType(Boolean), GetType(String)))
-            Next
-        Next
-        summary.Tables(0).Rows.Add("Sam Site", "Trenching", False, False, "")
-        summary.WriteXml(Path.Combine(db.Folder, "rptWebDocketSummary.print.xml"), XmlWriteMode.WriteSchema)
+        db.Answer("rptWebDocketSummary.print", StandInDatabase.Table("ContactName,WorkDescription,isShowToll,ShowInternalJobNumber,Signature", {"Sam Site", "Trenching", False, False, ""}),
+                  StandInDatabase.Table("AttachmentName"), StandInDatabase.Table("Question"), StandInDatabase.Table("DumpSiteName"), StandInDatabase.Table("TollName"))
 
         Dim pdf = service.GetDocketPDF(1038)
         Assert.Equal("%PDF", Text.Encoding.ASCII.GetString(pdf, 0, 4))
     End Sub
 
     ''' <summary>
-    ''' The APP docket is copied to the folder of the DayWorksFolder setting. Once System.Web is used,
-    ''' Mono's test host reads no appSettings, so the call runs in a domain of its own.
+    ''' Runs work in an application domain of its own, for a test that reads appSettings: once
+    ''' System.Web is used, Mono's test host reads none. Gives what work left under "result".
     ''' </summary>
-    <Fact>
-    Public Sub AppDocketFromFormDataIsFiledAsPdfWithItsTimesheets()
-        Dim domain = AppDomain.CreateDomain("app docket", Nothing, AppDomain.CurrentDomain.SetupInformation)
+    Friend Shared Function InOwnDomain(work As CrossAppDomainDelegate) As String()
+        Dim domain = AppDomain.CreateDomain(work.Method.Name, Nothing, AppDomain.CurrentDomain.SetupInformation)
         Try
-            domain.DoCallBack(AddressOf FileAppDocket)
-            Dim result = DirectCast(domain.GetData("result"), String())
-            Assert.EndsWith("05-03-2024 - APPS Dayworks - J-42 - D-900.pdf", result(0))
-            Assert.Equal("%PDF", result(1))
-            Assert.Contains("spCreateTimeSheetFromFormData @BookingDate=03/05/2024 00:00:00 @OperatorName=Alex Op @Hours=8 @Breaks=0.5 @Project=J-42 @Travel=1.5", result(2))
-            Assert.Contains("Forms_Update_JobForm @FormSubmissionID=5001", result(2))
+            domain.DoCallBack(work)
+            Return DirectCast(domain.GetData("result"), String())
         Finally
             AppDomain.Unload(domain)
         End Try
+    End Function
+
+    ''' <summary>
+    ''' The APP docket is copied to the folder of the DayWorksFolder setting.
+    ''' </summary>
+    <Fact>
+    Public Sub AppDocketFromFormDataIsFiledAsPdfWithItsTimesheets()
+        Dim result = InOwnDomain(AddressOf FileAppDocket)
+        Assert.EndsWith("05-03-2024 - APPS Dayworks - J-42 - D-900.pdf", result(0))
+        Assert.Equal("%PDF", result(1))
+        Assert.Contains("spCreateTimeSheetFromFormData @BookingDate=03/05/2024 00:00:00 @OperatorName=Alex Op @Hours=8 @Breaks=0.5 @Project=J-42 @Travel=1.5", result(2))
+        Assert.Contains("Forms_Update_JobForm @FormSubmissionID=5001", result(2))
     End Sub
 
     Private Shared Sub FileAppDocket()
