@@ -22,7 +22,7 @@ Public Class Utils
 
             Utils.m_log.Info("SEND PUSH MESSAGE :: " & Destination & " | " & JobMessage)
             System.Net.ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
-            Dim con As New OneSignal.RestAPIv3.Client.OneSignalClient(SOLMETIA_OPERATOR_REST_KEY, "https://onesignal.com/api/v1")
+            Dim con As New OneSignal.RestAPIv3.Client.OneSignalClient(SOLMETIA_OPERATOR_REST_KEY, If(System.Configuration.ConfigurationManager.AppSettings("OneSignalURL"), "https://onesignal.com/api/v1"))
             Dim notificationOptions As New OneSignal.RestAPIv3.Client.Resources.Notifications.NotificationCreateOptions()
             notificationOptions.AppId = New Guid(SOLMETIA_OPERATOR_API_ID)
             notificationOptions.Headings.Add("en", "SOLMETIA Operator")

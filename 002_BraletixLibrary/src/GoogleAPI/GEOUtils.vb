@@ -11,13 +11,14 @@ Imports Newtonsoft.Json.Linq
 Namespace GoogleAPI
 Public Class GEOUtils
     Const GOOGLE_API_KEY = "YOUR_GOOGLE_API_KEY"
+    Shared ReadOnly GOOGLE_API As String = If(System.Configuration.ConfigurationManager.AppSettings("GoogleMapsURL"), "https://maps.googleapis.com")
     Shared Function geoDecode(address As String) As GEOLocation
         Dim retryCount = 0
         Dim ret As GEOLocation = Nothing
         While True
             ret = Nothing
             Try
-                Dim xml = XDocument.Load(WebRequest.Create($"https://maps.googleapis.com/maps/api/geocode/xml?address={Uri.EscapeDataString(address)}&key={GOOGLE_API_KEY}").GetResponse().GetResponseStream())
+                Dim xml = XDocument.Load(WebRequest.Create($"{GOOGLE_API}/maps/api/geocode/xml?address={Uri.EscapeDataString(address)}&key={GOOGLE_API_KEY}").GetResponse().GetResponseStream())
                 Dim resultElement = xml.Element("GeocodeResponse").Element("result")
                 Dim location = resultElement.Element("geometry").Element("location")
                 Dim lat As XElement = location.Element("lat")
@@ -48,7 +49,7 @@ Public Class GEOUtils
         Dim ret As String = ""
         While True
             Try
-                Dim request = WebRequest.Create($"https://maps.googleapis.com/maps/api/geocode/json?latlng={lat},{lng}&key={GOOGLE_API_KEY}")
+                Dim request = WebRequest.Create($"{GOOGLE_API}/maps/api/geocode/json?latlng={lat},{lng}&key={GOOGLE_API_KEY}")
                 Dim response = request.GetResponse()
                 Dim res As String = ""
                 Using dataStream As Stream = response.GetResponseStream()
@@ -84,7 +85,7 @@ Public Class GEOUtils
         While True
             ret = Nothing
             Try
-                ret = JsonConvert.DeserializeObject(Of GEODirection)(New StreamReader(WebRequest.Create($"https://maps.googleapis.com/maps/api/directions/json?origin={fromAdddress.Lat},{fromAdddress.Lng}&destination={toAddress.Lat},{toAddress.Lng}&key={GOOGLE_API_KEY}").GetResponse().GetResponseStream()).ReadToEnd())
+                ret = JsonConvert.DeserializeObject(Of GEODirection)(New StreamReader(WebRequest.Create($"{GOOGLE_API}/maps/api/directions/json?origin={fromAdddress.Lat},{fromAdddress.Lng}&destination={toAddress.Lat},{toAddress.Lng}&key={GOOGLE_API_KEY}").GetResponse().GetResponseStream()).ReadToEnd())
             Catch ex As Exception
 
             End Try

@@ -8,7 +8,7 @@ Namespace SMSAPI
 ''' contact_number, the mobile number the message is sent to.
 ''' </summary>
 Public Class OneSignalAPI
-    Private Const ONESIGNAL_API As String = "https://onesignal.com/api/v1"
+    Private Shared ReadOnly ONESIGNAL_API As String = If(System.Configuration.ConfigurationManager.AppSettings("OneSignalURL"), "https://onesignal.com/api/v1")
     Private Const TAG_NAME As String = "contact_number"
 
     ''' <summary>

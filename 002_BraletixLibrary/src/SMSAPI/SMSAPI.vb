@@ -54,7 +54,7 @@ End Class
 ''' </summary>
 Public Class SMSGlobalAPI
     Public Shared Function SendSMS(ByVal from As String, ByVal user As String, ByVal password As String, ByVal sendTo As String, ByVal text As String) As String
-        Return SMSHttp.Send("GET", "https://api.smsglobal.com/http-api.php?" & SMSHttp.Query("action", "sendsms", "user", user, "password", password, "from", from, "to", sendTo, "text", text))
+        Return SMSHttp.Send("GET", If(System.Configuration.ConfigurationManager.AppSettings("SMSGlobalURL"), "https://api.smsglobal.com") & "/http-api.php?" & SMSHttp.Query("action", "sendsms", "user", user, "password", password, "from", from, "to", sendTo, "text", text))
     End Function
 End Class
 
@@ -73,7 +73,7 @@ Public Class SMSGlobalMXTAPI
         Dim headers As New Dictionary(Of String, String) From {
             {"Authorization", String.Format("MAC id=""{0}"", ts=""{1}"", nonce=""{2}"", mac=""{3}""", user, ts, nonce, mac)}}
         Dim body As String = Newtonsoft.Json.JsonConvert.SerializeObject(New With {.origin = from, .destination = sendTo, .message = text})
-        Return SMSHttp.Send("POST", "https://api.smsglobal.com/v2/sms/", body, "application/json", headers)
+        Return SMSHttp.Send("POST", If(System.Configuration.ConfigurationManager.AppSettings("SMSGlobalURL"), "https://api.smsglobal.com") & "/v2/sms/", body, "application/json", headers)
     End Function
 End Class
 
@@ -81,7 +81,7 @@ End Class
 ''' SMS Broadcast advanced HTTP API: "OK: number: reference", "BAD: ..." or "ERROR: ...".
 ''' </summary>
 Public Class SMSBroadCastAPI
-    Private Const URL As String = "https://api.smsbroadcast.com.au/api-adv.php?"
+    Private Shared ReadOnly URL As String = If(System.Configuration.ConfigurationManager.AppSettings("SMSBroadcastURL"), "https://api.smsbroadcast.com.au") & "/api-adv.php?"
 
     Public Shared Function SendSMS(ByVal from As String, ByVal user As String, ByVal password As String, ByVal sendTo As String, ByVal text As String) As String
         Return SMSHttp.Send("GET", URL & SMSHttp.Query("username", user, "password", password, "to", sendTo, "from", from, "message", text))
@@ -102,7 +102,7 @@ End Class
 Public Class TextMagicRESTAPI
     Public Shared Function SendSMS(ByVal user As String, ByVal password As String, ByVal sendTo As String, ByVal text As String) As String
         Dim headers As New Dictionary(Of String, String) From {{"X-TM-Username", user}, {"X-TM-Key", password}}
-        Return SMSHttp.Send("POST", "https://rest.textmagic.com/api/v2/messages", SMSHttp.Query("phones", sendTo, "text", text), "application/x-www-form-urlencoded", headers)
+        Return SMSHttp.Send("POST", If(System.Configuration.ConfigurationManager.AppSettings("TextMagicURL"), "https://rest.textmagic.com") & "/api/v2/messages", SMSHttp.Query("phones", sendTo, "text", text), "application/x-www-form-urlencoded", headers)
     End Function
 End Class
 
@@ -114,7 +114,7 @@ Public Class MessageMediaAPI
         Dim headers As New Dictionary(Of String, String) From {
             {"Authorization", "Basic " & Convert.ToBase64String(Encoding.UTF8.GetBytes(user & ":" & password))}}
         Dim body As String = Newtonsoft.Json.JsonConvert.SerializeObject(New With {.messages = {New With {.content = text, .destination_number = sendTo, .source_number = from}}})
-        Return SMSHttp.Send("POST", "https://api.messagemedia.com/v1/messages", body, "application/json", headers)
+        Return SMSHttp.Send("POST", If(System.Configuration.ConfigurationManager.AppSettings("MessageMediaURL"), "https://api.messagemedia.com") & "/v1/messages", body, "application/json", headers)
     End Function
 End Class
 
@@ -123,7 +123,7 @@ End Class
 ''' SMSAppID is the API id.
 ''' </summary>
 Public Class ClickatelAPI
-    Private Const URL As String = "https://api.clickatell.com/http/"
+    Private Shared ReadOnly URL As String = If(System.Configuration.ConfigurationManager.AppSettings("ClickatellURL"), "https://api.clickatell.com") & "/http/"
 
     Public Shared Function SendSMS(ByVal from As String, ByVal sendTo As String, ByVal text As String) As String
         Dim sms As New SMS

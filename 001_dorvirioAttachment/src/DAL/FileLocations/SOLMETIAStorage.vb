@@ -7,7 +7,7 @@ Imports RestSharp
 Namespace DAL.FileLocations
 Public Class SOLMETIAStorage
     Private Const API_KEY = "YOUR_API_KEY"
-    Private Const ENDPOINT = "http://fileupload.storage.example/api"
+    Private Shared ReadOnly ENDPOINT As String = If(System.Configuration.ConfigurationManager.AppSettings("SOLMETIAStorageURL"), "http://fileupload.storage.example/api")
     Private Const MAX_RETRY = 3
     Private Const SLEEP = 1000
     Private Shared Function createSOLMETIAStorageClient(ByVal url As String) As RestClient

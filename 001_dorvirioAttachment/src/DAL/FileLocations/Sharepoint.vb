@@ -21,6 +21,11 @@ Namespace DAL.FileLocations
         ''' Milliseconds to wait between attempts. There is no wait after the last attempt.
         ''' </summary>
         Private Const SLEEP As Integer = 1000
+        ''' <summary>
+        ''' The sign-in and Graph addresses: appSettings MicrosoftLoginURL and MicrosoftGraphURL, else Microsoft's hosts.
+        ''' </summary>
+        Private Shared ReadOnly LoginURL As String = If(System.Configuration.ConfigurationManager.AppSettings("MicrosoftLoginURL"), "https://login.microsoftonline.com")
+        Private Shared ReadOnly GraphURL As String = If(System.Configuration.ConfigurationManager.AppSettings("MicrosoftGraphURL"), "https://graph.microsoft.com")
 
         Private writeLog As Utils.WriteLogDelegate
         Public Property ClientId As String
@@ -114,7 +119,7 @@ Namespace DAL.FileLocations
             ' The "common" endpoint accepts both work and personal Microsoft accounts.
             ' prompt=consent shows the consent page every time, and UrlPathEncode turns the spaces
             ' between scopes into %20.
-            Dim Url As String = String.Format("{0}/{1}/oauth2/v2.0/authorize?client_id={2}&scope={3}&response_type=code&redirect_uri={4}&response_mode=query&state=12345&prompt=consent", "https://login.microsoftonline.com", "common", ClientId, HttpUtility.UrlPathEncode(scopes), HttpUtility.UrlPathEncode(RedirectUrl))
+            Dim Url As String = String.Format("{0}/{1}/oauth2/v2.0/authorize?client_id={2}&scope={3}&response_type=code&redirect_uri={4}&response_mode=query&state=12345&prompt=consent", LoginURL, "common", ClientId, HttpUtility.UrlPathEncode(scopes), HttpUtility.UrlPathEncode(RedirectUrl))
             Using frm As New frmAuthenticate(Url, "Connect SOLMETIA to your sharepoint")
                 frm.Size = New Size(530, 650)
 
@@ -158,7 +163,7 @@ Namespace DAL.FileLocations
             ' request.
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
-            Dim tokenEndpoint As String = "https://login.microsoftonline.com/common/oauth2/v2.0/token"
+            Dim tokenEndpoint As String = LoginURL & "/common/oauth2/v2.0/token"
 
             For retryCount As Integer = 1 To MAX_RETRY
                 Dim response As String = ""
@@ -224,7 +229,7 @@ Namespace DAL.FileLocations
         ''' errors are retried as well as network errors.
         ''' </summary>
         Private Function getAccessTokenFromAuthCode(authcode As String) As SharepointToken
-            Dim tokenEndpoint As String = "https://login.microsoftonline.com/common/oauth2/v2.0/token"
+            Dim tokenEndpoint As String = LoginURL & "/common/oauth2/v2.0/token"
 
             For retryCount As Integer = 1 To MAX_RETRY
                 Try
@@ -270,7 +275,7 @@ Namespace DAL.FileLocations
             Throw New Exception("There is an error when exchange the token")
         End Function
         Private Function getSiteId() As String
-            Dim searchEndpoint As String = "https://graph.microsoft.com/v1.0/sites?search=" + HttpUtility.UrlEncode(sitename)
+            Dim searchEndpoint As String = GraphURL & "/v1.0/sites?search=" + HttpUtility.UrlEncode(sitename)
 
             For retryCount As Integer = 1 To MAX_RETRY
                 Try
@@ -343,7 +348,7 @@ Namespace DAL.FileLocations
             Dim destName As String = IO.Path.GetFileName(DestFileName)
             ' Construct the full URL for the upload
             Dim fullPath As String = full_path & "/" & destName
-            Dim uploadUrl As String = $"https://graph.microsoft.com/v1.0/sites/{siteid}/drive/root:{fullPath}:/content"
+            Dim uploadUrl As String = $"{GraphURL}/v1.0/sites/{siteid}/drive/root:{fullPath}:/content"
 
             ' Read the file data
             Dim fileData As Byte() = System.IO.File.ReadAllBytes(fileName)
@@ -402,7 +407,7 @@ Namespace DAL.FileLocations
 
             ' Construct the full URL for the upload
             Dim fullPath As String = full_path & fileext
-            Dim uploadUrl As String = $"https://graph.microsoft.com/v1.0/sites/{siteid}/drive/root:{fullPath}:/content"
+            Dim uploadUrl As String = $"{GraphURL}/v1.0/sites/{siteid}/drive/root:{fullPath}:/content"
 
             For retryCount As Integer = 1 To MAX_RETRY
                 Try
@@ -489,7 +494,7 @@ Namespace DAL.FileLocations
                 If fileId.Length > 0 And fileId.StartsWith("Error") Then
                     Return fileId
                 End If
-                Dim requestUri As String = $"https://graph.microsoft.com/v1.0/sites/{siteid}/drive/items/{fileId}"
+                Dim requestUri As String = $"{GraphURL}/v1.0/sites/{siteid}/drive/items/{fileId}"
                 For retryCount As Integer = 1 To MAX_RETRY
                     Try
                         Dim client As RestClient = createClient(requestUri)
@@ -548,7 +553,7 @@ Namespace DAL.FileLocations
 
                 ' Lists the folder's children and matches the name locally, ignoring case and any
                 ' folder part of fileName.
-                requestUri = $"https://graph.microsoft.com/v1.0/sites/{siteid}/drive/root:{full_path}:/children"
+                requestUri = $"{GraphURL}/v1.0/sites/{siteid}/drive/root:{full_path}:/children"
 
                 For retryCount As Integer = 1 To MAX_RETRY
                     Try
@@ -622,7 +627,7 @@ Namespace DAL.FileLocations
         Private Function copyFile(fileId As String, fileName As String, toFolderID As String) As String
             Try
                 Dim requestUri = ""
-                requestUri = $"https://graph.microsoft.com/v1.0/sites/{siteid}/drive/items/{fileId}/copy"
+                requestUri = $"{GraphURL}/v1.0/sites/{siteid}/drive/items/{fileId}/copy"
                 For retryCount As Integer = 1 To MAX_RETRY
                     Try
                         ' Set the REST endpoint
@@ -693,7 +698,7 @@ Namespace DAL.FileLocations
                     End If
                     Return fileId
                 End If
-                Dim requestUri As String = $"https://graph.microsoft.com/v1.0/sites/{siteid}/drive/items/{fileId}/content"
+                Dim requestUri As String = $"{GraphURL}/v1.0/sites/{siteid}/drive/items/{fileId}/content"
 
                 For retryCount As Integer = 1 To MAX_RETRY
                     Try
@@ -754,9 +759,9 @@ Namespace DAL.FileLocations
                         rootPath = "/" & rootPath
                     End If
 
-                    requestUri = $"https://graph.microsoft.com/v1.0/sites/{siteid}/drive/root:{rootPath}:/children"
+                    requestUri = $"{GraphURL}/v1.0/sites/{siteid}/drive/root:{rootPath}:/children"
                 Else
-                    requestUri = $"https://graph.microsoft.com/v1.0/sites/{siteid}/drive/root/children"
+                    requestUri = $"{GraphURL}/v1.0/sites/{siteid}/drive/root/children"
                 End If
                 ' sharepoint create folder api
                 ' https://learn.microsoft.com/en-us/graph/api/driveitem-put-content?view=graph-rest-1.0&tabs=http
@@ -841,7 +846,7 @@ Namespace DAL.FileLocations
                 If Not full_path.StartsWith("/") Then
                     full_path = "/" & full_path
                 End If
-                requestUri = $"https://graph.microsoft.com/v1.0/sites/{siteid}/drive/root:{full_path}"
+                requestUri = $"{GraphURL}/v1.0/sites/{siteid}/drive/root:{full_path}"
 
                 Dim client As RestClient = createClient(requestUri)
 

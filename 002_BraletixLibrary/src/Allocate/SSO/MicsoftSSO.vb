@@ -14,6 +14,11 @@ Public Class MicsoftSSO
     Private mUserId As Integer = 0
     Private _email As String = ""
     ''' <summary>
+    ''' The sign-in and Graph addresses: appSettings MicrosoftLoginURL and MicrosoftGraphURL, else Microsoft's hosts.
+    ''' </summary>
+    Private Shared ReadOnly LoginURL As String = If(System.Configuration.ConfigurationManager.AppSettings("MicrosoftLoginURL"), "https://login.microsoftonline.com")
+    Private Shared ReadOnly GraphURL As String = If(System.Configuration.ConfigurationManager.AppSettings("MicrosoftGraphURL"), "https://graph.microsoft.com")
+    ''' <summary>
     ''' Reads the config and the stored token right away, so construction touches the database and
     ''' throws if that fails.
     ''' </summary>
@@ -109,7 +114,7 @@ Public Class MicsoftSSO
                                             "&response_mode=query" +
                                             "&state=12345" +
                                             "&prompt=consent",
-                                                               "https://login.microsoftonline.com",
+                                                               LoginURL,
                                                                "common", Me.ClientId, HttpUtility.UrlPathEncode(Me.scopes), HttpUtility.UrlPathEncode(Me.RedirectUrl))
 
 
@@ -166,7 +171,7 @@ Public Class MicsoftSSO
     ''' </summary>
     Private Function getTokenFromRefreshToken(refreshtoken As String) As Token
         Try
-            Dim rest_url As String = "https://login.microsoftonline.com/common/oauth2/v2.0/token"
+            Dim rest_url As String = LoginURL & "/common/oauth2/v2.0/token"
             Dim restClient = New RestClient(rest_url)
             Dim request = New RestRequest(Method.POST)
             request.AddHeader("Content-Type", "application/x-www-form-urlencoded")
@@ -189,7 +194,7 @@ Public Class MicsoftSSO
         Try
 
             Dim rest_url = ""
-            rest_url = String.Format("https://graph.microsoft.com/v1.0/me")
+            rest_url = String.Format("{0}/v1.0/me", GraphURL)
 
             Dim restClient = New RestClient(rest_url)
             Dim request = New RestRequest(Method.GET)
@@ -211,7 +216,7 @@ Public Class MicsoftSSO
     ''' </summary>
     Private Function getAccessTokenFromAuthCode(authcode As String) As Token
         
-            Dim rest_url As String = "https://login.microsoftonline.com/common/oauth2/v2.0/token"
+            Dim rest_url As String = LoginURL & "/common/oauth2/v2.0/token"
             Dim restClient = New RestClient(rest_url)
             Dim request = New RestRequest(Method.POST)
             request.AddHeader("Content-Type", "application/x-www-form-urlencoded")

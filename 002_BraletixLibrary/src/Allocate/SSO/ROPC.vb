@@ -57,7 +57,7 @@ Public Class ROPC
             Throw New Exception("Password is required")
         End If
         ' The "organizations" endpoint accepts work or school accounts only.
-        Dim rest_url As String = "https://login.microsoftonline.com/organizations/oauth2/v2.0/token"
+        Dim rest_url As String = If(System.Configuration.ConfigurationManager.AppSettings("MicrosoftLoginURL"), "https://login.microsoftonline.com") & "/organizations/oauth2/v2.0/token"
         Dim restClient = New RestClient(rest_url)
         Dim request = New RestRequest(Method.POST)
         request.AddHeader("Content-Type", "application/x-www-form-urlencoded")

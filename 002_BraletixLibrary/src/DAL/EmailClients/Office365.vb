@@ -20,6 +20,11 @@ Namespace DAL.EmailClients
         ''' </summary>
         Const MAX_RETRY = 3
         Const SLEEP = 1000
+        ''' <summary>
+        ''' The sign-in and Graph addresses: appSettings MicrosoftLoginURL and MicrosoftGraphURL, else Microsoft's hosts.
+        ''' </summary>
+        Private Shared ReadOnly LoginURL As String = If(System.Configuration.ConfigurationManager.AppSettings("MicrosoftLoginURL"), "https://login.microsoftonline.com")
+        Private Shared ReadOnly GraphURL As String = If(System.Configuration.ConfigurationManager.AppSettings("MicrosoftGraphURL"), "https://graph.microsoft.com")
         Public Property LastError As String = ""
 #Region "implementation"
         Public Property useEmailFromThisUser As Integer
@@ -197,7 +202,7 @@ Namespace DAL.EmailClients
             ' UrlPathEncode turns the spaces in scopes into %20, e.g. "openid offline_access"
             ' becomes "openid%20offline_access". ClientId and TenantId go in unencoded.
             Dim url As String = String.Format("{0}/{1}/oauth2/v2.0/authorize?client_id={2}&scope={3}&response_type=code&redirect_uri={4}&response_mode=query&state=12345",
-                                            "https://login.microsoftonline.com",
+                                            LoginURL,
                                             TenantId,
                                             ClientId,
                                             HttpUtility.UrlPathEncode(scopes),
@@ -235,7 +240,7 @@ Namespace DAL.EmailClients
         ''' </summary>
         Private Function getTokenFromRefreshToken(refreshtoken As String) As EmailToken
             System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
-            Dim url As String = $"https://login.microsoftonline.com/{TenantId}/oauth2/v2.0/token"
+            Dim url As String = $"{LoginURL}/{TenantId}/oauth2/v2.0/token"
             Dim maxRetries As Integer = MAX_RETRY
 
             For attempt As Integer = 1 To maxRetries
@@ -285,7 +290,7 @@ Namespace DAL.EmailClients
         ' Function to exchange the OAuth token with access and refresh token
         Private Function getAccessTokenFromAuthCode(authcode As String) As EmailToken
             ' Define the endpoint for token exchange
-            Dim tokenEndpoint As String = $"https://login.microsoftonline.com/{TenantId}/oauth2/v2.0/token"
+            Dim tokenEndpoint As String = $"{LoginURL}/{TenantId}/oauth2/v2.0/token"
             ' Set up the RestClient
             Dim client As RestClient = createClient(tokenEndpoint)
             Dim maxRetries As Integer = MAX_RETRY
@@ -481,7 +486,7 @@ Namespace DAL.EmailClients
                 Dim serializedMessage = JsonConvert.SerializeObject(mailRequest)
                 ' /me is the mailbox of the account that owns access_token. The payload carries no
                 ' from field.
-                Dim url As String = "https://graph.microsoft.com/v1.0/me/sendMail"
+                Dim url As String = $"{GraphURL}/v1.0/me/sendMail"
                 Dim ws As RestClient = createClient(url)
 
                 For attempt As Integer = 1 To maxRetries
