@@ -64,6 +64,17 @@ Public Class MessagingTests
     End Sub
 
     <Fact>
+    Public Sub ARestProvidersJsonReplyIsLoggedAsSent()
+        Dim db As New StandInDatabase()
+        db.Answer("SystemSetting", "SMSAppID,SMSAccountID,SMSUsername,SMSPassword", {"", "TEXTMAGIC", "acct", "key"})
+        LocalWeb.Route(Function(r) "{""id"":77,""href"":""/api/v2/messages/77"",""type"":""message""}", "https://rest.textmagic.com/")
+
+        Assert.True(SendSMS.doSendSMS(SmsTo("0400111222"), New Date(2025, 6, 1)))
+
+        Assert.Contains("@isSent=True", db.Executed)
+    End Sub
+
+    <Fact>
     Public Sub AProviderRefusalIsNotSent()
         Dim db As New StandInDatabase()
         db.Answer("SystemSetting", "SMSAppID,SMSAccountID,SMSUsername,SMSPassword", {"", "SMSBROADCAST", "acct", "pw"})

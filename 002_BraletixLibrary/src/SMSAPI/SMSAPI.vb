@@ -40,6 +40,14 @@ Friend Class SMSHttp
         End Try
     End Function
 
+    ''' <summary>
+    ''' The REST providers that answer a send with JSON that BookingSMS.Add does not read: their
+    ''' sends count as sent by the reply "true", and a failed call keeps its "ERROR: " text.
+    ''' </summary>
+    Friend Shared Function Sent(ByVal reply As String) As String
+        Return If(reply.StartsWith("ERROR"), reply, "true")
+    End Function
+
     Friend Shared Function Query(ByVal ParamArray pairs As String()) As String
         Dim parts As New List(Of String)
         For i As Integer = 0 To pairs.Length - 2 Step 2
@@ -73,7 +81,7 @@ Public Class SMSGlobalMXTAPI
         Dim headers As New Dictionary(Of String, String) From {
             {"Authorization", String.Format("MAC id=""{0}"", ts=""{1}"", nonce=""{2}"", mac=""{3}""", user, ts, nonce, mac)}}
         Dim body As String = Newtonsoft.Json.JsonConvert.SerializeObject(New With {.origin = from, .destination = sendTo, .message = text})
-        Return SMSHttp.Send("POST", If(System.Configuration.ConfigurationManager.AppSettings("SMSGlobalURL"), "https://api.smsglobal.com") & "/v2/sms/", body, "application/json", headers)
+        Return SMSHttp.Sent(SMSHttp.Send("POST", If(System.Configuration.ConfigurationManager.AppSettings("SMSGlobalURL"), "https://api.smsglobal.com") & "/v2/sms/", body, "application/json", headers))
     End Function
 End Class
 
@@ -102,7 +110,7 @@ End Class
 Public Class TextMagicRESTAPI
     Public Shared Function SendSMS(ByVal user As String, ByVal password As String, ByVal sendTo As String, ByVal text As String) As String
         Dim headers As New Dictionary(Of String, String) From {{"X-TM-Username", user}, {"X-TM-Key", password}}
-        Return SMSHttp.Send("POST", If(System.Configuration.ConfigurationManager.AppSettings("TextMagicURL"), "https://rest.textmagic.com") & "/api/v2/messages", SMSHttp.Query("phones", sendTo, "text", text), "application/x-www-form-urlencoded", headers)
+        Return SMSHttp.Sent(SMSHttp.Send("POST", If(System.Configuration.ConfigurationManager.AppSettings("TextMagicURL"), "https://rest.textmagic.com") & "/api/v2/messages", SMSHttp.Query("phones", sendTo, "text", text), "application/x-www-form-urlencoded", headers))
     End Function
 End Class
 
