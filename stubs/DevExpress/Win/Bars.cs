@@ -22,6 +22,8 @@ namespace DevExpress.XtraBars
     public partial class ItemClickEventArgs : EventArgs
     {
         public ItemClickEventArgs(BarItemLink link) { Link = link; }
+        public ItemClickEventArgs(BarItem item, BarItemLink link) : this(link) { Item = item; }
+        public BarItem Item { get; }
         public BarItemLink Link { get; }
     }
     public delegate void ItemClickEventHandler(object sender, ItemClickEventArgs e);
@@ -43,6 +45,7 @@ namespace DevExpress.XtraBars
         internal readonly List<ToolStripItem> Shown = new List<ToolStripItem>();
         public BarItem() { ImageOptions = new BarItemImageOptions { Owner = this }; }
         public string Name { get; set; }
+        public object Tag { get; set; }
         public string Caption { get => caption; set { caption = value ?? ""; Sync(); } }
         public bool Enabled { get => enabled; set { enabled = value; Sync(); } }
         public BarItemVisibility Visibility { get => visibility; set { visibility = value; Sync(); } }
@@ -59,7 +62,7 @@ namespace DevExpress.XtraBars
         public void PerformClick() => OnClick(null);
         internal virtual void OnClick(BarItemLink link)
         {
-            ItemClick?.Invoke(this, new ItemClickEventArgs(link));
+            ItemClick?.Invoke(this, new ItemClickEventArgs(this, link));
         }
         bool IsVisible => visibility == BarItemVisibility.Always || visibility == BarItemVisibility.OnlyInRuntime;
         /// <summary>Shows the item in a tool strip or menu.</summary>
@@ -91,7 +94,12 @@ namespace DevExpress.XtraBars
         }
         internal void Sync() { foreach (var t in Shown.ToList()) ApplyTo(t); }
     }
-    public partial class BarButtonItem : BarItem { }
+    public partial class BarButtonItem : BarItem
+    {
+        public BarButtonItem() { }
+        /// <summary>An item of a manager (added to its items) with a caption.</summary>
+        public BarButtonItem(BarManager manager, string caption) : this() { Caption = caption; manager?.Items.Add(this); }
+    }
     public partial class BarStaticItem : BarItem
     {
         internal override ToolStripItem CreateStripItem(bool inMenu) => Track(new ToolStripLabel());
@@ -234,6 +242,7 @@ namespace DevExpress.XtraBars
         public Control Form { get; set; }
         public Bar MainMenu { get; set; }
         public int MaxItemId { get; set; }
+        public bool DockingEnabled { get; set; } = true;
         public bool AllowCustomization { get; set; } = true;
         public bool AllowQuickCustomization { get; set; } = true;
         public void BeginInit() => initializing = true;
@@ -283,6 +292,8 @@ namespace DevExpress.XtraBars
         public BarManager Manager { get; set; }
         public LinksInfo LinksPersistInfo { get; } = new LinksInfo();
         ContextMenuStrip menu;
+        /// <summary>Adds an item to the menu (after the items it has).</summary>
+        public void AddItem(BarItem item) => LinksPersistInfo.AddRange(new[] { new LinkPersistInfo(item) });
         /// <summary>Shows the menu at a screen point.</summary>
         public void ShowPopup(Point screenPoint)
         {

@@ -278,7 +278,7 @@ namespace DevExpress.XtraBars.Ribbon.Gallery
     }
 
     /// <summary>A control that shows a gallery: items in rows, clicked and checked with the mouse.</summary>
-    public partial class GalleryControl : Control, ISupportInitialize
+    public partial class GalleryControl : Control, ISupportInitialize, ISupportLookAndFeel
     {
         GalleryControlGallery gallery;
         public GalleryControl() { SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.ResizeRedraw | ControlStyles.UserPaint, true); }
@@ -340,7 +340,7 @@ namespace DevExpress.XtraBars.Ribbon.Gallery
         {
             var info = e.ViewInfo;
             var gallery = info.Gallery;
-            var palette = SvgPaletteHelper.GetSvgPalette(gallery.Provider, info.State);
+            var palette = SvgPaletteHelper.GetSvgPalette(gallery.Provider, info.SvgPaletteState);
             var image = info.Item.ImageOptions.GetImage(gallery.ImageSize, palette);
             var imageBounds = new Rectangle(e.Bounds.X + (e.Bounds.Width - gallery.ImageSize.Width) / 2, e.Bounds.Y + 2, gallery.ImageSize.Width, gallery.ImageSize.Height);
             if (image != null) e.Cache.Graphics.DrawImage(image, imageBounds);
@@ -366,17 +366,9 @@ namespace DevExpress.XtraBars.Ribbon.Gallery
 
 namespace DevExpress.XtraBars.Ribbon.ViewInfo
 {
-    /// <summary>Scales sizes by the screen's DPI.</summary>
-    public partial class ScaleDpiHelper
-    {
-        public ScaleDpiHelper(float factor) { Factor = factor; }
-        public float Factor { get; }
-        public int ScaleHorizontal(int value) => (int)Math.Round(value * Factor);
-        public int ScaleVertical(int value) => (int)Math.Round(value * Factor);
-    }
     public partial class ScaleDpiProvider
     {
-        public ScaleDpiHelper ScaleDPI { get; } = new ScaleDpiHelper(1f);
+        public DevExpress.Utils.DPI.ScaleHelper ScaleDPI { get; } = DevExpress.Utils.DPI.ScaleHelper.Default;
     }
 
     /// <summary>Where a gallery's groups and items go in its bounds: groups one under another, items in rows.</summary>
@@ -562,6 +554,36 @@ namespace DevExpress.XtraBars.Helpers
                     using (var b = new SolidBrush(colors[i])) g.FillRectangle(b, i * w, 0, i == colors.Count - 1 ? 32 - i * w : w, 32);
             }
             return bmp;
+        }
+    }
+}
+
+namespace DevExpress.XtraBars.Designer
+{
+    /// <summary>A drop-down list of the skins the skin manager knows; choosing one sets SelectedSkinName.</summary>
+    public partial class SkinPopupControlContainer : DevExpress.XtraEditors.PopupContainerControl, ISupportLookAndFeel
+    {
+        readonly GalleryControl gallery = new GalleryControl { Dock = DockStyle.Fill };
+        string selectedSkinName;
+        public SkinPopupControlContainer(object manager, bool showPalettes)
+        {
+            Size = new Size(360, 300);
+            gallery.Gallery.ItemCheckMode = ItemCheckMode.SingleRadio;
+            gallery.Gallery.ImageSize = new Size(16, 16);
+            DevExpress.XtraBars.Helpers.SkinHelper.InitSkinGallery(gallery.Gallery, false, false, false);
+            gallery.Gallery.ItemClick += (s, e) => SelectedSkinName = (string)e.Item.Value;
+            Controls.Add(gallery);
+        }
+        public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel(null);
+        public virtual string SelectedSkinName
+        {
+            get => selectedSkinName;
+            set
+            {
+                selectedSkinName = value;
+                var item = gallery.Gallery.GetItemByValue(value);
+                if (item != null && !item.Checked) gallery.Gallery.SetItemCheck(item, true);
+            }
         }
     }
 }

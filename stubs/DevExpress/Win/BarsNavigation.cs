@@ -203,6 +203,7 @@ namespace DevExpress.XtraBars.Docking2010
         public int ButtonInterval { get; set; }
         public ContentAlignment ContentAlignment { get; set; }
         public ToolTipController ToolTipController { get; set; }
+        public Orientation Orientation { get => FlowDirection == FlowDirection.TopDown ? Orientation.Vertical : Orientation.Horizontal; set => FlowDirection = value == Orientation.Vertical ? FlowDirection.TopDown : FlowDirection.LeftToRight; }
         public event ButtonEventHandler ButtonClick;
         public void PerformClick(IBaseButton button) { if (button != null && button.Properties.Enabled) ButtonClick?.Invoke(this, new ButtonEventArgs(button)); }
         internal void Rebuild()
@@ -215,7 +216,7 @@ namespace DevExpress.XtraBars.Docking2010
                 {
                     var w = button as WindowsUIButton;
                     b.Text = w == null || w.UseCaption && w.ImageOptions.SvgImage == null && w.ImageOptions.Image == null ? button.Properties.Caption : "";
-                    b.Image = w?.ImageOptions.GetImage(null);
+                    b.Image = w?.ImageOptions.GetImage((DevExpress.Utils.Design.ISvgPaletteProvider)null);
                     b.Enabled = button.Properties.Enabled; b.Visible = button.Properties.Visible;
                     toolTip.SetToolTip(b, w?.SuperTip?.ToString() ?? button.Properties.ToolTip);
                 }

@@ -46,6 +46,51 @@ namespace DevExpress.Utils
     }
 }
 
+namespace DevExpress.Utils
+{
+    /// <summary>The screen's DPI and its ratio to 96 DPI.</summary>
+    public partial class DpiProvider
+    {
+        public static DpiProvider Default { get; } = new DpiProvider();
+        DpiProvider()
+        {
+            try { using (var g = Graphics.FromHwnd(IntPtr.Zero)) Dpi = g.DpiX; }
+            catch (Exception e) when (e is ArgumentException || e is ExternalException || e is OutOfMemoryException) { Dpi = 96; }
+        }
+        public float Dpi { get; }
+        public float DpiScaleFactor => Dpi / 96f;
+    }
+}
+
+namespace DevExpress.Utils.ScaleUtils
+{
+    /// <summary>The factor from 96 DPI to the screen's DPI, per axis.</summary>
+    public static partial class ScaleFactor
+    {
+        public static float Width => DpiProvider.Default.DpiScaleFactor;
+        public static float Height => DpiProvider.Default.DpiScaleFactor;
+    }
+}
+
+namespace DevExpress.Utils.Controls
+{
+    public static partial class DXCursors
+    {
+        public static Cursor Hand => Cursors.Hand;
+    }
+    public static partial class ImageHelper
+    {
+        /// <summary>An image collection cut from an image strip that an assembly holds as a resource.</summary>
+        public static ImageCollection CreateImageCollectionFromResources(string resourceName, System.Reflection.Assembly assembly, Size imageSize)
+        {
+            var collection = new ImageCollection { ImageSize = imageSize };
+            using (var stream = assembly.GetManifestResourceStream(resourceName))
+                if (stream != null) collection.AddImageStrip(Image.FromStream(stream));
+            return collection;
+        }
+    }
+}
+
 namespace DevExpress.Utils.Drawing
 {
     public enum ObjectState { Normal = 0, Hot = 1, Pressed = 2, Disabled = 4, Selected = 8 }
@@ -283,7 +328,7 @@ namespace DevExpress.Utils.Drawing.Helpers
     /// <summary>The user32 calls of the designers. Under Mono they do nothing and answer zero.</summary>
     public static partial class NativeMethods
     {
-        public const int SWP_NOSIZE = 0x0001, SWP_NOMOVE = 0x0002, SWP_NOACTIVATE = 0x0010, SWP_NOOWNERZORDER = 0x0200;
+        public const int SWP_NOSIZE = 0x0001, SWP_NOMOVE = 0x0002, SWP_NOACTIVATE = 0x0010, SWP_NOOWNERZORDER = 0x0200, SWP_NOSENDCHANGING = 0x0400;
         static bool OnWindows => Environment.OSVersion.Platform == PlatformID.Win32NT && Type.GetType("Mono.Runtime") == null;
         [DllImport("user32.dll", EntryPoint = "SetActiveWindow")] static extern IntPtr SetActiveWindow32(IntPtr hWnd);
         [DllImport("user32.dll", EntryPoint = "SetForegroundWindow")] static extern bool SetForegroundWindow32(IntPtr hWnd);
@@ -305,6 +350,16 @@ namespace DevExpress.Utils.Drawing.Helpers
 
 namespace DevExpress.Utils.DPI
 {
+    /// <summary>Scales sizes from 96 DPI to the screen's DPI.</summary>
+    public partial class ScaleHelper
+    {
+        public ScaleHelper(SizeF scaleFactor) { ScaleFactor = scaleFactor; }
+        public static ScaleHelper Default { get; } = new ScaleHelper(new SizeF(DpiProvider.Default.DpiScaleFactor, DpiProvider.Default.DpiScaleFactor));
+        public SizeF ScaleFactor { get; }
+        public int ScaleHorizontal(int value) => (int)Math.Round(value * ScaleFactor.Width);
+        public int ScaleVertical(int value) => (int)Math.Round(value * ScaleFactor.Height);
+        public Size ScaleSize(Size size) => new Size(ScaleHorizontal(size.Width), ScaleVertical(size.Height));
+    }
     public enum DpiAwarenessKind { None = 0, Unaware = 1, System = 2, SystemAware = System, PerMonitor = 3, PerMonitorAware = PerMonitor, PerMonitorV2 = 4 }
 
     /// <summary>A scope in which the thread runs system-DPI aware; leaving it restores the thread's awareness

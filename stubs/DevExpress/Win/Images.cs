@@ -106,9 +106,11 @@ namespace DevExpress.Utils
         void ClearImages();
         IEnumerable<IImageInfo<object>> GetImageInfo();
     }
-    public interface IImageCollection : IImageCollectionBase
+    public interface IImageCollection : IImageCollectionBase, IComponent
     {
+        Size ImageSize { get; }
         void AddImage(Image image, string key);
+        void AddImageStrip(Image strip);
     }
     public interface IImageCollection<out TImage, out TInfo> : IImageCollectionBase where TInfo : IImageInfo<TImage>
     {
@@ -120,6 +122,26 @@ namespace DevExpress.Utils
     {
         void Arrange();
     }
+    /// <summary>A collection that holds images for several DPIs.</summary>
+    public interface ISupportsHighDPI
+    {
+        IList<int> GetSupportedDPIList();
+    }
+    public static partial class DPIAwareInvariants
+    {
+        public const int DefaultDPI = 96;
+        public static readonly int[] SupportedDPIs = { 96, 120, 144, 192 };
+    }
+    /// <summary>Which image sizes a DPI-aware collection takes: its image size scaled to one of its DPIs.</summary>
+    public partial class DPIAwareImageCollectionHelper
+    {
+        readonly DPIAwareImageCollection collection;
+        public DPIAwareImageCollectionHelper(DPIAwareImageCollection collection) { this.collection = collection; }
+        public bool SupportsSize(Size size)
+            => ((ISupportsHighDPI)collection).GetSupportedDPIList().Any(dpi => size == new Size(collection.ImageSize.Width * dpi / DPIAwareInvariants.DefaultDPI, collection.ImageSize.Height * dpi / DPIAwareInvariants.DefaultDPI));
+    }
+    [Flags]
+    public enum SvgImageAttributes { Default = 0, Colored = 1, GrayScaled = 2, Office2013 = 4, SupportsCategorizationOnly = 8 }
 
     /// <summary>A raster image of a collection with the name (key) it is found by.</summary>
     public partial class ImageInfo : IImageInfo<object>
@@ -140,6 +162,7 @@ namespace DevExpress.Utils
         public SvgImageInfo(string name, SvgBitmap bitmap) { Name = name; Bitmap = bitmap; }
         public string Name { get; set; }
         public SvgBitmap Bitmap { get; set; }
+        public string Uri { get; set; }
         public SvgImage Image => Bitmap?.SvgImage;
         object IImageInfo<object>.Bitmap => Bitmap;
         object IImageInfo<object>.Image => Image;
@@ -164,7 +187,7 @@ namespace DevExpress.Utils
 
     /// <summary>The images of a collection as image infos in order, each found by index or by key.</summary>
     public partial class InnerImagesList : List<ImageInfo> { }
-    public partial class Images : IList
+    public partial class ImageCollectionImages : IList
     {
         readonly InnerImagesList inner = new InnerImagesList();
         public event EventHandler CollectionChanged;
@@ -203,6 +226,8 @@ namespace DevExpress.Utils
         public void AddImage(Image image, string key) => Images.Add(image, key);
         public void ClearImages() => Images.Clear();
         public IEnumerable<IImageInfo<object>> GetImageInfo() => Images.InnerImages;
+        /// <summary>Cuts a strip (images side by side at the collection's image size) into images and adds them.</summary>
+        public void AddImageStrip(Image strip) => ImageCollectionUtils.AddImageStrip(this, strip);
         /// <summary>An image read from a file into memory (the file is not kept open).</summary>
         public static Image ImageFromFile(string fileName)
         {
@@ -241,6 +266,22 @@ namespace DevExpress.Utils
 
     public static partial class ImageCollectionUtils
     {
+        internal static void AddImageStrip(IImageCollection collection, Image strip)
+        {
+            if (strip == null) return;
+            var size = collection.ImageSize;
+            for (int x = 0; x + size.Width <= strip.Width; x += size.Width)
+            {
+                var image = new Bitmap(size.Width, Math.Min(size.Height, strip.Height));
+                using (var g = Graphics.FromImage(image)) g.DrawImage(strip, new Rectangle(Point.Empty, image.Size), new Rectangle(x, 0, image.Width, image.Height), GraphicsUnit.Pixel);
+                collection.AddImage(image, null);
+            }
+        }
+        static readonly string[] frameworkTokens = { "b77a5c561934e089", "b03f5f7f11d50a3a", "31bf3856ad364e35", "cc7b13ffcd2ddd51", "adb9793829ddae60" };
+        /// <summary>Whether a referenced assembly may hold images of the project (the framework's own assemblies do not).</summary>
+        public static bool IsAcceptableImageResourceAssembly(string name, string publicKeyToken)
+            => !string.IsNullOrEmpty(name) && !name.StartsWith("System", StringComparison.OrdinalIgnoreCase) && name != "mscorlib"
+               && !frameworkTokens.Contains((publicKeyToken ?? "").ToLowerInvariant());
         /// <summary>Puts the loaded images into a collection: an image of a name the collection has replaces it,
         /// or, where the existing ones are to be kept, is left out.</summary>
         public static void DoMerge(IImageCollectionBase collection, IEnumerable<IImageInfo<object>> result, Type type, bool preserveSelected)
@@ -288,6 +329,7 @@ namespace DevExpress.Utils
         protected DPIAwareImageBase(ImageLocator locator) { ImageLocator = locator; }
         public ImageLocator ImageLocator { get; }
         public ImageInfo ImageInfo => ImageLocator.ImageInfo;
+        public Size Size => ImageInfo?.Image?.Size ?? Size.Empty;
         public string ImageKey => ImageInfo?.ImageKey;
         public IXtraCollection OwnerCollection { get; internal set; }
         /// <summary>The position of the image in its list.</summary>
@@ -309,6 +351,9 @@ namespace DevExpress.Utils
         public DefaultImage(ImageLocator locator) : base(locator) { }
         public DPIAwareImageList ImageList { get; } = new DPIAwareImageList();
         public bool ContainsImage(DPIAwareImageBase image) => image == this || image is DPIAwareImage a && ImageList.Contains(a);
+        /// <summary>The image for a DPI: the variant made for it, or this image at 96 DPI.</summary>
+        public DPIAwareImageBase GetAwareImage(int dpi) => (DPIAwareImageBase)ImageList.FirstOrDefault(i => i.DPI == dpi) ?? (dpi == 96 ? this : null);
+        public bool IsSupportedDPI(int dpi) => GetAwareImage(dpi) != null;
         Image IImagePreviewSupports.CreatePreview() => ImageInfo?.Image == null ? null : new Bitmap(ImageInfo.Image, 16, 16);
     }
     public partial class DefaultImageList : XtraCollection<DefaultImage>
@@ -316,8 +361,9 @@ namespace DevExpress.Utils
         protected override void OnItemInserted(DefaultImage item) => item.OwnerCollection = this;
     }
     /// <summary>A collection of images, each with variants for DPIs.</summary>
-    public partial class DPIAwareImageCollection : Component, IImageCollection, ISupportsListArrange
+    public partial class DPIAwareImageCollection : Component, IImageCollection, ISupportsListArrange, ISupportsHighDPI
     {
+        IList<int> ISupportsHighDPI.GetSupportedDPIList() => DPIAwareInvariants.SupportedDPIs;
         public DPIAwareImageCollection() { }
         public DPIAwareImageCollection(IContainer container) { container?.Add(this); }
         [Editor("DevExpress.Utils.Design.DPIAwareImageCollectionEditor, DevExpress.Design", typeof(UITypeEditor))]
@@ -326,6 +372,7 @@ namespace DevExpress.Utils
         public Size ImageSize { get; set; } = new Size(16, 16);
         public int ImageCount => Images.Count;
         public void AddImage(Image image, string key) => Images.Add(new DefaultImage(new ImageLocator(new ImageInfo(key, image))));
+        public void AddImageStrip(Image strip) => ImageCollectionUtils.AddImageStrip(this, strip);
         public void ClearImages() => Images.Clear();
         public IEnumerable<IImageInfo<object>> GetImageInfo() => Images.Select(i => (IImageInfo<object>)i.ImageInfo);
         public void Assign(ImageCollection source)
@@ -361,6 +408,8 @@ namespace DevExpress.Utils
         public SvgImage this[int index] => ImageInfos[index].Image;
         public SvgImage this[string name] => ImageInfos.FirstOrDefault(i => i.Name == name)?.Image;
         public void Add(string name, SvgImage image) => ImageInfos.Add(new SvgImageInfo(name, new SvgBitmap(image)));
+        /// <summary>Adds an image by the URI of a library image; the image itself is not shipped, so only its name and URI are kept.</summary>
+        public void Add(string name, string uri) => ImageInfos.Add(new SvgImageInfo(name, null) { Uri = uri });
         public ImageInfoCreator InfoCreator => ImageInfoCreatorFactory.CreateFor(this);
         public void ClearImages() => ImageInfos.Clear();
         public IEnumerable<IImageInfo<object>> GetImageInfo() => ImageInfos;

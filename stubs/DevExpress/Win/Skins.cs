@@ -128,23 +128,12 @@ namespace DevExpress.Skins
         /// <summary>Skins registered from the design-time project (none here beyond the known ones).</summary>
         public bool UserSkinsRegistered { get; private set; }
 
-        public SkinManager()
-        {
-            Register("DevExpress Style", false, Color.FromArgb(240, 240, 240), Color.Black);
-            Register("DevExpress Dark Style", false, Color.FromArgb(80, 80, 80), Color.White);
-            Register("Office 2010 Silver", false, Color.FromArgb(232, 237, 243), Color.Black);
-            Register("Visual Studio 2013 Blue", false, Color.FromArgb(214, 219, 233), Color.Black);
-            Register("Visual Studio 2013 Dark", false, Color.FromArgb(45, 45, 48), Color.FromArgb(241, 241, 241));
-            Register("DevExpress Design", false, Color.FromArgb(245, 245, 245), Color.Black);
-            Register("Basic", true, Color.White, Color.FromArgb(32, 32, 32), "Blue Dark", "Pine Light");
-            Register("The Bezier", true, Color.FromArgb(242, 242, 242), Color.Black, "Office White", "Dark Turquoise", "VS Blue");
-            Register("Office 2019 Colorful", true, Color.FromArgb(243, 243, 243), Color.FromArgb(38, 38, 38), "Fire Brick", "Forest");
-            Register(DefaultSkinName, true, Color.FromArgb(249, 249, 249), Color.FromArgb(32, 32, 32), "Clearness", "Darkness", "Sharpness");
-        }
+        public SkinManager() { foreach (var info in DevExpress.Skins.Info.SkinInfo.KnownSkins) Register(info); }
         public SkinContainer GetSkin(string name) => Skins[name];
-        public void RegisterSkin(SkinContainer skin) { if (!Skins.Contains(skin.SkinName)) Skins.Add(skin); }
-        void Register(string name, bool vector, Color back, Color fore, params string[] palettes)
+        void Register(DevExpress.Skins.Info.SkinInfo info)
         {
+            string name = info.Name; Color back = info.BackColor, fore = info.ForeColor; var palettes = info.PaletteNames;
+            bool vector = info.IsVector;
             var skin = new Skin(name);
             var c = skin.Colors;
             bool dark = back.GetBrightness() < 0.5f;
@@ -211,5 +200,37 @@ namespace DevExpress.Skins
             if (info?.Element == null || e.Cache == null) return;
             e.Cache.FillRectangle(info.Element.BackColor, e.Bounds);
         }
+    }
+}
+
+namespace DevExpress.Skins.Info
+{
+    /// <summary>What the skin manager registers a skin from: its name, base colours and, for a vector skin, the names
+    /// of its palettes besides the default one.</summary>
+    public partial class SkinInfo
+    {
+        public SkinInfo(string name, bool isVector, Color backColor, Color foreColor, params string[] paletteNames)
+        {
+            Name = name; IsVector = isVector; BackColor = backColor; ForeColor = foreColor; PaletteNames = paletteNames;
+        }
+        public string Name { get; }
+        public bool IsVector { get; }
+        public Color BackColor { get; }
+        public Color ForeColor { get; }
+        public string[] PaletteNames { get; }
+        /// <summary>The skins of its own the skin manager knows.</summary>
+        public static readonly SkinInfo[] KnownSkins =
+        {
+            new SkinInfo("DevExpress Style", false, Color.FromArgb(240, 240, 240), Color.Black),
+            new SkinInfo("DevExpress Dark Style", false, Color.FromArgb(80, 80, 80), Color.White),
+            new SkinInfo("Office 2010 Silver", false, Color.FromArgb(232, 237, 243), Color.Black),
+            new SkinInfo("Visual Studio 2013 Blue", false, Color.FromArgb(214, 219, 233), Color.Black),
+            new SkinInfo("Visual Studio 2013 Dark", false, Color.FromArgb(45, 45, 48), Color.FromArgb(241, 241, 241)),
+            new SkinInfo("DevExpress Design", false, Color.FromArgb(245, 245, 245), Color.Black),
+            new SkinInfo("Basic", true, Color.White, Color.FromArgb(32, 32, 32), "Blue Dark", "Pine Light"),
+            new SkinInfo("The Bezier", true, Color.FromArgb(242, 242, 242), Color.Black, "Office White", "Dark Turquoise", "VS Blue"),
+            new SkinInfo("Office 2019 Colorful", true, Color.FromArgb(243, 243, 243), Color.FromArgb(38, 38, 38), "Fire Brick", "Forest"),
+            new SkinInfo(SkinManager.DefaultSkinName, true, Color.FromArgb(249, 249, 249), Color.FromArgb(32, 32, 32), "Clearness", "Darkness", "Sharpness"),
+        };
     }
 }

@@ -120,6 +120,9 @@ namespace DevExpress.Utils
             OnChanged();
         }
         public virtual void Reset() => Assign(EmptyAppearance);
+        /// <summary>The size of a text in the appearance's font (wrapped at a width, where one is given).</summary>
+        public SizeF CalcTextSize(GraphicsCache cache, string text, int width)
+            => cache.Graphics.MeasureString(text ?? "", Font, width > 0 ? width : int.MaxValue);
         public virtual object Clone()
         {
             var copy = (AppearanceObject)Activator.CreateInstance(GetType());
@@ -192,7 +195,7 @@ namespace DevExpress.Utils
     }
     /// <summary>The images by index and key name. The designers' images are not in the repo, so naming an index that
     /// holds no image puts a blank image of the collection's size there.</summary>
-    public partial class ImageCollectionImages : Images
+    public partial class ImageCollectionImages
     {
         readonly ImageCollection owner;
         internal ImageCollectionImages(ImageCollection owner) { this.owner = owner; }
@@ -241,6 +244,7 @@ namespace DevExpress.Utils.Menu
         public DXMenuItem() { }
         public DXMenuItem(string caption) { Caption = caption; }
         public DXMenuItem(string caption, EventHandler click) : this(caption) { if (click != null) Click += click; }
+        public DXMenuItem(string caption, EventHandler click, DevExpress.Utils.Svg.SvgImage svgImage) : this(caption, click) { ImageOptions.SvgImage = svgImage; }
         public string Caption { get; set; }
         public Image Image { get; set; }
         public bool Enabled { get; set; } = true;
@@ -253,7 +257,7 @@ namespace DevExpress.Utils.Menu
         protected virtual void OnClick() => Click?.Invoke(this, EventArgs.Empty);
         internal virtual ToolStripItem ToToolStripItem()
         {
-            var t = new ToolStripMenuItem(Caption, Image ?? ImageOptions.GetImage(null), (s, e) => PerformClick()) { Enabled = Enabled, Visible = Visible, Tag = Tag };
+            var t = new ToolStripMenuItem(Caption, Image ?? ImageOptions.GetImage((DevExpress.Utils.Design.ISvgPaletteProvider)null), (s, e) => PerformClick()) { Enabled = Enabled, Visible = Visible, Tag = Tag };
             return t;
         }
     }
@@ -289,11 +293,15 @@ namespace DevExpress.Utils.Menu
     public partial class DXPopupMenu : DXSubMenuItem, IDisposable
     {
         ContextMenuStrip shown;
+        public DXPopupMenu() { }
+        public DXPopupMenu(EventHandler beforePopup) { if (beforePopup != null) BeforePopup += beforePopup; }
+        public event EventHandler BeforePopup;
         public MenuViewType MenuViewType { get; set; }
         /// <summary>Shows the items as a context menu at a point of a control.</summary>
         public void ShowPopup(Control control, Point pt)
         {
             shown?.Dispose();
+            BeforePopup?.Invoke(this, EventArgs.Empty);
             var m = shown = new ContextMenuStrip();
             foreach (var i in Items)
             {
@@ -471,6 +479,7 @@ namespace DevExpress.Utils
         [Editor("DevExpress.Utils.Design.SvgImageEditor, DevExpress.Design", typeof(System.Drawing.Design.UITypeEditor))]
         public DevExpress.Utils.Svg.SvgImage SvgImage { get; set; }
         public Size SvgImageSize { get; set; }
+        public bool HasSvgImage => SvgImage != null;
         public object Images { get; set; }
         public int ImageIndex { get; set; } = -1;
         public virtual void Assign(ImageOptions source)
@@ -482,6 +491,9 @@ namespace DevExpress.Utils
         /// <summary>The image to show: the bitmap, else the image-list image, else the SVG image rendered.</summary>
         public Image GetImage(DevExpress.Utils.Design.ISvgPaletteProvider palette)
             => Image ?? ImageCollection.GetImageListImage(Images, ImageIndex) ?? SvgImage?.Render(SvgImageSize.IsEmpty ? (Size?)null : SvgImageSize, palette, DefaultBoolean.Default, DefaultBoolean.Default);
+        /// <summary>The image as a skin shows it (an SVG image in the palette of the skin).</summary>
+        public Image GetImage(DevExpress.Skins.ISkinProvider skinProvider)
+            => GetImage(SvgImage == null ? null : DevExpress.Utils.Svg.SvgPaletteHelper.GetSvgPalette(skinProvider, DevExpress.Utils.Drawing.ObjectState.Normal));
         public override string ToString() => Image != null || SvgImage != null ? "(Image)" : "(none)";
     }
 
@@ -528,8 +540,10 @@ namespace DevExpress.Utils
     public delegate void ContextItemClickEventHandler(object sender, ContextItemClickEventArgs e);
 
     public interface IFlyoutPanel { }
+    public enum PopupToolWindowAnchor { TopLeft, TopRight, Top, Bottom, Left, Right, Center, Manual }
     public partial class FlyoutPanelOptions
     {
+        public PopupToolWindowAnchor AnchorType { get; set; } = PopupToolWindowAnchor.TopLeft;
         public Point Location { get; set; }
         public bool CloseOnOuterClick { get; set; } = true;
     }
@@ -544,6 +558,21 @@ namespace DevExpress.Utils
         public Control OwnerControl { get; }
         public FlyoutPanel Flyout { get; }
         public FlyoutPanelOptions Options { get; }
+        /// <summary>Where in the owner the flyout goes, by its anchor.</summary>
+        Point AnchorPoint(Size owner, Size flyout)
+        {
+            switch (Options.AnchorType)
+            {
+                case PopupToolWindowAnchor.TopRight: return new Point(owner.Width - flyout.Width, 0);
+                case PopupToolWindowAnchor.Top: return new Point((owner.Width - flyout.Width) / 2, 0);
+                case PopupToolWindowAnchor.Bottom: return new Point((owner.Width - flyout.Width) / 2, owner.Height - flyout.Height);
+                case PopupToolWindowAnchor.Left: return new Point(0, (owner.Height - flyout.Height) / 2);
+                case PopupToolWindowAnchor.Right: return new Point(owner.Width - flyout.Width, (owner.Height - flyout.Height) / 2);
+                case PopupToolWindowAnchor.Center: return new Point((owner.Width - flyout.Width) / 2, (owner.Height - flyout.Height) / 2);
+                case PopupToolWindowAnchor.Manual: return Options.Location;
+                default: return Point.Empty;
+            }
+        }
         protected virtual bool IsParentFormRequired => true;
         protected virtual bool CanDisplayFlyout(Form ownerFrm) => ownerFrm != null && ownerFrm.Visible;
         /// <summary>Shows the flyout's content beside the owner (not where the owner's form is required and missing).</summary>
@@ -552,7 +581,8 @@ namespace DevExpress.Utils
             var form = OwnerControl?.FindForm();
             if (IsParentFormRequired && form == null || !CanDisplayFlyout(form)) return false;
             ClientSize = Flyout.Size;
-            Location = OwnerControl != null ? OwnerControl.PointToScreen(Options.Location) : Options.Location;
+            Location = OwnerControl != null ? OwnerControl.PointToScreen(AnchorPoint(OwnerControl.Size, Flyout.Size)) : Options.Location;
+            if (Options.CloseOnOuterClick) Deactivate += (s, e) => Flyout.HidePopup();
             Flyout.Dock = DockStyle.Fill;
             Controls.Add(Flyout);
             Show();
@@ -568,6 +598,9 @@ namespace DevExpress.Utils
         public Control OwnerControl { get; set; }
         public FlyoutPanelOptions Options { get; } = new FlyoutPanelOptions();
         public bool IsPopupOpen => toolForm != null && toolForm.Visible;
+        public event EventHandler Hidden;
+        /// <summary>Sizes the panel to its content.</summary>
+        public void AdjustSize() => Size = GetPreferredSize(Size.Empty);
         protected virtual FlyoutPanelToolForm CreateToolFormCore(Control owner, FlyoutPanel flyout, FlyoutPanelOptions options) => new FlyoutPanelToolForm(owner, flyout, options);
         public bool ShowPopup()
         {
@@ -575,7 +608,14 @@ namespace DevExpress.Utils
             toolForm = CreateToolFormCore(OwnerControl, this, Options);
             return toolForm.ShowFlyout();
         }
-        public void HidePopup() { toolForm?.Controls.Remove(this); toolForm?.Dispose(); toolForm = null; }
+        public void HidePopup()
+        {
+            if (toolForm == null) return;
+            toolForm.Controls.Remove(this);
+            toolForm.Dispose();
+            toolForm = null;
+            Hidden?.Invoke(this, EventArgs.Empty);
+        }
     }
     public partial class FlyoutPanelControl : DevExpress.XtraEditors.PanelControl { }
 }
