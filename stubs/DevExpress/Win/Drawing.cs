@@ -20,8 +20,11 @@ namespace DevExpress.Utils
     {
         readonly Dictionary<Color, SolidBrush> brushes = new Dictionary<Color, SolidBrush>();
         readonly Dictionary<(Color, int), Pen> pens = new Dictionary<(Color, int), Pen>();
-        public GraphicsCache(PaintEventArgs e) : this(e.Graphics) { PaintArgs = e; }
-        public PaintEventArgs PaintArgs { get; }
+        PaintEventArgs paintArgs;
+        public GraphicsCache(PaintEventArgs e) : this(e.Graphics) { paintArgs = e; }
+        /// <summary>The graphics and the clip they draw in.</summary>
+        public PaintEventArgs PaintArgs => paintArgs ?? (paintArgs = new PaintEventArgs(Graphics, Rectangle.Round(Graphics.VisibleClipBounds)));
+        public DevExpress.Utils.Paint.CachePaint Paint { get; } = new DevExpress.Utils.Paint.CachePaint();
         public SolidBrush GetSolidBrush(Color color)
         {
             if (!brushes.TryGetValue(color, out var b)) brushes[color] = b = new SolidBrush(color);
@@ -88,6 +91,15 @@ namespace DevExpress.Utils.Controls
                 if (stream != null) collection.AddImageStrip(Image.FromStream(stream));
             return collection;
         }
+    }
+}
+
+namespace DevExpress.Utils.Paint
+{
+    /// <summary>The drawing calls of a graphics cache.</summary>
+    public partial class CachePaint
+    {
+        public void DrawImage(Graphics graphics, Image image, Rectangle bounds) { if (image != null) graphics.DrawImage(image, bounds); }
     }
 }
 
@@ -421,5 +433,16 @@ namespace DevExpress.Utils.Colors
             if (destinationType == typeof(string) && value is Color c && DXSkinColorHelper.IsDXSkinColor(c)) return c.Name;
             return base.ConvertTo(context, culture, value, destinationType);
         }
+    }
+}
+
+namespace DevExpress.Drawing
+{
+    /// <summary>An image of the drawing layer: a GDI+ image.</summary>
+    public partial class DXImage
+    {
+        public DXImage(Image image) { Image = image; }
+        public Image Image { get; }
+        public Size Size => Image?.Size ?? Size.Empty;
     }
 }

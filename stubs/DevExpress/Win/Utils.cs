@@ -388,10 +388,19 @@ namespace DevExpress.Utils
     /// <summary>Reads and writes XML without resolving DTDs or external entities.</summary>
     public static partial class SafeXml
     {
-        static System.Xml.XmlReaderSettings Settings => new System.Xml.XmlReaderSettings { DtdProcessing = System.Xml.DtdProcessing.Prohibit, XmlResolver = null };
-        public static System.Xml.XmlReader CreateReader(string path) => System.Xml.XmlReader.Create(path, Settings);
-        public static System.Xml.XmlReader CreateReader(Stream stream) => System.Xml.XmlReader.Create(stream, Settings);
+        static System.Xml.XmlReaderSettings Settings(Action<System.Xml.XmlReaderSettings> setUp = null)
+        {
+            var settings = new System.Xml.XmlReaderSettings { DtdProcessing = System.Xml.DtdProcessing.Prohibit, XmlResolver = null };
+            setUp?.Invoke(settings);
+            return settings;
+        }
+        public static System.Xml.XmlReader CreateReader(string path) => System.Xml.XmlReader.Create(path, Settings());
         public static System.Xml.Linq.XDocument CreateXDocument(System.Xml.XmlReader reader) { using (reader) return System.Xml.Linq.XDocument.Load(reader); }
+        public static System.Xml.Linq.XDocument CreateXDocument(Stream stream, Action<System.Xml.XmlReaderSettings> setUp = null) => CreateXDocument(System.Xml.XmlReader.Create(stream, Settings(setUp)));
+        public static System.Xml.Linq.XElement CreateXElement(Stream stream, Action<System.Xml.XmlReaderSettings> setUp)
+        {
+            using (var reader = System.Xml.XmlReader.Create(stream, Settings(setUp))) return System.Xml.Linq.XElement.Load(reader);
+        }
         public static System.Xml.XmlDocument CreateDocument(System.Xml.XmlReader reader, Action<System.Xml.XmlDocument> setUp)
         {
             var doc = new System.Xml.XmlDocument { XmlResolver = null };
@@ -399,17 +408,10 @@ namespace DevExpress.Utils
             using (reader) doc.Load(reader);
             return doc;
         }
-        public static System.Xml.Linq.XElement CreateXElement(Stream stream, Action<System.Xml.XmlReaderSettings> setUp)
-        {
-            var settings = Settings;
-            setUp?.Invoke(settings);
-            using (var reader = System.Xml.XmlReader.Create(stream, settings)) return System.Xml.Linq.XElement.Load(reader);
-        }
+        public static System.Xml.XmlDocument CreateDocument(string xml) => CreateDocument(System.Xml.XmlReader.Create(new StringReader(xml), Settings()), null);
         public static void Serialize<T>(Stream stream, T value) => new System.Xml.Serialization.XmlSerializer(typeof(T)).Serialize(stream, value);
-        public static T Deserialize<T>(Stream stream)
-        {
-            using (var reader = System.Xml.XmlReader.Create(stream, Settings)) return (T)new System.Xml.Serialization.XmlSerializer(typeof(T)).Deserialize(reader);
-        }
+        public static void Serialize<T>(TextWriter writer, T value) => new System.Xml.Serialization.XmlSerializer(typeof(T)).Serialize(writer, value);
+        public static object Deserialize(System.Xml.XmlReader reader, Type type) => new System.Xml.Serialization.XmlSerializer(type).Deserialize(reader);
     }
     /// <summary>A value computed on first use and again after it is marked dirty.</summary>
     public partial class ValueCache<T>
@@ -519,6 +521,14 @@ namespace DevExpress.Utils
         public SuperToolTip SuperTip { get; set; }
     }
     public partial class ContextButton : ContextItem { }
+
+    /// <summary>Named appearances (of a control's parts).</summary>
+    public partial class BaseAppearanceCollection
+    {
+        public System.Collections.Hashtable Names { get; } = new System.Collections.Hashtable();
+        public void AddAppearance(string name, AppearanceObject appearance) => Names[name] = appearance;
+        public AppearanceObject GetAppearance(string name) => Names[name] as AppearanceObject;
+    }
     public partial class ContextItemCollectionOptions
     {
         public ContextItemDisplayArea DisplayArea { get; set; }
