@@ -214,7 +214,6 @@ namespace DevExpress.XtraBars.Ribbon.Gallery
         public void EndUpdate() { if (--updateCount <= 0) { updateCount = 0; Refresh(); } }
         internal virtual void Refresh() { }
         public IEnumerable<DevExpress.XtraBars.Ribbon.GalleryItem> GetAllItems() => Groups.SelectMany(g => g.Items);
-        public List<DevExpress.XtraBars.Ribbon.GalleryItem> GetVisibleItems() => Groups.Where(g => g.Visible).SelectMany(g => g.Items).Where(i => i.Visible).ToList();
         public DevExpress.XtraBars.Ribbon.GalleryItem GetCheckedItem() => GetAllItems().FirstOrDefault(i => i.Checked);
         public List<DevExpress.XtraBars.Ribbon.GalleryItem> GetCheckedItems() => GetAllItems().Where(i => i.Checked).ToList();
         public DevExpress.XtraBars.Ribbon.GalleryItem GetItemByCaption(string caption) => GetAllItems().FirstOrDefault(i => i.Caption == caption);

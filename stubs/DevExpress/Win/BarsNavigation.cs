@@ -100,8 +100,6 @@ namespace DevExpress.XtraBars.Navigation
     public partial class NavigationBarItemAppearances
     {
         public AppearanceObject Normal { get; } = new AppearanceObject();
-        public AppearanceObject Hovered { get; } = new AppearanceObject();
-        public AppearanceObject Pressed { get; } = new AppearanceObject();
     }
     /// <summary>A row of items shown as tabs; the selected one is checked, and choosing another raises SelectedItemChanged.</summary>
     public partial class OfficeNavigationBar : ToolStrip, ISupportInitialize

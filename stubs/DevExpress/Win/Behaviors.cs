@@ -147,7 +147,6 @@ namespace DevExpress.Utils.Behaviors
     {
         [Editor("DevExpress.Utils.Behavior.Design.ScrollAnnotationTypeEditor, DevExpress.Design", typeof(UITypeEditor))]
         public ScrollAnnotationType Annotations { get; set; } = ScrollAnnotationType.FocusedRow | ScrollAnnotationType.SearchResults;
-        public System.Drawing.Color CustomColor { get; set; } = System.Drawing.Color.Empty;
     }
     /// <summary>Marks places of a list on its scroll bar (the focused row, search results, errors...).</summary>
     [DisplayName("Scroll Annotations")]
@@ -168,7 +167,6 @@ namespace DevExpress.Utils.Behaviors.Common
         public Storage Storage { get; set; } = Storage.Registry;
         [Editor("DevExpress.Utils.Behavior.Design.PersistencePathUITypeEditor, DevExpress.Design", typeof(UITypeEditor))]
         public string Path { get; set; } = "";
-        public bool RestoreBounds { get; set; } = true;
     }
     /// <summary>Keeps the layout of a form or user control between runs (in the registry or a file).</summary>
     [DisplayName("Persistence")]

@@ -50,8 +50,6 @@ namespace DevExpress.LookAndFeel
         public LookAndFeelStyle Style { get => style; set { if (style == value) return; style = value; OnChanged(); } }
         [Editor("DevExpress.Utils.Design.SkinNameUITypeEditor, DevExpress.Design", typeof(UITypeEditor))]
         public string SkinName { get => skinName; set { value = value ?? ""; if (skinName == value) return; skinName = value; OnChanged(); } }
-        [DefaultValue("")]
-        public string SkinMaskColorPaletteName { get => paletteName; set { value = value ?? ""; if (paletteName == value) return; paletteName = value; OnChanged(); } }
         [DefaultValue(true)]
         public bool UseDefaultLookAndFeel { get => useDefault; set { if (useDefault == value) return; useDefault = value; OnChanged(); } }
         [DefaultValue(DefaultBoolean.Default)]
@@ -76,7 +74,6 @@ namespace DevExpress.LookAndFeel
         /// <summary>The look and feel whose settings are in force: this one, or the one it follows.</summary>
         [Browsable(false)]
         public UserLookAndFeel ActiveLookAndFeel => !useDefault || this == Default ? this : (parent ?? Default).ActiveLookAndFeel;
-        [Browsable(false)] public LookAndFeelStyle ActiveStyle => ActiveLookAndFeel.style;
         [Browsable(false)] public string ActiveSkinName => ActiveLookAndFeel.skinName;
         [Browsable(false)] public string ActiveSvgPaletteName => ActiveLookAndFeel.paletteName;
         string ISkinProvider.SkinName => ActiveSkinName;

@@ -56,7 +56,6 @@ namespace DevExpress.Utils.Svg
         {
             using (var reader = new StreamReader(stream, Encoding.UTF8, true, 4096, true)) return new SvgImage(reader.ReadToEnd());
         }
-        public static SvgImage FromString(string svgText) => new SvgImage(svgText);
         /// <summary>An SVG image from the bytes of its file (as resources hold it).</summary>
         public static implicit operator SvgImage(byte[] data) => data == null ? null : FromStream(new MemoryStream(data));
         public void Save(string path) => File.WriteAllText(path, text);

@@ -440,6 +440,32 @@ namespace DevExpress.Utils
         }
     }
 
+    /// <summary>A component that takes images dropped on it (from the image picker).</summary>
+    public interface IImageDropInfo
+    {
+        string Caption { get; }
+    }
+    /// <summary>The "image://" URIs of library images (the path of the image resource, its size and type).</summary>
+    public static partial class DxImageUriParser
+    {
+        const string Scheme = "image://";
+        public static string GetUriFromResourcePath(string resourcePath)
+        {
+            if (string.IsNullOrEmpty(resourcePath) || resourcePath.StartsWith(Scheme, StringComparison.OrdinalIgnoreCase)) return resourcePath;
+            return Scheme + resourcePath.Replace('\\', '/').TrimStart('/').ToLowerInvariant();
+        }
+        /// <summary>The URI with the size and type asked for (default ones are left out) and a pixel size where one is given.</summary>
+        public static string FormatUri(string uri, DevExpress.Skins.ImageSize size, DevExpress.Skins.ImageType type, Size imageSize)
+        {
+            if (string.IsNullOrEmpty(uri)) return uri;
+            var query = new List<string>();
+            if (size != DevExpress.Skins.ImageSize.Default) query.Add("size=" + size);
+            if (type != DevExpress.Skins.ImageType.Default) query.Add("type=" + type);
+            if (!imageSize.IsEmpty) query.Add("imagesize=" + imageSize.Width + "x" + imageSize.Height);
+            return query.Count == 0 ? uri : uri + (uri.Contains("?") ? "&" : "?") + string.Join("&", query);
+        }
+    }
+
     public partial class HyperlinkClickEventArgs : EventArgs
     {
         public HyperlinkClickEventArgs(string link, string text) { Link = link; Text = text; }
@@ -455,8 +481,6 @@ namespace DevExpress.Utils
         readonly ToolTip toolTip = new ToolTip();
         public ToolTipController() { }
         public ToolTipController(IContainer container) { container?.Add(this); }
-        public static ToolTipController DefaultController { get; } = new ToolTipController();
-        public int InitialDelay { get => toolTip.InitialDelay; set => toolTip.InitialDelay = value; }
         public int AutoPopDelay { get => toolTip.AutoPopDelay; set => toolTip.AutoPopDelay = value; }
         public bool Active { get => toolTip.Active; set => toolTip.Active = value; }
         /// <summary>Shows the hint of the arguments at their control.</summary>
@@ -467,12 +491,11 @@ namespace DevExpress.Utils
             if (control == null || string.IsNullOrEmpty(text)) return;
             toolTip.Show(text, control, 0, control.Height, AutoPopDelay);
         }
-        public void HideHint() { foreach (Control c in Application.OpenForms) toolTip.Hide(c); }
         protected override void Dispose(bool disposing) { if (disposing) toolTip.Dispose(); base.Dispose(disposing); }
     }
 
     /// <summary>An image: a bitmap, an image of an image list, or an SVG image.</summary>
-    [Editor("DevExpress.Utils.Design.ImageOptionsUITypeEditor, DevExpress.Design", typeof(System.Drawing.Design.UITypeEditor))]
+    [Editor("DevExpress.Utils.Design.ImageOptionsEditor, DevExpress.Design", typeof(System.Drawing.Design.UITypeEditor))]
     [TypeConverter(typeof(ExpandableObjectConverter))]
     public partial class ImageOptions
     {
