@@ -105,7 +105,8 @@ namespace DevExpress.Utils.Behaviors
         /// <summary>The behavior types and the component types each applies to.</summary>
         static readonly List<KeyValuePair<Type, Type>> registrations = new List<KeyValuePair<Type, Type>>
         {
-            new KeyValuePair<Type, Type>(typeof(ScrollAnnotationsBehavior), typeof(ScrollableControl)),
+            new KeyValuePair<Type, Type>(typeof(ScrollAnnotationsBehavior), typeof(DataGridView)),
+            new KeyValuePair<Type, Type>(typeof(ScrollAnnotationsBehavior), typeof(TreeView)),
             new KeyValuePair<Type, Type>(typeof(ScrollAnnotationsBehavior), typeof(ListControl)),
             new KeyValuePair<Type, Type>(typeof(PersistenceBehavior), typeof(Form)),
             new KeyValuePair<Type, Type>(typeof(PersistenceBehavior), typeof(UserControl)),

@@ -403,7 +403,7 @@ namespace DevExpress.Utils.Colors
         public static Color Create(string name, Color value)
         {
             if (namedCtor == null) return Color.FromArgb(value.ToArgb());
-            return (Color)namedCtor.Invoke(new object[] { (long)(uint)value.ToArgb(), (short)(0x0002 | 0x0004), name, (KnownColor)0 });
+            return (Color)namedCtor.Invoke(new object[] { (long)(uint)value.ToArgb(), (short)(0x0002 | 0x0008), name, (KnownColor)0 });
         }
     }
 
