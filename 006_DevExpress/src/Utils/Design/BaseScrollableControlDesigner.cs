@@ -12,7 +12,6 @@ using System.Drawing.Design;
 using System.ComponentModel;
 using System.Drawing;
 using DevExpress.Utils.Drawing.Helpers;
-using DevExpress.XtraEditors.XtraScrollableControl;
 using DevExpress.Utils.Design.Components;
 
 namespace DevExpress.Utils.Design {

@@ -243,7 +243,7 @@ namespace DevExpress.Utils.Design {
     /// Pushed onto the BehaviorService while its popup is open. Action lists are gathered once, at
     /// construction.
     /// </summary>
-    public class ComponentItemDesignerActionBehavior : Behavior {
+    public class ComponentItemDesignerActionBehavior : System.Windows.Forms.Design.Behavior.Behavior {
         public ComponentItemDesignerActionBehavior(BehaviorService behaviorService, IComponent relatedComponent, IServiceProvider provider) {
             this.RelatedComponent = relatedComponent;
             this.BehaviorService = behaviorService;

@@ -129,7 +129,7 @@ namespace DevExpress.Utils.Design {
 	/// Forwards adorner mouse input to the control so the real placeholder hyperlink reacts at
 	/// design time.
 	/// </summary>
-	public class SvgImageBoxHyperlinkHintBehavior : Behavior {
+	public class SvgImageBoxHyperlinkHintBehavior : System.Windows.Forms.Design.Behavior.Behavior {
 		public SvgImageBoxHyperlinkHintBehavior(SvgImageBoxDesigner designer, BehaviorService behaviorService) : base(true, behaviorService) {
 			this.behaviorService = behaviorService;
 			this.designer = designer;

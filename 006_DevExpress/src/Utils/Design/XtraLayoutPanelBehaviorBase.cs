@@ -13,7 +13,7 @@ namespace DevExpress.Utils.Design {
 	/// Mouse behavior for panel glyphs. A left press on a glyph of type TGlyph starts capture, and
 	/// release or lost capture ends it.
 	/// </summary>
-	public abstract class XtraLayoutPanelBehaviorBase<TGlyph, TLayoutPanel> : Behavior
+	public abstract class XtraLayoutPanelBehaviorBase<TGlyph, TLayoutPanel> : System.Windows.Forms.Design.Behavior.Behavior
 		where TGlyph : Glyph
 		where TLayoutPanel : XtraLayoutPanelBase {
 

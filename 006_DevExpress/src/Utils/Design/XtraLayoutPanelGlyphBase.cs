@@ -10,7 +10,7 @@ namespace DevExpress.Utils.Design {
 		readonly Rectangle bounds;
 		readonly Cursor cursor;
 
-		protected XtraLayoutPanelGlyphBase(Rectangle bounds, Behavior behavior, Cursor cursor = null) : base(behavior) {
+		protected XtraLayoutPanelGlyphBase(Rectangle bounds, System.Windows.Forms.Design.Behavior.Behavior behavior, Cursor cursor = null) : base(behavior) {
 			this.bounds = bounds;
 			this.cursor = cursor ?? Cursors.Default;
 		}
