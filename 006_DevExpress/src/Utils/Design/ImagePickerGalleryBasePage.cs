@@ -270,12 +270,12 @@ namespace DevExpress.Utils.Design {
 			DXSvgImageGalleryStorage.Default.LoadAsync();
 		}
 		protected override IResourcePickerProvider CreateResourcePickerProvider() {
-			return new SvgResourcePickerUIWrapper(Form.EditValue, typeof(Svg.SvgImage), Form.ServiceProvider);
+			return new SvgResourcePickerUIWrapper(Form.EditValue, typeof(Utils.Svg.SvgImage), Form.ServiceProvider);
 		}
 		public override IEnumerable<object> GetValue() {
 			return SelectedValues;
 		}
-		public virtual SvgImageInfo CreateCollectionImageInfo(DXImageGalleryItem item, string name, Svg.SvgBitmap svgBmp, string uri) {
+		public virtual SvgImageInfo CreateCollectionImageInfo(DXImageGalleryItem item, string name, Utils.Svg.SvgBitmap svgBmp, string uri) {
 			return new DXGallerySvgImageInfo(name, svgBmp, uri);
 		}
 	}

@@ -19,7 +19,6 @@ using System.Diagnostics;
 using System.Diagnostics.CodeAnalysis;
 using DevExpress.Data.Design;
 using DevExpress.Data.Utils;
-using DevExpress.Utils.Design.ComponentDesigner;
 using DevExpress.Utils.Internal.Resources;
 using DevExpress.Utils.Svg;
 namespace DevExpress.Utils.Design {

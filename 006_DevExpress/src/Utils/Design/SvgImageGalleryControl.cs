@@ -23,7 +23,7 @@ namespace DevExpress.Utils.Design {
                 Tag = item
             };
             // The cast assumes every item in this storage holds an SvgImage.
-            galleryItem.ImageOptions.SvgImage = (Svg.SvgImage)item.ImageObject;
+            galleryItem.ImageOptions.SvgImage = (Utils.Svg.SvgImage)item.ImageObject;
             return galleryItem;
         }
     }
