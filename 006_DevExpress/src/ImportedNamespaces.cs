@@ -13,3 +13,4 @@ namespace DevExpress.Utils.Layout.Designer { static class ImportedNamespace { } 
 namespace DevExpress.Utils.Behaviors.DesignTime { static class ImportedNamespace { } }
 namespace DevExpress.XtraBars.Designer { static class ImportedNamespace { } }
 namespace DevExpress.XtraEditors.Mask.Design { static class ImportedNamespace { } }
+namespace XtraToolbox.TemplateGallery { static class ImportedNamespace { } }

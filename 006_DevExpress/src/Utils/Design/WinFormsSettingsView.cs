@@ -326,7 +326,7 @@ namespace DevExpress.Utils.Design {
                 if(ShowFontDialog(dlg) == DialogResult.OK) {
                     // A font equal to the default is stored as the shared default object, so the
                     // setting stays recognised as default.
-                    Controller.DisplayFont = DefaultWinFormsProjectSettings.IsDefaultFont(dlg.Font) ? DefaultWinFormsProjectSettings.AppFont : DevExpress.Utils.ApplicationFont.Create(dlg.Font);
+                    Controller.DisplayFont = DefaultWinFormsProjectSettings.IsDefaultFont(dlg.Font) ? DefaultWinFormsProjectSettings.AppFont : DevExpress.Utils.Design.ApplicationFont.Create(dlg.Font);
                 }
             }
         }
