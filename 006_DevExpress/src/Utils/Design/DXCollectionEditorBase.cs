@@ -211,9 +211,20 @@ namespace DevExpress.Utils.Design {
 		protected override object[] GetItems(object editValue) {
 			return ToArray(editValue as ICollection);
 		}
+		/// <summary>
+		/// A list gets the items in place; an array (fixed in size) is replaced by a new array of
+		/// the same element type.
+		/// </summary>
 		protected override object SetItems(object editValue, object[] value) {
+			if(value == null) return editValue;
+			Array array = editValue as Array;
+			if(array != null || (editValue == null && CollectionType.IsArray)) {
+				Array result = Array.CreateInstance(array != null ? array.GetType().GetElementType() : CollectionType.GetElementType(), value.Length);
+				Array.Copy(value, result, value.Length);
+				return result;
+			}
 			IList list = editValue as IList;
-			if(list != null && value != null) {
+			if(list != null) {
 				list.Clear();
 				foreach(object item in value) list.Add(item);
 			}
