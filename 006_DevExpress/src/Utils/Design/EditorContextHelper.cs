@@ -28,7 +28,6 @@ namespace DevExpress.Utils.Design {
 			this.propertyDescriptor = propertyDescriptor;
 			this.instance = instance;
 		}
-		public IDesigner Designer { get { return designer; } }
 		ISite Site { get { return (instance as IComponent)?.Site ?? designer?.Component?.Site; } }
 		IComponentChangeService ChangeService { get { return GetService(typeof(IComponentChangeService)) as IComponentChangeService; } }
 

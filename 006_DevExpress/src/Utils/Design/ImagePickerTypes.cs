@@ -62,7 +62,6 @@ namespace DevExpress.Utils.Design {
 	public interface IResourcePickerProvider : IDisposable {
 		ImageEditorView EditorView { get; }
 		IResourceImageProjectHelper ResourceHelper { get; }
-		object AddItemToProject(DXImageGalleryItem item);
 	}
 	/// <summary>
 	/// The project resources an image goes into.
@@ -98,10 +97,8 @@ namespace DevExpress.Utils.Design {
 		IImageCollectionBase Collection { get; }
 		IEnumerable<IImageInfo<object>> GetImageInfo();
 		IServiceProvider ServiceProvider { get; }
-		IImagePickerForm Form { get; set; }
-		bool InCollectionEditor { get; set; }
-		bool IsReadOnly { get; }
-		Type Type { get; }
+		IImagePickerForm Form { get; }
+		bool InCollectionEditor { get; }
 		IComponent Component { get; }
 	}
 	/// <summary>

@@ -195,12 +195,10 @@ namespace DevExpress.Utils.Design.Internal {
 		public ListBox ItemsList { get { return listBox; } }
 		public SimpleButton AddButton { get { return addButton; } }
 		public SimpleButton RemoveButton { get { return removeButton; } }
-		public ContextMenuStrip AddMenu { get { return addMenu; } }
 		/// <summary>
 		/// The items in the order shown.
 		/// </summary>
 		public IList<object> Items { get { return helper.Items; } }
-		public ItemTypeInfo[] ItemTypes { get { return itemTypes; } }
 		public virtual bool CanAdd { get { return true; } }
 		/// <summary>
 		/// With one type to add, whether the Add button adds it at once instead of showing the menu.
