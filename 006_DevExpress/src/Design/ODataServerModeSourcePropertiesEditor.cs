@@ -5,6 +5,7 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel.Design;
 using System.ComponentModel;
+using System.Drawing.Design;
 using System.Windows.Forms;
 using System.Windows.Forms.Design;
 using DevExpress.XtraEditors;

@@ -1,4 +1,5 @@
 using System;
+using DevExpress.Design.Metadata;
 using DevExpress.Data.Controls;
 
 namespace DevExpress.Design.DataAccess {

@@ -1,4 +1,5 @@
 using System;
+using DevExpress.Design.Metadata;
 using System.Collections.Generic;
 
 namespace DevExpress.Design.DataAccess {

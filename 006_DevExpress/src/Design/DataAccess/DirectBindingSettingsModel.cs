@@ -1,4 +1,5 @@
 using System;
+using DevExpress.Design.Metadata;
 
 namespace DevExpress.Design.DataAccess {
 	/// <summary>

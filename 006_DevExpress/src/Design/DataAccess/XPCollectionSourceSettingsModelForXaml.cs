@@ -1,4 +1,5 @@
 using System.Collections.Generic;
+using DevExpress.Design.Metadata;
 
 namespace DevExpress.Design.DataAccess {
     class XPCollectionSourceSettingsModelForXaml : XPCollectionSourceSettingsModel {

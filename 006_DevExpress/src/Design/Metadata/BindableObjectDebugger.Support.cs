@@ -188,7 +188,7 @@ namespace DevExpress.Design.Metadata {
     }
     public class ImplementsConstraint : TypeConstraint {
         readonly Type[] constraints;
-        public ImplementsConstraint(Type[] constraints) : base(typeof(object).Name) {
+        public ImplementsConstraint(params Type[] constraints) : base(typeof(object).Name) {
             this.constraints = constraints;
         }
         public override System.Collections.Generic.IEnumerable<System.Reflection.MemberInfo> GetMembers(Type type) {

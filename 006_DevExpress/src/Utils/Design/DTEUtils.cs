@@ -161,10 +161,10 @@ namespace DevExpress.Utils.Design
         /// </summary>
         public static IProject GetProject(IServiceProvider servProvider, bool throwOnError = false)
         {
-            IProject project = VisualStudioInterop.Base.VisualStudioInterop.GetService<IProject>(servProvider);
+            IProject project = DevExpress.VisualStudioInterop.Base.VisualStudioInterop.GetService<IProject>(servProvider);
             if (project == null)
             {
-                IProjectItem projItem = VisualStudioInterop.Base.VisualStudioInterop.GetService<IProjectItem>(servProvider);
+                IProjectItem projItem = DevExpress.VisualStudioInterop.Base.VisualStudioInterop.GetService<IProjectItem>(servProvider);
                 if (projItem != null)
                     project = projItem.ContainingProject;
             }
@@ -221,7 +221,7 @@ namespace DevExpress.Utils.Design
             ITypeResolutionService result = null;
             try
             {
-                IDynamicTypeService dynamicTypeService = VisualStudioInterop.Base.VisualStudioInterop.GetService<IDynamicTypeService>(host);
+                IDynamicTypeService dynamicTypeService = DevExpress.VisualStudioInterop.Base.VisualStudioInterop.GetService<IDynamicTypeService>(host);
                 IHierarchy hierarchy;
                 // The hierarchy for the project is looked up by its unique name, because the type
                 // resolution service is obtained per hierarchy.
@@ -367,7 +367,7 @@ namespace DevExpress.Utils.Design
         /// </summary>
         public static IProject GetProject(IServiceProvider serviceProvider)
         {
-            IProjectItem projectItem = VisualStudioInterop.Base.VisualStudioInterop.GetService<IProjectItem>(serviceProvider);
+            IProjectItem projectItem = DevExpress.VisualStudioInterop.Base.VisualStudioInterop.GetService<IProjectItem>(serviceProvider);
             if (projectItem == null)
                 return null;
             return projectItem.ContainingProject;

@@ -7,7 +7,6 @@ using DevExpress.Design.Filtering.Services;
 using DevExpress.Design.Filtering.Services.Win;
 using DevExpress.Design.ManagerDataServices;
 using DevExpress.Design.UI;
-using DevExpress.Design.UI.Platform;
 using DevExpress.Utils;
 using DevExpress.Xml.Internal;
 using System;
@@ -20,10 +19,10 @@ namespace DevExpress.Design.Filtering.UI {
         /// services are registered before the configurator window opens.
         /// </summary>
         static FilteringModelWizard() {
-            ServiceContainer.Register<IDataAccessTechnologyTypesProviderFactory, DataAccessTechnologyTypesProviderFactory>(PlatformCodeName.Win);
-            ServiceContainer.Register<IFilteringModelMetricAttributesCollectionFactory, FilteringModelMetricAttributesCollectionFactory>(PlatformCodeName.Win);
-            ServiceContainer.Register<IFilteringModelPropertiesSerializer, FilteringModelPropertiesSerializer>(PlatformCodeName.Win);
-            ServiceContainer.Register<IFilteringModelTypeConfigurationService, FilteringModelTypeConfigurationService>(PlatformCodeName.Win);
+            Platform.ServiceContainer.Register<IDataAccessTechnologyTypesProviderFactory, DataAccessTechnologyTypesProviderFactory>(PlatformCodeName.Win);
+            Platform.ServiceContainer.Register<IFilteringModelMetricAttributesCollectionFactory, FilteringModelMetricAttributesCollectionFactory>(PlatformCodeName.Win);
+            Platform.ServiceContainer.Register<IFilteringModelPropertiesSerializer, FilteringModelPropertiesSerializer>(PlatformCodeName.Win);
+            Platform.ServiceContainer.Register<IFilteringModelTypeConfigurationService, FilteringModelTypeConfigurationService>(PlatformCodeName.Win);
         }
         /// <summary>
         /// Returns the window's nullable dialog result. RunAsync opens the same window and returns

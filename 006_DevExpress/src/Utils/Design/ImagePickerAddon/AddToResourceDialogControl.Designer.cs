@@ -2,7 +2,7 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
     partial class AddToResourceDialogControl {
         DevExpress.XtraEditors.ComboBoxEdit cbProject;
         DevExpress.XtraEditors.TextEdit teName;
-        public AddToResourceDialogControl(System.Collections.Generic.IEnumerable<VisualStudioInterop.Base.IProject> projects, string activeProjName, string resourceName, ImageOptions image) {
+        public AddToResourceDialogControl(System.Collections.Generic.IEnumerable<DevExpress.VisualStudioInterop.Base.IProject> projects, string activeProjName, string resourceName, ImageOptions image) {
             this.Padding = new System.Windows.Forms.Padding(20);
 
             // Layout
@@ -63,7 +63,7 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
             teName.Text = resourceName;
 
             object selectedItem = null;
-            foreach(VisualStudioInterop.Base.IProject proj in projects) {
+            foreach(DevExpress.VisualStudioInterop.Base.IProject proj in projects) {
                 ProjectItemWrapper wrapper = new ProjectItemWrapper(proj);
                 cbProject.Properties.Items.Add(wrapper);
                 if(activeProjName != string.Empty && proj.Name == activeProjName)
@@ -80,7 +80,7 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
         }
 
 
-        public VisualStudioInterop.Base.IProject GetSelectedProject() {
+        public DevExpress.VisualStudioInterop.Base.IProject GetSelectedProject() {
             return (cbProject.SelectedItem as ProjectItemWrapper).Project;
         }
         public string GetResourceName() {
@@ -88,8 +88,8 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
         }
 
         private class ProjectItemWrapper {
-            public VisualStudioInterop.Base.IProject Project { get; private set; }
-            public ProjectItemWrapper(VisualStudioInterop.Base.IProject proj) {
+            public DevExpress.VisualStudioInterop.Base.IProject Project { get; private set; }
+            public ProjectItemWrapper(DevExpress.VisualStudioInterop.Base.IProject proj) {
                 Project = proj;
             }
             public override string ToString() {

@@ -1,0 +1,347 @@
+// Stand-in for DevExpress run-time utilities (DevExpress.Utils.Base, .Helpers, .Serializing, .Editors, .About,
+// .CommonDialogs, .Registrator): collections that report their changes, equatable/cloneable objects, reflection on
+// private fields, serialization attributes, the flags editor, and the usage log.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Drawing.Design;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using System.Windows.Forms.Design;
+
+namespace DevExpress.Utils.Base
+{
+    public enum ListChangeType { Added, Changed, Deleting, Deleted, Moved, Cleared, ItemAdded, ItemDeleting, ItemDeleted, ItemMoved }
+
+    public class ListChangeEventArgs : EventArgs
+    {
+        public ListChangeEventArgs(ListChangeType changeType, int index) : this(changeType, index, index) { }
+        public ListChangeEventArgs(ListChangeType changeType, int index, int newIndex)
+        {
+            ChangeType = changeType;
+            Index = index;
+            NewIndex = newIndex;
+        }
+        public ListChangeType ChangeType { get; private set; }
+        public int Index { get; private set; }
+        public int NewIndex { get; private set; }
+    }
+
+    public delegate void ListChangeEventHandler(object sender, ListChangeEventArgs e);
+
+    public interface IXtraCollection
+    {
+        int Count { get; }
+        int IndexOf(object item);
+        void Move(int oldIndex, int newIndex);
+    }
+
+    // A list that reports each change (ListChanged: Added, Deleting, Deleted, Moved, Changed, Cleared).
+    public class XtraCollection<T> : IList<T>, IList, IXtraCollection
+    {
+        readonly List<T> items = new List<T>();
+
+        public event ListChangeEventHandler ListChanged;
+
+        protected virtual void OnListChanged(ListChangeEventArgs e)
+        {
+            var handler = ListChanged;
+            if (handler != null) handler(this, e);
+        }
+
+        public T this[int index]
+        {
+            get { return items[index]; }
+            set
+            {
+                items[index] = value;
+                OnListChanged(new ListChangeEventArgs(ListChangeType.Changed, index));
+            }
+        }
+        public int Count { get { return items.Count; } }
+        public bool IsReadOnly { get { return false; } }
+        public void Add(T item) { Insert(items.Count, item); }
+        public void Insert(int index, T item)
+        {
+            items.Insert(index, item);
+            OnListChanged(new ListChangeEventArgs(ListChangeType.Added, index));
+        }
+        public bool Remove(T item)
+        {
+            int index = items.IndexOf(item);
+            if (index < 0) return false;
+            RemoveAt(index);
+            return true;
+        }
+        public void RemoveAt(int index)
+        {
+            OnListChanged(new ListChangeEventArgs(ListChangeType.Deleting, index));
+            items.RemoveAt(index);
+            OnListChanged(new ListChangeEventArgs(ListChangeType.Deleted, index));
+        }
+        public void Clear()
+        {
+            items.Clear();
+            OnListChanged(new ListChangeEventArgs(ListChangeType.Cleared, -1));
+        }
+        public void Move(int oldIndex, int newIndex)
+        {
+            if (oldIndex == newIndex) return;
+            T item = items[oldIndex];
+            items.RemoveAt(oldIndex);
+            items.Insert(newIndex, item);
+            OnListChanged(new ListChangeEventArgs(ListChangeType.Moved, oldIndex, newIndex));
+        }
+        public int IndexOf(T item) { return items.IndexOf(item); }
+        public bool Contains(T item) { return items.Contains(item); }
+        public void CopyTo(T[] array, int arrayIndex) { items.CopyTo(array, arrayIndex); }
+        public IEnumerator<T> GetEnumerator() { return items.GetEnumerator(); }
+        IEnumerator IEnumerable.GetEnumerator() { return items.GetEnumerator(); }
+        int IXtraCollection.IndexOf(object item) { return item is T ? items.IndexOf((T)item) : -1; }
+        object IList.this[int index] { get { return items[index]; } set { this[index] = (T)value; } }
+        bool IList.IsFixedSize { get { return false; } }
+        int IList.Add(object value) { Add((T)value); return items.Count - 1; }
+        bool IList.Contains(object value) { return value is T && items.Contains((T)value); }
+        int IList.IndexOf(object value) { return value is T ? items.IndexOf((T)value) : -1; }
+        void IList.Insert(int index, object value) { Insert(index, (T)value); }
+        void IList.Remove(object value) { if (value is T) Remove((T)value); }
+        bool ICollection.IsSynchronized { get { return false; } }
+        object ICollection.SyncRoot { get { return items; } }
+        void ICollection.CopyTo(Array array, int index) { ((ICollection)items).CopyTo(array, index); }
+    }
+
+    // Equality by EqualsTo, for objects of one type.
+    public abstract class EquatableObject<T> : IEquatable<T> where T : class
+    {
+        protected abstract bool EqualsTo(T other);
+        public bool Equals(T other)
+        {
+            if (ReferenceEquals(other, null)) return false;
+            return ReferenceEquals(this, other) || EqualsTo(other);
+        }
+        public override bool Equals(object obj)
+        {
+            return Equals(obj as T);
+        }
+        public override int GetHashCode()
+        {
+            return base.GetHashCode();
+        }
+    }
+
+    // Copies through CloneCore.
+    public abstract class CloneableObject<T> : EquatableObject<T>, ICloneable where T : class
+    {
+        protected abstract T CloneCore();
+        public T Clone() { return CloneCore(); }
+        object ICloneable.Clone() { return CloneCore(); }
+    }
+
+    public static class HashCodeHelper
+    {
+        public static int CalculateGeneric(params int[] hashCodes)
+        {
+            unchecked
+            {
+                int hash = 17;
+                foreach (int code in hashCodes) hash = hash * 31 + code;
+                return hash;
+            }
+        }
+    }
+}
+
+namespace DevExpress.Utils.Helpers
+{
+    // Private fields by name, for the design-time code that reaches into framework controls.
+    public static class NativeField
+    {
+        const BindingFlags AnyInstance = BindingFlags.Instance | BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic;
+
+        public static FieldInfo Try(Type type, string name)
+        {
+            for (Type t = type; t != null; t = t.BaseType)
+            {
+                FieldInfo field = t.GetField(name, AnyInstance | BindingFlags.DeclaredOnly);
+                if (field != null) return field;
+            }
+            return null;
+        }
+
+        public static FieldInfo Ensure(Type type, string name)
+        {
+            FieldInfo field = Try(type, name);
+            if (field == null) throw new MissingFieldException(type != null ? type.FullName : null, name);
+            return field;
+        }
+    }
+
+    public static class NativeField<T>
+    {
+        public static FieldInfo Try(string name) { return NativeField.Try(typeof(T), name); }
+        public static FieldInfo Ensure(string name) { return NativeField.Ensure(typeof(T), name); }
+    }
+
+    public enum IconSizeType { Small, Medium, Large, ExtraLarge }
+
+    // A folder or file browser's data: the rows of the current folder.
+    public interface IImageBrowserDataLayer
+    {
+        object DataSource { get; }
+        void SetPath(string path);
+        object GetRow(int dataIndex);
+    }
+
+    public static class FileSystemHelper
+    {
+        static int GetSize(IconSizeType size)
+        {
+            switch (size)
+            {
+                case IconSizeType.Small: return 16;
+                case IconSizeType.Medium: return 32;
+                case IconSizeType.Large: return 48;
+                default: return 256;
+            }
+        }
+
+        // The shell's icon of a file at the size asked for; a folder, or a file whose icon the system cannot give, gets
+        // an empty image of fallbackSize.
+        public static Image GetImage(string path, IconSizeType size, Size fallbackSize)
+        {
+            if (File.Exists(path))
+            {
+                try
+                {
+                    using (Icon icon = Icon.ExtractAssociatedIcon(path))
+                    {
+                        if (icon != null)
+                        {
+                            int side = GetSize(size);
+                            return new Bitmap(icon.ToBitmap(), side, side);
+                        }
+                    }
+                }
+                catch (ArgumentException) { }
+                catch (System.ComponentModel.Win32Exception) { }
+                catch (NotImplementedException) { }
+            }
+            return new Bitmap(fallbackSize.Width, fallbackSize.Height);
+        }
+    }
+}
+
+namespace DevExpress.Utils.Serializing
+{
+    public enum XtraSerializationVisibility { Hidden, Visible, Content, Collection, Reference, SimpleCollection, NameCollection }
+
+    // Marks a property for DevExpress's XML layout serializer, and how it is written.
+    [AttributeUsage(AttributeTargets.Property | AttributeTargets.Field)]
+    public class XtraSerializableProperty : Attribute
+    {
+        public XtraSerializableProperty() : this(XtraSerializationVisibility.Visible) { }
+        public XtraSerializableProperty(XtraSerializationVisibility visibility) { Visibility = visibility; }
+        public XtraSerializationVisibility Visibility { get; private set; }
+    }
+
+    // An object that stands for another (the one its properties belong to).
+    public interface IDXObjectWrapper
+    {
+        object SourceObject { get; }
+    }
+}
+
+namespace DevExpress.Utils.Editors
+{
+    // The drop-down of a flags enum property: a checked list of its values (AllowField chooses which).
+    public class AttributesEditor : UITypeEditor
+    {
+        public override UITypeEditorEditStyle GetEditStyle(ITypeDescriptorContext context) { return UITypeEditorEditStyle.DropDown; }
+
+        protected virtual void SetupListBox(CheckedListBox listBox) { }
+
+        protected virtual bool AllowField(object instance, FieldInfo field) { return true; }
+
+        public override object EditValue(ITypeDescriptorContext context, IServiceProvider provider, object value)
+        {
+            var service = provider != null ? provider.GetService(typeof(IWindowsFormsEditorService)) as IWindowsFormsEditorService : null;
+            Type enumType = value != null ? value.GetType() : context != null && context.PropertyDescriptor != null ? context.PropertyDescriptor.PropertyType : null;
+            if (service == null || enumType == null || !enumType.IsEnum) return value;
+            long current = value != null ? Convert.ToInt64(value) : 0;
+            object instance = context != null ? context.Instance : null;
+            using (var listBox = new CheckedListBox { BorderStyle = BorderStyle.None })
+            {
+                SetupListBox(listBox);
+                var fields = enumType.GetFields(BindingFlags.Public | BindingFlags.Static).Where(f => AllowField(instance, f)).ToArray();
+                foreach (FieldInfo field in fields)
+                {
+                    long flag = Convert.ToInt64(field.GetValue(null));
+                    if (flag != 0) listBox.Items.Add(field.Name, (current & flag) == flag);
+                }
+                service.DropDownControl(listBox);
+                long result = 0;
+                foreach (string name in listBox.CheckedItems) result |= Convert.ToInt64(Enum.Parse(enumType, name));
+                return Enum.ToObject(enumType, result);
+            }
+        }
+    }
+}
+
+namespace DevExpress.Utils.About
+{
+    // The usage log of the design-time tools: events are kept in memory (nothing is sent anywhere).
+    public sealed class UAlgo
+    {
+        public static readonly UAlgo Default = new UAlgo();
+        readonly List<string> events = new List<string>();
+        UAlgo() { }
+        public IEnumerable<string> Events { get { lock (events) return events.ToArray(); } }
+        public void DoEvent(int category, int kind, string message)
+        {
+            lock (events) events.Add(string.Format("{0}.{1}: {2}", category, kind, message));
+        }
+        public void DoEventObject(int category, int kind, object component)
+        {
+            DoEvent(category, kind, component != null ? component.GetType().FullName : string.Empty);
+        }
+    }
+}
+
+namespace DevExpress.Utils.CommonDialogs
+{
+    public static class XtraDialogsRuntimeProvider
+    {
+        // The assemblies a project references to use the skinned file and folder dialogs: in this stand-in, the one
+        // that holds them.
+        public static readonly string[] XtraDialogsAssemblies = { typeof(XtraDialogsRuntimeProvider).Assembly.GetName().Name };
+    }
+}
+
+namespace DevExpress.Utils.CommonDialogs.Internal
+{
+    public static class StylesHelper
+    {
+        // Whether a dialog style value picks the skinned dialogs (the "Skin" style).
+        public static bool IsSkinnableDialogStyle(object style)
+        {
+            return style != null && string.Equals(style.ToString(), "Skin", StringComparison.OrdinalIgnoreCase);
+        }
+    }
+}
+
+namespace DevExpress.Utils.Registrator
+{
+    public static class RegistratorHelper
+    {
+        // The designer host the editors' registration asks for design-time services.
+        public static IServiceProvider ServiceProvider { get; private set; }
+        public static void SetServiceProvider(IServiceProvider serviceProvider)
+        {
+            ServiceProvider = serviceProvider;
+        }
+    }
+}
