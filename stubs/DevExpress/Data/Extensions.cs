@@ -107,17 +107,6 @@ namespace DevExpress.Utils.Extensions
 
     public static class ConversionExtensions
     {
-        public static float ToSingle(this string value, float defaultValue)
-        {
-            float result;
-            return float.TryParse(value, NumberStyles.Float, CultureInfo.InvariantCulture, out result) ? result : defaultValue;
-        }
-
-        public static T ToEnum<T>(this string value) where T : struct
-        {
-            return (T)Enum.Parse(typeof(T), value, true);
-        }
-
         public static bool IsZero(this float value) { return Math.Abs(value) < 1e-6f; }
         public static bool IsZero(this double value) { return Math.Abs(value) < 1e-9; }
 
@@ -157,7 +146,151 @@ namespace DevExpress
         // The service of type T, or null.
         public static T GetService<T>(this IServiceProvider provider) where T : class
         {
+            return DevExpress.Utils.Extensions.DesignExtensions.GetService<T>(provider);
+        }
+    }
+}
+
+namespace DevExpress.Utils.Extensions
+{
+    public static class DesignExtensions
+    {
+        // The service of type T, or null.
+        public static T GetService<T>(this IServiceProvider provider) where T : class
+        {
             return provider != null ? provider.GetService(typeof(T)) as T : null;
         }
+    }
+
+    public enum EditFormDragKind { None, MoveItem, RemoveItem }
+
+    public static class DPIAwareInvariants
+    {
+        // The DPI images are designed for (100%).
+        public const int DefaultDPI = 96;
+    }
+
+    // The receiver of a drag started over a control: where the drag object would drop, the cursor to show, and the drop.
+    public interface IXtraDragControllerClient<TDragObject>
+    {
+        void CalcDragObject(Point point, TDragObject dragObject);
+        void GiveFeedback(TDragObject dragObject);
+        bool AllowDragDrop(TDragObject dragObject);
+        void DoDragDrop(TDragObject dragObject);
+    }
+
+    // Drags an object over a control with the mouse: DoDragDrop starts the drag, mouse moves ask the client where it is,
+    // releasing the button drops it when the client allows.
+    public class XtraDragController<TControl, TDragObject> where TControl : Control where TDragObject : class, new()
+    {
+        readonly IXtraDragControllerClient<TDragObject> client;
+        TDragObject dragObject;
+
+        public XtraDragController(TControl control, IXtraDragControllerClient<TDragObject> client)
+        {
+            Control = control;
+            this.client = client;
+        }
+
+        public TControl Control { get; private set; }
+        public bool IsInDragging { get { return dragObject != null; } }
+        public TDragObject DragObject { get { return dragObject; } }
+
+        public void DoDragDrop(TDragObject dragObject)
+        {
+            this.dragObject = dragObject ?? new TDragObject();
+            Control.Capture = true;
+            Update(System.Windows.Forms.Control.MousePosition);
+        }
+
+        protected bool IsDragDropAllowed()
+        {
+            return IsInDragging && client.AllowDragDrop(dragObject);
+        }
+
+        void Update(Point screenPoint)
+        {
+            client.CalcDragObject(Control.PointToClient(screenPoint), dragObject);
+            client.GiveFeedback(dragObject);
+            InvalidateControls();
+        }
+
+        public void OnMouseDown(MouseEventArgs e) { }
+
+        public void OnMouseMove(MouseEventArgs e)
+        {
+            if (IsInDragging) Update(Control.PointToScreen(e.Location));
+        }
+
+        public void OnMouseUp(MouseEventArgs e)
+        {
+            if (!IsInDragging) return;
+            var dropped = dragObject;
+            try
+            {
+                if (client.AllowDragDrop(dropped)) client.DoDragDrop(dropped);
+            }
+            finally
+            {
+                dragObject = null;
+                Control.Capture = false;
+                InvalidateControls();
+            }
+        }
+
+        protected virtual void InvalidateControls()
+        {
+            Control.Invalidate();
+        }
+    }
+
+    // Decides when a press over a draggable element becomes a drag: once the mouse moves past the system drag size.
+    public interface IStartDragControllerClient<THitInfo>
+    {
+        bool IsDraggableElement(Point point);
+        THitInfo CalcHitInfo(Point point);
+        void DoStartDragging(THitInfo hitInfo);
+    }
+
+    public class StartDragController<THitInfo> where THitInfo : class
+    {
+        readonly IStartDragControllerClient<THitInfo> client;
+        THitInfo pressedHitInfo;
+        Rectangle dragStartBounds;
+
+        public StartDragController(IStartDragControllerClient<THitInfo> client)
+        {
+            this.client = client;
+        }
+
+        public void OnMouseDown(MouseEventArgs e)
+        {
+            pressedHitInfo = null;
+            if (e.Button != MouseButtons.Left || !client.IsDraggableElement(e.Location)) return;
+            pressedHitInfo = client.CalcHitInfo(e.Location);
+            Size dragSize = SystemInformation.DragSize;
+            dragStartBounds = new Rectangle(e.X - dragSize.Width / 2, e.Y - dragSize.Height / 2, dragSize.Width, dragSize.Height);
+        }
+
+        public void OnMouseMove(MouseEventArgs e)
+        {
+            if (pressedHitInfo == null || e.Button != MouseButtons.Left || dragStartBounds.Contains(e.Location)) return;
+            var hitInfo = pressedHitInfo;
+            pressedHitInfo = null;
+            client.DoStartDragging(hitInfo);
+        }
+
+        public void OnMouseUp(MouseEventArgs e)
+        {
+            pressedHitInfo = null;
+        }
+    }
+
+    // The drag of the image collection editor as its form asks it.
+    public interface IEditFormDragController
+    {
+        bool IsOverGridCell(int rowHandle, DevExpress.XtraGrid.Columns.GridColumn column);
+        bool IsDragDropAllowed { get; }
+        bool IsInDragging { get; }
     }
 }

@@ -36,6 +36,7 @@ namespace DevExpress.Utils.Base
     public interface IXtraCollection
     {
         int Count { get; }
+        object this[int index] { get; }
         int IndexOf(object item);
         void Move(int oldIndex, int newIndex);
     }
@@ -102,6 +103,7 @@ namespace DevExpress.Utils.Base
         public IEnumerator<T> GetEnumerator() { return items.GetEnumerator(); }
         IEnumerator IEnumerable.GetEnumerator() { return items.GetEnumerator(); }
         int IXtraCollection.IndexOf(object item) { return item is T ? items.IndexOf((T)item) : -1; }
+        object IXtraCollection.this[int index] { get { return items[index]; } }
         object IList.this[int index] { get { return items[index]; } set { this[index] = (T)value; } }
         bool IList.IsFixedSize { get { return false; } }
         int IList.Add(object value) { Add((T)value); return items.Count - 1; }

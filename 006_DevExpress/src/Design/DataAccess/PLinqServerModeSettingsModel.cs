@@ -1,6 +1,5 @@
 using System;
 using DevExpress.Design.Metadata;
-using DevExpress.Developer.Components.Utils;
 using core = DevExpress.Design.Metadata;
 
 namespace DevExpress.Design.DataAccess {

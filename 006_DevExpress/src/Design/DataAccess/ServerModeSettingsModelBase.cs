@@ -1,4 +1,3 @@
-using DevExpress.Developer.Components.Utils;
 
 namespace DevExpress.Design.DataAccess {
     using ElementInfo = Metadata.IDataSourceElementInfo;
