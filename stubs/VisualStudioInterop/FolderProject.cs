@@ -433,6 +433,7 @@ namespace DevExpress.VisualStudioInterop.Base {
         readonly PropertyBag properties;
         string itemType;
         string customTool = string.Empty;
+        uint copyToOutputDirectory;
         StringDocument document;
         internal FolderProjectItem(FolderProject project, string path) {
             this.project = project;
@@ -444,12 +445,13 @@ namespace DevExpress.VisualStudioInterop.Base {
                 { "ItemType", () => ItemType },
                 { "BuildAction", () => BuildAction },
                 { "CustomTool", () => customTool },
-                { "CopyToOutputDirectory", () => (uint)0 }
+                { "CopyToOutputDirectory", () => copyToOutputDirectory }
             }, SetProperty);
         }
         void SetProperty(string name, object value) {
             switch(name) {
                 case "CustomTool": customTool = Convert.ToString(value); break;
+                case "CopyToOutputDirectory": copyToOutputDirectory = Convert.ToUInt32(value); break;
                 case "ItemType": itemType = Convert.ToString(value); break;
                 case "BuildAction": itemType = BuildActionNames[Convert.ToInt32(value)]; break;
             }
@@ -615,7 +617,26 @@ namespace DevExpress.VisualStudioInterop.Base {
             return reader;
         }
         public IResourceWriter GetResXResourceWriter(string resXFullName) {
-            return new ResXResourceWriter(resXFullName) { BasePath = Path.GetDirectoryName(resXFullName) };
+            return new ResXWriter(new ResXResourceWriter(resXFullName) { BasePath = Path.GetDirectoryName(resXFullName) });
+        }
+        // Data nodes (file references and all) are written as the nodes they are, whichever AddResource they come through.
+        sealed class ResXWriter : IResourceWriter {
+            readonly ResXResourceWriter writer;
+            public ResXWriter(ResXResourceWriter writer) { this.writer = writer; }
+            public void AddResource(string name, object value) {
+                var node = value as ResXDataNode;
+                if(node == null) {
+                    writer.AddResource(name, value);
+                    return;
+                }
+                node.Name = name;
+                writer.AddResource(node);
+            }
+            public void AddResource(string name, string value) { writer.AddResource(name, value); }
+            public void AddResource(string name, byte[] value) { writer.AddResource(name, value); }
+            public void Generate() { writer.Generate(); }
+            public void Close() { writer.Close(); }
+            public void Dispose() { writer.Dispose(); }
         }
         public object GetResXResourceValue(string resXFullName, string name) {
             using(var reader = new ResXResourceReader(resXFullName) { BasePath = Path.GetDirectoryName(resXFullName) }) {

@@ -59,6 +59,15 @@ namespace DevExpress.Utils.MVVM
 
     public sealed class MVVMContextFluentAPI<TViewModel>
     {
+        // x => x.Property, also when the property's value is converted to the binding's type.
+        static MemberExpression GetMember(Expression body)
+        {
+            var unary = body as UnaryExpression;
+            var member = (unary != null ? unary.Operand : body) as MemberExpression;
+            if (member == null) throw new ArgumentException("A binding names a property: x => x.Property.");
+            return member;
+        }
+
         readonly MVVMContext context;
         internal MVVMContextFluentAPI(MVVMContext context) { this.context = context; }
 
@@ -68,9 +77,9 @@ namespace DevExpress.Utils.MVVM
         // of it (INotifyPropertyChanged).
         public void SetBinding<TTarget, TValue>(TTarget target, Expression<Func<TTarget, TValue>> targetProperty, Expression<Func<TViewModel, TValue>> sourceProperty)
         {
-            var targetMember = (PropertyInfo)((MemberExpression)targetProperty.Body).Member;
+            var targetMember = (PropertyInfo)GetMember(targetProperty.Body).Member;
             var read = sourceProperty.Compile();
-            string sourceName = ((MemberExpression)sourceProperty.Body).Member.Name;
+            string sourceName = GetMember(sourceProperty.Body).Member.Name;
             TViewModel viewModel = ViewModel;
             targetMember.SetValue(target, read(viewModel), null);
             var notify = viewModel as INotifyPropertyChanged;

@@ -347,3 +347,27 @@ namespace DevExpress.Utils.Registrator
         }
     }
 }
+
+namespace DevExpress.Utils.Operator
+{
+    // The object behind a property grid's instance: a wrapper's source object, the first of several selected.
+    public static class DXObjectWrapper
+    {
+        public static object GetInstance(ITypeDescriptorContext context)
+        {
+            object instance = context != null ? context.Instance : null;
+            var many = instance as object[];
+            if (many != null) instance = many.Length > 0 ? many[0] : null;
+            var wrapper = instance as DevExpress.Utils.Serializing.IDXObjectWrapper;
+            return wrapper != null ? wrapper.SourceObject : instance;
+        }
+    }
+
+    // Names the property of the same component that holds the image list an image index refers to.
+    [AttributeUsage(AttributeTargets.Property)]
+    public class ImageListAttribute : Attribute
+    {
+        public ImageListAttribute(string name) { Name = name; }
+        public string Name { get; private set; }
+    }
+}
