@@ -6,8 +6,8 @@ using System.Windows.Forms;
 
 namespace DevExpress.Design.Internal {
 	/// <summary>
-	/// Adds a filter to the host's property grid: its property tabs are wrapped in ExtenderPropertiesTab, which shows
-	/// the properties matching Filter. A host that hands out no PropertyGrid service is left as it is.
+	/// The property filter of the host's property grid (the grid a designer's site hands out as a service), one per
+	/// grid; ExtenderPropertiesTab shows the properties that match Filter. A host with no PropertyGrid service gets none.
 	/// </summary>
 	public class PropertyGridExtender {
 		static readonly ConditionalWeakTable<PropertyGrid, PropertyGridExtender> extenders = new ConditionalWeakTable<PropertyGrid, PropertyGridExtender>();
