@@ -99,6 +99,11 @@ namespace DevExpress.VisualStudioInterop.Base.Helpers {
         public static void EnsureAssemblyReference(IProject project, string name, bool copyLocal) {
             if(!IsReferenceExists(project, name)) AddReference(project, name, copyLocal);
         }
+        // The active project of the designer's service provider gets the reference.
+        public static void EnsureAssemblyReference(IServiceProvider provider, string name, bool copyLocal) {
+            var project = GetActiveProject(provider);
+            if(project != null) EnsureAssemblyReference(project, name, copyLocal);
+        }
         // The reference joins the project; a project file on disk gets it as a Reference item.
         public static void AddReference(IProject project, string name, bool copyLocal) {
             var folderProject = project as FolderProject;
