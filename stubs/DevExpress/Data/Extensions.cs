@@ -1,0 +1,296 @@
+// Stand-in for DevExpress.Utils.Extensions: extension methods on .NET types (geometry, casts, sequences, conversions,
+// controls) as the design-time code calls them; and, in the root namespace, the typed GetService of a service provider.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Globalization;
+using System.Linq;
+using System.Threading;
+using System.Windows.Forms;
+
+namespace DevExpress.Utils.Extensions
+{
+    public static class PointExtensions
+    {
+        public static Point WithOffset(this Point point, Point offset) { return new Point(point.X + offset.X, point.Y + offset.Y); }
+        public static Point WithOffset(this Point point, int dx, int dy) { return new Point(point.X + dx, point.Y + dy); }
+        public static Point Invert(this Point point) { return new Point(-point.X, -point.Y); }
+        public static Rectangle CreateRect(this Point point, Size size) { return new Rectangle(point, size); }
+    }
+
+    public static class RectangleExtensions
+    {
+        public static Rectangle WithOffset(this Rectangle rect, Point offset) { return new Rectangle(rect.X + offset.X, rect.Y + offset.Y, rect.Width, rect.Height); }
+        public static Rectangle WithOffset(this Rectangle rect, int dx, int dy) { return new Rectangle(rect.X + dx, rect.Y + dy, rect.Width, rect.Height); }
+        public static Rectangle WithInflate(this Rectangle rect, int dx, int dy) { return Rectangle.Inflate(rect, dx, dy); }
+        // The centre point.
+        public static Point GetPivot(this Rectangle rect) { return new Point(rect.X + rect.Width / 2, rect.Y + rect.Height / 2); }
+        public static Point LeftTop(this Rectangle rect) { return new Point(rect.Left, rect.Top); }
+        public static Point RightTop(this Rectangle rect) { return new Point(rect.Right, rect.Top); }
+        public static Point LeftBottom(this Rectangle rect) { return new Point(rect.Left, rect.Bottom); }
+        public static Point RightBottom(this Rectangle rect) { return new Point(rect.Right, rect.Bottom); }
+    }
+
+    public static class SizeExtensions
+    {
+        public static Size Scale(this Size size, double factor)
+        {
+            return new Size((int)Math.Round(size.Width * factor), (int)Math.Round(size.Height * factor));
+        }
+    }
+
+    public static class ObjectExtensions
+    {
+        public static T CastTo<T>(this object obj) { return (T)obj; }
+        public static IEnumerable<T> Yield<T>(this T item) { yield return item; }
+        public static T[] YieldArray<T>(this T item) { return new[] { item }; }
+
+        // The getter's result, or defaultValue when the object is null or the getter throws.
+        public static TResult GetValueSafe<T, TResult>(this T obj, Func<T, TResult> getter, TResult defaultValue)
+        {
+            if (obj == null) return defaultValue;
+            try
+            {
+                return getter(obj);
+            }
+            catch (Exception e)
+            {
+                if (e is OutOfMemoryException || e is StackOverflowException) throw;
+                return defaultValue;
+            }
+        }
+
+        // Runs the action with the argument later, on the current thread's message loop (at once when there is none).
+        public static void BeginInvoke<T>(this object target, Action<T> action, T argument)
+        {
+            var context = SynchronizationContext.Current;
+            if (context != null) context.Post(s => action((T)s), argument);
+            else action(argument);
+        }
+    }
+
+    public static class EnumerableExtensions
+    {
+        public static void ForEach<T>(this IEnumerable<T> items, Action<T> action)
+        {
+            foreach (T item in items.ToArray()) action(item);
+        }
+
+        public static void Fill<T>(this Queue<T> queue, IEnumerable items)
+        {
+            if (items == null) return;
+            foreach (object item in items) queue.Enqueue((T)item);
+        }
+
+        // The items and, depth first, their descendants.
+        public static IEnumerable<T> Flatten<T>(this IEnumerable<T> items, Func<T, IEnumerable<T>> children)
+        {
+            foreach (T item in items)
+            {
+                yield return item;
+                var nested = children(item);
+                if (nested != null)
+                    foreach (T child in nested.Flatten(children)) yield return child;
+            }
+        }
+
+        // The selector's value of the first item that matches, or the default.
+        public static TResult Find<T, TResult>(this IEnumerable<T> items, Func<T, bool> match, Func<T, TResult> selector)
+        {
+            foreach (T item in items)
+                if (match(item)) return selector(item);
+            return default(TResult);
+        }
+    }
+
+    public static class ConversionExtensions
+    {
+        public static bool IsZero(this float value) { return Math.Abs(value) < 1e-6f; }
+        public static bool IsZero(this double value) { return Math.Abs(value) < 1e-9; }
+
+        public static bool TargetPropertyIs(this PropertyChangedEventArgs e, string propertyName)
+        {
+            return string.IsNullOrEmpty(e.PropertyName) || e.PropertyName == propertyName;
+        }
+    }
+
+    public static class ControlExtensions
+    {
+        // The controls below the control, down to depth levels.
+        public static IEnumerable<Control> CollectControls(this Control control, int depth)
+        {
+            if (depth <= 0) yield break;
+            foreach (Control child in control.Controls)
+            {
+                yield return child;
+                foreach (Control nested in child.CollectControls(depth - 1)) yield return nested;
+            }
+        }
+
+        // Queues the delegate on the control's thread unless the control has no handle or is gone.
+        public static bool BeginInvokeSafe(this Control control, Delegate method, params object[] args)
+        {
+            if (control == null || control.IsDisposed || !control.IsHandleCreated) return false;
+            control.BeginInvoke(method, args);
+            return true;
+        }
+    }
+}
+
+namespace DevExpress
+{
+    public static class ServiceProviderExtensions
+    {
+        // The service of type T, or null.
+        public static T GetService<T>(this IServiceProvider provider) where T : class
+        {
+            return DevExpress.Utils.Extensions.DesignExtensions.GetService<T>(provider);
+        }
+    }
+}
+
+namespace DevExpress.Utils.Extensions
+{
+    public static class DesignExtensions
+    {
+        // The service of type T, or null.
+        public static T GetService<T>(this IServiceProvider provider) where T : class
+        {
+            return provider != null ? provider.GetService(typeof(T)) as T : null;
+        }
+    }
+
+    public enum EditFormDragKind { None, MoveItem, RemoveItem }
+
+    public static class DPIAwareInvariants
+    {
+        // The DPI images are designed for (100%).
+        public const int DefaultDPI = 96;
+    }
+
+    // The receiver of a drag started over a control: where the drag object would drop, the cursor to show, and the drop.
+    public interface IXtraDragControllerClient<TDragObject>
+    {
+        void CalcDragObject(Point point, TDragObject dragObject);
+        void GiveFeedback(TDragObject dragObject);
+        bool AllowDragDrop(TDragObject dragObject);
+        void DoDragDrop(TDragObject dragObject);
+    }
+
+    // Drags an object over a control with the mouse: DoDragDrop starts the drag, mouse moves ask the client where it is,
+    // releasing the button drops it when the client allows.
+    public class XtraDragController<TControl, TDragObject> where TControl : Control where TDragObject : class, new()
+    {
+        readonly IXtraDragControllerClient<TDragObject> client;
+        TDragObject dragObject;
+
+        public XtraDragController(TControl control, IXtraDragControllerClient<TDragObject> client)
+        {
+            Control = control;
+            this.client = client;
+        }
+
+        public TControl Control { get; private set; }
+        public bool IsInDragging { get { return dragObject != null; } }
+        public TDragObject DragObject { get { return dragObject; } }
+
+        public void DoDragDrop(TDragObject dragObject)
+        {
+            this.dragObject = dragObject ?? new TDragObject();
+            Control.Capture = true;
+            Update(System.Windows.Forms.Control.MousePosition);
+        }
+
+        protected bool IsDragDropAllowed()
+        {
+            return IsInDragging && client.AllowDragDrop(dragObject);
+        }
+
+        void Update(Point screenPoint)
+        {
+            client.CalcDragObject(Control.PointToClient(screenPoint), dragObject);
+            client.GiveFeedback(dragObject);
+            InvalidateControls();
+        }
+
+        public void OnMouseDown(MouseEventArgs e) { }
+
+        public void OnMouseMove(MouseEventArgs e)
+        {
+            if (IsInDragging) Update(Control.PointToScreen(e.Location));
+        }
+
+        public void OnMouseUp(MouseEventArgs e)
+        {
+            if (!IsInDragging) return;
+            var dropped = dragObject;
+            try
+            {
+                if (client.AllowDragDrop(dropped)) client.DoDragDrop(dropped);
+            }
+            finally
+            {
+                dragObject = null;
+                Control.Capture = false;
+                InvalidateControls();
+            }
+        }
+
+        protected virtual void InvalidateControls()
+        {
+            Control.Invalidate();
+        }
+    }
+
+    // Decides when a press over a draggable element becomes a drag: once the mouse moves past the system drag size.
+    public interface IStartDragControllerClient<THitInfo>
+    {
+        bool IsDraggableElement(Point point);
+        THitInfo CalcHitInfo(Point point);
+        void DoStartDragging(THitInfo hitInfo);
+    }
+
+    public class StartDragController<THitInfo> where THitInfo : class
+    {
+        readonly IStartDragControllerClient<THitInfo> client;
+        THitInfo pressedHitInfo;
+        Rectangle dragStartBounds;
+
+        public StartDragController(IStartDragControllerClient<THitInfo> client)
+        {
+            this.client = client;
+        }
+
+        public void OnMouseDown(MouseEventArgs e)
+        {
+            pressedHitInfo = null;
+            if (e.Button != MouseButtons.Left || !client.IsDraggableElement(e.Location)) return;
+            pressedHitInfo = client.CalcHitInfo(e.Location);
+            Size dragSize = SystemInformation.DragSize;
+            dragStartBounds = new Rectangle(e.X - dragSize.Width / 2, e.Y - dragSize.Height / 2, dragSize.Width, dragSize.Height);
+        }
+
+        public void OnMouseMove(MouseEventArgs e)
+        {
+            if (pressedHitInfo == null || e.Button != MouseButtons.Left || dragStartBounds.Contains(e.Location)) return;
+            var hitInfo = pressedHitInfo;
+            pressedHitInfo = null;
+            client.DoStartDragging(hitInfo);
+        }
+
+        public void OnMouseUp(MouseEventArgs e)
+        {
+            pressedHitInfo = null;
+        }
+    }
+
+    // The drag of the image collection editor as its form asks it.
+    public interface IEditFormDragController
+    {
+        bool IsOverGridCell(int rowHandle, DevExpress.XtraGrid.Columns.GridColumn column);
+        bool IsDragDropAllowed { get; }
+        bool IsInDragging { get; }
+    }
+}
