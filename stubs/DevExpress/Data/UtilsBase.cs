@@ -1,5 +1,5 @@
 // Stand-in for DevExpress run-time utilities (DevExpress.Utils.Base, .Helpers, .Serializing, .Editors, .About,
-// .CommonDialogs, .Registrator): collections that report their changes, equatable/cloneable objects, reflection on
+// .CommonDialogs, .Registrator): equatable/cloneable objects, reflection on
 // private fields, serialization attributes, the flags editor, and the usage log.
 using System;
 using System.Collections;
@@ -15,107 +15,6 @@ using System.Windows.Forms.Design;
 
 namespace DevExpress.Utils.Base
 {
-    public enum ListChangeType { Added, Changed, Deleting, Deleted, Moved, Cleared, ItemAdded, ItemDeleting, ItemDeleted, ItemMoved }
-
-    public class ListChangeEventArgs : EventArgs
-    {
-        public ListChangeEventArgs(ListChangeType changeType, int index) : this(changeType, index, index) { }
-        public ListChangeEventArgs(ListChangeType changeType, int index, int newIndex)
-        {
-            ChangeType = changeType;
-            Index = index;
-            NewIndex = newIndex;
-        }
-        public ListChangeType ChangeType { get; private set; }
-        public int Index { get; private set; }
-        public int NewIndex { get; private set; }
-    }
-
-    public delegate void ListChangeEventHandler(object sender, ListChangeEventArgs e);
-
-    public interface IXtraCollection
-    {
-        int Count { get; }
-        object this[int index] { get; }
-        int IndexOf(object item);
-        void Move(int oldIndex, int newIndex);
-    }
-
-    // A list that reports each change (ListChanged: Added, Deleting, Deleted, Moved, Changed, Cleared).
-    public class XtraCollection<T> : IList<T>, IList, IXtraCollection
-    {
-        readonly List<T> items = new List<T>();
-
-        public event ListChangeEventHandler ListChanged;
-
-        protected virtual void OnListChanged(ListChangeEventArgs e)
-        {
-            var handler = ListChanged;
-            if (handler != null) handler(this, e);
-        }
-
-        public T this[int index]
-        {
-            get { return items[index]; }
-            set
-            {
-                items[index] = value;
-                OnListChanged(new ListChangeEventArgs(ListChangeType.Changed, index));
-            }
-        }
-        public int Count { get { return items.Count; } }
-        public bool IsReadOnly { get { return false; } }
-        public void Add(T item) { Insert(items.Count, item); }
-        public void Insert(int index, T item)
-        {
-            items.Insert(index, item);
-            OnListChanged(new ListChangeEventArgs(ListChangeType.Added, index));
-        }
-        public bool Remove(T item)
-        {
-            int index = items.IndexOf(item);
-            if (index < 0) return false;
-            RemoveAt(index);
-            return true;
-        }
-        public void RemoveAt(int index)
-        {
-            OnListChanged(new ListChangeEventArgs(ListChangeType.Deleting, index));
-            items.RemoveAt(index);
-            OnListChanged(new ListChangeEventArgs(ListChangeType.Deleted, index));
-        }
-        public void Clear()
-        {
-            items.Clear();
-            OnListChanged(new ListChangeEventArgs(ListChangeType.Cleared, -1));
-        }
-        public void Move(int oldIndex, int newIndex)
-        {
-            if (oldIndex == newIndex) return;
-            T item = items[oldIndex];
-            items.RemoveAt(oldIndex);
-            items.Insert(newIndex, item);
-            OnListChanged(new ListChangeEventArgs(ListChangeType.Moved, oldIndex, newIndex));
-        }
-        public int IndexOf(T item) { return items.IndexOf(item); }
-        public bool Contains(T item) { return items.Contains(item); }
-        public void CopyTo(T[] array, int arrayIndex) { items.CopyTo(array, arrayIndex); }
-        public IEnumerator<T> GetEnumerator() { return items.GetEnumerator(); }
-        IEnumerator IEnumerable.GetEnumerator() { return items.GetEnumerator(); }
-        int IXtraCollection.IndexOf(object item) { return item is T ? items.IndexOf((T)item) : -1; }
-        object IXtraCollection.this[int index] { get { return items[index]; } }
-        object IList.this[int index] { get { return items[index]; } set { this[index] = (T)value; } }
-        bool IList.IsFixedSize { get { return false; } }
-        int IList.Add(object value) { Add((T)value); return items.Count - 1; }
-        bool IList.Contains(object value) { return value is T && items.Contains((T)value); }
-        int IList.IndexOf(object value) { return value is T ? items.IndexOf((T)value) : -1; }
-        void IList.Insert(int index, object value) { Insert(index, (T)value); }
-        void IList.Remove(object value) { if (value is T) Remove((T)value); }
-        bool ICollection.IsSynchronized { get { return false; } }
-        object ICollection.SyncRoot { get { return items; } }
-        void ICollection.CopyTo(Array array, int index) { ((ICollection)items).CopyTo(array, index); }
-    }
-
     // Equality by EqualsTo, for objects of one type.
     public abstract class EquatableObject<T> : IEquatable<T> where T : class
     {
