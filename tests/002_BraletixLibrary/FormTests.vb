@@ -71,7 +71,7 @@ Public Class FormTests
         End Using
 
         Dim log = db.Executed
-        Assert.Contains("StoredProcedure procSupplierTypeImport @mode=validate @submode=types @Name=Crane hire @Color=" & Drawing.Color.Red.ToArgb(), log)
+        Assert.Contains("StoredProcedure procSupplierTypeImport @mode=validate @submode=types @Name=Crane hire @Color=" & System.Drawing.Color.Red.ToArgb(), log)
         Assert.Contains("<SupplierType ID=""7""><Color>-65536</Color></SupplierType>", log)
     End Sub
 

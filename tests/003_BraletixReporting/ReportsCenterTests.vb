@@ -263,13 +263,13 @@ Public Class ReportsCenterTests
         Try
             Using db As New T(), host As New Form(), cbo As New CheckedComboBoxEdit()
                 db.Answer("Supplier_SelectAll_BySearch", T.Table("SupplierID:Int32,Name,SupplierTypeID:Int32", {4, "Hire Co", 2}))
-                GlobalApp.SupplierTypeColours = New Dictionary(Of String, Drawing.Color) From {{"2", Drawing.Color.Red}}
+                GlobalApp.SupplierTypeColours = New Dictionary(Of String, System.Drawing.Color) From {{"2", System.Drawing.Color.Red}}
                 host.Controls.Add(cbo)
                 host.Show()
                 ReportUtils.populateSupplierCombox(cbo)
                 db.Run(Sub() cbo.ShowPopup())
                 Dim list = DirectCast(cbo.PopupWindow.Controls(3).Controls(0), CheckedListBoxControl)
-                Assert.Equal(Drawing.Color.Red.ToArgb(), DirectCast(list.Tag, DataTable).Rows(0)("SupplierColor"))
+                Assert.Equal(System.Drawing.Color.Red.ToArgb(), DirectCast(list.Tag, DataTable).Rows(0)("SupplierColor"))
             End Using
         Finally
             GlobalApp.SupplierTypeColours = saved

@@ -16,23 +16,24 @@ using DevExpress.XtraEditors.Repository;
 
 namespace DevExpress.XtraEditors
 {
-    /// <summary>A single-line (or memo) text editor; the base of the button and drop-down editors.</summary>
-    public partial class TextEdit : TextBox
+    /// <summary>The base of the editors that show their value as text: keeps the settings (Properties) and EditValue,
+    /// shows the display text and raises EditValueChanged.</summary>
+    public partial class BaseEdit : TextBox
     {
         readonly RepositoryItem item;
         object editValue;
         bool settingText;
         Panel buttonPanel;
-        public TextEdit()
+        public BaseEdit()
         {
-            item = CreateRepositoryItem();
+            item = CreateRepositoryItemCore();
             item.OwnerEdit = this;
             item.PropertiesChanged += (s, e) => OnPropertiesChanged();
             item.Appearance.Bind(this);
             OnPropertiesChanged();
         }
-        protected virtual RepositoryItem CreateRepositoryItem() => new RepositoryItemTextEdit();
-        public RepositoryItemTextEdit Properties => (RepositoryItemTextEdit)item;
+        protected virtual RepositoryItem CreateRepositoryItemCore() => new RepositoryItemTextEdit();
+        public RepositoryItem Properties => item;
         public object StyleController { get; set; }
         public object MenuManager { get; set; }
         public bool EnterMoveNextControl { get; set; }
@@ -64,7 +65,7 @@ namespace DevExpress.XtraEditors
             try { base.Text = GetDisplayText(); } finally { settingText = false; }
         }
         /// <summary>The text shown for the value; an empty value shows nothing (NullText is only a prompt).</summary>
-        protected virtual string GetDisplayText() => editValue == null || editValue is DBNull ? "" : Focused && editValue is string s ? s : item.GetDisplayText(editValue);
+        protected virtual string GetDisplayText() => editValue == null || editValue is DBNull ? "" : Focused && editValue is string s ? s : item.GetDisplayText(item.DisplayFormat, editValue);
         /// <summary>The value typed text stands for (for a plain text editor, the text itself).</summary>
         protected virtual object ParseText(string text) => text;
         protected virtual bool ParsesWhileTyping => true;
@@ -147,6 +148,12 @@ namespace DevExpress.XtraEditors
         protected virtual EditorButton DefaultButton => null;
     }
 
+    /// <summary>A single-line (or memo) text editor; the base of the button and drop-down editors.</summary>
+    public partial class TextEdit : BaseEdit
+    {
+        public new RepositoryItemTextEdit Properties => (RepositoryItemTextEdit)Item;
+    }
+
     /// <summary>An editor button: its image, caption or a drawn glyph (arrow, dots, cross).</summary>
     internal sealed class EditorButtonControl : Button
     {
@@ -182,13 +189,13 @@ namespace DevExpress.XtraEditors
     public partial class MemoEdit : TextEdit
     {
         public MemoEdit() { Multiline = true; AcceptsReturn = true; ScrollBars = ScrollBars.Vertical; WordWrap = true; }
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemMemoEdit();
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemMemoEdit();
         public new RepositoryItemMemoEdit Properties => (RepositoryItemMemoEdit)Item;
     }
 
     public partial class ButtonEdit : TextEdit
     {
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemButtonEdit();
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemButtonEdit();
         public new RepositoryItemButtonEdit Properties => (RepositoryItemButtonEdit)Item;
         public event ButtonPressedEventHandler ButtonClick;
         protected override EditorButton DefaultButton => defaultButton ?? (defaultButton = new EditorButton(GetType() == typeof(ButtonEdit) ? ButtonPredefines.Ellipsis : ButtonPredefines.Combo));
@@ -205,7 +212,7 @@ namespace DevExpress.XtraEditors
     public partial class SpinEdit : ButtonEdit
     {
         public SpinEdit() { SetEditValueSilently(0m); TextAlign = HorizontalAlignment.Right; }
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemSpinEdit();
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemSpinEdit();
         public new RepositoryItemSpinEdit Properties => (RepositoryItemSpinEdit)Item;
         protected override bool ParsesWhileTyping => false;
         static readonly EditorButton[] spinButtons = { new EditorButton(ButtonPredefines.SpinUp), new EditorButton(ButtonPredefines.SpinDown) };
@@ -238,8 +245,11 @@ namespace DevExpress.XtraEditors
     internal sealed class PopupHost
     {
         ToolStripDropDown dropDown;
+        bool forced;
         public bool IsOpen => dropDown != null && dropDown.Visible;
         public event EventHandler<ToolStripDropDownClosedEventArgs> Closed;
+        /// <summary>Asked before the drop-down closes (except on a forced close); false keeps it open.</summary>
+        public Func<bool> CanClose;
         public void Show(Control owner, Control content, Size size)
         {
             Close();
@@ -248,11 +258,13 @@ namespace DevExpress.XtraEditors
             dropDown = new ToolStripDropDown { Padding = Padding.Empty, AutoClose = true };
             dropDown.Items.Add(host);
             var dd = dropDown;
+            dd.Closing += (s, e) => { if (!forced && CanClose != null && !CanClose()) e.Cancel = true; };
             dd.Closed += (s, e) => { dd.Items.Clear(); Closed?.Invoke(owner, e); };
             dd.Show(owner, new Point(0, owner.Height));
             content.Focus();
         }
         public void Close() { if (IsOpen) dropDown.Close(ToolStripDropDownCloseReason.CloseCalled); }
+        public void ForceClose() { forced = true; try { Close(); } finally { forced = false; } }
     }
 
     /// <summary>A text editor whose drop-down button (or click) opens a popup.</summary>
@@ -260,8 +272,12 @@ namespace DevExpress.XtraEditors
     {
         readonly PopupHost popup = new PopupHost();
         bool accept;
-        public PopupBaseEdit() { popup.Closed += (s, e) => OnPopupClosed(); }
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemPopupBase();
+        public PopupBaseEdit() { popup.Closed += (s, e) => OnPopupClosed(); popup.CanClose = () => { var e = new CancelEventArgs(); OnQueryCloseUp(e); return !e.Cancel; }; }
+        public event CancelEventHandler QueryCloseUp;
+        protected virtual void OnQueryCloseUp(CancelEventArgs e) => QueryCloseUp?.Invoke(this, e);
+        /// <summary>Closes the popup whatever QueryCloseUp says, without taking its value.</summary>
+        public void ForceClosePopup() => popup.ForceClose();
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemPopupBase();
         public new RepositoryItemPopupBase Properties => (RepositoryItemPopupBase)Item;
         public bool IsPopupOpen => popup.IsOpen;
         public event EventHandler Popup;
@@ -305,8 +321,9 @@ namespace DevExpress.XtraEditors
         void OnPopupClosed()
         {
             OnPopupClosing();
-            var e = new CloseUpEventArgs(accept ? GetPopupValue() : EditValue, accept);
+            var e = new CloseUpEventArgs(accept ? GetPopupValue() : EditValue, accept, accept ? PopupCloseMode.Normal : PopupCloseMode.Cancel);
             CloseUp?.Invoke(this, e);
+            Properties.RaiseCloseUp(this, e);
             if (e.AcceptValue) EditValue = e.Value;
             Closed?.Invoke(this, new ClosedEventArgs());
             accept = false;
@@ -317,27 +334,30 @@ namespace DevExpress.XtraEditors
     {
         int lastIndex = -1;
         ListBox list;
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemComboBox();
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemComboBox();
         public new RepositoryItemComboBox Properties => (RepositoryItemComboBox)Item;
         public event EventHandler SelectedIndexChanged;
         public int SelectedIndex
         {
             get => IndexOfValue(EditValue);
-            set => EditValue = value >= 0 && value < Properties.Items.Count ? Properties.Items[value] : null;
+            set => EditValue = value >= 0 && value < Properties.Items.Count ? ItemValue(Properties.Items[value]) : null;
         }
+        /// <summary>The value an item stands for (an image combo item: its Value; else the item itself).</summary>
+        protected virtual object ItemValue(object item) => item is ImageComboBoxItem i ? i.Value : item;
+        public event EventHandler SelectedValueChanged;
         public object SelectedItem { get => SelectedIndex >= 0 ? Properties.Items[SelectedIndex] : null; set => EditValue = value; }
         int IndexOfValue(object v)
         {
-            int i = Properties.Items.IndexOf(v);
-            if (i < 0 && v != null) for (int k = 0; k < Properties.Items.Count; k++) if (Convert.ToString(Properties.Items[k]) == Convert.ToString(v)) return k;
-            return i;
+            for (int k = 0; k < Properties.Items.Count; k++) if (Equals(ItemValue(Properties.Items[k]), v)) return k;
+            if (v != null) for (int k = 0; k < Properties.Items.Count; k++) if (Convert.ToString(ItemValue(Properties.Items[k])) == Convert.ToString(v)) return k;
+            return -1;
         }
         protected override void OnEditValueChanged()
         {
             base.OnEditValueChanged();
             int i = SelectedIndex;
             if (Item.IsLoading) lastIndex = i;
-            if (i != lastIndex) { lastIndex = i; SelectedIndexChanged?.Invoke(this, EventArgs.Empty); }
+            if (i != lastIndex) { lastIndex = i; SelectedIndexChanged?.Invoke(this, EventArgs.Empty); SelectedValueChanged?.Invoke(this, EventArgs.Empty); }
         }
         protected override Control CreatePopupContent()
         {
@@ -349,13 +369,13 @@ namespace DevExpress.XtraEditors
             list.Height = Math.Min(Properties.DropDownRows, Math.Max(1, list.Items.Count)) * list.ItemHeight + 4;
             return list;
         }
-        protected override object GetPopupValue() => list != null && list.SelectedIndex >= 0 ? Properties.Items[list.SelectedIndex] : EditValue;
+        protected override object GetPopupValue() => list != null && list.SelectedIndex >= 0 ? ItemValue(Properties.Items[list.SelectedIndex]) : EditValue;
     }
 
     public partial class DateEdit : PopupBaseEdit
     {
         MonthCalendar calendar;
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemDateEdit();
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemDateEdit();
         public new RepositoryItemDateEdit Properties => (RepositoryItemDateEdit)Item;
         protected override bool ParsesWhileTyping => false;
         /// <summary>The date; DateTime.MinValue while the editor is empty.</summary>
@@ -385,7 +405,7 @@ namespace DevExpress.XtraEditors
     /// <summary>The lookup editors: EditValue is the ValueMember of a row of DataSource, the text its DisplayMember.</summary>
     public partial class LookUpEditBase : PopupBaseEdit
     {
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemLookUpEditBase();
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemLookUpEditBase();
         public new RepositoryItemLookUpEditBase Properties => (RepositoryItemLookUpEditBase)Item;
         protected override bool ForceReadOnlyText => true;
         public object GetSelectedDataRow() => Properties.GetDataSourceRowByKeyValue(EditValue);
@@ -400,7 +420,7 @@ namespace DevExpress.XtraEditors
     public partial class LookUpEdit : LookUpEditBase
     {
         DataGridView rowsView;
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemLookUpEdit();
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemLookUpEdit();
         public new RepositoryItemLookUpEdit Properties => (RepositoryItemLookUpEdit)Item;
         protected override Control CreatePopupContent()
         {
@@ -430,7 +450,7 @@ namespace DevExpress.XtraEditors
     public partial class GridLookUpEditBase : LookUpEditBase
     {
         DevExpress.XtraGrid.GridControl grid;
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemGridLookUpEdit();
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemGridLookUpEdit();
         public new RepositoryItemGridLookUpEditBase Properties => (RepositoryItemGridLookUpEditBase)Item;
         protected virtual bool ShowFindBox => false;
         protected override Control CreatePopupContent()
@@ -466,7 +486,7 @@ namespace DevExpress.XtraEditors
     }
     public partial class SearchLookUpEdit : GridLookUpEditBase
     {
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemSearchLookUpEdit();
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemSearchLookUpEdit();
         public new RepositoryItemSearchLookUpEdit Properties => (RepositoryItemSearchLookUpEdit)Item;
         protected override bool ShowFindBox => true;
     }
@@ -481,7 +501,7 @@ namespace DevExpress.XtraEditors
     public partial class PopupContainerEdit : PopupBaseEdit
     {
         Control parentBefore; Point locationBefore;
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemPopupContainerEdit();
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemPopupContainerEdit();
         public new RepositoryItemPopupContainerEdit Properties => (RepositoryItemPopupContainerEdit)Item;
         protected override bool ForceReadOnlyText => true;
         protected override Control CreatePopupContent()
@@ -509,7 +529,7 @@ namespace DevExpress.XtraEditors
     public partial class CheckedComboBoxEdit : PopupContainerEdit, DevExpress.Utils.Win.IPopupControl
     {
         CheckedListBoxControl list;
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemCheckedComboBoxEdit();
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemCheckedComboBoxEdit();
         public new RepositoryItemCheckedComboBoxEdit Properties => (RepositoryItemCheckedComboBoxEdit)Item;
         /// <summary>The open popup. The callers reach its list as PopupWindow.Controls(3).Controls(0): the first three
         /// places stand for the popup's footer controls, which this stand-in does not draw.</summary>
@@ -528,17 +548,17 @@ namespace DevExpress.XtraEditors
         protected override object GetPopupValue()
         {
             if (list != null) for (int i = 0; i < list.Items.Count; i++) ((CheckedListBoxItem)list.Items[i]).CheckState = list.GetItemCheckState(i);
-            return Properties.CheckedValueText();
+            return Properties.CheckedValue();
         }
         protected override void OnEditValueChanged()
         {
-            Properties.SetChecked(EditValue);
+            if (!Properties.SetCheckedFlags(EditValue)) Properties.SetChecked(EditValue);
             base.OnEditValueChanged();
         }
         protected override string GetDisplayText() => Properties.CheckedDisplayText();
         /// <summary>Sets the edit value and checks the items it names.</summary>
         public void SetEditValue(object value) { Properties.SetChecked(value); EditValue = value; }
-        public void CheckAll() { foreach (CheckedListBoxItem i in Properties.Items) i.CheckState = CheckState.Checked; EditValue = Properties.CheckedValueText(); }
+        public void CheckAll() { foreach (CheckedListBoxItem i in Properties.Items) i.CheckState = CheckState.Checked; EditValue = Properties.CheckedValue(); }
     }
 
     public enum TokenEditHitTest { None, Token, Glyph, TextArea, Button }
@@ -574,7 +594,7 @@ namespace DevExpress.XtraEditors
         readonly PopupHost popup = new PopupHost();
         CheckedListBox list;
         public TokenEdit() { popup.Closed += (s, e) => OnTokensPicked(); }
-        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemTokenEdit();
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemTokenEdit();
         public new RepositoryItemTokenEdit Properties => (RepositoryItemTokenEdit)Item;
         public event TokenEditValidateTokenEventHandler ValidateToken;
         protected override bool ParsesWhileTyping => false;
@@ -626,21 +646,26 @@ namespace DevExpress.XtraEditors
     /// <summary>A check box that EditValue ticks (ValueChecked, or true).</summary>
     public partial class CheckEdit : CheckBox
     {
-        readonly RepositoryItemCheckEdit item = new RepositoryItemCheckEdit();
+        readonly RepositoryItemCheckEdit item;
         public CheckEdit()
         {
+            item = (RepositoryItemCheckEdit)CreateRepositoryItemCore();
             item.OwnerEdit = this;
-            item.PropertiesChanged += (s, e) => { if (!string.IsNullOrEmpty(item.Caption)) base.Text = item.Caption; AutoCheck = !item.ReadOnly; };
+            item.PropertiesChanged += (s, e) => { if (!string.IsNullOrEmpty(item.Caption)) base.Text = item.Caption; };
+            AutoCheck = false;
             item.Appearance.Bind(this);
             AutoSize = false;
         }
+        protected virtual RepositoryItem CreateRepositoryItemCore() => new RepositoryItemCheckEdit();
         public RepositoryItemCheckEdit Properties => item;
         public object StyleController { get; set; }
         public object MenuManager { get; set; }
         public bool IsModified { get; set; }
-        /// <summary>Ticks the box for ValueChecked (or true); an empty value leaves it grayed or clear.</summary>
+        /// <summary>Ticks the box for ValueChecked (or true); an empty value leaves it grayed or clear.
+        /// Read back: ValueChecked when ticked, ValueUnchecked when clear, ValueGrayed (null) when grayed.</summary>
         public object EditValue
         {
+            get => CheckState == CheckState.Checked ? item.ValueChecked : CheckState == CheckState.Unchecked ? item.ValueUnchecked : item.ValueGrayed;
             set
             {
                 if (value == null || value is DBNull) CheckState = item.AllowGrayed ? CheckState.Indeterminate : CheckState.Unchecked;

@@ -50,10 +50,9 @@ namespace DevExpress.XtraEditors
     }
     public partial class SidePanel : Panel { }
 
-    public partial class LabelControl : Label
+    public partial class LabelControl : BaseStyleControl
     {
-        public LabelControl() { Appearance.Bind(this); AutoSize = true; }
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
+        public LabelControl() { AutoSize = true; }
         public LabelAutoSizeMode AutoSizeMode
         {
             set => AutoSize = value == LabelAutoSizeMode.Default || value == LabelAutoSizeMode.Horizontal;
@@ -62,7 +61,6 @@ namespace DevExpress.XtraEditors
         {
             set => base.BorderStyle = value == BorderStyles.Default || value == BorderStyles.NoBorder ? System.Windows.Forms.BorderStyle.None : System.Windows.Forms.BorderStyle.FixedSingle;
         }
-        public object StyleController { get; set; }
     }
 
     public partial class SimpleButtonImageOptions
@@ -74,9 +72,12 @@ namespace DevExpress.XtraEditors
 
     public partial class SimpleButton : Button
     {
+        AppearanceObject appearance;
         public SimpleButton() { Appearance.Bind(this); }
         public SimpleButtonImageOptions ImageOptions { get; } = new SimpleButtonImageOptions();
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
+        public AppearanceObject Appearance => appearance ?? (appearance = CreateAppearance());
+        /// <summary>Makes the button's appearance object (a derived button may give its own kind).</summary>
+        protected virtual AppearanceObject CreateAppearance() => new AppearanceObject();
         public object StyleController { get; set; }
         public SuperToolTip SuperTip { get; set; }
     }

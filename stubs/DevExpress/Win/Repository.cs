@@ -195,7 +195,9 @@ namespace DevExpress.XtraEditors.Repository
     public partial class RepositoryItem : Component, ISupportInitialize
     {
         bool readOnly;
-        internal Control OwnerEdit;
+        AppearanceObject appearance;
+        /// <summary>The editor these settings belong to (null for a grid column's item).</summary>
+        public Control OwnerEdit { get; internal set; }
         internal event EventHandler PropertiesChanged;
         protected internal void OnPropertiesChanged() => PropertiesChanged?.Invoke(this, EventArgs.Empty);
         public string Name { get; set; }
@@ -204,7 +206,9 @@ namespace DevExpress.XtraEditors.Repository
         public bool Enabled { get; set; } = true;
         public object Tag { get; set; }
         public BorderStyles BorderStyle { get; set; }
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
+        public AppearanceObject Appearance => appearance ?? (appearance = CreateAppearanceCore("Appearance"));
+        /// <summary>Makes the appearance object of the given name (a derived item may give its own kind).</summary>
+        protected virtual AppearanceObject CreateAppearanceCore(string appearanceName) => new AppearanceObject();
         public FormatInfo DisplayFormat { get; } = new FormatInfo();
         public FormatInfo EditFormat { get; } = new FormatInfo();
         /// <summary>Copies the settings of another item of the same kind.</summary>
@@ -217,6 +221,8 @@ namespace DevExpress.XtraEditors.Repository
         }
         /// <summary>The text a value is shown with, in the editor or a grid cell.</summary>
         public virtual string GetDisplayText(object editValue) => DisplayFormat.GetDisplayText(editValue);
+        /// <summary>The text a value is shown with in its editor; the editor asks this form.</summary>
+        public virtual string GetDisplayText(FormatInfo format, object editValue) => GetDisplayText(editValue);
         public void BeginUpdate() { }
         public void EndUpdate() => OnPropertiesChanged();
         int initCount;
@@ -261,17 +267,18 @@ namespace DevExpress.XtraEditors.Repository
     public partial class RepositoryItemMemoEdit : RepositoryItemTextEdit { }
     public partial class RepositoryItemButtonEdit : RepositoryItemTextEdit
     {
-        TextEditStyles textEditStyle;
+        /// <summary>The text style set (none set: Standard).</summary>
+        protected TextEditStyles? fTextEditStyle;
         public RepositoryItemButtonEdit() { Buttons.Changed += (s, e) => OnPropertiesChanged(); }
         public EditorButtonCollection Buttons { get; } = new EditorButtonCollection();
-        public TextEditStyles TextEditStyle { get => textEditStyle; set { textEditStyle = value; OnPropertiesChanged(); } }
+        public virtual TextEditStyles TextEditStyle { get => fTextEditStyle ?? TextEditStyles.Standard; set { fTextEditStyle = value; OnPropertiesChanged(); } }
         public BorderStyles ButtonsStyle { get; set; }
         public event ButtonPressedEventHandler ButtonClick;
         internal void RaiseButtonClick(object sender, ButtonPressedEventArgs e) => ButtonClick?.Invoke(sender, e);
         public override void Assign(RepositoryItem item)
         {
             base.Assign(item);
-            if (item is RepositoryItemButtonEdit b) { Buttons.Assign(b.Buttons); textEditStyle = b.TextEditStyle; ButtonClick += b.ButtonClick; }
+            if (item is RepositoryItemButtonEdit b) { Buttons.Assign(b.Buttons); fTextEditStyle = b.fTextEditStyle; ButtonClick += b.ButtonClick; }
         }
     }
     public partial class RepositoryItemPopupBase : RepositoryItemButtonEdit
@@ -325,6 +332,8 @@ namespace DevExpress.XtraEditors.Repository
         public bool AutoWidth { get; set; }
         public bool AllowGrayed { get; set; }
         public object ValueChecked { get; set; } = true;
+        public object ValueUnchecked { get; set; } = false;
+        public object ValueGrayed { get; set; }
         public event EventHandler CheckedChanged;
         internal void RaiseCheckedChanged(object sender, EventArgs e) => CheckedChanged?.Invoke(sender, e);
     }

@@ -1,0 +1,203 @@
+// Stand-in for DevExpress (WinForms part): the further DevExpress.XtraEditors controls the design-time code (006) uses:
+// image combo, memo drop-down, drop-down button, hyperlink label, search box, separator, split container, list box,
+// font combo, group box, style controller and the dialogs. Each sits on the nearest Windows Forms control.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Linq;
+using System.Windows.Forms;
+using DevExpress.Utils;
+using DevExpress.XtraEditors.Controls;
+using DevExpress.XtraEditors.Repository;
+
+namespace DevExpress.XtraEditors
+{
+    public enum LineOrientation { Auto, Horizontal, Vertical }
+    public enum SplitPanelVisibility { Both, Panel1, Panel2 }
+    public enum HighlightStyle { Default, Standard, Skinned }
+    public enum TileItemContentAlignment { Default, TopLeft, TopCenter, TopRight, MiddleLeft, MiddleCenter, MiddleRight, BottomLeft, BottomCenter, BottomRight, Manual }
+    public enum HyperlinkLinkBehavior { Default, AlwaysUnderline, HoverUnderline, NeverUnderline }
+
+    /// <summary>A combo box whose items carry a value, a description and an image index; EditValue is the item's value.</summary>
+    public partial class ImageComboBoxEdit : ComboBoxEdit
+    {
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemImageComboBox();
+        public new RepositoryItemImageComboBox Properties => (RepositoryItemImageComboBox)Item;
+    }
+
+    /// <summary>A text editor whose drop-down is a multi-line memo.</summary>
+    public partial class MemoExEdit : PopupBaseEdit
+    {
+        TextBox memo;
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemMemoExEdit();
+        public new RepositoryItemMemoExEdit Properties => (RepositoryItemMemoExEdit)Item;
+        protected override Control CreatePopupContent()
+        {
+            memo = new TextBox { Multiline = true, AcceptsReturn = true, ScrollBars = ScrollBars.Vertical, WordWrap = Properties.WordWrap, Text = Convert.ToString(EditValue), Height = 120 };
+            return memo;
+        }
+        protected override object GetPopupValue() => memo == null ? EditValue : memo.Text;
+    }
+
+    /// <summary>A button with a drop-down arrow; the arrow (or the button, when ActAsDropDown) opens DropDownControl.</summary>
+    public partial class DropDownButton : SimpleButton
+    {
+        public DropDownArrowStyle DropDownArrowStyle { get; set; }
+        /// <summary>The menu or control shown under the button (a context menu or a Windows Forms control).</summary>
+        public object DropDownControl { get; set; }
+        public bool ActAsDropDown { get; set; }
+        public event EventHandler ArrowButtonClick;
+        public void ShowDropDown()
+        {
+            var at = new Point(0, Height);
+            if (DropDownControl is ContextMenuStrip cms) cms.Show(this, at);
+            else if (DropDownControl is DevExpress.Utils.Menu.DXPopupMenu menu) menu.ShowPopup(this, at);
+            else if (DropDownControl is Control c)
+            {
+                var host = new ToolStripDropDown { Padding = Padding.Empty };
+                host.Items.Add(new ToolStripControlHost(c) { Margin = Padding.Empty, Padding = Padding.Empty, AutoSize = false, Size = c.Size });
+                host.Show(this, at);
+            }
+        }
+        protected override void OnClick(EventArgs e)
+        {
+            bool onArrow = PointToClient(MousePosition).X >= Width - 16;
+            if (ActAsDropDown || onArrow) { ArrowButtonClick?.Invoke(this, EventArgs.Empty); ShowDropDown(); return; }
+            base.OnClick(e);
+        }
+    }
+    public enum DropDownArrowStyle { Default, SplitButton, Show, Hide }
+
+    /// <summary>A label whose text is a link; a click raises HyperlinkClick with the link.</summary>
+    public partial class HyperlinkLabelControl : LabelControl
+    {
+        public HyperlinkLabelControl() { Cursor = Cursors.Hand; ForeColor = SystemColors.HotTrack; }
+        public LabelControlAppearanceObject AppearanceHovered { get; } = new LabelControlAppearanceObject();
+        public HyperlinkLinkBehavior LinkBehavior { get; set; }
+        public bool LinkVisited { get; set; }
+    }
+    public partial class LabelControl
+    {
+        protected override AppearanceObject CreateAppearance() => new LabelControlAppearanceObject();
+        public new LabelControlAppearanceObject Appearance => (LabelControlAppearanceObject)base.Appearance;
+    }
+    public partial class LabelControlAppearanceObject : AppearanceObject
+    {
+        public Color LinkColor { get; set; }
+        public Color PressedColor { get; set; }
+        public Color DisabledLinkColor { get; set; }
+    }
+    public partial class LabelControlAppearanceOptions : AppearanceOptions
+    {
+        public bool UseLinkColor { get; set; }
+        public bool UsePressedColor { get; set; }
+        public bool UseDisabledLinkColor { get; set; }
+    }
+
+    /// <summary>A search box: a text editor with a search and a clear button; typing raises EditValueChanged.</summary>
+    public partial class SearchControl : ButtonEdit
+    {
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemSearchControl();
+        public new RepositoryItemSearchControl Properties => (RepositoryItemSearchControl)Item;
+        protected override void OnButtonClick(EditorButton button)
+        {
+            if (button is ClearButton) { EditValue = null; return; }
+            base.OnButtonClick(button);
+        }
+    }
+
+    /// <summary>A line across the control (horizontal or vertical), with the padding around it.</summary>
+    [Designer("DevExpress.XtraEditors.Design.SeparatorControlDesigner, DevExpress.Design", typeof(System.ComponentModel.Design.IDesigner))]
+    public partial class SeparatorControl : Control
+    {
+        LineOrientation lineOrientation;
+        public SeparatorControl() { SetStyle(ControlStyles.ResizeRedraw | ControlStyles.SupportsTransparentBackColor, true); Padding = new Padding(9); Size = new Size(200, 19); }
+        [DefaultValue(LineOrientation.Auto)]
+        public LineOrientation LineOrientation { get => lineOrientation; set { lineOrientation = value; Invalidate(); } }
+        public Color LineColor { get; set; }
+        public int LineThickness { get; set; } = 1;
+        public AutoSizeMode AutoSizeMode { get; set; } = AutoSizeMode.GrowOnly;
+        bool IsVertical => lineOrientation == LineOrientation.Vertical || lineOrientation == LineOrientation.Auto && Height > Width;
+        public override Size GetPreferredSize(Size proposedSize) =>
+            IsVertical ? new Size(Padding.Horizontal + LineThickness, Height) : new Size(Width, Padding.Vertical + LineThickness);
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            var r = new Rectangle(Padding.Left, Padding.Top, Math.Max(0, Width - Padding.Horizontal), Math.Max(0, Height - Padding.Vertical));
+            using (var pen = new Pen(LineColor.IsEmpty ? SystemColors.ControlDark : LineColor, Math.Max(1, LineThickness)))
+                if (IsVertical) e.Graphics.DrawLine(pen, r.X + r.Width / 2, r.Top, r.X + r.Width / 2, r.Bottom);
+                else e.Graphics.DrawLine(pen, r.Left, r.Y + r.Height / 2, r.Right, r.Y + r.Height / 2);
+        }
+    }
+
+    public partial class SplitGroupPanel : Panel { }
+
+    /// <summary>Two panels and a splitter; PanelVisibility hides one of them.</summary>
+    public partial class SplitContainerControl : SplitContainer
+    {
+        SplitPanelVisibility visibility;
+        public SplitContainerControl() { Panel1 = new SplitGroupPanel(); Panel2 = new SplitGroupPanel(); base.Panel1.Controls.Add(Panel1); base.Panel2.Controls.Add(Panel2); Panel1.Dock = Panel2.Dock = DockStyle.Fill; }
+        public new SplitGroupPanel Panel1 { get; }
+        public new SplitGroupPanel Panel2 { get; }
+        public bool Horizontal { get => Orientation == Orientation.Vertical; set => Orientation = value ? Orientation.Vertical : Orientation.Horizontal; }
+        public int SplitterPosition { get => SplitterDistance; set { if (value > 0) SplitterDistance = value; } }
+        public SplitPanelVisibility PanelVisibility
+        {
+            get => visibility;
+            set { visibility = value; Panel1Collapsed = value == SplitPanelVisibility.Panel2; Panel2Collapsed = value == SplitPanelVisibility.Panel1; }
+        }
+    }
+
+    /// <summary>A list box bound to a list or holding items; DisplayMember names the shown property.</summary>
+    public partial class ListBoxControl : ListBox
+    {
+        public bool ShowFocusRect { get; set; } = true;
+        public HighlightStyle HighlightedItemStyle { get; set; }
+        public object GetItem(int index) => index >= 0 && index < Items.Count ? Items[index] : null;
+        public object GetItemValue(int index) => FilterItemValue(GetItem(index));
+        object FilterItemValue(object item) => string.IsNullOrEmpty(ValueMember) || item == null ? item : TypeDescriptor.GetProperties(item).Find(ValueMember, true)?.GetValue(item);
+    }
+
+    /// <summary>A combo listing the installed font families.</summary>
+    public partial class FontEdit : ComboBoxEdit
+    {
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemFontEdit();
+        public new RepositoryItemFontEdit Properties => (RepositoryItemFontEdit)Item;
+    }
+
+    /// <summary>A panel with a caption over its content.</summary>
+    [Designer("DevExpress.XtraEditors.Design.GroupDesigner, DevExpress.Design", typeof(System.ComponentModel.Design.IDesigner))]
+    public partial class GroupControl : PanelControl
+    {
+        public bool ShowCaption { get; set; } = true;
+    }
+
+    /// <summary>The shared look of the editors that name it as their StyleController.</summary>
+    [Designer("DevExpress.XtraEditors.Design.StyleControllerDesigner, DevExpress.Design", typeof(System.ComponentModel.Design.IDesigner))]
+    public partial class StyleController : Component
+    {
+        public StyleController() { }
+        public StyleController(IContainer container) { container?.Add(this); }
+        public AppearanceObject Appearance { get; } = new AppearanceObject();
+        public AppearanceObject AppearanceFocused { get; } = new AppearanceObject();
+        public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
+        public AppearanceObject AppearanceDropDown { get; } = new AppearanceObject();
+        public BorderStyles BorderStyle { get; set; }
+    }
+
+    /// <summary>The base of the styled controls (the labels): a label whose appearance (made by CreateAppearance) is
+    /// applied to it, and its view info (made by CreateViewInfo).</summary>
+    public partial class BaseStyleControl : Label
+    {
+        AppearanceObject appearance;
+        DevExpress.XtraEditors.ViewInfo.BaseStyleControlViewInfo viewInfo;
+        public BaseStyleControl() { Appearance.Bind(this); Appearance.ApplyTo(this); }
+        public AppearanceObject Appearance => appearance ?? (appearance = CreateAppearance());
+        protected virtual AppearanceObject CreateAppearance() => new AppearanceObject();
+        public object StyleController { get; set; }
+        public DevExpress.XtraEditors.ViewInfo.BaseStyleControlViewInfo ViewInfo => viewInfo ?? (viewInfo = CreateViewInfo());
+        protected virtual DevExpress.XtraEditors.ViewInfo.BaseStyleControlViewInfo CreateViewInfo() => new DevExpress.XtraEditors.ViewInfo.BaseStyleControlViewInfo(this);
+    }
+}

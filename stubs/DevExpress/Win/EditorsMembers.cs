@@ -1,0 +1,201 @@
+// Stand-in for DevExpress (WinForms part): members of the DevExpress.XtraEditors controls that the design-time code (006)
+// uses besides those the VB parts use: HTML-text labels with a line, button appearances and tooltips, check toggling,
+// picture values, bound checked lists, popup forms, input box arguments and scrolling options.
+using System;
+using System.Collections;
+using System.ComponentModel;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Text.RegularExpressions;
+using System.Windows.Forms;
+using DevExpress.Utils;
+using DevExpress.XtraEditors.Controls;
+
+namespace DevExpress.XtraEditors
+{
+    public partial class LabelControl
+    {
+        bool allowHtml, lineVisible;
+        /// <summary>True: the text's tags (&lt;b&gt;, &lt;a&gt;...) are not shown, only their text.</summary>
+        public bool AllowHtmlString { get => allowHtml; set { allowHtml = value; Invalidate(); } }
+        /// <summary>True: a line runs from the end of the text to the right edge.</summary>
+        public bool LineVisible { get => lineVisible; set { lineVisible = value; Invalidate(); } }
+        protected virtual bool ShowsTags => !allowHtml && !(this is HyperlinkLabelControl);
+        internal static string StripTags(string text) => Regex.Replace(text ?? "", "<[^>]*>", "");
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            if (ShowsTags && !lineVisible) { base.OnPaint(e); return; }
+            var text = ShowsTags ? Text : StripTags(Text);
+            var flags = TextFormatFlags.WordBreak | TextFormatFlags.NoPrefix;
+            TextRenderer.DrawText(e.Graphics, text, Font, ClientRectangle, Enabled ? ForeColor : SystemColors.GrayText, flags);
+            if (!lineVisible) return;
+            var size = TextRenderer.MeasureText(e.Graphics, text, Font, ClientSize, flags);
+            int y = Math.Min(ClientSize.Height - 1, size.Height / 2);
+            using (var pen = new Pen(SystemColors.ControlDark)) e.Graphics.DrawLine(pen, size.Width + 4, y, ClientSize.Width, y);
+        }
+        public override Size GetPreferredSize(Size proposedSize)
+        {
+            if (ShowsTags) return base.GetPreferredSize(proposedSize);
+            var s = TextRenderer.MeasureText(StripTags(Text), Font);
+            return new Size(s.Width + Padding.Horizontal, s.Height + Padding.Vertical);
+        }
+    }
+
+    public partial class HyperlinkLabelControl
+    {
+        readonly ToolTip tip = new ToolTip();
+        string toolTip;
+        /// <summary>The hint shown while the mouse rests on the link.</summary>
+        public string ToolTip { get => toolTip; set { toolTip = value; tip.SetToolTip(this, value); } }
+    }
+
+    public partial class SimpleButton
+    {
+        ToolTip tip;
+        string toolTip;
+        SimpleButtonViewInfo viewInfo;
+        /// <summary>False: a click does not move the focus to the button.</summary>
+        public bool AllowFocus { get => GetStyle(ControlStyles.Selectable); set { SetStyle(ControlStyles.Selectable, value); TabStop = value; } }
+        public string ToolTip
+        {
+            get => toolTip;
+            set { toolTip = value; (tip ?? (tip = new ToolTip())).SetToolTip(this, value); }
+        }
+        public AppearanceObject AppearanceHovered { get; } = new AppearanceObject();
+        public AppearanceObject AppearancePressed { get; } = new AppearanceObject();
+        public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
+        public SimpleButtonViewInfo ViewInfo => viewInfo ?? (viewInfo = new SimpleButtonViewInfo(this));
+        protected override void OnEnabledChanged(EventArgs e) { base.OnEnabledChanged(e); ViewInfo.UpdateAppearances(); }
+        protected override void OnMouseEnter(EventArgs e) { base.OnMouseEnter(e); ViewInfo.State = ObjectStateKind.Hot; }
+        protected override void OnMouseLeave(EventArgs e) { base.OnMouseLeave(e); ViewInfo.State = ObjectStateKind.Normal; }
+        protected override void OnMouseDown(MouseEventArgs e) { base.OnMouseDown(e); ViewInfo.State = ObjectStateKind.Pressed; }
+        protected override void OnMouseUp(MouseEventArgs e) { base.OnMouseUp(e); ViewInfo.State = ClientRectangle.Contains(e.Location) ? ObjectStateKind.Hot : ObjectStateKind.Normal; }
+    }
+    public enum ObjectStateKind { Normal, Hot, Pressed }
+    /// <summary>The button's state and the appearance that state takes (hovered, pressed, disabled or plain).</summary>
+    public partial class SimpleButtonViewInfo
+    {
+        readonly SimpleButton owner;
+        ObjectStateKind state;
+        internal SimpleButtonViewInfo(SimpleButton owner) { this.owner = owner; }
+        public Rectangle Bounds => owner.ClientRectangle;
+        public ObjectStateKind State { get => state; set { if (state == value) return; state = value; UpdateAppearances(); } }
+        public AppearanceObject PaintAppearance =>
+            !owner.Enabled ? owner.AppearanceDisabled : state == ObjectStateKind.Pressed ? owner.AppearancePressed : state == ObjectStateKind.Hot ? owner.AppearanceHovered : owner.Appearance;
+        /// <summary>Applies the appearance of the current state to the button (the plain one fills what the state's leaves unset).</summary>
+        public void UpdateAppearances()
+        {
+            owner.Appearance.ApplyTo(owner);
+            var a = PaintAppearance;
+            if (a != owner.Appearance) a.ApplyTo(owner);
+        }
+    }
+
+    public partial class SimpleButtonImageOptions
+    {
+        int imageIndex = -1;
+        /// <summary>The image list (an ImageList or an image collection) ImageIndex refers to.</summary>
+        public object ImageList { get; set; }
+        public int ImageIndex { get => imageIndex; set => imageIndex = value; }
+        public ImageLocation Location { get; set; }
+        /// <summary>The image ImageIndex names in ImageList, or null.</summary>
+        public Image GetImage()
+        {
+            if (imageIndex < 0) return null;
+            if (ImageList is ImageList il) return imageIndex < il.Images.Count ? il.Images[imageIndex] : null;
+            if (ImageList is DevExpress.Utils.ImageCollection ic) return imageIndex < ic.Images.Count ? ic.Images[imageIndex] : null;
+            return null;
+        }
+    }
+
+    public partial class CheckEdit
+    {
+        /// <summary>Changes the check state as a click does (grayed allowed: unchecked, checked, grayed).</summary>
+        public virtual void Toggle()
+        {
+            if (Properties.CheckStyle == CheckStyles.Radio) { Checked = true; return; }
+            CheckState = CheckState == CheckState.Unchecked ? CheckState.Checked
+                : CheckState == CheckState.Checked && Properties.AllowGrayed ? CheckState.Indeterminate : CheckState.Unchecked;
+        }
+        protected override void OnClick(EventArgs e)
+        {
+            if (!AutoCheck && !Properties.ReadOnly && Enabled) Toggle();
+            base.OnClick(e);
+        }
+    }
+
+    public partial class PictureEdit
+    {
+        object editValue;
+        public event EventHandler EditValueChanged;
+        /// <summary>The picture: an Image, its bytes, or a vector image (shown as its Image when it has one).</summary>
+        public object EditValue
+        {
+            get => editValue;
+            set
+            {
+                editValue = value;
+                Image = value as Image ?? (value is byte[] bytes && bytes.Length > 0 ? FromBytes(bytes) : null);
+                EditValueChanged?.Invoke(this, EventArgs.Empty);
+            }
+        }
+        static Image FromBytes(byte[] bytes) { try { return Image.FromStream(new MemoryStream(bytes)); } catch (ArgumentException) { return null; } }
+        public DevExpress.Utils.Svg.SvgImage SvgImage { get => editValue as DevExpress.Utils.Svg.SvgImage; set => EditValue = value; }
+    }
+
+    public partial class CheckedListBoxControl
+    {
+        string checkMember = "";
+        /// <summary>The property of the bound items that holds their check state (a bool).</summary>
+        public string CheckMember { get => checkMember; set { checkMember = value ?? ""; ApplyCheckMember(); } }
+        public bool ShowFocusRect { get; set; } = true;
+        public new event DevExpress.XtraEditors.Controls.ItemCheckEventHandler ItemCheck;
+        public void CheckAll() { for (int i = 0; i < Items.Count; i++) SetItemChecked(i, true); }
+        public void UnCheckAll() { for (int i = 0; i < Items.Count; i++) SetItemChecked(i, false); }
+        bool applying;
+        void ApplyCheckMember()
+        {
+            if (checkMember.Length == 0) return;
+            applying = true;
+            try { for (int i = 0; i < Items.Count; i++) if (Member(Items[i]) is PropertyDescriptor p && p.GetValue(Items[i]) is bool b) SetItemChecked(i, b); }
+            finally { applying = false; }
+        }
+        PropertyDescriptor Member(object item) => item == null ? null : TypeDescriptor.GetProperties(item).Find(checkMember, true);
+        protected override void OnDataSourceChanged(EventArgs e) { base.OnDataSourceChanged(e); ApplyCheckMember(); }
+        protected override void OnItemCheck(System.Windows.Forms.ItemCheckEventArgs e)
+        {
+            base.OnItemCheck(e);
+            if (applying) return;
+            if (checkMember.Length > 0 && e.Index >= 0 && e.Index < Items.Count && Member(Items[e.Index]) is PropertyDescriptor p && !p.IsReadOnly)
+                p.SetValue(Items[e.Index], e.NewValue == CheckState.Checked);
+            ItemCheck?.Invoke(this, new DevExpress.XtraEditors.Controls.ItemCheckEventArgs(e.Index, e.NewValue));
+        }
+    }
+
+    public partial class PopupBaseEdit
+    {
+        /// <summary>True: the popup closes at once on a click outside it.</summary>
+        protected virtual bool AllowImmediateClose => false;
+        /// <summary>The form the popup is shown in; this stand-in shows popups in a drop-down, not a form, so null.</summary>
+        public Form GetPopupEditForm() => null;
+    }
+
+    public partial class XtraInputBoxArgs
+    {
+        public XtraInputBoxArgs() { }
+        public XtraInputBoxArgs(IWin32Window owner, string prompt, string caption, object defaultResponse)
+        {
+            Owner = owner; Prompt = prompt; Caption = caption; DefaultResponse = defaultResponse;
+            Editor = new TextEdit();
+        }
+    }
+
+    public partial class XtraScrollableControl
+    {
+        public DefaultBoolean AllowTouchScroll { get; set; }
+        /// <summary>True: the control scrolls to the control that gets the focus.</summary>
+        public bool AlwaysScrollActiveControlIntoView { get; set; } = true;
+        protected override Point ScrollToControl(Control activeControl) => AlwaysScrollActiveControlIntoView ? base.ScrollToControl(activeControl) : AutoScrollPosition;
+    }
+}
