@@ -49,9 +49,10 @@ namespace DevExpress.XtraGrid
             RowHeadersWidth = 24;
             DataError += (s, e) => e.ThrowException = false;
         }
+        /// <summary>The view shown; until one is set, the default view (CreateDefaultView) is made and shown.</summary>
         public BaseView MainView
         {
-            get => mainView;
+            get => mainView ?? (MainView = CreateDefaultView());
             set
             {
                 if (mainView == value) return;
@@ -61,7 +62,7 @@ namespace DevExpress.XtraGrid
                 Rebind();
             }
         }
-        public BaseView DefaultView => mainView;
+        public BaseView DefaultView => MainView;
         public ViewCollection ViewCollection { get; } = new ViewCollection();
         public RepositoryItemCollection RepositoryItems { get; } = new RepositoryItemCollection();
         public EmbeddedNavigatorOptions EmbeddedNavigator { get; } = new EmbeddedNavigatorOptions();
@@ -324,7 +325,7 @@ namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
 namespace DevExpress.XtraGrid.Views.Grid
 {
     public enum NewItemRowPosition { None, Top, Bottom }
-    public enum DrawFocusRectStyle { None, RowFocus }
+    public enum DrawFocusRectStyle { None, RowFocus, CellFocus, RowFullFocus }
     public enum CustomizationFormSortMode { Default, Alphabetically }
 
     public partial class GridOptionsView : ColumnViewOptionsView
@@ -522,7 +523,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         internal void Rebuild()
         {
             var g = GridControl;
-            if (g == null || IsLoading) return;
+            if (g == null || IsLoading || updateCount > 0) return;
             if (grid != g) Attach(g);
             if (g.MainView != this) return;
             rebuilding = true;
@@ -543,6 +544,7 @@ namespace DevExpress.XtraGrid.Views.Grid
                 g.ReadOnly = !OptionsBehavior.Editable || OptionsBehavior.ReadOnly;
                 g.AutoSizeColumnsMode = OptionsView.ColumnAutoWidth ? DataGridViewAutoSizeColumnsMode.Fill : DataGridViewAutoSizeColumnsMode.None;
                 g.AutoSizeRowsMode = OptionsView.RowAutoHeight ? DataGridViewAutoSizeRowsMode.AllCells : DataGridViewAutoSizeRowsMode.None;
+                if (RowHeight > 0) g.RowTemplate.Height = RowHeight;
                 if (Appearance.HeaderPanel.Font != null) g.ColumnHeadersDefaultCellStyle.Font = Appearance.HeaderPanel.Font;
                 var fields = source == null ? null : ListBindingHelper.GetListItemProperties(source);
                 foreach (var c in VisibleColumns()) g.Columns.Add(MakeColumn(c, fields?.Find(c.FieldName, true)?.PropertyType));
@@ -590,6 +592,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             col.Width = Math.Max(c.Width, c.MinWidth);
             col.MinimumWidth = Math.Max(2, c.MinWidth);
             if (c.OptionsColumn.FixedWidth) { col.AutoSizeMode = DataGridViewAutoSizeColumnMode.None; col.Resizable = DataGridViewTriState.False; }
+            if (c == AutoFillColumn) col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
             col.ReadOnly = !c.OptionsColumn.AllowEdit || c.OptionsColumn.ReadOnly || (item?.ReadOnly ?? false);
             col.SortMode = DataGridViewColumnSortMode.Programmatic;
             if (c.SortOrder != ColumnSortOrder.None) col.HeaderCell.SortGlyphDirection = c.SortOrder == ColumnSortOrder.Ascending ? SortOrder.Ascending : SortOrder.Descending;
@@ -664,7 +667,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public object GetListSourceRowCellValue(int listSourceRow, string fieldName) =>
             source != null && listSourceRow >= 0 && listSourceRow < source.Count ? RepositoryItemLookUpEditBase.Field(source[listSourceRow], fieldName) : null;
         public object GetRowCellValue(int rowHandle, string fieldName) => RepositoryItemLookUpEditBase.Field(GetRow(rowHandle), fieldName);
-        public object GetRowCellValue(int rowHandle, GridColumn column) => GetRowCellValue(rowHandle, column?.FieldName);
+        public object GetRowCellValue(int rowHandle, GridColumn column) => IsUnbound(column) ? GetUnboundValue(rowHandle, column) : GetRowCellValue(rowHandle, column?.FieldName);
         /// <summary>Writes a cell of the row's data item and raises CellValueChanged.</summary>
         public void SetRowCellValue(int rowHandle, string fieldName, object value)
         {
@@ -861,6 +864,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             if (e.RowIndex < 0 || e.RowIndex >= RowCount) return;
             var column = ColumnAt(e.ColumnIndex);
             if (column == null) return;
+            if (IsUnbound(column)) { e.Value = GetUnboundValue(e.RowIndex, column); e.FormattingApplied = grid.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn; }
             if (!(grid.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn) && !(grid.Columns[e.ColumnIndex] is DataGridViewComboBoxColumn))
             {
                 e.Value = DisplayText(column, e.Value, e.RowIndex);
@@ -890,6 +894,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             if (CustomDrawCell == null || e.RowIndex < 0 || e.ColumnIndex < 0 || e.RowIndex >= RowCount) return;
             var column = ColumnAt(e.ColumnIndex);
             var a = new RowCellCustomDrawEventArgs(new GraphicsCache(e.Graphics), e.CellBounds, e.RowIndex, column, Convert.ToString(e.FormattedValue));
+            a.DefaultDrawAction = () => e.Paint(e.ClipBounds, DataGridViewPaintParts.All);
             e.PaintBackground(e.ClipBounds, (e.State & DataGridViewElementStates.Selected) != 0);
             CustomDrawCell(this, a);
             e.Handled = a.Handled;
