@@ -237,7 +237,8 @@ namespace DevExpress.XtraEditors.Repository
         int maxLength;
         public int MaxLength { get => maxLength; set { maxLength = value; OnPropertiesChanged(); } }
         public MaskProperties Mask { get; } = new MaskProperties();
-        public MaskSettings MaskSettings { get; } = new MaskSettings();
+        MaskSettings maskSettings;
+        public MaskSettings MaskSettings => maskSettings ?? (maskSettings = new MaskSettings { Owner = this });
         public string NullText { get; set; } = "";
         public string NullValuePrompt { get; set; } = "";
         public DefaultBoolean AllowNullInput { get; set; }

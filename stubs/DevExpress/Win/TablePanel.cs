@@ -232,6 +232,8 @@ namespace DevExpress.Utils.Layout
         protected XtraLayoutPanelBase() { SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); }
         [DefaultValue(false)]
         public bool UseSkinIndents { get; set; }
+        /// <summary>Scales values by the screen's DPI.</summary>
+        protected DevExpress.XtraEditors.ScaleHelper ScaleDPI => new DevExpress.XtraEditors.ScaleHelper(DevExpress.XtraEditors.ScaleHelper.ScaleFactor);
         /// <summary>While the controls are locked, adding or moving children does not lay the panel out.</summary>
         public bool ControlsLocked => locks > 0;
         public void LockControls() => locks++;

@@ -257,3 +257,34 @@ namespace DevExpress.XtraSplashScreen
         public void SetWaitFormCaption(string caption) => OnFormThread(() => { (form as DevExpress.XtraWaitForm.WaitForm)?.SetCaption(caption); form?.Refresh(); });
     }
 }
+
+namespace DevExpress.XtraTab
+{
+    public partial class TabPageChangedEventArgs : EventArgs
+    {
+        public TabPageChangedEventArgs(XtraTabPage prevPage, XtraTabPage page) { PrevPage = prevPage; Page = page; }
+        public XtraTabPage PrevPage { get; }
+        public XtraTabPage Page { get; }
+    }
+    public delegate void TabPageChangedEventHandler(object sender, TabPageChangedEventArgs e);
+
+    public partial class XtraTabPageCollection
+    {
+        public int Count => Pages.Count;
+        public int IndexOf(XtraTabPage page) => Pages.IndexOf(page);
+    }
+    public partial class XtraTabControl
+    {
+        XtraTabPage shown;
+        public int SelectedTabPageIndex { get => SelectedIndex; set => SelectedIndex = value; }
+        /// <summary>Raised when another page is selected, with the page before and the page now.</summary>
+        public event TabPageChangedEventHandler SelectedPageChanged;
+        protected override void OnSelectedIndexChanged(EventArgs e)
+        {
+            base.OnSelectedIndexChanged(e);
+            var prev = shown;
+            shown = SelectedTabPage;
+            if (prev != shown) SelectedPageChanged?.Invoke(this, new TabPageChangedEventArgs(prev, shown));
+        }
+    }
+}
