@@ -73,12 +73,8 @@ namespace DevExpress.XtraEditors
 
 namespace DevExpress.XtraEditors.ButtonPanel
 {
-    /// <summary>A button of a button panel: its caption, visibility and enabled state.</summary>
+    /// <summary>A button of a button panel (the panels' button classes implement it).</summary>
     public interface IBaseButton
     {
-        string Caption { get; set; }
-        bool Visible { get; set; }
-        bool Enabled { get; set; }
-        object Tag { get; set; }
     }
 }
