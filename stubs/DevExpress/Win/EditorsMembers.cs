@@ -199,3 +199,34 @@ namespace DevExpress.XtraEditors
         protected override Point ScrollToControl(Control activeControl) => AlwaysScrollActiveControlIntoView ? base.ScrollToControl(activeControl) : AutoScrollPosition;
     }
 }
+
+namespace DevExpress.XtraEditors.Popup
+{
+    /// <summary>The form a popup editor shows its drop-down in (the gallery editor's popup).</summary>
+    public partial class PopupBaseForm : Form
+    {
+        public PopupBaseForm(PopupBaseEdit ownerEdit)
+        {
+            OwnerEdit = ownerEdit;
+            FormBorderStyle = FormBorderStyle.SizableToolWindow; ShowInTaskbar = false; ControlBox = false; StartPosition = FormStartPosition.Manual;
+        }
+        public PopupBaseEdit OwnerEdit { get; }
+        /// <summary>A popup closes when it loses the focus (unless PopupHelper says to keep it).</summary>
+        protected override void OnDeactivate(EventArgs e)
+        {
+            base.OnDeactivate(e);
+            if (!PopupHelper.SuppressClosePopupForm && Visible) Close();
+        }
+    }
+}
+
+namespace DevExpress.XtraEditors.Controls
+{
+    /// <summary>Asks for the text a value is shown with.</summary>
+    public partial class QueryDisplayTextEventArgs : EventArgs
+    {
+        public QueryDisplayTextEventArgs(object editValue, string displayText) { EditValue = editValue; DisplayText = displayText; }
+        public object EditValue { get; }
+        public string DisplayText { get; set; }
+    }
+}

@@ -232,9 +232,10 @@ namespace DevExpress.XtraEditors
         public int LargeItemWidth { get; set; } = 250;
     }
     /// <summary>What the tile designers change on a tile control or a tile view: the item sizes, in a batch.</summary>
-    public interface ITileControl
+    public partial interface ITileControl
     {
         TileControlProperties Properties { get; }
+        TileControlViewInfo ViewInfo { get; }
         void BeginUpdate();
         void EndUpdate();
         void OnPropertiesChanged();
@@ -300,10 +301,42 @@ namespace DevExpress.XtraEditors
             return s;
         }
     }
+    /// <summary>A tile group as laid out: its items' view infos.</summary>
+    public partial class TileGroupViewInfo
+    {
+        public List<TileItemViewInfo> Items { get; } = new List<TileItemViewInfo>();
+    }
+    /// <summary>The tile control as laid out: its groups, each a row of items of the control's item size.</summary>
     public partial class TileControlViewInfo
     {
-        public TileControlViewInfo(TileControl owner) { Owner = owner; }
-        public TileControl Owner { get; }
+        public TileControlViewInfo(ITileControl owner) { Owner = owner; }
+        public ITileControl Owner { get; }
+        public List<TileGroupViewInfo> Groups { get; } = new List<TileGroupViewInfo>();
+        public DevExpress.XtraGrid.Views.Tile.ViewInfo.ElementDragDropController ElementDragDropController { get; } = new DevExpress.XtraGrid.Views.Tile.ViewInfo.ElementDragDropController();
+        /// <summary>Lays the groups' items out left to right, a group a row, at the control's item size.</summary>
+        public void CalcViewInfo(IEnumerable<TileGroup> groups)
+        {
+            Groups.Clear();
+            int y = 0, indent = 12;
+            foreach (var g in groups)
+            {
+                var gi = new TileGroupViewInfo();
+                int x = indent;
+                foreach (var item in g.Items)
+                {
+                    item.ItemInfo.Bounds = new Rectangle(x, y + indent, Owner.Properties.LargeItemWidth, Owner.Properties.ItemSize);
+                    gi.Items.Add(item.ItemInfo);
+                    x += Owner.Properties.LargeItemWidth + indent;
+                }
+                Groups.Add(gi);
+                y += Owner.Properties.ItemSize + indent;
+            }
+        }
+    }
+    public partial class TileGroup
+    {
+        public string Text { get; set; } = "";
+        public TableLayoutCollection<TileItem> Items { get; } = new TableLayoutCollection<TileItem>();
     }
     /// <summary>A panel of tiles (its items' sizes in Properties).</summary>
     public partial class TileControl : ScrollableControl, ITileControl
@@ -311,7 +344,17 @@ namespace DevExpress.XtraEditors
         int updates;
         TileControlViewInfo viewInfo;
         public TileControlProperties Properties { get; } = new TileControlProperties();
-        public TileControlViewInfo ViewInfo => viewInfo ?? (viewInfo = new TileControlViewInfo(this));
+        public TableLayoutCollection<TileGroup> Groups { get; } = new TableLayoutCollection<TileGroup>();
+        public TileControlViewInfo ViewInfo
+        {
+            get
+            {
+                if (viewInfo == null) viewInfo = new TileControlViewInfo(this);
+                foreach (var g in Groups) foreach (var i in g.Items) i.Control = this;
+                viewInfo.CalcViewInfo(Groups);
+                return viewInfo;
+            }
+        }
         public void BeginUpdate() => updates++;
         public void EndUpdate() { if (updates > 0 && --updates == 0) OnPropertiesChanged(); }
         public void OnPropertiesChanged() { if (updates == 0) { PerformLayout(); Invalidate(); } }
@@ -320,6 +363,12 @@ namespace DevExpress.XtraEditors
 
 namespace DevExpress.XtraGrid.Views.Tile.ViewInfo
 {
+    /// <summary>Drags tile elements by their drag indicator (none is shown here).</summary>
+    public partial class ElementDragDropController
+    {
+        public Rectangle DragIndicatorBounds { get; set; }
+        public bool CheckPressInDragIndicator(Point point) => DragIndicatorBounds.Contains(point);
+    }
     public enum ItemHorizontalAlignment { Default, Left, Center, Right }
     public enum ItemVerticalAlignment { Default, Top, Center, Bottom }
 
@@ -354,7 +403,9 @@ namespace DevExpress.XtraGrid.Views.Tile
         int updates;
         public TileViewOptionsTiles OptionsTiles { get; } = new TileViewOptionsTiles();
         public DevExpress.XtraEditors.TileControlProperties Properties { get; } = new DevExpress.XtraEditors.TileControlProperties();
+        DevExpress.XtraEditors.TileControlViewInfo viewInfo;
         public DevExpress.XtraEditors.ITileControl GetViewInfo() => this;
+        public DevExpress.XtraEditors.TileControlViewInfo ViewInfo => viewInfo ?? (viewInfo = new DevExpress.XtraEditors.TileControlViewInfo(this));
         public event MouseEventHandler MouseMove;
         public event MouseEventHandler MouseDown;
         public event MouseEventHandler MouseUp;

@@ -281,6 +281,7 @@ namespace DevExpress.XtraEditors
         public new RepositoryItemPopupBase Properties => (RepositoryItemPopupBase)Item;
         public bool IsPopupOpen => popup.IsOpen;
         public event EventHandler Popup;
+        internal void RaisePopup() => Popup?.Invoke(this, EventArgs.Empty);
         public event CloseUpEventHandler CloseUp;
         public event ClosedEventHandler Closed;
         protected override void OnButtonClick(EditorButton button)
@@ -313,7 +314,7 @@ namespace DevExpress.XtraEditors
             if (size.Width <= 0 || Properties.PopupWidthMode == PopupWidthMode.UseEditorWidth) size.Width = Math.Max(Width, size.Width > 0 && Properties.PopupWidthMode != PopupWidthMode.UseEditorWidth ? size.Width : Width);
             if (size.Height <= 0) size.Height = content.Height > 0 && content.Height != 100 ? content.Height : Math.Min(300, 18 * Math.Max(Properties.DropDownRows, 3) + 4);
             popup.Show(this, content, size);
-            Popup?.Invoke(this, EventArgs.Empty);
+            RaisePopup();
         }
         /// <summary>Closes the popup and takes its value.</summary>
         public void ClosePopup() { accept = true; popup.Close(); }

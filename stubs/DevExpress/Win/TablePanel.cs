@@ -226,7 +226,7 @@ namespace DevExpress.Utils.Layout
     }
 
     /// <summary>The base of the layout panels: a panel that lays its children out itself.</summary>
-    public abstract class XtraLayoutPanelBase : Panel, IXtraLayoutPanel
+    public abstract partial class XtraLayoutPanelBase : Panel, IXtraLayoutPanel
     {
         int locks;
         protected XtraLayoutPanelBase() { SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); }

@@ -1,0 +1,344 @@
+// Stand-in for DevExpress (WinForms part): the members and classes of the controls and editors (XtraEditors, XtraTab,
+// XtraTreeList, XtraGrid, Utils.Layout) whose types come from the look-and-feel, skin, gallery, flyout, HTML and data
+// parts of this stand-in (UserLookAndFeel, GalleryControl, FlyoutPanel, HtmlTemplate, SvgPalette, UnboundColumnType...).
+// DevExpress.csproj keeps this file out of the build until those parts are in; it then builds with the rest.
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Linq;
+using System.Text.RegularExpressions;
+using System.Windows.Forms;
+using DevExpress.LookAndFeel;
+using DevExpress.Utils;
+using DevExpress.XtraBars.Ribbon;
+using DevExpress.XtraBars.Ribbon.Gallery;
+using DevExpress.XtraEditors.Controls;
+using DevExpress.XtraEditors.Popup;
+using DevExpress.XtraEditors.Repository;
+
+namespace DevExpress.XtraEditors
+{
+    public partial class XtraUserControl
+    {
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
+    }
+    public partial class XtraForm
+    {
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
+    }
+    public partial class BaseStyleControl
+    {
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
+    }
+    public partial class PaletteEditorDialog
+    {
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
+        /// <summary>The palette edited or made (the template palette's colours under the new name).</summary>
+        public DevExpress.Utils.Svg.SvgPalette Palette { get; set; }
+    }
+    public partial class XtraInputBoxArgs { public UserLookAndFeel LookAndFeel { get; set; } }
+    public partial class XtraMessageBoxArgs { public UserLookAndFeel LookAndFeel { get; set; } }
+
+    public partial class LabelControl
+    {
+        /// <summary>Raised when the label's link (an &lt;href=...&gt; or &lt;a href=...&gt; in the text) is clicked.</summary>
+        public event HyperlinkClickEventHandler HyperlinkClick;
+        static readonly Regex LinkPattern = new Regex(@"<(?:a\s+)?href\s*=\s*['""]?([^'"">]*)['""]?\s*>(.*?)</(?:a|href)>", RegexOptions.IgnoreCase);
+        protected override void OnClick(EventArgs e)
+        {
+            base.OnClick(e);
+            var m = LinkPattern.Match(Text ?? "");
+            if (m.Success && HyperlinkClick != null) HyperlinkClick(this, new HyperlinkClickEventArgs { Link = m.Groups[1].Value, Text = m.Groups[2].Value });
+        }
+    }
+    public partial class LabelControlAppearanceObject
+    {
+        protected override AppearanceOptions CreateOptions() => new LabelControlAppearanceOptions();
+        public new LabelControlAppearanceOptions Options => (LabelControlAppearanceOptions)base.Options;
+    }
+
+    /// <summary>Shows a control in a dialog with the given buttons.</summary>
+    public static class XtraDialog
+    {
+        public static DialogResult Show(UserLookAndFeel lookAndFeel, Control content, string caption, MessageBoxButtons buttons)
+        {
+            using (var form = new XtraForm { Text = caption ?? "", FormBorderStyle = FormBorderStyle.FixedDialog, MinimizeBox = false, MaximizeBox = false, ShowInTaskbar = false, StartPosition = FormStartPosition.CenterParent })
+            {
+                var bar = new FlowLayoutPanel { Dock = DockStyle.Bottom, FlowDirection = FlowDirection.RightToLeft, Height = 36 };
+                foreach (var r in DevExpress.XtraEditors.Internal.XtraMessageHelper.MessageBoxButtonsToDialogResults(buttons).Reverse())
+                {
+                    var b = new Button { Text = r.ToString(), DialogResult = r };
+                    bar.Controls.Add(b);
+                    if (r == DialogResult.OK || r == DialogResult.Yes) form.AcceptButton = b;
+                    if (r == DialogResult.Cancel || r == DialogResult.No) form.CancelButton = b;
+                }
+                content.Dock = DockStyle.Fill;
+                form.ClientSize = new Size(Math.Max(content.Width, 240), content.Height + bar.Height);
+                form.Controls.Add(content);
+                form.Controls.Add(bar);
+                var result = form.ShowDialog();
+                form.Controls.Remove(content);
+                return result;
+            }
+        }
+    }
+
+    /// <summary>Shows the text of its HTML template (tags dropped; no HTML engine).</summary>
+    public partial class HtmlContentControl : Control
+    {
+        public HtmlTemplate HtmlTemplate { get; } = new HtmlTemplate();
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            var text = Regex.Replace(HtmlTemplate.Template ?? "", "<[^>]*>", " ");
+            TextRenderer.DrawText(e.Graphics, text, Font, ClientRectangle, ForeColor, TextFormatFlags.WordBreak);
+        }
+    }
+
+    public static class WindowsFormsSettings
+    {
+        /// <summary>How vector images are rendered, for every control.</summary>
+        public static DevExpress.Utils.Svg.SvgImageRenderingMode SvgImageRenderingMode { get; set; }
+    }
+
+    /// <summary>An editor whose drop-down is a gallery (Properties.Gallery): the checked item gives the value.</summary>
+    public partial class PopupGalleryEdit : PopupBaseEdit
+    {
+        PopupBaseForm form;
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemPopupGalleryEdit();
+        public new RepositoryItemPopupGalleryEdit Properties => (RepositoryItemPopupGalleryEdit)Item;
+        public virtual string EditorTypeName => "PopupGalleryEdit";
+        public bool ShowToolTips { get; set; } = true;
+        /// <summary>The checked items of the gallery.</summary>
+        public IEnumerable<GalleryItem> CheckedItems => Properties.Gallery.Groups.Cast<GalleryItemGroup>().SelectMany(g => g.Items.Cast<GalleryItem>()).Where(i => i.Checked);
+        protected virtual PopupBaseForm CreatePopupForm() => new PopupGalleryForm(this);
+        /// <summary>The gallery's item that a popup item stands for.</summary>
+        protected virtual GalleryItem GetOriginalItemByValue(GalleryItem popupGalleryItem) => GetOriginalItemByValue(popupGalleryItem?.Value);
+        /// <summary>The gallery's item with this value.</summary>
+        protected virtual GalleryItem GetOriginalItemByValue(object value) =>
+            Properties.Gallery.Groups.Cast<GalleryItemGroup>().SelectMany(g => g.Items.Cast<GalleryItem>()).FirstOrDefault(i => Equals(i.Value, value));
+        /// <summary>Checks the gallery item of the value (and only it).</summary>
+        public void SynchronizeGalleryWithEditValue(object value)
+        {
+            var match = GetOriginalItemByValue(value);
+            foreach (GalleryItemGroup g in Properties.Gallery.Groups) foreach (GalleryItem i in g.Items) i.Checked = i == match;
+        }
+        public void UpdateDisplayText() => ShowDisplayText();
+        protected override string GetDisplayText() => Properties.GetDisplayText(Properties.DisplayFormat, EditValue);
+        /// <summary>Shows the gallery form under the editor; its OK takes the checked item's value.</summary>
+        public override void ShowPopup()
+        {
+            if (Properties.ReadOnly || !Enabled) return;
+            form?.Close();
+            form = CreatePopupForm();
+            var size = Properties.PopupFormSize.IsEmpty ? new Size(Math.Max(Width, Properties.PopupFormMinSize.Width), Math.Max(300, Properties.PopupFormMinSize.Height)) : Properties.PopupFormSize;
+            form.StartPosition = FormStartPosition.Manual;
+            form.Bounds = new Rectangle(PointToScreen(new Point(0, Height)), size);
+            form.Show(FindForm());
+            RaisePopup();
+        }
+        /// <summary>Takes the checked item of the popup as the value (the form's OK).</summary>
+        internal void AcceptPopup(GalleryItem popupItem)
+        {
+            var original = popupItem == null ? null : GetOriginalItemByValue(popupItem);
+            if (original != null) SynchronizeGalleryWithEditValue(original.Value);
+            Properties.RaiseSyncEditValue();
+            if (original != null && Properties.SyncsByValue) EditValue = original.Value;
+        }
+    }
+
+    /// <summary>The gallery form of a popup gallery editor: the gallery control, OK and Close.</summary>
+    public partial class PopupGalleryForm : PopupBaseForm
+    {
+        SimpleButton ok, close;
+        GalleryControl gallery;
+        public PopupGalleryForm(PopupBaseEdit ownerEdit) : base(ownerEdit)
+        {
+            gallery = CreateGalleryControl();
+            gallery.Dock = DockStyle.Fill;
+            ok = CreateSimpleButton(); ok.Text = "OK"; ok.Click += (s, e) => { OwnerGalleryEdit?.AcceptPopup(GalleryControl.Gallery.Groups.Cast<GalleryItemGroup>().SelectMany(g => g.Items.Cast<GalleryItem>()).FirstOrDefault(i => i.Checked)); Close(); };
+            close = CreateSimpleButton(); close.Text = "Close"; close.Click += (s, e) => Close();
+            var bar = new FlowLayoutPanel { Dock = DockStyle.Bottom, FlowDirection = FlowDirection.RightToLeft, Height = 34 };
+            bar.Controls.AddRange(new Control[] { close, ok });
+            Controls.Add(gallery);
+            Controls.Add(bar);
+            FillGallery();
+            CheckGalleryItemsCore();
+            UpdateButtons();
+        }
+        public SimpleButton OkButton => ok;
+        public SimpleButton CloseButton => close;
+        public GalleryControl GalleryControl => gallery;
+        public PopupGalleryEdit OwnerGalleryEdit => OwnerEdit as PopupGalleryEdit;
+        protected virtual SimpleButton CreateSimpleButton() => new SimpleButton();
+        protected virtual GalleryControl CreateGalleryControl() => new GalleryControl();
+        protected virtual PopupGalleryEditGallery CreatePopupGalleryEditGallery() => new PopupGalleryEditGallery();
+        /// <summary>The popup shows copies of the editor's gallery items (the editor maps them back by value).</summary>
+        void FillGallery()
+        {
+            var edit = OwnerGalleryEdit;
+            if (edit == null) return;
+            foreach (GalleryItemGroup g in edit.Properties.Gallery.Groups)
+            {
+                var copy = new GalleryItemGroup { Caption = g.Caption };
+                foreach (GalleryItem i in g.Items)
+                {
+                    var c = (GalleryItem)Activator.CreateInstance(i.GetType());
+                    c.Caption = i.Caption; c.Value = i.Value; c.Tag = i.Tag; c.Checked = i.Checked;
+                    copy.Items.Add(c);
+                }
+                GalleryControl.Gallery.Groups.Add(copy);
+            }
+        }
+        /// <summary>Checks the popup items that stand for the editor's checked items.</summary>
+        protected virtual void CheckGalleryItemsCore()
+        {
+            var values = new HashSet<object>(OwnerGalleryEdit?.CheckedItems.Select(i => i.Value).Where(v => v != null) ?? Enumerable.Empty<object>());
+            foreach (GalleryItemGroup g in GalleryControl.Gallery.Groups) foreach (GalleryItem i in g.Items) i.Checked = i.Value != null && values.Contains(i.Value);
+        }
+        protected virtual void UpdateButtons() { ok.Enabled = GalleryControl.Gallery.Groups.Count > 0; }
+    }
+}
+
+namespace DevExpress.XtraEditors.Repository
+{
+    /// <summary>The settings of the popup gallery editor: its gallery and the popup's size and buttons.</summary>
+    public partial class RepositoryItemPopupGalleryEdit : RepositoryItemPopupBase
+    {
+        PopupGalleryEditGallery gallery;
+        public PopupGalleryEditGallery Gallery => gallery ?? (gallery = CreateGallery());
+        protected virtual PopupGalleryEditGallery CreateGallery() => new PopupGalleryEditGallery(this);
+        public virtual string EditorTypeName => "PopupGalleryEdit";
+        public Size PopupFormMinSize { get; set; }
+        public bool ShowButtons { get; set; } = true;
+        public new PopupGalleryEdit OwnerEdit => base.OwnerEdit as PopupGalleryEdit;
+        internal bool SyncsByValue => GetType().GetMethod(nameof(SyncEditValue), System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).DeclaringType == typeof(RepositoryItemPopupGalleryEdit);
+        internal void RaiseSyncEditValue() => SyncEditValue();
+        /// <summary>Sets the owner's value from the gallery's checked item (a derived editor may encode it its own way).</summary>
+        protected virtual void SyncEditValue() { }
+        protected bool IsNullValue(object value) => value == null || value is DBNull;
+        /// <summary>Gives the text a value is shown with: the caption of its gallery item.</summary>
+        protected virtual void PreQueryDisplayText(QueryDisplayTextEventArgs e)
+        {
+            var item = Gallery.Groups.Cast<GalleryItemGroup>().SelectMany(g => g.Items.Cast<GalleryItem>()).FirstOrDefault(i => Equals(i.Value, e.EditValue));
+            if (item != null) e.DisplayText = item.Caption;
+        }
+        public override string GetDisplayText(FormatInfo format, object editValue)
+        {
+            var e = new QueryDisplayTextEventArgs(editValue, Convert.ToString(editValue));
+            PreQueryDisplayText(e);
+            return e.DisplayText;
+        }
+    }
+}
+
+namespace DevExpress.XtraEditors.Controls
+{
+    /// <summary>A list of the skins; picking one sets SelectedSkinName.</summary>
+    public partial class SkinPopupControlContainer : PopupContainerControl
+    {
+        readonly ListBox list = new ListBox { Dock = DockStyle.Fill, BorderStyle = System.Windows.Forms.BorderStyle.None, IntegralHeight = false };
+        string selected;
+        UserLookAndFeel lookAndFeel;
+        public SkinPopupControlContainer(object owner, bool showDefault)
+        {
+            foreach (object skin in (System.Collections.IEnumerable)DevExpress.Skins.SkinManager.Default.Skins) list.Items.Add(TypeDescriptor.GetProperties(skin)["SkinName"]?.GetValue(skin) ?? skin.ToString());
+            list.Click += (s, e) => { if (list.SelectedItem != null) SelectedSkinName = (string)list.SelectedItem; };
+            Controls.Add(list);
+        }
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
+        public virtual string SelectedSkinName { get => selected; set { selected = value; list.SelectedItem = value; } }
+    }
+}
+
+namespace DevExpress.XtraEditors.Internal
+{
+    /// <summary>The window a flyout panel is shown in, over its owner.</summary>
+    public partial class FlyoutPanelToolForm : Form
+    {
+        public FlyoutPanelToolForm(Control owner, FlyoutPanel flyout, FlyoutPanelOptions options)
+        {
+            Owner = owner; Flyout = flyout; Options = options;
+            FormBorderStyle = FormBorderStyle.None; ShowInTaskbar = false; StartPosition = FormStartPosition.Manual;
+        }
+        public new Control Owner { get; }
+        public FlyoutPanel Flyout { get; }
+        public FlyoutPanelOptions Options { get; }
+        protected virtual bool IsParentFormRequired => true;
+        protected virtual bool CanDisplayFlyout(Form ownerForm) => ownerForm != null && ownerForm.Visible;
+        /// <summary>Shows the panel's window over its owner when the owner's form allows it.</summary>
+        public void ShowFlyout()
+        {
+            var ownerForm = Owner?.FindForm();
+            if (IsParentFormRequired && ownerForm == null || !CanDisplayFlyout(ownerForm)) return;
+            if (Owner != null) Location = Owner.PointToScreen(Options?.Location ?? Point.Empty);
+            Show(ownerForm);
+        }
+    }
+    public partial class InformationPanelToolForm : FlyoutPanelToolForm
+    {
+        public InformationPanelToolForm(Control owner, FlyoutPanel flyout, FlyoutPanelOptions options) : base(owner, flyout, options) { }
+    }
+    /// <summary>A flyout panel that tells its information (caption and description).</summary>
+    public partial class InformationPanel : FlyoutPanel
+    {
+        public InformationPanel() { }
+        public InformationPanel(InformationPanelInfo info) { Info = info; Text = info?.Caption; }
+        public InformationPanelInfo Info { get; }
+        protected virtual FlyoutPanelToolForm CreateToolFormCore(Control owner, FlyoutPanel flyout, FlyoutPanelOptions options) => new InformationPanelToolForm(owner, flyout, options);
+    }
+}
+
+namespace DevExpress.XtraEditors.ButtonPanel
+{
+    public delegate void ButtonEventHandler(object sender, DevExpress.XtraBars.Docking2010.ButtonEventArgs e);
+}
+
+namespace DevExpress.XtraTab
+{
+    public partial class XtraTabControl
+    {
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
+    }
+}
+
+namespace DevExpress.XtraTreeList
+{
+    public partial class TreeList
+    {
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
+    }
+}
+
+namespace DevExpress.XtraGrid.Columns
+{
+    public partial class GridColumn
+    {
+        /// <summary>The kind of values of an unbound column (its values come from CustomUnboundColumnData).</summary>
+        public DevExpress.Data.UnboundColumnType UnboundType { get; set; }
+    }
+}
+
+namespace DevExpress.Utils.Layout
+{
+    public partial class XtraLayoutPanelBase
+    {
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
+    }
+}
+
+namespace DevExpress.XtraEditors.ViewInfo
+{
+    public partial class LabelControlViewInfo
+    {
+        public UserLookAndFeel LookAndFeel => Owner?.LookAndFeel;
+    }
+}
