@@ -78,3 +78,85 @@ namespace DevExpress.XtraEditors.ButtonPanel
     {
     }
 }
+
+namespace DevExpress.XtraEditors.Registrator
+{
+    /// <summary>A kind of editor by name: its editor and settings types, view info, painter and accessibility types.</summary>
+    public partial class EditorClassInfo
+    {
+        public EditorClassInfo(string name, Type editorType, Type propertiesType, Type viewInfoType, object painter, bool designTimeVisible, System.Drawing.Image image, Type accessibleType)
+        { Name = name; EditorType = editorType; PropertiesType = propertiesType; ViewInfoType = viewInfoType; Painter = painter; DesignTimeVisible = designTimeVisible; Image = image; AccessibleType = accessibleType; }
+        public string Name { get; }
+        public Type EditorType { get; }
+        public Type PropertiesType { get; }
+        public Type ViewInfoType { get; }
+        public object Painter { get; }
+        public bool DesignTimeVisible { get; }
+        public System.Drawing.Image Image { get; }
+        public Type AccessibleType { get; }
+        /// <summary>A new settings object of this kind.</summary>
+        public DevExpress.XtraEditors.Repository.RepositoryItem CreateRepositoryItem() => (DevExpress.XtraEditors.Repository.RepositoryItem)Activator.CreateInstance(PropertiesType);
+    }
+    public partial class EditorClassInfoCollection : System.Collections.ObjectModel.KeyedCollection<string, EditorClassInfo>
+    {
+        protected override string GetKeyForItem(EditorClassInfo item) => item.Name;
+        /// <summary>Adds a kind, or replaces the kind of the same name.</summary>
+        public new void Add(EditorClassInfo item) { if (Contains(item.Name)) Remove(item.Name); base.Add(item); }
+    }
+    /// <summary>The registered editor kinds.</summary>
+    public partial class EditorRegistrationInfo
+    {
+        public static EditorRegistrationInfo Default { get; } = new EditorRegistrationInfo();
+        public EditorClassInfoCollection Editors { get; } = new EditorClassInfoCollection();
+    }
+}
+
+namespace DevExpress.XtraEditors.Popup
+{
+    /// <summary>The accessibility description of a popup editor.</summary>
+    public partial class PopupEditAccessible : Control.ControlAccessibleObject
+    {
+        public PopupEditAccessible(PopupBaseEdit edit) : base(edit) { }
+        public override AccessibleRole Role => AccessibleRole.ComboBox;
+    }
+}
+
+namespace DevExpress.XtraEditors.ViewInfo
+{
+    /// <summary>What a popup gallery editor shows: its text and buttons.</summary>
+    public partial class PopupGalleryEditViewInfo
+    {
+        public PopupGalleryEditViewInfo(DevExpress.XtraEditors.Repository.RepositoryItem item) { Item = item; }
+        public DevExpress.XtraEditors.Repository.RepositoryItem Item { get; }
+    }
+}
+
+namespace DevExpress.XtraEditors.Filtering
+{
+    /// <summary>A field a filter can be built on: its name, caption and type.</summary>
+    public partial class FilterColumn
+    {
+        public FilterColumn(string fieldName, string caption, Type columnType) { FieldName = fieldName; Caption = caption; ColumnType = columnType; }
+        public string FieldName { get; }
+        public string Caption { get; }
+        public Type ColumnType { get; }
+    }
+    public partial class FilterColumnCollection : System.Collections.ObjectModel.Collection<FilterColumn>
+    {
+        public FilterColumn this[string fieldName] => this.FirstOrDefault(c => c.FieldName == fieldName);
+    }
+}
+
+namespace DevExpress.XtraGrid.Repository
+{
+    public static class DPIAwareInvariants
+    {
+        /// <summary>The DPI the default images are for.</summary>
+        public const int DefaultDPI = 96;
+    }
+    /// <summary>An image set that has images for several DPI levels.</summary>
+    public interface ISupportsHighDPI
+    {
+        System.Collections.Generic.IEnumerable<int> GetSupportedDPIList();
+    }
+}
