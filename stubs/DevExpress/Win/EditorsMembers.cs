@@ -163,10 +163,11 @@ namespace DevExpress.XtraEditors
         }
         PropertyDescriptor Member(object item) => item == null ? null : TypeDescriptor.GetProperties(item).Find(checkMember, true);
         protected override void OnDataSourceChanged(EventArgs e) { base.OnDataSourceChanged(e); ApplyCheckMember(); }
-        protected override void OnItemCheck(System.Windows.Forms.ItemCheckEventArgs e)
+        void OnItemCheckCore(System.Windows.Forms.ItemCheckEventArgs e)
         {
             base.OnItemCheck(e);
             if (applying) return;
+            if (e.NewValue == CheckState.Checked) { applying = true; try { UncheckOthers(e.Index); } finally { applying = false; } }
             if (checkMember.Length > 0 && e.Index >= 0 && e.Index < Items.Count && Member(Items[e.Index]) is PropertyDescriptor p && !p.IsReadOnly)
                 p.SetValue(Items[e.Index], e.NewValue == CheckState.Checked);
             ItemCheck?.Invoke(this, new DevExpress.XtraEditors.Controls.ItemCheckEventArgs(e.Index, e.NewValue));

@@ -160,3 +160,66 @@ namespace DevExpress.XtraGrid.Repository
         System.Collections.Generic.IEnumerable<int> GetSupportedDPIList();
     }
 }
+
+namespace DevExpress.XtraEditors.Internal
+{
+    public enum CheckMode { Multiple, Single }
+}
+
+namespace DevExpress.XtraEditors.Controls
+{
+    /// <summary>Thrown when a control is set up in a way it cannot work with.</summary>
+    public class InvalidControlSettingsException : Exception
+    {
+        public InvalidControlSettingsException(string message) : base(message) { }
+    }
+}
+
+namespace DevExpress.XtraEditors
+{
+    public partial class CheckedListBoxControl
+    {
+        /// <summary>Single: checking an item clears the others.</summary>
+        public DevExpress.XtraEditors.Internal.CheckMode CheckMode { get; set; }
+        protected override void OnItemCheck(ItemCheckEventArgs e) => OnItemCheckCore(e);
+        void UncheckOthers(int index)
+        {
+            if (CheckMode != DevExpress.XtraEditors.Internal.CheckMode.Single) return;
+            for (int i = 0; i < Items.Count; i++) if (i != index && GetItemChecked(i)) SetItemChecked(i, false);
+        }
+    }
+
+    /// <summary>Edits an image index: a drop-down of the indexes of the image list the property names.</summary>
+    public class ImageIndexesEditor : System.Drawing.Design.UITypeEditor
+    {
+        public override System.Drawing.Design.UITypeEditorEditStyle GetEditStyle(ITypeDescriptorContext context) => System.Drawing.Design.UITypeEditorEditStyle.DropDown;
+    }
+    /// <summary>Edits an image key: a drop-down of the keys of the image list the property names.</summary>
+    public class ImageKeysEditor : System.Drawing.Design.UITypeEditor
+    {
+        public override System.Drawing.Design.UITypeEditorEditStyle GetEditStyle(ITypeDescriptorContext context) => System.Drawing.Design.UITypeEditorEditStyle.DropDown;
+    }
+}
+
+namespace DevExpress.XtraTreeList.Nodes
+{
+    /// <summary>What a node of an assembly's images holds: the assembly's name, short name and its images by name.</summary>
+    public partial class ImageNodeInfo
+    {
+        public ImageNodeInfo(string assemblyName, string shortAssemblyName, System.Collections.Generic.Dictionary<string, object> associatedImages)
+        { AssemblyName = assemblyName; ShortAssemblyName = shortAssemblyName; AssociatedImages = associatedImages; }
+        public string AssemblyName { get; }
+        public string ShortAssemblyName { get; }
+        public System.Collections.Generic.Dictionary<string, object> AssociatedImages { get; }
+    }
+}
+
+namespace DevExpress.XtraTabbedMdi
+{
+    public enum SelectionChangedState { SelectionChanged, SelectionCleared }
+    public partial class SelectionChangedEventArgs : EventArgs
+    {
+        public SelectionChangedEventArgs(SelectionChangedState selectionState) { SelectionState = selectionState; }
+        public SelectionChangedState SelectionState { get; }
+    }
+}
