@@ -128,6 +128,9 @@ namespace DevExpress.XtraEditors
     public partial class PictureEdit
     {
         object editValue;
+        /// <summary>The picture shown (the designer's image editor sets it).</summary>
+        [Editor("DevExpress.Utils.Design.DXImageEditor, DevExpress.Design", typeof(System.Drawing.Design.UITypeEditor))]
+        public new Image Image { get => base.Image; set => base.Image = value; }
         public event EventHandler EditValueChanged;
         /// <summary>The picture: an Image, its bytes, or a vector image (shown as its Image when it has one).</summary>
         public object EditValue

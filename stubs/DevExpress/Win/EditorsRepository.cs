@@ -62,6 +62,11 @@ namespace DevExpress.XtraEditors.Controls
         public PopupCloseMode CloseMode { get; set; }
     }
 
+    public partial class CheckedListBoxItem
+    {
+        public CheckedListBoxItem(object value, string description, CheckState checkState) : this(value, description) { CheckState = checkState; }
+    }
+
     public partial class RadioGroupItemCollection
     {
         public int Add(RadioGroupItem item) => List.Add(item);

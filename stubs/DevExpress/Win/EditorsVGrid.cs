@@ -33,6 +33,7 @@ namespace DevExpress.XtraEditors
         DevExpress.Utils.Svg.SvgImage svgImage;
         public const string PlaceholderText = "Load an image";
         public SvgImageBox() { SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); Size = new Size(200, 150); }
+        [Editor("DevExpress.Utils.Design.SvgImageEditor, DevExpress.Design", typeof(UITypeEditor))]
         public DevExpress.Utils.Svg.SvgImage SvgImage { get => svgImage; set { svgImage = value; Invalidate(); } }
         public event EventHandler PlaceholderHyperlinkClick;
         /// <summary>The placeholder's link, centred in the box; empty once an image is shown.</summary>

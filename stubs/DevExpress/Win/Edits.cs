@@ -33,6 +33,8 @@ namespace DevExpress.XtraEditors
             OnPropertiesChanged();
         }
         protected virtual RepositoryItem CreateRepositoryItemCore() => new RepositoryItemTextEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
+        [Editor("DevExpress.Utils.Design.RepositoryItemInvokeAllPropertiesUITypeEditor, DevExpress.Design", typeof(System.Drawing.Design.UITypeEditor))]
         public RepositoryItem Properties => item;
         public object StyleController { get; set; }
         public object MenuManager { get; set; }

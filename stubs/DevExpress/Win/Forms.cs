@@ -20,12 +20,14 @@ namespace DevExpress.XtraEditors
     public partial class XtraForm : Form
     {
         public XtraForm() { IconOptions = new FormIconOptions(this); Appearance.Bind(this); }
+        [Editor("DevExpress.Utils.Design.FormIconOptionsEditor, DevExpress.Design", typeof(System.Drawing.Design.UITypeEditor))]
         public FormIconOptions IconOptions { get; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         /// <summary>Skins paint no title bar here; a form may still say whether it wants that.</summary>
         protected virtual bool SupportAdvancedTitlePainting => true;
     }
 
+    [Designer("DevExpress.Utils.Design.XtraUserControlDocumentDesigner, DevExpress.Design", typeof(System.ComponentModel.Design.IRootDesigner))]
     public partial class XtraUserControl : UserControl
     {
         public XtraUserControl() { Appearance.Bind(this); }
@@ -37,17 +39,21 @@ namespace DevExpress.XtraEditors
         public XtraScrollableControl() { AutoScroll = true; }
     }
 
+    [Designer("DevExpress.XtraEditors.Design.GroupDesigner, DevExpress.Design", typeof(System.ComponentModel.Design.IDesigner))]
     public partial class PanelControl : Panel, ISupportInitialize
     {
+        BorderStyles borderStyle;
         public PanelControl() { Appearance.Bind(this); }
         public new BorderStyles BorderStyle
         {
-            set => base.BorderStyle = value == BorderStyles.NoBorder ? System.Windows.Forms.BorderStyle.None : System.Windows.Forms.BorderStyle.FixedSingle;
+            get => borderStyle;
+            set { borderStyle = value; base.BorderStyle = value == BorderStyles.NoBorder ? System.Windows.Forms.BorderStyle.None : System.Windows.Forms.BorderStyle.FixedSingle; }
         }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public void BeginInit() { }
         public void EndInit() { }
     }
+    [Designer("DevExpress.XtraEditors.Design.SidePanelDesigner, DevExpress.Design", typeof(System.ComponentModel.Design.IDesigner))]
     public partial class SidePanel : Panel { }
 
     public partial class LabelControl : BaseStyleControl
