@@ -62,6 +62,17 @@ namespace DevExpress.XtraEditors
         public new LabelControlAppearanceOptions Options => (LabelControlAppearanceOptions)base.Options;
     }
 
+    /// <summary>The icon options of a form, as image options (the icon is the form's).</summary>
+    public abstract partial class BaseFormIconOptions : DevExpress.Utils.ImageOptions
+    {
+        public Icon Icon => IconCore;
+        protected abstract Icon IconCore { get; }
+    }
+    public partial class FormIconOptions : BaseFormIconOptions
+    {
+        protected override Icon IconCore => form.Icon;
+    }
+
     /// <summary>Shows a control in a dialog with the given buttons.</summary>
     public static class XtraDialog
     {
