@@ -20,12 +20,14 @@ namespace DevExpress.XtraEditors
     public partial class XtraForm : Form
     {
         public XtraForm() { IconOptions = new FormIconOptions(this); Appearance.Bind(this); }
+        [Editor("DevExpress.Utils.Design.FormIconOptionsEditor, DevExpress.Design", typeof(System.Drawing.Design.UITypeEditor))]
         public FormIconOptions IconOptions { get; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         /// <summary>Skins paint no title bar here; a form may still say whether it wants that.</summary>
         protected virtual bool SupportAdvancedTitlePainting => true;
     }
 
+    [Designer("DevExpress.Utils.Design.XtraUserControlDocumentDesigner, DevExpress.Design", typeof(System.ComponentModel.Design.IRootDesigner))]
     public partial class XtraUserControl : UserControl
     {
         public XtraUserControl() { Appearance.Bind(this); }
@@ -37,23 +39,26 @@ namespace DevExpress.XtraEditors
         public XtraScrollableControl() { AutoScroll = true; }
     }
 
+    [Designer("DevExpress.XtraEditors.Design.GroupDesigner, DevExpress.Design", typeof(System.ComponentModel.Design.IDesigner))]
     public partial class PanelControl : Panel, ISupportInitialize
     {
+        BorderStyles borderStyle;
         public PanelControl() { Appearance.Bind(this); }
         public new BorderStyles BorderStyle
         {
-            set => base.BorderStyle = value == BorderStyles.NoBorder ? System.Windows.Forms.BorderStyle.None : System.Windows.Forms.BorderStyle.FixedSingle;
+            get => borderStyle;
+            set { borderStyle = value; base.BorderStyle = value == BorderStyles.NoBorder ? System.Windows.Forms.BorderStyle.None : System.Windows.Forms.BorderStyle.FixedSingle; }
         }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public void BeginInit() { }
         public void EndInit() { }
     }
+    [Designer("DevExpress.XtraEditors.Design.SidePanelDesigner, DevExpress.Design", typeof(System.ComponentModel.Design.IDesigner))]
     public partial class SidePanel : Panel { }
 
-    public partial class LabelControl : Label
+    public partial class LabelControl : BaseStyleControl
     {
-        public LabelControl() { Appearance.Bind(this); AutoSize = true; }
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
+        public LabelControl() { AutoSize = true; }
         public LabelAutoSizeMode AutoSizeMode
         {
             set => AutoSize = value == LabelAutoSizeMode.Default || value == LabelAutoSizeMode.Horizontal;
@@ -62,7 +67,6 @@ namespace DevExpress.XtraEditors
         {
             set => base.BorderStyle = value == BorderStyles.Default || value == BorderStyles.NoBorder ? System.Windows.Forms.BorderStyle.None : System.Windows.Forms.BorderStyle.FixedSingle;
         }
-        public object StyleController { get; set; }
     }
 
     public partial class SimpleButtonImageOptions
@@ -74,9 +78,12 @@ namespace DevExpress.XtraEditors
 
     public partial class SimpleButton : Button
     {
+        AppearanceObject appearance;
         public SimpleButton() { Appearance.Bind(this); }
         public SimpleButtonImageOptions ImageOptions { get; } = new SimpleButtonImageOptions();
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
+        public AppearanceObject Appearance => appearance ?? (appearance = CreateAppearance());
+        /// <summary>Makes the button's appearance object (a derived button may give its own kind).</summary>
+        protected virtual AppearanceObject CreateAppearance() => new AppearanceObject();
         public object StyleController { get; set; }
         public SuperToolTip SuperTip { get; set; }
     }
