@@ -54,7 +54,7 @@ namespace DevExpress.XtraEditors
         {
             base.OnClick(e);
             var m = LinkPattern.Match(Text ?? "");
-            if (m.Success && HyperlinkClick != null) HyperlinkClick(this, new HyperlinkClickEventArgs { Link = m.Groups[1].Value, Text = m.Groups[2].Value });
+            if (m.Success && HyperlinkClick != null) HyperlinkClick(this, new HyperlinkClickEventArgs(m.Groups[1].Value, m.Groups[2].Value));
         }
     }
     public partial class LabelControlAppearanceObject
@@ -82,7 +82,7 @@ namespace DevExpress.XtraEditors
             using (var form = new XtraForm { Text = caption ?? "", FormBorderStyle = FormBorderStyle.FixedDialog, MinimizeBox = false, MaximizeBox = false, ShowInTaskbar = false, StartPosition = FormStartPosition.CenterParent })
             {
                 var bar = new FlowLayoutPanel { Dock = DockStyle.Bottom, FlowDirection = FlowDirection.RightToLeft, Height = 36 };
-                foreach (var r in DevExpress.XtraEditors.Internal.XtraMessageHelper.MessageBoxButtonsToDialogResults(buttons).Reverse())
+                foreach (var r in Enumerable.Reverse(DevExpress.XtraEditors.Internal.XtraMessageHelper.MessageBoxButtonsToDialogResults(buttons)))
                 {
                     var b = new Button { Text = r.ToString(), DialogResult = r };
                     bar.Controls.Add(b);

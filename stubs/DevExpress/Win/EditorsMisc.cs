@@ -71,14 +71,6 @@ namespace DevExpress.XtraEditors
     }
 }
 
-namespace DevExpress.XtraEditors.ButtonPanel
-{
-    /// <summary>A button of a button panel (the panels' button classes implement it).</summary>
-    public interface IBaseButton
-    {
-    }
-}
-
 namespace DevExpress.XtraEditors.Registrator
 {
     /// <summary>A kind of editor by name: its editor and settings types, view info, painter and accessibility types.</summary>

@@ -64,8 +64,10 @@ namespace DevExpress.XtraEditors
     public partial class ButtonsPanelControl
     {
         /// <summary>A header button of a group box.</summary>
-        public partial class GroupBoxButton : DevExpress.XtraEditors.ButtonPanel.IBaseButton
+        public partial class GroupBoxButton : DevExpress.XtraEditors.ButtonPanel.IBaseButton, DevExpress.XtraEditors.ButtonPanel.IButtonProperties
         {
+            public DevExpress.XtraEditors.ButtonPanel.IButtonProperties Properties => this;
+            public bool Checked { get; set; }
             public GroupBoxButton() { }
             public GroupBoxButton(string caption) { Caption = caption; }
             public string Caption { get; set; } = "";
