@@ -302,7 +302,7 @@ namespace DevExpress.Data.Filtering.Helpers
     // A filtered component that also describes its columns (for their display names).
     public interface IFilteredComponent : IFilteredComponentBase
     {
-        object CreateFilterColumnCollection();
+        DevExpress.XtraEditors.Filtering.FilterColumnCollection CreateFilterColumnCollection();
     }
 
     // Display names of the properties a criteria names (null: no display name).

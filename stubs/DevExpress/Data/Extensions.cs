@@ -1,5 +1,6 @@
 // Stand-in for DevExpress.Utils.Extensions: extension methods on .NET types (geometry, casts, sequences, conversions,
-// controls) as the design-time code calls them; and, in the root namespace, the typed GetService of a service provider.
+// controls and their data bindings, editor contexts) as the design-time code calls them; in DevExpress.Utils, the corners
+// of a rectangle; and, in the root namespace, the typed GetService of a service provider.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -25,12 +26,16 @@ namespace DevExpress.Utils.Extensions
         public static Rectangle WithOffset(this Rectangle rect, Point offset) { return new Rectangle(rect.X + offset.X, rect.Y + offset.Y, rect.Width, rect.Height); }
         public static Rectangle WithOffset(this Rectangle rect, int dx, int dy) { return new Rectangle(rect.X + dx, rect.Y + dy, rect.Width, rect.Height); }
         public static Rectangle WithInflate(this Rectangle rect, int dx, int dy) { return Rectangle.Inflate(rect, dx, dy); }
-        // The centre point.
-        public static Point GetPivot(this Rectangle rect) { return new Point(rect.X + rect.Width / 2, rect.Y + rect.Height / 2); }
-        public static Point LeftTop(this Rectangle rect) { return new Point(rect.Left, rect.Top); }
-        public static Point RightTop(this Rectangle rect) { return new Point(rect.Right, rect.Top); }
-        public static Point LeftBottom(this Rectangle rect) { return new Point(rect.Left, rect.Bottom); }
-        public static Point RightBottom(this Rectangle rect) { return new Point(rect.Right, rect.Bottom); }
+        // The band of the given width (height) just inside each edge.
+        public static Rectangle LeftBoundRect(this Rectangle rect, int size) { return new Rectangle(rect.Left, rect.Top, Math.Min(size, rect.Width), rect.Height); }
+        public static Rectangle RightBoundRect(this Rectangle rect, int size) { int w = Math.Min(size, rect.Width); return new Rectangle(rect.Right - w, rect.Top, w, rect.Height); }
+        public static Rectangle TopBoundRect(this Rectangle rect, int size) { return new Rectangle(rect.Left, rect.Top, rect.Width, Math.Min(size, rect.Height)); }
+        public static Rectangle BottomBoundRect(this Rectangle rect, int size) { int h = Math.Min(size, rect.Height); return new Rectangle(rect.Left, rect.Bottom - h, rect.Width, h); }
+        // The rectangle less the padding on each side.
+        public static Rectangle ApplyPadding(this Rectangle rect, Padding padding)
+        {
+            return new Rectangle(rect.X + padding.Left, rect.Y + padding.Top, Math.Max(0, rect.Width - padding.Horizontal), Math.Max(0, rect.Height - padding.Vertical));
+        }
     }
 
     public static class SizeExtensions
@@ -46,6 +51,16 @@ namespace DevExpress.Utils.Extensions
         public static T CastTo<T>(this object obj) { return (T)obj; }
         public static IEnumerable<T> Yield<T>(this T item) { yield return item; }
         public static T[] YieldArray<T>(this T item) { return new[] { item }; }
+        // The selector's result for the object, or the fallback when the object is null.
+        public static TResult Return<T, TResult>(this T obj, Func<T, TResult> selector, TResult fallback) where T : class
+        {
+            return obj == null ? fallback : selector(obj);
+        }
+        // Runs the action on the lazy value only when it was made.
+        public static void DoIfValueCreated<T>(this Lazy<T> lazy, Action<T> action)
+        {
+            if (lazy != null && lazy.IsValueCreated) action(lazy.Value);
+        }
 
         // The getter's result, or defaultValue when the object is null or the getter throws.
         public static TResult GetValueSafe<T, TResult>(this T obj, Func<T, TResult> getter, TResult defaultValue)
@@ -76,6 +91,13 @@ namespace DevExpress.Utils.Extensions
         public static void ForEach<T>(this IEnumerable<T> items, Action<T> action)
         {
             foreach (T item in items.ToArray()) action(item);
+        }
+
+        // Removes the items the predicate matches.
+        public static void Remove<T>(this IList<T> list, Func<T, bool> match)
+        {
+            for (int i = list.Count - 1; i >= 0; i--)
+                if (match(list[i])) list.RemoveAt(i);
         }
 
         public static void Fill<T>(this Queue<T> queue, IEnumerable items)
@@ -118,6 +140,18 @@ namespace DevExpress.Utils.Extensions
 
     public static class ControlExtensions
     {
+        // Binds the control's property to the data source's member, updated as either changes. Each handler converts
+        // the values it is asked for (it checks ConvertEventArgs.DesiredType), so both take part in either direction.
+        public static Binding Bind(this Control control, object dataSource, string propertyName, string dataMember,
+            ConvertEventHandler parse = null, ConvertEventHandler format = null)
+        {
+            var binding = new Binding(propertyName, dataSource, dataMember, true, DataSourceUpdateMode.OnPropertyChanged);
+            foreach (var handler in new[] { parse, format })
+                if (handler != null) { binding.Parse += handler; binding.Format += handler; }
+            control.DataBindings.Add(binding);
+            return binding;
+        }
+
         // The controls below the control, down to depth levels.
         public static IEnumerable<Control> CollectControls(this Control control, int depth)
         {
@@ -129,6 +163,14 @@ namespace DevExpress.Utils.Extensions
             }
         }
 
+        // Whether the control holds the other one (at any depth).
+        public static bool IsParentOf(this Control control, Control child)
+        {
+            for (var c = child?.Parent; c != null; c = c.Parent)
+                if (c == control) return true;
+            return false;
+        }
+
         // Queues the delegate on the control's thread unless the control has no handle or is gone.
         public static bool BeginInvokeSafe(this Control control, Delegate method, params object[] args)
         {
@@ -136,6 +178,19 @@ namespace DevExpress.Utils.Extensions
             control.BeginInvoke(method, args);
             return true;
         }
+    }
+}
+
+namespace DevExpress.Utils
+{
+    // The centre and corners of a rectangle.
+    public static class RectangleCornerExtensions
+    {
+        public static Point GetPivot(this Rectangle rect) { return new Point(rect.X + rect.Width / 2, rect.Y + rect.Height / 2); }
+        public static Point LeftTop(this Rectangle rect) { return new Point(rect.Left, rect.Top); }
+        public static Point RightTop(this Rectangle rect) { return new Point(rect.Right, rect.Top); }
+        public static Point LeftBottom(this Rectangle rect) { return new Point(rect.Left, rect.Bottom); }
+        public static Point RightBottom(this Rectangle rect) { return new Point(rect.Right, rect.Bottom); }
     }
 }
 
@@ -160,15 +215,16 @@ namespace DevExpress.Utils.Extensions
         {
             return provider != null ? provider.GetService(typeof(T)) as T : null;
         }
+        // The component a property editor works on: the context's instance (the first one when several are selected)
+        // when it is a component, else null.
+        public static IComponent GetComponent(this ITypeDescriptorContext context)
+        {
+            var instance = context?.Instance;
+            return instance as IComponent ?? (instance as object[])?.OfType<IComponent>().FirstOrDefault();
+        }
     }
 
     public enum EditFormDragKind { None, MoveItem, RemoveItem }
-
-    public static class DPIAwareInvariants
-    {
-        // The DPI images are designed for (100%).
-        public const int DefaultDPI = 96;
-    }
 
     // The receiver of a drag started over a control: where the drag object would drop, the cursor to show, and the drop.
     public interface IXtraDragControllerClient<TDragObject>
@@ -188,18 +244,18 @@ namespace DevExpress.Utils.Extensions
 
         public XtraDragController(TControl control, IXtraDragControllerClient<TDragObject> client)
         {
-            Control = control;
+            DragControl = control;
             this.client = client;
         }
 
-        public TControl Control { get; private set; }
+        public TControl DragControl { get; private set; }
         public bool IsInDragging { get { return dragObject != null; } }
         public TDragObject DragObject { get { return dragObject; } }
 
         public void DoDragDrop(TDragObject dragObject)
         {
             this.dragObject = dragObject ?? new TDragObject();
-            Control.Capture = true;
+            DragControl.Capture = true;
             Update(System.Windows.Forms.Control.MousePosition);
         }
 
@@ -210,7 +266,7 @@ namespace DevExpress.Utils.Extensions
 
         void Update(Point screenPoint)
         {
-            client.CalcDragObject(Control.PointToClient(screenPoint), dragObject);
+            client.CalcDragObject(DragControl.PointToClient(screenPoint), dragObject);
             client.GiveFeedback(dragObject);
             InvalidateControls();
         }
@@ -219,7 +275,7 @@ namespace DevExpress.Utils.Extensions
 
         public void OnMouseMove(MouseEventArgs e)
         {
-            if (IsInDragging) Update(Control.PointToScreen(e.Location));
+            if (IsInDragging) Update(DragControl.PointToScreen(e.Location));
         }
 
         public void OnMouseUp(MouseEventArgs e)
@@ -233,14 +289,14 @@ namespace DevExpress.Utils.Extensions
             finally
             {
                 dragObject = null;
-                Control.Capture = false;
+                DragControl.Capture = false;
                 InvalidateControls();
             }
         }
 
         protected virtual void InvalidateControls()
         {
-            Control.Invalidate();
+            DragControl.Invalidate();
         }
     }
 

@@ -74,21 +74,55 @@ namespace DevExpress.Utils.MVVM
         public TViewModel ViewModel { get { return context.GetViewModel<TViewModel>(); } }
 
         // The target's property gets the view-model property's value now and whenever the view model reports a change
-        // of it (INotifyPropertyChanged).
-        public void SetBinding<TTarget, TValue>(TTarget target, Expression<Func<TTarget, TValue>> targetProperty, Expression<Func<TViewModel, TValue>> sourceProperty)
+        // of it (INotifyPropertyChanged); a change of the target's property (its <Property>Changed event) goes back to a
+        // writable view-model property.
+        public MVVMContextFluentAPI<TViewModel> SetBinding<TTarget, TValue>(TTarget target, Expression<Func<TTarget, TValue>> targetProperty, Expression<Func<TViewModel, TValue>> sourceProperty)
+        {
+            return SetBinding(target, targetProperty, sourceProperty, x => x, x => x);
+        }
+
+        // The same, with the value converted on its way to the target and back.
+        public MVVMContextFluentAPI<TViewModel> SetBinding<TTarget, TValue, TSourceValue>(TTarget target, Expression<Func<TTarget, TValue>> targetProperty,
+            Expression<Func<TViewModel, TSourceValue>> sourceProperty, Func<TSourceValue, TValue> convert, Func<TValue, TSourceValue> convertBack)
         {
             var targetMember = (PropertyInfo)GetMember(targetProperty.Body).Member;
+            var sourceMember = GetMember(sourceProperty.Body).Member as PropertyInfo;
             var read = sourceProperty.Compile();
             string sourceName = GetMember(sourceProperty.Body).Member.Name;
             TViewModel viewModel = ViewModel;
-            targetMember.SetValue(target, read(viewModel), null);
+            bool updating = false;
+            Action toTarget = () =>
+            {
+                if (updating) return;
+                updating = true;
+                try { targetMember.SetValue(target, convert(read(viewModel)), null); }
+                finally { updating = false; }
+            };
+            toTarget();
             var notify = viewModel as INotifyPropertyChanged;
             if (notify != null)
                 notify.PropertyChanged += (s, e) =>
                 {
-                    if (string.IsNullOrEmpty(e.PropertyName) || e.PropertyName == sourceName)
-                        targetMember.SetValue(target, read(viewModel), null);
+                    if (string.IsNullOrEmpty(e.PropertyName) || e.PropertyName == sourceName) toTarget();
                 };
+            var changed = target == null ? null : target.GetType().GetEvent(targetMember.Name + "Changed");
+            if (changed != null && changed.EventHandlerType == typeof(EventHandler) && sourceMember != null && sourceMember.CanWrite && convertBack != null)
+                changed.AddEventHandler(target, (EventHandler)((s, e) =>
+                {
+                    if (updating) return;
+                    updating = true;
+                    try { sourceMember.SetValue(viewModel, convertBack((TValue)targetMember.GetValue(target, null)), null); }
+                    finally { updating = false; }
+                }));
+            return this;
+        }
+
+        // A click on the control runs the view model's command.
+        public MVVMContextFluentAPI<TViewModel> BindCommand(Control control, Expression<Action<TViewModel>> command)
+        {
+            var run = command.Compile();
+            control.Click += (s, e) => run(ViewModel);
+            return this;
         }
     }
 

@@ -105,7 +105,7 @@ namespace DevExpress.XtraBars.Ribbon
         public bool Visible { get => visible; set { if (visible == value) return; visible = value; Gallery?.Refresh(); } }
         public GalleryItemCollection Items { get; }
         public BaseGallery Gallery { get; internal set; }
-        public bool HasVisibleItems => Items.Any(i => i.Visible);
+        public bool HasVisibleItems() => Items.Any(i => i.Visible);
         public GalleryItem GetItemByValue(object value) => Items.FirstOrDefault(i => Equals(i.Value, value));
         public override string ToString() => Caption;
     }
@@ -367,7 +367,7 @@ namespace DevExpress.XtraBars.Ribbon.ViewInfo
 {
     public partial class ScaleDpiProvider
     {
-        public DevExpress.Utils.DPI.ScaleHelper ScaleDPI { get; } = DevExpress.Utils.DPI.ScaleHelper.Default;
+        public DevExpress.XtraEditors.ScaleHelper ScaleDPI { get; } = new DevExpress.XtraEditors.ScaleHelper(DevExpress.XtraEditors.ScaleHelper.ScaleFactor);
     }
 
     /// <summary>Where a gallery's groups and items go in its bounds: groups one under another, items in rows.</summary>
@@ -393,7 +393,7 @@ namespace DevExpress.XtraBars.Ribbon.ViewInfo
             Bounds = bounds;
             Groups.Clear();
             int y = bounds.Y;
-            foreach (var group in Gallery.Groups.Where(g => g.Visible && g.HasVisibleItems))
+            foreach (var group in Gallery.Groups.Where(g => g.Visible && g.HasVisibleItems()))
             {
                 var gi = CreateGroupInfo(this, group);
                 y = gi.Calc(bounds.X, y, bounds.Width);

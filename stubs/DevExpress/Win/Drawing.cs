@@ -362,16 +362,6 @@ namespace DevExpress.Utils.Drawing.Helpers
 
 namespace DevExpress.Utils.DPI
 {
-    /// <summary>Scales sizes from 96 DPI to the screen's DPI.</summary>
-    public partial class ScaleHelper
-    {
-        public ScaleHelper(SizeF scaleFactor) { ScaleFactor = scaleFactor; }
-        public static ScaleHelper Default { get; } = new ScaleHelper(new SizeF(DpiProvider.Default.DpiScaleFactor, DpiProvider.Default.DpiScaleFactor));
-        public SizeF ScaleFactor { get; }
-        public int ScaleHorizontal(int value) => (int)Math.Round(value * ScaleFactor.Width);
-        public int ScaleVertical(int value) => (int)Math.Round(value * ScaleFactor.Height);
-        public Size ScaleSize(Size size) => new Size(ScaleHorizontal(size.Width), ScaleVertical(size.Height));
-    }
     public enum DpiAwarenessKind { None = 0, Unaware = 1, System = 2, SystemAware = System, PerMonitor = 3, PerMonitorAware = PerMonitor, PerMonitorV2 = 4 }
 
     /// <summary>A scope in which the thread runs system-DPI aware; leaving it restores the thread's awareness

@@ -18,7 +18,6 @@ namespace DevExpress.XtraEditors
     public enum SplitPanelVisibility { Both, Panel1, Panel2 }
     public enum HighlightStyle { Default, Standard, Skinned }
     public enum TileItemContentAlignment { Default, TopLeft, TopCenter, TopRight, MiddleLeft, MiddleCenter, MiddleRight, BottomLeft, BottomCenter, BottomRight, Manual }
-    public enum HyperlinkLinkBehavior { Default, AlwaysUnderline, HoverUnderline, NeverUnderline }
 
     /// <summary>A combo box whose items carry a value, a description and an image index; EditValue is the item's value.</summary>
     public partial class ImageComboBoxEdit : ComboBoxEdit
@@ -75,7 +74,7 @@ namespace DevExpress.XtraEditors
     {
         public HyperlinkLabelControl() { Cursor = Cursors.Hand; ForeColor = SystemColors.HotTrack; }
         public LabelControlAppearanceObject AppearanceHovered { get; } = new LabelControlAppearanceObject();
-        public HyperlinkLinkBehavior LinkBehavior { get; set; }
+        public LinkBehavior LinkBehavior { get; set; }
         public bool LinkVisited { get; set; }
     }
     public partial class LabelControl
@@ -118,7 +117,15 @@ namespace DevExpress.XtraEditors
         public LineOrientation LineOrientation { get => lineOrientation; set { lineOrientation = value; Invalidate(); } }
         public Color LineColor { get; set; }
         public int LineThickness { get; set; } = 1;
-        public AutoSizeMode AutoSizeMode { get; set; } = AutoSizeMode.GrowOnly;
+        bool autoSizeMode;
+        /// <summary>On: the separator's thickness (its height, or a vertical line's width) follows the line and the padding.</summary>
+        [DefaultValue(false)]
+        public bool AutoSizeMode { get => autoSizeMode; set { autoSizeMode = value; if (value) Size = GetPreferredSize(Size.Empty); } }
+        protected override void OnLayout(LayoutEventArgs e)
+        {
+            base.OnLayout(e);
+            if (autoSizeMode && Size != GetPreferredSize(Size.Empty)) Size = GetPreferredSize(Size.Empty);
+        }
         bool IsVertical => lineOrientation == LineOrientation.Vertical || lineOrientation == LineOrientation.Auto && Height > Width;
         public override Size GetPreferredSize(Size proposedSize) =>
             IsVertical ? new Size(Padding.Horizontal + LineThickness, Height) : new Size(Width, Padding.Vertical + LineThickness);

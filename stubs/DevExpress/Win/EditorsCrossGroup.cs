@@ -1,7 +1,6 @@
 // Stand-in for DevExpress (WinForms part): the members and classes of the controls and editors (XtraEditors, XtraTab,
 // XtraTreeList, XtraGrid, Utils.Layout) whose types come from the look-and-feel, skin, gallery, flyout, HTML and data
 // parts of this stand-in (UserLookAndFeel, GalleryControl, FlyoutPanel, HtmlTemplate, SvgPalette, UnboundColumnType...).
-// DevExpress.csproj keeps this file out of the build until those parts are in; it then builds with the rest.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -29,6 +28,17 @@ namespace DevExpress.XtraEditors
     {
         UserLookAndFeel lookAndFeel;
         public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
+    }
+    public partial class PictureEdit : ISupportLookAndFeel
+    {
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
+        /// <summary>The editor's border (none, or the framed 3D/single border of a picture box).</summary>
+        public new BorderStyles BorderStyle
+        {
+            get => base.BorderStyle == System.Windows.Forms.BorderStyle.None ? BorderStyles.NoBorder : BorderStyles.Default;
+            set => base.BorderStyle = value == BorderStyles.NoBorder ? System.Windows.Forms.BorderStyle.None : System.Windows.Forms.BorderStyle.FixedSingle;
+        }
     }
     public partial class BaseStyleControl
     {
@@ -249,49 +259,8 @@ namespace DevExpress.XtraEditors.Repository
     }
 }
 
-namespace DevExpress.XtraEditors.Controls
-{
-    /// <summary>A list of the skins; picking one sets SelectedSkinName.</summary>
-    public partial class SkinPopupControlContainer : PopupContainerControl
-    {
-        readonly ListBox list = new ListBox { Dock = DockStyle.Fill, BorderStyle = System.Windows.Forms.BorderStyle.None, IntegralHeight = false };
-        string selected;
-        UserLookAndFeel lookAndFeel;
-        public SkinPopupControlContainer(object owner, bool showDefault)
-        {
-            foreach (object skin in (System.Collections.IEnumerable)DevExpress.Skins.SkinManager.Default.Skins) list.Items.Add(TypeDescriptor.GetProperties(skin)["SkinName"]?.GetValue(skin) ?? skin.ToString());
-            list.Click += (s, e) => { if (list.SelectedItem != null) SelectedSkinName = (string)list.SelectedItem; };
-            Controls.Add(list);
-        }
-        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
-        public virtual string SelectedSkinName { get => selected; set { selected = value; list.SelectedItem = value; } }
-    }
-}
-
 namespace DevExpress.XtraEditors.Internal
 {
-    /// <summary>The window a flyout panel is shown in, over its owner.</summary>
-    public partial class FlyoutPanelToolForm : Form
-    {
-        public FlyoutPanelToolForm(Control owner, FlyoutPanel flyout, FlyoutPanelOptions options)
-        {
-            Owner = owner; Flyout = flyout; Options = options;
-            FormBorderStyle = FormBorderStyle.None; ShowInTaskbar = false; StartPosition = FormStartPosition.Manual;
-        }
-        public new Control Owner { get; }
-        public FlyoutPanel Flyout { get; }
-        public FlyoutPanelOptions Options { get; }
-        protected virtual bool IsParentFormRequired => true;
-        protected virtual bool CanDisplayFlyout(Form ownerForm) => ownerForm != null && ownerForm.Visible;
-        /// <summary>Shows the panel's window over its owner when the owner's form allows it.</summary>
-        public void ShowFlyout()
-        {
-            var ownerForm = Owner?.FindForm();
-            if (IsParentFormRequired && ownerForm == null || !CanDisplayFlyout(ownerForm)) return;
-            if (Owner != null) Location = Owner.PointToScreen(Options?.Location ?? Point.Empty);
-            Show(ownerForm);
-        }
-    }
     public partial class InformationPanelToolForm : FlyoutPanelToolForm
     {
         public InformationPanelToolForm(Control owner, FlyoutPanel flyout, FlyoutPanelOptions options) : base(owner, flyout, options) { }
@@ -302,13 +271,8 @@ namespace DevExpress.XtraEditors.Internal
         public InformationPanel() { }
         public InformationPanel(InformationPanelInfo info) { Info = info; Text = info?.Caption; }
         public InformationPanelInfo Info { get; }
-        protected virtual FlyoutPanelToolForm CreateToolFormCore(Control owner, FlyoutPanel flyout, FlyoutPanelOptions options) => new InformationPanelToolForm(owner, flyout, options);
+        protected override FlyoutPanelToolForm CreateToolFormCore(Control owner, FlyoutPanel flyout, FlyoutPanelOptions options) => new InformationPanelToolForm(owner, flyout, options);
     }
-}
-
-namespace DevExpress.XtraEditors.ButtonPanel
-{
-    public delegate void ButtonEventHandler(object sender, DevExpress.XtraBars.Docking2010.ButtonEventArgs e);
 }
 
 namespace DevExpress.XtraTab

@@ -186,6 +186,13 @@ namespace DevExpress.XtraEditors.Mask
         public bool TryGetValue(string key, out object value) => values.TryGetValue(key, out value);
         public IEnumerator<KeyValuePair<string, object>> GetEnumerator() => values.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
+        /// <summary>The manager that applies the mask (its type and constructor); the designer lists the registered ones.</summary>
+        [TypeConverter("DevExpress.XtraEditors.Design.MaskManagerTypeConverter, DevExpress.Design")]
+        public DevExpress.Data.Mask.MaskManager.TypeInfo MaskManager
+        {
+            get => Get("MaskManager") as DevExpress.Data.Mask.MaskManager.TypeInfo;
+            set => Set("MaskManager", value);
+        }
         /// <summary>True when the owner's older mask properties set a mask these settings do not hold yet.</summary>
         public bool CanLoadMaskProperties() => Owner != null && !string.IsNullOrEmpty(Owner.Mask.EditMask) && Owner.Mask.MaskType != MaskType.None && !values.ContainsKey("mask");
         /// <summary>Brings the older mask properties (the mask and its kind) into these settings.</summary>

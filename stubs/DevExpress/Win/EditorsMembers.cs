@@ -3,6 +3,7 @@
 // picture values, bound checked lists, popup forms, input box arguments and scrolling options.
 using System;
 using System.Collections;
+using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.IO;
@@ -154,6 +155,19 @@ namespace DevExpress.XtraEditors
         public string CheckMember { get => checkMember; set { checkMember = value ?? ""; ApplyCheckMember(); } }
         public bool ShowFocusRect { get; set; } = true;
         public new event DevExpress.XtraEditors.Controls.ItemCheckEventHandler ItemCheck;
+        CheckedListBoxControlItemCollection items;
+        /// <summary>The items (CheckedListBoxItem objects, whose check state is the one the list shows).</summary>
+        public new CheckedListBoxControlItemCollection Items => items ?? (items = new CheckedListBoxControlItemCollection(this));
+        /// <summary>Radio: the items show as radio buttons (a single one checked).</summary>
+        public CheckStyles CheckStyle { get; set; }
+        internal void OnItemCheckStateSet(CheckedListBoxItem item)
+        {
+            int index = IsDisposed ? -1 : base.Items.IndexOf(item);
+            if (index < 0 || GetItemCheckState(index) == item.CheckState) return;
+            applying = true;
+            try { SetItemCheckState(index, item.CheckState); }
+            finally { applying = false; }
+        }
         public void CheckAll() { for (int i = 0; i < Items.Count; i++) SetItemChecked(i, true); }
         public void UnCheckAll() { for (int i = 0; i < Items.Count; i++) SetItemChecked(i, false); }
         bool applying;
@@ -161,7 +175,7 @@ namespace DevExpress.XtraEditors
         {
             if (checkMember.Length == 0) return;
             applying = true;
-            try { for (int i = 0; i < Items.Count; i++) if (Member(Items[i]) is PropertyDescriptor p && p.GetValue(Items[i]) is bool b) SetItemChecked(i, b); }
+            try { for (int i = 0; i < base.Items.Count; i++) if (Member(base.Items[i]) is PropertyDescriptor p && p.GetValue(base.Items[i]) is bool b) SetItemChecked(i, b); }
             finally { applying = false; }
         }
         PropertyDescriptor Member(object item) => item == null ? null : TypeDescriptor.GetProperties(item).Find(checkMember, true);
@@ -169,12 +183,63 @@ namespace DevExpress.XtraEditors
         void OnItemCheckCore(System.Windows.Forms.ItemCheckEventArgs e)
         {
             base.OnItemCheck(e);
+            if (e.Index >= 0 && e.Index < base.Items.Count && base.Items[e.Index] is CheckedListBoxItem item && item.CheckState != e.NewValue)
+            {
+                item.Owner = null;
+                item.CheckState = e.NewValue;
+                item.Owner = this;
+            }
             if (applying) return;
             if (e.NewValue == CheckState.Checked) { applying = true; try { UncheckOthers(e.Index); } finally { applying = false; } }
-            if (checkMember.Length > 0 && e.Index >= 0 && e.Index < Items.Count && Member(Items[e.Index]) is PropertyDescriptor p && !p.IsReadOnly)
-                p.SetValue(Items[e.Index], e.NewValue == CheckState.Checked);
+            if (checkMember.Length > 0 && e.Index >= 0 && e.Index < base.Items.Count && Member(base.Items[e.Index]) is PropertyDescriptor p && !p.IsReadOnly)
+                p.SetValue(base.Items[e.Index], e.NewValue == CheckState.Checked);
             ItemCheck?.Invoke(this, new DevExpress.XtraEditors.Controls.ItemCheckEventArgs(e.Index, e.NewValue));
         }
+    }
+
+    /// <summary>The items of a checked list box control, each a CheckedListBoxItem that keeps the list's check state.</summary>
+    public sealed class CheckedListBoxControlItemCollection : IEnumerable
+    {
+        readonly CheckedListBoxControl owner;
+        internal CheckedListBoxControlItemCollection(CheckedListBoxControl owner) { this.owner = owner; }
+        CheckedListBox.ObjectCollection Inner => ((CheckedListBox)owner).Items;
+        public int Count => Inner.Count;
+        public CheckedListBoxItem this[int index] => Inner[index] as CheckedListBoxItem;
+        public int IndexOf(object item) => Inner.IndexOf(item);
+        public int Add(object item) => Add(item, CheckState.Unchecked);
+        public int Add(object item, CheckState state)
+        {
+            var listItem = item as CheckedListBoxItem;
+            if (listItem != null) { listItem.Owner = null; listItem.CheckState = state; }
+            int index = Inner.Add(item, state);
+            if (listItem != null) listItem.Owner = owner;
+            return index;
+        }
+        public int Add(CheckedListBoxItem item, bool enabled) { item.Enabled = enabled; return Add(item, item.CheckState); }
+        public int Add(object value, string description, CheckState state, bool enabled)
+            => Add(new CheckedListBoxItem(value, description) { Enabled = enabled }, state);
+        public void AddRange(CheckedListBoxItem[] items) { foreach (var i in items) Add(i, i.CheckState); }
+        public void Remove(object item) { if (item is CheckedListBoxItem i) i.Owner = null; Inner.Remove(item); }
+        public void Clear()
+        {
+            foreach (var i in Inner.OfType<CheckedListBoxItem>()) i.Owner = null;
+            Inner.Clear();
+        }
+        /// <summary>The values of the checked items.</summary>
+        public List<object> GetCheckedValues()
+        {
+            var values = new List<object>();
+            for (int i = 0; i < Inner.Count; i++)
+                if (owner.GetItemCheckState(i) == CheckState.Checked) values.Add(Inner[i] is CheckedListBoxItem item ? item.Value : Inner[i]);
+            return values;
+        }
+        public IEnumerator GetEnumerator() => Inner.GetEnumerator();
+    }
+
+    public partial class PanelControl
+    {
+        /// <summary>Lays the panel's children out again (after one of them was shown or hidden).</summary>
+        public void LayoutChanged() => PerformLayout();
     }
 
     public partial class PopupBaseEdit
@@ -197,7 +262,7 @@ namespace DevExpress.XtraEditors
 
     public partial class XtraScrollableControl
     {
-        public DefaultBoolean AllowTouchScroll { get; set; }
+        public bool AllowTouchScroll { get; set; }
         /// <summary>True: the control scrolls to the control that gets the focus.</summary>
         public bool AlwaysScrollActiveControlIntoView { get; set; } = true;
         protected override Point ScrollToControl(Control activeControl) => AlwaysScrollActiveControlIntoView ? base.ScrollToControl(activeControl) : AutoScrollPosition;

@@ -1,6 +1,6 @@
 // Stand-in for DevExpress (WinForms part): smaller DevExpress.XtraEditors types the design-time code (006) uses: the font
 // behaviours of the project settings, the property picker drop-down, command notifications of view models, the settings
-// error service contract, the category attribute and the button-panel button contract.
+// error service contract, the category attribute, the button-panel button contract and the editors' localizer.
 using System;
 using System.ComponentModel;
 using System.Linq;
@@ -103,16 +103,6 @@ namespace DevExpress.XtraEditors.Registrator
     }
 }
 
-namespace DevExpress.XtraEditors.Popup
-{
-    /// <summary>The accessibility description of a popup editor.</summary>
-    public partial class PopupEditAccessible : Control.ControlAccessibleObject
-    {
-        public PopupEditAccessible(PopupBaseEdit edit) : base(edit) { }
-        public override AccessibleRole Role => AccessibleRole.ComboBox;
-    }
-}
-
 namespace DevExpress.XtraEditors.ViewInfo
 {
     /// <summary>What a popup gallery editor shows: its text and buttons.</summary>
@@ -133,23 +123,15 @@ namespace DevExpress.XtraEditors.Filtering
         public string Caption { get; }
         public Type ColumnType { get; }
     }
-    public partial class FilterColumnCollection : System.Collections.ObjectModel.Collection<FilterColumn>
+    /// <summary>The fields a filter can be built on; a field's caption is its display name in a filter's text.</summary>
+    public partial class FilterColumnCollection : System.Collections.ObjectModel.Collection<FilterColumn>, DevExpress.Data.Filtering.Helpers.IDisplayCriteriaGeneratorNamesSourcePathed
     {
         public FilterColumn this[string fieldName] => this.FirstOrDefault(c => c.FieldName == fieldName);
-    }
-}
-
-namespace DevExpress.XtraGrid.Repository
-{
-    public static class DPIAwareInvariants
-    {
-        /// <summary>The DPI the default images are for.</summary>
-        public const int DefaultDPI = 96;
-    }
-    /// <summary>An image set that has images for several DPI levels.</summary>
-    public interface ISupportsHighDPI
-    {
-        System.Collections.Generic.IEnumerable<int> GetSupportedDPIList();
+        string DevExpress.Data.Filtering.Helpers.IDisplayCriteriaGeneratorNamesSourcePathed.GetDisplayName(string propertyPath)
+        {
+            var column = this[propertyPath];
+            return column == null || string.IsNullOrEmpty(column.Caption) ? null : column.Caption;
+        }
     }
 }
 
@@ -164,6 +146,18 @@ namespace DevExpress.XtraEditors.Controls
     public class InvalidControlSettingsException : Exception
     {
         public InvalidControlSettingsException(string message) : base(message) { }
+    }
+    /// <summary>The texts of the editors, by id.</summary>
+    public enum StringId { FilterEmptyEnter }
+    /// <summary>The editors' localizer: Active is the one in use (the built-in English texts unless replaced).</summary>
+    public class Localizer : DevExpress.Utils.Localization.XtraLocalizer<StringId>
+    {
+        public static new DevExpress.Utils.Localization.XtraLocalizer<StringId> Active
+        {
+            get => DevExpress.Utils.Localization.XtraLocalizer<StringId>.Active ?? (DevExpress.Utils.Localization.XtraLocalizer<StringId>.Active = new Localizer());
+            set => DevExpress.Utils.Localization.XtraLocalizer<StringId>.Active = value;
+        }
+        protected override void PopulateStringTable() => AddString(StringId.FilterEmptyEnter, "<enter a value>");
     }
 }
 
@@ -199,10 +193,14 @@ namespace DevExpress.XtraTreeList.Nodes
     public partial class ImageNodeInfo
     {
         public ImageNodeInfo(string assemblyName, string shortAssemblyName, System.Collections.Generic.Dictionary<string, object> associatedImages)
-        { AssemblyName = assemblyName; ShortAssemblyName = shortAssemblyName; AssociatedImages = associatedImages; }
+        {
+            AssemblyName = assemblyName; ShortAssemblyName = shortAssemblyName;
+            AssociatedImages = new System.Collections.Generic.Dictionary<string, System.Collections.Generic.Dictionary<string, object>> { [shortAssemblyName ?? ""] = associatedImages };
+        }
         public string AssemblyName { get; }
         public string ShortAssemblyName { get; }
-        public System.Collections.Generic.Dictionary<string, object> AssociatedImages { get; }
+        /// <summary>The node's images (by resource name), under the name of the assembly that holds them.</summary>
+        public System.Collections.Generic.Dictionary<string, System.Collections.Generic.Dictionary<string, object>> AssociatedImages { get; }
     }
 }
 

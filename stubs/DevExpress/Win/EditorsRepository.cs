@@ -64,12 +64,20 @@ namespace DevExpress.XtraEditors.Controls
 
     public partial class CheckedListBoxItem
     {
+        public CheckedListBoxItem() : this(null, null) { }
+        public CheckedListBoxItem(object value) : this(value, null) { }
         public CheckedListBoxItem(object value, string description, CheckState checkState) : this(value, description) { CheckState = checkState; }
+        public bool Enabled { get; set; } = true;
     }
 
     public partial class RadioGroupItemCollection
     {
         public int Add(RadioGroupItem item) => List.Add(item);
+    }
+
+    public partial class ComboBoxItemCollection
+    {
+        public void AddRange(ICollection items) { foreach (var i in items) List.Add(i); }
     }
 
     /// <summary>The check box options: the glyph style and its size.</summary>

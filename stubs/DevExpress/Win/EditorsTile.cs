@@ -236,6 +236,8 @@ namespace DevExpress.XtraEditors
     {
         TileControlProperties Properties { get; }
         TileControlViewInfo ViewInfo { get; }
+        /// <summary>What the control's animations run on: the control that shows them.</summary>
+        DevExpress.Utils.Drawing.Animation.ISupportXtraAnimation AnimationHost { get; }
         void BeginUpdate();
         void EndUpdate();
         void OnPropertiesChanged();
@@ -355,9 +357,17 @@ namespace DevExpress.XtraEditors
                 return viewInfo;
             }
         }
+        public DevExpress.Utils.Drawing.Animation.ISupportXtraAnimation AnimationHost => new TileAnimationHost(this);
         public void BeginUpdate() => updates++;
         public void EndUpdate() { if (updates > 0 && --updates == 0) OnPropertiesChanged(); }
         public void OnPropertiesChanged() { if (updates == 0) { PerformLayout(); Invalidate(); } }
+    }
+    /// <summary>Animations of a tile control run while the control that shows it is on screen.</summary>
+    sealed class TileAnimationHost : DevExpress.Utils.Drawing.Animation.ISupportXtraAnimation
+    {
+        public TileAnimationHost(Control owner) { OwnerControl = owner; }
+        public bool CanAnimate => OwnerControl != null && OwnerControl.IsHandleCreated && OwnerControl.Visible;
+        public Control OwnerControl { get; }
     }
 }
 
@@ -406,6 +416,7 @@ namespace DevExpress.XtraGrid.Views.Tile
         DevExpress.XtraEditors.TileControlViewInfo viewInfo;
         public DevExpress.XtraEditors.ITileControl GetViewInfo() => this;
         public DevExpress.XtraEditors.TileControlViewInfo ViewInfo => viewInfo ?? (viewInfo = new DevExpress.XtraEditors.TileControlViewInfo(this));
+        public DevExpress.Utils.Drawing.Animation.ISupportXtraAnimation AnimationHost => new DevExpress.XtraEditors.TileAnimationHost(GridControl);
         public event MouseEventHandler MouseMove;
         public event MouseEventHandler MouseDown;
         public event MouseEventHandler MouseUp;

@@ -12,12 +12,6 @@ using DevExpress.XtraEditors.Controls;
 
 namespace DevExpress.XtraEditors
 {
-    public static class DXCursors
-    {
-        public static Cursor Hand => Cursors.Hand;
-        public static Cursor Default => Cursors.Default;
-    }
-
     /// <summary>What the image box's designer asks: where the placeholder's link is and whether a point hits it.</summary>
     public interface ISvgImageBox
     {
@@ -49,7 +43,7 @@ namespace DevExpress.XtraEditors
             base.OnMouseClick(e);
             if (e.Button == MouseButtons.Left && CheckHitInPlaceholderHyperlink(e.Location)) PlaceholderHyperlinkClick?.Invoke(this, EventArgs.Empty);
         }
-        protected override void OnMouseMove(MouseEventArgs e) { base.OnMouseMove(e); Cursor = CheckHitInPlaceholderHyperlink(e.Location) ? DXCursors.Hand : Cursors.Default; }
+        protected override void OnMouseMove(MouseEventArgs e) { base.OnMouseMove(e); Cursor = CheckHitInPlaceholderHyperlink(e.Location) ? DevExpress.Utils.Controls.DXCursors.Hand : Cursors.Default; }
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);
@@ -98,11 +92,6 @@ namespace DevExpress.XtraEditors.Internal
         public string Caption { get; }
         public string Description { get; }
         public bool AllowClose { get; }
-    }
-    public partial class FlyoutPanelOptions
-    {
-        public Point Location { get; set; }
-        public bool CloseOnOuterClick { get; set; } = true;
     }
 }
 
@@ -172,8 +161,23 @@ namespace DevExpress.XtraDataLayout
     /// <summary>A layout control whose items edit a data source's fields.</summary>
     public partial class DataLayoutControl : DevExpress.XtraLayout.LayoutControl
     {
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
+        public DataLayoutControl()
+        {
+            // The controls' appearance: its font goes to the controls the layout holds.
+            Appearance.Control.Changed += (s, e) => { foreach (Control c in Controls) ApplyControlAppearance(c); };
+            ControlAdded += (s, e) => ApplyControlAppearance(e.Control);
+        }
+        public LayoutAppearanceCollection Appearance { get; } = new LayoutAppearanceCollection();
         public object DataSource { get; set; }
+        void ApplyControlAppearance(Control control)
+        {
+            if (Appearance.Control.Options.UseFont) control.Font = Appearance.Control.Font;
+        }
+    }
+    /// <summary>The appearances of a layout control's parts.</summary>
+    public partial class LayoutAppearanceCollection
+    {
+        public AppearanceObject Control { get; } = new AppearanceObject();
     }
 
     /// <summary>A property grid with the settings the look-and-feel editor uses.</summary>

@@ -37,6 +37,9 @@ namespace DevExpress.XtraEditors.ViewInfo
 
 namespace DevExpress.XtraEditors.Drawing
 {
+    /// <summary>The painter a button editor is registered with; the stand-in's editors are Windows Forms controls that
+    /// draw themselves, so it draws nothing of its own.</summary>
+    public partial class ButtonEditPainter { }
     /// <summary>Draws a label: its background, then its text.</summary>
     public partial class LabelControlObjectPainter
     {

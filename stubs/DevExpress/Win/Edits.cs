@@ -728,6 +728,7 @@ namespace DevExpress.XtraEditors
         }
         public object EditValue
         {
+            get => selectedIndex >= 0 && selectedIndex < item.Items.Count ? item.Items[selectedIndex].Value : null;
             set => SelectedIndex = item.Items.GetItemIndexByValue(value);
         }
         void Build()
@@ -783,7 +784,7 @@ namespace DevExpress.XtraEditors
             if (DrawItem != null && e.Index >= 0)
             {
                 var a = new AppearanceObject();
-                var item = Items[e.Index];
+                var item = base.Items[e.Index];
                 DrawItem(this, new ListBoxDrawItemEventArgs(a, item is CheckedListBoxItem c ? c.Value : item));
                 if (!a.ForeColor.IsEmpty) { base.OnDrawItem(new DrawItemEventArgs(e.Graphics, e.Font, e.Bounds, e.Index, e.State, a.ForeColor, e.BackColor)); return; }
             }

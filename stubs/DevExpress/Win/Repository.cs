@@ -129,10 +129,13 @@ namespace DevExpress.XtraEditors.Controls
     /// <summary>An item of a checked list (check box list or checked combo box).</summary>
     public partial class CheckedListBoxItem
     {
+        CheckState checkState;
         public CheckedListBoxItem(object value, string description) { Value = value; Description = description; }
         public object Value { get; set; }
         public string Description { get; set; }
-        public CheckState CheckState { get; set; }
+        /// <summary>The item's check state; in a checked list box control, the check box the list shows.</summary>
+        public CheckState CheckState { get => checkState; set { checkState = value; Owner?.OnItemCheckStateSet(this); } }
+        internal DevExpress.XtraEditors.CheckedListBoxControl Owner { get; set; }
         public override string ToString() => Description ?? Convert.ToString(Value);
     }
     public partial class CheckedListBoxItemCollection : CollectionBase

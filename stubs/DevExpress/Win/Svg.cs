@@ -244,7 +244,7 @@ namespace DevExpress.Utils.Svg
         public static SvgBitmap FromFile(string path) => new SvgBitmap(SvgImage.FromFile(path));
         public static SvgBitmap FromStream(Stream stream) => new SvgBitmap(SvgImage.FromStream(stream));
         public Image Render(ISvgPaletteProvider palette) => SvgImage?.Render(palette);
-        public Image Render(Size? size, ISvgPaletteProvider palette, DefaultBoolean highQuality, DefaultBoolean useSvgSize) => SvgImage?.Render(size, palette, highQuality, useSvgSize);
+        public Image Render(Size? size, ISvgPaletteProvider palette, DefaultBoolean highQuality = DefaultBoolean.Default, DefaultBoolean useSvgSize = DefaultBoolean.Default) => SvgImage?.Render(size, palette, highQuality, useSvgSize);
     }
 
     /// <summary>The key of a palette of a skin: its index and name (two keys of one name are one palette).</summary>
@@ -262,6 +262,43 @@ namespace DevExpress.Utils.Svg
     {
         public SvgCustomPaletteKey(int index, string name, string skinName) : base(index, name) { SkinName = skinName; }
         public string SkinName { get; }
+        public override bool Equals(object obj) => obj is SvgCustomPaletteKey k && k.Name == Name && k.SkinName == SkinName;
+        public override int GetHashCode() => base.GetHashCode() ^ (SkinName ?? "").GetHashCode();
+    }
+    /// <summary>The custom palettes of skins (as the application's settings keep them): each palette's colours by
+    /// palette name and skin. Written to XML as &lt;Palette Name= SkinName=&gt; elements of &lt;Color Name= Value=&gt;.</summary>
+    public partial class CustomPaletteCollection : System.Xml.Serialization.IXmlSerializable
+    {
+        public Dictionary<SvgCustomPaletteKey, SvgPalette> Palettes { get; } = new Dictionary<SvgCustomPaletteKey, SvgPalette>();
+        System.Xml.Schema.XmlSchema System.Xml.Serialization.IXmlSerializable.GetSchema() => null;
+        void System.Xml.Serialization.IXmlSerializable.WriteXml(System.Xml.XmlWriter writer)
+        {
+            foreach (var entry in Palettes)
+            {
+                writer.WriteStartElement("Palette");
+                writer.WriteAttributeString("Name", entry.Key.Name ?? "");
+                writer.WriteAttributeString("SkinName", entry.Key.SkinName ?? "");
+                foreach (var color in entry.Value.Colors)
+                {
+                    writer.WriteStartElement("Color");
+                    writer.WriteAttributeString("Name", color.Name);
+                    writer.WriteAttributeString("Value", ColorTranslator.ToHtml(color.Value));
+                    writer.WriteEndElement();
+                }
+                writer.WriteEndElement();
+            }
+        }
+        void System.Xml.Serialization.IXmlSerializable.ReadXml(System.Xml.XmlReader reader)
+        {
+            var root = (XElement)XNode.ReadFrom(reader);
+            foreach (var element in root.Elements("Palette"))
+            {
+                var palette = new SvgPalette();
+                foreach (var color in element.Elements("Color"))
+                    palette.Add((string)color.Attribute("Name"), ColorTranslator.FromHtml((string)color.Attribute("Value")));
+                Palettes[new SvgCustomPaletteKey(-1, (string)element.Attribute("Name"), (string)element.Attribute("SkinName"))] = palette;
+            }
+        }
     }
     public partial class SvgColor
     {

@@ -96,7 +96,7 @@ namespace DevExpress.Utils.Layout
     }
 
     /// <summary>The rows or columns of a panel; every change lays the panel out again.</summary>
-    public abstract class TablePanelEntityCollection<T> : CollectionBase where T : TablePanelEntity
+    public abstract class TablePanelEntityCollection<T> : CollectionBase, DevExpress.Utils.Base.IXtraCollection where T : TablePanelEntity
     {
         readonly TablePanel owner;
         protected TablePanelEntityCollection(TablePanel owner) { this.owner = owner; }
@@ -116,6 +116,8 @@ namespace DevExpress.Utils.Layout
             InnerList.Insert(Math.Max(0, Math.Min(newIndex, InnerList.Count)), e);
             owner.PerformLayout();
         }
+        public bool IsFirstItem(object item) => Count > 0 && List[0] == item;
+        public bool IsLastItem(object item) => Count > 0 && List[Count - 1] == item;
         protected override void OnValidate(object value)
         {
             if (!(value is T)) throw new ArgumentException("The item must be a " + typeof(T).Name + ".");
@@ -232,6 +234,32 @@ namespace DevExpress.Utils.Layout
         protected XtraLayoutPanelBase() { SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); }
         [DefaultValue(false)]
         public bool UseSkinIndents { get; set; }
+        AppearanceObject appearance;
+        /// <summary>The panel's appearance: its font and colours are the panel's own.</summary>
+        public AppearanceObject Appearance
+        {
+            get
+            {
+                if (appearance == null)
+                {
+                    appearance = new AppearanceObject();
+                    appearance.Changed += (s, e) =>
+                    {
+                        if (appearance.Options.UseFont) Font = appearance.Font;
+                        if (!appearance.BackColor.IsEmpty) BackColor = appearance.BackColor;
+                        if (!appearance.ForeColor.IsEmpty) ForeColor = appearance.ForeColor;
+                    };
+                }
+                return appearance;
+            }
+        }
+        /// <summary>The colour the panel shows behind its children: its own, or (when transparent) its parent's.</summary>
+        public Color GetBackColor()
+        {
+            for (Control c = this; c != null; c = c.Parent)
+                if (c.BackColor.A == 255) return c.BackColor;
+            return SystemColors.Control;
+        }
         /// <summary>Scales values by the screen's DPI.</summary>
         protected DevExpress.XtraEditors.ScaleHelper ScaleDPI => new DevExpress.XtraEditors.ScaleHelper(DevExpress.XtraEditors.ScaleHelper.ScaleFactor);
         /// <summary>While the controls are locked, adding or moving children does not lay the panel out.</summary>

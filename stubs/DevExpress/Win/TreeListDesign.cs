@@ -1,7 +1,7 @@
 // Stand-in for DevExpress (WinForms part): the DevExpress.XtraTreeList members the design-time code (006) uses besides
 // those the VB parts use: a tree bound to a list (KeyFieldName/ParentFieldName/RootValue, kept in step with the list's
 // changes) or built by the virtual-tree events, focus by node, node records, column sorting, the node style and state
-// image events, the tree-list lookup editor, and a mouse drag controller for drag-and-drop between controls.
+// image events and the tree-list lookup editor.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -386,58 +386,3 @@ namespace DevExpress.XtraEditors.Controls
     public delegate void CustomDisplayTextEventHandler(object sender, CustomDisplayTextEventArgs e);
 }
 
-namespace DevExpress.XtraTreeList
-{
-    /// <summary>What a drag controller asks of its owner: where the drag would drop, the feedback, whether it may drop, the drop.</summary>
-    public interface IXtraDragControllerClient<TDragObject>
-    {
-        void CalcDragObject(Point point, TDragObject dragObject);
-        void GiveFeedback(TDragObject dragObject);
-        bool AllowDragDrop(TDragObject dragObject);
-        void DoDragDrop(TDragObject dragObject);
-    }
-
-    /// <summary>Drags an object with the mouse over a control: DoDragDrop starts it, moves recalculate the target (through
-    /// the client), the button's release drops it where the client allows.</summary>
-    public abstract class XtraDragController<TControl, TDragObject> where TControl : Control where TDragObject : class, new()
-    {
-        readonly IXtraDragControllerClient<TDragObject> client;
-        TDragObject dragObject;
-        Cursor cursorBefore;
-        protected XtraDragController(TControl control, IXtraDragControllerClient<TDragObject> client) { Control = control; this.client = client; }
-        protected TControl Control { get; }
-        public bool IsInDragging => dragObject != null;
-        protected TDragObject DragObject => dragObject;
-        /// <summary>Starts dragging the object; the control captures the mouse until the button is released.</summary>
-        public void DoDragDrop(TDragObject dragObject)
-        {
-            this.dragObject = dragObject ?? new TDragObject();
-            cursorBefore = Control.Cursor;
-            Control.Capture = true;
-        }
-        public bool IsDragDropAllowed() => dragObject != null && client.AllowDragDrop(dragObject);
-        public void OnMouseDown(MouseEventArgs e) { if (IsInDragging && e.Button != MouseButtons.Left) Cancel(); }
-        public void OnMouseMove(MouseEventArgs e)
-        {
-            if (!IsInDragging) return;
-            client.CalcDragObject(e.Location, dragObject);
-            client.GiveFeedback(dragObject);
-            InvalidateControls();
-        }
-        public void OnMouseUp(MouseEventArgs e)
-        {
-            if (!IsInDragging) return;
-            var d = dragObject;
-            try { client.CalcDragObject(e.Location, d); if (client.AllowDragDrop(d)) client.DoDragDrop(d); }
-            finally { Cancel(); }
-        }
-        void Cancel()
-        {
-            dragObject = null;
-            Control.Capture = false;
-            Control.Cursor = cursorBefore;
-            InvalidateControls();
-        }
-        protected virtual void InvalidateControls() => Control.Invalidate();
-    }
-}

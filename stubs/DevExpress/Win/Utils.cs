@@ -518,7 +518,10 @@ namespace DevExpress.Utils
             => Image ?? ImageCollection.GetImageListImage(Images, ImageIndex) ?? SvgImage?.Render(SvgImageSize.IsEmpty ? (Size?)null : SvgImageSize, palette, DefaultBoolean.Default, DefaultBoolean.Default);
         /// <summary>The image as a skin shows it (an SVG image in the palette of the skin).</summary>
         public Image GetImage(DevExpress.Skins.ISkinProvider skinProvider)
-            => GetImage(SvgImage == null ? null : DevExpress.Utils.Svg.SvgPaletteHelper.GetSvgPalette(skinProvider, DevExpress.Utils.Drawing.ObjectState.Normal));
+            => GetImage(skinProvider, DevExpress.Utils.Drawing.ObjectState.Normal);
+        /// <summary>The image as a skin shows it in a state (an SVG image in the skin's palette for that state).</summary>
+        public Image GetImage(DevExpress.Skins.ISkinProvider skinProvider, DevExpress.Utils.Drawing.ObjectState state)
+            => GetImage(SvgImage == null ? null : DevExpress.Utils.Svg.SvgPaletteHelper.GetSvgPalette(skinProvider, state));
         public override string ToString() => Image != null || SvgImage != null ? "(Image)" : "(none)";
     }
 
@@ -546,11 +549,18 @@ namespace DevExpress.Utils
     public partial class ContextButton : ContextItem { }
 
     /// <summary>Named appearances (of a control's parts).</summary>
+    /// <summary>Appearances by name (a control's named appearances).</summary>
     public partial class BaseAppearanceCollection
     {
         public System.Collections.Hashtable Names { get; } = new System.Collections.Hashtable();
-        public void AddAppearance(string name, AppearanceObject appearance) => Names[name] = appearance;
         public AppearanceObject GetAppearance(string name) => Names[name] as AppearanceObject;
+        /// <summary>A name must be given and not be taken yet.</summary>
+        protected void ValidateAppearanceName(string name)
+        {
+            if (string.IsNullOrEmpty(name)) throw new ArgumentException("An appearance needs a name.", nameof(name));
+            if (Names.ContainsKey(name)) throw new ArgumentException("There is an appearance named '" + name + "' already.", nameof(name));
+        }
+        protected void InitAppearance(AppearanceObject appearance, string name) => Names[name] = appearance;
     }
     public partial class ContextItemCollectionOptions
     {
@@ -651,6 +661,56 @@ namespace DevExpress.Utils
         }
     }
     public partial class FlyoutPanelControl : DevExpress.XtraEditors.PanelControl { }
+
+    /// <summary>The clipboard, where a failure to reach it (another program holds it) is no error.</summary>
+    public sealed class SafeClipboardWin
+    {
+        public static SafeClipboardWin Instance { get; } = new SafeClipboardWin();
+        SafeClipboardWin() { }
+        public bool SetText(string text)
+        {
+            if (string.IsNullOrEmpty(text)) return false;
+            try { Clipboard.SetText(text); return true; }
+            catch (System.Runtime.InteropServices.ExternalException) { return false; }
+            catch (System.Threading.ThreadStateException) { return false; }
+        }
+    }
+    /// <summary>A new empty folder in the temporary folder, deleted with what it holds when disposed.</summary>
+    public sealed class TempFolder : IDisposable
+    {
+        public TempFolder()
+        {
+            Path = System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(Path);
+        }
+        public string Path { get; }
+        public void Dispose()
+        {
+            try { if (Directory.Exists(Path)) Directory.Delete(Path, true); }
+            catch (IOException) { }
+            catch (UnauthorizedAccessException) { }
+        }
+    }
+    public static class ResourceReaderExtensions
+    {
+        /// <summary>Each resource of the reader as its key and a stream of its data (stream and byte-array resources).</summary>
+        public static void ForEachResource(this System.Resources.ResourceReader reader, Action<string, Stream> action)
+            => ForEachResource(reader, key => true, action);
+        /// <summary>The resources whose key the filter takes; the others are not read.</summary>
+        public static void ForEachResource(this System.Resources.ResourceReader reader, Func<string, bool> filter, Action<string, Stream> action)
+        {
+            var entries = reader.GetEnumerator();
+            while (entries.MoveNext())
+            {
+                var key = entries.Key as string;
+                if (key == null || !filter(key)) continue;
+                var value = entries.Value;
+                var stream = value as Stream ?? (value is byte[] bytes ? new MemoryStream(bytes) : null);
+                if (stream == null) continue;
+                using (stream) action(key, stream);
+            }
+        }
+    }
 }
 
 namespace DevExpress.Utils.Controls
