@@ -1,6 +1,6 @@
 // The namespaces below are imported by 006's files (a using directive each) but hold none of the
-// types these files use: in the full design-time assembly they held other designers, which are not
-// in this repository. Each is declared here so that the directives name a namespace that exists.
+// types these files use: in the full products they held other designers and run-time types, which are
+// not in this repository. Each is declared here so that the directives name a namespace that exists.
 namespace DevExpress.Utils.Design.Images { static class ImportedNamespace { } }
 namespace DevExpress.Utils.Design.Drawing { static class ImportedNamespace { } }
 namespace DevExpress.Utils.Design.Serialization { static class ImportedNamespace { } }
@@ -9,8 +9,33 @@ namespace DevExpress.Utils.Design.DataAccess { static class ImportedNamespace { 
 namespace DevExpress.Utils.Design.ImageTypeEditors.Quick { static class ImportedNamespace { } }
 namespace DevExpress.Utils.Design.ImageTypeEditors.Presentation { static class ImportedNamespace { } }
 namespace DevExpress.Utils.DesignUtils { static class ImportedNamespace { } }
-namespace DevExpress.Utils.Layout.Designer { static class ImportedNamespace { } }
-namespace DevExpress.Utils.Behaviors.DesignTime { static class ImportedNamespace { } }
-namespace DevExpress.XtraBars.Designer { static class ImportedNamespace { } }
 namespace DevExpress.XtraEditors.Mask.Design { static class ImportedNamespace { } }
 namespace XtraToolbox.TemplateGallery { static class ImportedNamespace { } }
+namespace DevExpress.Design.CodeParser { static class ImportedNamespace { } }
+namespace DevExpress.Design.DataAccess.Xpo { static class ImportedNamespace { } }
+namespace DevExpress.Design.ManagerDataServices { static class ImportedNamespace { } }
+namespace DevExpress.Design.SmartTags { static class ImportedNamespace { } }
+namespace DevExpress.Design.Svg.Dialogs { static class ImportedNamespace { } }
+namespace DevExpress.Design.Tag { static class ImportedNamespace { } }
+namespace DevExpress.Design.VS { static class ImportedNamespace { } }
+namespace DevExpress.CodeParser { static class ImportedNamespace { } }
+namespace DevExpress.Data.Xpo { static class ImportedNamespace { } }
+namespace DevExpress.Developer.Components.Utils { static class ImportedNamespace { } }
+namespace DevExpress.Dialogs.Core.Items.ThumbnailProviding { static class ImportedNamespace { } }
+namespace DevExpress.Internal { static class ImportedNamespace { } }
+namespace DevExpress.Utils.Frames { static class ImportedNamespace { } }
+namespace DevExpress.Utils.Images { static class ImportedNamespace { } }
+namespace DevExpress.Utils.Localization.Internal { static class ImportedNamespace { } }
+namespace DevExpress.Utils.MVVM.UI { static class ImportedNamespace { } }
+namespace DevExpress.Utils.Native { static class ImportedNamespace { } }
+namespace DevExpress.Utils.ParametersForm { static class ImportedNamespace { } }
+namespace DevExpress.Utils.Serializing.Helpers { static class ImportedNamespace { } }
+namespace DevExpress.Utils.Text { static class ImportedNamespace { } }
+namespace DevExpress.Utils.UI { static class ImportedNamespace { } }
+namespace DevExpress.Utils.UI.Internal { static class ImportedNamespace { } }
+namespace DevExpress.UtilsEditors.Drawing { static class ImportedNamespace { } }
+namespace DevExpress.Xml.Internal { static class ImportedNamespace { } }
+namespace DevExpress.XtraDialogs { static class ImportedNamespace { } }
+namespace DevExpress.XtraEditors.Menu { static class ImportedNamespace { } }
+namespace DevExpress.XtraEditors.Palette { static class ImportedNamespace { } }
+namespace DevExpress.XtraGrid.Repository { static class ImportedNamespace { } }

@@ -1,5 +1,6 @@
 using System;
 using DevExpress.Design.Metadata;
+using DevExpress.Developer.Components.Utils;
 using core = DevExpress.Design.Metadata;
 
 namespace DevExpress.Design.DataAccess {

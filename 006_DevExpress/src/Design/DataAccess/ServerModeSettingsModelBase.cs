@@ -1,3 +1,4 @@
+using DevExpress.Developer.Components.Utils;
 
 namespace DevExpress.Design.DataAccess {
     using ElementInfo = Metadata.IDataSourceElementInfo;

@@ -1,7 +1,11 @@
 using System;
 using System.Collections.Generic;
 using System.ComponentModel.Design;
+using DevExpress.CodeParser;
+using DevExpress.Data.Xpo;
+using DevExpress.Design.DataAccess.Xpo;
 using DevExpress.Design.Metadata;
+using DevExpress.Developer.Components.Utils;
 using DevExpress.Entity.Design.Metadata;
 using core = DevExpress.Design.Metadata;
 

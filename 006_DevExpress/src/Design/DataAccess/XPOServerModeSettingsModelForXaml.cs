@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using DevExpress.Data.Xpo;
 using DevExpress.Entity.Design.Metadata;
 using core = DevExpress.Design.Metadata;
 

@@ -1,6 +1,8 @@
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.Linq;
+using DevExpress.Data.Xpo;
+using DevExpress.Design.DataAccess.Xpo;
 using DevExpress.Design.Metadata;
 using DevExpress.Entity.Design.Metadata;
 using DevExpress.Utils;
