@@ -62,6 +62,19 @@ namespace DevExpress.LookAndFeel.DesignService {
 		}
 	}
 	/// <summary>
+	/// The look and feel a designer draws its own parts in: the one the host's look-and-feel service sets up (the
+	/// IDE's), else the default one.
+	/// </summary>
+	public static class LookAndFeelProviderHelper {
+		public static UserLookAndFeel GetLookAndFeel(IServiceProvider serviceProvider) {
+			var service = serviceProvider == null ? null : serviceProvider.GetService(typeof(DevExpress.Utils.ILookAndFeelService)) as DevExpress.Utils.ILookAndFeelService;
+			if(service == null) return UserLookAndFeel.Default;
+			var lookAndFeel = new UserLookAndFeel(null);
+			service.InitializeRootLookAndFeel(lookAndFeel);
+			return lookAndFeel;
+		}
+	}
+	/// <summary>
 	/// A designer window drawn with the design-time skin.
 	/// </summary>
 	public class XtraDesignForm : DevExpress.XtraEditors.XtraForm {

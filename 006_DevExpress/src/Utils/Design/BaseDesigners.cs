@@ -70,6 +70,7 @@ namespace DevExpress.Utils.Design {
 	/// </summary>
 	public class XtraScrollableControlDesigner : BaseScrollableControlDesigner {
 		protected virtual bool UseVerbsAsActionList { get { return false; } }
+		protected ISelectionService SelectionService { get { return GetService(typeof(ISelectionService)) as ISelectionService; } }
 		public override DesignerActionListCollection ActionLists {
 			get { return UseVerbsAsActionList ? new DesignerActionListCollection() : base.ActionLists; }
 		}

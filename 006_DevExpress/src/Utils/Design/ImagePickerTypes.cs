@@ -324,6 +324,26 @@ namespace DevExpress.Utils.Design {
 		public string AssemblyName { get; private set; }
 		public string ManifestResourceName { get; private set; }
 	}
+	/// <summary>
+	/// A vector image embedded in an assembly the project references.
+	/// </summary>
+	public class ProjectReferenceSvgImageInfo : SvgImageInfo, IProjectReferenceImageInfo<object> {
+		public ProjectReferenceSvgImageInfo(string name, SvgBitmap image, string assemblyName, string manifestResourceName)
+			: base(name ?? Path.GetFileNameWithoutExtension(manifestResourceName ?? string.Empty), image) {
+			AssemblyName = assemblyName;
+			ManifestResourceName = manifestResourceName;
+		}
+		public string AssemblyName { get; private set; }
+		public string ManifestResourceName { get; private set; }
+	}
+	/// <summary>
+	/// An image of the project's resources as the image editors list it: its resource key and the image (a
+	/// bitmap or a vector image).
+	/// </summary>
+	public interface IVsProjectImage {
+		string Key { get; }
+		object Image { get; }
+	}
 	public class DXGallerySvgImageInfo : SvgImageInfo, IDXGalleryImageInfo<object> {
 		public DXGallerySvgImageInfo(string name, SvgBitmap image, string uri) : base(name, image) {
 			Uri = uri;

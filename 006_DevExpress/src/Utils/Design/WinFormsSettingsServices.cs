@@ -10,6 +10,17 @@ namespace DevExpress.Utils.Design {
 	/// </summary>
 	public enum WinFormsSettingsViewKind { EmptyView, DetailView }
 	/// <summary>
+	/// Whether the settings page edits the project's settings (Default), edits settings the user changed (Custom),
+	/// or is read-only (Disabled: a debugger is attached or the app.config cannot be read).
+	/// </summary>
+	public enum WinFormsSettingsViewControllerStatus { Default, Custom, Disabled }
+	/// <summary>
+	/// The skins the settings page offers.
+	/// </summary>
+	public interface ISkinStorageService {
+		SkinItemCollection EnumerateSkins();
+	}
+	/// <summary>
 	/// The DevExpress settings of a project's app.config: the values of its setting keys and the
 	/// custom skin palettes. An empty document stands for a project without an app.config.
 	/// </summary>

@@ -1,0 +1,85 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.ComponentModel.Design;
+using System.Linq;
+using System.Reflection;
+using System.Resources;
+using System.Text;
+using DevExpress.VisualStudioInterop;
+using DevExpress.VisualStudioInterop.Base;
+
+namespace DevExpress.Utils.Design {
+	/// <summary>
+	/// Finds a project's image resources: the entries of its resource files (.resx, not a form's own) whose value
+	/// is of the type asked for (an image, or a vector image), each as its resource name with the full name of the
+	/// resources class that gives it (the root namespace and the file's path, e.g. "App.Properties.Resources").
+	/// </summary>
+	public class ImageResearcher {
+		readonly IProject project;
+		readonly IServiceProvider serviceProvider;
+		readonly string typeFullName;
+		public ImageResearcher(IProject project, IServiceProvider serviceProvider, string typeFullName) {
+			this.project = project;
+			this.serviceProvider = serviceProvider;
+			this.typeFullName = typeFullName;
+			ImageResourceCollection = new List<KeyValuePair<string, string>>();
+		}
+		public List<KeyValuePair<string, string>> ImageResourceCollection { get; private set; }
+		public void Refresh() {
+			ImageResourceCollection.Clear();
+			if(project == null) return;
+			var host = serviceProvider == null ? null : serviceProvider.GetService(typeof(IDesignerHost)) as IDesignerHost;
+			string rootNamespace = DTEHelper.GetPropertyValue(project, "RootNamespace");
+			Type wanted = FindType(typeFullName);
+			foreach(var resx in project.Tools.GetProjectResXFileNames(host)) {
+				string className = (string.IsNullOrEmpty(rootNamespace) ? string.Empty : rootNamespace + ".") + GetClassName(resx.Key);
+				using(var reader = new ResXResourceReader(resx.Value) { UseResXDataNodes = true }) {
+					foreach(DictionaryEntry entry in reader) {
+						var node = (ResXDataNode)entry.Value;
+						if(IsWanted(node.GetValueTypeName((ITypeResolutionService)null), wanted))
+							ImageResourceCollection.Add(new KeyValuePair<string, string>(node.Name, className));
+					}
+				}
+			}
+		}
+		bool IsWanted(string valueTypeName, Type wanted) {
+			if(string.IsNullOrEmpty(typeFullName)) return true;
+			string name = (valueTypeName ?? string.Empty).Split(',')[0].Trim();
+			if(name == typeFullName) return true;
+			Type valueType = FindType(name);
+			return wanted != null && valueType != null && wanted.IsAssignableFrom(valueType);
+		}
+		static Type FindType(string fullName) {
+			if(string.IsNullOrEmpty(fullName)) return null;
+			return Type.GetType(fullName, false) ?? AppDomain.CurrentDomain.GetAssemblies().Select(a => a.GetType(fullName, false)).FirstOrDefault(t => t != null);
+		}
+		/// <summary>
+		/// "Properties\Resources.resx" gives "Properties.Resources"; a VB project's "My Project" folder gives
+		/// "My.Resources".
+		/// </summary>
+		static string GetClassName(string relativePath) {
+			var name = new StringBuilder(relativePath);
+			name.Replace('\\', '.').Replace('/', '.').Replace("My Project", "My.Resources").Replace(" ", string.Empty);
+			return System.IO.Path.GetFileNameWithoutExtension(name.ToString());
+		}
+	}
+	/// <summary>
+	/// The name a referenced assembly's images are listed under: its simple name.
+	/// </summary>
+	public static class ImageCollectionAssemblyLoadHelper {
+		public static string GetActualAssemblyName(Assembly assembly) {
+			return assembly == null ? null : assembly.GetName().Name;
+		}
+	}
+	/// <summary>
+	/// The site of an object a smart tag or editor works on: the component's own site.
+	/// </summary>
+	public static class SmartTagHelper {
+		public static ISite GetSite(object instance) {
+			var component = instance as IComponent;
+			return component == null ? null : component.Site;
+		}
+	}
+}
