@@ -1,3 +1,4 @@
+using DevExpress.LookAndFeel;
 using DevExpress.LookAndFeel.Design;
 using System;
 using DevExpress.VisualStudioInterop.Base;

@@ -17,7 +17,7 @@ namespace DevExpress.Utils.Design {
     /// </summary>
     public class DeliveredResourceInfoWithType : IDisposable {
         public DeliveredResourceInfoWithType(DeliveredResourceInfo info) : this(SafeTypeResolver.GetKnownUserType(info.ItemTypeName, false), info.ValidIdentifier, info.FilePath, info.ImageData) { } 
-        public DeliveredResourceInfoWithType(Type itemType, string validIdentifier, string filePath, byte[] image) {
+        public DeliveredResourceInfoWithType(Type itemType, string validIdentifier, string filePath, byte[] image = null) {
             ItemType = itemType;
             ValidIdentifier = validIdentifier;
             FilePath = filePath;

@@ -17,6 +17,7 @@ using System.Drawing;
 using System.Windows.Forms;
 
 using DevExpress.XtraEditors;
+using DevExpress.XtraEditors.Repository;
 
 
 namespace DevExpress.Utils.Design {

@@ -95,7 +95,7 @@ namespace DevExpress.Utils.Design
 			return string.Empty;
 		}
 		protected override object[] GetItems(object editValue) {
-			Utils.Images images = editValue as Utils.Images;
+			ImageCollectionImages images = editValue as ImageCollectionImages;
 			if (images != null) {
 				// This cast assumes InnerImages is a List of ImageInfo; another list type would
 				// throw here.

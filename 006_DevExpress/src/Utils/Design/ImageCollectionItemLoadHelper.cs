@@ -127,7 +127,7 @@ namespace DevExpress.Utils.Design {
             var imageInstance = new object();
 
             using(var uiWrapper = new SvgResourcePickerUIWrapper(imageInstance, imageType, context.DescriptorContext)) {
-                var options = new SvgImageCollectionPickerFormOptions(isForProjectResources: false, allowGalleryItems: true, previewSize: null, useAdaptiveLayoutForPreview: false);
+                var options = new SvgImageCollectionPickerFormOptions(false, true, null, false);
                 using(var form = ImageEditorFactory.Store(ImageCollectionItemKind.Svg).CreateForm(context.DescriptorContext, options, imageType, imageInstance, uiWrapper)) {
                     imageInfos = null;
                     form.InitServices(context.DescriptorContext, uiWrapper);

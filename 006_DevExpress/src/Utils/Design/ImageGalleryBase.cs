@@ -360,14 +360,14 @@ namespace DevExpress.Utils.Design {
 			return IsMatchBySize(gi) && IsMatchByType(gi);
 		}
 		protected bool IsMatchBySize(DXImageGalleryItem gi) {
-			if (gi.ItemSize == ItemSize.Small) {
+			if (gi.ItemSize == DXImageGalleryItemSize.Small) {
 				return Options.UseSmallImages;
 			}
 			return Options.UseLargeImages;
 		}
 		#endregion
 		#region EventsHandlers
-		void OnCategoryItemCheck(object sender, ItemCheckEventArgs e) {
+		void OnCategoryItemCheck(object sender, XtraEditors.Controls.ItemCheckEventArgs e) {
 			// Row 0 is Select All and holds no category, so it must never reach the cast below. In
 			// search mode the category groups stay hidden and only the search result is rebuilt.
 			if (IsSearchMode || e.Index == 0) {

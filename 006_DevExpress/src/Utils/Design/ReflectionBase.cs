@@ -33,7 +33,7 @@ namespace DevExpress.Utils.Design
 		  // An empty Type array selects the parameterless overload.
 		  return CreateDelegate<T>(sourceType, source, methodName, new Type[0]);
 		}
-		protected T CreateDelegate<T>(string methodName, Type[] types) {
+		protected T CreateDelegate<T>(string methodName, params Type[] types) {
 		  return CreateDelegate<T>(sourceType, source, methodName, types);
 		}
 		static T CreateDelegate<T>(Type sourceType, object source, string methodName, Type[] types) {

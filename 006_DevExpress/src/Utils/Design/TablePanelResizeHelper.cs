@@ -7,7 +7,7 @@ namespace DevExpress.Utils.Design {
         /// exists on one side of it. The left search starts just before the pivot, and the right
         /// search includes the pivot itself.
         /// </summary>
-        public static TablePanelResizableEntries GetResizableEntries(System.Collections.IList collection, TablePanelEntity pivotEntry) {
+        public static TablePanelResizableEntries GetResizableEntries(this System.Collections.IList collection, TablePanelEntity pivotEntry) {
             int pivotEntityIndex = collection.IndexOf(pivotEntry);
             if(pivotEntityIndex == -1)
                 return null;

@@ -170,7 +170,7 @@ namespace DevExpress.Utils.Design {
             if (cevent.DesiredType != typeof(object)) return;
             var skin = cevent.Value as SkinItem;
             if(skin != null) {
-                cevent.Value = Skins.SkinEngineHelper.EncodeSkinName(skin.Name, skin.Compact);
+                cevent.Value = SkinEngineHelper.EncodeSkinName(skin.Name, skin.Compact);
             }
         }
         /// <summary>
@@ -183,7 +183,7 @@ namespace DevExpress.Utils.Design {
             var skinName = cevent.Value as string;
             if(!string.IsNullOrEmpty(skinName)) {
                 bool compact;
-                skinName = Skins.SkinEngineHelper.DecodeSkinName(skinName, out compact);
+                skinName = SkinEngineHelper.DecodeSkinName(skinName, out compact);
                 var skin = DefaultWinFormsProjectSettings.IsDefaultSkin(skinName) ? DefaultWinFormsProjectSettings.Skin :
                     Controller.Skins.GetSkin(skinName, () => Controller.Skins.First());
                 cevent.Value = compact ? (SkinItem)new CompactSkinItem(skin) : skin;
