@@ -149,6 +149,13 @@ namespace DevExpress.Utils.Extensions
             foreach (var handler in new[] { parse, format })
                 if (handler != null) { binding.Parse += handler; binding.Format += handler; }
             control.DataBindings.Add(binding);
+            // A data source that tells of its changes (INotifyPropertyChanged) is read again when the member changes.
+            var notify = dataSource as INotifyPropertyChanged;
+            if (notify != null)
+                notify.PropertyChanged += (s, e) =>
+                {
+                    if ((string.IsNullOrEmpty(e.PropertyName) || e.PropertyName == dataMember) && binding.IsBinding) binding.ReadValue();
+                };
             return binding;
         }
 
