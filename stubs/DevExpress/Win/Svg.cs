@@ -52,10 +52,9 @@ namespace DevExpress.Utils.Svg
         public string Text => text;
 
         public static SvgImage FromFile(string path) => new SvgImage(File.ReadAllText(path));
-        public static SvgImage FromStream(Stream stream)
-        {
-            using (var reader = new StreamReader(stream, Encoding.UTF8, true, 4096, true)) return new SvgImage(reader.ReadToEnd());
-        }
+        /// <summary>An SVG image read from a stream (as a resource file's image is created).</summary>
+        public SvgImage(Stream stream) : this(new StreamReader(stream, Encoding.UTF8, true, 4096, true).ReadToEnd()) { }
+        public static SvgImage FromStream(Stream stream) => new SvgImage(stream);
         /// <summary>An SVG image from the bytes of its file (as resources hold it).</summary>
         public static implicit operator SvgImage(byte[] data) => data == null ? null : FromStream(new MemoryStream(data));
         public void Save(string path) => File.WriteAllText(path, text);

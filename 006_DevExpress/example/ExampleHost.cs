@@ -1,0 +1,149 @@
+// The designer host of the short designer example: what Visual Studio's designer gives 006's design-time code and no
+// more. A DesignSurface holds the components; the host adds the services a designer host hands in (IUIService,
+// IWindowsFormsEditorService, type resolution and discovery); the designers, editors and
+// converters come from the run-time classes' [Designer]/[Editor]/[TypeConverter] attributes through TypeDescriptor.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.ComponentModel.Design;
+using System.ComponentModel.Design.Serialization;
+using System.Drawing;
+using System.Drawing.Design;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using System.Windows.Forms.Design;
+
+namespace DesignerExample
+{
+    public class ExampleHost : DesignSurface, IUIService, IWindowsFormsEditorService, ITypeResolutionService, ITypeDiscoveryService
+    {
+        Form dropDown;
+
+        public ExampleHost(Type rootType) : base(rootType)
+        {
+            ServiceContainer.AddService(typeof(IUIService), this);
+            ServiceContainer.AddService(typeof(IWindowsFormsEditorService), this);
+            ServiceContainer.AddService(typeof(ITypeResolutionService), this);
+            ServiceContainer.AddService(typeof(ITypeDiscoveryService), this);
+        }
+
+        public IDesignerHost Host => (IDesignerHost)GetService(typeof(IDesignerHost));
+
+        /// <summary>A run-time type by full or simple name, from the stand-in, Windows Forms or 006.</summary>
+        public static Type FindType(string name)
+        {
+            var assemblies = new[] { typeof(DevExpress.XtraEditors.XtraForm).Assembly, typeof(Control).Assembly, typeof(ExampleHost).Assembly, typeof(DevExpress.Utils.Design.DXCollectionEditorBase).Assembly };
+            return assemblies.Select(a => a.GetType(name)).FirstOrDefault(t => t != null)
+                ?? assemblies.SelectMany(a => a.GetTypes()).FirstOrDefault(t => t.IsPublic && t.Name == name)
+                ?? throw new ArgumentException("No run-time type " + name);
+        }
+
+        /// <summary>Creates the component on the surface, as the toolbox does: its designer comes with it.</summary>
+        public IComponent Add(Type type)
+        {
+            if (type == Host.RootComponent.GetType()) return Host.RootComponent;
+            var component = Host.CreateComponent(type);
+            if (component is Control control && Host.RootComponent is Control root) root.Controls.Add(control);
+            (Host.GetDesigner(component) as ComponentDesigner)?.InitializeNewComponent(null);
+            return component;
+        }
+
+        public IDesigner Designer(IComponent component) => Host.GetDesigner(component);
+
+        /// <summary>The property's editor, opened as the property grid opens it; the value it gives is set.</summary>
+        public object Edit(IComponent component, string property)
+        {
+            var context = new EditContext(this, component, TypeDescriptor.GetProperties(component)[property] ?? throw new ArgumentException("No property " + property));
+            var editor = (UITypeEditor)context.PropertyDescriptor.GetEditor(typeof(UITypeEditor)) ?? throw new InvalidOperationException(property + " has no editor");
+            object value = editor.EditValue(context, context, context.PropertyDescriptor.GetValue(component));
+            if (!context.PropertyDescriptor.IsReadOnly && !Equals(value, context.PropertyDescriptor.GetValue(component)))
+                context.PropertyDescriptor.SetValue(component, value);
+            return context.PropertyDescriptor.GetValue(component);
+        }
+
+        /// <summary>The component's action lists: the designer's and the designer action service's.</summary>
+        public DesignerActionListCollection ActionLists(IComponent component)
+        {
+            var lists = new DesignerActionListCollection();
+            var designer = Designer(component) as ComponentDesigner;
+            if (designer != null) lists.AddRange(designer.ActionLists);
+            return lists;
+        }
+
+        /// <summary>The component's statements, through the serializer its attributes name, as C#.</summary>
+        public string Serialize(IComponent component)
+        {
+            var manager = new DesignerSerializationManager(this);
+            using (manager.CreateSession())
+            {
+                var serializer = (CodeDomSerializer)((IDesignerSerializationManager)manager).GetSerializer(component.GetType(), typeof(CodeDomSerializer));
+                var code = new System.IO.StringWriter();
+                var statements = serializer.Serialize((IDesignerSerializationManager)manager, component) as System.CodeDom.CodeStatementCollection;
+                foreach (System.CodeDom.CodeStatement statement in statements ?? new System.CodeDom.CodeStatementCollection())
+                    new Microsoft.CSharp.CSharpCodeProvider().GenerateCodeFromStatement(statement, code, new System.CodeDom.Compiler.CodeGeneratorOptions());
+                return code.ToString();
+            }
+        }
+
+        // IUIService: dialogs and messages go to the user, owned by the design surface's window.
+        public IWin32Window GetDialogOwnerWindow() => View as Control;
+        public DialogResult ShowDialog(Form form) => form.ShowDialog(GetDialogOwnerWindow());
+        public void ShowError(string message) => MessageBox.Show(message, "Designer", MessageBoxButtons.OK, MessageBoxIcon.Error);
+        public void ShowError(Exception ex) => ShowError(ex.Message);
+        public void ShowError(Exception ex, string message) => ShowError(message + Environment.NewLine + ex.Message);
+        public void ShowMessage(string message) => MessageBox.Show(message, "Designer");
+        public void ShowMessage(string message, string caption) => MessageBox.Show(message, caption);
+        public DialogResult ShowMessage(string message, string caption, MessageBoxButtons buttons) => MessageBox.Show(message, caption, buttons);
+        public bool ShowComponentEditor(object component, IWin32Window parent) => false;
+        public bool ShowToolWindow(Guid toolWindow) => false;
+        public bool CanShowComponentEditor(object component) => false;
+        public void SetUIDirty() { }
+        public IDictionary Styles { get; } = new Hashtable { ["DialogFont"] = Control.DefaultFont, ["HighlightColor"] = SystemColors.Highlight };
+
+        // IWindowsFormsEditorService: a drop-down is a borderless window under the mouse until CloseDropDown.
+        public void DropDownControl(Control control)
+        {
+            using (dropDown = new Form { FormBorderStyle = FormBorderStyle.None, StartPosition = FormStartPosition.Manual, ShowInTaskbar = false, Location = Cursor.Position, ClientSize = control.Size })
+            {
+                control.Dock = DockStyle.Fill;
+                dropDown.Controls.Add(control);
+                dropDown.Deactivate += (s, e) => CloseDropDown();
+                dropDown.ShowDialog(GetDialogOwnerWindow());
+                dropDown.Controls.Remove(control);
+            }
+            dropDown = null;
+        }
+        public void CloseDropDown() { if (dropDown != null) dropDown.DialogResult = DialogResult.OK; }
+        DialogResult IWindowsFormsEditorService.ShowDialog(Form dialog) => ShowDialog(dialog);
+
+        // ITypeResolutionService / ITypeDiscoveryService over the assemblies the example has loaded.
+        public Assembly GetAssembly(AssemblyName name) => GetAssembly(name, false);
+        public Assembly GetAssembly(AssemblyName name, bool throwOnError) => AppDomain.CurrentDomain.GetAssemblies().FirstOrDefault(a => a.GetName().Name == name.Name) ?? (throwOnError ? Assembly.Load(name) : null);
+        public Type GetType(string name) => GetType(name, false, false);
+        public Type GetType(string name, bool throwOnError) => GetType(name, throwOnError, false);
+        public Type GetType(string name, bool throwOnError, bool ignoreCase)
+            => Type.GetType(name, false, ignoreCase) ?? AppDomain.CurrentDomain.GetAssemblies().Select(a => a.GetType(name, false, ignoreCase)).FirstOrDefault(t => t != null)
+               ?? (throwOnError ? throw new TypeLoadException(name) : (Type)null);
+        public void ReferenceAssembly(AssemblyName name) { }
+        public string GetPathOfAssembly(AssemblyName name) => GetAssembly(name)?.Location;
+        public ICollection GetTypes(Type baseType, bool excludeGlobalTypes)
+            => AppDomain.CurrentDomain.GetAssemblies().Where(a => !a.IsDynamic).SelectMany(a => { try { return a.GetTypes(); } catch (ReflectionTypeLoadException e) { return e.Types.Where(t => t != null).ToArray(); } })
+               .Where(t => baseType == null || baseType.IsAssignableFrom(t)).ToArray();
+
+        /// <summary>The context the property grid gives an editor: the component, its property, the host's services and change notifications.</summary>
+        sealed class EditContext : ITypeDescriptorContext
+        {
+            readonly ExampleHost host;
+            public EditContext(ExampleHost host, object instance, PropertyDescriptor property) { this.host = host; Instance = instance; PropertyDescriptor = property; }
+            public IContainer Container => host.ComponentContainer;
+            public object Instance { get; }
+            public PropertyDescriptor PropertyDescriptor { get; }
+            public object GetService(Type serviceType) => host.GetService(serviceType);
+            IComponentChangeService Changes => (IComponentChangeService)host.GetService(typeof(IComponentChangeService));
+            public bool OnComponentChanging() { Changes?.OnComponentChanging(Instance, PropertyDescriptor); return true; }
+            public void OnComponentChanged() => Changes?.OnComponentChanged(Instance, PropertyDescriptor, null, null);
+        }
+    }
+}

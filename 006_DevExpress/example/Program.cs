@@ -1,0 +1,142 @@
+// The short designer example: the start that does Visual Studio's part for 006's design-time code. It puts the
+// run-time component its command line names on a design surface (ExampleHost) and opens what is asked for through
+// TypeDescriptor: the component's designer, a verb, its smart tags, a property's editor or converter, its CodeDom
+// serialization, or one of the IDE's tool windows; then it prints the component's set properties.
+using System;
+using System.ComponentModel;
+using System.ComponentModel.Design;
+using System.ComponentModel.Design.Serialization;
+using System.Linq;
+using System.Windows.Forms;
+using DevExpress.VisualStudioInterop.Base;
+
+namespace DesignerExample
+{
+    static class Program
+    {
+        const string Usage = @"DesignerExample [--project <folder>] <component type> [what]
+  what: designer (the default: the designer, its verbs and smart tags, and the surface with a property grid)
+        verb <text> | actions (the smart-tag panel) | action <member> [value]
+        edit <property> | convert <property> [text] | serialize
+  or:   DesignerExample [--project <folder>] imagepicker | settings";
+
+        [STAThread]
+        static int Main(string[] args)
+        {
+            var list = args.ToList();
+            int p = list.IndexOf("--project");
+            if (p >= 0) { VisualStudioInterop.OpenFolder(list[p + 1]); list.RemoveRange(p, 2); }
+            if (list.Count == 0) { Console.Error.WriteLine(Usage); return 2; }
+            Application.EnableVisualStyles();
+            DevExpress.Utils.Design.DesignTimeTools.IsDesignMode = true;
+            DevExpress.LookAndFeel.UserLookAndFeel.Default = new DevExpress.LookAndFeel.Design.UserLookAndFeelDefault();
+            try { return Run(list); }
+            catch (Exception ex) { Console.Error.WriteLine(ex); return 1; }
+        }
+
+        static int Run(System.Collections.Generic.List<string> args)
+        {
+            if (args[0] == "imagepicker" || args[0] == "settings")
+            {
+                using (var tools = new ExampleHost(typeof(UserControl)))
+                {
+                    if (args[0] == "imagepicker") DevExpress.Utils.Design.ImagePickerAddon.DevExpressImagePicker.Show(tools);
+                    else DevExpress.Utils.Design.WinFormsSettingsDesigner.Show(tools);
+                    RunIdeWindows();
+                }
+                return 0;
+            }
+            Type type = ExampleHost.FindType(args[0]);
+            // A user control or form is designed as the document (its root designer); any other component sits on a form.
+            using (var host = new ExampleHost(typeof(ContainerControl).IsAssignableFrom(type) ? type : typeof(Form)))
+            {
+                IComponent component = host.Add(type);
+                string what = args.Count > 1 ? args[1] : "designer";
+                string arg = args.Count > 2 ? args[2] : null;
+                switch (what)
+                {
+                    case "designer":
+                        var designer = host.Designer(component);
+                        Console.WriteLine("designer: " + designer.GetType().FullName);
+                        foreach (DesignerVerb v in designer.Verbs) Console.WriteLine("verb: " + v.Text);
+                        foreach (DesignerActionList l in host.ActionLists(component))
+                            foreach (DesignerActionItem i in l.GetSortedActionItems()) Console.WriteLine("action: " + i.DisplayName + " (" + (i as DesignerActionMethodItem)?.MemberName + (i as DesignerActionPropertyItem)?.MemberName + ")");
+                        ShowSurface(host, component);
+                        break;
+                    case "verb":
+                        host.Designer(component).Verbs.Cast<DesignerVerb>().First(v => v.Text.Replace("&", "") == arg).Invoke();
+                        break;
+                    case "actions":
+                        using (var form = new Form { Text = component.Site.Name + " Tasks", AutoSize = true, AutoSizeMode = AutoSizeMode.GrowAndShrink })
+                        {
+                            var panel = new DevExpress.Utils.Design.DxDesignerActionPanel(host);
+                            panel.Initialize(host.ActionLists(component), new DesignerActionListCollection(), component.Site.Name, type.Name);
+                            form.Controls.Add(panel);
+                            host.ShowDialog(form);
+                        }
+                        break;
+                    case "action":
+                        var item = host.ActionLists(component).Cast<DesignerActionList>().SelectMany(l => l.GetSortedActionItems().Cast<DesignerActionItem>().Select(i => new { l, i }))
+                            .First(x => (x.i as DesignerActionMethodItem)?.MemberName == arg || (x.i as DesignerActionPropertyItem)?.MemberName == arg);
+                        if (item.i is DesignerActionMethodItem)
+                            item.l.GetType().GetMethod(arg, System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(item.l, null);
+                        else
+                        {
+                            var property = TypeDescriptor.GetProperties(item.l)[arg];
+                            property.SetValue(item.l, property.Converter.ConvertFromInvariantString(args[3]));
+                        }
+                        break;
+                    case "edit":
+                        Console.WriteLine(arg + " = " + Describe(host.Edit(component, arg)));
+                        break;
+                    case "convert":
+                        var pd = TypeDescriptor.GetProperties(component)[arg];
+                        Console.WriteLine("converter: " + pd.Converter.GetType().FullName);
+                        if (args.Count > 3) pd.SetValue(component, pd.Converter.ConvertFromInvariantString(args[3]));
+                        var value = pd.GetValue(component);
+                        Console.WriteLine("to string: " + pd.Converter.ConvertToInvariantString(value));
+                        if (value != null && pd.Converter.CanConvertTo(typeof(InstanceDescriptor)))
+                            Console.WriteLine("to instance descriptor: " + ((InstanceDescriptor)pd.Converter.ConvertTo(value, typeof(InstanceDescriptor))).MemberInfo);
+                        break;
+                    case "serialize":
+                        Console.Write(host.Serialize(component));
+                        break;
+                    default:
+                        Console.Error.WriteLine(Usage);
+                        return 2;
+                }
+                foreach (PropertyDescriptor property in TypeDescriptor.GetProperties(component).Cast<PropertyDescriptor>().Where(d => d.ShouldSerializeValue(component)))
+                    Console.WriteLine(component.Site.Name + "." + property.Name + " = " + Describe(property.GetValue(component)));
+            }
+            return 0;
+        }
+
+        static string Describe(object value)
+        {
+            if (value is System.Collections.ICollection items && !(value is string))
+                return items.Count + " item(s): " + string.Join(", ", items.Cast<object>());
+            return Convert.ToString(value) ?? "(none)";
+        }
+
+        /// <summary>The surface's view beside a property grid on the component: its editors open from the grid.</summary>
+        static void ShowSurface(ExampleHost host, IComponent component)
+        {
+            using (var form = new Form { Text = "Designer: " + component.Site.Name, Size = new System.Drawing.Size(900, 600) })
+            {
+                var grid = new PropertyGrid { Dock = DockStyle.Right, Width = 320, SelectedObject = component, Site = component.Site };
+                var view = (Control)host.View;
+                view.Dock = DockStyle.Fill;
+                form.Controls.Add(view);
+                form.Controls.Add(grid);
+                Application.Run(form);
+            }
+        }
+
+        /// <summary>The IDE's tool windows that a call opened, until the last is closed.</summary>
+        static void RunIdeWindows()
+        {
+            var windows = Application.OpenForms.Cast<Form>().ToList();
+            if (windows.Count > 0) Application.Run(windows[0]);
+        }
+    }
+}

@@ -1,0 +1,40 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Windows.Forms;
+using Xunit;
+
+namespace DevExpress.Design.Tests
+{
+    /// <summary>
+    /// What a user does on the test thread: runs an action that opens dialogs and answers each modal dialog once,
+    /// from the dialog's own message loop (so that a dialog the answer opens is answered too).
+    /// </summary>
+    static class DialogSteps
+    {
+        public static void Answer(Action open, Action<Form> answer)
+        {
+            var answered = new HashSet<Form>();
+            using (var timer = new Timer { Interval = 50 })
+            {
+                timer.Tick += (s, e) =>
+                {
+                    foreach (var form in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.IsHandleCreated && answered.Add(f)).ToList())
+                        form.BeginInvoke(new Action(() => answer(form)));
+                };
+                timer.Start();
+                open();
+            }
+        }
+
+        /// <summary>The first control of the type (and text, where given) in the form.</summary>
+        public static T Find<T>(Control parent, string text = null) where T : Control
+        {
+            var found = All(parent).OfType<T>().FirstOrDefault(c => text == null || c.Text.Replace("&", "") == text);
+            Assert.True(found != null, "no " + typeof(T).Name + " " + text + " in " + parent.Text);
+            return found;
+        }
+
+        public static IEnumerable<Control> All(Control parent) => parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(All(c)));
+    }
+}
