@@ -1,4 +1,5 @@
 Imports System.Diagnostics
+Imports Braletix.Reporting
 Imports T = Braletix.Tests.ReportsStandIn
 
 <Collection("SQL stand-in")>
@@ -10,6 +11,36 @@ Public Class ReportsCentreStartTests
             db.Answer("spReport2020.reportlist", T.Table(T.ReportList, {"Jobs", "Job Sheet", "The jobs of one day.", "JobSheet"}, {"Finance", "Invoice Details", "Invoice lines.", "InvoiceDetails"}))
             Dim list = DirectCast(db.Centre.griReports.DataSource, DataTable)
             Assert.Equal({"JobSheet", "InvoiceDetails"}, list.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("reportid"))))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A search that hides the open report moves the focus, and the report, to the row it leaves
+    ''' shown; clearing the search keeps that report, wherever its row now stands.
+    ''' </summary>
+    <Fact>
+    Public Sub SearchCarriesTheOpenReportWithTheFocusedRow()
+        Using db As New T()
+            db.Answer("spReport2020.reportlist", T.Table(T.ReportList, {"Jobs", "Declined Jobs", "", "DeclinedJob"}, {"Jobs", "Off Hire", "", "OffHireReport"}, {"Jobs", "Stand Down", "", "StandDownReport"}))
+            db.Answer("rptDeclinedJob", T.Table("Reason"))
+            db.Answer("rptCivilOffHireReport", T.Table("Site"))
+            db.Answer("Booking_SelectAll_ByDateRange_ForStandDownReport", T.Table("Reason"))
+            Dim centre = db.Centre
+            Dim shown = Function() If(centre.ctrPreview1.PanelControl1.Controls.Count = 0, "", DirectCast(centre.ctrPreview1.PanelControl1.Controls(0), IReport).reportId)
+            db.Run(Sub() centre.vwReport.FocusedRowHandle = centre.vwReport.LocateByValue("reportid", "OffHireReport"))
+            Assert.Equal("OffHireReport", shown())
+            db.Run(Sub()
+                       centre.txtFind.Text = "stand down"
+                       FormSteps.Pump(Function() centre.vwReport.RowCount = 1)
+                   End Sub)
+            Assert.Equal("StandDownReport", shown())
+            db.Run(Sub()
+                       centre.txtFind.Text = ""
+                       FormSteps.Pump(Function() centre.vwReport.RowCount = 3)
+                   End Sub)
+            Assert.Equal("StandDownReport", CStr(centre.vwReport.GetDataRow(centre.vwReport.FocusedRowHandle)("reportid")))
+            Assert.Equal("StandDownReport", shown())
+            Assert.Empty(db.Dialogs)
         End Using
     End Sub
 

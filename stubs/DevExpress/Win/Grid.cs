@@ -420,6 +420,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         RowList rows;
         string findText = "";
         int lastFocused = GridControl.InvalidRowHandle;
+        object lastRow;
         bool rebuilding, rebuildPending;
         IBindingList watched;
         Label footer;
@@ -526,7 +527,8 @@ namespace DevExpress.XtraGrid.Views.Grid
             if (grid != g) Attach(g);
             if (g.MainView != this) return;
             rebuilding = true;
-            int prevCount = RowCount, prevFocus = FocusedRowHandle;
+            int prevCount = RowCount;
+            var prevRow = GetRow(FocusedRowHandle);
             try
             {
                 Unwatch();
@@ -557,11 +559,23 @@ namespace DevExpress.XtraGrid.Views.Grid
                 UpdateFooter();
             }
             finally { rebuilding = false; }
-            if (prevFocus >= 0 && prevFocus < RowCount) FocusedRowHandle = prevFocus;
+            // Focus stays on its row wherever the row now stands; a row the filter hides hands focus to the first row shown.
+            int keep = FindRow(prevRow);
+            if (keep < 0 && prevRow != null && RowCount > 0) keep = 0;
+            if (keep >= 0) FocusedRowHandle = keep;
             else if (GroupCount > 0) try { g.CurrentCell = null; } catch (InvalidOperationException) { } // a grouped view starts on its top group row, no data row
             if (RowCount != prevCount) RowCountChanged?.Invoke(this, EventArgs.Empty);
+            NoteFocus();
+        }
+        /// <summary>Raises FocusedRowChanged when the focused row (not only its handle) has changed.</summary>
+        void NoteFocus()
+        {
             int now = FocusedRowHandle;
-            if (now != lastFocused) { lastFocused = now; FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs()); }
+            var row = GetRow(now);
+            row = (row as DataRowView)?.Row ?? row;
+            if (now == lastFocused && Equals(row, lastRow)) return;
+            lastFocused = now; lastRow = row;
+            FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs());
         }
         List<GridColumn> VisibleColumns() => columns.Cast<GridColumn>().Where(c => c.Visible && (c.GroupIndex < 0 || OptionsView.ShowGroupedColumns)).OrderBy(c => c.VisibleIndex).ToList();
         /// <summary>The grid column for a view column over a field of this type (null when the source has no such field).</summary>
@@ -807,9 +821,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         GridColumn ColumnAt(int index) => index >= 0 && grid != null && index < grid.Columns.Count ? grid.Columns[index].Tag as GridColumn : null;
         void OnCurrentCellChanged(object sender, EventArgs e)
         {
-            if (rebuilding) return;
-            int now = FocusedRowHandle;
-            if (now != lastFocused) { lastFocused = now; FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs()); }
+            if (!rebuilding) NoteFocus();
         }
         void OnCellValueChanged(object sender, DataGridViewCellEventArgs e)
         {
