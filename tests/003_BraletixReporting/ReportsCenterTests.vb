@@ -254,6 +254,28 @@ Public Class ReportsCenterTests
     End Sub
 
     ''' <summary>
+    ''' The supplier drop-down of a report screen lists the suppliers, and the one picked becomes
+    ''' the supplier the report runs for.
+    ''' </summary>
+    <Fact>
+    Public Sub SupplierDropDownListsAndTakesTheSupplier()
+        Using db As New T()
+            Arrange(db, "SupplierRatesReport")
+            db.Run(Sub() db.Centre.ctrPreview1.showreport("SupplierRatesReport"))
+            Dim cbo = DirectCast(Part(db.Centre.ctrPreview1.PanelControl1.Controls(0), "cboSupplier"), SearchLookUpEdit)
+            Dim view = cbo.Properties.PopupView
+            db.Run(Sub()
+                       cbo.ShowPopup()
+                       Assert.Equal(1, view.GridControl.Rows.Count)
+                       view.FocusedRowHandle = 0
+                       cbo.ClosePopup()
+                   End Sub)
+            Assert.Equal(5, cbo.EditValue)
+            Assert.Empty(db.Dialogs)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The report screens' supplier filter gives each supplier its type's colour, and its popup
     ''' hands the suppliers to the list that draws them in those colours.
     ''' </summary>

@@ -304,8 +304,8 @@ namespace DevExpress.XtraEditors
         internal void AcceptOnClose() => accept = true;
         void OnPopupClosed()
         {
-            OnPopupClosing();
             var e = new CloseUpEventArgs(accept ? GetPopupValue() : EditValue, accept);
+            OnPopupClosing();
             CloseUp?.Invoke(this, e);
             if (e.AcceptValue) EditValue = e.Value;
             Closed?.Invoke(this, new ClosedEventArgs());
@@ -436,7 +436,8 @@ namespace DevExpress.XtraEditors
         protected override Control CreatePopupContent()
         {
             var panel = new Panel { Height = 260 };
-            grid = new DevExpress.XtraGrid.GridControl { Dock = DockStyle.Fill };
+            // The drop-down is no form's child, so the grid is given the BindingContext that its rows need.
+            grid = new DevExpress.XtraGrid.GridControl { Dock = DockStyle.Fill, BindingContext = new BindingContext() };
             grid.MainView = Properties.PopupView;
             grid.DataSource = Properties.DataSource;
             panel.Controls.Add(grid);
