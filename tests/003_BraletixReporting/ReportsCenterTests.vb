@@ -255,7 +255,7 @@ Public Class ReportsCenterTests
 
     ''' <summary>
     ''' The supplier drop-down of a report screen lists the suppliers, and the one picked becomes
-    ''' the supplier the report runs for.
+    ''' the supplier the report runs for; the drop-down's controls go with it when it closes.
     ''' </summary>
     <Fact>
     Public Sub SupplierDropDownListsAndTakesTheSupplier()
@@ -264,13 +264,16 @@ Public Class ReportsCenterTests
             db.Run(Sub() db.Centre.ctrPreview1.showreport("SupplierRatesReport"))
             Dim cbo = DirectCast(Part(db.Centre.ctrPreview1.PanelControl1.Controls(0), "cboSupplier"), SearchLookUpEdit)
             Dim view = cbo.Properties.PopupView
+            Dim grid As Control = Nothing
             db.Run(Sub()
                        cbo.ShowPopup()
+                       grid = view.GridControl
                        Assert.Equal(1, view.GridControl.Rows.Count)
                        view.FocusedRowHandle = 0
                        cbo.ClosePopup()
                    End Sub)
             Assert.Equal(5, cbo.EditValue)
+            Assert.True(grid.IsDisposed)
             Assert.Empty(db.Dialogs)
         End Using
     End Sub

@@ -248,7 +248,15 @@ namespace DevExpress.XtraEditors
             dropDown = new ToolStripDropDown { Padding = Padding.Empty, AutoClose = true };
             dropDown.Items.Add(host);
             var dd = dropDown;
-            dd.Closed += (s, e) => { dd.Items.Clear(); Closed?.Invoke(owner, e); };
+            dd.Closed += (s, e) =>
+            {
+                dd.Items.Clear();
+                Closed?.Invoke(owner, e);
+                // The host goes once the closing click or key is handled. It would take its content along, so a content handed
+                // back to a parent of its own (a PopupContainerControl) only spares it its finalizer. The drop-down stays: Mono
+                // keeps a closed drop-down as the strip with keyboard capture until the next click or key.
+                if (owner.IsHandleCreated) owner.BeginInvoke(new Action(() => { if (content.Parent == null) host.Dispose(); else GC.SuppressFinalize(host); }));
+            };
             dd.Show(owner, new Point(0, owner.Height));
             content.Focus();
         }
