@@ -254,6 +254,24 @@ Public Class ReportsCenterTests
     End Sub
 
     ''' <summary>
+    ''' The PDF of a shown report prints its footer as the preview does, © included.
+    ''' </summary>
+    <Fact>
+    Public Sub PdfExportPrintsTheFooterAsShown()
+        Using db As New T()
+            Arrange(db, "OffHireReport")
+            Dim viewer = db.Centre.ctrPreview1
+            db.Run(Sub() viewer.showreport("OffHireReport"))
+            Assert.Contains(GlobalApp.ReportFooterBrandName, viewer.DocumentViewer1.Controls(0).Text)
+            Dim pdf = Path.Combine(db.Folder, "report.pdf")
+            DirectCast(viewer.DocumentViewer1.DocumentSource, XtraReport).ExportToPdf(pdf)
+            Using doc = PdfDocument.Open(pdf)
+                Assert.Contains(GlobalApp.ReportFooterBrandName, String.Join(" ", doc.GetPages().Select(Function(p) p.Text)))
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The supplier drop-down of a report screen lists the suppliers, and the one picked becomes
     ''' the supplier the report runs for; the drop-down's controls go with it when it closes.
     ''' </summary>

@@ -16,6 +16,8 @@ using MiniExcelLibs;
 using UglyToad.PdfPig.Content;
 using UglyToad.PdfPig.Core;
 using UglyToad.PdfPig.Fonts.Standard14Fonts;
+using UglyToad.PdfPig.Graphics.Operations.TextShowing;
+using UglyToad.PdfPig.Tokens;
 using UglyToad.PdfPig.Writer;
 
 namespace DevExpress.XtraReports.UI
@@ -108,7 +110,7 @@ namespace DevExpress.XtraReports.UI
 
         internal byte[] ToPdf()
         {
-            var builder = new PdfDocumentBuilder();
+            var builder = new PdfDocumentBuilder(new MemoryStream(), true, PdfWriterType.Default, 1.7, new WinAnsiTokenWriter());
             var regular = builder.AddStandard14Font(Standard14Font.Helvetica);
             var bold = builder.AddStandard14Font(Standard14Font.HelveticaBold);
             if (Pages.Count == 0) builder.AddPage(595, 842);
@@ -139,11 +141,27 @@ namespace DevExpress.XtraReports.UI
                         if (text.Length == 0) continue;
                         double x = (align & 0x222) != 0 ? item.X + (item.W - width) / 2
                                  : (align & 0x444) != 0 ? item.X + item.W - item.PadRight - width : item.X + item.PadLeft;
+                        int shown = page.CurrentStream.Operations.Count;
                         page.AddText(text, item.FontSize, new PdfPoint(x, height - (top + i * item.LineHeight + item.FontSize)), font);
+                        ToWinAnsi(page, shown, text);
                     }
                 }
             }
             return builder.Build();
+        }
+
+        /// <summary>PdfPig shows text in StandardEncoding, which has no ©, so the fonts are declared WinAnsiEncoding
+        /// (WinAnsiTokenWriter) and the words just shown are re-encoded to it.</summary>
+        static void ToWinAnsi(PdfPageBuilder page, int from, string text)
+        {
+            var ops = page.CurrentStream.Operations;
+            for (int i = from, at = 0; i < ops.Count; i++)
+                if (ops[i] is ShowText shown) { int n = shown.Bytes.Length; ops[i] = new ShowText(WinAnsi.GetBytes(text.Substring(at, n))); at += n; }
+        }
+        static readonly Encoding WinAnsi = Encoding.GetEncoding(1252);
+        sealed class WinAnsiTokenWriter : TokenWriter
+        {
+            protected override void WriteName(NameToken name, Stream stream) => base.WriteName(name.Data == "StandardEncoding" ? NameToken.WinAnsiEncoding : name, stream);
         }
 
         /// <summary>The text with each character the standard font cannot write replaced by '?', and its width.</summary>
