@@ -1,5 +1,6 @@
 Imports System.Diagnostics
 Imports Braletix.Reporting
+Imports Braletix.Library
 Imports T = Braletix.Tests.ReportsStandIn
 
 <Collection("SQL stand-in")>
@@ -42,6 +43,26 @@ Public Class ReportsCentreStartTests
             Assert.Equal("StandDownReport", shown())
             Assert.Empty(db.Dialogs)
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' The StandIn folder shipped beside Braletix.exe holds the settings row that the start reads:
+    ''' Monthly Summary's screen has its settings, and a report header prints the company's details
+    ''' in place of its cell names.
+    ''' </summary>
+    <Fact>
+    Public Sub ShippedStandInHoldsTheSettingsTheStartReads()
+        SharedModule.InitSharedModule("StandIn", "Data Source=stand-in;Initial Catalog=" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "StandIn"))
+        Assert.NotNull(GlobalApp.Settings)
+        Using ctl As New ctlMonthlySummary()
+            Assert.NotNull(ctl.report)
+        End Using
+        Dim pdf = Path.GetTempFileName()
+        Call New rptReportsHeader().ExportToPdf(pdf)
+        Using doc = UglyToad.PdfPig.PdfDocument.Open(pdf)
+            Assert.DoesNotContain("XrTableCell", String.Join(" ", doc.GetPages().Select(Function(p) p.Text)))
+        End Using
+        File.Delete(pdf)
     End Sub
 
     ''' <summary>
