@@ -271,6 +271,69 @@ Public Class ReportsCenterTests
         End Using
     End Sub
 
+    Private Shared Function AllControls(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+    ''' <summary>
+    ''' Answers Mono's save dialog: the file name in its name box, then Save.
+    ''' </summary>
+    Private Shared Sub SaveAs(dialog As Form, file As String)
+        Dim all = AllControls(dialog).ToList()
+        all.OfType(Of ComboBox)().First(Function(c) c.Text.EndsWith(Path.GetExtension(file))).Text = file
+        all.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Prints a PrintDocument's pages onto bitmaps as Mono's PrintDocument.Print runs them on a
+    ''' printer (begin, each page while HasMorePages, end), so that no printer is needed, and then
+    ''' cancels the document's own print. Returns the number of pages that came out with ink.
+    ''' </summary>
+    Private Shared Function PrintedPages(print As Drawing.Printing.PrintDocument) As Integer
+        Dim raise = Sub(name As String, e As EventArgs) GetType(Drawing.Printing.PrintDocument).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(print, {e})
+        Dim inked = 0, more = True
+        raise("OnBeginPrint", New Drawing.Printing.PrintEventArgs())
+        While more
+            Using page As New Drawing.Bitmap(842, 595), g = Drawing.Graphics.FromImage(page)
+                g.Clear(Drawing.Color.White)
+                Dim e As New Drawing.Printing.PrintPageEventArgs(g, New Drawing.Rectangle(0, 0, 842, 595), New Drawing.Rectangle(0, 0, 842, 595), New Drawing.Printing.PageSettings())
+                raise("OnPrintPage", e)
+                more = e.HasMorePages
+                If Enumerable.Range(0, page.Height).Any(Function(y) Enumerable.Range(0, page.Width).Any(Function(x) page.GetPixel(x, y).ToArgb() <> Drawing.Color.White.ToArgb())) Then inked += 1
+            End Using
+        End While
+        raise("OnEndPrint", New Drawing.Printing.PrintEventArgs())
+        AddHandler print.BeginPrint, Sub(s, e) e.Cancel = True
+        Return inked
+    End Function
+
+    ''' <summary>
+    ''' The preview's ribbon exports the shown report to PDF and xlsx, and prints its pages.
+    ''' </summary>
+    <Fact>
+    Public Sub PreviewRibbonExportsAndPrintsTheShownReport()
+        Using db As New T()
+            Arrange(db, "OffHireReport")
+            Dim viewer = db.Centre.ctrPreview1
+            db.Run(Sub() viewer.showreport("OffHireReport"))
+            Dim ribbon = viewer.Controls.OfType(Of DevExpress.XtraBars.Ribbon.RibbonControl)().Single()
+            Dim command = Sub(caption As String) ribbon.Items.Cast(Of ToolStripItem)().Single(Function(i) i.Text = caption).PerformClick()
+            Dim pdf = Path.Combine(db.Folder, "shown.pdf"), xlsx = Path.Combine(db.Folder, "shown.xlsx")
+            FormSteps.Click(Sub() command("PDF File"), Sub(f) SaveAs(f, pdf))
+            FormSteps.Click(Sub() command("XLSX File"), Sub(f) SaveAs(f, xlsx))
+            Using doc = PdfDocument.Open(pdf)
+                Assert.Contains("Off hired at Main St", String.Join(" ", doc.GetPages().Select(Function(p) p.Text)))
+            End Using
+            Assert.Contains("Off hired at Main St", MiniExcelLibs.MiniExcel.Query(xlsx).Cast(Of IDictionary(Of String, Object))().SelectMany(Function(r) r.Values).Select(Function(v) CStr(v)))
+
+            Dim printed = 0
+            AddHandler viewer.DocumentViewer1.PrintingSystem.StartPrint, Sub(s, e) printed = PrintedPages(e.PrintDocument)
+            db.Run(Sub() command("Quick Print"))
+            Assert.Equal(1, printed)
+            Assert.Empty(db.Dialogs)
+        End Using
+    End Sub
+
     ''' <summary>
     ''' The supplier drop-down of a report screen lists the suppliers, and the one picked becomes
     ''' the supplier the report runs for; the drop-down's controls go with it when it closes.

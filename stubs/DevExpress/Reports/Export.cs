@@ -1,6 +1,7 @@
 // Stand-in for the exports and the preview of DevExpress.XtraReports / DevExpress.XtraPrinting.Preview: the rendered
 // document is written as PDF through PdfPig (standard 14 fonts), as xlsx through MiniExcel (a row a printed line),
-// and shown as text lines in a plain Windows Forms window.
+// printed through a Windows Forms PrintDocument, and shown as text lines in a plain Windows Forms window whose preview
+// ribbon commands (print, zoom, export) a DocumentViewerRibbonController runs.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -150,6 +151,18 @@ namespace DevExpress.XtraReports.UI
             return builder.Build();
         }
 
+        /// <summary>Draws a page's text as the PDF places it (in points), for printing.</summary>
+        internal void Draw(Graphics g, int page)
+        {
+            g.PageUnit = GraphicsUnit.Point;
+            foreach (var item in Pages[page].Items)
+                using (var font = new Font(FontFamily.GenericSansSerif, item.FontSize, item.Bold ? FontStyle.Bold : FontStyle.Regular))
+                using (var brush = new SolidBrush(item.ForeColor))
+                using (var format = new StringFormat(StringFormatFlags.NoClip) { Alignment = ((int)item.Alignment & 0x222) != 0 ? StringAlignment.Center : ((int)item.Alignment & 0x444) != 0 ? StringAlignment.Far : StringAlignment.Near })
+                    for (int i = 0; i < item.Lines.Length; i++)
+                        g.DrawString(item.Lines[i], font, brush, new RectangleF(item.X + item.PadLeft, item.Y + item.PadTop + i * item.LineHeight, Math.Max(1, item.W - item.PadLeft - item.PadRight), item.LineHeight), format);
+        }
+
         /// <summary>PdfPig shows text in StandardEncoding, which has no ©, so the fonts are declared WinAnsiEncoding
         /// (WinAnsiTokenWriter) and the words just shown are re-encoded to it.</summary>
         static void ToWinAnsi(PdfPageBuilder page, int from, string text)
@@ -216,8 +229,82 @@ namespace DevExpress.XtraPrinting.Preview
         }
 
         void ShowDocument(object sender, EventArgs e) => text.Text = (documentSource as XtraReport)?.Document?.ToText() ?? "";
+
+        internal void Zoom(float step) => text.Font = new Font(text.Font.FontFamily, Math.Max(4f, text.Font.Size + step));
     }
 
-    /// <summary>Declared by the viewer's layout only; the plain viewer has no ribbon.</summary>
-    public partial class PrintPreviewRibbonPageGroup : Component { }
+    public partial class PrintPreviewRibbonPage : XtraBars.Ribbon.RibbonPage { }
+    public partial class PrintPreviewRibbonPageGroup : XtraBars.Ribbon.RibbonPageGroup { }
+
+    /// <summary>A preview command: a click has its controller (ContextSpecifier) run the Command.</summary>
+    public partial class PrintPreviewBarItem : XtraBars.BarButtonItem
+    {
+        public PrintingSystemCommand Command { get; set; }
+        public object ContextSpecifier { get; set; }
+        internal override void OnClick(XtraBars.BarItemLink link)
+        {
+            base.OnClick(link);
+            (ContextSpecifier as DocumentViewerRibbonController)?.Execute(Command);
+        }
+    }
+
+    /// <summary>Joins a ribbon's preview commands to a DocumentViewer: they print its report through Windows Forms
+    /// printing, export it through the renderer and zoom the viewer; the status bar tells what was done.</summary>
+    public partial class DocumentViewerRibbonController : Component
+    {
+        public DocumentViewerRibbonController() { }
+        public DocumentViewerRibbonController(IContainer container) { container?.Add(this); }
+        public DocumentViewer DocumentViewer { get; set; }
+        public XtraBars.Ribbon.RibbonControl RibbonControl { get; set; }
+        public XtraBars.Ribbon.RibbonStatusBar RibbonStatusBar { get; set; }
+
+        internal void Execute(PrintingSystemCommand command)
+        {
+            if (!(DocumentViewer?.DocumentSource is XtraReport report)) return;
+            try
+            {
+                switch (command)
+                {
+                    case PrintingSystemCommand.Print: Print(report, true); break;
+                    case PrintingSystemCommand.QuickPrint: Print(report, false); break;
+                    case PrintingSystemCommand.ZoomIn: DocumentViewer.Zoom(1); break;
+                    case PrintingSystemCommand.ZoomOut: DocumentViewer.Zoom(-1); break;
+                    case PrintingSystemCommand.ExportPdf: Save(report, "PDF file|*.pdf", ".pdf", report.ExportToPdf); break;
+                    case PrintingSystemCommand.ExportXlsx: Save(report, "Excel workbook|*.xlsx", ".xlsx", path => report.ExportToXlsx(path, null)); break;
+                }
+            }
+            catch (Exception ex) { MessageBox.Show(DocumentViewer, ex.Message, "Print Preview", MessageBoxButtons.OK, MessageBoxIcon.Error); }
+        }
+
+        void Save(XtraReport report, string filter, string extension, Action<string> export)
+        {
+            using (var dialog = new SaveFileDialog { Filter = filter, FileName = report.GetType().Name + extension })
+                if (dialog.ShowDialog(DocumentViewer) == DialogResult.OK) { export(dialog.FileName); Tell("Saved " + dialog.FileName); }
+        }
+
+        /// <summary>Prints the rendered pages, after the print dialog when asked.</summary>
+        void Print(XtraReport report, bool ask)
+        {
+            var document = report.EnsureDocument();
+            using (var print = new System.Drawing.Printing.PrintDocument { DocumentName = report.GetType().Name })
+            {
+                int page = 0;
+                print.DefaultPageSettings.Landscape = document.Pages.Count > 0 && document.Pages[0].Width > document.Pages[0].Height;
+                print.PrintPage += (s, e) => { document.Draw(e.Graphics, page++); e.HasMorePages = page < document.Pages.Count; };
+                if (ask)
+                    using (var dialog = new PrintDialog { Document = print, UseEXDialog = true })
+                        if (dialog.ShowDialog(DocumentViewer) != DialogResult.OK) return;
+                DocumentViewer.PrintingSystem.OnStartPrint(print);
+                print.Print();
+                Tell($"Printed {page} page(s) on {print.PrinterSettings.PrinterName}");
+            }
+        }
+
+        void Tell(string what)
+        {
+            if (RibbonStatusBar == null) return;
+            RibbonStatusBar.Items.Clear();
+            RibbonStatusBar.Items.Add(what);
+        }
+    }
 }

@@ -1,6 +1,6 @@
 // Stand-in for DevExpress (WinForms part): DevExpress.XtraBars (+ Docking, Ribbon). A BarManager shows each bar as a
-// ToolStrip in its dock control and each PopupMenu as a context menu; items keep caption, state and visibility in step
-// with what they show, and raise ItemClick.
+// ToolStrip in its dock control, each PopupMenu as a context menu and a RibbonControl as one ToolStrip of its groups;
+// items keep caption, state and visibility in step with what they show, and raise ItemClick.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -301,7 +301,18 @@ namespace DevExpress.XtraBars.Docking
     public enum DockVisibility { Visible, Hidden }
     public enum DockingStyle { Float, Top, Bottom, Left, Right, Fill }
 
-    public partial class DockManager : Component { }
+    /// <summary>Keeps the form and its root panels; each DockPanel docks itself.</summary>
+    public partial class DockManager : Component
+    {
+        public DockManager() { }
+        public DockManager(IContainer container) { container?.Add(this); }
+        public ContainerControl Form { get; set; }
+        public DockPanelCollection RootPanels { get; } = new DockPanelCollection();
+    }
+    public partial class DockPanelCollection : CollectionBase
+    {
+        public void AddRange(DockPanel[] panels) { foreach (var p in panels) List.Add(p); }
+    }
     /// <summary>A docked panel of a form; hidden or shown through Visibility.</summary>
     public partial class DockPanel : Panel
     {
@@ -316,6 +327,53 @@ namespace DevExpress.XtraBars.Docking
 
 namespace DevExpress.XtraBars.Ribbon
 {
-    /// <summary>The status line under a ribbon; no ribbon is made here, so it is a plain status strip.</summary>
-    public partial class RibbonStatusBar : StatusStrip { }
+    /// <summary>The status line under a ribbon: a plain status strip.</summary>
+    public partial class RibbonStatusBar : StatusStrip
+    {
+        public RibbonControl Ribbon { get; set; }
+    }
+
+    /// <summary>A ribbon as one tool strip: each group of its pages is its caption and its items' buttons.</summary>
+    public partial class RibbonControl : ToolStrip, ISupportInitialize
+    {
+        public RibbonControl() { GripStyle = ToolStripGripStyle.Hidden; Dock = DockStyle.Top; }
+        public RibbonPageCollection Pages { get; } = new RibbonPageCollection();
+        public RibbonStatusBar StatusBar { get; set; }
+        public void BeginInit() { }
+        public void EndInit()
+        {
+            Items.Clear();
+            foreach (RibbonPage page in Pages)
+                foreach (RibbonPageGroup group in page.Groups)
+                {
+                    if (Items.Count > 0) Items.Add(new ToolStripSeparator());
+                    Items.Add(new ToolStripLabel(group.Text) { ForeColor = SystemColors.GrayText });
+                    foreach (BarItem item in group.ItemLinks) Items.Add(item.CreateStripItem(false));
+                }
+        }
+    }
+    public partial class RibbonPage : Component
+    {
+        public string Name { get; set; }
+        public string Text { get; set; }
+        public RibbonPageGroupCollection Groups { get; } = new RibbonPageGroupCollection();
+    }
+    public partial class RibbonPageGroup : Component
+    {
+        public string Name { get; set; }
+        public string Text { get; set; }
+        public RibbonPageGroupItemLinkCollection ItemLinks { get; } = new RibbonPageGroupItemLinkCollection();
+    }
+    public partial class RibbonPageCollection : CollectionBase
+    {
+        public void AddRange(RibbonPage[] pages) { foreach (var p in pages) List.Add(p); }
+    }
+    public partial class RibbonPageGroupCollection : CollectionBase
+    {
+        public void AddRange(RibbonPageGroup[] groups) { foreach (var g in groups) List.Add(g); }
+    }
+    public partial class RibbonPageGroupItemLinkCollection : CollectionBase
+    {
+        public void Add(BarItem item) => List.Add(item);
+    }
 }
