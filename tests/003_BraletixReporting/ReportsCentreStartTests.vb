@@ -1,4 +1,6 @@
 Imports System.Diagnostics
+Imports Braletix.Reporting
+Imports Braletix.Library
 Imports T = Braletix.Tests.ReportsStandIn
 
 <Collection("SQL stand-in")>
@@ -11,6 +13,58 @@ Public Class ReportsCentreStartTests
             Dim list = DirectCast(db.Centre.griReports.DataSource, DataTable)
             Assert.Equal({"JobSheet", "InvoiceDetails"}, list.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("reportid"))))
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' A search that hides the open report moves the focus, and the report, to the row it leaves
+    ''' shown; clearing the search keeps that report, wherever its row now stands.
+    ''' </summary>
+    <Fact>
+    Public Sub SearchCarriesTheOpenReportWithTheFocusedRow()
+        Using db As New T()
+            db.Answer("spReport2020.reportlist", T.Table(T.ReportList, {"Jobs", "Declined Jobs", "", "DeclinedJob"}, {"Jobs", "Off Hire", "", "OffHireReport"}, {"Jobs", "Stand Down", "", "StandDownReport"}))
+            db.Answer("rptDeclinedJob", T.Table("Reason"))
+            db.Answer("rptCivilOffHireReport", T.Table("Site"))
+            db.Answer("Booking_SelectAll_ByDateRange_ForStandDownReport", T.Table("Reason"))
+            Dim centre = db.Centre
+            Dim shown = Function() If(centre.ctrPreview1.PanelControl1.Controls.Count = 0, "", DirectCast(centre.ctrPreview1.PanelControl1.Controls(0), IReport).reportId)
+            db.Run(Sub() centre.vwReport.FocusedRowHandle = centre.vwReport.LocateByValue("reportid", "OffHireReport"))
+            Assert.Equal("OffHireReport", shown())
+            db.Run(Sub()
+                       centre.txtFind.Text = "stand down"
+                       FormSteps.Pump(Function() centre.vwReport.RowCount = 1)
+                   End Sub)
+            Assert.Equal("StandDownReport", shown())
+            db.Run(Sub()
+                       centre.txtFind.Text = ""
+                       FormSteps.Pump(Function() centre.vwReport.RowCount = 3)
+                   End Sub)
+            Assert.Equal("StandDownReport", CStr(centre.vwReport.GetDataRow(centre.vwReport.FocusedRowHandle)("reportid")))
+            Assert.Equal("StandDownReport", shown())
+            Assert.Empty(db.Dialogs)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The StandIn folder shipped beside Braletix.exe holds the settings row that the start reads:
+    ''' Monthly Summary's screen has its settings, and a report header prints the company's details
+    ''' in place of its cell names.
+    ''' </summary>
+    <Fact>
+    Public Sub ShippedStandInHoldsTheSettingsTheStartReads()
+        SharedModule.InitSharedModule("StandIn", "Data Source=stand-in;Initial Catalog=" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "StandIn"))
+        Assert.NotNull(GlobalApp.Settings)
+        Using ctl As New ctlMonthlySummary()
+            Assert.NotNull(ctl.report)
+        End Using
+        Dim pdf = Path.GetTempFileName()
+        Call New rptReportsHeader().ExportToPdf(pdf)
+        Using doc = UglyToad.PdfPig.PdfDocument.Open(pdf)
+            Dim text = String.Join(" ", doc.GetPages().Select(Function(p) p.Text))
+            Assert.DoesNotContain("XrTableCell", text)
+            Assert.Contains("Telephone: 07 3000 0000", text)
+        End Using
+        File.Delete(pdf)
     End Sub
 
     ''' <summary>

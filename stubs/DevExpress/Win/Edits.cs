@@ -261,7 +261,15 @@ namespace DevExpress.XtraEditors
             dropDown.Items.Add(host);
             var dd = dropDown;
             dd.Closing += (s, e) => { if (!forced && CanClose != null && !CanClose()) e.Cancel = true; };
-            dd.Closed += (s, e) => { dd.Items.Clear(); Closed?.Invoke(owner, e); };
+            dd.Closed += (s, e) =>
+            {
+                dd.Items.Clear();
+                Closed?.Invoke(owner, e);
+                // The host goes once the closing click or key is handled. It would take its content along, so a content handed
+                // back to a parent of its own (a PopupContainerControl) only spares it its finalizer. The drop-down stays: Mono
+                // keeps a closed drop-down as the strip with keyboard capture until the next click or key.
+                if (owner.IsHandleCreated) owner.BeginInvoke(new Action(() => { if (content.Parent == null) host.Dispose(); else GC.SuppressFinalize(host); }));
+            };
             dd.Show(owner, new Point(0, owner.Height));
             content.Focus();
         }
@@ -323,8 +331,8 @@ namespace DevExpress.XtraEditors
         internal void AcceptOnClose() => accept = true;
         void OnPopupClosed()
         {
-            OnPopupClosing();
             var e = new CloseUpEventArgs(accept ? GetPopupValue() : EditValue, accept, accept ? PopupCloseMode.Normal : PopupCloseMode.Cancel);
+            OnPopupClosing();
             CloseUp?.Invoke(this, e);
             Properties.RaiseCloseUp(this, e);
             if (e.AcceptValue) EditValue = e.Value;
@@ -459,7 +467,8 @@ namespace DevExpress.XtraEditors
         protected override Control CreatePopupContent()
         {
             var panel = new Panel { Height = 260 };
-            grid = new DevExpress.XtraGrid.GridControl { Dock = DockStyle.Fill };
+            // The drop-down is no form's child, so the grid is given the BindingContext that its rows need.
+            grid = new DevExpress.XtraGrid.GridControl { Dock = DockStyle.Fill, BindingContext = new BindingContext() };
             grid.MainView = Properties.PopupView;
             grid.DataSource = Properties.DataSource;
             panel.Controls.Add(grid);
