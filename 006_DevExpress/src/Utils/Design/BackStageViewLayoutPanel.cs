@@ -630,6 +630,10 @@ namespace DevExpress.Utils.Design {
 			if(destinationType == typeof(InstanceDescriptor)) return true;
 			return base.CanConvertTo(context, destinationType);
 		}
+		public override object ConvertTo(ITypeDescriptorContext context, System.Globalization.CultureInfo culture, object value, Type destinationType) {
+			if(destinationType == typeof(InstanceDescriptor) && value is TEntity) return CreateInstanceDescriptor((TEntity)value);
+			return base.ConvertTo(context, culture, value, destinationType);
+		}
 		private InstanceDescriptor CreateInstanceDescriptor(TEntity entity) {
 			System.Collections.ICollection arglist = CollectConstructorArguments(entity);
 			// The constructor is matched by the runtime types of the arguments, so each argument
