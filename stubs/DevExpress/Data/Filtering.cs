@@ -19,7 +19,7 @@ namespace DevExpress.Utils.Filtering
     public class FilteringUIContext : Component
     {
         readonly CustomMetricsAttributeExpressionCollection customMetricAttributes = new CustomMetricsAttributeExpressionCollection();
-        [DefaultValue(null)]
+        [DefaultValue(null), TypeConverter("DevExpress.Utils.MVVM.Design.ModelObjectTypeConverter, DevExpress.Design")]
         public Type ModelType { get; set; }
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public CustomMetricsAttributeExpressionCollection CustomMetricAttributes { get { return customMetricAttributes; } }

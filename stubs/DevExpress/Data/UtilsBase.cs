@@ -63,6 +63,8 @@ namespace DevExpress.Utils.Helpers
     {
         const BindingFlags AnyInstance = BindingFlags.Instance | BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic;
 
+        // A field of a framework class by name; where Mono keeps the value in a property of its own, that property's
+        // backing field (isLocalizable: <IsLocalizable>k__BackingField).
         public static FieldInfo Try(Type type, string name)
         {
             for (Type t = type; t != null; t = t.BaseType)
@@ -70,7 +72,7 @@ namespace DevExpress.Utils.Helpers
                 FieldInfo field = t.GetField(name, AnyInstance | BindingFlags.DeclaredOnly);
                 if (field != null) return field;
             }
-            return null;
+            return string.IsNullOrEmpty(name) || name.StartsWith("<") ? null : Try(type, "<" + char.ToUpperInvariant(name[0]) + name.Substring(1) + ">k__BackingField");
         }
 
         public static FieldInfo Ensure(Type type, string name)

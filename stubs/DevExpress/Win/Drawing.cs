@@ -410,7 +410,8 @@ namespace DevExpress.Utils.Colors
         }
     }
 
-    /// <summary>Converts a skin colour to and from its "@Name" text; other colours as ColorConverter does.</summary>
+    /// <summary>Converts a skin colour to and from its "@Name" text, and to the code that makes it again
+    /// (Color.FromName("@Name")); other colours as ColorConverter does.</summary>
     public partial class DXSkinColorConverter : ColorConverter
     {
         public override object ConvertFrom(ITypeDescriptorContext context, System.Globalization.CultureInfo culture, object value)
@@ -421,6 +422,8 @@ namespace DevExpress.Utils.Colors
         public override object ConvertTo(ITypeDescriptorContext context, System.Globalization.CultureInfo culture, object value, Type destinationType)
         {
             if (destinationType == typeof(string) && value is Color c && DXSkinColorHelper.IsDXSkinColor(c)) return c.Name;
+            if (destinationType == typeof(System.ComponentModel.Design.Serialization.InstanceDescriptor) && value is Color skin && DXSkinColorHelper.IsDXSkinColor(skin))
+                return new System.ComponentModel.Design.Serialization.InstanceDescriptor(typeof(Color).GetMethod("FromName"), new object[] { skin.Name });
             return base.ConvertTo(context, culture, value, destinationType);
         }
     }

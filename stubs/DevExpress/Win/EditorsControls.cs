@@ -23,6 +23,7 @@ namespace DevExpress.XtraEditors
     public partial class ImageComboBoxEdit : ComboBoxEdit
     {
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemImageComboBox();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemImageComboBox Properties => (RepositoryItemImageComboBox)Item;
     }
 
@@ -31,6 +32,7 @@ namespace DevExpress.XtraEditors
     {
         TextBox memo;
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemMemoExEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemMemoExEdit Properties => (RepositoryItemMemoExEdit)Item;
         protected override Control CreatePopupContent()
         {
@@ -99,6 +101,7 @@ namespace DevExpress.XtraEditors
     public partial class SearchControl : ButtonEdit
     {
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemSearchControl();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemSearchControl Properties => (RepositoryItemSearchControl)Item;
         protected override void OnButtonClick(EditorButton button)
         {
@@ -171,6 +174,7 @@ namespace DevExpress.XtraEditors
     public partial class FontEdit : ComboBoxEdit
     {
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemFontEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemFontEdit Properties => (RepositoryItemFontEdit)Item;
     }
 

@@ -133,6 +133,7 @@ namespace DevExpress.XtraEditors
     {
         PopupBaseForm form;
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemPopupGalleryEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemPopupGalleryEdit Properties => (RepositoryItemPopupGalleryEdit)Item;
         public virtual string EditorTypeName => "PopupGalleryEdit";
         public bool ShowToolTips { get; set; } = true;

@@ -153,6 +153,7 @@ namespace DevExpress.XtraEditors
     /// <summary>A single-line (or memo) text editor; the base of the button and drop-down editors.</summary>
     public partial class TextEdit : BaseEdit
     {
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemTextEdit Properties => (RepositoryItemTextEdit)Item;
     }
 
@@ -192,12 +193,14 @@ namespace DevExpress.XtraEditors
     {
         public MemoEdit() { Multiline = true; AcceptsReturn = true; ScrollBars = ScrollBars.Vertical; WordWrap = true; }
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemMemoEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemMemoEdit Properties => (RepositoryItemMemoEdit)Item;
     }
 
     public partial class ButtonEdit : TextEdit
     {
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemButtonEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemButtonEdit Properties => (RepositoryItemButtonEdit)Item;
         public event ButtonPressedEventHandler ButtonClick;
         protected override EditorButton DefaultButton => defaultButton ?? (defaultButton = new EditorButton(GetType() == typeof(ButtonEdit) ? ButtonPredefines.Ellipsis : ButtonPredefines.Combo));
@@ -215,6 +218,7 @@ namespace DevExpress.XtraEditors
     {
         public SpinEdit() { SetEditValueSilently(0m); TextAlign = HorizontalAlignment.Right; }
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemSpinEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemSpinEdit Properties => (RepositoryItemSpinEdit)Item;
         protected override bool ParsesWhileTyping => false;
         static readonly EditorButton[] spinButtons = { new EditorButton(ButtonPredefines.SpinUp), new EditorButton(ButtonPredefines.SpinDown) };
@@ -288,6 +292,7 @@ namespace DevExpress.XtraEditors
         /// <summary>Closes the popup whatever QueryCloseUp says, without taking its value.</summary>
         public void ForceClosePopup() => popup.ForceClose();
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemPopupBase();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemPopupBase Properties => (RepositoryItemPopupBase)Item;
         public bool IsPopupOpen => popup.IsOpen;
         public event EventHandler Popup;
@@ -346,6 +351,7 @@ namespace DevExpress.XtraEditors
         int lastIndex = -1;
         ListBox list;
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemComboBox();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemComboBox Properties => (RepositoryItemComboBox)Item;
         public event EventHandler SelectedIndexChanged;
         public int SelectedIndex
@@ -387,6 +393,7 @@ namespace DevExpress.XtraEditors
     {
         MonthCalendar calendar;
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemDateEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemDateEdit Properties => (RepositoryItemDateEdit)Item;
         protected override bool ParsesWhileTyping => false;
         /// <summary>The date; DateTime.MinValue while the editor is empty.</summary>
@@ -417,6 +424,7 @@ namespace DevExpress.XtraEditors
     public partial class LookUpEditBase : PopupBaseEdit
     {
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemLookUpEditBase();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemLookUpEditBase Properties => (RepositoryItemLookUpEditBase)Item;
         protected override bool ForceReadOnlyText => true;
         public object GetSelectedDataRow() => Properties.GetDataSourceRowByKeyValue(EditValue);
@@ -432,6 +440,7 @@ namespace DevExpress.XtraEditors
     {
         DataGridView rowsView;
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemLookUpEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemLookUpEdit Properties => (RepositoryItemLookUpEdit)Item;
         protected override Control CreatePopupContent()
         {
@@ -462,6 +471,7 @@ namespace DevExpress.XtraEditors
     {
         DevExpress.XtraGrid.GridControl grid;
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemGridLookUpEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemGridLookUpEditBase Properties => (RepositoryItemGridLookUpEditBase)Item;
         protected virtual bool ShowFindBox => false;
         protected override Control CreatePopupContent()
@@ -494,11 +504,13 @@ namespace DevExpress.XtraEditors
     }
     public partial class GridLookUpEdit : GridLookUpEditBase
     {
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemGridLookUpEdit Properties => (RepositoryItemGridLookUpEdit)Item;
     }
     public partial class SearchLookUpEdit : GridLookUpEditBase
     {
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemSearchLookUpEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemSearchLookUpEdit Properties => (RepositoryItemSearchLookUpEdit)Item;
         protected override bool ShowFindBox => true;
     }
@@ -514,6 +526,7 @@ namespace DevExpress.XtraEditors
     {
         Control parentBefore; Point locationBefore;
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemPopupContainerEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemPopupContainerEdit Properties => (RepositoryItemPopupContainerEdit)Item;
         protected override bool ForceReadOnlyText => true;
         protected override Control CreatePopupContent()
@@ -542,6 +555,7 @@ namespace DevExpress.XtraEditors
     {
         CheckedListBoxControl list;
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemCheckedComboBoxEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemCheckedComboBoxEdit Properties => (RepositoryItemCheckedComboBoxEdit)Item;
         /// <summary>The open popup. The callers reach its list as PopupWindow.Controls(3).Controls(0): the first three
         /// places stand for the popup's footer controls, which this stand-in does not draw.</summary>
@@ -607,6 +621,7 @@ namespace DevExpress.XtraEditors
         CheckedListBox list;
         public TokenEdit() { popup.Closed += (s, e) => OnTokensPicked(); }
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemTokenEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemTokenEdit Properties => (RepositoryItemTokenEdit)Item;
         public event TokenEditValidateTokenEventHandler ValidateToken;
         protected override bool ParsesWhileTyping => false;
@@ -669,6 +684,7 @@ namespace DevExpress.XtraEditors
             AutoSize = false;
         }
         protected virtual RepositoryItem CreateRepositoryItemCore() => new RepositoryItemCheckEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public RepositoryItemCheckEdit Properties => item;
         public object StyleController { get; set; }
         public object MenuManager { get; set; }
@@ -704,6 +720,7 @@ namespace DevExpress.XtraEditors
         }
         static PictureBoxSizeMode ToSizeMode(PictureSizeMode m) =>
             m == PictureSizeMode.Stretch ? PictureBoxSizeMode.StretchImage : m == PictureSizeMode.Zoom || m == PictureSizeMode.Squeeze ? PictureBoxSizeMode.Zoom : PictureBoxSizeMode.Normal;
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public RepositoryItemPictureEdit Properties => item;
     }
 
@@ -718,6 +735,7 @@ namespace DevExpress.XtraEditors
             item.PropertiesChanged += (s, e) => Build();
             item.Appearance.Bind(this);
         }
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public RepositoryItemRadioGroup Properties => item;
         public object StyleController { get; set; }
         public event EventHandler SelectedIndexChanged;
@@ -768,6 +786,7 @@ namespace DevExpress.XtraEditors
     {
         readonly RepositoryItemProgressBar item = new RepositoryItemProgressBar();
         public ProgressBarControl() { item.OwnerEdit = this; item.PropertiesChanged += (s, e) => { Minimum = item.Minimum; Maximum = item.Maximum; Step = item.Step; }; }
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public RepositoryItemProgressBar Properties => item;
         public object StyleController { get; set; }
         public object EditValue { get => Value; set => Position = Convert.ToInt32(value ?? 0); }

@@ -287,9 +287,19 @@ namespace DevExpress.XtraGrid.Views.Base
         public bool ShowPrintExportProgress { get; set; } = true;
     }
 
-    /// <summary>A view with columns; GridView does the work.</summary>
-    public partial class ColumnView : BaseView
+    /// <summary>A view with columns; GridView does the work. Its filter (RowCriteria) is kept as a setting that the
+    /// designer shows with the columns' captions; the rows shown are not filtered by it.</summary>
+    public partial class ColumnView : BaseView, DevExpress.Data.Filtering.Helpers.IFilteredComponent
     {
+        [DefaultValue(null), TypeConverter("DevExpress.Utils.Design.FilterTypeConverter, DevExpress.Design")]
+        public DevExpress.Data.Filtering.CriteriaOperator RowCriteria { get; set; }
+        /// <summary>The fields a filter of the view names: its columns, by field name and caption.</summary>
+        public DevExpress.XtraEditors.Filtering.FilterColumnCollection CreateFilterColumnCollection()
+        {
+            var result = new DevExpress.XtraEditors.Filtering.FilterColumnCollection();
+            if (Columns != null) foreach (GridColumn column in Columns) result.Add(new DevExpress.XtraEditors.Filtering.FilterColumn(column.FieldName, column.Caption, typeof(object)));
+            return result;
+        }
         public ColumnViewOptionsBehavior OptionsBehavior { get; } = new ColumnViewOptionsBehavior();
         public ColumnViewOptionsSelection OptionsSelection { get; } = new ColumnViewOptionsSelection();
         public ColumnViewOptionsFind OptionsFind { get; } = new ColumnViewOptionsFind();

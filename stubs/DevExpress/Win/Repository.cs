@@ -195,6 +195,7 @@ namespace DevExpress.XtraEditors.Repository
     public enum ZoomingOperationMode { Default, MouseWheel }
 
     /// <summary>Settings shared by all editors; editors and grid columns read them.</summary>
+    [System.ComponentModel.Design.Serialization.DesignerSerializer("DevExpress.Serialization.CodeDom.DXComponentCodeDomSerializer, DevExpress.Design", "System.ComponentModel.Design.Serialization.CodeDomSerializer, System.Design")]
     public partial class RepositoryItem : Component, ISupportInitialize
     {
         bool readOnly;
@@ -241,6 +242,7 @@ namespace DevExpress.XtraEditors.Repository
         public int MaxLength { get => maxLength; set { maxLength = value; OnPropertiesChanged(); } }
         public MaskProperties Mask { get; } = new MaskProperties();
         MaskSettings maskSettings;
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public MaskSettings MaskSettings => maskSettings ?? (maskSettings = new MaskSettings { Owner = this });
         public string NullText { get; set; } = "";
         public string NullValuePrompt { get; set; } = "";

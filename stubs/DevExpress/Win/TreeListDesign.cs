@@ -322,6 +322,7 @@ namespace DevExpress.XtraTreeList
     public partial class TreeListLookUpEdit : PopupBaseEdit
     {
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemTreeListLookUpEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemTreeListLookUpEdit Properties => (RepositoryItemTreeListLookUpEdit)Item;
         protected override bool ForceReadOnlyText => true;
         public event DevExpress.XtraEditors.Controls.CustomDisplayTextEventHandler CustomDisplayText;
