@@ -15,6 +15,7 @@ Public Class SharedModule
         Braletix.Library.GlobalApp.ActiveConnection.isSelected = True
 
         ConnectionString = cnn
+        _dorvirio.Attachment.DAL.FileAttachment.g_ConnectionString = cnn
 
         Braletix.Library.GlobalApp.Settings = DAL.SystemSettingsExtended.SelectTopSystemSetting()
         ' The current user becomes the administrator with the lowest UserId. At least one

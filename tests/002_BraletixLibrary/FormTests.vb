@@ -116,6 +116,25 @@ Public Class FormTests
         Assert.Contains("RCPT TO:<site@mail.test>", text)
         Assert.Contains("Subject: Booking 12", text)
     End Sub
+
+    <Fact>
+    Public Sub EmailFormLoadsEachBookingsAttachmentsThroughTheStartsConnection()
+        Dim db As New StandInDatabase()
+        db.Answer("SystemSetting", StandInDatabase.Table("SystemSettingID:Int32", {1}))
+        db.Answer("SystemSettingExt", StandInDatabase.Table("id:Int32", {1}))
+        db.Answer("spEmailAttachments.CustomerEmail", "SourceId,SourceType,filename,displayname", {7, "Booking", "docket.pdf", "Docket"})
+        _dorvirio.Attachment.DAL.FileAttachment.g_ConnectionString = ""
+        SharedModule.InitSharedModule("test", db.ConnectionString)
+
+        Using form As New frmEmail({Message(12, "site@mail.test", "Your docket"), Message(15, "yard@mail.test", "Your docket")}.ToList(), SMSUtils.EmailAttachmentSources.Free, "")
+            Dim pages = form.XtraTabControl1.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().ToList()
+            Assert.Equal({"Booking ID# 12", "Booking ID# 15"}, pages.Select(Function(p) p.Text))
+            For Each page In pages
+                Dim files = DirectCast(DirectCast(page.Controls(0), ctrEmail).griFile.DataSource, DataTable)
+                Assert.Equal("Docket", files.Rows(0)("displayname"))
+            Next
+        End Using
+    End Sub
     <Fact>
     Public Sub AProjectsOverriddenSupplierRateIsSaved()
         Dim db As New StandInDatabase()
