@@ -22,6 +22,10 @@ Public Class AddAttachmentDialog
 
     Public Property DisableShowHideFromOperator As Boolean
     Public Property FileAttachment As DAL.FileAttachment
+    ''' <summary>
+    ''' The grid's name check: False keeps the file from being stored and the dialog open.
+    ''' </summary>
+    Public Property CheckName As Func(Of String, Boolean)
 
     Public Sub New(ByVal SourceId As Long, ByVal SourceType As DAL.SourceType, ByVal LocationType As DAL.FileLocations.FileLocationTypes, ByVal logFunc As Utils.WriteLogDelegate)
         mSourceId = SourceId
@@ -80,6 +84,7 @@ Public Class AddAttachmentDialog
             added.SourceType = mSourceType
             added.SourceId = mSourceId
             added.Name = IO.Path.GetFileName(fileName)
+            If CheckName IsNot Nothing AndAlso Not CheckName(added.Name) Then Exit Sub
             added.Description = If(txtDescription.Text.Trim().Length > 0, txtDescription.Text.Trim(), IO.Path.GetFileNameWithoutExtension(fileName))
             added.isViewable = chkViewable.Checked
             added.SizeInKB = Utils.SizeInKB(fileName)

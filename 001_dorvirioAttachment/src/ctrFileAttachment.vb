@@ -364,15 +364,19 @@ Public Class ctrFileAttachment
     Private Sub bbiAdd_ItemClick(sender As Object, e As ItemClickEventArgs) Handles bbiAdd.ItemClick
         Using dlg As New AddAttachmentDialog(Me.SourceId, Me.SourceType, mLocationType, writeLog)
             dlg.DisableShowHideFromOperator = Me.DisableShowHideFromOperator
+            ' The dialog asks this before it stores anything. Names are matched against every row
+            ' loaded in mDetails, archived ones included, whatever the filter shows. mDetails must
+            ' have been loaded before Add is used.
+            dlg.CheckName = Function(name As String)
+                                Dim existRs As DataRow = mDetails.Rows.Cast(Of Object)().Where(Function(column) column("name") = name).FirstOrDefault()
+                                If existRs IsNot Nothing Then
+                                    XtraMessageBox.Show("File already exists:" & name, "Attachment", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                    Return False
+                                End If
+                                Return True
+                            End Function
             If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 Dim added As DAL.FileAttachment = dlg.FileAttachment
-                ' Names are matched against every row loaded in mDetails, archived ones included,
-                ' whatever the filter shows. mDetails must have been loaded before Add is used.
-                Dim existRs As DataRow = mDetails.Rows.Cast(Of Object)().Where(Function(column) column("name") = added.Name).FirstOrDefault()
-                If existRs IsNot Nothing Then
-                    XtraMessageBox.Show("File already exists:" & added.Name, "Attachment", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Exit Sub
-                End If
                 If Not added Is Nothing Then
                     Dim dr As DataRow = mDetails.NewRow()
                     dr("FileAttachmentId") = added.FileAttachmentId

@@ -75,6 +75,21 @@ Public Class ctrFileAttachmentTests
     End Sub
 
     <Fact>
+    Public Sub AFileNamedAsAnAttachedOneIsRefusedBeforeItIsStored()
+        Using db As New AttachmentStandIn(), host As New Form()
+            Dim stored = Path.Combine(db.SharedFolder, "Portfolio9", "report.pdf")
+            Directory.CreateDirectory(Path.GetDirectoryName(stored))
+            File.WriteAllText(stored, "old")
+            Dim ctr = Open(db, host, 9, Row(5, "report.pdf", False))
+            Dim source = Path.Combine(db.Folder, "report.pdf")
+            File.WriteAllText(source, "new")
+            AddFile(db, ctr, source)
+            Assert.Equal("old", File.ReadAllText(stored))
+            Assert.Equal(5L, CLng(Table(ctr).Rows.Cast(Of DataRow)().Single()("FileAttachmentId")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DeleteRemovesRecordFileAndRow()
         Using db As New AttachmentStandIn(), host As New Form()
             Dim stored = Path.Combine(db.SharedFolder, "Portfolio9", "old.txt")
