@@ -340,7 +340,7 @@ Partial Public Class Data : Implements IService1
         If dt IsNot Nothing Then
             If dt.Rows.count > 0 Then
                 Dim ds As DataSet = New DataSet()
-                ds.Tables.Add(dt)
+                ds.Tables.Add(dt.Copy())
                 Return Utils.CompressDataSet(ds)
             End If
         End If

@@ -73,6 +73,13 @@ Public Class DataServiceTests
         Assert.Equal("site-plan.pdf", files.Tables(0).Rows(0)("FileName"))
     End Sub
 
+    <Fact>
+    Public Sub PortalCustomerContactsAreListed()
+        db.Answer("CustomerContact_SelectAll_ByCustomerID", "CustomerContactId,ContactName,Email", {1, "Amy", "amy@mail.test"})
+        Dim contacts = Decompress(service.PO_GetCustomerContacts(4))
+        Assert.Equal("Amy", contacts.Tables(0).Rows(0)("ContactName"))
+    End Sub
+
     Private Const DocketColumns As String = "DocketID,SupplierContactID,JobID,MachineID,StartTime,FinishTime,DownTime,TravelTime,PONumber,WorkDescription,ContactName,Email,Signature,DateAdded,DateUpdated,DocketCreated,DocketNum,DateSubmitted,Latitude,Longitude,JobNotes"
 
     Private Shared Function Docket(docketId As Integer, bookingId As Integer) As Object()
