@@ -117,9 +117,10 @@ Public Partial Class Data
                 Dim mailClient = New SmtpClient()
                 mailClient.UseDefaultCredentials = False
                 mailClient.Credentials = New System.Net.NetworkCredential("info@mailer.example", "<SMTP_PASSWORD>")
-                mailClient.EnableSsl = True
-                mailClient.Host = "smtp.office365.com"
-                mailClient.Port = 587
+                Dim UseSSL As String = System.Configuration.ConfigurationManager.AppSettings("UseSSL")
+                mailClient.EnableSsl = String.IsNullOrEmpty(UseSSL) OrElse UseSSL = "1"
+                mailClient.Host = System.Configuration.ConfigurationManager.AppSettings("SMTPServer")
+                mailClient.Port = System.Configuration.ConfigurationManager.AppSettings("SMTPPort")
 
                 mailClient.Send(message)
 

@@ -278,9 +278,10 @@ Partial Public Class Data
             client.UseDefaultCredentials = False
             'END 1.1.7
             client.Credentials = New System.Net.NetworkCredential(System.Configuration.ConfigurationManager.AppSettings("SendWHSEmailFrom"), System.Configuration.ConfigurationManager.AppSettings("SendSMTPPassword"))
-            client.EnableSsl = True
-            client.Host = "smtp.office365.com"
-            client.Port = 587
+            Dim UseSSL As String = System.Configuration.ConfigurationManager.AppSettings("UseSSL")
+            client.EnableSsl = String.IsNullOrEmpty(UseSSL) OrElse UseSSL = "1"
+            client.Host = System.Configuration.ConfigurationManager.AppSettings("SMTPServer")
+            client.Port = System.Configuration.ConfigurationManager.AppSettings("SMTPPort")
 
             client.Send(message)
 

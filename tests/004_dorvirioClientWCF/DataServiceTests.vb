@@ -118,10 +118,16 @@ Public Class DataServiceTests
 
     ''' <summary>
     ''' Runs work in an application domain of its own, for a test that reads appSettings: once
-    ''' System.Web is used, Mono's test host reads none. Gives what work left under "result".
+    ''' System.Web is used (each call of the host uses it), Mono reads appSettings from the config
+    ''' of the entry assembly, and a domain without one (Mono's test host, or this one) from
+    ''' System.Web.dll.config in its base folder. That file is this domain's config: the tests' own
+    ''' with the given appSettings entries added. Gives what work left under "result".
     ''' </summary>
-    Friend Shared Function InOwnDomain(work As CrossAppDomainDelegate) As String()
-        Dim domain = AppDomain.CreateDomain(work.Method.Name, Nothing, AppDomain.CurrentDomain.SetupInformation)
+    Friend Shared Function InOwnDomain(work As CrossAppDomainDelegate, Optional settings As String = "") As String()
+        Dim setup = AppDomain.CurrentDomain.SetupInformation
+        setup.ConfigurationFile = Path.Combine(setup.ApplicationBase, "System.Web.dll.config")
+        File.WriteAllText(setup.ConfigurationFile, File.ReadAllText(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile).Replace("<appSettings>", "<appSettings>" & settings))
+        Dim domain = AppDomain.CreateDomain(work.Method.Name, Nothing, setup)
         Try
             domain.DoCallBack(work)
             Return DirectCast(domain.GetData("result"), String())
@@ -153,6 +159,29 @@ Public Class DataServiceTests
                                                                 """49"":{""answer"":""[{\""Employee\"":\""Alex Op\"",\""Total Hours\"":\""8\"",\""Breaks (hours)\"":\""0.5\"",\""Travel (hours)\"":\""1.5\""}]""}}}")
             Dim header = If(File.Exists(filed), Text.Encoding.ASCII.GetString(File.ReadAllBytes(filed), 0, 4), "")
             AppDomain.CurrentDomain.SetData("result", {pdf, header, test.db.Executed})
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' PrintQuote mails the quote to its client contact through the SMTP server of the SMTP settings.
+    ''' </summary>
+    <Fact>
+    Public Sub QuoteIsMailedToItsContact()
+        Dim smtp As New LocalSmtp()
+        Dim result = InOwnDomain(AddressOf MailQuote, "<add key=""SMTPServer"" value=""127.0.0.1"" /><add key=""SMTPPort"" value=""" & smtp.Port & """ /><add key=""UseSSL"" value=""0"" />")
+        Assert.Equal("True", result(0))
+        smtp.Session.Wait(10000)
+        Assert.Contains("RCPT TO:<amy@mail.test>", smtp.Transcript.ToString())
+        Assert.Contains("Subject: Quote Q-5", smtp.Transcript.ToString())
+    End Sub
+
+    Private Shared Sub MailQuote()
+        Using test As New DataServiceTests()
+            test.db.Answer("EstimationQuote_Select", StartTests.RowFor(Function(r) New Braletix.Library.DAL.EstimationQuote(r), "QuoteID,QuoteDate,QuoteNumber,JobName,ClientID,ClientContactID,LastUpdated,UpdatedBy,DateAdded,AddedBy", 5, Date.Today, "Q-5", "Main St", 4, 3, Date.Now, 1, Date.Now, 1))
+            test.db.Answer("EstimationSetting", "EstimationMargin,QuoteFileLocation,QuoteEmailSubject,QuoteEmailContent", {0.0, test.db.Folder, "Quote [QUOTENUMBER]", "Your quote"})
+            test.db.Answer("rptPrintEstimationQuote", StandInDatabase.Table("QuoteNumber"))
+            test.db.Answer("CustomerContact_Select", StartTests.RowFor(Function(r) New Braletix.Library.DAL.CustomerContact(r), "CustomerContactID,CustomerID,ContactName,ContactNumber,LastUpdated,UpdatedBy,UpdateVer,Email", 3, 4, "Amy", "", Date.Now, 1, New Byte() {1}, "amy@mail.test"))
+            AppDomain.CurrentDomain.SetData("result", {test.service.PrintQuote(5)})
         End Using
     End Sub
 
