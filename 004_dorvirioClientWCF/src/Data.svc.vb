@@ -195,14 +195,16 @@ Partial Public Class Data
         Try
             m_log.Info("WHSIDs :: " & WHSIDs)
             Dim WHSObjects = WHSIDs.Split(","c)
+            Dim FolderPath As String = System.Web.HttpContext.Current.Server.MapPath("~") & "WHS\" & BookingID.ToString & "\"
+            Dim FolderPath2 As String = System.Web.HttpContext.Current.Server.MapPath("~") & "WHS\"
+            IO.Directory.CreateDirectory(FolderPath)
 
             For Each object_id In WHSObjects
                 m_log.Info("GENERATING PDF :: " & object_id)
-                DAL.WHS.DoProcessWSH(CLng(object_id), BookingID, False)
+                Dim pdf As String = DAL.WHS.DoProcessWSH(CLng(object_id), BookingID, False)
+                IO.File.Copy(pdf, FolderPath & object_id & "-" & IO.Path.GetFileName(pdf), True)
             Next
 
-            Dim FolderPath As String = System.Web.HttpContext.Current.Server.MapPath("~") & "WHS\" & BookingID.ToString & "\"
-            Dim FolderPath2 As String = System.Web.HttpContext.Current.Server.MapPath("~") & "WHS\"
             Dim _filename As String = String.Format("WHS-{0}.{1}", BookingID, "zip")
 
             If IO.File.Exists(FolderPath2 & "\" & _filename) Then

@@ -163,6 +163,43 @@ Public Class DataServiceTests
     End Sub
 
     ''' <summary>
+    ''' GetWHSPDF zips the booking's WHS documents under the site root (the program's folder), and
+    ''' EmailWHSPDF mails the zip's link through the SMTP server of the SMTP settings.
+    ''' </summary>
+    <Fact>
+    Public Sub WhsDocumentsAreZippedUnderTheSiteRootAndMailed()
+        Dim smtp As New LocalSmtp()
+        Dim result = InOwnDomain(AddressOf ZipAndMailWhs, "<add key=""SMTPServer"" value=""127.0.0.1"" /><add key=""SMTPPort"" value=""" & smtp.Port & """ /><add key=""UseSSL"" value=""0"" />")
+        Assert.Equal("WHS-2001.zip", result(0))
+        Assert.Equal("7-SWMS.pdf,8-SWMS.pdf", result(1))
+        Assert.Equal("EMAIL SENT :: site@mail.test", result(2))
+        smtp.Session.Wait(10000)
+        Assert.Contains("RCPT TO:<site@mail.test>", smtp.Transcript.ToString())
+        Assert.Contains("<A HREF='http://127.0.0.1/WHS/WHS-2001.zip'>Download ZIP Package</A>", smtp.Transcript.ToString())
+    End Sub
+
+    Private Shared Sub ZipAndMailWhs()
+        Using test As New DataServiceTests()
+            test.db.Answer("ProcWHS.WHS_by_id", StandInDatabase.Table("template,TemplateContent", {"SWMS.rtf", Text.Encoding.ASCII.GetBytes("{\rtf1 Safe work method statement}")}))
+            test.db.Answer("spTagProcessing", "JOBID", {2001})
+            test.db.Answer("spTagProcessing.IMAGE_TAGS", "tags", {""})
+            test.db.Answer("spTagProcessing.TABLE_TAGS", "tags", {""})
+            test.db.Answer("spTagProcessing_Material", "MATERIAL", {"Sand"})
+            test.db.Answer("web_GetWHSListByIDs", "Name", {"SWMS"})
+            Dim folder = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WHS")
+            If Directory.Exists(folder) Then Directory.Delete(folder, True)
+
+            Dim zip = test.service.GetWHSPDF("7,8", 2001)
+            Dim names As String
+            Using archive = ZipFile.OpenRead(Path.Combine(folder, zip))
+                names = String.Join(",", archive.Entries.Select(Function(e) e.FullName).OrderBy(Function(n) n))
+            End Using
+            Dim sent = test.service.EmailWHSPDF("http://127.0.0.1/WHS/" & zip, "site@mail.test", "Sam Site", "2001", "7,8")
+            AppDomain.CurrentDomain.SetData("result", {zip, names, sent})
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' PrintQuote mails the quote to its client contact through the SMTP server of the SMTP settings.
     ''' </summary>
     <Fact>
