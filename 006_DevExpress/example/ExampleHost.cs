@@ -36,7 +36,7 @@ namespace DesignerExample
         {
             var assemblies = new[] { typeof(DevExpress.XtraEditors.XtraForm).Assembly, typeof(Control).Assembly, typeof(ExampleHost).Assembly, typeof(DevExpress.Utils.Design.DXCollectionEditorBase).Assembly };
             return assemblies.Select(a => a.GetType(name)).FirstOrDefault(t => t != null)
-                ?? assemblies.SelectMany(a => a.GetTypes()).FirstOrDefault(t => t.IsPublic && t.Name == name)
+                ?? assemblies.SelectMany(LoadableTypes).FirstOrDefault(t => t.IsPublic && t.Name == name)
                 ?? throw new ArgumentException("No run-time type " + name);
         }
 
@@ -110,6 +110,8 @@ namespace DesignerExample
                 control.Dock = DockStyle.Fill;
                 dropDown.Controls.Add(control);
                 dropDown.Deactivate += (s, e) => CloseDropDown();
+                dropDown.KeyPreview = true; // Enter closes it too (Xvfb without a window manager never deactivates it)
+                dropDown.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) CloseDropDown(); };
                 dropDown.ShowDialog(GetDialogOwnerWindow());
                 dropDown.Controls.Remove(control);
             }
@@ -128,9 +130,10 @@ namespace DesignerExample
                ?? (throwOnError ? throw new TypeLoadException(name) : (Type)null);
         public void ReferenceAssembly(AssemblyName name) { }
         public string GetPathOfAssembly(AssemblyName name) => GetAssembly(name)?.Location;
+        static Type[] LoadableTypes(Assembly a) { try { return a.GetTypes(); } catch (ReflectionTypeLoadException e) { return e.Types.Where(t => t != null).ToArray(); } }
         public ICollection GetTypes(Type baseType, bool excludeGlobalTypes)
-            => AppDomain.CurrentDomain.GetAssemblies().Where(a => !a.IsDynamic).SelectMany(a => { try { return a.GetTypes(); } catch (ReflectionTypeLoadException e) { return e.Types.Where(t => t != null).ToArray(); } })
-               .Where(t => baseType == null || baseType.IsAssignableFrom(t)).ToArray();
+            => AppDomain.CurrentDomain.GetAssemblies().Where(a => !a.IsDynamic).SelectMany(LoadableTypes)
+               .Where(t => { try { return baseType == null || baseType.IsAssignableFrom(t); } catch (TypeLoadException) { return false; } }).ToArray(); // Mono: types of WPF bases do not load
 
         /// <summary>The context the property grid gives an editor: the component, its property, the host's services and change notifications.</summary>
         sealed class EditContext : ITypeDescriptorContext
