@@ -14,11 +14,12 @@ namespace DesignerExample
 {
     static class Program
     {
-        const string Usage = @"DesignerExample [--project <folder>] <component type> [what]
+        const string Usage = @"DesignerExample [--project <folder>] [--set <property> <value>]... <component type> [what]
   what: designer (the default: the designer, its verbs and smart tags, and the surface with a property grid)
         verb <text> | actions (the smart-tag panel) | action <member> [value]
-        edit <property> | convert <property> [text] | serialize
-  or:   DesignerExample [--project <folder>] imagepicker | settings";
+        edit <property> | convert <property> [text] | serialize | wizard (data source) | filtering (model)
+  or:   DesignerExample [--project <folder>] imagepicker | settings | connections [<name> <connection string>]";
+        static readonly System.Collections.Generic.List<string[]> sets = new System.Collections.Generic.List<string[]>();
 
         [STAThread]
         static int Main(string[] args)
@@ -26,6 +27,7 @@ namespace DesignerExample
             var list = args.ToList();
             int p = list.IndexOf("--project");
             if (p >= 0) { VisualStudioInterop.OpenFolder(list[p + 1]); list.RemoveRange(p, 2); }
+            for (int s; (s = list.IndexOf("--set")) >= 0; list.RemoveRange(s, 3)) sets.Add(new[] { list[s + 1], list[s + 2] });
             if (list.Count == 0) { Console.Error.WriteLine(Usage); return 2; }
             Application.EnableVisualStyles();
             DevExpress.Utils.Design.DesignTimeTools.IsDesignMode = true;
@@ -46,11 +48,22 @@ namespace DesignerExample
                 }
                 return 0;
             }
+            if (args[0] == "connections")
+            {
+                using (var tools = new ExampleHost(typeof(UserControl)))
+                {
+                    var provider = new DevExpress.Utils.Design.NetCore.NetCoreConnectionStringsProvider(tools);
+                    if (args.Count > 2) provider.AddConnectionString(args[1], args[2]);
+                    foreach (var c in provider.GetConnections()) Console.WriteLine(c.Name + " = " + c.RunTimeConnectionString);
+                }
+                return 0;
+            }
             Type type = ExampleHost.FindType(args[0]);
             // A user control or form is designed as the document (its root designer); any other component sits on a form.
             using (var host = new ExampleHost(typeof(ContainerControl).IsAssignableFrom(type) ? type : typeof(Form)))
             {
                 IComponent component = host.Add(type);
+                foreach (var set in sets) Set(host, component, set[0], set[1]);
                 string what = args.Count > 1 ? args[1] : "designer";
                 string arg = args.Count > 2 ? args[2] : null;
                 switch (what)
@@ -98,6 +111,12 @@ namespace DesignerExample
                         if (value != null && pd.Converter.CanConvertTo(typeof(InstanceDescriptor)))
                             Console.WriteLine("to instance descriptor: " + ((InstanceDescriptor)pd.Converter.ConvertTo(value, typeof(InstanceDescriptor))).MemberInfo);
                         break;
+                    case "wizard":
+                        Console.WriteLine("wizard: " + DevExpress.Design.DataAccess.UI.DataSourceWizard.Run(host, component));
+                        break;
+                    case "filtering":
+                        Console.WriteLine("wizard: " + DevExpress.Design.Filtering.UI.FilteringModelWizard.Run(host, component));
+                        break;
                     case "serialize":
                         Console.Write(host.Serialize(component));
                         break;
@@ -109,6 +128,16 @@ namespace DesignerExample
                     Console.WriteLine(component.Site.Name + "." + property.Name + " = " + Describe(property.GetValue(component)));
             }
             return 0;
+        }
+
+        /// <summary>A property (Name.Property for one of its value's) set as in the property grid: from text through its
+        /// converter, or, where it takes no text, to a new component of the type named (dropped from the toolbox).</summary>
+        static void Set(ExampleHost host, object target, string path, string text)
+        {
+            var names = path.Split('.');
+            foreach (var name in names.Take(names.Length - 1)) target = TypeDescriptor.GetProperties(target)[name].GetValue(target);
+            var pd = TypeDescriptor.GetProperties(target)[names.Last()];
+            pd.SetValue(target, pd.Converter.CanConvertFrom(typeof(string)) ? pd.Converter.ConvertFromInvariantString(text) : host.Add(ExampleHost.FindType(text)));
         }
 
         static string Describe(object value)
