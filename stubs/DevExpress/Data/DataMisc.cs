@@ -56,6 +56,8 @@ namespace DevExpress.Data
         public object DataSource { get; set; }
         [DefaultValue(ShowValues.All)]
         public ShowValues ShowValues { get; set; }
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
+        public CalculatedColumnCollection CalculatedColumns { get; } = new CalculatedColumnCollection();
 
         // Keeps the current rows as the ones later rows are compared with.
         public void TakeSnapshot()

@@ -106,7 +106,7 @@ namespace DevExpress.Data.Linq
         [DefaultValue(null), TypeConverter(typeof(Helpers.LinqServerModeSourceObjectTypeConverter))]
         public Type ElementType { get; set; }
         [DefaultValue(""), Editor("DevExpress.Design.ServerModeSourceKeyExpressionEditor, DevExpress.Design", typeof(UITypeEditor))]
-        public string KeyExpression { get; set; }
+        public string KeyExpression { get; set; } = "";
         [DefaultValue(null)]
         public IQueryable QueryableSource { get; set; }
         protected override Type RowTypeCore { get { return ElementType; } }
@@ -119,7 +119,7 @@ namespace DevExpress.Data.Linq
         [DefaultValue(null), TypeConverter(typeof(Helpers.LinqServerModeSourceObjectTypeConverter))]
         public Type DesignTimeElementType { get; set; }
         [DefaultValue(""), Editor("DevExpress.Design.InstantFeedbackSourceKeyExpressionEditor, DevExpress.Design", typeof(UITypeEditor))]
-        public string KeyExpression { get; set; }
+        public string KeyExpression { get; set; } = "";
         protected override Type RowTypeCore { get { return DesignTimeElementType; } }
     }
 }
@@ -164,10 +164,10 @@ namespace DevExpress.Data.ODataLinq
         [DefaultValue(null), TypeConverter(typeof(Helpers.ODataServerModeSourceObjectTypeConverter))]
         public Type ElementType { get; set; }
         [DefaultValue(""), Editor("DevExpress.Design.ServerModeSourceKeyExpressionEditor, DevExpress.Design", typeof(UITypeEditor))]
-        public string KeyExpression { get; set; }
+        public string KeyExpression { get; set; } = "";
         // The element type's properties the source loads, separated by ';' (empty: whole objects).
         [DefaultValue(""), Editor("DevExpress.Design.ODataServerModeSourcePropertiesEditor, DevExpress.Design", typeof(UITypeEditor))]
-        public string Properties { get; set; }
+        public string Properties { get; set; } = "";
         [DefaultValue(null)]
         public IQueryable Query { get; set; }
         protected override Type RowTypeCore { get { return ElementType; } }
@@ -180,9 +180,9 @@ namespace DevExpress.Data.ODataLinq
         [DefaultValue(null), TypeConverter(typeof(Helpers.ODataServerModeSourceObjectTypeConverter))]
         public Type DesignTimeElementType { get; set; }
         [DefaultValue(""), Editor("DevExpress.Design.InstantFeedbackSourceKeyExpressionEditor, DevExpress.Design", typeof(UITypeEditor))]
-        public string KeyExpression { get; set; }
+        public string KeyExpression { get; set; } = "";
         [DefaultValue(""), Editor("DevExpress.Design.ODataServerModeSourcePropertiesEditor, DevExpress.Design", typeof(UITypeEditor))]
-        public string Properties { get; set; }
+        public string Properties { get; set; } = "";
         protected override Type RowTypeCore { get { return DesignTimeElementType; } }
     }
 }
@@ -195,7 +195,7 @@ namespace DevExpress.Data
         [DefaultValue(null), AttributeProvider(typeof(IListSource))]
         public object DataSource { get; set; }
         [DefaultValue(""), Editor("DevExpress.Design.RealTimeSourcePropertiesEditor, DevExpress.Design", typeof(UITypeEditor))]
-        public string DisplayableProperties { get; set; }
+        public string DisplayableProperties { get; set; } = "";
         bool IListSource.ContainsListCollection { get { return false; } }
         IList IListSource.GetList()
         {

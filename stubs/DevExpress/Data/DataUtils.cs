@@ -31,10 +31,19 @@ namespace DevExpress.Data.Browsing
             PropertyDescriptorCollection properties;
             var type = dataSource as Type;
             if (dataSource == null) properties = PropertyDescriptorCollection.Empty;
-            else if (type != null) properties = ListBindingHelper.GetListItemProperties(type);
+            else if (type != null) properties = GetTypeItemProperties(type);
             else properties = ListBindingHelper.GetListItemProperties(dataSource);
             if (!browsableOnly) return properties;
             return new PropertyDescriptorCollection(properties.Cast<PropertyDescriptor>().Where(p => p.IsBrowsable).ToArray());
+        }
+
+        // The properties of a type's items (an array's or typed list's element type, else the type itself), as the
+        // framework's ListBindingHelper gives them for a Type (Mono's takes the Type for an object and lists its members).
+        internal static PropertyDescriptorCollection GetTypeItemProperties(Type type)
+        {
+            if (type.IsArray) return TypeDescriptor.GetProperties(type.GetElementType());
+            var indexer = typeof(IList).IsAssignableFrom(type) ? type.GetProperty("Item", new[] { typeof(int) }) : null;
+            return TypeDescriptor.GetProperties(indexer != null && indexer.PropertyType != typeof(object) ? indexer.PropertyType : type);
         }
     }
 
@@ -44,13 +53,13 @@ namespace DevExpress.Data.Browsing
         public PropertyDescriptorCollection GetItemProperties(object dataSource, string dataMember)
         {
             if (dataSource == null) return PropertyDescriptorCollection.Empty;
-            PropertyDescriptorCollection properties = dataSource is Type ? ListBindingHelper.GetListItemProperties((Type)dataSource) : ListBindingHelper.GetListItemProperties(dataSource);
+            PropertyDescriptorCollection properties = dataSource is Type ? DataBrowserHelperBase.GetTypeItemProperties((Type)dataSource) : ListBindingHelper.GetListItemProperties(dataSource);
             if (string.IsNullOrEmpty(dataMember)) return properties;
             foreach (string member in dataMember.Split('.'))
             {
                 PropertyDescriptor property = properties.Find(member, false);
                 if (property == null) return PropertyDescriptorCollection.Empty;
-                properties = ListBindingHelper.GetListItemProperties(property.PropertyType);
+                properties = DataBrowserHelperBase.GetTypeItemProperties(property.PropertyType);
             }
             return properties;
         }
