@@ -301,6 +301,7 @@ namespace DevExpress.Utils.Design {
 		}
 		internal string GetItemDisplayText(object value) { return GetDisplayText(value); }
 		internal bool AllowMultipleSelection { get { return CanSelectMultipleInstances(); } }
+		internal bool AllowRemove(object item) { return CanRemoveInstance(item); }
 		/// <summary>
 		/// Called when an item moved before another in the form; with live updates the edited
 		/// collection follows.

@@ -353,7 +353,7 @@ namespace DevExpress.Utils.Design.Internal {
 		protected void UpdateUIElementsState() {
 			int index = listBox.SelectedIndex;
 			addButton.Enabled = CanAdd && itemTypes.Length > 0;
-			removeButton.Enabled = index >= 0;
+			removeButton.Enabled = index >= 0 && (editor == null || SelectedItems.All(editor.AllowRemove));
 			upButton.Enabled = index > 0 && listBox.SelectedIndices.Count == 1;
 			downButton.Enabled = index >= 0 && index < helper.Count - 1 && listBox.SelectedIndices.Count == 1;
 		}
