@@ -420,7 +420,7 @@ namespace DevExpress.Utils.Design.NetCore {
             Func<object> getValue;
             Func<bool> read;
 
-            public JsonTextReader(StringReader stringReader) : base(ReaderType, stringReader)
+            public JsonTextReader(StringReader stringReader) : base(ReaderType, new object[] { stringReader })
             {
             }
             public JsonToken TokenType
@@ -445,7 +445,7 @@ namespace DevExpress.Utils.Design.NetCore {
             Action<string> writeRaw;
             Action<Formatting> setFormatting;
 
-            public JsonTextWriter(StringWriter stringWriter) : base(WriterType, stringWriter)
+            public JsonTextWriter(StringWriter stringWriter) : base(WriterType, new object[] { stringWriter })
             {
             }
             public Formatting Formatting { set => (setFormatting ?? (setFormatting = CreateDelegate<Action<Formatting>>("set_Formatting", FormattingType))).Invoke(value); }
