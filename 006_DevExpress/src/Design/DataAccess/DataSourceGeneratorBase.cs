@@ -4,9 +4,9 @@ using DevExpress.Design.ComponentModel;
 
 namespace DevExpress.Design.DataAccess {
 	/// <summary>
-	/// Makes the data source the settings describe: creates it (CreateDataSourceItem), sets it up
-	/// (InitializeDataSourceItem), hands it to the bound component (SetDataSource), sets the component's own binding
-	/// properties and finally writes the code-behind the source needs.
+	/// Makes the data source the settings describe: creates it, or takes the component chosen on the surface
+	/// (CreateDataSourceItem), sets it up (InitializeDataSourceItem), hands it to the bound component (SetDataSource),
+	/// sets the component's own binding properties and finally writes the code-behind the source needs.
 	/// </summary>
 	abstract class DataSourceGeneratorBase : IDataSourceGenerator {
 		public void Generate(IDataSourceGeneratorContext context) {
@@ -19,6 +19,8 @@ namespace DevExpress.Design.DataAccess {
 		}
 		protected virtual IModelItem CreateDataSourceItem(IDataSourceGeneratorContext context) {
 			var info = context.SettingsModel.Info;
+			var component = info is DataSourceInfo ? ((DataSourceInfo)info).Component : null;
+			if(component != null) return new DevExpress.Design.Win.ModelGeneration.ModelItem(component);
 			return info != null && info.SourceType != null ? context.CreateDataSource(info.SourceType) : null;
 		}
 		protected abstract void InitializeDataSourceItem(IModelItem dataSourceItem, IDataSourceGeneratorContext context);

@@ -12,6 +12,7 @@ namespace DevExpress.Design.DataAccess {
 		public DataSourceInfo(IDataAccessTechnologyInfoItem item) {
 			Name = item.Name;
 			SourceType = item.Type;
+			Component = item is IComponentDataAccessTechnologyInfoItem ? ((IComponentDataAccessTechnologyInfoItem)item).Component : null;
 			var elements = new List<IDataSourceElementInfo>();
 			foreach(var member in item.Members) {
 				Type elementType = GetElementType(GetMemberType(member));
@@ -23,6 +24,10 @@ namespace DevExpress.Design.DataAccess {
 		}
 		public string Name { get; private set; }
 		public Type SourceType { get; private set; }
+		/// <summary>
+		/// The component on the design surface that is the data source (null for a type of the project).
+		/// </summary>
+		public object Component { get; private set; }
 		public IEnumerable<IDataSourceElementInfo> Elements { get; private set; }
 		static Type GetMemberType(System.Reflection.MemberInfo member) {
 			var property = member as System.Reflection.PropertyInfo;
