@@ -3,11 +3,16 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.ComponentModel.Design;
 using System.Linq;
+using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using DesignerExample;
 using DevExpress.Data;
 using DevExpress.Data.Linq;
 using DevExpress.Data.ODataLinq;
+using DevExpress.Design.DataAccess;
+using DevExpress.Design.DataAccess.UI;
+using DevExpress.Design.DataAccess.UI.WizardPages.Helpers;
+using DevExpress.Design.UI;
 using Xunit;
 
 namespace DevExpress.Design.Tests
@@ -136,6 +141,32 @@ namespace DevExpress.Design.Tests
                 Assert.Same(rows, comparative.DataSource);
                 Assert.Equal(ShowValues.Differences, comparative.ShowValues);
                 Assert.Equal(typeof(Hire), virtualSource.RowType);
+            }
+        }
+
+        [Fact]
+        public void TheDataSourceWizardBuildsTheChosenSourcesSettingsAndBindsTheComponentToIt()
+        {
+            // DataSourceWizard.Run registers the platform's services and opens a WPF window (which Mono cannot load) over
+            // these view models; Finish runs the configuration service.
+            RuntimeHelpers.RunClassConstructor(typeof(DataSourceWizard).TypeHandle);
+            RuntimeHelpers.RunClassConstructor(typeof(DataAccessConfiguratorWindow).TypeHandle);
+            using (var host = new ExampleHost(typeof(Form)))
+            {
+                var binding = (BindingSource)host.Add(typeof(BindingSource));
+                var rows = host.Add(typeof(UnboundSource));
+                var context = new DataAccessConfiguratorContext(DataAccessMetadataLoader.Load(typeof(BindingSource), null, null)) { Component = binding };
+                var steps = new DataAccessConfiguratorViewModel(host, context);
+                steps.SelectedTechnology = steps.Technologies.Single(t => t.Name == "UnboundSource");
+
+                Assert.Same(rows, ((IComponentDataAccessTechnologyInfoItem)steps.SelectedItem).Component);
+                Assert.Equal(new[] { "DirectBinding", "SimpleBinding" }, steps.ProcessingModes.Select(m => m.GetCodeName().ToString()));
+                Assert.Equal(new[] { "CustomBindingProperties", "RowCount", "ShowDesignData", "ShowCodeBehind" }, steps.Properties.Select(p => p.GetCodeName().ToString()));
+                Assert.True(context.SettingsModel.IsValid);
+                Platform.ServiceContainer.Resolve<IDataAccessConfigurationService>().Configure(host, context);
+                Assert.Same(rows, binding.DataSource);
+
+                Assert.Throws<NotSupportedException>(() => steps.SelectedProcessingMode = DataProcessingModes.ServerMode);
             }
         }
 
