@@ -70,7 +70,7 @@ namespace DevExpress.Design.Filtering.Services.Win {
 
         bool Assign(FilteringUIContext component, IFilteringModelConfiguratorContext configuratorContext) {
             var modelType = TypeInfo.GetTypeValue(configuratorContext.ModelType);
-            return AssignModelType(component, modelType) || 
+            return AssignModelType(component, modelType) | 
                    AssignCustomMetricAttributes(component, modelType, configuratorContext.CustomAttributes);
         }
 
