@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.ComponentModel.Design;
+using System.IO;
 using System.Linq;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
@@ -13,6 +14,8 @@ using DevExpress.Design.DataAccess;
 using DevExpress.Design.DataAccess.UI;
 using DevExpress.Design.DataAccess.UI.WizardPages.Helpers;
 using DevExpress.Design.UI;
+using DevExpress.Utils.Design.NetCore;
+using Ide = DevExpress.VisualStudioInterop.Base.VisualStudioInterop;
 using Xunit;
 
 namespace DevExpress.Design.Tests
@@ -168,6 +171,60 @@ namespace DevExpress.Design.Tests
 
                 Assert.Throws<NotSupportedException>(() => steps.SelectedProcessingMode = DataProcessingModes.ServerMode);
             }
+        }
+
+        [Fact]
+        public void AConnectionStringAddedToAProjectWithoutSettingsMakesItsAppsettingsJson()
+        {
+            // Reading and writing the JSON goes through Newtonsoft.Json by reflection, whose enum-typed members Mono
+            // will not bind to 006's own enums (README): here, the project side of the job.
+            string folder = NewProjectFolder();
+            var project = Ide.OpenFolder(folder);
+            try
+            {
+                using (var host = new ExampleHost(typeof(Form)))
+                {
+                    var provider = new NetCoreConnectionStringsProvider(host);
+                    Assert.Null(provider.GetConnectionConfigPath());
+                    Assert.Throws<InvalidOperationException>(() => provider.GetConnectionStringInfo("Plant"));
+                    provider.AddConnectionString("Plant", "Data Source=127.0.0.1;Initial Catalog=Plant");
+
+                    string path = Path.Combine(folder, "appsettings.json");
+                    Assert.Equal(path, provider.GetConnectionConfigPath());
+                    Assert.Equal(1u, project.ProjectItems.Item("appsettings.json").Properties.Item("CopyToOutputDirectory").Value);
+                    Assert.Equal(new byte[] { 0xEF, 0xBB, 0xBF }, File.ReadAllBytes(path).Take(3));
+                }
+            }
+            finally { Ide.CurrentDTE.CloseFolder(project); Directory.Delete(folder, true); }
+        }
+
+        [Fact]
+        public void ConnectionStringsNeedAProjectAndAnAppsettingsJsonTheEditorMayChange()
+        {
+            using (var host = new ExampleHost(typeof(Form)))
+            {
+                Assert.Empty(new NetCoreConnectionStringsProvider(null).GetConnections());
+                Assert.Throws<InvalidOperationException>(() => new NetCoreConnectionStringsProvider(host).AddConnectionString("Plant", "Data Source=127.0.0.1"));
+
+                string folder = NewProjectFolder();
+                string path = Path.Combine(folder, "appsettings.json");
+                File.WriteAllText(path, "{\n  \"ConnectionStrings\": { \"Plant\": \"Data Source=127.0.0.1\" }\n}");
+                File.SetAttributes(path, FileAttributes.ReadOnly);
+                var project = Ide.OpenFolder(folder);
+                try
+                {
+                    Assert.Throws<IOException>(() => new NetCoreConnectionStringsProvider(host).AddConnectionString("Cartage", "Data Source=127.0.0.1"));
+                }
+                finally { Ide.CurrentDTE.CloseFolder(project); File.SetAttributes(path, FileAttributes.Normal); Directory.Delete(folder, true); }
+            }
+        }
+
+        static string NewProjectFolder()
+        {
+            string folder = Path.Combine(Path.GetTempPath(), "j6-" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(folder);
+            File.WriteAllText(Path.Combine(folder, "Hire.csproj"), "<Project Sdk=\"Microsoft.NET.Sdk\" />");
+            return folder;
         }
 
         /// <summary>A smart-tag property item set, as the smart-tag panel sets it.</summary>
