@@ -225,6 +225,8 @@ Partial Public Class Data
                             Filename = Filename & "\Jobs\" & JobID & "\dkt-" & JobID & ".pdf"
                             m_log.Info("GetWebDocketPDF :: PDF NAME : " & Filename)
                         End If
+                        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Filename))
+                        IO.File.WriteAllBytes(Filename, PdfBytes)
 
                     Else
                         m_log.Info("GetWebDocketPDF :: PDF FILE BYTES EMPTY")

@@ -222,6 +222,38 @@ Public Class DataServiceTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' EmailDocket mails the customer the booking's docket PDF, filed as Jobs\&lt;job&gt;\dkt-&lt;job&gt;.pdf
+    ''' under the web settings' backup location.
+    ''' </summary>
+    <Fact>
+    Public Sub EmailedDocketCarriesTheDocketPdf()
+        Dim smtp As New LocalSmtp()
+        Dim result = InOwnDomain(AddressOf MailDocket, "<add key=""SMTPServer"" value=""127.0.0.1"" /><add key=""SMTPPort"" value=""" & smtp.Port & """ /><add key=""UseSSL"" value=""0"" />" &
+                                 "<add key=""SendCustomerEmailFrom"" value=""service@localhost"" />")
+        Assert.Equal("True", result(0))
+        smtp.Session.Wait(10000)
+        Assert.Contains("RCPT TO:<sam@site.example>", smtp.Transcript.ToString())
+        Assert.Contains("filename=dkt-2001.pdf", smtp.Transcript.ToString())
+        Assert.Contains("JVBERi0", smtp.Transcript.ToString())
+    End Sub
+
+    Private Shared Sub MailDocket()
+        Using test As New DataServiceTests()
+            test.db.Answer("web_JobInfo_SelectByBookingID", "BookingID,DocketNum", {2001, 1038})
+            test.db.Answer("webSetting_SelectAll", "SettingID,BackupLocation1", {1, test.db.Folder})
+            test.db.Answer("GetClientID", "ClientID", {"LOCAL"})
+            test.db.Answer("webDocket_Select", DocketColumns, Docket(1038, 2001))
+            test.db.Answer("rptWebDocketSummary.print", StandInDatabase.Table("ContactName,WorkDescription,isShowToll,ShowInternalJobNumber,Signature", {"Sam Site", "Trenching", False, False, ""}),
+                           StandInDatabase.Table("AttachmentName"), StandInDatabase.Table("Question"), StandInDatabase.Table("DumpSiteName"), StandInDatabase.Table("TollName"))
+            test.db.Answer("spTagProcessing", "JOBID", {2001})
+            test.db.Answer("spTagProcessing.IMAGE_TAGS", "tags", {""})
+            test.db.Answer("spTagProcessing.TABLE_TAGS", "tags", {""})
+            test.db.Answer("spTagProcessing_Material", "MATERIAL", {"Sand"})
+            AppDomain.CurrentDomain.SetData("result", {test.service.EmailDocket("{""jobID"":""2001"",""contactemail"":""sam@site.example"",""contactname"":""Sam Site""}").ToString()})
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         factory.Abort()
         host.Close()
