@@ -504,6 +504,7 @@ Partial Public Class Data
             client.Host = System.Configuration.ConfigurationManager.AppSettings("SMTPServer")
             client.Port = System.Configuration.ConfigurationManager.AppSettings("SMTPPort")
             client.Send(mail)
+            mail.Attachments.Dispose()
 
         Catch ex As Exception
             m_log.Error("SendCustomerEmail :: ERROR : ", ex)
@@ -584,6 +585,7 @@ Partial Public Class Data
             message.Attachments.Add(New System.Net.Mail.Attachment(body))
 
             client.Send(message)
+            message.Attachments.Dispose()
 
         Catch ex As Exception
             m_log.Error("SendSupplierEmail :: ERROR : ", ex)

@@ -224,7 +224,7 @@ Public Class DataServiceTests
 
     ''' <summary>
     ''' EmailDocket mails the customer the booking's docket PDF, filed as Jobs\&lt;job&gt;\dkt-&lt;job&gt;.pdf
-    ''' under the web settings' backup location.
+    ''' under the web settings' backup location; e-mailed again after it changed, it is filed anew.
     ''' </summary>
     <Fact>
     Public Sub EmailedDocketCarriesTheDocketPdf()
@@ -236,6 +236,7 @@ Public Class DataServiceTests
         Assert.Contains("RCPT TO:<sam@site.example>", smtp.Transcript.ToString())
         Assert.Contains("filename=dkt-2001.pdf", smtp.Transcript.ToString())
         Assert.Contains("JVBERi0", smtp.Transcript.ToString())
+        Assert.Contains("Backfill", result(1))
     End Sub
 
     Private Shared Sub MailDocket()
@@ -250,7 +251,14 @@ Public Class DataServiceTests
             test.db.Answer("spTagProcessing.IMAGE_TAGS", "tags", {""})
             test.db.Answer("spTagProcessing.TABLE_TAGS", "tags", {""})
             test.db.Answer("spTagProcessing_Material", "MATERIAL", {"Sand"})
-            AppDomain.CurrentDomain.SetData("result", {test.service.EmailDocket("{""jobID"":""2001"",""contactemail"":""sam@site.example"",""contactname"":""Sam Site""}").ToString()})
+            Dim json = "{""jobID"":""2001"",""contactemail"":""sam@site.example"",""contactname"":""Sam Site""}"
+            Dim sent = test.service.EmailDocket(json).ToString()
+            test.db.Answer("rptWebDocketSummary.print", StandInDatabase.Table("ContactName,WorkDescription,isShowToll,ShowInternalJobNumber,Signature", {"Sam Site", "Backfill", False, False, ""}),
+                           StandInDatabase.Table("AttachmentName"), StandInDatabase.Table("Question"), StandInDatabase.Table("DumpSiteName"), StandInDatabase.Table("TollName"))
+            test.service.EmailDocket(json)
+            Using pdf = UglyToad.PdfPig.PdfDocument.Open(Path.Combine(test.db.Folder, "Jobs", "2001", "dkt-2001.pdf"))
+                AppDomain.CurrentDomain.SetData("result", {sent, String.Join(" ", pdf.GetPages().Select(Function(p) p.Text))})
+            End Using
         End Using
     End Sub
 
