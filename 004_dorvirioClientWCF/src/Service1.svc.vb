@@ -225,6 +225,8 @@ Partial Public Class Data
                             Filename = Filename & "\Jobs\" & JobID & "\dkt-" & JobID & ".pdf"
                             m_log.Info("GetWebDocketPDF :: PDF NAME : " & Filename)
                         End If
+                        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Filename))
+                        IO.File.WriteAllBytes(Filename, PdfBytes)
 
                     Else
                         m_log.Info("GetWebDocketPDF :: PDF FILE BYTES EMPTY")
@@ -278,9 +280,10 @@ Partial Public Class Data
             client.UseDefaultCredentials = False
             'END 1.1.7
             client.Credentials = New System.Net.NetworkCredential(System.Configuration.ConfigurationManager.AppSettings("SendWHSEmailFrom"), System.Configuration.ConfigurationManager.AppSettings("SendSMTPPassword"))
-            client.EnableSsl = True
-            client.Host = "smtp.office365.com"
-            client.Port = 587
+            Dim UseSSL As String = System.Configuration.ConfigurationManager.AppSettings("UseSSL")
+            client.EnableSsl = String.IsNullOrEmpty(UseSSL) OrElse UseSSL = "1"
+            client.Host = System.Configuration.ConfigurationManager.AppSettings("SMTPServer")
+            client.Port = System.Configuration.ConfigurationManager.AppSettings("SMTPPort")
 
             client.Send(message)
 
@@ -501,6 +504,7 @@ Partial Public Class Data
             client.Host = System.Configuration.ConfigurationManager.AppSettings("SMTPServer")
             client.Port = System.Configuration.ConfigurationManager.AppSettings("SMTPPort")
             client.Send(mail)
+            mail.Attachments.Dispose()
 
         Catch ex As Exception
             m_log.Error("SendCustomerEmail :: ERROR : ", ex)
@@ -581,6 +585,7 @@ Partial Public Class Data
             message.Attachments.Add(New System.Net.Mail.Attachment(body))
 
             client.Send(message)
+            message.Attachments.Dispose()
 
         Catch ex As Exception
             m_log.Error("SendSupplierEmail :: ERROR : ", ex)

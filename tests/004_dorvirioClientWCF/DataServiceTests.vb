@@ -73,6 +73,13 @@ Public Class DataServiceTests
         Assert.Equal("site-plan.pdf", files.Tables(0).Rows(0)("FileName"))
     End Sub
 
+    <Fact>
+    Public Sub PortalCustomerContactsAreListed()
+        db.Answer("CustomerContact_SelectAll_ByCustomerID", "CustomerContactId,ContactName,Email", {1, "Amy", "amy@mail.test"})
+        Dim contacts = Decompress(service.PO_GetCustomerContacts(4))
+        Assert.Equal("Amy", contacts.Tables(0).Rows(0)("ContactName"))
+    End Sub
+
     Private Const DocketColumns As String = "DocketID,SupplierContactID,JobID,MachineID,StartTime,FinishTime,DownTime,TravelTime,PONumber,WorkDescription,ContactName,Email,Signature,DateAdded,DateUpdated,DocketCreated,DocketNum,DateSubmitted,Latitude,Longitude,JobNotes"
 
     Private Shared Function Docket(docketId As Integer, bookingId As Integer) As Object()
@@ -111,10 +118,16 @@ Public Class DataServiceTests
 
     ''' <summary>
     ''' Runs work in an application domain of its own, for a test that reads appSettings: once
-    ''' System.Web is used, Mono's test host reads none. Gives what work left under "result".
+    ''' System.Web is used (each call of the host uses it), Mono reads appSettings from the config
+    ''' of the entry assembly, and a domain without one (Mono's test host, or this one) from
+    ''' System.Web.dll.config in its base folder. That file is this domain's config: the tests' own
+    ''' with the given appSettings entries added. Gives what work left under "result".
     ''' </summary>
-    Friend Shared Function InOwnDomain(work As CrossAppDomainDelegate) As String()
-        Dim domain = AppDomain.CreateDomain(work.Method.Name, Nothing, AppDomain.CurrentDomain.SetupInformation)
+    Friend Shared Function InOwnDomain(work As CrossAppDomainDelegate, Optional settings As String = "") As String()
+        Dim setup = AppDomain.CurrentDomain.SetupInformation
+        setup.ConfigurationFile = Path.Combine(setup.ApplicationBase, "System.Web.dll.config")
+        File.WriteAllText(setup.ConfigurationFile, File.ReadAllText(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile).Replace("<appSettings>", "<appSettings>" & settings))
+        Dim domain = AppDomain.CreateDomain(work.Method.Name, Nothing, setup)
         Try
             domain.DoCallBack(work)
             Return DirectCast(domain.GetData("result"), String())
@@ -146,6 +159,106 @@ Public Class DataServiceTests
                                                                 """49"":{""answer"":""[{\""Employee\"":\""Alex Op\"",\""Total Hours\"":\""8\"",\""Breaks (hours)\"":\""0.5\"",\""Travel (hours)\"":\""1.5\""}]""}}}")
             Dim header = If(File.Exists(filed), Text.Encoding.ASCII.GetString(File.ReadAllBytes(filed), 0, 4), "")
             AppDomain.CurrentDomain.SetData("result", {pdf, header, test.db.Executed})
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' GetWHSPDF zips the booking's WHS documents under the site root (the program's folder), and
+    ''' EmailWHSPDF mails the zip's link through the SMTP server of the SMTP settings.
+    ''' </summary>
+    <Fact>
+    Public Sub WhsDocumentsAreZippedUnderTheSiteRootAndMailed()
+        Dim smtp As New LocalSmtp()
+        Dim result = InOwnDomain(AddressOf ZipAndMailWhs, "<add key=""SMTPServer"" value=""127.0.0.1"" /><add key=""SMTPPort"" value=""" & smtp.Port & """ /><add key=""UseSSL"" value=""0"" />")
+        Assert.Equal("WHS-2001.zip", result(0))
+        Assert.Equal("7-SWMS.pdf,8-SWMS.pdf", result(1))
+        Assert.Equal("EMAIL SENT :: site@mail.test", result(2))
+        smtp.Session.Wait(10000)
+        Assert.Contains("RCPT TO:<site@mail.test>", smtp.Transcript.ToString())
+        Assert.Contains("<A HREF='http://127.0.0.1/WHS/WHS-2001.zip'>Download ZIP Package</A>", smtp.Transcript.ToString())
+    End Sub
+
+    Private Shared Sub ZipAndMailWhs()
+        Using test As New DataServiceTests()
+            test.db.Answer("ProcWHS.WHS_by_id", StandInDatabase.Table("template,TemplateContent", {"SWMS.rtf", Text.Encoding.ASCII.GetBytes("{\rtf1 Safe work method statement}")}))
+            test.db.Answer("spTagProcessing", "JOBID", {2001})
+            test.db.Answer("spTagProcessing.IMAGE_TAGS", "tags", {""})
+            test.db.Answer("spTagProcessing.TABLE_TAGS", "tags", {""})
+            test.db.Answer("spTagProcessing_Material", "MATERIAL", {"Sand"})
+            test.db.Answer("web_GetWHSListByIDs", "Name", {"SWMS"})
+            Dim folder = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WHS")
+            If Directory.Exists(folder) Then Directory.Delete(folder, True)
+
+            Dim zip = test.service.GetWHSPDF("7,8", 2001)
+            Dim names As String
+            Using archive = ZipFile.OpenRead(Path.Combine(folder, zip))
+                names = String.Join(",", archive.Entries.Select(Function(e) e.FullName).OrderBy(Function(n) n))
+            End Using
+            Dim sent = test.service.EmailWHSPDF("http://127.0.0.1/WHS/" & zip, "site@mail.test", "Sam Site", "2001", "7,8")
+            AppDomain.CurrentDomain.SetData("result", {zip, names, sent})
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' PrintQuote mails the quote to its client contact through the SMTP server of the SMTP settings.
+    ''' </summary>
+    <Fact>
+    Public Sub QuoteIsMailedToItsContact()
+        Dim smtp As New LocalSmtp()
+        Dim result = InOwnDomain(AddressOf MailQuote, "<add key=""SMTPServer"" value=""127.0.0.1"" /><add key=""SMTPPort"" value=""" & smtp.Port & """ /><add key=""UseSSL"" value=""0"" />")
+        Assert.Equal("True", result(0))
+        smtp.Session.Wait(10000)
+        Assert.Contains("RCPT TO:<amy@mail.test>", smtp.Transcript.ToString())
+        Assert.Contains("Subject: Quote Q-5", smtp.Transcript.ToString())
+    End Sub
+
+    Private Shared Sub MailQuote()
+        Using test As New DataServiceTests()
+            test.db.Answer("EstimationQuote_Select", StartTests.RowFor(Function(r) New Braletix.Library.DAL.EstimationQuote(r), "QuoteID,QuoteDate,QuoteNumber,JobName,ClientID,ClientContactID,LastUpdated,UpdatedBy,DateAdded,AddedBy", 5, Date.Today, "Q-5", "Main St", 4, 3, Date.Now, 1, Date.Now, 1))
+            test.db.Answer("EstimationSetting", "EstimationMargin,QuoteFileLocation,QuoteEmailSubject,QuoteEmailContent", {0.0, test.db.Folder, "Quote [QUOTENUMBER]", "Your quote"})
+            test.db.Answer("rptPrintEstimationQuote", StandInDatabase.Table("QuoteNumber"))
+            test.db.Answer("CustomerContact_Select", StartTests.RowFor(Function(r) New Braletix.Library.DAL.CustomerContact(r), "CustomerContactID,CustomerID,ContactName,ContactNumber,LastUpdated,UpdatedBy,UpdateVer,Email", 3, 4, "Amy", "", Date.Now, 1, New Byte() {1}, "amy@mail.test"))
+            AppDomain.CurrentDomain.SetData("result", {test.service.PrintQuote(5)})
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' EmailDocket mails the customer the booking's docket PDF, filed as Jobs\&lt;job&gt;\dkt-&lt;job&gt;.pdf
+    ''' under the web settings' backup location; e-mailed again after it changed, it is filed anew.
+    ''' </summary>
+    <Fact>
+    Public Sub EmailedDocketCarriesTheDocketPdf()
+        Dim smtp As New LocalSmtp()
+        Dim result = InOwnDomain(AddressOf MailDocket, "<add key=""SMTPServer"" value=""127.0.0.1"" /><add key=""SMTPPort"" value=""" & smtp.Port & """ /><add key=""UseSSL"" value=""0"" />" &
+                                 "<add key=""SendCustomerEmailFrom"" value=""service@localhost"" />")
+        Assert.Equal("True", result(0))
+        smtp.Session.Wait(10000)
+        Assert.Contains("RCPT TO:<sam@site.example>", smtp.Transcript.ToString())
+        Assert.Contains("filename=dkt-2001.pdf", smtp.Transcript.ToString())
+        Assert.Contains("JVBERi0", smtp.Transcript.ToString())
+        Assert.Contains("Backfill", result(1))
+    End Sub
+
+    Private Shared Sub MailDocket()
+        Using test As New DataServiceTests()
+            test.db.Answer("web_JobInfo_SelectByBookingID", "BookingID,DocketNum", {2001, 1038})
+            test.db.Answer("webSetting_SelectAll", "SettingID,BackupLocation1", {1, test.db.Folder})
+            test.db.Answer("GetClientID", "ClientID", {"LOCAL"})
+            test.db.Answer("webDocket_Select", DocketColumns, Docket(1038, 2001))
+            test.db.Answer("rptWebDocketSummary.print", StandInDatabase.Table("ContactName,WorkDescription,isShowToll,ShowInternalJobNumber,Signature", {"Sam Site", "Trenching", False, False, ""}),
+                           StandInDatabase.Table("AttachmentName"), StandInDatabase.Table("Question"), StandInDatabase.Table("DumpSiteName"), StandInDatabase.Table("TollName"))
+            test.db.Answer("spTagProcessing", "JOBID", {2001})
+            test.db.Answer("spTagProcessing.IMAGE_TAGS", "tags", {""})
+            test.db.Answer("spTagProcessing.TABLE_TAGS", "tags", {""})
+            test.db.Answer("spTagProcessing_Material", "MATERIAL", {"Sand"})
+            Dim json = "{""jobID"":""2001"",""contactemail"":""sam@site.example"",""contactname"":""Sam Site""}"
+            Dim sent = test.service.EmailDocket(json).ToString()
+            test.db.Answer("rptWebDocketSummary.print", StandInDatabase.Table("ContactName,WorkDescription,isShowToll,ShowInternalJobNumber,Signature", {"Sam Site", "Backfill", False, False, ""}),
+                           StandInDatabase.Table("AttachmentName"), StandInDatabase.Table("Question"), StandInDatabase.Table("DumpSiteName"), StandInDatabase.Table("TollName"))
+            test.service.EmailDocket(json)
+            Using pdf = UglyToad.PdfPig.PdfDocument.Open(Path.Combine(test.db.Folder, "Jobs", "2001", "dkt-2001.pdf"))
+                AppDomain.CurrentDomain.SetData("result", {sent, String.Join(" ", pdf.GetPages().Select(Function(p) p.Text))})
+            End Using
         End Using
     End Sub
 
