@@ -17,7 +17,7 @@ using System.Windows.Forms.Design;
 
 namespace DesignerExample
 {
-    public class ExampleHost : DesignSurface, IUIService, IWindowsFormsEditorService, ITypeResolutionService, ITypeDiscoveryService
+    public class ExampleHost : DesignSurface, IUIService, IWindowsFormsEditorService, ITypeResolutionService, ITypeDiscoveryService, INameCreationService
     {
         Form dropDown;
 
@@ -27,6 +27,7 @@ namespace DesignerExample
             ServiceContainer.AddService(typeof(IWindowsFormsEditorService), this);
             ServiceContainer.AddService(typeof(ITypeResolutionService), this);
             ServiceContainer.AddService(typeof(ITypeDiscoveryService), this);
+            ServiceContainer.AddService(typeof(INameCreationService), this);
         }
 
         public IDesignerHost Host => (IDesignerHost)GetService(typeof(IDesignerHost));
@@ -46,7 +47,8 @@ namespace DesignerExample
             if (type == Host.RootComponent.GetType()) return Host.RootComponent;
             var component = Host.CreateComponent(type);
             if (component is Control control && Host.RootComponent is Control root) root.Controls.Add(control);
-            (Host.GetDesigner(component) as ComponentDesigner)?.InitializeNewComponent(null);
+            try { (Host.GetDesigner(component) as ComponentDesigner)?.InitializeNewComponent(null); }
+            catch (NotImplementedException) { } // Mono's ControlDesigner has none: the control keeps its defaults
             return component;
         }
 
@@ -61,6 +63,16 @@ namespace DesignerExample
             if (!context.PropertyDescriptor.IsReadOnly && !Equals(value, context.PropertyDescriptor.GetValue(component)))
                 context.PropertyDescriptor.SetValue(component, value);
             return context.PropertyDescriptor.GetValue(component);
+        }
+
+        /// <summary>The context the property grid hands a property's converter (Name.Property: a property of a property's
+        /// value, as the grid expands it).</summary>
+        public ITypeDescriptorContext Context(IComponent component, string property)
+        {
+            object instance = component;
+            var names = property.Split('.');
+            foreach (var name in names.Take(names.Length - 1)) instance = TypeDescriptor.GetProperties(instance)[name].GetValue(instance);
+            return new EditContext(this, instance, TypeDescriptor.GetProperties(instance)[names.Last()] ?? throw new ArgumentException("No property " + property));
         }
 
         /// <summary>The component's action lists: the designer's and the designer action service's.</summary>
@@ -78,14 +90,32 @@ namespace DesignerExample
             var manager = new DesignerSerializationManager(this);
             using (manager.CreateSession())
             {
+                // What the designer loader hands the manager: the default CodeDom serializers (Mono keeps them in an
+                // internal provider) and the root component as `this`.
+                ((IDesignerSerializationManager)manager).AddSerializationProvider((IDesignerSerializationProvider)Activator.CreateInstance(typeof(CodeDomSerializer).Assembly.GetType("System.ComponentModel.Design.Serialization.CodeDomSerializationProvider"), true));
+                ((IDesignerSerializationManager)manager).Context.Push(new RootContext(new System.CodeDom.CodeThisReferenceExpression(), Host.RootComponent));
+                var added = new System.CodeDom.CodeStatementCollection(); // the component's statements, as the type serializer hands them on
+                ((IDesignerSerializationManager)manager).Context.Push(added);
                 var serializer = (CodeDomSerializer)((IDesignerSerializationManager)manager).GetSerializer(component.GetType(), typeof(CodeDomSerializer));
                 var code = new System.IO.StringWriter();
                 var statements = serializer.Serialize((IDesignerSerializationManager)manager, component) as System.CodeDom.CodeStatementCollection;
-                foreach (System.CodeDom.CodeStatement statement in statements ?? new System.CodeDom.CodeStatementCollection())
+                foreach (System.CodeDom.CodeStatement statement in (statements ?? new System.CodeDom.CodeStatementCollection()).Cast<System.CodeDom.CodeStatement>().Concat(statements == added ? new System.CodeDom.CodeStatement[0] : added.Cast<System.CodeDom.CodeStatement>()))
                     new Microsoft.CSharp.CSharpCodeProvider().GenerateCodeFromStatement(statement, code, new System.CodeDom.Compiler.CodeGeneratorOptions());
+                foreach (object error in manager.Errors) code.WriteLine("// error: " + error);
                 return code.ToString();
             }
         }
+
+        // INameCreationService: a new component is named after its type and a number (textEdit1), as the designer names it.
+        public string CreateName(IContainer container, Type type)
+        {
+            string name = char.ToLowerInvariant(type.Name[0]) + type.Name.Substring(1);
+            int n = 1;
+            while (container?.Components[name + n] != null) n++;
+            return name + n;
+        }
+        public bool IsValidName(string name) => !string.IsNullOrEmpty(name) && !char.IsDigit(name[0]) && name.All(c => char.IsLetterOrDigit(c) || c == '_');
+        public void ValidateName(string name) { if (!IsValidName(name)) throw new ArgumentException("Not a valid name: " + name); }
 
         // IUIService: dialogs and messages go to the user, owned by the design surface's window.
         public IWin32Window GetDialogOwnerWindow() => View as Control;
@@ -142,6 +172,7 @@ namespace DesignerExample
             public EditContext(ExampleHost host, object instance, PropertyDescriptor property) { this.host = host; Instance = instance; PropertyDescriptor = property; }
             public IContainer Container => host.ComponentContainer;
             public object Instance { get; }
+            public object Component => Instance; // the grid entry's component, which converters read by reflection
             public PropertyDescriptor PropertyDescriptor { get; }
             public object GetService(Type serviceType) => host.GetService(serviceType);
             IComponentChangeService Changes => (IComponentChangeService)host.GetService(typeof(IComponentChangeService));

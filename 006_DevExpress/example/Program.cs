@@ -103,13 +103,19 @@ namespace DesignerExample
                         Console.WriteLine(arg + " = " + Describe(host.Edit(component, arg)));
                         break;
                     case "convert":
-                        var pd = TypeDescriptor.GetProperties(component)[arg];
+                        // As the property grid converts: with the context of the component's property; its drop-down
+                        // lists the converter's standard values.
+                        var context = host.Context(component, arg);
+                        var pd = context.PropertyDescriptor;
                         Console.WriteLine("converter: " + pd.Converter.GetType().FullName);
-                        if (args.Count > 3) pd.SetValue(component, pd.Converter.ConvertFromInvariantString(args[3]));
-                        var value = pd.GetValue(component);
-                        Console.WriteLine("to string: " + pd.Converter.ConvertToInvariantString(value));
-                        if (value != null && pd.Converter.CanConvertTo(typeof(InstanceDescriptor)))
-                            Console.WriteLine("to instance descriptor: " + ((InstanceDescriptor)pd.Converter.ConvertTo(value, typeof(InstanceDescriptor))).MemberInfo);
+                        if (pd.Converter.GetStandardValuesSupported(context))
+                            Console.WriteLine("values: " + string.Join(", ", pd.Converter.GetStandardValues(context).Cast<object>().Select(v => pd.Converter.ConvertToInvariantString(context, v))));
+                        if (args.Count > 3) pd.SetValue(context.Instance, pd.Converter.ConvertFromInvariantString(context, args[3]));
+                        var value = pd.GetValue(context.Instance);
+                        Console.WriteLine("to string: " + pd.Converter.ConvertToInvariantString(context, value));
+                        if (value != null && pd.Converter.CanConvertTo(context, typeof(InstanceDescriptor)))
+                            try { Console.WriteLine("to instance descriptor: " + ((InstanceDescriptor)pd.Converter.ConvertTo(context, System.Globalization.CultureInfo.InvariantCulture, value, typeof(InstanceDescriptor))).MemberInfo); }
+                            catch (NotSupportedException e) { Console.WriteLine("to instance descriptor: " + e.Message); }
                         break;
                     case "wizard":
                         Console.WriteLine("wizard: " + DevExpress.Design.DataAccess.UI.DataSourceWizard.Run(host, component));
