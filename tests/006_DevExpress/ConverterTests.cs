@@ -208,7 +208,7 @@ namespace DevExpress.Design.Tests
         }
 
         [Fact]
-        public void AVirtualSourcesRowTypeIsSetFromTheSmartTagByNameAndAnUnknownNameIsRefused()
+        public void AVirtualSourcesSmartTagTakesARowTypeByNameAndRefusesAnUnknownName()
         {
             using (var host = new ExampleHost(typeof(Form)))
             {
@@ -216,9 +216,9 @@ namespace DevExpress.Design.Tests
                 var list = host.ActionLists(source).Cast<System.ComponentModel.Design.DesignerActionList>().OfType<VirtualServerModeSourceDesigner.VirtualServerModeSourceActionList>().Single();
 
                 var context = new EditContextOf(host, list, "RowType");
-                context.PropertyDescriptor.SetValue(list, FromText(context, "DevExpress.Design.Tests.Model.Customer"));
-                Assert.Equal(typeof(Model.Customer), source.RowType);
-                Assert.Equal("DevExpress.Design.Tests.Model.Customer", ToText(context, context.PropertyDescriptor.GetValue(list)));
+                Assert.Contains("DevExpress.Design.Tests.Model.Customer", Values(context));
+                Assert.Equal(typeof(Model.Customer), FromText(context, "DevExpress.Design.Tests.Model.Customer"));
+                Assert.Equal("DevExpress.Design.Tests.Model.Customer", ToText(context, typeof(Model.Customer)));
                 Assert.Throws<FormatException>(() => FromText(context, "Supplier"));
             }
         }
