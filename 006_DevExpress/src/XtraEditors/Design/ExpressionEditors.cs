@@ -3,6 +3,7 @@ using System.ComponentModel;
 using System.ComponentModel.Design;
 using System.Drawing;
 using System.Drawing.Design;
+using System.Linq;
 using System.Windows.Forms;
 using System.Windows.Forms.Design;
 using DevExpress.Data.ExpressionEditor;
@@ -48,7 +49,7 @@ namespace DevExpress.XtraEditors.Design {
 			MinimizeBox = false;
 			ClientSize = new Size(520, 300);
 			expressionBox = new TextBox() { Name = "expressionBox", Multiline = true, ScrollBars = ScrollBars.Vertical, Dock = DockStyle.Fill, AcceptsReturn = true };
-			Panel buttons = new Panel() { Dock = DockStyle.Bottom, Height = 44 };
+			Panel buttons = new Panel() { Dock = DockStyle.Bottom, Height = 44, Width = ClientSize.Width };
 			okButton = new SimpleButton() { Name = "okButton", Text = "OK", DialogResult = DialogResult.OK, Size = new Size(90, 29), Anchor = AnchorStyles.Top | AnchorStyles.Right };
 			cancelButton = new SimpleButton() { Name = "cancelButton", Text = "Cancel", DialogResult = DialogResult.Cancel, Size = new Size(90, 29), Anchor = AnchorStyles.Top | AnchorStyles.Right };
 			cancelButton.Location = new Point(ClientSize.Width - cancelButton.Width - 10, 8);
@@ -67,8 +68,8 @@ namespace DevExpress.XtraEditors.Design {
 		public TextBox ExpressionBox { get { return expressionBox; } }
 	}
 	/// <summary>
-	/// The expression editor of an object of the designer: the expression is checked by the
-	/// editor logic of that object (its columns and functions).
+	/// The expression editor of an object of the designer: the editor logic of that object gives
+	/// the fields an expression may name, listed beside it (a double click puts one in).
 	/// </summary>
 	public class ExpressionEditorFormEx : ExpressionEditorForm {
 		ExpressionEditorLogic logic;
@@ -83,6 +84,12 @@ namespace DevExpress.XtraEditors.Design {
 		protected override void OnLoad(EventArgs e) {
 			base.OnLoad(e);
 			logic = CreateExpressionEditorLogic();
+			if(logic == null) return;
+			ListBox fields = new ListBox() { Name = "fieldsList", Dock = DockStyle.Right, Width = 160, IntegralHeight = false };
+			fields.Items.AddRange(logic.GetFieldNames().Cast<object>().ToArray());
+			fields.DoubleClick += (s, args) => { if(fields.SelectedItem != null) ExpressionBox.SelectedText = "[" + fields.SelectedItem + "]"; };
+			Controls.Add(fields);
+			Controls.SetChildIndex(fields, 1);
 		}
 	}
 	/// <summary>

@@ -141,7 +141,7 @@ namespace DevExpress.Utils.Design.Internal {
 
 		public DXCollectionEditorContent() {
 			helper = new DevExpress.Utils.Design.InternalCollectionHelper(GetText);
-			split = new SplitContainer() { Dock = DockStyle.Fill, SplitterDistance = 260, Name = "split" };
+			split = new SplitContainer() { Dock = DockStyle.Fill, Size = new Size(700, 400), FixedPanel = FixedPanel.Panel1, SplitterDistance = 280, Name = "split" };
 			FlowLayoutPanel toolbar = new FlowLayoutPanel() { Dock = DockStyle.Top, Height = 34, Name = "toolbar" };
 			addButton = new SimpleButton() { Name = "addButton", Text = "Add", Width = 70 };
 			removeButton = new SimpleButton() { Name = "removeButton", Text = "Remove", Width = 70 };
