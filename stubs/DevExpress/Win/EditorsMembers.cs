@@ -37,6 +37,8 @@ namespace DevExpress.XtraEditors
         }
         public override Size GetPreferredSize(Size proposedSize)
         {
+            if (autoSizeMode == LabelAutoSizeMode.Vertical) // the width stays; the height fits the text wrapped in it
+                return new Size(Width, TextRenderer.MeasureText(ShowsTags ? Text : StripTags(Text), Font, new Size(Math.Max(1, Width - Padding.Horizontal), 0), TextFormatFlags.WordBreak | TextFormatFlags.NoPrefix).Height + Padding.Vertical);
             if (ShowsTags) return base.GetPreferredSize(proposedSize);
             var s = TextRenderer.MeasureText(StripTags(Text), Font);
             return new Size(s.Width + Padding.Horizontal, s.Height + Padding.Vertical);

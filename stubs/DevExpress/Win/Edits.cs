@@ -148,6 +148,8 @@ namespace DevExpress.XtraEditors
         protected virtual IEnumerable<EditorButton> ShownButtons(EditorButtonCollection buttons) =>
             buttons.Count > 0 || DefaultButton == null ? buttons.Cast<EditorButton>() : new[] { DefaultButton };
         protected virtual EditorButton DefaultButton => null;
+        /// <summary>An editor sizes its height to its text (auto height); its width stays as set.</summary>
+        public override Size GetPreferredSize(Size proposedSize) => new Size(Width, base.GetPreferredSize(proposedSize).Height);
     }
 
     /// <summary>A single-line (or memo) text editor; the base of the button and drop-down editors.</summary>

@@ -58,10 +58,11 @@ namespace DevExpress.XtraEditors
 
     public partial class LabelControl : BaseStyleControl
     {
+        LabelAutoSizeMode autoSizeMode;
         public LabelControl() { AutoSize = true; }
         public LabelAutoSizeMode AutoSizeMode
         {
-            set => AutoSize = value == LabelAutoSizeMode.Default || value == LabelAutoSizeMode.Horizontal;
+            set { autoSizeMode = value; AutoSize = value != LabelAutoSizeMode.None; }
         }
         public new BorderStyles BorderStyle
         {
