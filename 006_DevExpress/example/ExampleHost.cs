@@ -17,7 +17,7 @@ using System.Windows.Forms.Design;
 
 namespace DesignerExample
 {
-    public class ExampleHost : DesignSurface, IUIService, IWindowsFormsEditorService, ITypeResolutionService, ITypeDiscoveryService
+    public class ExampleHost : DesignSurface, IUIService, IWindowsFormsEditorService, ITypeResolutionService, ITypeDiscoveryService, INameCreationService
     {
         Form dropDown;
 
@@ -27,6 +27,8 @@ namespace DesignerExample
             ServiceContainer.AddService(typeof(IWindowsFormsEditorService), this);
             ServiceContainer.AddService(typeof(ITypeResolutionService), this);
             ServiceContainer.AddService(typeof(ITypeDiscoveryService), this);
+            ServiceContainer.AddService(typeof(INameCreationService), this);
+            if (Host.RootComponent?.Site != null && Host.RootComponent.Site.Name == null) Host.RootComponent.Site.Name = CreateName(Host.Container, rootType);
         }
 
         public IDesignerHost Host => (IDesignerHost)GetService(typeof(IDesignerHost));
@@ -134,6 +136,15 @@ namespace DesignerExample
         public ICollection GetTypes(Type baseType, bool excludeGlobalTypes)
             => AppDomain.CurrentDomain.GetAssemblies().Where(a => !a.IsDynamic).SelectMany(LoadableTypes)
                .Where(t => { try { return baseType == null || baseType.IsAssignableFrom(t); } catch (TypeLoadException) { return false; } }).ToArray(); // Mono: types of WPF bases do not load
+
+        // INameCreationService: a component is named as the toolbox names it (listBox1, listBox2...).
+        public string CreateName(IContainer container, Type type)
+        {
+            string name = char.ToLowerInvariant(type.Name[0]) + type.Name.Substring(1);
+            return name + Enumerable.Range(1, int.MaxValue - 1).First(i => container?.Components[name + i] == null);
+        }
+        public bool IsValidName(string name) => !string.IsNullOrEmpty(name) && !char.IsDigit(name[0]) && name.All(c => char.IsLetterOrDigit(c) || c == '_');
+        public void ValidateName(string name) { if (!IsValidName(name)) throw new ArgumentException("Not a valid name: " + name); }
 
         /// <summary>The context the property grid gives an editor: the component, its property, the host's services and change notifications.</summary>
         sealed class EditContext : ITypeDescriptorContext

@@ -14,7 +14,8 @@ namespace DesignerExample
 {
     static class Program
     {
-        const string Usage = @"DesignerExample [--project <folder>] [--set <property> <value>]... <component type> [what]
+        const string Usage = @"DesignerExample [--project <folder>] [--set <property> <value>]... [<type>+...]<component type> [what]
+  (the types before the component's, joined by +, are put on the surface first)
   what: designer (the default: the designer, its verbs and smart tags, and the surface with a property grid)
         verb <text> | actions (the smart-tag panel) | action <member> [value]
         edit <property> | convert <property> [text] | serialize | wizard (data source) | filtering (model)
@@ -30,6 +31,8 @@ namespace DesignerExample
             for (int s; (s = list.IndexOf("--set")) >= 0; list.RemoveRange(s, 3)) sets.Add(new[] { list[s + 1], list[s + 2] });
             if (list.Count == 0) { Console.Error.WriteLine(Usage); return 2; }
             Application.EnableVisualStyles();
+            // An error in a dialog's handler is shown and the dialog goes on, as in the IDE (Mono would end the dialog).
+            Application.ThreadException += (s, e) => { Console.Error.WriteLine(e.Exception); MessageBox.Show(e.Exception.Message, "Designer", MessageBoxButtons.OK, MessageBoxIcon.Error); };
             DevExpress.Utils.Design.DesignTimeTools.IsDesignMode = true;
             DevExpress.LookAndFeel.UserLookAndFeel.Default = new DevExpress.LookAndFeel.Design.UserLookAndFeelDefault();
             try { return Run(list); }
@@ -58,10 +61,12 @@ namespace DesignerExample
                 }
                 return 0;
             }
-            Type type = ExampleHost.FindType(args[0]);
+            string[] types = args[0].Split('+');
+            Type type = ExampleHost.FindType(types.Last());
             // A user control or form is designed as the document (its root designer); any other component sits on a form.
             using (var host = new ExampleHost(typeof(ContainerControl).IsAssignableFrom(type) ? type : typeof(Form)))
             {
+                foreach (string other in types.Take(types.Length - 1)) host.Add(ExampleHost.FindType(other));
                 IComponent component = host.Add(type);
                 foreach (var set in sets) Set(host, component, set[0], set[1]);
                 string what = args.Count > 1 ? args[1] : "designer";
