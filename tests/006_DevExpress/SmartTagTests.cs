@@ -1,0 +1,92 @@
+using System.ComponentModel;
+using System.ComponentModel.Design;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using DesignerExample;
+using DevExpress.Data;
+using DevExpress.Utils.Design;
+using DevExpress.XtraEditors;
+using Xunit;
+
+namespace DevExpress.Design.Tests
+{
+    /// <summary>
+    /// A designer's smart tags: its action lists in DxDesignerActionPanel, built as the popup builds it when the glyph
+    /// is clicked (BehaviorService, which Mono lacks, only places the popup), and the properties editor its
+    /// "All Properties..." item opens.
+    /// </summary>
+    public class SmartTagTests
+    {
+        /// <summary>Runs the item's method on its list as DesignerActionMethodItem.Invoke does (Mono's throws).</summary>
+        static void Invoke(ExampleHost host, IComponent component, string displayName)
+        {
+            var found = host.ActionLists(component).Cast<DesignerActionList>()
+                .SelectMany(l => l.GetSortedActionItems().OfType<DesignerActionMethodItem>().Select(i => new { l, i }))
+                .Single(x => x.i.DisplayName == displayName);
+            found.l.GetType().GetMethod(found.i.MemberName, BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance).Invoke(found.l, null);
+        }
+
+        [Fact]
+        public void AnItemOfTheSmartTagPanelChangesTheComponent()
+        {
+            using (var host = new ExampleHost(typeof(Form)))
+            {
+                var source = (ComparativeSource)host.Add(typeof(ComparativeSource));
+                string[] lines = null;
+                using (var form = new Form())
+                {
+                    var panel = new DxDesignerActionPanel(host);
+                    panel.Initialize(((ComponentDesigner)host.Designer(source)).ActionLists, null, typeof(ComparativeSource).Name, "Tasks");
+                    form.Controls.Add(panel);
+                    DialogSteps.Answer(() => host.ShowDialog(form), f =>
+                    {
+                        lines = panel.Controls.Cast<Control>().Select(c => c.GetType().Name + ":" + c.Text).ToArray();
+                        var combo = DialogSteps.Find<ImageComboBoxEdit>(panel);
+                        combo.SelectedIndex = combo.Properties.Items.Cast<object>().ToList().FindIndex(i => i.ToString() == "Differences");
+                        f.Close();
+                    });
+                }
+
+                Assert.Equal(new[] { "HeaderLabelControl:ComparativeSource", "LabelControl:DataSource", "TextEdit:", "LabelControl:ShowValues",
+                    "ImageComboBoxEdit:All", "HyperlinkLabelControl:<a href=''>Choose CalculatedColumns</a>" }, lines);
+                Assert.Equal(ShowValues.Differences, source.ShowValues);
+            }
+        }
+
+        [Fact]
+        public void AllPropertiesOpensThePropertiesEditorWhoseGridChangesTheControl()
+        {
+            using (var host = new ExampleHost(typeof(Form)))
+            {
+                // Host.Add would go on to InitializeNewComponent, which Mono's ControlDesigner lacks (README).
+                var separator = (SeparatorControl)host.Host.CreateComponent(typeof(SeparatorControl));
+                object shown = null;
+                DialogSteps.Answer(() => Invoke(host, separator, "All Properties..."), form =>
+                {
+                    var grid = DialogSteps.Find<PropertyGrid>(form);
+                    shown = grid.SelectedObject;
+                    TypeDescriptor.GetProperties(grid.SelectedObject)["LineThickness"].SetValue(grid.SelectedObject, 3);
+                    form.Close();
+                });
+
+                Assert.Same(separator, shown);
+                Assert.Equal(3, separator.LineThickness);
+            }
+        }
+
+        [Fact]
+        public void OnlyDesignersThatLetThePropertiesEditorOpenOfferAllProperties()
+        {
+            using (var host = new ExampleHost(typeof(Form)))
+            {
+                var separator = host.Host.CreateComponent(typeof(SeparatorControl));
+                var source = host.Add(typeof(ComparativeSource));
+                string[] Items(IComponent c) => host.ActionLists(c).Cast<DesignerActionList>().SelectMany(l => l.GetSortedActionItems().Cast<DesignerActionItem>()).Select(i => i.DisplayName).ToArray();
+
+                Assert.Contains(PropertiesEditorActionList.ActionName, Items(separator)); // a control designer
+                Assert.DoesNotContain(PropertiesEditorActionList.ActionName, Items(source)); // a component designer
+            }
+        }
+    }
+}
