@@ -28,6 +28,7 @@ namespace DesignerExample
             ServiceContainer.AddService(typeof(ITypeResolutionService), this);
             ServiceContainer.AddService(typeof(ITypeDiscoveryService), this);
             ServiceContainer.AddService(typeof(INameCreationService), this);
+            if (Host.RootComponent?.Site != null && Host.RootComponent.Site.Name == null) Host.RootComponent.Site.Name = CreateName(Host.Container, rootType);
         }
 
         public IDesignerHost Host => (IDesignerHost)GetService(typeof(IDesignerHost));

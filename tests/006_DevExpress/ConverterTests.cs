@@ -147,7 +147,7 @@ namespace DevExpress.Design.Tests
                 var button = host.Add(typeof(Button));
                 var context = host.Context(flyout, "OwnerControl");
 
-                Assert.Equal(new[] { "(none)", "button1" }, Values(context).Where(v => v != "").OrderBy(v => v));
+                Assert.Equal(new[] { "(none)", "button1", "form1" }, Values(context).OrderBy(v => v));
                 Assert.Same(button, FromText(context, "button1"));
                 Assert.Equal(new[] { "(none)", "flyoutPanel1", "flyoutPanel2" }, Values(new EditContextOf(host, new FlyoutHolder(), "Flyout")).Where(v => v != "").OrderBy(v => v));
             }
