@@ -45,11 +45,29 @@ namespace DesignerExample
         public IComponent Add(Type type)
         {
             if (type == Host.RootComponent.GetType()) return Host.RootComponent;
-            var component = Host.CreateComponent(type);
+            IComponent component;
+            try { component = Host.CreateComponent(type); }
+            catch (NotImplementedException e) when (MonoGap(e))
+            {
+                // The designer's Initialize stopped in Mono's base designer: the host ends the adding as it would have.
+                component = Host.Container.Components.Cast<IComponent>().Last();
+                if (component is IExtenderProvider provider) ((IExtenderProviderService)GetService(typeof(IExtenderProviderService))).AddExtenderProvider(provider);
+            }
             if (component is Control control && Host.RootComponent is Control root) root.Controls.Add(control);
             try { (Host.GetDesigner(component) as ComponentDesigner)?.InitializeNewComponent(null); }
-            catch (NotImplementedException) { } // Mono's ControlDesigner has none: the control keeps its defaults
+            catch (NotImplementedException e) when (MonoGap(e)) { } // Mono's ControlDesigner has none: the control keeps its defaults
             return component;
+        }
+
+        /// <summary>A step that stops at what Mono's designer run time leaves out (README, "006 under Mono"): told,
+        /// and the run goes on (what the step had done stays).</summary>
+        public static bool MonoGap(Exception e)
+        {
+            // (Mono's JIT may inline the member that throws: the site is then the method that calls it.)
+            string what = e is NotImplementedException ? (e.TargetSite.DeclaringType.Assembly == typeof(ControlDesigner).Assembly ? "" : "a member of its designer run time, called from ") + e.TargetSite.DeclaringType.Name + "." + e.TargetSite.Name
+                : e is TypeInitializationException t && t.TypeName == "DevExpress.Utils.Design.ComponentCacheHelper" ? "the serializers' ComponentCache, which a designer clears on a change" : null;
+            if (what != null) Console.WriteLine("Mono lacks " + what + ": the rest of that step is followed through the code (README)");
+            return what != null;
         }
 
         public IDesigner Designer(IComponent component) => Host.GetDesigner(component);

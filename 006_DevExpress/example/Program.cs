@@ -33,7 +33,7 @@ namespace DesignerExample
             DevExpress.Utils.Design.DesignTimeTools.IsDesignMode = true;
             DevExpress.LookAndFeel.UserLookAndFeel.Default = new DevExpress.LookAndFeel.Design.UserLookAndFeelDefault();
             try { return Run(list); }
-            catch (Exception ex) { Console.Error.WriteLine(ex); return 1; }
+            catch (Exception ex) { if (!ExampleHost.MonoGap(ex.GetBaseException())) Console.Error.WriteLine(ex); return 1; }
         }
 
         static int Run(System.Collections.Generic.List<string> args)
@@ -92,7 +92,8 @@ namespace DesignerExample
                         var item = host.ActionLists(component).Cast<DesignerActionList>().SelectMany(l => l.GetSortedActionItems().Cast<DesignerActionItem>().Select(i => new { l, i }))
                             .First(x => (x.i as DesignerActionMethodItem)?.MemberName == arg || (x.i as DesignerActionPropertyItem)?.MemberName == arg);
                         if (item.i is DesignerActionMethodItem)
-                            item.l.GetType().GetMethod(arg, System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(item.l, null);
+                            try { item.l.GetType().GetMethod(arg, System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(item.l, null); }
+                            catch (System.Reflection.TargetInvocationException e) when (ExampleHost.MonoGap(e.InnerException)) { }
                         else
                         {
                             var property = TypeDescriptor.GetProperties(item.l)[arg];
