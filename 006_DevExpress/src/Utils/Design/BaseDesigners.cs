@@ -89,7 +89,8 @@ namespace DevExpress.Utils.Design {
 		public static bool GetAllowToolSupported(ToolboxItem tool) {
 			if(tool == null) return false;
 			if(tool.TypeName == typeof(MainMenu).FullName) return false;
-			Type type = tool.GetType((IDesignerHost)null);
+			// The type through the tool's assembly name (a tool asked without a host answers none on Mono).
+			Type type = tool.AssemblyName == null ? null : Type.GetType(tool.TypeName + ", " + tool.AssemblyName.FullName, false);
 			return type == null || !typeof(Form).IsAssignableFrom(type);
 		}
 		protected override bool GetToolSupported(ToolboxItem tool) {
