@@ -15,7 +15,7 @@ namespace DevExpress.Utils.Design {
 	/// <summary>
 	/// The kind of images an editor or a file dialog deals with.
 	/// </summary>
-	public enum ImageCollectionItemKind { All, Any, Image, Bitmap, Raster, Svg, DevExpress_Images }
+	public enum ImageCollectionItemKind { All, Image, Svg, Any = All, Bitmap = Image, Raster = Image, DevExpress_Images = Image }
 	/// <summary>
 	/// The style of an image of the image gallery.
 	/// </summary>
