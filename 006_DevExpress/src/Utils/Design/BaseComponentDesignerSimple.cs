@@ -267,8 +267,9 @@ namespace DevExpress.Utils.Design {
 		static readonly System.Type cacheType;
 		static readonly MethodInfo removeEntryMethod;
 		/// <summary>
-		/// The type initializer throws when the internal type or its RemoveEntry method cannot be
-		/// found, so the first use of this class then fails with TypeInitializationException.
+		/// The type initializer throws when the internal type has no RemoveEntry method, so the
+		/// first use of this class then fails with TypeInitializationException; without the type
+		/// there is no cache, and the members do nothing.
 		/// </summary>
 		static ComponentCacheHelper() {
 			cacheType = SafeTypeResolver.GetKnownType(typeof(System.ComponentModel.Design.DesignerActionList).Assembly, ComponentCacheType);
@@ -276,8 +277,7 @@ namespace DevExpress.Utils.Design {
 				removeEntryMethod = cacheType.GetMethod("RemoveEntry", BindingFlags.Instance | BindingFlags.NonPublic);
 				if(removeEntryMethod == null)
 					throw new NotSupportedException("Native API for the Serialization.ComponentCache.RemoveEntry accessor is changed dramatically! Please check the actual sources and a ComponentCacheHelper class.");
-			} else
-				throw new NotSupportedException("Native API for the Serialization.ComponentCache is changed dramatically! Please check the actual sources and a ComponentCacheHelper class.");
+			}
 		}
 		public static object GetComponentCacheService(IServiceProvider serviceProvider) {
 			return serviceProvider == null || cacheType == null ? null : serviceProvider.GetService(cacheType);
