@@ -146,6 +146,9 @@ namespace DevExpress.Utils.Extensions
             ConvertEventHandler parse = null, ConvertEventHandler format = null)
         {
             var binding = new Binding(propertyName, dataSource, dataMember, true, DataSourceUpdateMode.OnPropertyChanged);
+            // A member of a reference type takes null for an empty value, as the framework's binding gives it (Mono's gives DBNull).
+            var member = TypeDescriptor.GetProperties(dataSource)[dataMember];
+            if (member != null && !member.PropertyType.IsValueType) binding.DataSourceNullValue = null;
             foreach (var handler in new[] { parse, format })
                 if (handler != null) { binding.Parse += handler; binding.Format += handler; }
             control.DataBindings.Add(binding);

@@ -53,6 +53,7 @@ namespace DevExpress.XtraEditors
             var at = new Point(0, Height);
             if (DropDownControl is ContextMenuStrip cms) cms.Show(this, at);
             else if (DropDownControl is DevExpress.Utils.Menu.DXPopupMenu menu) menu.ShowPopup(this, at);
+            else if (DropDownControl is DevExpress.XtraBars.PopupMenu popup) popup.ShowPopup(PointToScreen(at));
             else if (DropDownControl is Control c)
             {
                 var host = new ToolStripDropDown { Padding = Padding.Empty };
@@ -62,7 +63,8 @@ namespace DevExpress.XtraEditors
         }
         protected override void OnClick(EventArgs e)
         {
-            bool onArrow = PointToClient(MousePosition).X >= Width - 16;
+            // With the arrow hidden the whole button opens the drop-down.
+            bool onArrow = PointToClient(MousePosition).X >= Width - 16 || DropDownArrowStyle == DropDownArrowStyle.Hide;
             if (ActAsDropDown || onArrow) { ArrowButtonClick?.Invoke(this, EventArgs.Empty); ShowDropDown(); return; }
             base.OnClick(e);
         }

@@ -228,10 +228,14 @@ namespace DevExpress.Utils
         public IEnumerable<IImageInfo<object>> GetImageInfo() => Images.InnerImages;
         /// <summary>Cuts a strip (images side by side at the collection's image size) into images and adds them.</summary>
         public void AddImageStrip(Image strip) => ImageCollectionUtils.AddImageStrip(this, strip);
-        /// <summary>An image read from a file into memory (the file is not kept open).</summary>
+        /// <summary>An image read from a file into memory (the file is not kept open); null when the file holds no image.</summary>
         public static Image ImageFromFile(string fileName)
         {
-            using (var stream = new MemoryStream(File.ReadAllBytes(fileName))) return new Bitmap(Image.FromStream(stream));
+            try
+            {
+                using (var stream = new MemoryStream(File.ReadAllBytes(fileName))) return new Bitmap(Image.FromStream(stream));
+            }
+            catch (ArgumentException) { return null; }
         }
         /// <summary>The images of an image list (an ImageCollection or a Windows Forms ImageList).</summary>
         public static int GetImageListImageCount(object images)
@@ -332,6 +336,7 @@ namespace DevExpress.Utils
         public Size Size => ImageInfo?.Image?.Size ?? Size.Empty;
         public string ImageKey => ImageInfo?.ImageKey;
         public IXtraCollection OwnerCollection { get; internal set; }
+        public override string ToString() => ImageKey ?? "";
         /// <summary>The position of the image in its list.</summary>
         public int ImageID => OwnerCollection?.IndexOf(this) ?? throw new InvalidOperationException("The image is in no list.");
     }
@@ -395,8 +400,10 @@ namespace DevExpress.Utils
     /// <summary>A collection of SVG images by name.</summary>
     [Designer("DevExpress.Utils.Design.SvgImageCollectionDesigner, DevExpress.Design")]
     [DesignerSerializer("DevExpress.Utils.Design.ImageCollectionCodeDomSerializerBase, DevExpress.Design", "System.ComponentModel.Design.Serialization.CodeDomSerializer, System.Design")]
-    public partial class SvgImageCollection : Component, IImageCollection<object, IImageInfo<object>>
+    public partial class SvgImageCollection : Component, IImageCollection<object, IImageInfo<object>>, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         public SvgImageCollection() { }
         public SvgImageCollection(IContainer container) { container?.Add(this); }
         [Editor("DevExpress.Utils.Design.SvgImageInfoCollectionEditor, DevExpress.Design", typeof(UITypeEditor))]
