@@ -46,7 +46,8 @@ namespace DesignerExample
             if (type == Host.RootComponent.GetType()) return Host.RootComponent;
             var component = Host.CreateComponent(type);
             if (component is Control control && Host.RootComponent is Control root) root.Controls.Add(control);
-            (Host.GetDesigner(component) as ComponentDesigner)?.InitializeNewComponent(null);
+            // Mono's ControlDesigner does not implement InitializeNewComponent: a control's designer is then left as created.
+            try { (Host.GetDesigner(component) as ComponentDesigner)?.InitializeNewComponent(null); } catch (NotImplementedException) { }
             return component;
         }
 

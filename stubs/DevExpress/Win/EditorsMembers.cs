@@ -95,14 +95,13 @@ namespace DevExpress.XtraEditors
 
     public partial class SimpleButtonImageOptions
     {
-        int imageIndex = -1;
         /// <summary>The image list (an ImageList or an image collection) ImageIndex refers to.</summary>
         public object ImageList { get; set; }
-        public int ImageIndex { get => imageIndex; set => imageIndex = value; }
         public ImageLocation Location { get; set; }
         /// <summary>The image ImageIndex names in ImageList, or null.</summary>
         public Image GetImage()
         {
+            int imageIndex = ImageIndex;
             if (imageIndex < 0) return null;
             if (ImageList is ImageList il) return imageIndex < il.Images.Count ? il.Images[imageIndex] : null;
             if (ImageList is DevExpress.Utils.ImageCollection ic) return imageIndex < ic.Images.Count ? ic.Images[imageIndex] : null;
@@ -145,11 +144,15 @@ namespace DevExpress.XtraEditors
             }
         }
         static Image FromBytes(byte[] bytes) { try { return Image.FromStream(new MemoryStream(bytes)); } catch (ArgumentException) { return null; } }
+        [Editor("DevExpress.Utils.Design.SvgImageEditor, DevExpress.Design", typeof(System.Drawing.Design.UITypeEditor))]
         public DevExpress.Utils.Svg.SvgImage SvgImage { get => editValue as DevExpress.Utils.Svg.SvgImage; set => EditValue = value; }
     }
 
     public partial class CheckedListBoxControl
     {
+        SelectionMode selectionMode = SelectionMode.One;
+        /// <summary>How items are selected; the Windows Forms checked list under it selects one item at a time, also in a multiple mode.</summary>
+        public new SelectionMode SelectionMode { get => selectionMode; set { selectionMode = value; base.SelectionMode = value == SelectionMode.None ? SelectionMode.None : SelectionMode.One; } }
         string checkMember = "";
         /// <summary>The property of the bound items that holds their check state (a bool).</summary>
         public string CheckMember { get => checkMember; set { checkMember = value ?? ""; ApplyCheckMember(); } }
@@ -180,8 +183,11 @@ namespace DevExpress.XtraEditors
         }
         PropertyDescriptor Member(object item) => item == null ? null : TypeDescriptor.GetProperties(item).Find(checkMember, true);
         protected override void OnDataSourceChanged(EventArgs e) { base.OnDataSourceChanged(e); ApplyCheckMember(); }
+        bool committing;
+        /// <summary>The list's ItemCheck comes after the item's new state is kept (the Windows Forms event comes before).</summary>
         void OnItemCheckCore(System.Windows.Forms.ItemCheckEventArgs e)
         {
+            if (committing) return;
             base.OnItemCheck(e);
             if (e.Index >= 0 && e.Index < base.Items.Count && base.Items[e.Index] is CheckedListBoxItem item && item.CheckState != e.NewValue)
             {
@@ -193,6 +199,8 @@ namespace DevExpress.XtraEditors
             if (e.NewValue == CheckState.Checked) { applying = true; try { UncheckOthers(e.Index); } finally { applying = false; } }
             if (checkMember.Length > 0 && e.Index >= 0 && e.Index < base.Items.Count && Member(base.Items[e.Index]) is PropertyDescriptor p && !p.IsReadOnly)
                 p.SetValue(base.Items[e.Index], e.NewValue == CheckState.Checked);
+            committing = true;
+            try { SetItemCheckState(e.Index, e.NewValue); } finally { committing = false; }
             ItemCheck?.Invoke(this, new DevExpress.XtraEditors.Controls.ItemCheckEventArgs(e.Index, e.NewValue));
         }
     }

@@ -69,10 +69,9 @@ namespace DevExpress.XtraEditors
         }
     }
 
-    public partial class SimpleButtonImageOptions
+    /// <summary>A button's image options: the image options (bitmap, SVG image) and the image list's image.</summary>
+    public partial class SimpleButtonImageOptions : DevExpress.Utils.ImageOptions
     {
-        public DevExpress.Utils.Svg.SvgImage SvgImage { get; set; }
-        public Size SvgImageSize { get; set; }
         public ImageAlignToText ImageToTextAlignment { get; set; }
     }
 
