@@ -1,0 +1,192 @@
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.ComponentModel.Design;
+using System.Drawing;
+using System.Drawing.Design;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using DesignerExample;
+using DevExpress.Utils;
+using DevExpress.Utils.Design;
+using DevExpress.Utils.Svg;
+using DevExpress.XtraBars;
+using DevExpress.XtraEditors;
+using Xunit;
+
+namespace DevExpress.Design.Tests
+{
+    /// <summary>Issue 16, jobs 1, 2 and 7: image collections, the image of a property, the SVG image box.</summary>
+    public class ImageEditorTests : IDisposable
+    {
+        readonly string folder = Path.Combine(Path.GetTempPath(), "ImageEditorTests" + Guid.NewGuid().ToString("N"));
+
+        public ImageEditorTests()
+        {
+            DesignTimeTools.IsDesignMode = true; // as the example's start sets it: the editors open their designer dialogs
+            Directory.CreateDirectory(folder);
+            foreach (var c in new[] { Color.Red, Color.Green, Color.Blue })
+                using (var b = new Bitmap(16, 16)) { using (var g = Graphics.FromImage(b)) g.Clear(c); b.Save(File(c.Name.ToLower() + ".png")); }
+            System.IO.File.WriteAllText(File("broken.png"), "no image");
+            System.IO.File.WriteAllText(File("dot.svg"), "<svg xmlns=\"http://www.w3.org/2000/svg\" width=\"16\" height=\"16\"><circle cx=\"8\" cy=\"8\" r=\"6\"/></svg>");
+            System.IO.File.WriteAllText(File("bad.svg"), "<notsvg/>");
+        }
+        public void Dispose() => Directory.Delete(folder, true);
+        string File(string name) => Path.Combine(folder, name);
+
+        /// <summary>Picks the files in Mono's open-file dialog: their names in the name box, then Open (once the dialog has
+        /// drawn its thumbnails: Open stops their thread, which waits for the dialog's thread).</summary>
+        static void Pick(Form fileDialog, params string[] files)
+        {
+            for (int i = 0; i < 40; i++) { Application.DoEvents(); System.Threading.Thread.Sleep(25); }
+            DialogSteps.All(fileDialog).OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = string.Join(" ", files.Select(f => "\"" + f + "\""));
+            DialogSteps.Find<Button>(fileDialog, "Open").PerformClick();
+        }
+        /// <summary>DialogSteps.Answer; a step that fails closes its dialog and fails the test.</summary>
+        static void Answer(Action open, Action<Form> answer)
+        {
+            Exception failure = null;
+            DialogSteps.Answer(open, form =>
+            {
+                try { answer(form); }
+                catch (Exception e) { failure = failure ?? e; form.DialogResult = DialogResult.Cancel; }
+            });
+            if (failure != null) throw new Exception("A dialog step failed", failure);
+        }
+        /// <summary>A click on the button (PerformClick does nothing for a button that takes no focus).</summary>
+        static void Click(Button button) => typeof(Button).GetMethod("OnClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(button, new object[] { EventArgs.Empty });
+        static bool IsFileDialog(Form form) => form.GetType().DeclaringType == typeof(CommonDialog) && DialogSteps.All(form).OfType<ComboBox>().Any();
+
+        [Fact]
+        public void ImagesLoadedFromDiskInTheCollectionEditorAndOneRemovedAreTheImageCollections()
+        {
+            using (var host = new ExampleHost(typeof(Form)))
+            {
+                var images = (ImageCollection)host.Add(typeof(ImageCollection));
+                var designer = Assert.IsType<ImageCollectionDesigner>(host.Designer(images));
+                Assert.Contains("From Disk...", designer.Verbs.Cast<DesignerVerb>().Select(v => v.Text));
+                var actions = host.ActionLists(images).OfType<ImageCollectionActionListCore>().Single();
+
+                // "Edit Images...": the collection editor of Images; a broken file among the chosen ones is left out.
+                Answer(actions.OnEditImages, form =>
+                {
+                    if (IsFileDialog(form)) Pick(form, File("blue.png"), File("broken.png"), File("red.png"));
+                    if (!(form is DXCollectionEditorBase.DXCollectionEditorBaseForm editor)) return;
+                    editor.ContentControl.AddItem(editor.CreateNewItemTypes().First(t => t.DisplayName == "Load From Disk"));
+                    Assert.Equal(2, editor.ContentControl.Items.Count);
+                    editor.ContentControl.RemoveItem(editor.ContentControl.Items[0]);
+                    editor.OkButton.PerformClick();
+                });
+
+                Assert.Equal(new[] { "red.png" }, images.Images.Keys);
+                Assert.Equal(Color.Red.ToArgb(), ((Bitmap)images.Images[0]).GetPixel(8, 8).ToArgb());
+            }
+        }
+
+        [Fact]
+        public void ImagesLoadedFromDiskInTheDPIAwareEditorAndOneDeletedAreTheDPIAwareCollections()
+        {
+            using (var host = new ExampleHost(typeof(Form)))
+            {
+                var images = (DPIAwareImageCollection)host.Add(typeof(DPIAwareImageCollection));
+                Answer(() => host.Edit(images, "Images"), form =>
+                {
+                    if (IsFileDialog(form)) Pick(form, File("green.png"), File("red.png"));
+                    if (!(form is DPIAwareImageCollectionEditorForm editor)) return;
+                    var menu = (PopupMenu)DialogSteps.Find<DropDownButton>(editor, "Load Images").DropDownControl;
+                    menu.LinksPersistInfo.Cast<LinkPersistInfo>().Select(l => l.Item).First(i => i.Caption == "From Disk...").PerformClick();
+                    editor.Controller.SelectedItem = editor.Controller.TreeItemList.First(i => i.Image.ImageKey == "red.png");
+                    editor.Controller.DeleteItem();
+                    editor.Close();
+                });
+                Assert.Equal(new[] { "green.png" }, images.Images.Select(i => i.ImageKey));
+            }
+        }
+
+        [Fact]
+        public void AnImageImportedInTheImageOptionsEditorBecomesTheButtonsImage()
+        {
+            using (var host = new ExampleHost(typeof(Form)))
+            {
+                var button = (SimpleButton)host.Add(typeof(SimpleButton));
+                Answer(() => host.Edit(button, "ImageOptions"), form =>
+                {
+                    if (IsFileDialog(form)) Pick(form, File("green.png"));
+                    if (!(form is ImageOptionsEditorForm editor)) return;
+                    editor.TabControl.SelectedTabPageIndex = 0;
+                    Click(DialogSteps.Find<SimpleButton>(editor, "Import..."));
+                    Click(DialogSteps.All(editor).OfType<SimpleButton>().First(b => b.DialogResult == DialogResult.OK));
+                });
+                Assert.Null(button.ImageOptions.SvgImage);
+                Assert.Equal(Color.Green.ToArgb(), ((Bitmap)button.ImageOptions.Image).GetPixel(8, 8).ToArgb());
+            }
+        }
+
+        [Fact]
+        public void AnSvgFileImportedInTheSvgImageEditorBecomesThePictureEditsSvgImageAndAFileThatIsNoSvgIsRefused()
+        {
+            using (var host = new ExampleHost(typeof(Form)))
+            {
+                var picture = (PictureEdit)host.Add(typeof(PictureEdit));
+                var files = new Queue<string>(new[] { File("bad.svg"), File("dot.svg") });
+                var refusals = new List<string>();
+                Answer(() => host.Edit(picture, "SvgImage"), form =>
+                {
+                    if (IsFileDialog(form)) Pick(form, files.Dequeue());
+                    if (form.Text == "Import")
+                    {
+                        refusals.Add(form.Text);
+                        DialogSteps.Find<Button>(form, "OK").PerformClick();
+                    }
+                    if (!(form is ImageEditorFormBase editor)) return;
+                    editor.TabControl.SelectedTabPageIndex = 0;
+                    Click(DialogSteps.Find<SimpleButton>(editor, "Import..."));
+                    Click(DialogSteps.Find<SimpleButton>(editor, "Import..."));
+                    Click(DialogSteps.All(editor).OfType<SimpleButton>().First(b => b.DialogResult == DialogResult.OK));
+                });
+                Assert.Single(refusals);
+                Assert.Contains("circle", Assert.IsType<SvgImage>(picture.SvgImage).Text);
+            }
+        }
+
+        [Fact]
+        public void TheImageEditorsFindTheirFactoryAndFileDialogByKindAndRefuseOtherKinds()
+        {
+            // The raster kind stands under several names: one factory and one file filter for all of them.
+            var raster = ImageEditorFactory.Store(ImageCollectionItemKind.Raster);
+            Assert.Same(raster, ImageEditorFactory.Store(ImageCollectionItemKind.Bitmap));
+            Assert.Same(raster, ImageEditorFactory.Store(ImageCollectionItemKind.DevExpress_Images));
+            Assert.NotSame(raster, ImageEditorFactory.Store(ImageCollectionItemKind.Svg));
+            Assert.Throws<NotImplementedException>(() => ImageEditorFactory.Store(ImageCollectionItemKind.Any));
+            Assert.StartsWith("Image file(*.png", OpenImageFileHelper.Factory[ImageCollectionItemKind.DevExpress_Images].GetFilterString(false));
+            Assert.Equal("Svg Image file(*.svg)|*.svg|All Files (*.*)|*.*", OpenImageFileHelper.Factory[ImageCollectionItemKind.Svg].GetFilterString(true));
+            // The collection editor makes items of the four image info kinds only.
+            Assert.Throws<ArgumentException>(() => ImageCollectionFactory.Default.GetItemFactory(typeof(SvgImageInfo)));
+        }
+
+        [Fact]
+        public void TheSvgImageBoxEditorCommitsTheBoxsChangesOnOkAndCancelsThemOtherwise()
+        {
+            foreach (var result in new[] { DialogResult.OK, DialogResult.Cancel })
+                using (var host = new ExampleHost(typeof(Form)))
+                {
+                    // Off the surface: Mono cannot make the box's designer (README, "006 under Mono").
+                    var box = new SvgImageBox();
+                    var editor = (UITypeEditor)TypeDescriptor.GetEditor(box, typeof(UITypeEditor));
+                    var changed = new List<object>();
+                    var transactions = new List<bool>();
+                    ((IComponentChangeService)host.GetService(typeof(IComponentChangeService))).ComponentChanged += (s, e) => changed.Add(e.Component);
+                    host.Host.TransactionClosed += (s, e) => transactions.Add(e.TransactionCommitted);
+                    Answer(() => Assert.Same(box, editor.EditValue(null, host, box)), form =>
+                    {
+                        if (!(form is DevExpress.XtraVerticalGrid.SvgImageBoxCustomizationForm customization)) return;
+                        Assert.Same(box, DialogSteps.Find<PropertyGrid>(customization).SelectedObject);
+                        form.DialogResult = result;
+                    });
+                    Assert.Equal(new[] { result == DialogResult.OK }, transactions);
+                    Assert.Equal(result == DialogResult.OK ? new object[] { box } : new object[0], changed);
+                }
+        }
+    }
+}
