@@ -64,6 +64,13 @@ namespace DesignerExample
             return context.PropertyDescriptor.GetValue(component);
         }
 
+        /// <summary>The component's own editor (its type's [Editor]), opened on the component with the host's services.</summary>
+        public object EditComponent(IComponent component)
+        {
+            var editor = (UITypeEditor)TypeDescriptor.GetEditor(component, typeof(UITypeEditor)) ?? throw new InvalidOperationException(component.GetType().Name + " has no editor");
+            return editor.EditValue(new EditContext(this, component, null), this, component);
+        }
+
         /// <summary>The component's action lists: the designer's and the designer action service's.</summary>
         public DesignerActionListCollection ActionLists(IComponent component)
         {

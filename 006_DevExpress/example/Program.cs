@@ -17,7 +17,7 @@ namespace DesignerExample
         const string Usage = @"DesignerExample [--project <folder>] <component type> [what]
   what: designer (the default: the designer, its verbs and smart tags, and the surface with a property grid)
         verb <text> | actions (the smart-tag panel) | action <member> [value]
-        edit <property> | convert <property> [text] | serialize
+        edit [<property>] (no property: the component's own editor) | convert <property> [text] | serialize
   or:   DesignerExample [--project <folder>] imagepicker | settings";
 
         [STAThread]
@@ -50,9 +50,11 @@ namespace DesignerExample
             // A user control or form is designed as the document (its root designer); any other component sits on a form.
             using (var host = new ExampleHost(typeof(ContainerControl).IsAssignableFrom(type) ? type : typeof(Form)))
             {
-                IComponent component = host.Add(type);
                 string what = args.Count > 1 ? args[1] : "designer";
                 string arg = args.Count > 2 ? args[2] : null;
+                // The component's own editor opens on a component off the surface: Mono cannot make some designers
+                // (SvgImageBox's needs the BehaviorService), and such a component cannot be put on the surface.
+                IComponent component = what == "edit" && arg == null ? (IComponent)Activator.CreateInstance(type) : host.Add(type);
                 switch (what)
                 {
                     case "designer":
@@ -87,7 +89,8 @@ namespace DesignerExample
                         }
                         break;
                     case "edit":
-                        Console.WriteLine(arg + " = " + Describe(host.Edit(component, arg)));
+                        if (arg == null) Console.WriteLine(type.Name + " = " + Describe(host.EditComponent(component)));
+                        else Console.WriteLine(arg + " = " + Describe(host.Edit(component, arg)));
                         break;
                     case "convert":
                         var pd = TypeDescriptor.GetProperties(component)[arg];
@@ -106,7 +109,7 @@ namespace DesignerExample
                         return 2;
                 }
                 foreach (PropertyDescriptor property in TypeDescriptor.GetProperties(component).Cast<PropertyDescriptor>().Where(d => d.ShouldSerializeValue(component)))
-                    Console.WriteLine(component.Site.Name + "." + property.Name + " = " + Describe(property.GetValue(component)));
+                    Console.WriteLine((component.Site?.Name ?? type.Name) + "." + property.Name + " = " + Describe(property.GetValue(component)));
             }
             return 0;
         }

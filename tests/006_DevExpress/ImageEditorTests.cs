@@ -1,9 +1,7 @@
 using System;
 using System.Collections.Generic;
-using System.ComponentModel;
 using System.ComponentModel.Design;
 using System.Drawing;
-using System.Drawing.Design;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
@@ -173,12 +171,11 @@ namespace DevExpress.Design.Tests
                 {
                     // Off the surface: Mono cannot make the box's designer (README, "006 under Mono").
                     var box = new SvgImageBox();
-                    var editor = (UITypeEditor)TypeDescriptor.GetEditor(box, typeof(UITypeEditor));
                     var changed = new List<object>();
                     var transactions = new List<bool>();
                     ((IComponentChangeService)host.GetService(typeof(IComponentChangeService))).ComponentChanged += (s, e) => changed.Add(e.Component);
                     host.Host.TransactionClosed += (s, e) => transactions.Add(e.TransactionCommitted);
-                    Answer(() => Assert.Same(box, editor.EditValue(null, host, box)), form =>
+                    Answer(() => Assert.Same(box, host.EditComponent(box)), form =>
                     {
                         if (!(form is DevExpress.XtraVerticalGrid.SvgImageBoxCustomizationForm customization)) return;
                         Assert.Same(box, DialogSteps.Find<PropertyGrid>(customization).SelectedObject);
