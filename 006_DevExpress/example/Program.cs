@@ -18,7 +18,7 @@ namespace DesignerExample
   (the types before the component's, joined by +, are put on the surface first)
   what: designer (the default: the designer, its verbs and smart tags, and the surface with a property grid)
         verb <text> | actions (the smart-tag panel) | action <member> [value]
-        edit <property> | convert <property> [text] | serialize | wizard (data source) | filtering (model)
+        edit [<property>] (no property: the component's own editor) | convert <property> [text] | serialize | wizard (data source) | filtering (model)
   or:   DesignerExample [--project <folder>] imagepicker | settings | connections [<name> <connection string>]";
         static readonly System.Collections.Generic.List<string[]> sets = new System.Collections.Generic.List<string[]>();
 
@@ -67,10 +67,12 @@ namespace DesignerExample
             using (var host = new ExampleHost(typeof(ContainerControl).IsAssignableFrom(type) ? type : typeof(Form)))
             {
                 foreach (string other in types.Take(types.Length - 1)) host.Add(ExampleHost.FindType(other));
-                IComponent component = host.Add(type);
-                foreach (var set in sets) Set(host, component, set[0], set[1]);
                 string what = args.Count > 1 ? args[1] : "designer";
                 string arg = args.Count > 2 ? args[2] : null;
+                // The component's own editor opens on a component off the surface: Mono cannot make some designers
+                // (SvgImageBox's needs the BehaviorService), and such a component cannot be put on the surface.
+                IComponent component = what == "edit" && arg == null ? (IComponent)Activator.CreateInstance(type) : host.Add(type);
+                foreach (var set in sets) Set(host, component, set[0], set[1]);
                 switch (what)
                 {
                     case "designer":
@@ -106,7 +108,8 @@ namespace DesignerExample
                         }
                         break;
                     case "edit":
-                        Console.WriteLine(arg + " = " + Describe(host.Edit(component, arg)));
+                        if (arg == null) Console.WriteLine(type.Name + " = " + Describe(host.EditComponent(component)));
+                        else Console.WriteLine(arg + " = " + Describe(host.Edit(component, arg)));
                         break;
                     case "convert":
                         // As the property grid converts: with the context of the component's property; its drop-down
@@ -137,7 +140,7 @@ namespace DesignerExample
                         return 2;
                 }
                 foreach (PropertyDescriptor property in TypeDescriptor.GetProperties(component).Cast<PropertyDescriptor>().Where(d => d.ShouldSerializeValue(component)))
-                    Console.WriteLine(component.Site.Name + "." + property.Name + " = " + Describe(property.GetValue(component)));
+                    Console.WriteLine((component.Site?.Name ?? type.Name) + "." + property.Name + " = " + Describe(property.GetValue(component)));
             }
             return 0;
         }
