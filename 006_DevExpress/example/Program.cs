@@ -40,6 +40,9 @@ namespace DesignerExample
             {
                 using (var tools = new ExampleHost(typeof(UserControl)))
                 {
+                    // The picker works while a form or user control designer is open in the IDE: this surface is that designer.
+                    if (args[0] == "imagepicker") VisualStudioInterop.CurrentDTE.OpenDesigner(tools.Host, VisualStudioInterop.GetActiveProject(), "UserControl1");
+
                     if (args[0] == "imagepicker") DevExpress.Utils.Design.ImagePickerAddon.DevExpressImagePicker.Show(tools);
                     else DevExpress.Utils.Design.WinFormsSettingsDesigner.Show(tools);
                     RunIdeWindows();

@@ -119,10 +119,11 @@ namespace DevExpress.XtraBars.Ribbon
         protected override void ClearItems() { foreach (var g in this) g.Gallery = null; base.ClearItems(); Owner.Refresh(); }
     }
 
-    /// <summary>The scroll area of a gallery control, in which the items are shown.</summary>
+    /// <summary>The scroll area of a gallery control. The control draws and clicks its items itself, so the client is
+    /// not shown over them.</summary>
     public partial class GalleryControlClient : Control
     {
-        public GalleryControlClient() { }
+        public GalleryControlClient() { Visible = false; }
         public GalleryControlClient(GalleryControl galleryControl) : this() { GalleryControl = galleryControl; }
         public GalleryControl GalleryControl { get; set; }
     }

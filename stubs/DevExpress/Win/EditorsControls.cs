@@ -158,8 +158,16 @@ namespace DevExpress.XtraEditors
     }
 
     /// <summary>A list box bound to a list or holding items; DisplayMember names the shown property.</summary>
-    public partial class ListBoxControl : ListBox
+    public partial class ListBoxControl : ListBox, ISupportInitialize
     {
+        void ISupportInitialize.BeginInit() { }
+        void ISupportInitialize.EndInit() { }
+        /// <summary>A list, or any sequence (taken as a list of its items).</summary>
+        public new object DataSource
+        {
+            get => base.DataSource;
+            set => base.DataSource = value is System.Collections.IEnumerable items && !(value is System.Collections.IList) && !(value is IListSource) && !(value is string) ? items.Cast<object>().ToList() : value;
+        }
         public bool ShowFocusRect { get; set; } = true;
         public HighlightStyle HighlightedItemStyle { get; set; }
         public object GetItem(int index) => index >= 0 && index < Items.Count ? Items[index] : null;

@@ -163,8 +163,19 @@ namespace DevExpress.XtraEditors.Controls
 
 namespace DevExpress.XtraEditors
 {
-    public partial class CheckedListBoxControl
+    public partial class CheckedListBoxControl : ISupportInitialize
     {
+        void ISupportInitialize.BeginInit() { }
+        void ISupportInitialize.EndInit() { }
+        SelectionMode selectionMode = SelectionMode.One;
+        /// <summary>How items are selected; the list shows one selected item at a time (several are chosen by their checks).</summary>
+        public new SelectionMode SelectionMode { get => selectionMode; set { selectionMode = value; base.SelectionMode = value == SelectionMode.None ? SelectionMode.None : SelectionMode.One; } }
+        /// <summary>A list, or any sequence (taken as a list of its items).</summary>
+        public new object DataSource
+        {
+            get => base.DataSource;
+            set => base.DataSource = value is System.Collections.IEnumerable items && !(value is System.Collections.IList) && !(value is IListSource) && !(value is string) ? items.Cast<object>().ToList() : value;
+        }
         /// <summary>Single: checking an item clears the others.</summary>
         public DevExpress.XtraEditors.Internal.CheckMode CheckMode { get; set; }
         protected override void OnItemCheck(ItemCheckEventArgs e) => OnItemCheckCore(e);

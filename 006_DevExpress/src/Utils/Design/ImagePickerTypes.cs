@@ -13,9 +13,10 @@ using DevExpress.XtraBars.Ribbon.Gallery;
 namespace DevExpress.Utils.Design {
 	#region Enums
 	/// <summary>
-	/// The kind of images an editor or a file dialog deals with.
+	/// The kind of images an editor or a file dialog deals with: raster images (under any of their names, as the
+	/// editors' and dialogs' tables are keyed by one of them), vector images, or both.
 	/// </summary>
-	public enum ImageCollectionItemKind { All, Any, Image, Bitmap, Raster, Svg, DevExpress_Images }
+	public enum ImageCollectionItemKind { All, Image, Svg, Any = All, Bitmap = Image, Raster = Image, DevExpress_Images = Image }
 	/// <summary>
 	/// The style of an image of the image gallery.
 	/// </summary>
@@ -226,7 +227,8 @@ namespace DevExpress.Utils.Design {
 				if(imageAssembly == null) {
 					imageAssembly = AppDomain.CurrentDomain.GetAssemblies().FirstOrDefault(x => x.GetName().Name == ImageAssemblyName);
 					if(imageAssembly == null) {
-						string path = Path.Combine(Path.GetDirectoryName(typeof(DxImageAssemblyUtil).Assembly.Location) ?? string.Empty, ImageAssemblyName + ".dll");
+						// Beside this assembly where it was loaded from (its code base: a shadow copy's location is elsewhere).
+						string path = Path.Combine(Path.GetDirectoryName(new Uri(typeof(DxImageAssemblyUtil).Assembly.CodeBase).LocalPath) ?? string.Empty, ImageAssemblyName + ".dll");
 						if(File.Exists(path)) imageAssembly = Assembly.LoadFrom(path);
 					}
 				}

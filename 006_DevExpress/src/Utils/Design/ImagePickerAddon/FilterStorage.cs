@@ -20,8 +20,8 @@ namespace DevExpress.Utils.Design.ImagePickerAddon
 
         public ContentFilterModel GetFilterModel(GalleryContentBase content)
         {
-            // Throws KeyNotFoundException for content that has not been added.
-            return models[content.Key];
+            // Null for content that has not been added.
+            return models.TryGetValue(content.Key, out var model) ? model : null;
         }
     }
 }
