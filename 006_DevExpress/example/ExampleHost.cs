@@ -27,6 +27,9 @@ namespace DesignerExample
             ServiceContainer.AddService(typeof(IWindowsFormsEditorService), this);
             ServiceContainer.AddService(typeof(ITypeResolutionService), this);
             ServiceContainer.AddService(typeof(ITypeDiscoveryService), this);
+            // The designed document's project item, in the IDE's project where one is open (the project stands for the document).
+            if (DevExpress.VisualStudioInterop.Base.VisualStudioInterop.GetActiveProject() is DevExpress.VisualStudioInterop.Base.IProjectItem document)
+                ServiceContainer.AddService(typeof(DevExpress.VisualStudioInterop.Base.IProjectItem), document);
         }
 
         public IDesignerHost Host => (IDesignerHost)GetService(typeof(IDesignerHost));
@@ -118,19 +121,20 @@ namespace DesignerExample
         public void CloseDropDown() { if (dropDown != null) dropDown.DialogResult = DialogResult.OK; }
         DialogResult IWindowsFormsEditorService.ShowDialog(Form dialog) => ShowDialog(dialog);
 
-        // ITypeResolutionService / ITypeDiscoveryService over the assemblies the example has loaded.
+        // ITypeResolutionService / ITypeDiscoveryService over the assemblies the example has loaded (and the open project's resource classes).
         public Assembly GetAssembly(AssemblyName name) => GetAssembly(name, false);
         public Assembly GetAssembly(AssemblyName name, bool throwOnError) => AppDomain.CurrentDomain.GetAssemblies().FirstOrDefault(a => a.GetName().Name == name.Name) ?? (throwOnError ? Assembly.Load(name) : null);
         public Type GetType(string name) => GetType(name, false, false);
         public Type GetType(string name, bool throwOnError) => GetType(name, throwOnError, false);
         public Type GetType(string name, bool throwOnError, bool ignoreCase)
-            => Type.GetType(name, false, ignoreCase) ?? AppDomain.CurrentDomain.GetAssemblies().Select(a => a.GetType(name, false, ignoreCase)).FirstOrDefault(t => t != null)
+            => Type.GetType(name, false, ignoreCase) ?? (DevExpress.VisualStudioInterop.Base.VisualStudioInterop.GetActiveProject() as DevExpress.VisualStudioInterop.Base.FolderProject)?.GetResourceClass(name)
+               ?? AppDomain.CurrentDomain.GetAssemblies().Select(a => a.GetType(name, false, ignoreCase)).FirstOrDefault(t => t != null)
                ?? (throwOnError ? throw new TypeLoadException(name) : (Type)null);
         public void ReferenceAssembly(AssemblyName name) { }
         public string GetPathOfAssembly(AssemblyName name) => GetAssembly(name)?.Location;
         public ICollection GetTypes(Type baseType, bool excludeGlobalTypes)
             => AppDomain.CurrentDomain.GetAssemblies().Where(a => !a.IsDynamic).SelectMany(a => { try { return a.GetTypes(); } catch (ReflectionTypeLoadException e) { return e.Types.Where(t => t != null).ToArray(); } })
-               .Where(t => baseType == null || baseType.IsAssignableFrom(t)).ToArray();
+               .Where(t => { try { return baseType == null || baseType.IsAssignableFrom(t); } catch (TypeLoadException) { return false; } }).ToArray(); // (a type Mono cannot load, e.g. a WPF one, is none)
 
         /// <summary>The context the property grid gives an editor: the component, its property, the host's services and change notifications.</summary>
         sealed class EditContext : ITypeDescriptorContext

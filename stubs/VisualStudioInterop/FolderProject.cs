@@ -21,6 +21,7 @@ namespace DevExpress.VisualStudioInterop.Base {
         public StandInDTE() { }
         public FolderProject ActiveProject { get; set; }
         public FolderProject OpenFolder(string folder) {
+            RegisterProjectKindSettings();
             var project = new FolderProject(this, folder);
             projects.Add(project);
             ActiveProject = project;
@@ -36,6 +37,18 @@ namespace DevExpress.VisualStudioInterop.Base {
             if(projects.Count == 1) BeforeClosing?.Invoke();
         }
         public IEnumerable<IProject> Projects { get { return projects.ToArray(); } }
+        // The IDE's settings for its project kinds, which it keeps under its registry root (read from the local machine's
+        // registry) while it runs: a file added to a project's resources is copied into the project's Resources folder.
+        // Where the registry cannot be written, none is there and such files stay where they are.
+        void RegisterProjectKindSettings() {
+            foreach(string kind in new[] { FolderProject.CSharpProjectKind, FolderProject.VBProjectKind }) {
+                try {
+                    using(var key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(Path.Combine(RegistryRoot, "Projects", kind)))
+                        key.SetValue("ResourcesFolderBehavior", "AddToResourcesFolder");
+                }
+                catch(Exception e) when(e is UnauthorizedAccessException || e is IOException || e is System.Security.SecurityException) { }
+            }
+        }
         // A designer the caller has open: its window answers GetDesignerHost.
         public IWindow OpenDesigner(IDesignerHost host, IProject project, string caption) {
             return Open(new StandInWindow(this, caption, host, project, null));
@@ -166,7 +179,7 @@ namespace DevExpress.VisualStudioInterop.Base {
         }
     }
 
-    public sealed class FolderProject : IProject, IProjectTools, IHierarchy, ICodeModel, IProjectItem {
+    public sealed partial class FolderProject : IProject, IProjectTools, IHierarchy, ICodeModel, IProjectItem {
         public const string CSharpProjectKind = "{FAE04EC0-301F-11D3-BF4B-00C04F79EFBC}";
         public const string VBProjectKind = "{F184B08F-C81C-45F6-A57F-5ABD9991F28F}";
         readonly StandInDTE dte;
@@ -201,7 +214,7 @@ namespace DevExpress.VisualStudioInterop.Base {
             if(root != null && !string.IsNullOrEmpty(root.Value)) RootNamespace = root.Value;
             foreach(var reference in doc.Descendants().Where(e => e.Name.LocalName == "Reference" || e.Name.LocalName == "ProjectReference")) {
                 var include = (string)reference.Attribute("Include");
-                if(!string.IsNullOrEmpty(include)) references.Add(new FolderReference(include));
+                if(!string.IsNullOrEmpty(include)) references.Add(new FolderReference(include, Folder));
             }
             foreach(var package in doc.Descendants().Where(e => e.Name.LocalName == "PackageReference")) {
                 var include = (string)package.Attribute("Include");
@@ -309,12 +322,12 @@ namespace DevExpress.VisualStudioInterop.Base {
     }
 
     public sealed class FolderReference : IReference {
-        public FolderReference(string include) {
-            // "Name, Version=1.0.0.0, Culture=neutral, PublicKeyToken=..." or a path to a .dll or a project.
+        public FolderReference(string include, string projectFolder = null) {
+            // "Name, Version=1.0.0.0, Culture=neutral, PublicKeyToken=..." or a path to a .dll or a project (relative to the project's folder).
             var parts = include.Split(',').Select(p => p.Trim()).ToArray();
             string name = parts[0];
             if(name.EndsWith(".dll", StringComparison.OrdinalIgnoreCase) || name.EndsWith("proj", StringComparison.OrdinalIgnoreCase)) {
-                Path = name;
+                Path = projectFolder == null ? name : System.IO.Path.GetFullPath(System.IO.Path.Combine(projectFolder, name.Replace('\\', System.IO.Path.DirectorySeparatorChar)));
                 name = System.IO.Path.GetFileNameWithoutExtension(name);
             }
             Name = Identity = name;
@@ -617,13 +630,17 @@ namespace DevExpress.VisualStudioInterop.Base {
             return reader;
         }
         public IResourceWriter GetResXResourceWriter(string resXFullName) {
-            return new ResXWriter(new ResXResourceWriter(resXFullName) { BasePath = Path.GetDirectoryName(resXFullName) });
+            return new ResXWriter(new ResXResourceWriter(resXFullName) { BasePath = Path.GetDirectoryName(resXFullName) }, resXFullName);
         }
         // Data nodes (file references and all) are written as the nodes they are, whichever AddResource they come through.
+        // Mono's writer cannot write a file with no resources: such a file is written as the ResX headers alone.
         sealed class ResXWriter : IResourceWriter {
             readonly ResXResourceWriter writer;
-            public ResXWriter(ResXResourceWriter writer) { this.writer = writer; }
+            readonly string fileName;
+            bool added;
+            public ResXWriter(ResXResourceWriter writer, string fileName) { this.writer = writer; this.fileName = fileName; }
             public void AddResource(string name, object value) {
+                added = true;
                 var node = value as ResXDataNode;
                 if(node == null) {
                     writer.AddResource(name, value);
@@ -632,11 +649,16 @@ namespace DevExpress.VisualStudioInterop.Base {
                 node.Name = name;
                 writer.AddResource(node);
             }
-            public void AddResource(string name, string value) { writer.AddResource(name, value); }
-            public void AddResource(string name, byte[] value) { writer.AddResource(name, value); }
-            public void Generate() { writer.Generate(); }
-            public void Close() { writer.Close(); }
-            public void Dispose() { writer.Dispose(); }
+            public void AddResource(string name, string value) { added = true; writer.AddResource(name, value); }
+            public void AddResource(string name, byte[] value) { added = true; writer.AddResource(name, value); }
+            public void Generate() {
+                if(added) writer.Generate();
+                else new XDocument(new XElement("root", Header("resmimetype", ResXResourceWriter.ResMimeType), Header("version", "2.0"),
+                    Header("reader", typeof(ResXResourceReader).AssemblyQualifiedName), Header("writer", typeof(ResXResourceWriter).AssemblyQualifiedName))).Save(fileName);
+            }
+            static XElement Header(string name, string value) { return new XElement("resheader", new XAttribute("name", name), new XElement("value", value)); }
+            public void Close() { if(added) writer.Close(); }
+            public void Dispose() { if(added) writer.Dispose(); }
         }
         public object GetResXResourceValue(string resXFullName, string name) {
             using(var reader = new ResXResourceReader(resXFullName) { BasePath = Path.GetDirectoryName(resXFullName) }) {

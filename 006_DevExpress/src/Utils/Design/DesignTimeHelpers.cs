@@ -41,7 +41,8 @@ namespace DevExpress.Utils.Design {
 		}
 		static bool? isDesignMode;
 		/// <summary>
-		/// The assembly loaded already under that name, else loaded by its name or from its path.
+		/// The assembly loaded already under that name, else loaded from its path, from the file of the designer's
+		/// project reference of that name, or by its name.
 		/// </summary>
 		public static Assembly LoadAssembly(string name, bool throwOnError) {
 			if(string.IsNullOrEmpty(name)) {
@@ -52,7 +53,9 @@ namespace DevExpress.Utils.Design {
 				if(File.Exists(name)) return Assembly.LoadFrom(name);
 				AssemblyName assemblyName = new AssemblyName(name);
 				Assembly loaded = AppDomain.CurrentDomain.GetAssemblies().FirstOrDefault(x => AssemblyName.ReferenceMatchesDefinition(assemblyName, x.GetName()));
-				return loaded ?? Assembly.Load(assemblyName);
+				string referencePath = VisualStudioInterop.GetActiveProject()?.References.OfType<DevExpress.VisualStudioInterop.Base.IReference>()
+					.Where(x => string.Equals(x.Name, assemblyName.Name, StringComparison.OrdinalIgnoreCase)).Select(x => x.Path).FirstOrDefault(File.Exists);
+				return loaded ?? (referencePath != null ? Assembly.LoadFrom(referencePath) : Assembly.Load(assemblyName));
 			} catch(Exception) {
 				if(throwOnError) throw;
 				return null;
