@@ -133,14 +133,14 @@ namespace DevExpress.XtraEditors
         [Editor("DevExpress.Utils.Design.DXImageEditor, DevExpress.Design", typeof(System.Drawing.Design.UITypeEditor))]
         public new Image Image { get => base.Image; set => base.Image = value; }
         public event EventHandler EditValueChanged;
-        /// <summary>The picture: an Image, its bytes, or a vector image (shown as its Image when it has one).</summary>
+        /// <summary>The picture: an Image, its bytes, or a vector image (shown drawn).</summary>
         public object EditValue
         {
             get => editValue;
             set
             {
                 editValue = value;
-                Image = value as Image ?? (value is byte[] bytes && bytes.Length > 0 ? FromBytes(bytes) : null);
+                Image = value as Image ?? (value as DevExpress.Utils.Svg.SvgImage)?.Render() ?? (value is byte[] bytes && bytes.Length > 0 ? FromBytes(bytes) : null);
                 EditValueChanged?.Invoke(this, EventArgs.Empty);
             }
         }

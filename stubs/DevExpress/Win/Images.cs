@@ -180,7 +180,10 @@ namespace DevExpress.Utils
         public static ImageInfoCreator CreateFor<T>(T collection)
         {
             if (typeof(UniversalImageCollection).IsAssignableFrom(typeof(T))) return new ImageInfoCreator(typeof(ImageInfo), typeof(SvgImageInfo));
-            if (typeof(SvgImageCollection).IsAssignableFrom(typeof(T))) return new ImageInfoCreator(typeof(SvgImageInfo));
+            // The other sources' infos (gallery, project resources, referenced assemblies) are the designer assembly's.
+            if (typeof(SvgImageCollection).IsAssignableFrom(typeof(T)))
+                return new ImageInfoCreator(new[] { "DXGallerySvgImageInfo", "ProjectSvgImageInfo", "ProjectReferenceSvgImageInfo" }
+                    .Select(n => Type.GetType("DevExpress.Utils.Design." + n + ", DevExpress.Design", false)).Where(t => t != null).Prepend(typeof(SvgImageInfo)).ToArray());
             return new ImageInfoCreator(typeof(ImageInfo));
         }
     }
@@ -282,8 +285,9 @@ namespace DevExpress.Utils
         public static bool IsAcceptableImageResourceAssembly(string name, string publicKeyToken)
             => !string.IsNullOrEmpty(name) && !name.StartsWith("System", StringComparison.OrdinalIgnoreCase) && name != "mscorlib"
                && !frameworkTokens.Contains((publicKeyToken ?? "").ToLowerInvariant());
-        /// <summary>Puts the loaded images into a collection: an image of a name the collection has replaces it,
-        /// or, where the existing ones are to be kept, is left out.</summary>
+        /// <summary>Puts the loaded images into a collection (an info of the collection's kind as it is, so that it keeps
+        /// where it came from): an image of a name the collection has replaces it, or, where the existing ones are to be
+        /// kept, is left out.</summary>
         public static void DoMerge(IImageCollectionBase collection, IEnumerable<IImageInfo<object>> result, Type type, bool preserveSelected)
         {
             if (collection == null || result == null) return;
@@ -297,7 +301,7 @@ namespace DevExpress.Utils
                             if (i >= 0 && preserveSelected) break;
                             var image = info.Bitmap as Image ?? (info.Bitmap as SvgBitmap)?.Render(null);
                             if (i >= 0) c.Images.RemoveAt(i);
-                            c.Images.Insert(i >= 0 ? i : c.Images.Count, new ImageInfo(info.Name, image));
+                            c.Images.Insert(i >= 0 ? i : c.Images.Count, info as ImageInfo ?? new ImageInfo(info.Name, image));
                             break;
                         }
                     case DPIAwareImageCollection d:
@@ -309,7 +313,7 @@ namespace DevExpress.Utils
                             if (existing != null && preserveSelected) break;
                             if (existing != null) s.ImageInfos.Remove(existing);
                             var svg = info.Bitmap as SvgBitmap ?? (info.Bitmap is SvgImage img ? new SvgBitmap(img) : null);
-                            if (svg != null) s.ImageInfos.Add(new SvgImageInfo(info.Name, svg));
+                            if (svg != null) s.ImageInfos.Add(info as SvgImageInfo ?? new SvgImageInfo(info.Name, svg));
                             break;
                         }
                 }
@@ -395,9 +399,11 @@ namespace DevExpress.Utils
     /// <summary>A collection of SVG images by name.</summary>
     [Designer("DevExpress.Utils.Design.SvgImageCollectionDesigner, DevExpress.Design")]
     [DesignerSerializer("DevExpress.Utils.Design.ImageCollectionCodeDomSerializerBase, DevExpress.Design", "System.ComponentModel.Design.Serialization.CodeDomSerializer, System.Design")]
-    public partial class SvgImageCollection : Component, IImageCollection<object, IImageInfo<object>>
+    public partial class SvgImageCollection : Component, IImageCollection<object, IImageInfo<object>>, ISupportInitialize
     {
         public SvgImageCollection() { }
+        void ISupportInitialize.BeginInit() { }
+        void ISupportInitialize.EndInit() { }
         public SvgImageCollection(IContainer container) { container?.Add(this); }
         [Editor("DevExpress.Utils.Design.SvgImageInfoCollectionEditor, DevExpress.Design", typeof(UITypeEditor))]
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]

@@ -276,7 +276,8 @@ namespace DevExpress.XtraTab
     public partial class XtraTabControl
     {
         XtraTabPage shown;
-        public int SelectedTabPageIndex { get => SelectedIndex; set => SelectedIndex = value; }
+        /// <summary>The index of the selected page; an index with no page is ignored.</summary>
+        public int SelectedTabPageIndex { get => SelectedIndex; set { if (value >= 0 && value < TabCount) SelectedIndex = value; } }
         /// <summary>Raised when another page is selected, with the page before and the page now.</summary>
         public event TabPageChangedEventHandler SelectedPageChanged;
         protected override void OnSelectedIndexChanged(EventArgs e)

@@ -197,12 +197,12 @@ namespace DevExpress.Utils.Design {
 			base.OnClosed(e);
 		}
 		/// <summary>
-		/// An image info for each image checked, named by its resource.
+		/// An image info for each image checked, named by its resource (a list of image infos, as the callers take it).
 		/// </summary>
 		public IEnumerable<object> GetValue() {
 			IDictionary<string, Dictionary<string, object>> selected = view?.SelectedImages;
 			if(selected == null) return null;
-			List<object> result = new List<object>();
+			List<IImageInfo<object>> result = new List<IImageInfo<object>>();
 			foreach(var assembly in selected)
 				foreach(var image in assembly.Value)
 					result.Add(CreateImageInfo(assembly.Key, image));
