@@ -29,6 +29,9 @@ namespace DesignerExample
             ServiceContainer.AddService(typeof(ITypeDiscoveryService), this);
             ServiceContainer.AddService(typeof(INameCreationService), this);
             if (Host.RootComponent?.Site != null && Host.RootComponent.Site.Name == null) Host.RootComponent.Site.Name = CreateName(Host.Container, rootType);
+            // The designed document's project item, in the IDE's project where one is open (the project stands for the document).
+            if (DevExpress.VisualStudioInterop.Base.VisualStudioInterop.GetActiveProject() is DevExpress.VisualStudioInterop.Base.IProjectItem document)
+                ServiceContainer.AddService(typeof(DevExpress.VisualStudioInterop.Base.IProjectItem), document);
         }
 
         public IDesignerHost Host => (IDesignerHost)GetService(typeof(IDesignerHost));
@@ -176,13 +179,14 @@ namespace DesignerExample
         public void CloseDropDown() { if (dropDown != null) dropDown.DialogResult = DialogResult.OK; }
         DialogResult IWindowsFormsEditorService.ShowDialog(Form dialog) => ShowDialog(dialog);
 
-        // ITypeResolutionService / ITypeDiscoveryService over the assemblies the example has loaded.
+        // ITypeResolutionService / ITypeDiscoveryService over the assemblies the example has loaded (and the open project's resource classes).
         public Assembly GetAssembly(AssemblyName name) => GetAssembly(name, false);
         public Assembly GetAssembly(AssemblyName name, bool throwOnError) => AppDomain.CurrentDomain.GetAssemblies().FirstOrDefault(a => a.GetName().Name == name.Name) ?? (throwOnError ? Assembly.Load(name) : null);
         public Type GetType(string name) => GetType(name, false, false);
         public Type GetType(string name, bool throwOnError) => GetType(name, throwOnError, false);
         public Type GetType(string name, bool throwOnError, bool ignoreCase)
-            => Type.GetType(name, false, ignoreCase) ?? AppDomain.CurrentDomain.GetAssemblies().Select(a => a.GetType(name, false, ignoreCase)).FirstOrDefault(t => t != null)
+            => Type.GetType(name, false, ignoreCase) ?? (DevExpress.VisualStudioInterop.Base.VisualStudioInterop.GetActiveProject() as DevExpress.VisualStudioInterop.Base.FolderProject)?.GetResourceClass(name)
+               ?? AppDomain.CurrentDomain.GetAssemblies().Select(a => a.GetType(name, false, ignoreCase)).FirstOrDefault(t => t != null)
                ?? (throwOnError ? throw new TypeLoadException(name) : (Type)null);
         public void ReferenceAssembly(AssemblyName name) { }
         public string GetPathOfAssembly(AssemblyName name) => GetAssembly(name)?.Location;
