@@ -71,14 +71,7 @@ namespace DevExpress.Utils.Design {
 				Text = collectionEditor == null || collectionEditor.CollectionItemType == null ? "Collection Editor" : collectionEditor.CollectionItemType.Name + " Collection Editor";
 				Size = new Size(720, 520);
 				MinimumSize = new Size(480, 360);
-				okButton = new SimpleButton() { Name = "okButton", Text = "OK", DialogResult = DialogResult.OK, Size = closeButton.Size, Anchor = AnchorStyles.Top | AnchorStyles.Right };
-				btnsPanel.Width = closeButton.Width * 2 + 6;
-				btnsPanel.Left = pnlBottom.Width - btnsPanel.Width - 12;
-				closeButton.Text = "Cancel";
-				closeButton.Left = btnsPanel.Width - closeButton.Width;
-				okButton.Left = closeButton.Left - okButton.Width - 6;
-				btnsPanel.Controls.Add(okButton);
-				AcceptButton = okButton;
+				okButton = AddOkButton();
 				content = CreateContentControl();
 				content.Dock = DockStyle.Fill;
 				pnlFrame.Controls.Add(content);

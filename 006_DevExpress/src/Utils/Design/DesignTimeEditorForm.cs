@@ -75,6 +75,20 @@ namespace DevExpress.Utils.Design {
 			this.pnlMainForm.ResumeLayout(false);
 			this.ResumeLayout(false);
 		}
+		/// <summary>
+		/// An OK button beside the close button, which becomes Cancel: the dialog's accept button.
+		/// </summary>
+		protected SimpleButton AddOkButton() {
+			var okButton = new SimpleButton() { Name = "okButton", Text = "OK", DialogResult = DialogResult.OK, Size = closeButton.Size, Anchor = AnchorStyles.Top | AnchorStyles.Right };
+			btnsPanel.Width = closeButton.Width * 2 + 6;
+			btnsPanel.Left = pnlBottom.Width - btnsPanel.Width - 12;
+			closeButton.Text = "Cancel";
+			closeButton.Left = btnsPanel.Width - closeButton.Width;
+			okButton.Left = closeButton.Left - okButton.Width - 6;
+			btnsPanel.Controls.Add(okButton);
+			AcceptButton = okButton;
+			return okButton;
+		}
 		protected virtual void OnCloseButtonClick(object sender, EventArgs e) {
 			if(!Modal) Close();
 		}

@@ -306,14 +306,7 @@ namespace DevExpress.Utils.Design {
 			pnlFrame.Controls.Add(propertyGrid);
 			pnlFrame.Controls.Add(templates);
 			pnlFrame.Controls.Add(commands);
-			okButton = new SimpleButton() { Name = "okButton", Text = "OK", DialogResult = DialogResult.OK, Size = closeButton.Size, Anchor = AnchorStyles.Top | AnchorStyles.Right };
-			btnsPanel.Width = closeButton.Width * 2 + 6;
-			btnsPanel.Left = pnlBottom.Width - btnsPanel.Width - 12;
-			closeButton.Text = "Cancel";
-			closeButton.Left = btnsPanel.Width - closeButton.Width;
-			okButton.Left = closeButton.Left - okButton.Width - 6;
-			btnsPanel.Controls.Add(okButton);
-			AcceptButton = okButton;
+			okButton = AddOkButton();
 			templates.SelectedIndexChanged += (s, e) => OnTemplateSelected();
 			propertyGrid.PropertyValueChanged += (s, e) => { viewModel?.SetAllowSave(); UpdateButtons(); };
 			saveAsButton.Click += (s, e) => RunCommand(() => viewModel.SaveAs(CreateInputBoxArgs(AppearanceObjectEditorViewModel.DefaultNewName)));

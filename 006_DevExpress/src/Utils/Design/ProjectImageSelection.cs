@@ -163,14 +163,7 @@ namespace DevExpress.Utils.Design {
 			Size = new Size(640, 480);
 			treeList = new TreeList() { Dock = DockStyle.Fill, Name = "treeList" };
 			preview = new PictureEdit() { Dock = DockStyle.Right, Width = 200, Name = "preview" };
-			okButton = new SimpleButton() { Name = "okButton", Text = "OK", DialogResult = DialogResult.OK, Size = closeButton.Size, Anchor = AnchorStyles.Top | AnchorStyles.Right };
-			btnsPanel.Width = closeButton.Width * 2 + 6;
-			btnsPanel.Left = pnlBottom.Width - btnsPanel.Width - 12;
-			closeButton.Text = "Cancel";
-			closeButton.Left = btnsPanel.Width - closeButton.Width;
-			okButton.Left = closeButton.Left - okButton.Width - 6;
-			btnsPanel.Controls.Add(okButton);
-			AcceptButton = okButton;
+			okButton = AddOkButton();
 			pnlFrame.Controls.Add(treeList);
 			pnlFrame.Controls.Add(preview);
 			((TreeView)treeList).AfterSelect += (s, e) => view?.OnSelectionChanged();
