@@ -192,13 +192,16 @@ namespace DevExpress.VisualStudioInterop.Base {
                 { "FileName", () => Path.GetFileName(FullName) },
                 { "RootNamespace", () => RootNamespace },
                 { "DefaultNamespace", () => RootNamespace },
-                { "AssemblyName", () => Name }
+                { "AssemblyName", () => Name },
+                { "TargetFrameworkMoniker", () => TargetFrameworkMoniker }
             });
         }
         void ReadProjectFile(string projectFile) {
             XDocument doc = XDocument.Load(projectFile);
             var root = doc.Descendants().FirstOrDefault(e => e.Name.LocalName == "RootNamespace");
             if(root != null && !string.IsNullOrEmpty(root.Value)) RootNamespace = root.Value;
+            var framework = doc.Descendants().FirstOrDefault(e => e.Name.LocalName == "TargetFramework" || e.Name.LocalName == "TargetFrameworks" || e.Name.LocalName == "TargetFrameworkVersion");
+            if(framework != null && !string.IsNullOrEmpty(framework.Value)) TargetFrameworkMoniker = ToMoniker(framework.Value.Split(';')[0].Trim());
             foreach(var reference in doc.Descendants().Where(e => e.Name.LocalName == "Reference" || e.Name.LocalName == "ProjectReference")) {
                 var include = (string)reference.Attribute("Include");
                 if(!string.IsNullOrEmpty(include)) references.Add(new FolderReference(include));
@@ -209,7 +212,17 @@ namespace DevExpress.VisualStudioInterop.Base {
                     packages.Add(new StandInPackage(include, (string)package.Attribute("Version") ?? package.Elements().Where(e => e.Name.LocalName == "Version").Select(e => e.Value).FirstOrDefault()));
             }
         }
+        // "v4.8" (TargetFrameworkVersion), "net48", "netcoreapp3.1" or "net8.0-windows" (TargetFramework) as the moniker.
+        static string ToMoniker(string framework) {
+            var core = Regex.Match(framework, @"^net(?:coreapp)?(\d+\.\d+)", RegexOptions.IgnoreCase);
+            if(core.Success) return ".NETCoreApp,Version=v" + core.Groups[1].Value;
+            var fx = Regex.Match(framework, @"^net(\d)(\d)(\d?)$", RegexOptions.IgnoreCase);
+            if(fx.Success) return ".NETFramework,Version=v" + fx.Groups[1].Value + "." + fx.Groups[2].Value + (fx.Groups[3].Value.Length > 0 ? "." + fx.Groups[3].Value : "");
+            return ".NETFramework,Version=" + framework;
+        }
         public string Folder { get; private set; }
+        // A folder without a project file is a .NET Framework project, as Visual Studio's Windows Forms template makes it.
+        public string TargetFrameworkMoniker { get; private set; } = ".NETFramework,Version=v4.8";
         public string RootNamespace { get; private set; }
         public Language Language { get; private set; }
         public IList<FolderReference> ReferenceList { get { return references; } }

@@ -145,16 +145,22 @@ namespace DevExpress.Utils.Extensions
         public static Binding Bind(this Control control, object dataSource, string propertyName, string dataMember,
             ConvertEventHandler parse = null, ConvertEventHandler format = null)
         {
-            var binding = new Binding(propertyName, dataSource, dataMember, true, DataSourceUpdateMode.OnPropertyChanged);
+            // What the binding puts into the control is not written back (as under .NET; Mono's binding would): the
+            // control's changes reach the data source only outside the binding's own reads.
+            var binding = new Binding(propertyName, dataSource, dataMember, true, DataSourceUpdateMode.Never);
             foreach (var handler in new[] { parse, format })
                 if (handler != null) { binding.Parse += handler; binding.Format += handler; }
             control.DataBindings.Add(binding);
+            binding.DataSourceUpdateMode = DataSourceUpdateMode.OnPropertyChanged;
             // A data source that tells of its changes (INotifyPropertyChanged) is read again when the member changes.
             var notify = dataSource as INotifyPropertyChanged;
             if (notify != null)
                 notify.PropertyChanged += (s, e) =>
                 {
-                    if ((string.IsNullOrEmpty(e.PropertyName) || e.PropertyName == dataMember) && binding.IsBinding) binding.ReadValue();
+                    if ((!string.IsNullOrEmpty(e.PropertyName) && e.PropertyName != dataMember) || !binding.IsBinding) return;
+                    binding.DataSourceUpdateMode = DataSourceUpdateMode.Never;
+                    try { binding.ReadValue(); }
+                    finally { binding.DataSourceUpdateMode = DataSourceUpdateMode.OnPropertyChanged; }
                 };
             return binding;
         }

@@ -268,11 +268,11 @@ namespace DevExpress.XtraBars.Ribbon.Gallery
         protected override BaseGalleryViewInfo CreateViewInfo() => new GalleryControlGalleryViewInfo(this);
         public override ISkinProvider Provider => GalleryControl?.LookAndFeel ?? base.Provider;
     }
-    /// <summary>The gallery of a gallery editor (the list of items its popup shows).</summary>
+    /// <summary>The gallery of a gallery editor (the list of items its popup shows): its checked item is the value.</summary>
     public partial class PopupGalleryEditGallery : StandaloneGallery
     {
-        public PopupGalleryEditGallery() { }
-        public PopupGalleryEditGallery(DevExpress.XtraEditors.Repository.RepositoryItem properties) { Properties = properties; }
+        public PopupGalleryEditGallery() { ItemCheckMode = ItemCheckMode.SingleRadio; }
+        public PopupGalleryEditGallery(DevExpress.XtraEditors.Repository.RepositoryItem properties) : this() { Properties = properties; }
         public DevExpress.XtraEditors.Repository.RepositoryItem Properties { get; }
     }
 
@@ -493,6 +493,8 @@ namespace DevExpress.XtraBars.Helpers
             CreateCustomGalleryItem?.Invoke(null, e);
             return e.GalleryItem ?? new DevExpress.XtraBars.Ribbon.GalleryItem();
         }
+        /// <summary>The skin the designers show themselves in: not offered to applications.</summary>
+        const string DesignersSkinName = "DevExpress Design";
         /// <summary>A group a skin item goes in: the standard skins, the bonus skins or the theme skins.</summary>
         public static void InitSkinGallery(object galleryEdit, bool useDefaultCustomization, bool useDefaultEventHandler, bool showCompactSkins)
         {
@@ -505,6 +507,7 @@ namespace DevExpress.XtraBars.Helpers
                 var groups = new Dictionary<string, DevExpress.XtraBars.Ribbon.GalleryItemGroup>();
                 foreach (SkinContainer skin in SkinManager.Default.Skins)
                 {
+                    if (skin.SkinName == DesignersSkinName) continue;
                     string groupName = SkinCollectionHelper.IsBonusSkin(skin.SkinName) ? "Bonus Skins" : SkinCollectionHelper.IsThemeSkin(skin.SkinName) ? "Theme Skins" : "Standard Skins";
                     if (!groups.TryGetValue(groupName, out var group)) { groups[groupName] = group = new DevExpress.XtraBars.Ribbon.GalleryItemGroup { Caption = groupName }; gallery.Groups.Add(group); }
                     foreach (bool compact in showCompactSkins && skin.SkinName == SkinManager.DefaultSkinName ? new[] { false, true } : new[] { false })
@@ -531,7 +534,7 @@ namespace DevExpress.XtraBars.Helpers
                 gallery.Groups.Clear();
                 var group = new DevExpress.XtraBars.Ribbon.GalleryItemGroup { Caption = showGroupCaption ? skin.Name : "" };
                 gallery.Groups.Add(group);
-                foreach (var p in skin.SvgPalettes)
+                foreach (var p in skin.SvgPalettes.Concat(skin.CustomSvgPalettes))
                 {
                     var item = new DevExpress.XtraBars.Ribbon.GalleryItem { Caption = p.Key.Name, Value = p.Key.Name, Tag = p.Key.Name, Hint = p.Key.Name };
                     item.ImageOptions.Image = GetPalettePreviewImage(p.Value);

@@ -76,7 +76,8 @@ namespace DevExpress.Skins
         public SvgPalette this[string name] => this.FirstOrDefault(p => p.Key.Name == name).Value;
     }
 
-    /// <summary>A skin: its name, colours, elements and SVG palettes (the default palette makes it a vector skin).</summary>
+    /// <summary>A skin: its name, colours, elements and SVG palettes: its default palette (which makes it a vector skin) and
+    /// its named palettes, to which the designer adds the project's own.</summary>
     public partial class Skin
     {
         public const string DefaultSkinPaletteName = "DefaultSkinPalette";
@@ -147,7 +148,7 @@ namespace DevExpress.Skins
             {
                 skin.SvgPalettes.Add(new SvgPaletteKey(0, Skin.DefaultSkinPaletteName), SvgPalette.FromColors(back, fore, c["Primary"]));
                 for (int i = 0; i < palettes.Length; i++)
-                    skin.SvgPalettes.Add(new SvgPaletteKey(i + 1, palettes[i]), SvgPalette.FromColors(back, fore, Color.FromArgb(40 * (i + 1) % 256, 90, 160)));
+                    skin.CustomSvgPalettes.Add(new SvgPaletteKey(i + 1, palettes[i]), SvgPalette.FromColors(back, fore, Color.FromArgb(40 * (i + 1) % 256, 90, 160)));
             }
             Skins.Add(new SkinContainer(name, skin));
         }

@@ -20,7 +20,7 @@ namespace DevExpress.Utils.Design {
 					.ToDevExpressProject();
 				// Reached only when the converter returned without throwing.
 				ResolveService<IWinFormsSettingsViewHostService>()
-					.RequestTransition(WinFormsSettingsViewKind.EmptyView);
+					.RequestTransition(WinFormsSettingsViewKind.DetailView);
 			} catch {
 				if (!showExceptionMessageBox)
 					return;

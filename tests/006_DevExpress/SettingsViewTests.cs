@@ -1,0 +1,156 @@
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using DesignerExample;
+using DevExpress.Utils.Design;
+using DevExpress.VisualStudioInterop.Base;
+using DevExpress.XtraBars.Ribbon;
+using DevExpress.XtraEditors;
+using Xunit;
+
+// The designer's windows, dialogs and services are the process's own (open forms, the IDE, the default look and feel):
+// the tests run one after the other.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+namespace DevExpress.Design.Tests
+{
+    /// <summary>The WinForms project settings: the tool window over a project folder's app.config, as the IDE opens it.</summary>
+    public class SettingsViewTests : IDisposable
+    {
+        readonly string folder = Path.Combine(Path.GetTempPath(), "settings-" + Guid.NewGuid().ToString("N"));
+        const string Config = "<?xml version=\"1.0\" encoding=\"utf-8\"?>\n<configuration>\n  <startup>\n    <supportedRuntime version=\"v4.0\" sku=\".NETFramework,Version=v4.8\" />\n  </startup>\n</configuration>\n";
+
+        public SettingsViewTests()
+        {
+            Directory.CreateDirectory(folder);
+            File.WriteAllText(Path.Combine(folder, "App.config"), Config);
+            DevExpress.VisualStudioInterop.Base.VisualStudioInterop.CurrentDTE = new StandInDTE();
+        }
+        public void Dispose()
+        {
+            foreach (var form in Application.OpenForms.Cast<Form>().ToList()) form.Dispose();
+            Directory.Delete(folder, true);
+        }
+
+        void Project(params string[] references)
+        {
+            File.WriteAllText(Path.Combine(folder, "Depot.csproj"), "<Project><ItemGroup>" + string.Concat(references.Select(r => "<Reference Include=\"" + r + "\" />")) + "</ItemGroup></Project>");
+            DevExpress.VisualStudioInterop.Base.VisualStudioInterop.OpenFolder(folder);
+        }
+
+        /// <summary>Opens the settings as the IDE's command does, and gives the tool window once its page has loaded.</summary>
+        static Form ShowSettings()
+        {
+            using (var host = new ExampleHost(typeof(UserControl)))
+                WinFormsSettingsDesigner.Show(host);
+            var window = Application.OpenForms.Cast<Form>().Single(f => f.Text == "DevExpress Project Settings");
+            Pump(100);
+            return window;
+        }
+        static void Pump(int milliseconds)
+        {
+            var watch = Stopwatch.StartNew();
+            while (watch.ElapsedMilliseconds < milliseconds) { Application.DoEvents(); System.Threading.Thread.Sleep(10); }
+        }
+        /// <summary>Opens a gallery editor's popup, clicks the item of the caption and OK, as the user does.</summary>
+        static void Choose(Control window, string editor, string caption)
+        {
+            var edit = DialogSteps.All(window).OfType<PopupGalleryEdit>().Single(e => e.Name == editor);
+            edit.ShowPopup();
+            var popup = Application.OpenForms.OfType<PopupGalleryForm>().Single();
+            var item = popup.GalleryControl.Gallery.Groups.Cast<GalleryItemGroup>().SelectMany(g => g.Items.Cast<GalleryItem>()).First(i => i.Caption == caption);
+            popup.GalleryControl.Gallery.OnItemClick(item);
+            popup.OkButton.PerformClick();
+            Pump(50);
+        }
+
+        [Fact]
+        public void ASkinPaletteAndFontChosenInTheSettingsAreWrittenToTheAppConfig()
+        {
+            Project("DevExpress.Data");
+            var window = ShowSettings();
+
+            Choose(window, "pgSkin", "The Bezier");
+            Choose(window, "pgPalette", "VS Blue");
+            DialogSteps.All(window).OfType<CheckEdit>().Single(c => c.Name == "ceSegoeUIFontBehavior").Checked = true;
+            Pump(1500);
+
+            string config = File.ReadAllText(Path.Combine(folder, "App.config"));
+            Assert.Contains("<value>Skin/The Bezier</value>", config);
+            Assert.Contains("<value>VS Blue</value>", config);
+            Assert.Contains("<value>UseSegoeUI</value>", config);
+        }
+
+        [Fact]
+        public void AddingTheLibrariesTurnsTheEmptyPageIntoTheSettings()
+        {
+            Project();
+            var window = ShowSettings();
+            Assert.Single(DialogSteps.All(window).OfType<WinFormsSettingsEmptyView>());
+
+            var messages = new System.Collections.Generic.List<string>();
+            DialogSteps.Answer(() => { DialogSteps.Find<SimpleButton>(window, "Add Libraries").PerformClick(); Pump(100); }, form => { messages.Add(form.Text); form.Close(); });
+
+            Assert.Empty(messages);
+            Assert.Single(DialogSteps.All(window).OfType<WinFormsSettingsView>());
+            Assert.Contains(DevExpress.VisualStudioInterop.Base.VisualStudioInterop.CurrentDTE.ActiveProject.ReferenceList, r => r.Name == typeof(PanelControl).Assembly.GetName().Name);
+        }
+
+        [Fact]
+        public void ThePageShowsTheAppConfigsSettingsAndIsDisabledWhereItCannotBeRead()
+        {
+            File.WriteAllText(Path.Combine(folder, "App.config"), Config.Replace("<startup>", "<applicationSettings><DevExpress.LookAndFeel.Design.AppSettings>"
+                + "<setting name=\"DefaultAppSkin\" serializeAs=\"String\"><value>Skin/Office 2019 Colorful</value></setting>"
+                + "<setting name=\"DefaultPalette\" serializeAs=\"String\"><value>Forest</value></setting>"
+                + "</DevExpress.LookAndFeel.Design.AppSettings></applicationSettings><startup>"));
+            Project("DevExpress.Data");
+            var window = ShowSettings();
+            var view = DialogSteps.All(window).OfType<WinFormsSettingsView>().Single();
+            Assert.Equal("Office 2019 Colorful", DialogSteps.All(view).OfType<PopupGalleryEdit>().Single(e => e.Name == "pgSkin").EditValue);
+            Assert.Equal("Forest", DialogSteps.All(view).OfType<PopupGalleryEdit>().Single(e => e.Name == "pgPalette").EditValue);
+            Assert.True(view.Enabled);
+            window.Dispose();
+
+            File.WriteAllText(Path.Combine(folder, "App.config"), "<configuration><broken");
+            Assert.False(DialogSteps.All(ShowSettings()).OfType<WinFormsSettingsView>().Single().Enabled);
+        }
+
+        [Fact]
+        public void AWriteThatFailsIsShownInTheErrorPanelUntilItIsClosed()
+        {
+            Project("DevExpress.Data");
+            var window = ShowSettings();
+            var view = DialogSteps.All(window).OfType<WinFormsSettingsView>().Single();
+            File.WriteAllText(Path.Combine(folder, "App.config"), "<configuration><broken");
+
+            Choose(window, "pgSkin", "WXI");
+            Pump(1500);
+
+            var panel = Application.OpenForms.OfType<DevExpress.XtraEditors.Internal.InformationPanelToolForm>().Single();
+            Assert.StartsWith("Error: System.Xml.XmlException", panel.Flyout.Text);
+            Assert.False(view.Enabled);
+            DialogSteps.Find<Button>(panel, "Close").PerformClick();
+            Assert.True(view.Enabled);
+            Assert.Equal("<configuration><broken", File.ReadAllText(Path.Combine(folder, "App.config")));
+        }
+
+        [Fact]
+        public void TheLookAndFeelEditorsLinkOpensTheProjectSettingsOnce()
+        {
+            Project("DevExpress.Data");
+            using (var host = new ExampleHost(typeof(Form)))
+            {
+                var button = (SimpleButton)host.Add(typeof(SimpleButton));
+                var click = typeof(Control).GetMethod("OnClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
+                for (int i = 0; i < 2; i++)
+                {
+                    DialogSteps.Answer(() => host.Edit(button, "LookAndFeel"), form => click.Invoke(DialogSteps.All(form).Single(c => c.Name == "projectSettingsHyperlink"), new object[] { EventArgs.Empty }));
+                    Pump(100);
+                }
+            }
+            Assert.Single(Application.OpenForms.Cast<Form>(), f => f.Text == "DevExpress Project Settings");
+        }
+    }
+}
