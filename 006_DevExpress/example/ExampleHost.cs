@@ -46,7 +46,8 @@ namespace DesignerExample
             if (type == Host.RootComponent.GetType()) return Host.RootComponent;
             var component = Host.CreateComponent(type);
             if (component is Control control && Host.RootComponent is Control root) root.Controls.Add(control);
-            (Host.GetDesigner(component) as ComponentDesigner)?.InitializeNewComponent(null);
+            try { (Host.GetDesigner(component) as ComponentDesigner)?.InitializeNewComponent(null); }
+            catch (NotImplementedException) { } // Mono's ControlDesigner does not have it
             return component;
         }
 

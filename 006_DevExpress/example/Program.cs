@@ -107,6 +107,8 @@ namespace DesignerExample
                 }
                 foreach (PropertyDescriptor property in TypeDescriptor.GetProperties(component).Cast<PropertyDescriptor>().Where(d => d.ShouldSerializeValue(component)))
                     Console.WriteLine(component.Site.Name + "." + property.Name + " = " + Describe(property.GetValue(component)));
+                Application.DoEvents(); // what the step left to the IDE (a tool window an editor's link asked for)
+                RunIdeWindows();
             }
             return 0;
         }

@@ -4,6 +4,7 @@ using System;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
+using DevExpress.LookAndFeel;
 using DevExpress.Utils;
 using DevExpress.XtraEditors.Controls;
 
@@ -86,6 +87,10 @@ namespace DevExpress.XtraEditors
         protected virtual AppearanceObject CreateAppearance() => new AppearanceObject();
         public object StyleController { get; set; }
         public SuperToolTip SuperTip { get; set; }
+        UserLookAndFeel lookAndFeel;
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
+        bool ShouldSerializeLookAndFeel() => LookAndFeel.ShouldSerialize();
     }
 
     public partial class SplitterControl : Splitter

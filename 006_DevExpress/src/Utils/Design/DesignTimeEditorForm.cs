@@ -43,7 +43,8 @@ namespace DevExpress.Utils.Design {
 			this.closeButton.Click += new EventHandler(OnCloseButtonClick);
 			this.btnsPanel.Name = "btnsPanel";
 			this.btnsPanel.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder;
-			this.btnsPanel.Anchor = AnchorStyles.Top | AnchorStyles.Right;
+			// The buttons panel keeps to the right of the bottom panel whatever size a dialog gives the form.
+			this.btnsPanel.Dock = DockStyle.Right;
 			this.btnsPanel.Controls.Add(this.closeButton);
 			this.productLabel.Name = "productLabel";
 			this.productLabel.Location = new Point(12, 18);
@@ -55,7 +56,6 @@ namespace DevExpress.Utils.Design {
 			this.pnlBottom.Padding = new Padding(12, 14, 12, 12);
 			this.pnlBottom.Controls.Add(this.btnsPanel);
 			this.pnlBottom.Controls.Add(this.productLabel);
-			this.btnsPanel.Location = new Point(this.pnlBottom.Width - this.btnsPanel.Width - 12, 14);
 			this.pnlFrame.Name = "pnlFrame";
 			this.pnlFrame.BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder;
 			this.pnlFrame.Dock = DockStyle.Fill;
