@@ -107,8 +107,9 @@ namespace DesignerExample
                 }
                 foreach (PropertyDescriptor property in TypeDescriptor.GetProperties(component).Cast<PropertyDescriptor>().Where(d => d.ShouldSerializeValue(component)))
                     Console.WriteLine(component.Site.Name + "." + property.Name + " = " + Describe(property.GetValue(component)));
-                Application.DoEvents(); // what the step left to the IDE (a tool window an editor's link asked for)
-                RunIdeWindows();
+                Application.DoEvents(); // what the step left to the IDE: a tool window an editor's link asked for runs until closed
+                var toolWindow = VisualStudioInterop.CurrentDTE.Windows.Cast<IWindow>().Select(w => (w.Object as Control)?.FindForm()).FirstOrDefault(f => f != null);
+                if (toolWindow != null) Application.Run(toolWindow);
             }
             return 0;
         }
