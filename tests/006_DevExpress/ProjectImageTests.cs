@@ -25,8 +25,9 @@ namespace DevExpress.Design.Tests
     /// Issue 16 job 6: the images of the IDE's project (a folder of images with a .resx and a referenced image library)
     /// through the image picker and the image collections' "From Referenced Assemblies..." and "From Project Resources...".
     /// </summary>
-    public class ProjectImageTests
+    public class ProjectImageTests : IDisposable
     {
+        public void Dispose() => IDE.CurrentDTE = null; // the next test starts with no project open
         [Fact]
         public void TheImagePickerAddsABrowsedImageToTheProjectResources()
         {
