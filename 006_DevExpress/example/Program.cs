@@ -142,7 +142,7 @@ namespace DesignerExample
                         Console.Error.WriteLine(Usage);
                         return 2;
                 }
-                foreach (PropertyDescriptor property in TypeDescriptor.GetProperties(component).Cast<PropertyDescriptor>().Where(d => d.ShouldSerializeValue(component)))
+                foreach (PropertyDescriptor property in TypeDescriptor.GetProperties(component).Cast<PropertyDescriptor>().Where(d => d.IsBrowsable && d.SerializationVisibility != DesignerSerializationVisibility.Hidden && d.ShouldSerializeValue(component)))
                     Console.WriteLine((component.Site?.Name ?? type.Name) + "." + property.Name + " = " + Describe(property.GetValue(component)));
                 Application.DoEvents(); // what the step left to the IDE: a tool window an editor's link asked for runs until closed
                 var toolWindow = VisualStudioInterop.CurrentDTE.Windows.Cast<IWindow>().Select(w => (w.Object as Control)?.FindForm()).FirstOrDefault(f => f != null);
