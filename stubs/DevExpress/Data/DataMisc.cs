@@ -1,6 +1,6 @@
 // Stand-in for further DevExpress run-time types that the design-time code names: the comparative source, data
 // controller and list adapter of DevExpress.Data, project resource folder behaviour, the XML layout serializer,
-// DPI scale and image helpers, the tool window anchor and the editors' accessible objects.
+// image helpers and the editors' accessible objects.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -11,7 +11,6 @@ using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
-using System.Runtime.InteropServices;
 using System.Xml.Linq;
 
 namespace DevExpress.Data
@@ -158,33 +157,6 @@ namespace DevExpress.Utils.Serializing
 
 namespace DevExpress.Utils.Helpers
 {
-    // The screen's DPI as a factor of 96.
-    public sealed class DpiProvider
-    {
-        public static readonly DpiProvider Default = new DpiProvider();
-        float? scaleFactor;
-        DpiProvider() { }
-        public float DpiScaleFactor
-        {
-            get
-            {
-                if (scaleFactor == null)
-                {
-                    try
-                    {
-                        using (var graphics = Graphics.FromHwnd(IntPtr.Zero)) scaleFactor = graphics.DpiX / 96f;
-                    }
-                    catch (Exception e)
-                    {
-                        if (!(e is ArgumentException || e is ExternalException || e is NotImplementedException)) throw;
-                        scaleFactor = 1f;
-                    }
-                }
-                return scaleFactor.Value;
-            }
-        }
-    }
-
     public static class ColoredImageHelper
     {
         // The image in shades of color: each pixel keeps its alpha and brightness.
@@ -218,11 +190,6 @@ namespace DevExpress.Utils.Helpers
             return System.Text.Encoding.Unicode.GetString(bytes).TrimEnd('\0');
         }
     }
-}
-
-namespace DevExpress.Utils.Win
-{
-    public enum PopupToolWindowAnchor { Manual, Top, Bottom, Left, Right, Center, TopRight, TopLeft, BottomRight, BottomLeft }
 }
 
 namespace DevExpress.Accessibility
