@@ -19,32 +19,9 @@ namespace DevExpress.Data
 
     public enum UnboundColumnType { Bound, Integer, Decimal, DateTime, String, Boolean, Object }
 
-    // A list the data controller reads rows through.
-    public interface IListAdapter
-    {
-        int Count { get; }
-        object GetRow(int index);
-    }
-
-    // The rows of a data source (an IList or IListSource) and the current one.
-    public class CurrencyDataController : IListAdapter
-    {
-        IList list = new ArrayList();
-        public object DataSource
-        {
-            get { return list; }
-            set
-            {
-                var source = value as IListSource;
-                list = source != null ? source.GetList() : value as IList ?? new ArrayList();
-                CurrentIndex = list.Count > 0 ? 0 : -1;
-            }
-        }
-        public int CurrentIndex { get; set; }
-        public int Count { get { return list.Count; } }
-        public object GetRow(int index) { return index >= 0 && index < list.Count ? list[index] : null; }
-        public object CurrentRow { get { return GetRow(CurrentIndex); } }
-    }
+    // Named by the design-time code only for the assembly that holds them.
+    public interface IListAdapter { }
+    public class CurrencyDataController : IListAdapter { }
 
     // Rows of a data source side by side with the rows it had when compared (ShowValues picks which are shown).
     [Designer("DevExpress.Utils.Design.ComparativeSourceDesigner, DevExpress.Design")]
