@@ -23,11 +23,11 @@ namespace DevExpress.Data
     public interface IListAdapter { }
     public class CurrencyDataController : IListAdapter { }
 
-    // Rows of a data source side by side with the rows it had when compared (ShowValues picks which are shown).
+    // The rows of its data source as they are; ShowValues and the calculated columns are settings the designer edits
+    // (no snapshot of earlier rows is taken to compare with).
     [Designer("DevExpress.Utils.Design.ComparativeSourceDesigner, DevExpress.Design")]
     public class ComparativeSource : Component, IListSource
     {
-        IList snapshot = new ArrayList();
         [AttributeProvider(typeof(IListSource)), DefaultValue(null), Category("Data")]
         public object DataSource { get; set; }
         [DefaultValue(ShowValues.All)]
@@ -35,25 +35,11 @@ namespace DevExpress.Data
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public CalculatedColumnCollection CalculatedColumns { get; } = new CalculatedColumnCollection();
 
-        // Keeps the current rows as the ones later rows are compared with.
-        public void TakeSnapshot()
-        {
-            snapshot = new ArrayList(GetSourceList());
-        }
-
-        IList GetSourceList()
-        {
-            var source = DataSource as IListSource;
-            return source != null ? source.GetList() : DataSource as IList ?? new ArrayList();
-        }
-
         bool IListSource.ContainsListCollection { get { return false; } }
 
         IList IListSource.GetList()
         {
-            var rows = GetSourceList();
-            if (ShowValues == ShowValues.All) return rows;
-            return rows.Cast<object>().Where(r => !snapshot.Contains(r)).ToList();
+            return ListBindingHelper.GetList(DataSource) as IList ?? new ArrayList();
         }
     }
 }

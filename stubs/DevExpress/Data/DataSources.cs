@@ -199,8 +199,7 @@ namespace DevExpress.Data
         bool IListSource.ContainsListCollection { get { return false; } }
         IList IListSource.GetList()
         {
-            var source = DataSource as IListSource;
-            return source != null ? source.GetList() : DataSource as IList ?? new ArrayList();
+            return System.Windows.Forms.ListBindingHelper.GetList(DataSource) as IList ?? new ArrayList();
         }
     }
 
