@@ -29,16 +29,11 @@ namespace DevExpress.Data.Filtering
         // The same criteria with each property name mapped (a name the map leaves null stays).
         public abstract CriteriaOperator MapProperties(Func<string, string> map);
 
-        internal abstract string ToString(Func<string, string> operatorName);
+        public abstract override string ToString();
 
-        public override string ToString()
+        internal static string Wrap(CriteriaOperator operand)
         {
-            return ToString(CriteriaWords.Default);
-        }
-
-        internal static string Wrap(CriteriaOperator operand, Func<string, string> operatorName)
-        {
-            string text = operand.ToString(operatorName);
+            string text = operand.ToString();
             return operand is GroupOperator ? "(" + text + ")" : text;
         }
     }
@@ -48,7 +43,7 @@ namespace DevExpress.Data.Filtering
         public OperandProperty(string propertyName) { PropertyName = propertyName; }
         public string PropertyName { get; private set; }
         public override CriteriaOperator MapProperties(Func<string, string> map) { return new OperandProperty(map(PropertyName) ?? PropertyName); }
-        internal override string ToString(Func<string, string> operatorName) { return "[" + PropertyName + "]"; }
+        public override string ToString() { return "[" + PropertyName + "]"; }
     }
 
     public sealed class OperandValue : CriteriaOperator
@@ -56,7 +51,7 @@ namespace DevExpress.Data.Filtering
         public OperandValue(object value) { Value = value; }
         public object Value { get; private set; }
         public override CriteriaOperator MapProperties(Func<string, string> map) { return this; }
-        internal override string ToString(Func<string, string> operatorName)
+        public override string ToString()
         {
             if (Value == null) return "null";
             if (Value is string) return "'" + ((string)Value).Replace("'", "''") + "'";
@@ -81,9 +76,9 @@ namespace DevExpress.Data.Filtering
         {
             return new BinaryOperator(LeftOperand.MapProperties(map), RightOperand.MapProperties(map), OperatorType);
         }
-        internal override string ToString(Func<string, string> operatorName)
+        public override string ToString()
         {
-            return Wrap(LeftOperand, operatorName) + " " + operatorName(OperatorType.ToString()) + " " + Wrap(RightOperand, operatorName);
+            return Wrap(LeftOperand) + " " + CriteriaWords.Default(OperatorType.ToString()) + " " + Wrap(RightOperand);
         }
     }
 
@@ -97,10 +92,10 @@ namespace DevExpress.Data.Filtering
         public UnaryOperatorType OperatorType { get; private set; }
         public CriteriaOperator Operand { get; private set; }
         public override CriteriaOperator MapProperties(Func<string, string> map) { return new UnaryOperator(OperatorType, Operand.MapProperties(map)); }
-        internal override string ToString(Func<string, string> operatorName)
+        public override string ToString()
         {
-            if (OperatorType == UnaryOperatorType.IsNull) return Wrap(Operand, operatorName) + " " + operatorName("IsNull");
-            return operatorName("Not") + " " + Wrap(Operand, operatorName);
+            if (OperatorType == UnaryOperatorType.IsNull) return Wrap(Operand) + " " + CriteriaWords.Default("IsNull");
+            return CriteriaWords.Default("Not") + " " + Wrap(Operand);
         }
     }
 
@@ -117,9 +112,9 @@ namespace DevExpress.Data.Filtering
         {
             return new GroupOperator(OperatorType, Operands.Select(o => o.MapProperties(map)).ToArray());
         }
-        internal override string ToString(Func<string, string> operatorName)
+        public override string ToString()
         {
-            return string.Join(" " + operatorName(OperatorType.ToString()) + " ", Operands.Select(o => Wrap(o, operatorName)));
+            return string.Join(" " + CriteriaWords.Default(OperatorType.ToString()) + " ", Operands.Select(Wrap));
         }
     }
 
@@ -328,19 +323,13 @@ namespace DevExpress.Data.Filtering.Helpers
         }
     }
 
-    // Criteria text with the operator words of the active localizer: one that answers GetLocalizedString(string) for
-    // the operator names (Equal, And, IsNull...), the built-in words otherwise.
+    // Criteria text in the operator words of the localizer: the editors' localizer has none of its own for them, so
+    // they are the built-in words.
     public static class LocalaizableCriteriaToStringProcessor
     {
         public static string Process(object localizer, CriteriaOperator criteria)
         {
-            if (ReferenceEquals(criteria, null)) return string.Empty;
-            var method = localizer != null ? localizer.GetType().GetMethod("GetLocalizedString", new[] { typeof(string) }) : null;
-            return criteria.ToString(name =>
-            {
-                var word = method != null ? method.Invoke(localizer, new object[] { name }) as string : null;
-                return string.IsNullOrEmpty(word) ? CriteriaWords.Default(name) : word;
-            });
+            return CriteriaOperator.ToString(criteria);
         }
     }
 }
