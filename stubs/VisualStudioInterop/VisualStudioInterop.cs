@@ -19,7 +19,7 @@ namespace DevExpress.VisualStudioInterop.Base {
         }
         // A service of the designer host first; the IDE itself, its active project and its edit-query service otherwise.
         public static T GetService<T>(IServiceProvider provider) where T : class {
-            T service = provider != null ? provider.GetService(typeof(T)) as T : null;
+            T service = provider.GetService<T>();
             if(service != null) return service;
             if(typeof(T) == typeof(IDTE)) return current as T;
             if(typeof(T) == typeof(IProject)) return current.ActiveProject as T;

@@ -7,7 +7,6 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.ComponentModel;
-using System.ComponentModel.Design;
 using System.Drawing.Design;
 using System.Globalization;
 using System.Linq;
@@ -29,9 +28,7 @@ namespace DevExpress.Data.Helpers
             if (name == null) return base.ConvertFrom(context, culture, value);
             name = name.Trim();
             if (name.Length == 0 || name == "(none)") return null;
-            var resolution = context != null ? context.GetService(typeof(ITypeResolutionService)) as ITypeResolutionService : null;
-            Type type = resolution != null ? resolution.GetType(name, false) : null;
-            type = type ?? Type.GetType(name, false) ?? GetStandardTypes(context).FirstOrDefault(t => t.FullName == name || t.Name == name);
+            Type type = DevExpress.Data.Internal.TypesHelper.GetTypeFromResolutionService(context, name) ?? Type.GetType(name, false) ?? GetStandardTypes(context).FirstOrDefault(t => t.FullName == name || t.Name == name);
             if (type == null) throw new FormatException(string.Format(CultureInfo.CurrentCulture, "The type '{0}' is not found.", name));
             return type;
         }
@@ -60,9 +57,7 @@ namespace DevExpress.Data.Helpers
 
         IEnumerable<Type> GetStandardTypes(ITypeDescriptorContext context)
         {
-            var discovery = context != null ? context.GetService(typeof(ITypeDiscoveryService)) as ITypeDiscoveryService : null;
-            if (discovery == null) return Enumerable.Empty<Type>();
-            return discovery.GetTypes(typeof(object), true).Cast<Type>().Where(IsElementType).Distinct();
+            return DevExpress.Data.Internal.TypesHelper.GetTypesFromSolution(context).Where(IsElementType).Distinct();
         }
     }
 

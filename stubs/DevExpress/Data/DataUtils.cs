@@ -174,20 +174,15 @@ namespace DevExpress.Data.Internal
     // assembly, or the project's types.
     public static class TypesHelper
     {
-        static T GetService<T>(ITypeDescriptorContext context) where T : class
-        {
-            return context != null ? context.GetService(typeof(T)) as T : null;
-        }
-
         static IComponent GetRootComponent(ITypeDescriptorContext context)
         {
-            var host = GetService<IDesignerHost>(context);
+            var host = context.GetService<IDesignerHost>();
             return host != null ? host.RootComponent : null;
         }
 
         public static Type GetTypeFromResolutionService(ITypeDescriptorContext context, string typeName)
         {
-            var service = GetService<ITypeResolutionService>(context);
+            var service = context.GetService<ITypeResolutionService>();
             return service != null ? service.GetType(typeName, false) : null;
         }
 
@@ -212,7 +207,7 @@ namespace DevExpress.Data.Internal
 
         public static IEnumerable<Type> GetTypesFromSolution(ITypeDescriptorContext context)
         {
-            var discovery = GetService<ITypeDiscoveryService>(context);
+            var discovery = context.GetService<ITypeDiscoveryService>();
             if (discovery == null) return Enumerable.Empty<Type>();
             return discovery.GetTypes(typeof(object), true).Cast<Type>().Where(t => t != null).ToArray();
         }

@@ -171,7 +171,7 @@ namespace DevExpress.Utils.Editors
 
         public override object EditValue(ITypeDescriptorContext context, IServiceProvider provider, object value)
         {
-            var service = provider != null ? provider.GetService(typeof(IWindowsFormsEditorService)) as IWindowsFormsEditorService : null;
+            var service = provider.GetService<IWindowsFormsEditorService>();
             Type enumType = value != null ? value.GetType() : context != null && context.PropertyDescriptor != null ? context.PropertyDescriptor.PropertyType : null;
             if (service == null || enumType == null || !enumType.IsEnum) return value;
             long current = value != null ? Convert.ToInt64(value) : 0;
