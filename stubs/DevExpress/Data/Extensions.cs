@@ -72,7 +72,7 @@ namespace DevExpress.Utils.Extensions
             }
             catch (Exception e)
             {
-                if (e is OutOfMemoryException || e is StackOverflowException) throw;
+                if (DevExpress.Data.Internal.ProjectUtilities.IsCriticalException(e)) throw;
                 return defaultValue;
             }
         }
