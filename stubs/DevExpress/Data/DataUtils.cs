@@ -28,13 +28,17 @@ namespace DevExpress.Data.Browsing
 
         public PropertyDescriptorCollection GetListItemProperties(object dataSource)
         {
-            PropertyDescriptorCollection properties;
-            var type = dataSource as Type;
-            if (dataSource == null) properties = PropertyDescriptorCollection.Empty;
-            else if (type != null) properties = GetTypeItemProperties(type);
-            else properties = ListBindingHelper.GetListItemProperties(dataSource);
+            PropertyDescriptorCollection properties = GetItemProperties(dataSource);
             if (!browsableOnly) return properties;
             return new PropertyDescriptorCollection(properties.Cast<PropertyDescriptor>().Where(p => p.IsBrowsable).ToArray());
+        }
+
+        // The item properties of a data source: none for null, a type's items' (below), a list's through the framework.
+        internal static PropertyDescriptorCollection GetItemProperties(object dataSource)
+        {
+            if (dataSource == null) return PropertyDescriptorCollection.Empty;
+            var type = dataSource as Type;
+            return type != null ? GetTypeItemProperties(type) : ListBindingHelper.GetListItemProperties(dataSource);
         }
 
         // The properties of a type's items (an array's or typed list's element type, else the type itself), as the
@@ -52,8 +56,7 @@ namespace DevExpress.Data.Browsing
     {
         public PropertyDescriptorCollection GetItemProperties(object dataSource, string dataMember)
         {
-            if (dataSource == null) return PropertyDescriptorCollection.Empty;
-            PropertyDescriptorCollection properties = dataSource is Type ? DataBrowserHelperBase.GetTypeItemProperties((Type)dataSource) : ListBindingHelper.GetListItemProperties(dataSource);
+            PropertyDescriptorCollection properties = DataBrowserHelperBase.GetItemProperties(dataSource);
             if (string.IsNullOrEmpty(dataMember)) return properties;
             foreach (string member in dataMember.Split('.'))
             {
