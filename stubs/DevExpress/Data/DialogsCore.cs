@@ -62,7 +62,6 @@ namespace DevExpress.Dialogs.Core.ViewModel
     public class KernelViewModel : IDisposable
     {
         readonly List<IDisposable> viewModels = new List<IDisposable>();
-        public IEnumerable<object> ViewModels { get { return viewModels; } }
         public void AddViewModel(IDisposable viewModel) { viewModels.Add(viewModel); }
         public void RemoveViewModel(IDisposable viewModel, bool dispose)
         {
@@ -78,18 +77,13 @@ namespace DevExpress.Dialogs.Core.ViewModel
     // The items of the current folder (folders first, then files, by name); DataSourceChanged when the folder changes.
     public class ListViewViewModel : IDisposable
     {
-        readonly Func<TaskScheduler> schedulerFactory;
-        public ListViewViewModel(Func<TaskScheduler> schedulerFactory)
-        {
-            this.schedulerFactory = schedulerFactory;
-        }
-        public string CurrentPath { get; private set; }
+        // The folder is listed at once, on the caller's thread: no scheduler is needed.
+        public ListViewViewModel(Func<TaskScheduler> schedulerFactory) { }
         public IBindingList Items { get; private set; }
         public event EventHandler DataSourceChanged;
 
         public void SetCurrentPathItem(string path)
         {
-            CurrentPath = path;
             var items = new BindingList<ShellItemLink>();
             if (!string.IsNullOrEmpty(path) && Directory.Exists(path))
             {

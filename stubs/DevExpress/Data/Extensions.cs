@@ -266,7 +266,6 @@ namespace DevExpress.Utils.Extensions
 
         public TControl DragControl { get; private set; }
         public bool IsInDragging { get { return dragObject != null; } }
-        public TDragObject DragObject { get { return dragObject; } }
 
         public void DoDragDrop(TDragObject dragObject)
         {

@@ -155,68 +155,65 @@ namespace DevExpress.Utils.MVVM.Services
     // designer writes it back as that call with the same arguments (SerializerParameters).
     public abstract class RegistrationExpression
     {
-        protected RegistrationExpression(string methodName, params object[] serializerParameters)
+        protected RegistrationExpression(params object[] serializerParameters)
         {
-            MethodName = methodName;
             SerializerParameters = serializerParameters;
         }
-        [Browsable(false)]
-        public string MethodName { get; private set; }
         [Browsable(false)]
         public object[] SerializerParameters { get; private set; }
         public string Key { get { return SerializerParameters.Length > 0 ? SerializerParameters[0] as string : null; } }
 
-        public static RegistrationExpression RegisterDispatcherService(string key, bool yieldToParent) { return new DispatcherServiceRegistrationExpression("RegisterDispatcherService", key, yieldToParent); }
-        public static RegistrationExpression RegisterMessageBoxService(string key, bool yieldToParent, DefaultMessageBoxServiceType type) { return new MessageBoxServiceRegistrationExpression("RegisterMessageBoxService", key, yieldToParent, type, null); }
-        public static RegistrationExpression RegisterMessageBoxService(string key, bool yieldToParent, IWin32Window owner, DefaultMessageBoxServiceType type) { return new MessageBoxServiceRegistrationExpression("RegisterMessageBoxService", key, yieldToParent, type, owner); }
-        public static RegistrationExpression RegisterDialogService(string key, bool yieldToParent) { return new DialogServiceRegistrationExpression("RegisterDialogService", key, yieldToParent); }
-        public static RegistrationExpression RegisterDocumentManagerService(string key, bool yieldToParent) { return new DocumentManagerServiceRegistrationExpression("RegisterDocumentManagerService", key, yieldToParent); }
-        public static RegistrationExpression RegisterWindowedDocumentManagerService(string key, bool yieldToParent) { return new WindowedDocumentManagerServiceRegistrationExpression("RegisterWindowedDocumentManagerService", key, yieldToParent); }
-        public static RegistrationExpression RegisterNavigationService(string key, bool yieldToParent) { return new NavigationServiceRegistrationExpression("RegisterNavigationService", key, yieldToParent); }
-        public static RegistrationExpression RegisterConfirmation(string key, bool yieldToParent) { return new ConfirmationBehaviorRegistrationExpression("RegisterConfirmation", key, yieldToParent); }
-        public static RegistrationExpression RegisterEventToCommand(string key, bool yieldToParent) { return new EventToCommandBehaviorRegistrationExpression("RegisterEventToCommand", key, yieldToParent); }
-        public static RegistrationExpression RegisterEventToCommandParameterized(string key, bool yieldToParent) { return new EventToCommandBehaviorParameterizedRegistrationExpression("RegisterEventToCommandParameterized", key, yieldToParent); }
-        public static RegistrationExpression RegisterNotificationService(string key, bool yieldToParent) { return new NotificationServiceRegistrationExpression("RegisterNotificationService", key, yieldToParent); }
-        public static RegistrationExpression RegisterSplashScreenService(string key, bool yieldToParent) { return new SplashScreenServiceRegistrationExpression("RegisterSplashScreenService", key, yieldToParent); }
-        public static RegistrationExpression RegisterLayoutSerializationService(string key, bool yieldToParent) { return new LayoutSerializationServiceRegistrationExpression("RegisterLayoutSerializationService", key, yieldToParent); }
-        public static RegistrationExpression RegisterOpenFileDialogService(string key, bool yieldToParent) { return new OpenFileDialogServiceRegistrationExpression("RegisterOpenFileDialogService", key, yieldToParent); }
-        public static RegistrationExpression RegisterXtraOpenFileDialogService(string key, bool yieldToParent, FileBrowserStyle style) { return new OpenFileDialogServiceRegistrationExpression("RegisterXtraOpenFileDialogService", key, yieldToParent, style); }
-        public static RegistrationExpression RegisterSaveFileDialogService(string key, bool yieldToParent) { return new SaveFileDialogServiceRegistrationExpression("RegisterSaveFileDialogService", key, yieldToParent); }
-        public static RegistrationExpression RegisterXtraSaveFileDialogService(string key, bool yieldToParent, FileBrowserStyle style) { return new SaveFileDialogServiceRegistrationExpression("RegisterXtraSaveFileDialogService", key, yieldToParent, style); }
-        public static RegistrationExpression RegisterFolderBrowserDialogService(string key, bool yieldToParent) { return new FolderBrowserDialogServiceRegistrationExpression("RegisterFolderBrowserDialogService", key, yieldToParent); }
-        public static RegistrationExpression RegisterXtraFolderBrowserDialogService(string key, bool yieldToParent, FolderBrowserStyle style) { return new FolderBrowserDialogServiceRegistrationExpression("RegisterXtraFolderBrowserDialogService", key, yieldToParent, style); }
+        public static RegistrationExpression RegisterDispatcherService(string key, bool yieldToParent) { return new DispatcherServiceRegistrationExpression(key, yieldToParent); }
+        public static RegistrationExpression RegisterMessageBoxService(string key, bool yieldToParent, DefaultMessageBoxServiceType type) { return new MessageBoxServiceRegistrationExpression(key, yieldToParent, type, null); }
+        public static RegistrationExpression RegisterMessageBoxService(string key, bool yieldToParent, IWin32Window owner, DefaultMessageBoxServiceType type) { return new MessageBoxServiceRegistrationExpression(key, yieldToParent, type, owner); }
+        public static RegistrationExpression RegisterDialogService(string key, bool yieldToParent) { return new DialogServiceRegistrationExpression(key, yieldToParent); }
+        public static RegistrationExpression RegisterDocumentManagerService(string key, bool yieldToParent) { return new DocumentManagerServiceRegistrationExpression(key, yieldToParent); }
+        public static RegistrationExpression RegisterWindowedDocumentManagerService(string key, bool yieldToParent) { return new WindowedDocumentManagerServiceRegistrationExpression(key, yieldToParent); }
+        public static RegistrationExpression RegisterNavigationService(string key, bool yieldToParent) { return new NavigationServiceRegistrationExpression(key, yieldToParent); }
+        public static RegistrationExpression RegisterConfirmation(string key, bool yieldToParent) { return new ConfirmationBehaviorRegistrationExpression(key, yieldToParent); }
+        public static RegistrationExpression RegisterEventToCommand(string key, bool yieldToParent) { return new EventToCommandBehaviorRegistrationExpression(key, yieldToParent); }
+        public static RegistrationExpression RegisterEventToCommandParameterized(string key, bool yieldToParent) { return new EventToCommandBehaviorParameterizedRegistrationExpression(key, yieldToParent); }
+        public static RegistrationExpression RegisterNotificationService(string key, bool yieldToParent) { return new NotificationServiceRegistrationExpression(key, yieldToParent); }
+        public static RegistrationExpression RegisterSplashScreenService(string key, bool yieldToParent) { return new SplashScreenServiceRegistrationExpression(key, yieldToParent); }
+        public static RegistrationExpression RegisterLayoutSerializationService(string key, bool yieldToParent) { return new LayoutSerializationServiceRegistrationExpression(key, yieldToParent); }
+        public static RegistrationExpression RegisterOpenFileDialogService(string key, bool yieldToParent) { return new OpenFileDialogServiceRegistrationExpression(key, yieldToParent); }
+        public static RegistrationExpression RegisterXtraOpenFileDialogService(string key, bool yieldToParent, FileBrowserStyle style) { return new OpenFileDialogServiceRegistrationExpression(key, yieldToParent, style); }
+        public static RegistrationExpression RegisterSaveFileDialogService(string key, bool yieldToParent) { return new SaveFileDialogServiceRegistrationExpression(key, yieldToParent); }
+        public static RegistrationExpression RegisterXtraSaveFileDialogService(string key, bool yieldToParent, FileBrowserStyle style) { return new SaveFileDialogServiceRegistrationExpression(key, yieldToParent, style); }
+        public static RegistrationExpression RegisterFolderBrowserDialogService(string key, bool yieldToParent) { return new FolderBrowserDialogServiceRegistrationExpression(key, yieldToParent); }
+        public static RegistrationExpression RegisterXtraFolderBrowserDialogService(string key, bool yieldToParent, FolderBrowserStyle style) { return new FolderBrowserDialogServiceRegistrationExpression(key, yieldToParent, style); }
     }
 
     [TypeConverter("DevExpress.Utils.MVVM.Design.DispatcherServiceRegistrationExpressionConverter, DevExpress.Design")]
-    sealed class DispatcherServiceRegistrationExpression : RegistrationExpression { public DispatcherServiceRegistrationExpression(string m, params object[] p) : base(m, p) { } }
+    sealed class DispatcherServiceRegistrationExpression : RegistrationExpression { public DispatcherServiceRegistrationExpression(params object[] p) : base(p) { } }
     [TypeConverter("DevExpress.Utils.MVVM.Design.MessageBoxServiceRegistrationExpressionConverter, DevExpress.Design")]
-    sealed class MessageBoxServiceRegistrationExpression : RegistrationExpression { public MessageBoxServiceRegistrationExpression(string m, params object[] p) : base(m, p) { } }
+    sealed class MessageBoxServiceRegistrationExpression : RegistrationExpression { public MessageBoxServiceRegistrationExpression(params object[] p) : base(p) { } }
     [TypeConverter("DevExpress.Utils.MVVM.Design.DialogServiceRegistrationExpressionConverter, DevExpress.Design")]
-    sealed class DialogServiceRegistrationExpression : RegistrationExpression { public DialogServiceRegistrationExpression(string m, params object[] p) : base(m, p) { } }
+    sealed class DialogServiceRegistrationExpression : RegistrationExpression { public DialogServiceRegistrationExpression(params object[] p) : base(p) { } }
     [TypeConverter("DevExpress.Utils.MVVM.Design.DocumentManagerServiceRegistrationExpressionConverter, DevExpress.Design")]
-    sealed class DocumentManagerServiceRegistrationExpression : RegistrationExpression { public DocumentManagerServiceRegistrationExpression(string m, params object[] p) : base(m, p) { } }
+    sealed class DocumentManagerServiceRegistrationExpression : RegistrationExpression { public DocumentManagerServiceRegistrationExpression(params object[] p) : base(p) { } }
     [TypeConverter("DevExpress.Utils.MVVM.Design.WindowedDocumentManagerServiceRegistrationExpressionConverter, DevExpress.Design")]
-    sealed class WindowedDocumentManagerServiceRegistrationExpression : RegistrationExpression { public WindowedDocumentManagerServiceRegistrationExpression(string m, params object[] p) : base(m, p) { } }
+    sealed class WindowedDocumentManagerServiceRegistrationExpression : RegistrationExpression { public WindowedDocumentManagerServiceRegistrationExpression(params object[] p) : base(p) { } }
     [TypeConverter("DevExpress.Utils.MVVM.Design.NavigationServiceRegistrationExpressionConverter, DevExpress.Design")]
-    sealed class NavigationServiceRegistrationExpression : RegistrationExpression { public NavigationServiceRegistrationExpression(string m, params object[] p) : base(m, p) { } }
+    sealed class NavigationServiceRegistrationExpression : RegistrationExpression { public NavigationServiceRegistrationExpression(params object[] p) : base(p) { } }
     [TypeConverter("DevExpress.Utils.MVVM.Design.ConfirmationBehaviorRegistrationExpressionConverter, DevExpress.Design")]
-    sealed class ConfirmationBehaviorRegistrationExpression : RegistrationExpression { public ConfirmationBehaviorRegistrationExpression(string m, params object[] p) : base(m, p) { } }
+    sealed class ConfirmationBehaviorRegistrationExpression : RegistrationExpression { public ConfirmationBehaviorRegistrationExpression(params object[] p) : base(p) { } }
     [TypeConverter("DevExpress.Utils.MVVM.Design.EventToCommandBehaviorRegistrationExpressionConverter, DevExpress.Design")]
-    sealed class EventToCommandBehaviorRegistrationExpression : RegistrationExpression { public EventToCommandBehaviorRegistrationExpression(string m, params object[] p) : base(m, p) { } }
+    sealed class EventToCommandBehaviorRegistrationExpression : RegistrationExpression { public EventToCommandBehaviorRegistrationExpression(params object[] p) : base(p) { } }
     [TypeConverter("DevExpress.Utils.MVVM.Design.EventToCommandBehaviorParameterizedRegistrationExpressionConverter, DevExpress.Design")]
-    sealed class EventToCommandBehaviorParameterizedRegistrationExpression : RegistrationExpression { public EventToCommandBehaviorParameterizedRegistrationExpression(string m, params object[] p) : base(m, p) { } }
+    sealed class EventToCommandBehaviorParameterizedRegistrationExpression : RegistrationExpression { public EventToCommandBehaviorParameterizedRegistrationExpression(params object[] p) : base(p) { } }
     [TypeConverter("DevExpress.Utils.MVVM.Design.NotificationServiceRegistrationExpressionConverter, DevExpress.Design")]
-    sealed class NotificationServiceRegistrationExpression : RegistrationExpression { public NotificationServiceRegistrationExpression(string m, params object[] p) : base(m, p) { } }
+    sealed class NotificationServiceRegistrationExpression : RegistrationExpression { public NotificationServiceRegistrationExpression(params object[] p) : base(p) { } }
     [TypeConverter("DevExpress.Utils.MVVM.Design.SplashScreenServiceRegistrationExpressionConverter, DevExpress.Design")]
-    sealed class SplashScreenServiceRegistrationExpression : RegistrationExpression { public SplashScreenServiceRegistrationExpression(string m, params object[] p) : base(m, p) { } }
+    sealed class SplashScreenServiceRegistrationExpression : RegistrationExpression { public SplashScreenServiceRegistrationExpression(params object[] p) : base(p) { } }
     [TypeConverter("DevExpress.Utils.MVVM.Design.LayoutSerializationServiceRegistrationExpressionConverter, DevExpress.Design")]
-    sealed class LayoutSerializationServiceRegistrationExpression : RegistrationExpression { public LayoutSerializationServiceRegistrationExpression(string m, params object[] p) : base(m, p) { } }
+    sealed class LayoutSerializationServiceRegistrationExpression : RegistrationExpression { public LayoutSerializationServiceRegistrationExpression(params object[] p) : base(p) { } }
     [TypeConverter("DevExpress.Utils.MVVM.Design.OpenFileDialogServiceRegistrationExpressionConverter, DevExpress.Design")]
-    sealed class OpenFileDialogServiceRegistrationExpression : RegistrationExpression { public OpenFileDialogServiceRegistrationExpression(string m, params object[] p) : base(m, p) { } }
+    sealed class OpenFileDialogServiceRegistrationExpression : RegistrationExpression { public OpenFileDialogServiceRegistrationExpression(params object[] p) : base(p) { } }
     [TypeConverter("DevExpress.Utils.MVVM.Design.SaveFileDialogServiceRegistrationExpressionConverter, DevExpress.Design")]
-    sealed class SaveFileDialogServiceRegistrationExpression : RegistrationExpression { public SaveFileDialogServiceRegistrationExpression(string m, params object[] p) : base(m, p) { } }
+    sealed class SaveFileDialogServiceRegistrationExpression : RegistrationExpression { public SaveFileDialogServiceRegistrationExpression(params object[] p) : base(p) { } }
     [TypeConverter("DevExpress.Utils.MVVM.Design.FolderBrowserDialogServiceRegistrationExpressionConverter, DevExpress.Design")]
-    sealed class FolderBrowserDialogServiceRegistrationExpression : RegistrationExpression { public FolderBrowserDialogServiceRegistrationExpression(string m, params object[] p) : base(m, p) { } }
+    sealed class FolderBrowserDialogServiceRegistrationExpression : RegistrationExpression { public FolderBrowserDialogServiceRegistrationExpression(params object[] p) : base(p) { } }
 
     // Writes a registration expression as the call of RegistrationExpression's Register method that makes it:
     // the method GetRegisterMethodName names, taking the expression's SerializerParameters.

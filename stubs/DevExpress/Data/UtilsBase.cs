@@ -196,21 +196,13 @@ namespace DevExpress.Utils.Editors
 
 namespace DevExpress.Utils.About
 {
-    // The usage log of the design-time tools: events are kept in memory (nothing is sent anywhere).
+    // The usage log of the design-time tools: nothing is kept or sent.
     public sealed class UAlgo
     {
         public static readonly UAlgo Default = new UAlgo();
-        readonly List<string> events = new List<string>();
         UAlgo() { }
-        public IEnumerable<string> Events { get { lock (events) return events.ToArray(); } }
-        public void DoEvent(int category, int kind, string message)
-        {
-            lock (events) events.Add(string.Format("{0}.{1}: {2}", category, kind, message));
-        }
-        public void DoEventObject(int category, int kind, object component)
-        {
-            DoEvent(category, kind, component != null ? component.GetType().FullName : string.Empty);
-        }
+        public void DoEvent(int category, int kind, string message) { }
+        public void DoEventObject(int category, int kind, object component) { }
     }
 }
 
@@ -240,12 +232,8 @@ namespace DevExpress.Utils.Registrator
 {
     public static class RegistratorHelper
     {
-        // The designer host the editors' registration asks for design-time services.
-        public static IServiceProvider ServiceProvider { get; private set; }
-        public static void SetServiceProvider(IServiceProvider serviceProvider)
-        {
-            ServiceProvider = serviceProvider;
-        }
+        // The designer host the editors' registration would ask for design-time services; nothing in the stand-in asks.
+        public static void SetServiceProvider(IServiceProvider serviceProvider) { }
     }
 }
 
