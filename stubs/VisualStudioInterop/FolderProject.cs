@@ -251,10 +251,16 @@ namespace DevExpress.VisualStudioInterop.Base {
         }
         internal FolderProjectItem FindItem(string fileName) {
             string path = Path.GetFullPath(fileName);
-            bool inFolder = path.StartsWith(Folder + Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase);
-            if((inFolder && (File.Exists(path) || Directory.Exists(path)) && !Excluded.Contains(path)) || Linked.Contains(path, StringComparer.OrdinalIgnoreCase))
+            if((InFolder(path) && (File.Exists(path) || Directory.Exists(path)) && !Excluded.Contains(path)) || IsLinked(path))
                 return GetItem(path);
             return null;
+        }
+        // A full path below the project's folder; a linked file, added from outside it.
+        internal bool InFolder(string path) {
+            return path.StartsWith(Folder + Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase);
+        }
+        internal bool IsLinked(string path) {
+            return Linked.Contains(path, StringComparer.OrdinalIgnoreCase);
         }
         #region IProject
         public string Name { get; private set; }
@@ -327,7 +333,7 @@ namespace DevExpress.VisualStudioInterop.Base {
         #endregion
         internal string GetRelativePath(string path) {
             path = Path.GetFullPath(path);
-            if(path.StartsWith(Folder + Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase))
+            if(InFolder(path))
                 return path.Substring(Folder.Length + 1);
             return Path.GetFileName(path);
         }
@@ -415,7 +421,7 @@ namespace DevExpress.VisualStudioInterop.Base {
             string path = Path.GetFullPath(fileName);
             if(!File.Exists(path)) throw new FileNotFoundException(null, path);
             project.Excluded.Remove(path);
-            if(!path.StartsWith(project.Folder + Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) && !project.Linked.Contains(path, StringComparer.OrdinalIgnoreCase))
+            if(!project.InFolder(path) && !project.IsLinked(path))
                 project.Linked.Add(path);
             return project.GetItem(path);
         }
@@ -674,11 +680,7 @@ namespace DevExpress.VisualStudioInterop.Base {
             public void Dispose() { if(added) writer.Dispose(); }
         }
         public object GetResXResourceValue(string resXFullName, string name) {
-            using(var reader = new ResXResourceReader(resXFullName) { BasePath = Path.GetDirectoryName(resXFullName) }) {
-                foreach(DictionaryEntry entry in reader)
-                    if((string)entry.Key == name) return entry.Value;
-            }
-            return null;
+            return FolderProject.ReadResource(resXFullName, name);
         }
     }
 }
