@@ -19,7 +19,7 @@ namespace DevExpress.VisualStudioInterop.Base {
         readonly List<FolderProject> projects = new List<FolderProject>();
         readonly List<StandInWindow> windows = new List<StandInWindow>();
         public StandInDTE() { }
-        public FolderProject ActiveProject { get; set; }
+        public FolderProject ActiveProject { get; private set; }
         public FolderProject OpenFolder(string folder) {
             RegisterProjectKindSettings();
             var project = new FolderProject(this, folder);
@@ -36,7 +36,6 @@ namespace DevExpress.VisualStudioInterop.Base {
             ProjectRemoved?.Invoke(project);
             if(projects.Count == 1) BeforeClosing?.Invoke();
         }
-        public IEnumerable<IProject> Projects { get { return projects.ToArray(); } }
         // The IDE's settings for its project kinds, which it keeps under its registry root (read from the local machine's
         // registry) while it runs: a file added to a project's resources is copied into the project's Resources folder.
         // Where the registry cannot be written, none is there and such files stay where they are.
@@ -239,7 +238,6 @@ namespace DevExpress.VisualStudioInterop.Base {
         public string RootNamespace { get; private set; }
         public Language Language { get; private set; }
         public IList<FolderReference> ReferenceList { get { return references; } }
-        public IList<StandInPackage> Packages { get { return packages; } }
         internal FolderProjectItem GetItem(string path) {
             path = Path.GetFullPath(path);
             FolderProjectItem item;
@@ -576,7 +574,6 @@ namespace DevExpress.VisualStudioInterop.Base {
         }
         public int AbsoluteCharOffset { get; private set; }
         public int Line { get { return document.Text.Substring(0, AbsoluteCharOffset).Count(c => c == '\n') + 1; } }
-        public int LineCharOffset { get { return AbsoluteCharOffset - LineStart(AbsoluteCharOffset) + 1; } }
         int LineStart(int offset) { return document.Text.LastIndexOf('\n', Math.Max(0, offset - 1)) + 1; }
         public IEditPoint CreateEditPoint() { return new TextPoint(document, AbsoluteCharOffset); }
         int End(object pointOrCount) {

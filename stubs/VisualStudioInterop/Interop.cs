@@ -153,7 +153,6 @@ namespace DevExpress.VisualStudioInterop.Base {
     }
     public interface ITextPoint {
         int Line { get; }
-        int LineCharOffset { get; }
         int AbsoluteCharOffset { get; }
         IEditPoint CreateEditPoint();
     }
