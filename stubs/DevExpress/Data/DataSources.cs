@@ -235,7 +235,7 @@ namespace DevExpress.Data
 
         IList IListSource.GetList()
         {
-            return Enumerable.Range(0, RowCount).Select(i => (object)new UnboundSourceRow(this, i)).ToList();
+            return Enumerable.Range(0, RowCount).Select(i => (object)new UnboundSourceRow(i)).ToList();
         }
 
         PropertyDescriptorCollection ITypedList.GetItemProperties(PropertyDescriptor[] listAccessors)
@@ -247,8 +247,7 @@ namespace DevExpress.Data
 
         sealed class UnboundSourceRow
         {
-            public UnboundSourceRow(UnboundSource source, int index) { Source = source; Index = index; }
-            public UnboundSource Source { get; private set; }
+            public UnboundSourceRow(int index) { Index = index; }
             public int Index { get; private set; }
         }
 
