@@ -19,7 +19,7 @@ namespace DevExpress.VisualStudioInterop.Base {
         readonly List<FolderProject> projects = new List<FolderProject>();
         readonly List<StandInWindow> windows = new List<StandInWindow>();
         public StandInDTE() { }
-        public FolderProject ActiveProject { get; set; }
+        public FolderProject ActiveProject { get; private set; }
         public FolderProject OpenFolder(string folder) {
             RegisterProjectKindSettings();
             var project = new FolderProject(this, folder);
@@ -36,7 +36,6 @@ namespace DevExpress.VisualStudioInterop.Base {
             ProjectRemoved?.Invoke(project);
             if(projects.Count == 1) BeforeClosing?.Invoke();
         }
-        public IEnumerable<IProject> Projects { get { return projects.ToArray(); } }
         // The IDE's settings for its project kinds, which it keeps under its registry root (read from the local machine's
         // registry) while it runs: a file added to a project's resources is copied into the project's Resources folder.
         // Where the registry cannot be written, none is there and such files stay where they are.
@@ -239,7 +238,6 @@ namespace DevExpress.VisualStudioInterop.Base {
         public string RootNamespace { get; private set; }
         public Language Language { get; private set; }
         public IList<FolderReference> ReferenceList { get { return references; } }
-        public IList<StandInPackage> Packages { get { return packages; } }
         internal FolderProjectItem GetItem(string path) {
             path = Path.GetFullPath(path);
             FolderProjectItem item;
@@ -251,10 +249,16 @@ namespace DevExpress.VisualStudioInterop.Base {
         }
         internal FolderProjectItem FindItem(string fileName) {
             string path = Path.GetFullPath(fileName);
-            bool inFolder = path.StartsWith(Folder + Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase);
-            if((inFolder && (File.Exists(path) || Directory.Exists(path)) && !Excluded.Contains(path)) || Linked.Contains(path, StringComparer.OrdinalIgnoreCase))
+            if((InFolder(path) && (File.Exists(path) || Directory.Exists(path)) && !Excluded.Contains(path)) || IsLinked(path))
                 return GetItem(path);
             return null;
+        }
+        // A full path below the project's folder; a linked file, added from outside it.
+        internal bool InFolder(string path) {
+            return path.StartsWith(Folder + Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase);
+        }
+        internal bool IsLinked(string path) {
+            return Linked.Contains(path, StringComparer.OrdinalIgnoreCase);
         }
         #region IProject
         public string Name { get; private set; }
@@ -327,7 +331,7 @@ namespace DevExpress.VisualStudioInterop.Base {
         #endregion
         internal string GetRelativePath(string path) {
             path = Path.GetFullPath(path);
-            if(path.StartsWith(Folder + Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase))
+            if(InFolder(path))
                 return path.Substring(Folder.Length + 1);
             return Path.GetFileName(path);
         }
@@ -415,7 +419,7 @@ namespace DevExpress.VisualStudioInterop.Base {
             string path = Path.GetFullPath(fileName);
             if(!File.Exists(path)) throw new FileNotFoundException(null, path);
             project.Excluded.Remove(path);
-            if(!path.StartsWith(project.Folder + Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) && !project.Linked.Contains(path, StringComparer.OrdinalIgnoreCase))
+            if(!project.InFolder(path) && !project.IsLinked(path))
                 project.Linked.Add(path);
             return project.GetItem(path);
         }
@@ -570,7 +574,6 @@ namespace DevExpress.VisualStudioInterop.Base {
         }
         public int AbsoluteCharOffset { get; private set; }
         public int Line { get { return document.Text.Substring(0, AbsoluteCharOffset).Count(c => c == '\n') + 1; } }
-        public int LineCharOffset { get { return AbsoluteCharOffset - LineStart(AbsoluteCharOffset) + 1; } }
         int LineStart(int offset) { return document.Text.LastIndexOf('\n', Math.Max(0, offset - 1)) + 1; }
         public IEditPoint CreateEditPoint() { return new TextPoint(document, AbsoluteCharOffset); }
         int End(object pointOrCount) {
@@ -674,11 +677,7 @@ namespace DevExpress.VisualStudioInterop.Base {
             public void Dispose() { if(added) writer.Dispose(); }
         }
         public object GetResXResourceValue(string resXFullName, string name) {
-            using(var reader = new ResXResourceReader(resXFullName) { BasePath = Path.GetDirectoryName(resXFullName) }) {
-                foreach(DictionaryEntry entry in reader)
-                    if((string)entry.Key == name) return entry.Value;
-            }
-            return null;
+            return FolderProject.ReadResource(resXFullName, name);
         }
     }
 }

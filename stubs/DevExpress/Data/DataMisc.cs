@@ -1,6 +1,6 @@
 // Stand-in for further DevExpress run-time types that the design-time code names: the comparative source, data
 // controller and list adapter of DevExpress.Data, project resource folder behaviour, the XML layout serializer,
-// DPI scale and image helpers, the tool window anchor and the editors' accessible objects.
+// image helpers and the editors' accessible objects.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -11,7 +11,6 @@ using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
-using System.Runtime.InteropServices;
 using System.Xml.Linq;
 
 namespace DevExpress.Data
@@ -20,38 +19,15 @@ namespace DevExpress.Data
 
     public enum UnboundColumnType { Bound, Integer, Decimal, DateTime, String, Boolean, Object }
 
-    // A list the data controller reads rows through.
-    public interface IListAdapter
-    {
-        int Count { get; }
-        object GetRow(int index);
-    }
+    // Named by the design-time code only for the assembly that holds them.
+    public interface IListAdapter { }
+    public class CurrencyDataController : IListAdapter { }
 
-    // The rows of a data source (an IList or IListSource) and the current one.
-    public class CurrencyDataController : IListAdapter
-    {
-        IList list = new ArrayList();
-        public object DataSource
-        {
-            get { return list; }
-            set
-            {
-                var source = value as IListSource;
-                list = source != null ? source.GetList() : value as IList ?? new ArrayList();
-                CurrentIndex = list.Count > 0 ? 0 : -1;
-            }
-        }
-        public int CurrentIndex { get; set; }
-        public int Count { get { return list.Count; } }
-        public object GetRow(int index) { return index >= 0 && index < list.Count ? list[index] : null; }
-        public object CurrentRow { get { return GetRow(CurrentIndex); } }
-    }
-
-    // Rows of a data source side by side with the rows it had when compared (ShowValues picks which are shown).
+    // The rows of its data source as they are; ShowValues and the calculated columns are settings the designer edits
+    // (no snapshot of earlier rows is taken to compare with).
     [Designer("DevExpress.Utils.Design.ComparativeSourceDesigner, DevExpress.Design")]
     public class ComparativeSource : Component, IListSource
     {
-        IList snapshot = new ArrayList();
         [AttributeProvider(typeof(IListSource)), DefaultValue(null), Category("Data")]
         public object DataSource { get; set; }
         [DefaultValue(ShowValues.All)]
@@ -59,25 +35,11 @@ namespace DevExpress.Data
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public CalculatedColumnCollection CalculatedColumns { get; } = new CalculatedColumnCollection();
 
-        // Keeps the current rows as the ones later rows are compared with.
-        public void TakeSnapshot()
-        {
-            snapshot = new ArrayList(GetSourceList());
-        }
-
-        IList GetSourceList()
-        {
-            var source = DataSource as IListSource;
-            return source != null ? source.GetList() : DataSource as IList ?? new ArrayList();
-        }
-
         bool IListSource.ContainsListCollection { get { return false; } }
 
         IList IListSource.GetList()
         {
-            var rows = GetSourceList();
-            if (ShowValues == ShowValues.All) return rows;
-            return rows.Cast<object>().Where(r => !snapshot.Contains(r)).ToList();
+            return ListBindingHelper.GetList(DataSource) as IList ?? new ArrayList();
         }
     }
 }
@@ -158,33 +120,6 @@ namespace DevExpress.Utils.Serializing
 
 namespace DevExpress.Utils.Helpers
 {
-    // The screen's DPI as a factor of 96.
-    public sealed class DpiProvider
-    {
-        public static readonly DpiProvider Default = new DpiProvider();
-        float? scaleFactor;
-        DpiProvider() { }
-        public float DpiScaleFactor
-        {
-            get
-            {
-                if (scaleFactor == null)
-                {
-                    try
-                    {
-                        using (var graphics = Graphics.FromHwnd(IntPtr.Zero)) scaleFactor = graphics.DpiX / 96f;
-                    }
-                    catch (Exception e)
-                    {
-                        if (!(e is ArgumentException || e is ExternalException || e is NotImplementedException)) throw;
-                        scaleFactor = 1f;
-                    }
-                }
-                return scaleFactor.Value;
-            }
-        }
-    }
-
     public static class ColoredImageHelper
     {
         // The image in shades of color: each pixel keeps its alpha and brightness.
@@ -218,11 +153,6 @@ namespace DevExpress.Utils.Helpers
             return System.Text.Encoding.Unicode.GetString(bytes).TrimEnd('\0');
         }
     }
-}
-
-namespace DevExpress.Utils.Win
-{
-    public enum PopupToolWindowAnchor { Manual, Top, Bottom, Left, Right, Center, TopRight, TopLeft, BottomRight, BottomLeft }
 }
 
 namespace DevExpress.Accessibility

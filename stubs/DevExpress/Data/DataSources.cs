@@ -7,7 +7,6 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.ComponentModel;
-using System.ComponentModel.Design;
 using System.Drawing.Design;
 using System.Globalization;
 using System.Linq;
@@ -29,9 +28,7 @@ namespace DevExpress.Data.Helpers
             if (name == null) return base.ConvertFrom(context, culture, value);
             name = name.Trim();
             if (name.Length == 0 || name == "(none)") return null;
-            var resolution = context != null ? context.GetService(typeof(ITypeResolutionService)) as ITypeResolutionService : null;
-            Type type = resolution != null ? resolution.GetType(name, false) : null;
-            type = type ?? Type.GetType(name, false) ?? GetStandardTypes(context).FirstOrDefault(t => t.FullName == name || t.Name == name);
+            Type type = DevExpress.Data.Internal.TypesHelper.GetTypeFromResolutionService(context, name) ?? Type.GetType(name, false) ?? GetStandardTypes(context).FirstOrDefault(t => t.FullName == name || t.Name == name);
             if (type == null) throw new FormatException(string.Format(CultureInfo.CurrentCulture, "The type '{0}' is not found.", name));
             return type;
         }
@@ -60,9 +57,7 @@ namespace DevExpress.Data.Helpers
 
         IEnumerable<Type> GetStandardTypes(ITypeDescriptorContext context)
         {
-            var discovery = context != null ? context.GetService(typeof(ITypeDiscoveryService)) as ITypeDiscoveryService : null;
-            if (discovery == null) return Enumerable.Empty<Type>();
-            return discovery.GetTypes(typeof(object), true).Cast<Type>().Where(IsElementType).Distinct();
+            return DevExpress.Data.Internal.TypesHelper.GetTypesFromSolution(context).Where(IsElementType).Distinct();
         }
     }
 
@@ -199,8 +194,7 @@ namespace DevExpress.Data
         bool IListSource.ContainsListCollection { get { return false; } }
         IList IListSource.GetList()
         {
-            var source = DataSource as IListSource;
-            return source != null ? source.GetList() : DataSource as IList ?? new ArrayList();
+            return System.Windows.Forms.ListBindingHelper.GetList(DataSource) as IList ?? new ArrayList();
         }
     }
 
@@ -241,7 +235,7 @@ namespace DevExpress.Data
 
         IList IListSource.GetList()
         {
-            return Enumerable.Range(0, RowCount).Select(i => (object)new UnboundSourceRow(this, i)).ToList();
+            return Enumerable.Range(0, RowCount).Select(i => (object)new UnboundSourceRow(i)).ToList();
         }
 
         PropertyDescriptorCollection ITypedList.GetItemProperties(PropertyDescriptor[] listAccessors)
@@ -253,8 +247,7 @@ namespace DevExpress.Data
 
         sealed class UnboundSourceRow
         {
-            public UnboundSourceRow(UnboundSource source, int index) { Source = source; Index = index; }
-            public UnboundSource Source { get; private set; }
+            public UnboundSourceRow(int index) { Index = index; }
             public int Index { get; private set; }
         }
 

@@ -28,13 +28,17 @@ namespace DevExpress.Data.Browsing
 
         public PropertyDescriptorCollection GetListItemProperties(object dataSource)
         {
-            PropertyDescriptorCollection properties;
-            var type = dataSource as Type;
-            if (dataSource == null) properties = PropertyDescriptorCollection.Empty;
-            else if (type != null) properties = GetTypeItemProperties(type);
-            else properties = ListBindingHelper.GetListItemProperties(dataSource);
+            PropertyDescriptorCollection properties = GetItemProperties(dataSource);
             if (!browsableOnly) return properties;
             return new PropertyDescriptorCollection(properties.Cast<PropertyDescriptor>().Where(p => p.IsBrowsable).ToArray());
+        }
+
+        // The item properties of a data source: none for null, a type's items' (below), a list's through the framework.
+        internal static PropertyDescriptorCollection GetItemProperties(object dataSource)
+        {
+            if (dataSource == null) return PropertyDescriptorCollection.Empty;
+            var type = dataSource as Type;
+            return type != null ? GetTypeItemProperties(type) : ListBindingHelper.GetListItemProperties(dataSource);
         }
 
         // The properties of a type's items (an array's or typed list's element type, else the type itself), as the
@@ -52,8 +56,7 @@ namespace DevExpress.Data.Browsing
     {
         public PropertyDescriptorCollection GetItemProperties(object dataSource, string dataMember)
         {
-            if (dataSource == null) return PropertyDescriptorCollection.Empty;
-            PropertyDescriptorCollection properties = dataSource is Type ? DataBrowserHelperBase.GetTypeItemProperties((Type)dataSource) : ListBindingHelper.GetListItemProperties(dataSource);
+            PropertyDescriptorCollection properties = DataBrowserHelperBase.GetItemProperties(dataSource);
             if (string.IsNullOrEmpty(dataMember)) return properties;
             foreach (string member in dataMember.Split('.'))
             {
@@ -174,20 +177,15 @@ namespace DevExpress.Data.Internal
     // assembly, or the project's types.
     public static class TypesHelper
     {
-        static T GetService<T>(ITypeDescriptorContext context) where T : class
-        {
-            return context != null ? context.GetService(typeof(T)) as T : null;
-        }
-
         static IComponent GetRootComponent(ITypeDescriptorContext context)
         {
-            var host = GetService<IDesignerHost>(context);
+            var host = context.GetService<IDesignerHost>();
             return host != null ? host.RootComponent : null;
         }
 
         public static Type GetTypeFromResolutionService(ITypeDescriptorContext context, string typeName)
         {
-            var service = GetService<ITypeResolutionService>(context);
+            var service = context.GetService<ITypeResolutionService>();
             return service != null ? service.GetType(typeName, false) : null;
         }
 
@@ -212,7 +210,7 @@ namespace DevExpress.Data.Internal
 
         public static IEnumerable<Type> GetTypesFromSolution(ITypeDescriptorContext context)
         {
-            var discovery = GetService<ITypeDiscoveryService>(context);
+            var discovery = context.GetService<ITypeDiscoveryService>();
             if (discovery == null) return Enumerable.Empty<Type>();
             return discovery.GetTypes(typeof(object), true).Cast<Type>().Where(t => t != null).ToArray();
         }

@@ -72,7 +72,7 @@ namespace DevExpress.Utils.Extensions
             }
             catch (Exception e)
             {
-                if (e is OutOfMemoryException || e is StackOverflowException) throw;
+                if (DevExpress.Data.Internal.ProjectUtilities.IsCriticalException(e)) throw;
                 return defaultValue;
             }
         }
@@ -266,7 +266,6 @@ namespace DevExpress.Utils.Extensions
 
         public TControl DragControl { get; private set; }
         public bool IsInDragging { get { return dragObject != null; } }
-        public TDragObject DragObject { get { return dragObject; } }
 
         public void DoDragDrop(TDragObject dragObject)
         {
