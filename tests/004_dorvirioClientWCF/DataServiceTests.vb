@@ -163,13 +163,20 @@ Public Class DataServiceTests
     End Sub
 
     ''' <summary>
+    ''' The appSettings entries that send the service's mail to the local SMTP server.
+    ''' </summary>
+    Private Shared Function SmtpSettings(smtp As LocalSmtp) As String
+        Return "<add key=""SMTPServer"" value=""127.0.0.1"" /><add key=""SMTPPort"" value=""" & smtp.Port & """ /><add key=""UseSSL"" value=""0"" />"
+    End Function
+
+    ''' <summary>
     ''' GetWHSPDF zips the booking's WHS documents under the site root (the program's folder), and
     ''' EmailWHSPDF mails the zip's link through the SMTP server of the SMTP settings.
     ''' </summary>
     <Fact>
     Public Sub WhsDocumentsAreZippedUnderTheSiteRootAndMailed()
         Dim smtp As New LocalSmtp()
-        Dim result = InOwnDomain(AddressOf ZipAndMailWhs, "<add key=""SMTPServer"" value=""127.0.0.1"" /><add key=""SMTPPort"" value=""" & smtp.Port & """ /><add key=""UseSSL"" value=""0"" />")
+        Dim result = InOwnDomain(AddressOf ZipAndMailWhs, SmtpSettings(smtp))
         Assert.Equal("WHS-2001.zip", result(0))
         Assert.Equal("7-SWMS.pdf,8-SWMS.pdf", result(1))
         Assert.Equal("EMAIL SENT :: site@mail.test", result(2))
@@ -205,7 +212,7 @@ Public Class DataServiceTests
     <Fact>
     Public Sub QuoteIsMailedToItsContact()
         Dim smtp As New LocalSmtp()
-        Dim result = InOwnDomain(AddressOf MailQuote, "<add key=""SMTPServer"" value=""127.0.0.1"" /><add key=""SMTPPort"" value=""" & smtp.Port & """ /><add key=""UseSSL"" value=""0"" />")
+        Dim result = InOwnDomain(AddressOf MailQuote, SmtpSettings(smtp))
         Assert.Equal("True", result(0))
         smtp.Session.Wait(10000)
         Assert.Contains("RCPT TO:<amy@mail.test>", smtp.Transcript.ToString())
@@ -229,7 +236,7 @@ Public Class DataServiceTests
     <Fact>
     Public Sub EmailedDocketCarriesTheDocketPdf()
         Dim smtp As New LocalSmtp()
-        Dim result = InOwnDomain(AddressOf MailDocket, "<add key=""SMTPServer"" value=""127.0.0.1"" /><add key=""SMTPPort"" value=""" & smtp.Port & """ /><add key=""UseSSL"" value=""0"" />" &
+        Dim result = InOwnDomain(AddressOf MailDocket, SmtpSettings(smtp) &
                                  "<add key=""SendCustomerEmailFrom"" value=""service@localhost"" />")
         Assert.Equal("True", result(0))
         smtp.Session.Wait(10000)
