@@ -253,24 +253,6 @@ Public Class ReportsCenterTests
         End Using
     End Sub
 
-    ''' <summary>
-    ''' The PDF of a shown report prints its footer as the preview does, © included.
-    ''' </summary>
-    <Fact>
-    Public Sub PdfExportPrintsTheFooterAsShown()
-        Using db As New T()
-            Arrange(db, "OffHireReport")
-            Dim viewer = db.Centre.ctrPreview1
-            db.Run(Sub() viewer.showreport("OffHireReport"))
-            Assert.Contains(GlobalApp.ReportFooterBrandName, viewer.DocumentViewer1.Controls(0).Text)
-            Dim pdf = Path.Combine(db.Folder, "report.pdf")
-            DirectCast(viewer.DocumentViewer1.DocumentSource, XtraReport).ExportToPdf(pdf)
-            Using doc = PdfDocument.Open(pdf)
-                Assert.Contains(GlobalApp.ReportFooterBrandName, String.Join(" ", doc.GetPages().Select(Function(p) p.Text)))
-            End Using
-        End Using
-    End Sub
-
     Private Shared Function AllControls(parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
     End Function
@@ -308,7 +290,8 @@ Public Class ReportsCenterTests
     End Function
 
     ''' <summary>
-    ''' The preview's ribbon exports the shown report to PDF and xlsx, and prints its pages.
+    ''' The preview's ribbon exports the shown report to PDF (its footer as the preview shows it, ©
+    ''' included) and xlsx, and prints its pages.
     ''' </summary>
     <Fact>
     Public Sub PreviewRibbonExportsAndPrintsTheShownReport()
@@ -316,13 +299,16 @@ Public Class ReportsCenterTests
             Arrange(db, "OffHireReport")
             Dim viewer = db.Centre.ctrPreview1
             db.Run(Sub() viewer.showreport("OffHireReport"))
+            Assert.Contains(GlobalApp.ReportFooterBrandName, viewer.DocumentViewer1.Controls(0).Text)
             Dim ribbon = viewer.Controls.OfType(Of DevExpress.XtraBars.Ribbon.RibbonControl)().Single()
             Dim command = Sub(caption As String) ribbon.Items.Cast(Of ToolStripItem)().Single(Function(i) i.Text = caption).PerformClick()
             Dim pdf = Path.Combine(db.Folder, "shown.pdf"), xlsx = Path.Combine(db.Folder, "shown.xlsx")
             FormSteps.Click(Sub() command("PDF File"), Sub(f) SaveAs(f, pdf))
             FormSteps.Click(Sub() command("XLSX File"), Sub(f) SaveAs(f, xlsx))
             Using doc = PdfDocument.Open(pdf)
-                Assert.Contains("Off hired at Main St", String.Join(" ", doc.GetPages().Select(Function(p) p.Text)))
+                Dim text = String.Join(" ", doc.GetPages().Select(Function(p) p.Text))
+                Assert.Contains("Off hired at Main St", text)
+                Assert.Contains(GlobalApp.ReportFooterBrandName, text)
             End Using
             Assert.Contains("Off hired at Main St", MiniExcelLibs.MiniExcel.Query(xlsx).Cast(Of IDictionary(Of String, Object))().SelectMany(Function(r) r.Values).Select(Function(v) CStr(v)))
 
