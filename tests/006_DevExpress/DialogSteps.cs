@@ -11,23 +11,30 @@ namespace DevExpress.Design.Tests
 {
     /// <summary>
     /// What a user does on the test thread: runs an action that opens dialogs and answers each modal dialog once,
-    /// from the dialog's own message loop (so that a dialog the answer opens is answered too).
+    /// from the dialog's own message loop (so that a dialog the answer opens is answered too). An answer that fails
+    /// closes its dialog, and the failure fails the test.
     /// </summary>
     static class DialogSteps
     {
         public static void Answer(Action open, Action<Form> answer)
         {
             var answered = new HashSet<Form>();
+            Exception failure = null;
             using (var timer = new Timer { Interval = 50 })
             {
                 timer.Tick += (s, e) =>
                 {
                     foreach (var form in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.IsHandleCreated && answered.Add(f)).ToList())
-                        form.BeginInvoke(new Action(() => answer(form)));
+                        form.BeginInvoke(new Action(() =>
+                        {
+                            try { answer(form); }
+                            catch (Exception x) { failure = failure ?? x; form.DialogResult = DialogResult.Cancel; }
+                        }));
                 };
                 timer.Start();
                 open();
             }
+            if (failure != null) throw new Exception("A dialog step failed", failure);
         }
 
         /// <summary>The first control of the type (and text, where given) in the form.</summary>

@@ -41,17 +41,6 @@ namespace DevExpress.Design.Tests
             DialogSteps.All(fileDialog).OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = string.Join(" ", files.Select(f => "\"" + f + "\""));
             DialogSteps.Find<Button>(fileDialog, "Open").PerformClick();
         }
-        /// <summary>DialogSteps.Answer; a step that fails closes its dialog and fails the test.</summary>
-        static void Answer(Action open, Action<Form> answer)
-        {
-            Exception failure = null;
-            DialogSteps.Answer(open, form =>
-            {
-                try { answer(form); }
-                catch (Exception e) { failure = failure ?? e; form.DialogResult = DialogResult.Cancel; }
-            });
-            if (failure != null) throw new Exception("A dialog step failed", failure);
-        }
         /// <summary>A click on the button (PerformClick does nothing for a button that takes no focus).</summary>
         static void Click(Button button) => typeof(Button).GetMethod("OnClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(button, new object[] { EventArgs.Empty });
         static bool IsFileDialog(Form form) => form.GetType().DeclaringType == typeof(CommonDialog) && DialogSteps.All(form).OfType<ComboBox>().Any();
@@ -67,7 +56,7 @@ namespace DevExpress.Design.Tests
                 var actions = host.ActionLists(images).OfType<ImageCollectionActionListCore>().Single();
 
                 // "Edit Images...": the collection editor of Images; a broken file among the chosen ones is left out.
-                Answer(actions.OnEditImages, form =>
+                DialogSteps.Answer(actions.OnEditImages, form =>
                 {
                     if (IsFileDialog(form)) Pick(form, File("blue.png"), File("broken.png"), File("red.png"));
                     if (!(form is DXCollectionEditorBase.DXCollectionEditorBaseForm editor)) return;
@@ -88,7 +77,7 @@ namespace DevExpress.Design.Tests
             using (var host = new ExampleHost(typeof(Form)))
             {
                 var images = (DPIAwareImageCollection)host.Add(typeof(DPIAwareImageCollection));
-                Answer(() => host.Edit(images, "Images"), form =>
+                DialogSteps.Answer(() => host.Edit(images, "Images"), form =>
                 {
                     if (IsFileDialog(form)) Pick(form, File("green.png"), File("red.png"));
                     if (!(form is DPIAwareImageCollectionEditorForm editor)) return;
@@ -108,7 +97,7 @@ namespace DevExpress.Design.Tests
             using (var host = new ExampleHost(typeof(Form)))
             {
                 var button = (SimpleButton)host.Add(typeof(SimpleButton));
-                Answer(() => host.Edit(button, "ImageOptions"), form =>
+                DialogSteps.Answer(() => host.Edit(button, "ImageOptions"), form =>
                 {
                     if (IsFileDialog(form)) Pick(form, File("green.png"));
                     if (!(form is ImageOptionsEditorForm editor)) return;
@@ -129,7 +118,7 @@ namespace DevExpress.Design.Tests
                 var picture = (PictureEdit)host.Add(typeof(PictureEdit));
                 var files = new Queue<string>(new[] { File("bad.svg"), File("dot.svg") });
                 var refusals = new List<string>();
-                Answer(() => host.Edit(picture, "SvgImage"), form =>
+                DialogSteps.Answer(() => host.Edit(picture, "SvgImage"), form =>
                 {
                     if (IsFileDialog(form)) Pick(form, files.Dequeue());
                     if (form.Text == "Import")
@@ -175,7 +164,7 @@ namespace DevExpress.Design.Tests
                     var transactions = new List<bool>();
                     ((IComponentChangeService)host.GetService(typeof(IComponentChangeService))).ComponentChanged += (s, e) => changed.Add(e.Component);
                     host.Host.TransactionClosed += (s, e) => transactions.Add(e.TransactionCommitted);
-                    Answer(() => Assert.Same(box, host.EditComponent(box)), form =>
+                    DialogSteps.Answer(() => Assert.Same(box, host.EditComponent(box)), form =>
                     {
                         if (!(form is DevExpress.XtraVerticalGrid.SvgImageBoxCustomizationForm customization)) return;
                         Assert.Same(box, DialogSteps.Find<PropertyGrid>(customization).SelectedObject);
