@@ -1,6 +1,8 @@
 using System;
 using System.Collections.Generic;
+using System.Diagnostics;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using Xunit;
 
@@ -46,5 +48,15 @@ namespace DevExpress.Design.Tests
         }
 
         public static IEnumerable<Control> All(Control parent) => parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(All(c)));
+
+        /// <summary>A click on the control as the mouse clicks it (PerformClick does nothing for a button that takes no focus).</summary>
+        public static void Click(Control control) => typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { EventArgs.Empty });
+
+        /// <summary>Lets the forms work for the time given, or until done.</summary>
+        public static void Pump(int milliseconds, Func<bool> done = null)
+        {
+            var watch = Stopwatch.StartNew();
+            while (watch.ElapsedMilliseconds < milliseconds && (done == null || !done())) { Application.DoEvents(); System.Threading.Thread.Sleep(10); }
+        }
     }
 }

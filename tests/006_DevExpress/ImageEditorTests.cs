@@ -37,12 +37,10 @@ namespace DevExpress.Design.Tests
         /// drawn its thumbnails: Open stops their thread, which waits for the dialog's thread).</summary>
         static void Pick(Form fileDialog, params string[] files)
         {
-            for (int i = 0; i < 40; i++) { Application.DoEvents(); System.Threading.Thread.Sleep(25); }
+            DialogSteps.Pump(1000);
             DialogSteps.All(fileDialog).OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = string.Join(" ", files.Select(f => "\"" + f + "\""));
             DialogSteps.Find<Button>(fileDialog, "Open").PerformClick();
         }
-        /// <summary>A click on the button (PerformClick does nothing for a button that takes no focus).</summary>
-        static void Click(Button button) => typeof(Button).GetMethod("OnClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(button, new object[] { EventArgs.Empty });
         static bool IsFileDialog(Form form) => form.GetType().DeclaringType == typeof(CommonDialog) && DialogSteps.All(form).OfType<ComboBox>().Any();
 
         [Fact]
@@ -102,8 +100,8 @@ namespace DevExpress.Design.Tests
                     if (IsFileDialog(form)) Pick(form, File("green.png"));
                     if (!(form is ImageOptionsEditorForm editor)) return;
                     editor.TabControl.SelectedTabPageIndex = 0;
-                    Click(DialogSteps.Find<SimpleButton>(editor, "Import..."));
-                    Click(DialogSteps.All(editor).OfType<SimpleButton>().First(b => b.DialogResult == DialogResult.OK));
+                    DialogSteps.Click(DialogSteps.Find<SimpleButton>(editor, "Import..."));
+                    DialogSteps.Click(DialogSteps.All(editor).OfType<SimpleButton>().First(b => b.DialogResult == DialogResult.OK));
                 });
                 Assert.Null(button.ImageOptions.SvgImage);
                 Assert.Equal(Color.Green.ToArgb(), ((Bitmap)button.ImageOptions.Image).GetPixel(8, 8).ToArgb());
@@ -128,9 +126,9 @@ namespace DevExpress.Design.Tests
                     }
                     if (!(form is ImageEditorFormBase editor)) return;
                     editor.TabControl.SelectedTabPageIndex = 0;
-                    Click(DialogSteps.Find<SimpleButton>(editor, "Import..."));
-                    Click(DialogSteps.Find<SimpleButton>(editor, "Import..."));
-                    Click(DialogSteps.All(editor).OfType<SimpleButton>().First(b => b.DialogResult == DialogResult.OK));
+                    DialogSteps.Click(DialogSteps.Find<SimpleButton>(editor, "Import..."));
+                    DialogSteps.Click(DialogSteps.Find<SimpleButton>(editor, "Import..."));
+                    DialogSteps.Click(DialogSteps.All(editor).OfType<SimpleButton>().First(b => b.DialogResult == DialogResult.OK));
                 });
                 Assert.Single(refusals);
                 Assert.Contains("circle", Assert.IsType<SvgImage>(picture.SvgImage).Text);

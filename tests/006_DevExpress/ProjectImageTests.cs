@@ -68,7 +68,7 @@ namespace DevExpress.Design.Tests
             {
                 picker.Tab("SVG");
                 var gallery = (DevExpress.XtraBars.Ribbon.Gallery.GalleryControl)DialogSteps.All(picker.View).First(c => c.Name == "galleryControl");
-                WaitFor(() => gallery.Gallery.Groups.Count > 0);
+                DialogSteps.Pump(5000, () => gallery.Gallery.Groups.Count > 0);
                 Func<string[]> shown = () => gallery.Gallery.Groups.Cast<DevExpress.XtraBars.Ribbon.GalleryItemGroup>().Where(g => g.Visible).Select(g => g.Caption).ToArray();
                 Assert.Equal(new[] { "Actions", "Edit" }, gallery.Gallery.Groups.Cast<DevExpress.XtraBars.Ribbon.GalleryItemGroup>().Select(g => g.Caption));
                 Assert.Equal(new[] { "add.svg", "remove.svg" }, gallery.Gallery.Groups[0].Items.Select(i => i.Caption));
@@ -252,9 +252,8 @@ namespace DevExpress.Design.Tests
         static void Ok(Form form)
         {
             var ok = DialogSteps.All(form).OfType<Button>().First(b => b.Text == "OK" && b.Visible);
-            WaitFor(() => ok.Enabled);
-            // Clicked as the mouse clicks it (PerformClick skips a button that takes no focus, as the picker's do).
-            typeof(Button).GetMethod("OnClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(ok, new object[] { EventArgs.Empty });
+            DialogSteps.Pump(5000, () => ok.Enabled);
+            DialogSteps.Click(ok); // the picker's buttons take no focus
         }
 
         static System.Collections.Generic.IEnumerable<TreeNode> Nodes(TreeNodeCollection nodes)
@@ -264,11 +263,6 @@ namespace DevExpress.Design.Tests
         {
             using (var reader = new ResXResourceReader(resx) { UseResXDataNodes = true, BasePath = Path.GetDirectoryName(resx) })
                 return reader.Cast<DictionaryEntry>().Select(e => (ResXDataNode)e.Value).ToList();
-        }
-
-        static void WaitFor(Func<bool> done)
-        {
-            for (int i = 0; i < 100 && !done(); i++) { Application.DoEvents(); System.Threading.Thread.Sleep(50); }
         }
 
         /// <summary>

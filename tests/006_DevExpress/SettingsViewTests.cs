@@ -1,5 +1,4 @@
 using System;
-using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
@@ -43,13 +42,8 @@ namespace DevExpress.Design.Tests
             using (var host = new ExampleHost(typeof(UserControl)))
                 WinFormsSettingsDesigner.Show(host);
             var window = Application.OpenForms.Cast<Form>().Single(f => f.Text == "DevExpress Project Settings");
-            Pump(100);
+            DialogSteps.Pump(100);
             return window;
-        }
-        static void Pump(int milliseconds)
-        {
-            var watch = Stopwatch.StartNew();
-            while (watch.ElapsedMilliseconds < milliseconds) { Application.DoEvents(); System.Threading.Thread.Sleep(10); }
         }
         /// <summary>Opens a gallery editor's popup, clicks the item of the caption and OK, as the user does.</summary>
         static void Choose(Control window, string editor, string caption)
@@ -60,7 +54,7 @@ namespace DevExpress.Design.Tests
             var item = popup.GalleryControl.Gallery.Groups.Cast<GalleryItemGroup>().SelectMany(g => g.Items.Cast<GalleryItem>()).First(i => i.Caption == caption);
             popup.GalleryControl.Gallery.OnItemClick(item);
             popup.OkButton.PerformClick();
-            Pump(50);
+            DialogSteps.Pump(50);
         }
 
         [Fact]
@@ -72,7 +66,7 @@ namespace DevExpress.Design.Tests
             Choose(window, "pgSkin", "The Bezier");
             Choose(window, "pgPalette", "VS Blue");
             DialogSteps.All(window).OfType<CheckEdit>().Single(c => c.Name == "ceSegoeUIFontBehavior").Checked = true;
-            Pump(1500);
+            DialogSteps.Pump(1500);
 
             string config = File.ReadAllText(Path.Combine(folder, "App.config"));
             Assert.Contains("<value>Skin/The Bezier</value>", config);
@@ -88,7 +82,7 @@ namespace DevExpress.Design.Tests
             Assert.Single(DialogSteps.All(window).OfType<WinFormsSettingsEmptyView>());
 
             var messages = new System.Collections.Generic.List<string>();
-            DialogSteps.Answer(() => { DialogSteps.Find<SimpleButton>(window, "Add Libraries").PerformClick(); Pump(100); }, form => { messages.Add(form.Text); form.Close(); });
+            DialogSteps.Answer(() => { DialogSteps.Find<SimpleButton>(window, "Add Libraries").PerformClick(); DialogSteps.Pump(100); }, form => { messages.Add(form.Text); form.Close(); });
 
             Assert.Empty(messages);
             Assert.Single(DialogSteps.All(window).OfType<WinFormsSettingsView>());
@@ -123,7 +117,7 @@ namespace DevExpress.Design.Tests
             File.WriteAllText(Path.Combine(folder, "App.config"), "<configuration><broken");
 
             Choose(window, "pgSkin", "WXI");
-            Pump(1500);
+            DialogSteps.Pump(1500);
 
             var panel = Application.OpenForms.OfType<DevExpress.XtraEditors.Internal.InformationPanelToolForm>().Single();
             Assert.StartsWith("Error: System.Xml.XmlException", panel.Flyout.Text);
@@ -140,11 +134,10 @@ namespace DevExpress.Design.Tests
             using (var host = new ExampleHost(typeof(Form)))
             {
                 var button = (SimpleButton)host.Add(typeof(SimpleButton));
-                var click = typeof(Control).GetMethod("OnClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
                 for (int i = 0; i < 2; i++)
                 {
-                    DialogSteps.Answer(() => host.Edit(button, "LookAndFeel"), form => click.Invoke(DialogSteps.All(form).Single(c => c.Name == "projectSettingsHyperlink"), new object[] { EventArgs.Empty }));
-                    Pump(100);
+                    DialogSteps.Answer(() => host.Edit(button, "LookAndFeel"), form => DialogSteps.Click(DialogSteps.All(form).Single(c => c.Name == "projectSettingsHyperlink")));
+                    DialogSteps.Pump(100);
                 }
             }
             Assert.Single(Application.OpenForms.Cast<Form>(), f => f.Text == "DevExpress Project Settings");
