@@ -82,9 +82,9 @@ namespace DevExpress.Design.Tests
 
                 source.Properties = "Id;Code";
                 Assert.Contains("ClearProperties", Items(host, source));
-                DialogSteps.Answer(() => Invoke(host, source, "ClearProperties"), form => DialogSteps.Find<Button>(form, "No").PerformClick());
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, source, "ClearProperties"), form => DialogSteps.Find<Button>(form, "No").PerformClick());
                 Assert.Equal("Id;Code", source.Properties);
-                DialogSteps.Answer(() => Invoke(host, source, "ClearProperties"), form => DialogSteps.Find<Button>(form, "Yes").PerformClick());
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, source, "ClearProperties"), form => DialogSteps.Find<Button>(form, "Yes").PerformClick());
                 Assert.Equal("", source.Properties);
             }
         }
@@ -118,7 +118,7 @@ namespace DevExpress.Design.Tests
             using (var host = new ExampleHost(typeof(Form)))
             {
                 var source = (UnboundSource)host.Add(typeof(UnboundSource));
-                DialogSteps.Answer(() => Invoke(host, source, "EditProperties"), form =>
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, source, "EditProperties"), form =>
                 {
                     DialogSteps.Find<Button>(form, "Add").PerformClick();
                     DialogSteps.Find<Button>(form, "Add").PerformClick();
@@ -237,12 +237,5 @@ namespace DevExpress.Design.Tests
         static string[] Items(ExampleHost host, IComponent component)
             => host.ActionLists(component).Cast<DesignerActionList>().SelectMany(l => l.GetSortedActionItems().Cast<DesignerActionItem>())
                 .Select(i => (i as DesignerActionMethodItem)?.MemberName ?? (i as DesignerActionPropertyItem)?.MemberName).ToArray();
-
-        /// <summary>A smart-tag method item run, as the panel runs it (Mono's DesignerActionMethodItem.Invoke is not implemented).</summary>
-        static void Invoke(ExampleHost host, IComponent component, string member)
-        {
-            var list = host.ActionLists(component).Cast<DesignerActionList>().First(l => l.GetSortedActionItems().Cast<DesignerActionItem>().OfType<DesignerActionMethodItem>().Any(i => i.MemberName == member));
-            list.GetType().GetMethod(member).Invoke(list, null);
-        }
     }
 }

@@ -1,9 +1,12 @@
 using System;
 using System.Collections.Generic;
+using System.ComponentModel;
+using System.ComponentModel.Design;
 using System.Diagnostics;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
+using DesignerExample;
 using Xunit;
 
 // The dialogs are the process's (Application.OpenForms): the tests run one at a time.
@@ -51,6 +54,15 @@ namespace DevExpress.Design.Tests
 
         /// <summary>A click on the control as the mouse clicks it (PerformClick does nothing for a button that takes no focus).</summary>
         public static void Click(Control control) => typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { EventArgs.Empty });
+
+        /// <summary>The smart-tag item of that member or text run as the panel runs it: its action list's method (Mono's
+        /// DesignerActionMethodItem.Invoke is not implemented).</summary>
+        public static void RunSmartTagItem(ExampleHost host, IComponent component, string item)
+        {
+            var run = host.ActionLists(component).Cast<DesignerActionList>()
+                .SelectMany(l => l.GetSortedActionItems().OfType<DesignerActionMethodItem>().Where(i => i.MemberName == item || i.DisplayName == item).Select(i => new { l, i })).Single();
+            run.l.GetType().GetMethod(run.i.MemberName, BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance).Invoke(run.l, null);
+        }
 
         /// <summary>Lets the forms work for the time given, or until done.</summary>
         public static void Pump(int milliseconds, Func<bool> done = null)

@@ -97,8 +97,8 @@ namespace DevExpress.Design.Tests
                 var images = (ImageCollection)host.Add(typeof(ImageCollection));
                 var vector = (SvgImageCollection)host.Add(typeof(SvgImageCollection));
 
-                DialogSteps.Answer(() => Verb(host, images, "From Referenced Assemblies..."), form => Check(form, "Icons"));
-                DialogSteps.Answer(() => Verb(host, vector, "From Referenced Assemblies..."), form => Check(form, "Vector"));
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, images, "From Referenced Assemblies..."), form => Check(form, "Icons"));
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, vector, "From Referenced Assemblies..."), form => Check(form, "Vector"));
 
                 Assert.Equal(new[] { "ShopIcons.Icons.Add", "ShopIcons.Icons.Delete" }, images.Images.Keys.OrderBy(k => k));
                 Assert.Equal(Color.FromArgb(255, 0, 0), ((Bitmap)images.Images["ShopIcons.Icons.Add"]).GetPixel(8, 8));
@@ -114,9 +114,9 @@ namespace DevExpress.Design.Tests
             using (var host = new ExampleHost(typeof(Form)))
             {
                 var images = (ImageCollection)host.Add(typeof(ImageCollection));
-                DialogSteps.Answer(() => Verb(host, images, "From Referenced Assemblies..."), form => Check(form, "Add.png"));
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, images, "From Referenced Assemblies..."), form => Check(form, "Add.png"));
                 string[] offered = null;
-                DialogSteps.Answer(() => Verb(host, images, "From Referenced Assemblies..."), form =>
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, images, "From Referenced Assemblies..."), form =>
                 {
                     offered = Nodes(DialogSteps.Find<TreeView>(form).Nodes).Select(n => n.Text).ToArray();
                     Check(form, "Delete.png");
@@ -131,7 +131,7 @@ namespace DevExpress.Design.Tests
             {
                 var images = (ImageCollection)host.Add(typeof(ImageCollection));
                 string warning = null;
-                DialogSteps.Answer(() => Verb(host, images, "From Referenced Assemblies..."), form => { if (form.Text == "Warning") warning = form.Text; form.Close(); });
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, images, "From Referenced Assemblies..."), form => { if (form.Text == "Warning") warning = form.Text; form.Close(); });
 
                 Assert.Equal("Warning", warning);
                 Assert.Equal(0, images.Images.Count);
@@ -147,8 +147,8 @@ namespace DevExpress.Design.Tests
                 var images = (ImageCollection)host.Add(typeof(ImageCollection));
                 var vector = (SvgImageCollection)host.Add(typeof(SvgImageCollection));
 
-                DialogSteps.Answer(() => Verb(host, images, "From Project Resources..."), form => PickResources(form, 0, 1));
-                DialogSteps.Answer(() => Verb(host, vector, "From Project Resources..."), form => PickResources(form, 0));
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, images, "From Project Resources..."), form => PickResources(form, 0, 1));
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, vector, "From Project Resources..."), form => PickResources(form, 0));
 
                 Assert.Equal(new[] { "Add", "Delete" }, images.Images.Keys.OrderBy(k => k));
                 Assert.Equal(Color.FromArgb(0, 0, 255), ((Bitmap)images.Images["Delete"]).GetPixel(8, 8));
@@ -160,7 +160,7 @@ namespace DevExpress.Design.Tests
             {
                 var images = (ImageCollection)host.Add(typeof(ImageCollection));
                 string said = null;
-                DialogSteps.Answer(() => Verb(host, images, "From Project Resources..."), form => { if (form.Text == "Information") said = form.Text; form.Close(); });
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, images, "From Project Resources..."), form => { if (form.Text == "Information") said = form.Text; form.Close(); });
 
                 Assert.Equal("Information", said);
                 Assert.Equal(0, images.Images.Count);
@@ -218,17 +218,6 @@ namespace DevExpress.Design.Tests
                 });
                 return result;
             }
-        }
-
-        /// <summary>
-        /// The smart-tag item (and verb) of that text, run as the designer runs it: its action list's method (Mono's
-        /// DesignerActionMethodItem.Invoke is not implemented).
-        /// </summary>
-        static void Verb(ExampleHost host, IComponent component, string text)
-        {
-            var run = host.ActionLists(component).Cast<DesignerActionList>()
-                .SelectMany(l => l.GetSortedActionItems().OfType<DesignerActionMethodItem>().Where(i => i.DisplayName == text).Select(i => new { l, i })).Single();
-            run.l.GetType().GetMethod(run.i.MemberName, System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(run.l, null);
         }
 
         /// <summary>The node of that text in the referenced assemblies' tree is checked (and what is under it), then OK.</summary>

@@ -1,7 +1,6 @@
 using System.ComponentModel;
 using System.ComponentModel.Design;
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
 using DesignerExample;
 using DevExpress.Data;
@@ -18,15 +17,6 @@ namespace DevExpress.Design.Tests
     /// </summary>
     public class SmartTagTests
     {
-        /// <summary>Runs the item's method on its list as DesignerActionMethodItem.Invoke does (Mono's throws).</summary>
-        static void Invoke(ExampleHost host, IComponent component, string displayName)
-        {
-            var found = host.ActionLists(component).Cast<DesignerActionList>()
-                .SelectMany(l => l.GetSortedActionItems().OfType<DesignerActionMethodItem>().Select(i => new { l, i }))
-                .Single(x => x.i.DisplayName == displayName);
-            found.l.GetType().GetMethod(found.i.MemberName, BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance).Invoke(found.l, null);
-        }
-
         [Fact]
         public void AnItemOfTheSmartTagPanelChangesTheComponent()
         {
@@ -62,7 +52,7 @@ namespace DevExpress.Design.Tests
                 // Host.Add would go on to InitializeNewComponent, which Mono's ControlDesigner lacks (README).
                 var separator = (SeparatorControl)host.Host.CreateComponent(typeof(SeparatorControl));
                 object shown = null;
-                DialogSteps.Answer(() => Invoke(host, separator, "All Properties..."), form =>
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, separator, "All Properties..."), form =>
                 {
                     var grid = DialogSteps.Find<PropertyGrid>(form);
                     shown = grid.SelectedObject;
