@@ -30,7 +30,7 @@ namespace DevExpress.Design.Tests
                 var manager = (TransitionManager)host.Add(typeof(TransitionManager));
                 var list = host.ActionLists(manager).OfType<TransitionControlDesignerActionList>().Single();
 
-                DialogSteps.Answer(() => Step(list.EditTransitions), form =>
+                DialogSteps.Answer(list.EditTransitions, form =>
                 {
                     DialogSteps.Find<Button>(form, "Add").PerformClick();
                     DialogSteps.Find<Button>(form, "Add").PerformClick();
@@ -72,7 +72,7 @@ namespace DevExpress.Design.Tests
                     new BehaviorWrapper(typeof(ScrollAnnotationsBehavior), new ScrollAnnotationsBehaviorProperties(), null, true, manager, true, null),
                 };
 
-                Step(() => behaviors.SetValue(manager, wrappers));
+                behaviors.SetValue(manager, wrappers);
 
                 var attached = Assert.Single(manager.GetAllBehaviors());
                 Assert.IsType<PersistenceBehavior>(attached);
@@ -123,14 +123,6 @@ namespace DevExpress.Design.Tests
                 Assert.False(tools.GetToolSupported(new ToolboxItem(typeof(XtraForm))));
                 Assert.False(tools.GetToolSupported(new ToolboxItem(typeof(MainMenu))));
             }
-        }
-
-        /// <summary>A designer step; the change it sends stops, after the change, where Mono lacks the serializers'
-        /// ComponentCache (README, "006 under Mono").</summary>
-        static void Step(Action step)
-        {
-            try { step(); }
-            catch (TypeInitializationException e) when (ExampleHost.MonoGap(e)) { }
         }
     }
 }
