@@ -35,14 +35,6 @@ namespace DevExpress.Design.Tests
         static void SetSetting(object wrapper, string name, object value)
             => TypeDescriptor.GetConverter(wrapper).GetProperties(wrapper)[name].SetValue(wrapper, value);
 
-        static TablePanel AddTablePanel(ExampleHost host)
-        {
-            // Mono's ControlDesigner lacks InheritanceAttribute, where the TablePanel designer's Initialize stops (README);
-            // the panel is on the surface all the same.
-            try { host.Add(typeof(TablePanel)); } catch (NotImplementedException) { }
-            return host.Host.Container.Components.OfType<TablePanel>().Single();
-        }
-
         [Fact]
         public void BehaviorsAddedEditedAndRemovedOnTheManagerAreAttachedToTheirTargets()
         {
@@ -159,7 +151,7 @@ namespace DevExpress.Design.Tests
         {
             using (var host = new ExampleHost(typeof(Form)))
             {
-                var panel = AddTablePanel(host);
+                var panel = (TablePanel)host.Add(typeof(TablePanel));
                 int rowsWhileOpen = 0;
                 bool cancelShown = true;
                 Edit(host, panel, "Rows", form =>
@@ -186,7 +178,7 @@ namespace DevExpress.Design.Tests
         {
             using (var host = new ExampleHost(typeof(Form)))
             {
-                var panel = AddTablePanel(host);
+                var panel = (TablePanel)host.Add(typeof(TablePanel));
                 Edit(host, panel, "Columns", form =>
                 {
                     var content = form.ContentControl;

@@ -49,8 +49,7 @@ namespace DevExpress.Design.Tests
         {
             using (var host = new ExampleHost(typeof(Form)))
             {
-                // Host.Add would go on to InitializeNewComponent, which Mono's ControlDesigner lacks (README).
-                var separator = (SeparatorControl)host.Host.CreateComponent(typeof(SeparatorControl));
+                var separator = (SeparatorControl)host.Add(typeof(SeparatorControl));
                 object shown = null;
                 DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, separator, "All Properties..."), form =>
                 {
@@ -70,7 +69,7 @@ namespace DevExpress.Design.Tests
         {
             using (var host = new ExampleHost(typeof(Form)))
             {
-                var separator = host.Host.CreateComponent(typeof(SeparatorControl));
+                var separator = host.Add(typeof(SeparatorControl));
                 var source = host.Add(typeof(ComparativeSource));
                 string[] Items(IComponent c) => host.ActionLists(c).Cast<DesignerActionList>().SelectMany(l => l.GetSortedActionItems().Cast<DesignerActionItem>()).Select(i => i.DisplayName).ToArray();
 
