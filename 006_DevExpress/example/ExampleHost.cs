@@ -88,8 +88,8 @@ namespace DesignerExample
         }
 
         /// <summary>The context the property grid hands a property's converter (Name.Property: a property of a property's
-        /// value, as the grid expands it).</summary>
-        public ITypeDescriptorContext Context(IComponent component, string property)
+        /// value, as the grid expands it); the object may be off the surface (an item of a collection editor's grid).</summary>
+        public ITypeDescriptorContext Context(object component, string property)
         {
             object instance = component;
             var names = property.Split('.');

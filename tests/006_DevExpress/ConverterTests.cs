@@ -109,7 +109,7 @@ namespace DevExpress.Design.Tests
                 Assert.Equal(new[] { "Annotations", "Target" }, TypeDescriptor.GetConverter(wrapper).GetProperties(wrapper).Cast<PropertyDescriptor>().Select(p => p.Name));
                 Assert.Throws<NotSupportedException>(() => TypeDescriptor.GetConverter(wrapper).ConvertTo(manager, typeof(string)));
 
-                var context = new EditContextOf(host, wrapper, "Target");
+                var context = host.Context(wrapper, "Target");
                 Assert.Equal(new[] { "dataGridView1", "listBox1" }, Values(context));
                 Assert.Same(list, FromText(context, "listBox1"));
                 Assert.Null(FromText(context, "None"));
@@ -149,7 +149,7 @@ namespace DevExpress.Design.Tests
 
                 Assert.Equal(new[] { "(none)", "button1", "form1" }, Values(context).OrderBy(v => v));
                 Assert.Same(button, FromText(context, "button1"));
-                Assert.Equal(new[] { "(none)", "flyoutPanel1", "flyoutPanel2" }, Values(new EditContextOf(host, new FlyoutHolder(), "Flyout")).Where(v => v != "").OrderBy(v => v));
+                Assert.Equal(new[] { "(none)", "flyoutPanel1", "flyoutPanel2" }, Values(host.Context(new FlyoutHolder(), "Flyout")).Where(v => v != "").OrderBy(v => v));
             }
         }
 
@@ -215,7 +215,7 @@ namespace DevExpress.Design.Tests
                 var source = (DevExpress.Data.VirtualServerModeSource)host.Add(typeof(DevExpress.Data.VirtualServerModeSource));
                 var list = host.ActionLists(source).Cast<System.ComponentModel.Design.DesignerActionList>().OfType<VirtualServerModeSourceDesigner.VirtualServerModeSourceActionList>().Single();
 
-                var context = new EditContextOf(host, list, "RowType");
+                var context = host.Context(list, "RowType");
                 Assert.Contains("DevExpress.Design.Tests.Model.Customer", Values(context));
                 Assert.Equal(typeof(Model.Customer), FromText(context, "DevExpress.Design.Tests.Model.Customer"));
                 Assert.Equal("DevExpress.Design.Tests.Model.Customer", ToText(context, typeof(Model.Customer)));
@@ -227,20 +227,6 @@ namespace DevExpress.Design.Tests
         class FlyoutHolder : Component
         {
             public DevExpress.Utils.FlyoutPanel Flyout { get; set; }
-        }
-
-        /// <summary>The property grid's context for an object that is not a component of the surface (an item the
-        /// collection editor shows, a component of our own).</summary>
-        sealed class EditContextOf : ITypeDescriptorContext
-        {
-            readonly ExampleHost host;
-            public EditContextOf(ExampleHost host, object instance, string property) { this.host = host; Instance = instance; PropertyDescriptor = TypeDescriptor.GetProperties(instance)[property]; }
-            public IContainer Container => host.ComponentContainer;
-            public object Instance { get; }
-            public PropertyDescriptor PropertyDescriptor { get; }
-            public object GetService(Type serviceType) => host.GetService(serviceType);
-            public bool OnComponentChanging() => true;
-            public void OnComponentChanged() { }
         }
     }
 }
