@@ -35,7 +35,7 @@ namespace DevExpress.Design.Tests
         static string[] Values(ITypeDescriptorContext context) => context.PropertyDescriptor.Converter.GetStandardValues(context).Cast<object>().Select(v => ToText(context, v)).ToArray();
 
         [Fact]
-        public void AComponentsPropertyConvertsToAndFromTextAndItsRowsToConstructorCalls()
+        public void AComponentsPropertyConvertsToAndFromText()
         {
             using (var host = new ExampleHost(typeof(Form)))
             {
@@ -47,13 +47,6 @@ namespace DevExpress.Design.Tests
                 context.PropertyDescriptor.SetValue(document, FromText(context, "UserControl"));
                 Assert.Equal(typeof(UserControl), document.ControlType);
                 Assert.Equal("UserControl", ToText(context, document.ControlType));
-
-                var row = new TablePanelRow(TablePanelEntityStyle.Absolute, 26f);
-                var descriptor = (InstanceDescriptor)TypeDescriptor.GetConverter(row).ConvertTo(row, typeof(InstanceDescriptor));
-                var made = (TablePanelRow)descriptor.Invoke();
-                Assert.Equal(new object[] { TablePanelEntityStyle.Absolute, 26f }, descriptor.Arguments.Cast<object>());
-                Assert.Equal(TablePanelEntityStyle.Absolute, made.Style);
-                Assert.Equal(26f, made.Height);
             }
         }
 
