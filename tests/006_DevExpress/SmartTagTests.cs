@@ -45,13 +45,14 @@ namespace DevExpress.Design.Tests
         }
 
         [Fact]
-        public void AllPropertiesOpensThePropertiesEditorWhoseGridChangesTheControl()
+        public void AControlsAllPropertiesOpensThePropertiesEditorWhoseGridChangesItAndAComponentsSmartTagHasNone()
         {
             using (var host = new ExampleHost(typeof(Form)))
             {
                 var separator = (SeparatorControl)host.Add(typeof(SeparatorControl));
+                var source = host.Add(typeof(ComparativeSource));
                 object shown = null;
-                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, separator, "All Properties..."), form =>
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, separator, PropertiesEditorActionList.ActionName), form =>
                 {
                     var grid = DialogSteps.Find<PropertyGrid>(form);
                     shown = grid.SelectedObject;
@@ -61,20 +62,7 @@ namespace DevExpress.Design.Tests
 
                 Assert.Same(separator, shown);
                 Assert.Equal(3, separator.LineThickness);
-            }
-        }
-
-        [Fact]
-        public void OnlyDesignersThatLetThePropertiesEditorOpenOfferAllProperties()
-        {
-            using (var host = new ExampleHost(typeof(Form)))
-            {
-                var separator = host.Add(typeof(SeparatorControl));
-                var source = host.Add(typeof(ComparativeSource));
-                string[] Items(IComponent c) => host.ActionLists(c).Cast<DesignerActionList>().SelectMany(l => l.GetSortedActionItems().Cast<DesignerActionItem>()).Select(i => i.DisplayName).ToArray();
-
-                Assert.Contains(PropertiesEditorActionList.ActionName, Items(separator)); // a control designer
-                Assert.DoesNotContain(PropertiesEditorActionList.ActionName, Items(source)); // a component designer
+                Assert.DoesNotContain(host.ActionLists(source).Cast<DesignerActionList>().SelectMany(l => l.GetSortedActionItems().Cast<DesignerActionItem>()), i => i.DisplayName == PropertiesEditorActionList.ActionName);
             }
         }
     }
