@@ -178,7 +178,7 @@ namespace DevExpress.Design.Tests
         {
             // Reading and writing the JSON goes through Newtonsoft.Json by reflection, whose enum-typed members Mono
             // will not bind to 006's own enums (README): here, the project side of the job.
-            string folder = NewProjectFolder();
+            string folder = ProjectImageTests.NewProject(resx: false);
             var project = Ide.OpenFolder(folder);
             try
             {
@@ -206,7 +206,7 @@ namespace DevExpress.Design.Tests
                 Assert.Empty(new NetCoreConnectionStringsProvider(null).GetConnections());
                 Assert.Throws<InvalidOperationException>(() => new NetCoreConnectionStringsProvider(host).AddConnectionString("Plant", "Data Source=127.0.0.1"));
 
-                string folder = NewProjectFolder();
+                string folder = ProjectImageTests.NewProject(resx: false);
                 string path = Path.Combine(folder, "appsettings.json");
                 File.WriteAllText(path, "{\n  \"ConnectionStrings\": { \"Plant\": \"Data Source=127.0.0.1\" }\n}");
                 File.SetAttributes(path, FileAttributes.ReadOnly);
@@ -217,14 +217,6 @@ namespace DevExpress.Design.Tests
                 }
                 finally { Ide.CurrentDTE.CloseFolder(project); File.SetAttributes(path, FileAttributes.Normal); Directory.Delete(folder, true); }
             }
-        }
-
-        static string NewProjectFolder()
-        {
-            string folder = Path.Combine(Path.GetTempPath(), "j6-" + Guid.NewGuid().ToString("N"));
-            Directory.CreateDirectory(folder);
-            File.WriteAllText(Path.Combine(folder, "Hire.csproj"), "<Project Sdk=\"Microsoft.NET.Sdk\" />");
-            return folder;
         }
 
         /// <summary>A smart-tag property item set, as the smart-tag panel sets it.</summary>

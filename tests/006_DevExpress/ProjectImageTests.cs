@@ -259,7 +259,7 @@ namespace DevExpress.Design.Tests
         /// string (and, where asked, the images); where asked, lib/ShopIcons.dll holding two images and two SVG images,
         /// referenced by the project.
         /// </summary>
-        static string NewProject(bool resx = true, bool imagesInResx = false, bool library = false)
+        internal static string NewProject(bool resx = true, bool imagesInResx = false, bool library = false)
         {
             string folder = Path.Combine(Path.GetTempPath(), "j4-" + Guid.NewGuid().ToString("N"), "Shop");
             Directory.CreateDirectory(Path.Combine(folder, "Images"));
