@@ -24,8 +24,7 @@ namespace DevExpress.Design.Tests
         {
             DesignTimeTools.IsDesignMode = true; // as the example's start sets it: the editors open their designer dialogs
             Directory.CreateDirectory(folder);
-            foreach (var c in new[] { Color.Red, Color.Green, Color.Blue })
-                using (var b = new Bitmap(16, 16)) { using (var g = Graphics.FromImage(b)) g.Clear(c); b.Save(File(c.Name.ToLower() + ".png")); }
+            foreach (var c in new[] { Color.Red, Color.Green, Color.Blue }) ProjectImageTests.Save(File(c.Name.ToLower() + ".png"), c);
             System.IO.File.WriteAllText(File("broken.png"), "no image");
             System.IO.File.WriteAllText(File("dot.svg"), "<svg xmlns=\"http://www.w3.org/2000/svg\" width=\"16\" height=\"16\"><circle cx=\"8\" cy=\"8\" r=\"6\"/></svg>");
             System.IO.File.WriteAllText(File("bad.svg"), "<notsvg/>");

@@ -283,7 +283,8 @@ namespace DevExpress.Design.Tests
             return folder;
         }
 
-        static void Save(string path, Color color)
+        /// <summary>A 16 x 16 PNG of one colour.</summary>
+        internal static void Save(string path, Color color)
         {
             using (var bitmap = new Bitmap(16, 16))
             {
