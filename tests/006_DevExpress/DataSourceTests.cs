@@ -82,9 +82,9 @@ namespace DevExpress.Design.Tests
 
                 source.Properties = "Id;Code";
                 Assert.Contains("ClearProperties", Items(host, source));
-                DialogSteps.Answer(() => Invoke(host, source, "ClearProperties"), form => DialogSteps.Find<Button>(form, "No").PerformClick());
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, source, "ClearProperties"), form => DialogSteps.Find<Button>(form, "No").PerformClick());
                 Assert.Equal("Id;Code", source.Properties);
-                DialogSteps.Answer(() => Invoke(host, source, "ClearProperties"), form => DialogSteps.Find<Button>(form, "Yes").PerformClick());
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, source, "ClearProperties"), form => DialogSteps.Find<Button>(form, "Yes").PerformClick());
                 Assert.Equal("", source.Properties);
             }
         }
@@ -118,7 +118,7 @@ namespace DevExpress.Design.Tests
             using (var host = new ExampleHost(typeof(Form)))
             {
                 var source = (UnboundSource)host.Add(typeof(UnboundSource));
-                DialogSteps.Answer(() => Invoke(host, source, "EditProperties"), form =>
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, source, "EditProperties"), form =>
                 {
                     DialogSteps.Find<Button>(form, "Add").PerformClick();
                     DialogSteps.Find<Button>(form, "Add").PerformClick();
@@ -178,7 +178,7 @@ namespace DevExpress.Design.Tests
         {
             // Reading and writing the JSON goes through Newtonsoft.Json by reflection, whose enum-typed members Mono
             // will not bind to 006's own enums (README): here, the project side of the job.
-            string folder = NewProjectFolder();
+            string folder = ProjectImageTests.NewProject(resx: false);
             var project = Ide.OpenFolder(folder);
             try
             {
@@ -206,7 +206,7 @@ namespace DevExpress.Design.Tests
                 Assert.Empty(new NetCoreConnectionStringsProvider(null).GetConnections());
                 Assert.Throws<InvalidOperationException>(() => new NetCoreConnectionStringsProvider(host).AddConnectionString("Plant", "Data Source=127.0.0.1"));
 
-                string folder = NewProjectFolder();
+                string folder = ProjectImageTests.NewProject(resx: false);
                 string path = Path.Combine(folder, "appsettings.json");
                 File.WriteAllText(path, "{\n  \"ConnectionStrings\": { \"Plant\": \"Data Source=127.0.0.1\" }\n}");
                 File.SetAttributes(path, FileAttributes.ReadOnly);
@@ -219,14 +219,6 @@ namespace DevExpress.Design.Tests
             }
         }
 
-        static string NewProjectFolder()
-        {
-            string folder = Path.Combine(Path.GetTempPath(), "j6-" + Guid.NewGuid().ToString("N"));
-            Directory.CreateDirectory(folder);
-            File.WriteAllText(Path.Combine(folder, "Hire.csproj"), "<Project Sdk=\"Microsoft.NET.Sdk\" />");
-            return folder;
-        }
-
         /// <summary>A smart-tag property item set, as the smart-tag panel sets it.</summary>
         static void SetSmartTag(ExampleHost host, IComponent component, string member, object value)
         {
@@ -237,12 +229,5 @@ namespace DevExpress.Design.Tests
         static string[] Items(ExampleHost host, IComponent component)
             => host.ActionLists(component).Cast<DesignerActionList>().SelectMany(l => l.GetSortedActionItems().Cast<DesignerActionItem>())
                 .Select(i => (i as DesignerActionMethodItem)?.MemberName ?? (i as DesignerActionPropertyItem)?.MemberName).ToArray();
-
-        /// <summary>A smart-tag method item run, as the panel runs it (Mono's DesignerActionMethodItem.Invoke is not implemented).</summary>
-        static void Invoke(ExampleHost host, IComponent component, string member)
-        {
-            var list = host.ActionLists(component).Cast<DesignerActionList>().First(l => l.GetSortedActionItems().Cast<DesignerActionItem>().OfType<DesignerActionMethodItem>().Any(i => i.MemberName == member));
-            list.GetType().GetMethod(member).Invoke(list, null);
-        }
     }
 }

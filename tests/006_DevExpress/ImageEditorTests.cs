@@ -24,8 +24,7 @@ namespace DevExpress.Design.Tests
         {
             DesignTimeTools.IsDesignMode = true; // as the example's start sets it: the editors open their designer dialogs
             Directory.CreateDirectory(folder);
-            foreach (var c in new[] { Color.Red, Color.Green, Color.Blue })
-                using (var b = new Bitmap(16, 16)) { using (var g = Graphics.FromImage(b)) g.Clear(c); b.Save(File(c.Name.ToLower() + ".png")); }
+            foreach (var c in new[] { Color.Red, Color.Green, Color.Blue }) ProjectImageTests.Save(File(c.Name.ToLower() + ".png"), c);
             System.IO.File.WriteAllText(File("broken.png"), "no image");
             System.IO.File.WriteAllText(File("dot.svg"), "<svg xmlns=\"http://www.w3.org/2000/svg\" width=\"16\" height=\"16\"><circle cx=\"8\" cy=\"8\" r=\"6\"/></svg>");
             System.IO.File.WriteAllText(File("bad.svg"), "<notsvg/>");
@@ -37,23 +36,10 @@ namespace DevExpress.Design.Tests
         /// drawn its thumbnails: Open stops their thread, which waits for the dialog's thread).</summary>
         static void Pick(Form fileDialog, params string[] files)
         {
-            for (int i = 0; i < 40; i++) { Application.DoEvents(); System.Threading.Thread.Sleep(25); }
+            DialogSteps.Pump(1000);
             DialogSteps.All(fileDialog).OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = string.Join(" ", files.Select(f => "\"" + f + "\""));
             DialogSteps.Find<Button>(fileDialog, "Open").PerformClick();
         }
-        /// <summary>DialogSteps.Answer; a step that fails closes its dialog and fails the test.</summary>
-        static void Answer(Action open, Action<Form> answer)
-        {
-            Exception failure = null;
-            DialogSteps.Answer(open, form =>
-            {
-                try { answer(form); }
-                catch (Exception e) { failure = failure ?? e; form.DialogResult = DialogResult.Cancel; }
-            });
-            if (failure != null) throw new Exception("A dialog step failed", failure);
-        }
-        /// <summary>A click on the button (PerformClick does nothing for a button that takes no focus).</summary>
-        static void Click(Button button) => typeof(Button).GetMethod("OnClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(button, new object[] { EventArgs.Empty });
         static bool IsFileDialog(Form form) => form.GetType().DeclaringType == typeof(CommonDialog) && DialogSteps.All(form).OfType<ComboBox>().Any();
 
         [Fact]
@@ -67,7 +53,7 @@ namespace DevExpress.Design.Tests
                 var actions = host.ActionLists(images).OfType<ImageCollectionActionListCore>().Single();
 
                 // "Edit Images...": the collection editor of Images; a broken file among the chosen ones is left out.
-                Answer(actions.OnEditImages, form =>
+                DialogSteps.Answer(actions.OnEditImages, form =>
                 {
                     if (IsFileDialog(form)) Pick(form, File("blue.png"), File("broken.png"), File("red.png"));
                     if (!(form is DXCollectionEditorBase.DXCollectionEditorBaseForm editor)) return;
@@ -88,7 +74,7 @@ namespace DevExpress.Design.Tests
             using (var host = new ExampleHost(typeof(Form)))
             {
                 var images = (DPIAwareImageCollection)host.Add(typeof(DPIAwareImageCollection));
-                Answer(() => host.Edit(images, "Images"), form =>
+                DialogSteps.Answer(() => host.Edit(images, "Images"), form =>
                 {
                     if (IsFileDialog(form)) Pick(form, File("green.png"), File("red.png"));
                     if (!(form is DPIAwareImageCollectionEditorForm editor)) return;
@@ -108,13 +94,13 @@ namespace DevExpress.Design.Tests
             using (var host = new ExampleHost(typeof(Form)))
             {
                 var button = (SimpleButton)host.Add(typeof(SimpleButton));
-                Answer(() => host.Edit(button, "ImageOptions"), form =>
+                DialogSteps.Answer(() => host.Edit(button, "ImageOptions"), form =>
                 {
                     if (IsFileDialog(form)) Pick(form, File("green.png"));
                     if (!(form is ImageOptionsEditorForm editor)) return;
                     editor.TabControl.SelectedTabPageIndex = 0;
-                    Click(DialogSteps.Find<SimpleButton>(editor, "Import..."));
-                    Click(DialogSteps.All(editor).OfType<SimpleButton>().First(b => b.DialogResult == DialogResult.OK));
+                    DialogSteps.Click(DialogSteps.Find<SimpleButton>(editor, "Import..."));
+                    DialogSteps.Click(DialogSteps.All(editor).OfType<SimpleButton>().First(b => b.DialogResult == DialogResult.OK));
                 });
                 Assert.Null(button.ImageOptions.SvgImage);
                 Assert.Equal(Color.Green.ToArgb(), ((Bitmap)button.ImageOptions.Image).GetPixel(8, 8).ToArgb());
@@ -129,7 +115,7 @@ namespace DevExpress.Design.Tests
                 var picture = (PictureEdit)host.Add(typeof(PictureEdit));
                 var files = new Queue<string>(new[] { File("bad.svg"), File("dot.svg") });
                 var refusals = new List<string>();
-                Answer(() => host.Edit(picture, "SvgImage"), form =>
+                DialogSteps.Answer(() => host.Edit(picture, "SvgImage"), form =>
                 {
                     if (IsFileDialog(form)) Pick(form, files.Dequeue());
                     if (form.Text == "Import")
@@ -139,9 +125,9 @@ namespace DevExpress.Design.Tests
                     }
                     if (!(form is ImageEditorFormBase editor)) return;
                     editor.TabControl.SelectedTabPageIndex = 0;
-                    Click(DialogSteps.Find<SimpleButton>(editor, "Import..."));
-                    Click(DialogSteps.Find<SimpleButton>(editor, "Import..."));
-                    Click(DialogSteps.All(editor).OfType<SimpleButton>().First(b => b.DialogResult == DialogResult.OK));
+                    DialogSteps.Click(DialogSteps.Find<SimpleButton>(editor, "Import..."));
+                    DialogSteps.Click(DialogSteps.Find<SimpleButton>(editor, "Import..."));
+                    DialogSteps.Click(DialogSteps.All(editor).OfType<SimpleButton>().First(b => b.DialogResult == DialogResult.OK));
                 });
                 Assert.Single(refusals);
                 Assert.Contains("circle", Assert.IsType<SvgImage>(picture.SvgImage).Text);
@@ -175,7 +161,7 @@ namespace DevExpress.Design.Tests
                     var transactions = new List<bool>();
                     ((IComponentChangeService)host.GetService(typeof(IComponentChangeService))).ComponentChanged += (s, e) => changed.Add(e.Component);
                     host.Host.TransactionClosed += (s, e) => transactions.Add(e.TransactionCommitted);
-                    Answer(() => Assert.Same(box, host.EditComponent(box)), form =>
+                    DialogSteps.Answer(() => Assert.Same(box, host.EditComponent(box)), form =>
                     {
                         if (!(form is DevExpress.XtraVerticalGrid.SvgImageBoxCustomizationForm customization)) return;
                         Assert.Same(box, DialogSteps.Find<PropertyGrid>(customization).SelectedObject);

@@ -68,7 +68,7 @@ namespace DevExpress.Design.Tests
             {
                 picker.Tab("SVG");
                 var gallery = (DevExpress.XtraBars.Ribbon.Gallery.GalleryControl)DialogSteps.All(picker.View).First(c => c.Name == "galleryControl");
-                WaitFor(() => gallery.Gallery.Groups.Count > 0);
+                DialogSteps.Pump(5000, () => gallery.Gallery.Groups.Count > 0);
                 Func<string[]> shown = () => gallery.Gallery.Groups.Cast<DevExpress.XtraBars.Ribbon.GalleryItemGroup>().Where(g => g.Visible).Select(g => g.Caption).ToArray();
                 Assert.Equal(new[] { "Actions", "Edit" }, gallery.Gallery.Groups.Cast<DevExpress.XtraBars.Ribbon.GalleryItemGroup>().Select(g => g.Caption));
                 Assert.Equal(new[] { "add.svg", "remove.svg" }, gallery.Gallery.Groups[0].Items.Select(i => i.Caption));
@@ -97,8 +97,8 @@ namespace DevExpress.Design.Tests
                 var images = (ImageCollection)host.Add(typeof(ImageCollection));
                 var vector = (SvgImageCollection)host.Add(typeof(SvgImageCollection));
 
-                DialogSteps.Answer(() => Verb(host, images, "From Referenced Assemblies..."), form => Check(form, "Icons"));
-                DialogSteps.Answer(() => Verb(host, vector, "From Referenced Assemblies..."), form => Check(form, "Vector"));
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, images, "From Referenced Assemblies..."), form => Check(form, "Icons"));
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, vector, "From Referenced Assemblies..."), form => Check(form, "Vector"));
 
                 Assert.Equal(new[] { "ShopIcons.Icons.Add", "ShopIcons.Icons.Delete" }, images.Images.Keys.OrderBy(k => k));
                 Assert.Equal(Color.FromArgb(255, 0, 0), ((Bitmap)images.Images["ShopIcons.Icons.Add"]).GetPixel(8, 8));
@@ -114,9 +114,9 @@ namespace DevExpress.Design.Tests
             using (var host = new ExampleHost(typeof(Form)))
             {
                 var images = (ImageCollection)host.Add(typeof(ImageCollection));
-                DialogSteps.Answer(() => Verb(host, images, "From Referenced Assemblies..."), form => Check(form, "Add.png"));
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, images, "From Referenced Assemblies..."), form => Check(form, "Add.png"));
                 string[] offered = null;
-                DialogSteps.Answer(() => Verb(host, images, "From Referenced Assemblies..."), form =>
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, images, "From Referenced Assemblies..."), form =>
                 {
                     offered = Nodes(DialogSteps.Find<TreeView>(form).Nodes).Select(n => n.Text).ToArray();
                     Check(form, "Delete.png");
@@ -131,7 +131,7 @@ namespace DevExpress.Design.Tests
             {
                 var images = (ImageCollection)host.Add(typeof(ImageCollection));
                 string warning = null;
-                DialogSteps.Answer(() => Verb(host, images, "From Referenced Assemblies..."), form => { if (form.Text == "Warning") warning = form.Text; form.Close(); });
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, images, "From Referenced Assemblies..."), form => { if (form.Text == "Warning") warning = form.Text; form.Close(); });
 
                 Assert.Equal("Warning", warning);
                 Assert.Equal(0, images.Images.Count);
@@ -147,8 +147,8 @@ namespace DevExpress.Design.Tests
                 var images = (ImageCollection)host.Add(typeof(ImageCollection));
                 var vector = (SvgImageCollection)host.Add(typeof(SvgImageCollection));
 
-                DialogSteps.Answer(() => Verb(host, images, "From Project Resources..."), form => PickResources(form, 0, 1));
-                DialogSteps.Answer(() => Verb(host, vector, "From Project Resources..."), form => PickResources(form, 0));
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, images, "From Project Resources..."), form => PickResources(form, 0, 1));
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, vector, "From Project Resources..."), form => PickResources(form, 0));
 
                 Assert.Equal(new[] { "Add", "Delete" }, images.Images.Keys.OrderBy(k => k));
                 Assert.Equal(Color.FromArgb(0, 0, 255), ((Bitmap)images.Images["Delete"]).GetPixel(8, 8));
@@ -160,7 +160,7 @@ namespace DevExpress.Design.Tests
             {
                 var images = (ImageCollection)host.Add(typeof(ImageCollection));
                 string said = null;
-                DialogSteps.Answer(() => Verb(host, images, "From Project Resources..."), form => { if (form.Text == "Information") said = form.Text; form.Close(); });
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, images, "From Project Resources..."), form => { if (form.Text == "Information") said = form.Text; form.Close(); });
 
                 Assert.Equal("Information", said);
                 Assert.Equal(0, images.Images.Count);
@@ -220,17 +220,6 @@ namespace DevExpress.Design.Tests
             }
         }
 
-        /// <summary>
-        /// The smart-tag item (and verb) of that text, run as the designer runs it: its action list's method (Mono's
-        /// DesignerActionMethodItem.Invoke is not implemented).
-        /// </summary>
-        static void Verb(ExampleHost host, IComponent component, string text)
-        {
-            var run = host.ActionLists(component).Cast<DesignerActionList>()
-                .SelectMany(l => l.GetSortedActionItems().OfType<DesignerActionMethodItem>().Where(i => i.DisplayName == text).Select(i => new { l, i })).Single();
-            run.l.GetType().GetMethod(run.i.MemberName, System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(run.l, null);
-        }
-
         /// <summary>The node of that text in the referenced assemblies' tree is checked (and what is under it), then OK.</summary>
         static void Check(Form form, string text)
         {
@@ -252,9 +241,8 @@ namespace DevExpress.Design.Tests
         static void Ok(Form form)
         {
             var ok = DialogSteps.All(form).OfType<Button>().First(b => b.Text == "OK" && b.Visible);
-            WaitFor(() => ok.Enabled);
-            // Clicked as the mouse clicks it (PerformClick skips a button that takes no focus, as the picker's do).
-            typeof(Button).GetMethod("OnClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(ok, new object[] { EventArgs.Empty });
+            DialogSteps.Pump(5000, () => ok.Enabled);
+            DialogSteps.Click(ok); // the picker's buttons take no focus
         }
 
         static System.Collections.Generic.IEnumerable<TreeNode> Nodes(TreeNodeCollection nodes)
@@ -266,17 +254,12 @@ namespace DevExpress.Design.Tests
                 return reader.Cast<DictionaryEntry>().Select(e => (ResXDataNode)e.Value).ToList();
         }
 
-        static void WaitFor(Func<bool> done)
-        {
-            for (int i = 0; i < 100 && !done(); i++) { Application.DoEvents(); System.Threading.Thread.Sleep(50); }
-        }
-
         /// <summary>
         /// A project folder: Images/Add.png (red) and Delete.png (blue) and Star.svg, Shop.csproj, Properties/Resources.resx with a
         /// string (and, where asked, the images); where asked, lib/ShopIcons.dll holding two images and two SVG images,
         /// referenced by the project.
         /// </summary>
-        static string NewProject(bool resx = true, bool imagesInResx = false, bool library = false)
+        internal static string NewProject(bool resx = true, bool imagesInResx = false, bool library = false)
         {
             string folder = Path.Combine(Path.GetTempPath(), "j4-" + Guid.NewGuid().ToString("N"), "Shop");
             Directory.CreateDirectory(Path.Combine(folder, "Images"));
@@ -300,7 +283,8 @@ namespace DevExpress.Design.Tests
             return folder;
         }
 
-        static void Save(string path, Color color)
+        /// <summary>A 16 x 16 PNG of one colour.</summary>
+        internal static void Save(string path, Color color)
         {
             using (var bitmap = new Bitmap(16, 16))
             {

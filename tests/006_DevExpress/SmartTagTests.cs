@@ -1,7 +1,6 @@
 using System.ComponentModel;
 using System.ComponentModel.Design;
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
 using DesignerExample;
 using DevExpress.Data;
@@ -18,15 +17,6 @@ namespace DevExpress.Design.Tests
     /// </summary>
     public class SmartTagTests
     {
-        /// <summary>Runs the item's method on its list as DesignerActionMethodItem.Invoke does (Mono's throws).</summary>
-        static void Invoke(ExampleHost host, IComponent component, string displayName)
-        {
-            var found = host.ActionLists(component).Cast<DesignerActionList>()
-                .SelectMany(l => l.GetSortedActionItems().OfType<DesignerActionMethodItem>().Select(i => new { l, i }))
-                .Single(x => x.i.DisplayName == displayName);
-            found.l.GetType().GetMethod(found.i.MemberName, BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance).Invoke(found.l, null);
-        }
-
         [Fact]
         public void AnItemOfTheSmartTagPanelChangesTheComponent()
         {
@@ -55,14 +45,14 @@ namespace DevExpress.Design.Tests
         }
 
         [Fact]
-        public void AllPropertiesOpensThePropertiesEditorWhoseGridChangesTheControl()
+        public void AControlsAllPropertiesOpensThePropertiesEditorWhoseGridChangesItAndAComponentsSmartTagHasNone()
         {
             using (var host = new ExampleHost(typeof(Form)))
             {
-                // Host.Add would go on to InitializeNewComponent, which Mono's ControlDesigner lacks (README).
-                var separator = (SeparatorControl)host.Host.CreateComponent(typeof(SeparatorControl));
+                var separator = (SeparatorControl)host.Add(typeof(SeparatorControl));
+                var source = host.Add(typeof(ComparativeSource));
                 object shown = null;
-                DialogSteps.Answer(() => Invoke(host, separator, "All Properties..."), form =>
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, separator, PropertiesEditorActionList.ActionName), form =>
                 {
                     var grid = DialogSteps.Find<PropertyGrid>(form);
                     shown = grid.SelectedObject;
@@ -72,20 +62,7 @@ namespace DevExpress.Design.Tests
 
                 Assert.Same(separator, shown);
                 Assert.Equal(3, separator.LineThickness);
-            }
-        }
-
-        [Fact]
-        public void OnlyDesignersThatLetThePropertiesEditorOpenOfferAllProperties()
-        {
-            using (var host = new ExampleHost(typeof(Form)))
-            {
-                var separator = host.Host.CreateComponent(typeof(SeparatorControl));
-                var source = host.Add(typeof(ComparativeSource));
-                string[] Items(IComponent c) => host.ActionLists(c).Cast<DesignerActionList>().SelectMany(l => l.GetSortedActionItems().Cast<DesignerActionItem>()).Select(i => i.DisplayName).ToArray();
-
-                Assert.Contains(PropertiesEditorActionList.ActionName, Items(separator)); // a control designer
-                Assert.DoesNotContain(PropertiesEditorActionList.ActionName, Items(source)); // a component designer
+                Assert.DoesNotContain(host.ActionLists(source).Cast<DesignerActionList>().SelectMany(l => l.GetSortedActionItems().Cast<DesignerActionItem>()), i => i.DisplayName == PropertiesEditorActionList.ActionName);
             }
         }
     }
