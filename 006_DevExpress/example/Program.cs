@@ -45,12 +45,14 @@ namespace DesignerExample
             {
                 using (var tools = new ExampleHost(typeof(UserControl)))
                 {
-                    // The picker works while a form or user control designer is open in the IDE: this surface is that designer.
-                    if (args[0] == "imagepicker") VisualStudioInterop.CurrentDTE.OpenDesigner(tools.Host, VisualStudioInterop.GetActiveProject(), "UserControl1");
-
-                    if (args[0] == "imagepicker") DevExpress.Utils.Design.ImagePickerAddon.DevExpressImagePicker.Show(tools);
+                    if (args[0] == "imagepicker")
+                    {
+                        // The picker works while a form or user control designer is open in the IDE: this surface is that designer.
+                        VisualStudioInterop.CurrentDTE.OpenDesigner(tools.Host, VisualStudioInterop.GetActiveProject(), "UserControl1");
+                        DevExpress.Utils.Design.ImagePickerAddon.DevExpressImagePicker.Show(tools);
+                    }
                     else DevExpress.Utils.Design.WinFormsSettingsDesigner.Show(tools);
-                    RunIdeWindows();
+                    RunToolWindow();
                 }
                 return 0;
             }
@@ -144,9 +146,7 @@ namespace DesignerExample
                 }
                 foreach (PropertyDescriptor property in TypeDescriptor.GetProperties(component).Cast<PropertyDescriptor>().Where(d => d.IsBrowsable && d.SerializationVisibility != DesignerSerializationVisibility.Hidden && d.ShouldSerializeValue(component)))
                     Console.WriteLine((component.Site?.Name ?? type.Name) + "." + property.Name + " = " + Describe(property.GetValue(component)));
-                Application.DoEvents(); // what the step left to the IDE: a tool window an editor's link asked for runs until closed
-                var toolWindow = VisualStudioInterop.CurrentDTE.Windows.Cast<IWindow>().Select(w => (w.Object as Control)?.FindForm()).FirstOrDefault(f => f != null);
-                if (toolWindow != null) Application.Run(toolWindow);
+                RunToolWindow(); // what the step left to the IDE: a tool window an editor's link asked for
             }
             return 0;
         }
@@ -182,11 +182,13 @@ namespace DesignerExample
             }
         }
 
-        /// <summary>The IDE's tool windows that a call opened, until the last is closed.</summary>
-        static void RunIdeWindows()
+        /// <summary>A tool window the IDE opened (the image picker, the project settings, one an editor's link asked for),
+        /// until it is closed.</summary>
+        static void RunToolWindow()
         {
-            var windows = Application.OpenForms.Cast<Form>().ToList();
-            if (windows.Count > 0) Application.Run(windows[0]);
+            Application.DoEvents();
+            var toolWindow = VisualStudioInterop.CurrentDTE.Windows.Cast<IWindow>().Select(w => (w.Object as Control)?.FindForm()).FirstOrDefault(f => f != null);
+            if (toolWindow != null) Application.Run(toolWindow);
         }
     }
 }
