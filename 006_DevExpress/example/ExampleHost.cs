@@ -39,7 +39,7 @@ namespace DesignerExample
         /// <summary>A run-time type by full or simple name, from the stand-in, Windows Forms or 006.</summary>
         public static Type FindType(string name)
         {
-            var assemblies = new[] { typeof(DevExpress.XtraEditors.XtraForm).Assembly, typeof(Control).Assembly, typeof(ExampleHost).Assembly, typeof(DevExpress.Utils.Design.DXCollectionEditorBase).Assembly };
+            var assemblies = new[] { typeof(DevExpress.XtraEditors.XtraForm).Assembly, typeof(Control).Assembly, typeof(DevExpress.Utils.Design.DXCollectionEditorBase).Assembly };
             return assemblies.Select(a => a.GetType(name)).FirstOrDefault(t => t != null)
                 ?? assemblies.SelectMany(LoadableTypes).FirstOrDefault(t => t.IsPublic && t.Name == name)
                 ?? throw new ArgumentException("No run-time type " + name);
@@ -104,7 +104,7 @@ namespace DesignerExample
             return editor.EditValue(new EditContext(this, component, null), this, component);
         }
 
-        /// <summary>The component's action lists: the designer's and the designer action service's.</summary>
+        /// <summary>The component's action lists, as its designer gives them.</summary>
         public DesignerActionListCollection ActionLists(IComponent component)
         {
             var lists = new DesignerActionListCollection();
