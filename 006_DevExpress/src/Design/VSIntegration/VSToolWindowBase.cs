@@ -8,7 +8,7 @@ namespace DevExpress.Design.VSIntegration {
 	/// A tool window of the IDE. The stand-in IDE has no window frames, so the frame is a plain form hosting the
 	/// window's control; while shown, the window is listed among the IDE's windows (its object is the hosted control).
 	/// </summary>
-	public abstract class VSToolWindowBase : IVSToolWindow, IDisposable {
+	public abstract class VSToolWindowBase : IVSToolWindow {
 		readonly IServiceProvider serviceProvider;
 		readonly string caption;
 		Form frame;
@@ -18,13 +18,9 @@ namespace DevExpress.Design.VSIntegration {
 		protected VSToolWindowBase(IServiceProvider servProvider, String caption, Guid toolWindowGuid, String bitmapResourceName) {
 			this.serviceProvider = servProvider;
 			this.caption = caption;
-			ToolWindowGuid = toolWindowGuid;
 			BitmapResourceName = bitmapResourceName;
 		}
-		public Guid ToolWindowGuid { get; private set; }
 		public string BitmapResourceName { get; private set; }
-		public string Caption { get { return caption; } }
-		protected IServiceProvider ServiceProvider { get { return serviceProvider; } }
 		/// <summary>
 		/// Where the window keeps its settings (whether it was left open).
 		/// </summary>
@@ -33,9 +29,7 @@ namespace DevExpress.Design.VSIntegration {
 		protected virtual bool SupportsTabImage { get { return !string.IsNullOrEmpty(BitmapResourceName); } }
 		protected virtual bool? IsFloating { get { return null; } }
 		protected virtual bool? IsLinkable { get { return null; } }
-		public Form Frame { get { return frame; } }
 		public bool IsValid { get { return !closed; } }
-		public bool IsPersistent { get; private set; }
 		Form EnsureFrame() {
 			if(frame == null) {
 				frame = new Form { Text = caption, ShowInTaskbar = false, FormBorderStyle = IsFloating == false ? FormBorderStyle.SizableToolWindow : FormBorderStyle.Sizable, Size = new Size(640, 480) };
@@ -60,10 +54,9 @@ namespace DevExpress.Design.VSIntegration {
 			Show(provider);
 		}
 		/// <summary>
-		/// Shows the window and marks it to be shown again the next time the IDE starts.
+		/// Shows the window; the stand-in IDE keeps no windows for its next start.
 		/// </summary>
 		public void ShowPersistently() {
-			IsPersistent = true;
 			Show(serviceProvider);
 		}
 		public void Hide(IServiceProvider provider) {
@@ -94,9 +87,5 @@ namespace DevExpress.Design.VSIntegration {
 			return OleCommandNotSupported;
 		}
 		protected const int OleCommandNotSupported = unchecked((int)0x80040100);
-		public void Dispose() {
-			Close();
-			if(frame != null) frame.Dispose();
-		}
 	}
 }
