@@ -33,9 +33,6 @@ namespace DevExpress.Utils.Design {
 			return path.TrimEnd('\\') + "\\" + name;
 		}
 		public string RegistryPath { get { return registryPath; } }
-		protected IDictionary<string, string> Properties { get { return properties; } }
-		public bool IsEmpty { get { return properties.Count == 0; } }
-		public void Clear() { properties.Clear(); }
 
 		#region Add
 		public void AddProperty(string name, object value) {
@@ -60,7 +57,6 @@ namespace DevExpress.Utils.Design {
 		#endregion
 
 		#region Restore
-		public bool IsPropertyExists(string name) { return name != null && properties.ContainsKey(name); }
 		public object RestoreProperty(string name, Type type, object defaultValue) {
 			string text;
 			if(name == null || type == null || !properties.TryGetValue(name, out text)) return defaultValue;
@@ -74,8 +70,6 @@ namespace DevExpress.Utils.Design {
 			return (T)RestoreProperty(name, typeof(T), defaultValue);
 		}
 		public bool RestoreBoolProperty(string name, bool defaultValue) { return RestoreProperty<bool>(name, defaultValue); }
-		public int RestoreIntProperty(string name, int defaultValue) { return RestoreProperty<int>(name, defaultValue); }
-		public string RestoreStringProperty(string name, string defaultValue) { return RestoreProperty<string>(name, defaultValue); }
 		/// <summary>
 		/// Puts the form back where it was, when what was stored still lies on a screen.
 		/// </summary>
