@@ -81,7 +81,6 @@ namespace DevExpress.Utils.Design {
 				closeButton.Visible = ShowCancelButton;
 				content.Initialize(collectionEditor, this);
 			}
-			public DXCollectionEditorBase CollectionEditor { get { return collectionEditor; } }
 			public DXCollectionEditorContent ContentControl { get { return content; } }
 			public SimpleButton OkButton { get { return okButton; } }
 			protected virtual DXCollectionEditorContent CreateContentControl() { return new DXCollectionEditorContent(); }
@@ -99,7 +98,6 @@ namespace DevExpress.Utils.Design {
 		#region Edit
 		protected new ITypeDescriptorContext Context { get { return context; } }
 		protected IServiceProvider ServiceProvider { get { return provider; } }
-		protected object EditingValue { get { return editValue; } }
 		/// <summary>
 		/// The edited collection itself (not the form's copy of its items).
 		/// </summary>
@@ -242,7 +240,6 @@ namespace DevExpress.Utils.Design {
 		protected new virtual DXCollectionEditorBaseForm CreateCollectionForm() { return new DXCollectionEditorBaseForm(this); }
 		protected virtual bool AllowLiveUpdates { get { return false; } }
 		protected virtual bool SupportsTransactions { get { return true; } }
-		internal bool LiveUpdates { get { return AllowLiveUpdates; } }
 		/// <summary>
 		/// An item made by the editor itself; null lets the host or the type's constructor make it.
 		/// </summary>
