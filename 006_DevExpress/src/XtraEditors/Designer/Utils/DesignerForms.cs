@@ -12,23 +12,16 @@ using DevExpress.XtraTab;
 
 namespace DevExpress.XtraEditors.Designer.Utils {
 	/// <summary>
-	/// A page of a designer: its caption and description, the frame type that shows it and its
-	/// images.
+	/// A page of a designer: its caption and the frame type that shows it (the navigation bar
+	/// shows captions, no descriptions or images).
 	/// </summary>
 	public class DesignerItem {
 		public DesignerItem(string caption, string description, Type frameType, Image largeImage, Image smallImage) {
 			Caption = caption;
-			Description = description;
 			FrameType = frameType;
-			LargeImage = largeImage;
-			SmallImage = smallImage;
 		}
 		public string Caption { get; private set; }
-		public string Description { get; private set; }
 		public Type FrameType { get; private set; }
-		public Image LargeImage { get; private set; }
-		public Image SmallImage { get; private set; }
-		public DesignerGroup Group { get; internal set; }
 		public override string ToString() { return Caption; }
 	}
 	/// <summary>
@@ -38,17 +31,11 @@ namespace DevExpress.XtraEditors.Designer.Utils {
 		readonly List<DesignerItem> items = new List<DesignerItem>();
 		public DesignerGroup(string caption, string description, Image image, bool expanded) {
 			Caption = caption;
-			Description = description;
-			Image = image;
-			Expanded = expanded;
 		}
 		public string Caption { get; private set; }
-		public string Description { get; private set; }
-		public Image Image { get; private set; }
-		public bool Expanded { get; set; }
 		public IList<DesignerItem> Items { get { return items; } }
 		public DesignerItem Add(string caption, string description, Type frameType, Image largeImage, Image smallImage) {
-			DesignerItem item = new DesignerItem(caption, description, frameType, largeImage, smallImage) { Group = this };
+			DesignerItem item = new DesignerItem(caption, description, frameType, largeImage, smallImage);
 			items.Add(item);
 			return item;
 		}
@@ -68,11 +55,8 @@ namespace DevExpress.XtraEditors.Designer.Utils {
 		readonly DesignerGroupCollection groups = new DesignerGroupCollection();
 		public BaseDesigner() { }
 		public DesignerGroupCollection Groups { get { return groups; } }
-		public object EditingObject { get; private set; }
 		protected virtual object SmallImageList { get { return null; } }
-		protected virtual object LargeImageList { get { return null; } }
 		public virtual void Init(object editingObject) {
-			EditingObject = editingObject;
 			CreateGroups();
 		}
 		protected virtual void CreateGroups() { }
@@ -176,7 +160,6 @@ namespace DevExpress.XtraEditors.Designer.Utils {
 		public BaseDesigner ActiveDesigner { get; protected set; }
 		public IComponent EditingComponent { get { return EditingObject as IComponent; } }
 		public DesignerNavBar NavBar { get { return navBar; } }
-		public XtraFrame ActiveFrame { get { return activeFrame; } }
 		protected override string RegistryStorePath { get { return @"Software\Designer\"; } }
 		protected virtual void CreateDesigner() { ActiveDesigner = new BaseDesigner(); }
 		public override void InitEditingObject(object editingObject) {
@@ -238,7 +221,6 @@ namespace DevExpress.XtraEditors.Designer.Utils {
 				return designerImages16;
 			}
 		}
-		public BaseDesignerForm OwnerForm { get; private set; }
 		public object EditingObject { get; private set; }
 		public IComponent EditingComponent { get { return EditingObject as IComponent; } }
 		public DesignerItem DesignerItem { get; private set; }
@@ -251,7 +233,6 @@ namespace DevExpress.XtraEditors.Designer.Utils {
 		/// </summary>
 		protected virtual bool AllowGlobalStore { get { return true; } }
 		public virtual void InitFrame(BaseDesignerForm ownerForm, object editingObject, DesignerItem item) {
-			OwnerForm = ownerForm;
 			EditingObject = editingObject;
 			DesignerItem = item;
 		}
