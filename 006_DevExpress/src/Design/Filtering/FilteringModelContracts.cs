@@ -63,15 +63,6 @@ namespace DevExpress.Design.Filtering {
 				OnValueChanged();
 			}
 		}
-		/// <summary>
-		/// Whether the value is one of those that mean "as the model declares it".
-		/// </summary>
-		public bool IsDefaultValue {
-			get {
-				T[] defaults = GetDefaultValues();
-				return defaults != null ? defaults.Contains(Value) : EqualityComparer<T>.Default.Equals(Value, GetDefaultValue());
-			}
-		}
 		protected virtual void OnValueChanged() {
 			if(metricPropertyCallback != null)
 				metricPropertyCallback(this, customAttributes.ToArray());
