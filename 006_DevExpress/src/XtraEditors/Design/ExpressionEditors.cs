@@ -72,18 +72,14 @@ namespace DevExpress.XtraEditors.Design {
 	/// the fields an expression may name, listed beside it (a double click puts one in).
 	/// </summary>
 	public class ExpressionEditorFormEx : ExpressionEditorForm {
-		ExpressionEditorLogic logic;
 		public ExpressionEditorFormEx(object contextInstance, IDesignerHost designerHost) {
 			ContextInstance = contextInstance;
-			DesignerHost = designerHost;
 		}
 		public object ContextInstance { get; private set; }
-		public IDesignerHost DesignerHost { get; private set; }
 		protected virtual ExpressionEditorLogic CreateExpressionEditorLogic() { return null; }
-		public ExpressionEditorLogic Logic { get { return logic; } }
 		protected override void OnLoad(EventArgs e) {
 			base.OnLoad(e);
-			logic = CreateExpressionEditorLogic();
+			ExpressionEditorLogic logic = CreateExpressionEditorLogic();
 			if(logic == null) return;
 			ListBox fields = new ListBox() { Name = "fieldsList", Dock = DockStyle.Right, Width = 160, IntegralHeight = false };
 			fields.Items.AddRange(logic.GetFieldNames().Cast<object>().ToArray());
