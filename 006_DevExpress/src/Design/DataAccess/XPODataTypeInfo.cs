@@ -11,12 +11,7 @@ namespace DevExpress.Design.DataAccess {
 	static class XPODataTypeInfo {
 		const string XpoNamespace = "DevExpress.Xpo.";
 		public static Type GetXPOType(string xpoTypeName) {
-			string fullName = XpoNamespace + xpoTypeName;
-			foreach(Assembly assembly in AppDomain.CurrentDomain.GetAssemblies()) {
-				Type type = assembly.GetType(fullName, false);
-				if(type != null) return type;
-			}
-			return null;
+			return DevExpress.Data.Internal.SafeTypeResolver.GetKnownUserType(XpoNamespace + xpoTypeName, false);
 		}
 		/// <summary>
 		/// The fields of a persistent class, without the ones every persistent object has (the public properties of

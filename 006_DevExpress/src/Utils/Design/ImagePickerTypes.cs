@@ -308,11 +308,7 @@ namespace DevExpress.Utils.Design {
 		/// loaded assemblies.
 		/// </summary>
 		public ProjectImageInfo(string name, Image image, string resourceTypeName, string resourceName)
-			: this(name, image, FindType(resourceTypeName), resourceName) {
-		}
-		static Type FindType(string typeName) {
-			if(string.IsNullOrEmpty(typeName)) return null;
-			return AppDomain.CurrentDomain.GetAssemblies().Select(x => x.GetType(typeName, false)).FirstOrDefault(x => x != null);
+			: this(name, image, DevExpress.Data.Internal.SafeTypeResolver.GetKnownUserType(resourceTypeName, false), resourceName) {
 		}
 		public Type ResourceType { get; private set; }
 		public string ResourceName { get; set; }

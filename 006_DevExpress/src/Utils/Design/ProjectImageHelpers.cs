@@ -3,10 +3,10 @@ using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.ComponentModel.Design;
-using System.Linq;
 using System.Reflection;
 using System.Resources;
 using System.Text;
+using DevExpress.Data.Internal;
 using DevExpress.VisualStudioInterop;
 using DevExpress.VisualStudioInterop.Base;
 
@@ -32,7 +32,7 @@ namespace DevExpress.Utils.Design {
 			if(project == null) return;
 			var host = serviceProvider == null ? null : serviceProvider.GetService(typeof(IDesignerHost)) as IDesignerHost;
 			string rootNamespace = DTEHelper.GetPropertyValue(project, "RootNamespace");
-			Type wanted = FindType(typeFullName);
+			Type wanted = SafeTypeResolver.GetKnownUserType(typeFullName, false);
 			foreach(var resx in project.Tools.GetProjectResXFileNames(host)) {
 				string className = (string.IsNullOrEmpty(rootNamespace) ? string.Empty : rootNamespace + ".") + GetClassName(resx.Key);
 				using(var reader = new ResXResourceReader(resx.Value) { UseResXDataNodes = true }) {
@@ -48,12 +48,8 @@ namespace DevExpress.Utils.Design {
 			if(string.IsNullOrEmpty(typeFullName)) return true;
 			string name = (valueTypeName ?? string.Empty).Split(',')[0].Trim();
 			if(name == typeFullName) return true;
-			Type valueType = FindType(name);
+			Type valueType = SafeTypeResolver.GetKnownUserType(name, false);
 			return wanted != null && valueType != null && wanted.IsAssignableFrom(valueType);
-		}
-		static Type FindType(string fullName) {
-			if(string.IsNullOrEmpty(fullName)) return null;
-			return Type.GetType(fullName, false) ?? AppDomain.CurrentDomain.GetAssemblies().Select(a => a.GetType(fullName, false)).FirstOrDefault(t => t != null);
 		}
 		/// <summary>
 		/// "Properties\Resources.resx" gives "Properties.Resources"; a VB project's "My Project" folder gives
