@@ -80,16 +80,9 @@ namespace DevExpress.Utils.MVVM.Design {
 				types = discovery.GetTypes(typeof(object), true).OfType<Type>();
 			else {
 				object instance = context?.Instance;
-				types = instance == null ? Enumerable.Empty<Type>() : GetLoadableTypes(instance.GetType().Assembly);
+				types = instance == null ? Enumerable.Empty<Type>() : DevExpress.Design.Metadata.AvailableTypes.Safe(instance.GetType().Assembly).Where(t => t != null);
 			}
 			return filter == null ? types.ToList() : types.Where(filter).ToList();
-		}
-		static IEnumerable<Type> GetLoadableTypes(System.Reflection.Assembly assembly) {
-			try {
-				return assembly.GetTypes();
-			} catch(System.Reflection.ReflectionTypeLoadException e) {
-				return e.Types.Where(t => t != null);
-			}
 		}
 		static Type ResolveType(ITypeDescriptorContext context, string name) {
 			ITypeResolutionService resolver = context?.GetService(typeof(ITypeResolutionService)) as ITypeResolutionService;

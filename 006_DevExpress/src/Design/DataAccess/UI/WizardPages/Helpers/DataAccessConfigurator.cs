@@ -114,19 +114,10 @@ namespace DevExpress.Design.DataAccess.UI.WizardPages.Helpers {
 		public DataAccessConfiguratorViewModel(IServiceProvider serviceProvider, IDataAccessConfiguratorContext context) {
 			this.serviceProvider = serviceProvider;
 			this.context = context;
-			Technologies = GetTypes(typeof(DataAccessTechnologyConstraint).Assembly)
-				.Where(t => t.IsSubclassOf(typeof(DataAccessTechnologyConstraint)) && !t.IsAbstract)
+			// The assembly's types that load (where WPF is missing, as under Mono, its window classes do not).
+			Technologies = AvailableTypes.Safe(typeof(DataAccessTechnologyConstraint).Assembly)
+				.Where(t => t != null && t.IsSubclassOf(typeof(DataAccessTechnologyConstraint)) && !t.IsAbstract)
 				.Select(t => new DataAccessTechnology(t)).OrderBy(t => t.Name).ToArray();
-		}
-		/// <summary>
-		/// The assembly's types that load (where WPF is missing, as under Mono, its window classes do not).
-		/// </summary>
-		static IEnumerable<Type> GetTypes(System.Reflection.Assembly assembly) {
-			try {
-				return assembly.GetTypes();
-			} catch(System.Reflection.ReflectionTypeLoadException e) {
-				return e.Types.Where(t => t != null);
-			}
 		}
 		public IEnumerable<DataAccessTechnology> Technologies { get; private set; }
 		public DataAccessTechnology SelectedTechnology {
