@@ -1,7 +1,5 @@
 using System;
-using System.Collections.Generic;
 using System.ComponentModel;
-using System.ComponentModel.Design;
 
 namespace DevExpress.Utils.Design.SmartTags {
 	/// <summary>
@@ -12,39 +10,11 @@ namespace DevExpress.Utils.Design.SmartTags {
 		AttributesEditor, ImageIndexesEditor, ImageKeysEditor, Custom
 	}
 	/// <summary>
-	/// An action list that shows properties of another object (Instance) in a smart tag: each
-	/// property item is backed by a SmartDesignerPropertyDescriptor, which reads and writes the
-	/// instance, not the list.
+	/// Smart-tag lines that show properties of another object: such a line's descriptor is a
+	/// SmartDesignerPropertyDescriptor, which reads and writes that object (Instance), not the
+	/// action list. The panel checks for it; no 006 list makes such lines.
 	/// </summary>
-	public class SmartDesignerActionList : DesignerActionList {
-		readonly object instance;
-		readonly List<DesignerActionItem> items = new List<DesignerActionItem>();
-		public SmartDesignerActionList(IComponent component, object instance) : base(component) {
-			this.instance = instance ?? component;
-		}
-		public object Instance { get { return instance; } }
-		public void AddProperty(string propertyName, string displayName, string category) {
-			items.Add(new DesignerActionPropertyItem(propertyName, displayName, category));
-		}
-		public void AddMethod(string memberName, string displayName, string category) {
-			items.Add(new DesignerActionMethodItem(this, memberName, displayName, category));
-		}
-		public override DesignerActionItemCollection GetSortedActionItems() {
-			DesignerActionItemCollection result = new DesignerActionItemCollection();
-			foreach(DesignerActionItem item in items)
-				result.Add(item);
-			return result;
-		}
-		/// <summary>
-		/// The descriptors of the instance's properties, wrapped so that the panel edits the
-		/// instance.
-		/// </summary>
-		public PropertyDescriptorCollection GetProperties() {
-			List<PropertyDescriptor> result = new List<PropertyDescriptor>();
-			foreach(PropertyDescriptor pd in TypeDescriptor.GetProperties(instance))
-				result.Add(new SmartDesignerPropertyDescriptor(pd, instance));
-			return new PropertyDescriptorCollection(result.ToArray());
-		}
+	public class SmartDesignerActionList {
 		public class SmartDesignerPropertyDescriptor : PropertyDescriptor {
 			readonly PropertyDescriptor source;
 			public SmartDesignerPropertyDescriptor(PropertyDescriptor source, object instance) : base(source) {
