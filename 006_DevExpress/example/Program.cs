@@ -153,12 +153,11 @@ namespace DesignerExample
 
         /// <summary>A property (Name.Property for one of its value's) set as in the property grid: from text through its
         /// converter, or, where it takes no text, to a new component of the type named (dropped from the toolbox).</summary>
-        static void Set(ExampleHost host, object target, string path, string text)
+        static void Set(ExampleHost host, IComponent component, string path, string text)
         {
-            var names = path.Split('.');
-            foreach (var name in names.Take(names.Length - 1)) target = TypeDescriptor.GetProperties(target)[name].GetValue(target);
-            var pd = TypeDescriptor.GetProperties(target)[names.Last()];
-            pd.SetValue(target, pd.Converter.CanConvertFrom(typeof(string)) ? pd.Converter.ConvertFromInvariantString(text) : host.Add(ExampleHost.FindType(text)));
+            var context = host.Context(component, path);
+            var pd = context.PropertyDescriptor;
+            pd.SetValue(context.Instance, pd.Converter.CanConvertFrom(typeof(string)) ? pd.Converter.ConvertFromInvariantString(text) : host.Add(ExampleHost.FindType(text)));
         }
 
         static string Describe(object value)
