@@ -31,7 +31,6 @@ namespace DevExpress.Utils.Native { static class ImportedNamespace { } }
 namespace DevExpress.Utils.ParametersForm { static class ImportedNamespace { } }
 namespace DevExpress.Utils.Serializing.Helpers { static class ImportedNamespace { } }
 namespace DevExpress.Utils.Text { static class ImportedNamespace { } }
-namespace DevExpress.Utils.UI { static class ImportedNamespace { } }
 namespace DevExpress.Utils.UI.Internal { static class ImportedNamespace { } }
 namespace DevExpress.UtilsEditors.Drawing { static class ImportedNamespace { } }
 namespace DevExpress.Xml.Internal { static class ImportedNamespace { } }
