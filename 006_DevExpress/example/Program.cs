@@ -45,12 +45,14 @@ namespace DesignerExample
             {
                 using (var tools = new ExampleHost(typeof(UserControl)))
                 {
-                    // The picker works while a form or user control designer is open in the IDE: this surface is that designer.
-                    if (args[0] == "imagepicker") VisualStudioInterop.CurrentDTE.OpenDesigner(tools.Host, VisualStudioInterop.GetActiveProject(), "UserControl1");
-
-                    if (args[0] == "imagepicker") DevExpress.Utils.Design.ImagePickerAddon.DevExpressImagePicker.Show(tools);
+                    if (args[0] == "imagepicker")
+                    {
+                        // The picker works while a form or user control designer is open in the IDE: this surface is that designer.
+                        VisualStudioInterop.CurrentDTE.OpenDesigner(tools.Host, VisualStudioInterop.GetActiveProject(), "UserControl1");
+                        DevExpress.Utils.Design.ImagePickerAddon.DevExpressImagePicker.Show(tools);
+                    }
                     else DevExpress.Utils.Design.WinFormsSettingsDesigner.Show(tools);
-                    RunIdeWindows();
+                    RunToolWindow();
                 }
                 return 0;
             }
@@ -144,21 +146,18 @@ namespace DesignerExample
                 }
                 foreach (PropertyDescriptor property in TypeDescriptor.GetProperties(component).Cast<PropertyDescriptor>().Where(d => d.IsBrowsable && d.SerializationVisibility != DesignerSerializationVisibility.Hidden && d.ShouldSerializeValue(component)))
                     Console.WriteLine((component.Site?.Name ?? type.Name) + "." + property.Name + " = " + Describe(property.GetValue(component)));
-                Application.DoEvents(); // what the step left to the IDE: a tool window an editor's link asked for runs until closed
-                var toolWindow = VisualStudioInterop.CurrentDTE.Windows.Cast<IWindow>().Select(w => (w.Object as Control)?.FindForm()).FirstOrDefault(f => f != null);
-                if (toolWindow != null) Application.Run(toolWindow);
+                RunToolWindow(); // what the step left to the IDE: a tool window an editor's link asked for
             }
             return 0;
         }
 
         /// <summary>A property (Name.Property for one of its value's) set as in the property grid: from text through its
         /// converter, or, where it takes no text, to a new component of the type named (dropped from the toolbox).</summary>
-        static void Set(ExampleHost host, object target, string path, string text)
+        static void Set(ExampleHost host, IComponent component, string path, string text)
         {
-            var names = path.Split('.');
-            foreach (var name in names.Take(names.Length - 1)) target = TypeDescriptor.GetProperties(target)[name].GetValue(target);
-            var pd = TypeDescriptor.GetProperties(target)[names.Last()];
-            pd.SetValue(target, pd.Converter.CanConvertFrom(typeof(string)) ? pd.Converter.ConvertFromInvariantString(text) : host.Add(ExampleHost.FindType(text)));
+            var context = host.Context(component, path);
+            var pd = context.PropertyDescriptor;
+            pd.SetValue(context.Instance, pd.Converter.CanConvertFrom(typeof(string)) ? pd.Converter.ConvertFromInvariantString(text) : host.Add(ExampleHost.FindType(text)));
         }
 
         static string Describe(object value)
@@ -182,11 +181,13 @@ namespace DesignerExample
             }
         }
 
-        /// <summary>The IDE's tool windows that a call opened, until the last is closed.</summary>
-        static void RunIdeWindows()
+        /// <summary>A tool window the IDE opened (the image picker, the project settings, one an editor's link asked for),
+        /// until it is closed.</summary>
+        static void RunToolWindow()
         {
-            var windows = Application.OpenForms.Cast<Form>().ToList();
-            if (windows.Count > 0) Application.Run(windows[0]);
+            Application.DoEvents();
+            var toolWindow = VisualStudioInterop.CurrentDTE.Windows.Cast<IWindow>().Select(w => (w.Object as Control)?.FindForm()).FirstOrDefault(f => f != null);
+            if (toolWindow != null) Application.Run(toolWindow);
         }
     }
 }
