@@ -193,10 +193,15 @@ namespace DevExpress.XtraTreeList
             {
                 var a = new AppearanceObject();
                 CustomDrawNodeCell(this, new CustomDrawNodeCellEventArgs(n, a, n.Node.Text));
-                if (!a.ForeColor.IsEmpty) n.Node.ForeColor = a.ForeColor;
-                if (!a.BackColor.IsEmpty) n.Node.BackColor = a.BackColor;
-                if (a.Font != null) n.Node.NodeFont = a.Font;
+                ShowAppearance(n, a);
             }
+        }
+        /// <summary>Shows a node in the colours and font a handler set in the appearance.</summary>
+        void ShowAppearance(TreeListNode n, AppearanceObject a)
+        {
+            if (!a.ForeColor.IsEmpty) n.Node.ForeColor = a.ForeColor;
+            if (!a.BackColor.IsEmpty) n.Node.BackColor = a.BackColor;
+            if (a.Font != null) n.Node.NodeFont = a.Font;
         }
         public TreeListHitInfo CalcHitInfo(Point pt)
         {

@@ -302,9 +302,7 @@ namespace DevExpress.XtraTreeList
             {
                 var a = new AppearanceObject();
                 NodeCellStyle(this, new GetCustomNodeCellStyleEventArgs(n, Columns.Cast<TreeListColumn>().FirstOrDefault(c => c.Visible), a));
-                if (!a.ForeColor.IsEmpty) n.Node.ForeColor = a.ForeColor;
-                if (!a.BackColor.IsEmpty) n.Node.BackColor = a.BackColor;
-                if (a.Font != null) n.Node.NodeFont = a.Font;
+                ShowAppearance(n, a);
             }
             if (GetStateImage != null) { var e = new GetStateImageEventArgs(n); GetStateImage(this, e); n.StateImageIndex = e.NodeImageIndex; }
         }
