@@ -219,7 +219,7 @@ namespace DevExpress.XtraEditors
             {
                 var cell = template.CellBounds(e.Bounds, el.RowIndex, el.ColumnIndex);
                 if (el.ImageOptions.Image != null) e.Graphics.DrawImage(el.ImageOptions.Image, cell.X + (cell.Width - el.ImageOptions.Image.Width) / 2, cell.Y + (cell.Height - el.ImageOptions.Image.Height) / 2);
-                if (el.TextVisible) TextRenderer.DrawText(e.Graphics, el.Text, el.Appearance.Normal.Font ?? e.Font, cell, e.ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis);
+                if (el.TextVisible) TextRenderer.DrawText(e.Graphics, el.Text, el.Appearance.Normal.Options.UseFont ? el.Appearance.Normal.Font : e.Font, cell, e.ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis);
             }
             if (ShowFocusRect) e.DrawFocusRectangle();
         }

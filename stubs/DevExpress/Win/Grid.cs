@@ -557,7 +557,7 @@ namespace DevExpress.XtraGrid.Views.Grid
                 g.AutoSizeColumnsMode = OptionsView.ColumnAutoWidth ? DataGridViewAutoSizeColumnsMode.Fill : DataGridViewAutoSizeColumnsMode.None;
                 g.AutoSizeRowsMode = OptionsView.RowAutoHeight ? DataGridViewAutoSizeRowsMode.AllCells : DataGridViewAutoSizeRowsMode.None;
                 if (RowHeight > 0) g.RowTemplate.Height = RowHeight;
-                if (Appearance.HeaderPanel.Font != null) g.ColumnHeadersDefaultCellStyle.Font = Appearance.HeaderPanel.Font;
+                if (Appearance.HeaderPanel.Options.UseFont) g.ColumnHeadersDefaultCellStyle.Font = Appearance.HeaderPanel.Font;
                 var fields = source == null ? null : ListBindingHelper.GetListItemProperties(source);
                 foreach (var c in VisibleColumns()) g.Columns.Add(MakeColumn(c, fields?.Find(c.FieldName, true)?.PropertyType));
                 if (source != null)
@@ -623,7 +623,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             var h = c.AppearanceCell.TextOptions.HAlignment;
             if (h != HorzAlignment.Default) col.DefaultCellStyle.Alignment = (DataGridViewContentAlignment)AppearanceObject.ToContentAlignment(h, VertAlignment.Center);
             if (c.AppearanceCell.TextOptions.WordWrap == WordWrap.Wrap) col.DefaultCellStyle.WrapMode = DataGridViewTriState.True;
-            if (c.AppearanceCell.Font != null) col.DefaultCellStyle.Font = c.AppearanceCell.Font;
+            if (c.AppearanceCell.Options.UseFont) col.DefaultCellStyle.Font = c.AppearanceCell.Font;
             if (!c.AppearanceCell.BackColor.IsEmpty) col.DefaultCellStyle.BackColor = c.AppearanceCell.BackColor;
             if (!c.AppearanceCell.ForeColor.IsEmpty) col.DefaultCellStyle.ForeColor = c.AppearanceCell.ForeColor;
             return col;
@@ -907,7 +907,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         }
         static void Apply(AppearanceObject a, DataGridViewCellStyle style)
         {
-            if (a.Font != null) style.Font = a.Font;
+            if (a.Options.UseFont) style.Font = a.Font;
             if (!a.ForeColor.IsEmpty) { style.ForeColor = a.ForeColor; style.SelectionForeColor = a.ForeColor; }
             if (!a.BackColor.IsEmpty) style.BackColor = a.BackColor;
         }

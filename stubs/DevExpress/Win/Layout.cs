@@ -223,7 +223,7 @@ namespace DevExpress.XtraLayout
             bool framed = !isRoot && g.OwnerTab == null && g.GroupBordersVisible;
             int mx = Math.Max(0, (size.Width - design.Width) / 2), my = Math.Max(0, size.Height - design.Height);
             int top = framed && g.TextVisible ? Math.Max(0, my - mx) : my / 2, bottom = my - top;
-            if (framed && shown && g.Visible) groupFrames.Add((rect, g.TextVisible ? g.Text : "", g.AppearanceGroup.Font));
+            if (framed && shown && g.Visible) groupFrames.Add((rect, g.TextVisible ? g.Text : "", g.AppearanceGroup.Options.UseFont ? g.AppearanceGroup.Font : null));
             var content = new Rectangle(rect.X + mx, rect.Y + top, Math.Max(0, rect.Width - 2 * mx), Math.Max(0, rect.Height - top - bottom));
             PlaceItems(items, design, content, shown && g.Visible);
         }
@@ -310,7 +310,7 @@ namespace DevExpress.XtraLayout
                 if (item.CaptionLabel == null) { item.CaptionLabel = new Label { AutoSize = false, AutoEllipsis = true }; Controls.Add(item.CaptionLabel); }
                 var label = item.CaptionLabel;
                 label.Text = item is SimpleSeparator ? "" : item.Text;
-                if (item.AppearanceItemCaption.Font != null) label.Font = item.AppearanceItemCaption.Font;
+                if (item.AppearanceItemCaption.Options.UseFont) label.Font = item.AppearanceItemCaption.Font;
                 if (!item.AppearanceItemCaption.ForeColor.IsEmpty) label.ForeColor = item.AppearanceItemCaption.ForeColor;
                 if (item is SimpleSeparator) { label.BorderStyle = BorderStyle.Fixed3D; label.SetBounds(r.X, r.Y + r.Height / 2, r.Width, 2); }
                 else if (item.Control == null) label.SetBounds(r.X, r.Y, r.Width, r.Height);

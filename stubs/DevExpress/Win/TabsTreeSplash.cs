@@ -201,7 +201,7 @@ namespace DevExpress.XtraTreeList
         {
             if (!a.ForeColor.IsEmpty) n.Node.ForeColor = a.ForeColor;
             if (!a.BackColor.IsEmpty) n.Node.BackColor = a.BackColor;
-            if (a.Font != null) n.Node.NodeFont = a.Font;
+            if (a.Options.UseFont) n.Node.NodeFont = a.Font;
         }
         public TreeListHitInfo CalcHitInfo(Point pt)
         {
