@@ -138,18 +138,17 @@ namespace DevExpress.XtraEditors
         public virtual string EditorTypeName => "PopupGalleryEdit";
         public bool ShowToolTips { get; set; } = true;
         /// <summary>The checked items of the gallery.</summary>
-        public IEnumerable<GalleryItem> CheckedItems => Properties.Gallery.Groups.Cast<GalleryItemGroup>().SelectMany(g => g.Items.Cast<GalleryItem>()).Where(i => i.Checked);
+        public IEnumerable<GalleryItem> CheckedItems => Properties.Gallery.GetCheckedItems();
         protected virtual PopupBaseForm CreatePopupForm() => new PopupGalleryForm(this);
         /// <summary>The gallery's item that a popup item stands for.</summary>
         protected virtual GalleryItem GetOriginalItemByValue(GalleryItem popupGalleryItem) => GetOriginalItemByValue(popupGalleryItem?.Value);
         /// <summary>The gallery's item with this value.</summary>
-        protected virtual GalleryItem GetOriginalItemByValue(object value) =>
-            Properties.Gallery.Groups.Cast<GalleryItemGroup>().SelectMany(g => g.Items.Cast<GalleryItem>()).FirstOrDefault(i => Equals(i.Value, value));
+        protected virtual GalleryItem GetOriginalItemByValue(object value) => Properties.Gallery.GetItemByValue(value);
         /// <summary>Checks the gallery item of the value (and only it).</summary>
         public void SynchronizeGalleryWithEditValue(object value)
         {
             var match = GetOriginalItemByValue(value);
-            foreach (GalleryItemGroup g in Properties.Gallery.Groups) foreach (GalleryItem i in g.Items) i.Checked = i == match;
+            foreach (var i in Properties.Gallery.GetAllItems()) i.Checked = i == match;
         }
         public void UpdateDisplayText() => ShowDisplayText();
         protected override string GetDisplayText() => Properties.GetDisplayText(Properties.DisplayFormat, EditValue);
@@ -184,7 +183,7 @@ namespace DevExpress.XtraEditors
         {
             gallery = CreateGalleryControl();
             gallery.Dock = DockStyle.Fill;
-            ok = CreateSimpleButton(); ok.Text = "OK"; ok.Click += (s, e) => { OwnerGalleryEdit?.AcceptPopup(GalleryControl.Gallery.Groups.Cast<GalleryItemGroup>().SelectMany(g => g.Items.Cast<GalleryItem>()).FirstOrDefault(i => i.Checked)); Close(); };
+            ok = CreateSimpleButton(); ok.Text = "OK"; ok.Click += (s, e) => { OwnerGalleryEdit?.AcceptPopup(GalleryControl.Gallery.GetCheckedItem()); Close(); };
             close = CreateSimpleButton(); close.Text = "Close"; close.Click += (s, e) => Close();
             var bar = new FlowLayoutPanel { Dock = DockStyle.Bottom, FlowDirection = FlowDirection.RightToLeft, Height = 34 };
             bar.Controls.AddRange(new Control[] { close, ok });
@@ -218,7 +217,7 @@ namespace DevExpress.XtraEditors
         protected virtual void CheckGalleryItemsCore()
         {
             var values = new HashSet<object>(OwnerGalleryEdit?.CheckedItems.Select(i => i.Value).Where(v => v != null) ?? Enumerable.Empty<object>());
-            foreach (GalleryItemGroup g in GalleryControl.Gallery.Groups) foreach (GalleryItem i in g.Items) i.Checked = i.Value != null && values.Contains(i.Value);
+            foreach (var i in GalleryControl.Gallery.GetAllItems()) i.Checked = i.Value != null && values.Contains(i.Value);
         }
         protected virtual void UpdateButtons() { ok.Enabled = GalleryControl.Gallery.Groups.Count > 0; }
     }
@@ -244,7 +243,7 @@ namespace DevExpress.XtraEditors.Repository
         /// <summary>Gives the text a value is shown with: the caption of its gallery item.</summary>
         protected virtual void PreQueryDisplayText(QueryDisplayTextEventArgs e)
         {
-            var item = Gallery.Groups.Cast<GalleryItemGroup>().SelectMany(g => g.Items.Cast<GalleryItem>()).FirstOrDefault(i => Equals(i.Value, e.EditValue));
+            var item = Gallery.GetItemByValue(e.EditValue);
             if (item != null) e.DisplayText = item.Caption;
         }
         public override string GetDisplayText(FormatInfo format, object editValue)
