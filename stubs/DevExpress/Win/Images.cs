@@ -409,8 +409,6 @@ namespace DevExpress.Utils
         public void BeginInit() { }
         public void EndInit() { }
         public SvgImageCollection() { }
-        void ISupportInitialize.BeginInit() { }
-        void ISupportInitialize.EndInit() { }
         public SvgImageCollection(IContainer container) { container?.Add(this); }
         [Editor("DevExpress.Utils.Design.SvgImageInfoCollectionEditor, DevExpress.Design", typeof(UITypeEditor))]
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
