@@ -171,8 +171,11 @@ namespace DevExpress.XtraEditors
         public new object DataSource
         {
             get => base.DataSource;
-            set => base.DataSource = value is System.Collections.IEnumerable items && !(value is System.Collections.IList) && !(value is IListSource) && !(value is string) ? items.Cast<object>().ToList() : value;
+            set => base.DataSource = AsList(value);
         }
+        /// <summary>A data source as the list boxes take it: a sequence that is no list becomes the list of its items.</summary>
+        internal static object AsList(object value) =>
+            value is System.Collections.IEnumerable items && !(value is System.Collections.IList) && !(value is IListSource) && !(value is string) ? items.Cast<object>().ToList() : value;
         public bool ShowFocusRect { get; set; } = true;
         public HighlightStyle HighlightedItemStyle { get; set; }
         public object GetItem(int index) => index >= 0 && index < Items.Count ? Items[index] : null;

@@ -171,7 +171,7 @@ namespace DevExpress.XtraEditors
         public new object DataSource
         {
             get => base.DataSource;
-            set => base.DataSource = value is System.Collections.IEnumerable items && !(value is System.Collections.IList) && !(value is IListSource) && !(value is string) ? items.Cast<object>().ToList() : value;
+            set => base.DataSource = ListBoxControl.AsList(value);
         }
         /// <summary>Single: checking an item clears the others.</summary>
         public DevExpress.XtraEditors.Internal.CheckMode CheckMode { get; set; }
