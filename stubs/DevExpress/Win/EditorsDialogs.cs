@@ -119,18 +119,8 @@ namespace DevExpress.XtraEditors
     {
         public ScaleHelper(SizeF scaleFactor) { Factor = scaleFactor; }
         public SizeF Factor { get; }
-        static SizeF? system;
-        /// <summary>The screen's scale factor.</summary>
-        public static SizeF ScaleFactor
-        {
-            get
-            {
-                if (system == null)
-                    try { using (var g = Graphics.FromHwnd(IntPtr.Zero)) system = new SizeF(g.DpiX / 96f, g.DpiY / 96f); }
-                    catch (Exception) { system = new SizeF(1f, 1f); }
-                return system.Value;
-            }
-        }
+        /// <summary>The screen's scale factor (the DPI provider's).</summary>
+        public static SizeF ScaleFactor => new SizeF(DevExpress.Utils.ScaleUtils.ScaleFactor.Width, DevExpress.Utils.ScaleUtils.ScaleFactor.Height);
         public static Size ScaleSize(Size size) => new Size((int)Math.Round(size.Width * ScaleFactor.Width), (int)Math.Round(size.Height * ScaleFactor.Height));
         public int ScaleHorizontal(int value) => (int)Math.Round(value * Factor.Width);
         public int ScaleVertical(int value) => (int)Math.Round(value * Factor.Height);
