@@ -195,7 +195,9 @@ namespace DevExpress.XtraTreeList
         public object GetDataRecordByNode(TreeListNode node) => node?.Record;
         public object GetFocusedRow() => GetDataRecordByNode(FocusedNode);
         /// <summary>The node that shows a record, or null.</summary>
-        public TreeListNode FindNodeByRecord(object record) => All(base.Nodes).FirstOrDefault(n => Equals(n.Record, record));
+        public TreeListNode FindNodeByRecord(object record) => AllNodes.FirstOrDefault(n => Equals(n.Record, record));
+        /// <summary>Every node of the tree, each before its children.</summary>
+        internal IEnumerable<TreeListNode> AllNodes => All(base.Nodes);
 
         protected override void OnAfterSelect(TreeViewEventArgs e)
         {
@@ -363,8 +365,7 @@ namespace DevExpress.XtraEditors.Repository
             var c = TreeList.Columns.Cast<TreeListColumn>().FirstOrDefault(x => string.Equals(x.FieldName, member, StringComparison.OrdinalIgnoreCase));
             return c != null ? n.GetValue(c) : RepositoryItemLookUpEditBase.Field(TreeList.GetDataRecordByNode(n), member);
         }
-        static IEnumerable<TreeListNode> All(IEnumerable<TreeListNode> nodes) => nodes.SelectMany(n => new[] { n }.Concat(All(n.Nodes)));
-        internal TreeListNode FindNode(object value) => value == null ? null : All(TreeList.Nodes).FirstOrDefault(n => RepositoryItemLookUpEditBase.SameValue(ValueOf(n), value));
+        internal TreeListNode FindNode(object value) => value == null ? null : TreeList.AllNodes.FirstOrDefault(n => RepositoryItemLookUpEditBase.SameValue(ValueOf(n), value));
         public override string GetDisplayText(object editValue)
         {
             var n = FindNode(editValue);
