@@ -455,17 +455,8 @@ namespace DevExpress.XtraBars.Ribbon.ViewInfo
 
 namespace DevExpress.XtraBars.Ribbon.Drawing
 {
-    /// <summary>A panel that shows an HTML template's text (tags taken out; no styles are applied).</summary>
-    public partial class CustomHtmlContentControl : Control
-    {
-        public DevExpress.Utils.Html.HtmlTemplate HtmlTemplate { get; } = new DevExpress.Utils.Html.HtmlTemplate();
-        public CustomHtmlContentControl() { HtmlTemplate.Changed += (s, e) => Invalidate(); }
-        protected override void OnPaint(PaintEventArgs e)
-        {
-            base.OnPaint(e);
-            TextRenderer.DrawText(e.Graphics, HtmlTemplate.PlainText, Font, ClientRectangle, ForeColor, TextFormatFlags.WordBreak);
-        }
-    }
+    /// <summary>A panel that shows an HTML template's text, as the editors' HTML content control does.</summary>
+    public partial class CustomHtmlContentControl : DevExpress.XtraEditors.HtmlContentControl { }
 }
 
 namespace DevExpress.XtraBars.Helpers

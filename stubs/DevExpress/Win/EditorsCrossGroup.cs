@@ -110,15 +110,15 @@ namespace DevExpress.XtraEditors
         }
     }
 
-    /// <summary>Shows the text of its HTML template (tags dropped; no HTML engine).</summary>
+    /// <summary>Shows the text of its HTML template (tags taken out; no HTML engine, no styles are applied).</summary>
     public partial class HtmlContentControl : Control
     {
         public HtmlTemplate HtmlTemplate { get; } = new HtmlTemplate();
+        public HtmlContentControl() { HtmlTemplate.Changed += (s, e) => Invalidate(); }
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);
-            var text = Regex.Replace(HtmlTemplate.Template ?? "", "<[^>]*>", " ");
-            TextRenderer.DrawText(e.Graphics, text, Font, ClientRectangle, ForeColor, TextFormatFlags.WordBreak);
+            TextRenderer.DrawText(e.Graphics, HtmlTemplate.PlainText, Font, ClientRectangle, ForeColor, TextFormatFlags.WordBreak);
         }
     }
 
