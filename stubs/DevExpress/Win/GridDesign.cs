@@ -133,27 +133,22 @@ namespace DevExpress.XtraGrid.Views.Grid
         /// <summary>The handle of the row that shows the data-source row at this index.</summary>
         public int GetRowHandle(int listSourceRowIndex)
         {
-            var src = DataSourceList();
-            if (src == null || listSourceRowIndex < 0 || listSourceRowIndex >= src.Count) return GridControl.InvalidRowHandle;
-            int h = FindRow(src[listSourceRowIndex]);
-            return h;
+            if (source == null || listSourceRowIndex < 0 || listSourceRowIndex >= source.Count) return GridControl.InvalidRowHandle;
+            return FindRow(source[listSourceRowIndex]);
         }
         /// <summary>The data-source row a row handle shows, as its index in the data source.</summary>
         public int GetDataSourceRowIndex(int rowHandle)
         {
-            var src = DataSourceList();
             var row = GetRow(rowHandle);
-            return src == null || row == null ? -1 : src.IndexOf(row);
+            return source == null || row == null ? -1 : source.IndexOf(row);
         }
-        IList DataSourceList() => GridControl?.DataSource == null ? null : ListBindingHelper.GetList(GridControl.DataSource, GridControl.DataMember) as IList;
 
         /// <summary>A column whose field the data-source rows do not have: its values come from CustomUnboundColumnData.</summary>
         bool IsUnbound(GridColumn column)
         {
             if (column == null) return false;
             if (string.IsNullOrEmpty(column.FieldName)) return true;
-            var src = DataSourceList();
-            return src != null && ListBindingHelper.GetListItemProperties(src).Find(column.FieldName, true) == null;
+            return source != null && ListBindingHelper.GetListItemProperties(source).Find(column.FieldName, true) == null;
         }
         object GetUnboundValue(int rowHandle, GridColumn column)
         {
