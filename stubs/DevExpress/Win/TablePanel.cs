@@ -236,23 +236,7 @@ namespace DevExpress.Utils.Layout
         public bool UseSkinIndents { get; set; }
         AppearanceObject appearance;
         /// <summary>The panel's appearance: its font and colours are the panel's own.</summary>
-        public AppearanceObject Appearance
-        {
-            get
-            {
-                if (appearance == null)
-                {
-                    appearance = new AppearanceObject();
-                    appearance.Changed += (s, e) =>
-                    {
-                        if (appearance.Options.UseFont) Font = appearance.Font;
-                        if (!appearance.BackColor.IsEmpty) BackColor = appearance.BackColor;
-                        if (!appearance.ForeColor.IsEmpty) ForeColor = appearance.ForeColor;
-                    };
-                }
-                return appearance;
-            }
-        }
+        public AppearanceObject Appearance => appearance ?? (appearance = new AppearanceObject().Bind(this));
         /// <summary>The colour the panel shows behind its children: its own, or (when transparent) its parent's.</summary>
         public Color GetBackColor()
         {
