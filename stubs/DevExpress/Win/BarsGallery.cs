@@ -243,8 +243,6 @@ namespace DevExpress.XtraBars.Ribbon.Gallery
         }
         public void OnItemDoubleClick(DevExpress.XtraBars.Ribbon.GalleryItem item) { if (item != null) ItemDoubleClick?.Invoke(this, new GalleryItemClickEventArgs(this, item)); }
         public void OnItemRightClick(DevExpress.XtraBars.Ribbon.GalleryItem item) { if (item != null) ItemRightClick?.Invoke(this, new GalleryItemClickEventArgs(this, item)); }
-        public void OnContextButtonClick(ContextItem button, DevExpress.XtraBars.Ribbon.GalleryItem item) => ContextButtonClick?.Invoke(this, new ContextItemClickEventArgs(button, item));
-        public void OnContextButtonCustomize(ContextItem button, DevExpress.XtraBars.Ribbon.GalleryItem item) => ContextButtonCustomize?.Invoke(this, new GalleryContextButtonCustomizeEventArgs(button, item));
     }
     public delegate void GalleryContextButtonCustomizeEventHandler(object sender, GalleryContextButtonCustomizeEventArgs e);
 

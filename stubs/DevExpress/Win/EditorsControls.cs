@@ -48,8 +48,6 @@ namespace DevExpress.XtraEditors
         public DropDownArrowStyle DropDownArrowStyle { get; set; }
         /// <summary>The menu or control shown under the button (a context menu or a Windows Forms control).</summary>
         public object DropDownControl { get; set; }
-        public bool ActAsDropDown { get; set; }
-        public event EventHandler ArrowButtonClick;
         public void ShowDropDown()
         {
             var at = new Point(0, Height);
@@ -67,7 +65,7 @@ namespace DevExpress.XtraEditors
         {
             // With the arrow hidden the whole button opens the drop-down.
             bool onArrow = PointToClient(MousePosition).X >= Width - 16 || DropDownArrowStyle == DropDownArrowStyle.Hide;
-            if (ActAsDropDown || onArrow) { ArrowButtonClick?.Invoke(this, EventArgs.Empty); ShowDropDown(); return; }
+            if (onArrow) { ShowDropDown(); return; }
             base.OnClick(e);
         }
     }
@@ -90,13 +88,11 @@ namespace DevExpress.XtraEditors
     {
         public Color LinkColor { get; set; }
         public Color PressedColor { get; set; }
-        public Color DisabledLinkColor { get; set; }
     }
     public partial class LabelControlAppearanceOptions : AppearanceOptions
     {
         public bool UseLinkColor { get; set; }
         public bool UsePressedColor { get; set; }
-        public bool UseDisabledLinkColor { get; set; }
     }
 
     /// <summary>A search box: a text editor with a search and a clear button; typing raises EditValueChanged.</summary>
@@ -179,8 +175,6 @@ namespace DevExpress.XtraEditors
         public bool ShowFocusRect { get; set; } = true;
         public HighlightStyle HighlightedItemStyle { get; set; }
         public object GetItem(int index) => index >= 0 && index < Items.Count ? Items[index] : null;
-        public object GetItemValue(int index) => FilterItemValue(GetItem(index));
-        object FilterItemValue(object item) => string.IsNullOrEmpty(ValueMember) || item == null ? item : TypeDescriptor.GetProperties(item).Find(ValueMember, true)?.GetValue(item);
     }
 
     /// <summary>A combo listing the installed font families.</summary>
@@ -204,11 +198,6 @@ namespace DevExpress.XtraEditors
     {
         public StyleController() { }
         public StyleController(IContainer container) { container?.Add(this); }
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceFocused { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceDropDown { get; } = new AppearanceObject();
-        public BorderStyles BorderStyle { get; set; }
     }
 
     /// <summary>The base of the styled controls (the labels): a label whose appearance (made by CreateAppearance) is

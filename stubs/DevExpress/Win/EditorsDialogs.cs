@@ -123,7 +123,6 @@ namespace DevExpress.XtraEditors
         public static SizeF ScaleFactor => new SizeF(DevExpress.Utils.ScaleUtils.ScaleFactor.Width, DevExpress.Utils.ScaleUtils.ScaleFactor.Height);
         public static Size ScaleSize(Size size) => new Size((int)Math.Round(size.Width * ScaleFactor.Width), (int)Math.Round(size.Height * ScaleFactor.Height));
         public int ScaleHorizontal(int value) => (int)Math.Round(value * Factor.Width);
-        public int ScaleVertical(int value) => (int)Math.Round(value * Factor.Height);
     }
 
     public partial class BaseEdit
@@ -153,10 +152,9 @@ namespace DevExpress.XtraEditors.Repository
 {
     public partial class CheckEditImageOptions
     {
-        /// <summary>The image list (or collection) ImageIndexChecked and ImageIndexUnchecked refer to.</summary>
+        /// <summary>The image list (or collection) ImageIndexChecked refers to.</summary>
         public object Images { get; set; }
         public int ImageIndexChecked { get; set; } = -1;
-        public int ImageIndexUnchecked { get; set; } = -1;
     }
 }
 
@@ -245,7 +243,6 @@ namespace DevExpress.XtraSplashScreen
                 if (startupDelay <= 0) Show();
                 else { delay = new Timer { Interval = startupDelay }; delay.Tick += (s, e) => { delay.Stop(); Show(); }; delay.Start(); }
             }
-            public bool IsShown => form != null && form.Visible;
             public void Close()
             {
                 delay?.Stop(); delay?.Dispose(); delay = null;

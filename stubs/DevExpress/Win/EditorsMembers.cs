@@ -100,15 +100,6 @@ namespace DevExpress.XtraEditors
         /// <summary>The image list (an ImageList or an image collection) ImageIndex refers to.</summary>
         public object ImageList { get; set; }
         public ImageLocation Location { get; set; }
-        /// <summary>The image ImageIndex names in ImageList, or null.</summary>
-        public Image GetImage()
-        {
-            int imageIndex = ImageIndex;
-            if (imageIndex < 0) return null;
-            if (ImageList is ImageList il) return imageIndex < il.Images.Count ? il.Images[imageIndex] : null;
-            if (ImageList is DevExpress.Utils.ImageCollection ic) return imageIndex < ic.Images.Count ? ic.Images[imageIndex] : null;
-            return null;
-        }
     }
 
     public partial class CheckEdit

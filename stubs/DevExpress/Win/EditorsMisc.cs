@@ -86,8 +86,6 @@ namespace DevExpress.XtraEditors.Registrator
         public bool DesignTimeVisible { get; }
         public System.Drawing.Image Image { get; }
         public Type AccessibleType { get; }
-        /// <summary>A new settings object of this kind.</summary>
-        public DevExpress.XtraEditors.Repository.RepositoryItem CreateRepositoryItem() => (DevExpress.XtraEditors.Repository.RepositoryItem)Activator.CreateInstance(PropertiesType);
     }
     public partial class EditorClassInfoCollection : System.Collections.ObjectModel.KeyedCollection<string, EditorClassInfo>
     {

@@ -145,7 +145,6 @@ namespace DevExpress.XtraEditors.Repository
     {
         /// <summary>The image list or collection the items' image indexes refer to.</summary>
         public object SmallImages { get; set; }
-        public object LargeImages { get; set; }
         /// <summary>The item with this value, or null.</summary>
         public ImageComboBoxItem GetItem(object value) => Items.Cast<object>().OfType<ImageComboBoxItem>().FirstOrDefault(i => RepositoryItemLookUpEditBase.SameValue(i.Value, value));
         public override string GetDisplayText(object editValue)
@@ -163,14 +162,6 @@ namespace DevExpress.XtraEditors.Repository
         public CheckStyles CheckStyle { get => checkStyle; set { checkStyle = value; OnPropertiesChanged(); } }
         public int EditValueChangedDelay { get; set; }
         public CheckEditImageOptions ImageOptions { get; } = new CheckEditImageOptions();
-    }
-    public partial class CheckEditImageOptions
-    {
-        public Image ImageChecked { get; set; }
-        public Image ImageUnchecked { get; set; }
-        public DevExpress.Utils.Svg.SvgImage SvgImageChecked { get; set; }
-        public DevExpress.Utils.Svg.SvgImage SvgImageUnchecked { get; set; }
-        public Size SvgImageSize { get; set; }
     }
 
     public partial class RepositoryItemCheckedComboBoxEdit
@@ -244,14 +235,10 @@ namespace DevExpress.XtraEditors.Repository
         public SearchButton() : base(ButtonPredefines.Search) { }
     }
 
-    /// <summary>Settings of the search box: its buttons, the prompt and the delay before a search.</summary>
+    /// <summary>Settings of the search box: its search and clear buttons.</summary>
     public partial class RepositoryItemSearchControl : RepositoryItemButtonEdit
     {
         public RepositoryItemSearchControl() { Buttons.Add(new SearchButton()); Buttons.Add(new ClearButton()); }
-        public bool ShowSearchButton { get; set; } = true;
-        public bool ShowClearButton { get; set; } = true;
-        public bool ShowDefaultButtonsMode { get; set; }
-        public int FindDelay { get; set; } = 1000;
     }
 
     /// <summary>A combo whose items are the installed font family names.</summary>
@@ -262,6 +249,5 @@ namespace DevExpress.XtraEditors.Repository
             using (var fonts = new InstalledFontCollection())
                 foreach (var f in fonts.Families) Items.Add(f.Name);
         }
-        public bool ShowOnlyRegularStyle { get; set; }
     }
 }

@@ -29,13 +29,8 @@ namespace DevExpress.XtraEditors.TableLayout
     public partial class TableColumnDefinition : TableDefinitionBase
     {
         public int PaddingLeft { get; set; }
-        public int PaddingRight { get; set; }
     }
-    public partial class TableRowDefinition : TableDefinitionBase
-    {
-        public int PaddingTop { get; set; }
-        public int PaddingBottom { get; set; }
-    }
+    public partial class TableRowDefinition : TableDefinitionBase { }
 
     /// <summary>A cell that covers several rows or columns.</summary>
     public partial class TableSpan
@@ -186,9 +181,6 @@ namespace DevExpress.XtraEditors
     public partial class TileItemAppearances
     {
         public AppearanceObject Normal { get; } = new AppearanceObject();
-        public AppearanceObject Hovered { get; } = new AppearanceObject();
-        public AppearanceObject Pressed { get; } = new AppearanceObject();
-        public AppearanceObject Selected { get; } = new AppearanceObject();
     }
     public partial class TileItemElementImageOptions
     {

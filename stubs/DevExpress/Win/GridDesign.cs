@@ -95,7 +95,6 @@ namespace DevExpress.XtraGrid.Views.Grid
     public partial class GridOptionsView
     {
         public bool EnableAppearanceEvenRow { get; set; }
-        public bool EnableAppearanceOddRow { get; set; }
         public DefaultBoolean ShowPreviewRowLines { get; set; }
         public bool ShowPreview { get; set; }
     }
@@ -104,13 +103,10 @@ namespace DevExpress.XtraGrid.Views.Grid
         public bool AllowColumnMoving { get; set; } = true;
         public bool AllowFilter { get; set; } = true;
         public bool AllowGroup { get; set; } = true;
-        public bool AllowColumnResizing { get; set; } = true;
     }
     public partial class GridOptionsMenu
     {
         public bool EnableColumnMenu { get; set; } = true;
-        public bool EnableGroupPanelMenu { get; set; } = true;
-        public bool EnableFooterMenu { get; set; } = true;
     }
 
     public partial class GridView

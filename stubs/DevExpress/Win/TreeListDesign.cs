@@ -23,7 +23,6 @@ namespace DevExpress.XtraTreeList.Columns
     {
         /// <summary>Sorts the nodes of each level by this column's values.</summary>
         public SortOrder SortOrder { get; set; }
-        public int SortIndex { get; set; } = -1;
     }
 }
 
@@ -45,7 +44,6 @@ namespace DevExpress.XtraTreeList.Nodes
         public int Count => nodes.Count;
         public TreeListNode this[int index] => (TreeListNode)nodes[index].Tag;
         public TreeListNode FirstNode => Count > 0 ? this[0] : null;
-        public TreeListNode LastNode => Count > 0 ? this[Count - 1] : null;
         IEnumerator<TreeListNode> IEnumerable<TreeListNode>.GetEnumerator() => nodes.Cast<TreeNode>().Select(n => (TreeListNode)n.Tag).GetEnumerator();
     }
 
