@@ -548,7 +548,6 @@ namespace DevExpress.Utils
     }
     public partial class ContextButton : ContextItem { }
 
-    /// <summary>Named appearances (of a control's parts).</summary>
     /// <summary>Appearances by name (a control's named appearances).</summary>
     public partial class BaseAppearanceCollection
     {
