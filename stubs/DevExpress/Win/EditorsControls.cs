@@ -1,6 +1,7 @@
 // Stand-in for DevExpress (WinForms part): the further DevExpress.XtraEditors controls the design-time code (006) uses:
 // image combo, memo drop-down, drop-down button, hyperlink label, search box, separator, split container, list box,
-// font combo, group box, style controller and the dialogs. Each sits on the nearest Windows Forms control.
+// font combo, group box, style controller, HTML content control and the popup gallery editor with its form. Each sits on
+// the nearest Windows Forms control.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -8,8 +9,13 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
+using DevExpress.LookAndFeel;
 using DevExpress.Utils;
+using DevExpress.Utils.Html;
+using DevExpress.XtraBars.Ribbon;
+using DevExpress.XtraBars.Ribbon.Gallery;
 using DevExpress.XtraEditors.Controls;
+using DevExpress.XtraEditors.Popup;
 using DevExpress.XtraEditors.Repository;
 
 namespace DevExpress.XtraEditors
@@ -88,6 +94,8 @@ namespace DevExpress.XtraEditors
     {
         public Color LinkColor { get; set; }
         public Color PressedColor { get; set; }
+        protected override AppearanceOptions CreateOptions() => new LabelControlAppearanceOptions();
+        public new LabelControlAppearanceOptions Options => (LabelControlAppearanceOptions)base.Options;
     }
     public partial class LabelControlAppearanceOptions : AppearanceOptions
     {
@@ -212,5 +220,113 @@ namespace DevExpress.XtraEditors
         public object StyleController { get; set; }
         public DevExpress.XtraEditors.ViewInfo.BaseStyleControlViewInfo ViewInfo => viewInfo ?? (viewInfo = CreateViewInfo());
         protected virtual DevExpress.XtraEditors.ViewInfo.BaseStyleControlViewInfo CreateViewInfo() => new DevExpress.XtraEditors.ViewInfo.BaseStyleControlViewInfo(this);
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
+    }
+
+    /// <summary>Shows the text of its HTML template (tags taken out; no HTML engine, no styles are applied).</summary>
+    public partial class HtmlContentControl : Control
+    {
+        public HtmlTemplate HtmlTemplate { get; } = new HtmlTemplate();
+        public HtmlContentControl() { HtmlTemplate.Changed += (s, e) => Invalidate(); }
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            TextRenderer.DrawText(e.Graphics, HtmlTemplate.PlainText, Font, ClientRectangle, ForeColor, TextFormatFlags.WordBreak);
+        }
+    }
+
+    /// <summary>An editor whose drop-down is a gallery (Properties.Gallery): the checked item gives the value.</summary>
+    public partial class PopupGalleryEdit : PopupBaseEdit
+    {
+        PopupBaseForm form;
+        protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemPopupGalleryEdit();
+        [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
+        public new RepositoryItemPopupGalleryEdit Properties => (RepositoryItemPopupGalleryEdit)Item;
+        public virtual string EditorTypeName => "PopupGalleryEdit";
+        public bool ShowToolTips { get; set; } = true;
+        /// <summary>The checked items of the gallery.</summary>
+        public IEnumerable<GalleryItem> CheckedItems => Properties.Gallery.GetCheckedItems();
+        protected virtual PopupBaseForm CreatePopupForm() => new PopupGalleryForm(this);
+        /// <summary>The gallery's item that a popup item stands for.</summary>
+        protected virtual GalleryItem GetOriginalItemByValue(GalleryItem popupGalleryItem) => GetOriginalItemByValue(popupGalleryItem?.Value);
+        /// <summary>The gallery's item with this value.</summary>
+        protected virtual GalleryItem GetOriginalItemByValue(object value) => Properties.Gallery.GetItemByValue(value);
+        /// <summary>Checks the gallery item of the value (and only it).</summary>
+        public void SynchronizeGalleryWithEditValue(object value)
+        {
+            var match = GetOriginalItemByValue(value);
+            foreach (var i in Properties.Gallery.GetAllItems()) i.Checked = i == match;
+        }
+        public void UpdateDisplayText() => ShowDisplayText();
+        protected override string GetDisplayText() => Properties.GetDisplayText(Properties.DisplayFormat, EditValue);
+        /// <summary>Shows the gallery form under the editor; its OK takes the checked item's value.</summary>
+        public override void ShowPopup()
+        {
+            if (Properties.ReadOnly || !Enabled) return;
+            form?.Close();
+            form = CreatePopupForm();
+            var size = Properties.PopupFormSize.IsEmpty ? new Size(Math.Max(Width, Properties.PopupFormMinSize.Width), Math.Max(300, Properties.PopupFormMinSize.Height)) : Properties.PopupFormSize;
+            form.StartPosition = FormStartPosition.Manual;
+            form.Bounds = new Rectangle(PointToScreen(new Point(0, Height)), size);
+            form.Show(FindForm());
+            RaisePopup();
+        }
+        /// <summary>Takes the checked item of the popup as the value (the form's OK).</summary>
+        internal void AcceptPopup(GalleryItem popupItem)
+        {
+            var original = popupItem == null ? null : GetOriginalItemByValue(popupItem);
+            if (original != null) SynchronizeGalleryWithEditValue(original.Value);
+            Properties.RaiseSyncEditValue();
+            if (original != null && Properties.SyncsByValue) EditValue = original.Value;
+        }
+    }
+
+    /// <summary>The gallery form of a popup gallery editor: the gallery control, OK and Close.</summary>
+    public partial class PopupGalleryForm : PopupBaseForm
+    {
+        SimpleButton ok, close;
+        GalleryControl gallery;
+        public PopupGalleryForm(PopupBaseEdit ownerEdit) : base(ownerEdit)
+        {
+            gallery = CreateGalleryControl();
+            gallery.Dock = DockStyle.Fill;
+            ok = CreateSimpleButton(); ok.Text = "OK"; ok.Click += (s, e) => { OwnerGalleryEdit?.AcceptPopup(GalleryControl.Gallery.GetCheckedItem()); Close(); };
+            close = CreateSimpleButton(); close.Text = "Close"; close.Click += (s, e) => Close();
+            var bar = new FlowLayoutPanel { Dock = DockStyle.Bottom, FlowDirection = FlowDirection.RightToLeft, Height = 34 };
+            bar.Controls.AddRange(new Control[] { close, ok });
+            Controls.Add(gallery);
+            Controls.Add(bar);
+            FillGallery();
+            CheckGalleryItemsCore();
+            UpdateButtons();
+        }
+        public SimpleButton OkButton => ok;
+        public SimpleButton CloseButton => close;
+        public GalleryControl GalleryControl => gallery;
+        public PopupGalleryEdit OwnerGalleryEdit => OwnerEdit as PopupGalleryEdit;
+        protected virtual SimpleButton CreateSimpleButton() => new SimpleButton();
+        protected virtual GalleryControl CreateGalleryControl() => new GalleryControl();
+        protected virtual PopupGalleryEditGallery CreatePopupGalleryEditGallery() => new PopupGalleryEditGallery();
+        /// <summary>The popup shows copies of the editor's gallery items (the editor maps them back by value).</summary>
+        void FillGallery()
+        {
+            var edit = OwnerGalleryEdit;
+            if (edit == null) return;
+            GalleryControl.Gallery.ItemCheckMode = edit.Properties.Gallery.ItemCheckMode;
+            foreach (GalleryItemGroup g in edit.Properties.Gallery.Groups)
+            {
+                var copy = new GalleryItemGroup { Caption = g.Caption };
+                foreach (GalleryItem i in g.Items) copy.Items.Add(i.Clone());
+                GalleryControl.Gallery.Groups.Add(copy);
+            }
+        }
+        /// <summary>Checks the popup items that stand for the editor's checked items.</summary>
+        protected virtual void CheckGalleryItemsCore()
+        {
+            var values = new HashSet<object>(OwnerGalleryEdit?.CheckedItems.Select(i => i.Value).Where(v => v != null) ?? Enumerable.Empty<object>());
+            foreach (var i in GalleryControl.Gallery.GetAllItems()) i.Checked = i.Value != null && values.Contains(i.Value);
+        }
+        protected virtual void UpdateButtons() { ok.Enabled = GalleryControl.Gallery.Groups.Count > 0; }
     }
 }

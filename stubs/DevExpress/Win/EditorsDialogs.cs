@@ -1,6 +1,7 @@
 // Stand-in for DevExpress (WinForms part): the DevExpress.XtraEditors dialogs and helpers the design-time code (006) uses:
-// message boxes from arguments (caption, text, buttons, icon, a Showing event with the form), the palette-name dialog,
-// DPI scaling helpers, editor validation text, the mask settings' dictionary, and the splash screen manager's overlay.
+// message boxes from arguments (caption, text, buttons, icon, a Showing event with the form), a control shown in a
+// dialog, the palette-name dialog, DPI scaling helpers, editor validation text, the mask settings' dictionary, and the
+// splash screen manager's overlay.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -8,6 +9,7 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
+using DevExpress.LookAndFeel;
 using DevExpress.Utils;
 
 namespace DevExpress.XtraEditors.Internal
@@ -54,6 +56,7 @@ namespace DevExpress.XtraEditors
         /// <summary>Raised with the message form before it is shown.</summary>
         public event EventHandler<XtraMessageShowingArgs> Showing;
         internal void RaiseShowing(Form form) => Showing?.Invoke(this, new XtraMessageShowingArgs(form));
+        public UserLookAndFeel LookAndFeel { get; set; }
     }
     public partial class XtraMessageShowingArgs : EventArgs
     {
@@ -88,6 +91,32 @@ namespace DevExpress.XtraEditors
         }
     }
 
+    /// <summary>Shows a control in a dialog with the given buttons.</summary>
+    public static class XtraDialog
+    {
+        public static DialogResult Show(UserLookAndFeel lookAndFeel, Control content, string caption, MessageBoxButtons buttons)
+        {
+            using (var form = new XtraForm { Text = caption ?? "", FormBorderStyle = FormBorderStyle.FixedDialog, MinimizeBox = false, MaximizeBox = false, ShowInTaskbar = false, StartPosition = FormStartPosition.CenterParent })
+            {
+                var bar = new FlowLayoutPanel { Dock = DockStyle.Bottom, FlowDirection = FlowDirection.RightToLeft, Height = 36 };
+                foreach (var r in Enumerable.Reverse(DevExpress.XtraEditors.Internal.XtraMessageHelper.MessageBoxButtonsToDialogResults(buttons)))
+                {
+                    var b = new Button { Text = r.ToString(), DialogResult = r };
+                    bar.Controls.Add(b);
+                    if (r == DialogResult.OK || r == DialogResult.Yes) form.AcceptButton = b;
+                    if (r == DialogResult.Cancel || r == DialogResult.No) form.CancelButton = b;
+                }
+                content.Dock = DockStyle.Fill;
+                form.ClientSize = new Size(Math.Max(content.Width, 240), content.Height + bar.Height);
+                form.Controls.Add(content);
+                form.Controls.Add(bar);
+                var result = form.ShowDialog();
+                form.Controls.Remove(content);
+                return result;
+            }
+        }
+    }
+
     /// <summary>Asks for a palette's name (new or renamed) for the skin; PaletteName holds the answer.</summary>
     public partial class PaletteEditorDialog : Form
     {
@@ -112,6 +141,10 @@ namespace DevExpress.XtraEditors
             PaletteName = mode == PaletteEditorMode.CreatePalette ? paletteName + " Copy" : paletteName;
             return ShowDialog();
         }
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
+        /// <summary>The palette edited or made (the template palette's colours under the new name).</summary>
+        public DevExpress.Utils.Svg.SvgPalette Palette { get; set; }
     }
 
     /// <summary>Scales sizes by the screen's DPI (96 DPI = 1).</summary>

@@ -1,6 +1,7 @@
 // Stand-in for DevExpress (WinForms part): members of the DevExpress.XtraEditors controls that the design-time code (006)
-// uses besides those the VB parts use: HTML-text labels with a line, button appearances and tooltips, check toggling,
-// picture values, bound checked lists, popup forms, input box arguments and scrolling options.
+// uses besides those the VB parts use: HTML-text labels with a line and a link, button appearances and tooltips, check
+// toggling, picture values, look and feel and border, bound checked lists, popup forms, input box arguments and scrolling
+// options.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -10,6 +11,7 @@ using System.IO;
 using System.Linq;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
+using DevExpress.LookAndFeel;
 using DevExpress.Utils;
 using DevExpress.XtraEditors.Controls;
 
@@ -42,6 +44,15 @@ namespace DevExpress.XtraEditors
             if (ShowsTags) return base.GetPreferredSize(proposedSize);
             var s = TextRenderer.MeasureText(StripTags(Text), Font);
             return new Size(s.Width + Padding.Horizontal, s.Height + Padding.Vertical);
+        }
+        /// <summary>Raised when the label's link (an &lt;href=...&gt; or &lt;a href=...&gt; in the text) is clicked.</summary>
+        public event HyperlinkClickEventHandler HyperlinkClick;
+        static readonly Regex LinkPattern = new Regex(@"<(?:a\s+)?href\s*=\s*['""]?([^'"">]*)['""]?\s*>(.*?)</(?:a|href)>", RegexOptions.IgnoreCase);
+        protected override void OnClick(EventArgs e)
+        {
+            base.OnClick(e);
+            var m = LinkPattern.Match(Text ?? "");
+            if (m.Success && HyperlinkClick != null) HyperlinkClick(this, new HyperlinkClickEventArgs(m.Groups[1].Value, m.Groups[2].Value));
         }
     }
 
@@ -118,7 +129,7 @@ namespace DevExpress.XtraEditors
         }
     }
 
-    public partial class PictureEdit
+    public partial class PictureEdit : ISupportLookAndFeel
     {
         object editValue;
         /// <summary>The picture shown (the designer's image editor sets it).</summary>
@@ -139,6 +150,14 @@ namespace DevExpress.XtraEditors
         static Image FromBytes(byte[] bytes) { try { return Image.FromStream(new MemoryStream(bytes)); } catch (ArgumentException) { return null; } }
         [Editor("DevExpress.Utils.Design.SvgImageEditor, DevExpress.Design", typeof(System.Drawing.Design.UITypeEditor))]
         public DevExpress.Utils.Svg.SvgImage SvgImage { get => editValue as DevExpress.Utils.Svg.SvgImage; set => EditValue = value; }
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
+        /// <summary>The editor's border (none, or the framed 3D/single border of a picture box).</summary>
+        public new BorderStyles BorderStyle
+        {
+            get => base.BorderStyle == System.Windows.Forms.BorderStyle.None ? BorderStyles.NoBorder : BorderStyles.Default;
+            set => base.BorderStyle = value == BorderStyles.NoBorder ? System.Windows.Forms.BorderStyle.None : System.Windows.Forms.BorderStyle.FixedSingle;
+        }
     }
 
     public partial class CheckedListBoxControl
@@ -259,6 +278,7 @@ namespace DevExpress.XtraEditors
             Owner = owner; Prompt = prompt; Caption = caption; DefaultResponse = defaultResponse;
             Editor = new TextEdit();
         }
+        public UserLookAndFeel LookAndFeel { get; set; }
     }
 
     public partial class XtraScrollableControl

@@ -1,6 +1,7 @@
 // Stand-in for DevExpress (WinForms part): smaller DevExpress.XtraEditors types the design-time code (006) uses: the font
 // behaviours of the project settings, the property picker drop-down, command notifications of view models, the settings
-// error service contract, the category attribute, the button-panel button contract and the editors' localizer.
+// error service contract, the category attribute, the button-panel button contract, the editors' localizer and the
+// rendering mode of vector images (WindowsFormsSettings).
 using System;
 using System.ComponentModel;
 using System.Linq;
@@ -13,6 +14,12 @@ namespace DevExpress.XtraEditors
 {
     /// <summary>Which font the application's controls take.</summary>
     public enum WindowsFormsFontBehavior { Default, UseControlFont, UseWindowsFont, UseTahoma, UseSegoeUI, ForceWindowsFont, ForceTahoma, ForceSegoeUI }
+
+    public static class WindowsFormsSettings
+    {
+        /// <summary>How vector images are rendered, for every control.</summary>
+        public static DevExpress.Utils.Svg.SvgImageRenderingMode SvgImageRenderingMode { get; set; }
+    }
 
     /// <summary>Shows how an error of the project-settings view is reported.</summary>
     public interface IWinFormsSettingsErrorService

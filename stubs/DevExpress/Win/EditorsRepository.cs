@@ -1,6 +1,7 @@
 // Stand-in for DevExpress (WinForms part): the editor settings and parts the design-time code (006) uses besides those
 // the VB parts use (DevExpress.XtraEditors.Repository, .Controls, .Mask): image combo items, flag lists, memo drop-down,
-// search box and font list settings, check box styles, context images, popup and close-up details.
+// search box and font list settings, check box styles, context images, popup and close-up details, the popup gallery
+// editor's settings.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -10,6 +11,7 @@ using System.Drawing.Text;
 using System.Linq;
 using System.Windows.Forms;
 using DevExpress.Utils;
+using DevExpress.XtraBars.Ribbon.Gallery;
 using DevExpress.XtraEditors.Controls;
 
 namespace DevExpress.XtraEditors
@@ -248,6 +250,35 @@ namespace DevExpress.XtraEditors.Repository
         {
             using (var fonts = new InstalledFontCollection())
                 foreach (var f in fonts.Families) Items.Add(f.Name);
+        }
+    }
+
+    /// <summary>The settings of the popup gallery editor: its gallery and the popup's size and buttons.</summary>
+    public partial class RepositoryItemPopupGalleryEdit : RepositoryItemPopupBase
+    {
+        PopupGalleryEditGallery gallery;
+        public PopupGalleryEditGallery Gallery => gallery ?? (gallery = CreateGallery());
+        protected virtual PopupGalleryEditGallery CreateGallery() => new PopupGalleryEditGallery(this);
+        public virtual string EditorTypeName => "PopupGalleryEdit";
+        public Size PopupFormMinSize { get; set; }
+        public bool ShowButtons { get; set; } = true;
+        public new PopupGalleryEdit OwnerEdit => base.OwnerEdit as PopupGalleryEdit;
+        internal bool SyncsByValue => GetType().GetMethod(nameof(SyncEditValue), System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).DeclaringType == typeof(RepositoryItemPopupGalleryEdit);
+        internal void RaiseSyncEditValue() => SyncEditValue();
+        /// <summary>Sets the owner's value from the gallery's checked item (a derived editor may encode it its own way).</summary>
+        protected virtual void SyncEditValue() { }
+        protected bool IsNullValue(object value) => value == null || value is DBNull;
+        /// <summary>Gives the text a value is shown with: the caption of its gallery item.</summary>
+        protected virtual void PreQueryDisplayText(QueryDisplayTextEventArgs e)
+        {
+            var item = Gallery.GetItemByValue(e.EditValue);
+            if (item != null) e.DisplayText = item.Caption;
+        }
+        public override string GetDisplayText(FormatInfo format, object editValue)
+        {
+            var e = new QueryDisplayTextEventArgs(editValue, Convert.ToString(editValue));
+            PreQueryDisplayText(e);
+            return e.DisplayText;
         }
     }
 }

@@ -1,6 +1,6 @@
 // Stand-in for DevExpress (WinForms part): the SVG image box and its customization form with a property grid
 // (DevExpress.XtraEditors, DevExpress.XtraVerticalGrid), the data layout control and its property grid
-// (DevExpress.XtraDataLayout), the group box's header buttons, and the information panel's description.
+// (DevExpress.XtraDataLayout), the group box's header buttons, and the information panel with its description.
 using System;
 using System.Collections.ObjectModel;
 using System.ComponentModel;
@@ -92,6 +92,36 @@ namespace DevExpress.XtraEditors.Internal
         public string Caption { get; }
         public string Description { get; }
         public bool AllowClose { get; }
+    }
+    public partial class InformationPanelToolForm : FlyoutPanelToolForm
+    {
+        public InformationPanelToolForm(Control owner, FlyoutPanel flyout, FlyoutPanelOptions options) : base(owner, flyout, options) { }
+    }
+    /// <summary>A flyout panel that tells its information: the caption, the description below it (scrolled where long)
+    /// and, where the information allows it, a Close button that hides the panel.</summary>
+    public partial class InformationPanel : FlyoutPanel
+    {
+        public InformationPanel() { }
+        public InformationPanel(InformationPanelInfo info)
+        {
+            Info = info; Text = info?.Caption;
+            if (info == null) return;
+            var description = new TextBox { Text = info.Description ?? "", Multiline = true, ReadOnly = true, ScrollBars = ScrollBars.Vertical, Dock = DockStyle.Fill, BorderStyle = System.Windows.Forms.BorderStyle.None };
+            var caption = new Label { Text = info.Caption, Dock = DockStyle.Top, AutoSize = false, Height = 36, Font = new Font(Font, FontStyle.Bold) };
+            Controls.Add(description);
+            Controls.Add(caption);
+            if (info.AllowClose)
+            {
+                var close = new Button { Text = "Close", Dock = DockStyle.Bottom };
+                close.Click += (s, e) => HidePopup();
+                Controls.Add(close);
+            }
+        }
+        public InformationPanelInfo Info { get; }
+        /// <summary>As wide as the owner (or 480), high enough for the caption and some lines of the description.</summary>
+        public override Size GetPreferredSize(Size proposedSize)
+            => Info == null ? base.GetPreferredSize(proposedSize) : new Size(Math.Max(OwnerControl?.ClientSize.Width ?? 0, 480), 36 + Font.Height * 8 + (Info.AllowClose ? 24 : 0));
+        protected override FlyoutPanelToolForm CreateToolFormCore(Control owner, FlyoutPanel flyout, FlyoutPanelOptions options) => new InformationPanelToolForm(owner, flyout, options);
     }
 }
 

@@ -2,6 +2,7 @@
 // the styled controls. A view info knows its control, bounds and appearance; the controls paint as their Windows Forms
 // base does, so a painter only draws what a derived painter asks of it.
 using System.Drawing;
+using DevExpress.LookAndFeel;
 using DevExpress.Utils;
 
 namespace DevExpress.XtraEditors.ViewInfo
@@ -23,6 +24,7 @@ namespace DevExpress.XtraEditors.ViewInfo
         /// <summary>The painter the label's background and text are drawn with.</summary>
         protected virtual DevExpress.XtraEditors.Drawing.LabelControlObjectPainter GetLabelPainter() => new DevExpress.XtraEditors.Drawing.LabelControlObjectPainter();
         public DevExpress.XtraEditors.Drawing.LabelControlObjectPainter Painter => GetLabelPainter();
+        public UserLookAndFeel LookAndFeel => Owner?.LookAndFeel;
     }
 
     /// <summary>What a label painter draws: the view info, the graphics and the bounds.</summary>

@@ -10,12 +10,19 @@ using DevExpress.XtraEditors.Controls;
 
 namespace DevExpress.XtraEditors
 {
-    public partial class FormIconOptions
+    /// <summary>The icon options of a form, as image options (the icon is the form's).</summary>
+    public abstract partial class BaseFormIconOptions : DevExpress.Utils.ImageOptions
+    {
+        public Icon Icon => IconCore;
+        protected abstract Icon IconCore { get; }
+    }
+    public partial class FormIconOptions : BaseFormIconOptions
     {
         readonly Form form;
         internal FormIconOptions(Form form) { this.form = form; }
         public bool ShowIcon { get => form.ShowIcon; set => form.ShowIcon = value; }
         public Icon Icon { get => form.Icon; set { if (value != null) form.Icon = value; } }
+        protected override Icon IconCore => form.Icon;
     }
 
     public partial class XtraForm : Form
@@ -26,6 +33,8 @@ namespace DevExpress.XtraEditors
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         /// <summary>Skins paint no title bar here; a form may still say whether it wants that.</summary>
         protected virtual bool SupportAdvancedTitlePainting => true;
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
     }
 
     [Designer("DevExpress.Utils.Design.XtraUserControlDocumentDesigner, DevExpress.Design", typeof(System.ComponentModel.Design.IRootDesigner))]
@@ -33,6 +42,8 @@ namespace DevExpress.XtraEditors
     {
         public XtraUserControl() { Appearance.Bind(this); }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
     }
 
     public partial class XtraScrollableControl : ScrollableControl

@@ -63,6 +63,8 @@ namespace DevExpress.XtraGrid.Columns
     public partial class GridColumn
     {
         public object Tag { get; set; }
+        /// <summary>The kind of values of an unbound column (its values come from CustomUnboundColumnData).</summary>
+        public DevExpress.Data.UnboundColumnType UnboundType { get; set; }
     }
 
     /// <summary>Asks for (IsGetData) or hands over (IsSetData) the value of an unbound column in a row.</summary>

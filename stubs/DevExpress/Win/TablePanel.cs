@@ -11,6 +11,7 @@ using System.Drawing.Design;
 using System.Linq;
 using System.Windows.Forms;
 using System.Windows.Forms.Layout;
+using DevExpress.LookAndFeel;
 using DevExpress.Utils.Layout.Designer;
 
 namespace DevExpress.Utils.Layout
@@ -289,6 +290,8 @@ namespace DevExpress.Utils.Layout
             var s = c.AutoSize ? c.GetPreferredSize(Size.Empty) : c.Size;
             return new Size(s.Width + c.Margin.Horizontal, s.Height + c.Margin.Vertical);
         }
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
     }
 
     /// <summary>A grid of rows and columns; each child sits in its cell (SetRow/SetColumn, spans by SetRowSpan/SetColumnSpan).</summary>

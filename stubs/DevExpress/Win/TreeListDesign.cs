@@ -10,6 +10,7 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
+using DevExpress.LookAndFeel;
 using DevExpress.Utils;
 using DevExpress.XtraEditors;
 using DevExpress.XtraEditors.Repository;
@@ -314,6 +315,8 @@ namespace DevExpress.XtraTreeList
         /// <summary>The area the nodes scroll in.</summary>
         protected virtual Rectangle CalcScrollClientRect() => ClientRectangle;
         protected override void OnSizeChanged(EventArgs e) { base.OnSizeChanged(e); ViewInfo.CalcViewInfo(); }
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
     }
 
     /// <summary>A lookup editor whose drop-down is a tree list; EditValue is the chosen node's ValueMember.</summary>
