@@ -243,8 +243,6 @@ namespace DevExpress.XtraBars.Ribbon.Gallery
         }
         public void OnItemDoubleClick(DevExpress.XtraBars.Ribbon.GalleryItem item) { if (item != null) ItemDoubleClick?.Invoke(this, new GalleryItemClickEventArgs(this, item)); }
         public void OnItemRightClick(DevExpress.XtraBars.Ribbon.GalleryItem item) { if (item != null) ItemRightClick?.Invoke(this, new GalleryItemClickEventArgs(this, item)); }
-        public void OnContextButtonClick(ContextItem button, DevExpress.XtraBars.Ribbon.GalleryItem item) => ContextButtonClick?.Invoke(this, new ContextItemClickEventArgs(button, item));
-        public void OnContextButtonCustomize(ContextItem button, DevExpress.XtraBars.Ribbon.GalleryItem item) => ContextButtonCustomize?.Invoke(this, new GalleryContextButtonCustomizeEventArgs(button, item));
     }
     public delegate void GalleryContextButtonCustomizeEventHandler(object sender, GalleryContextButtonCustomizeEventArgs e);
 
@@ -455,17 +453,8 @@ namespace DevExpress.XtraBars.Ribbon.ViewInfo
 
 namespace DevExpress.XtraBars.Ribbon.Drawing
 {
-    /// <summary>A panel that shows an HTML template's text (tags taken out; no styles are applied).</summary>
-    public partial class CustomHtmlContentControl : Control
-    {
-        public DevExpress.Utils.Html.HtmlTemplate HtmlTemplate { get; } = new DevExpress.Utils.Html.HtmlTemplate();
-        public CustomHtmlContentControl() { HtmlTemplate.Changed += (s, e) => Invalidate(); }
-        protected override void OnPaint(PaintEventArgs e)
-        {
-            base.OnPaint(e);
-            TextRenderer.DrawText(e.Graphics, HtmlTemplate.PlainText, Font, ClientRectangle, ForeColor, TextFormatFlags.WordBreak);
-        }
-    }
+    /// <summary>A panel that shows an HTML template's text, as the editors' HTML content control does.</summary>
+    public partial class CustomHtmlContentControl : DevExpress.XtraEditors.HtmlContentControl { }
 }
 
 namespace DevExpress.XtraBars.Helpers

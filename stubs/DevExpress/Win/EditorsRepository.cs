@@ -1,6 +1,7 @@
 // Stand-in for DevExpress (WinForms part): the editor settings and parts the design-time code (006) uses besides those
 // the VB parts use (DevExpress.XtraEditors.Repository, .Controls, .Mask): image combo items, flag lists, memo drop-down,
-// search box and font list settings, check box styles, context images, popup and close-up details.
+// search box and font list settings, check box styles, context images, popup and close-up details, the popup gallery
+// editor's settings.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -10,6 +11,7 @@ using System.Drawing.Text;
 using System.Linq;
 using System.Windows.Forms;
 using DevExpress.Utils;
+using DevExpress.XtraBars.Ribbon.Gallery;
 using DevExpress.XtraEditors.Controls;
 
 namespace DevExpress.XtraEditors
@@ -145,7 +147,6 @@ namespace DevExpress.XtraEditors.Repository
     {
         /// <summary>The image list or collection the items' image indexes refer to.</summary>
         public object SmallImages { get; set; }
-        public object LargeImages { get; set; }
         /// <summary>The item with this value, or null.</summary>
         public ImageComboBoxItem GetItem(object value) => Items.Cast<object>().OfType<ImageComboBoxItem>().FirstOrDefault(i => RepositoryItemLookUpEditBase.SameValue(i.Value, value));
         public override string GetDisplayText(object editValue)
@@ -163,14 +164,6 @@ namespace DevExpress.XtraEditors.Repository
         public CheckStyles CheckStyle { get => checkStyle; set { checkStyle = value; OnPropertiesChanged(); } }
         public int EditValueChangedDelay { get; set; }
         public CheckEditImageOptions ImageOptions { get; } = new CheckEditImageOptions();
-    }
-    public partial class CheckEditImageOptions
-    {
-        public Image ImageChecked { get; set; }
-        public Image ImageUnchecked { get; set; }
-        public DevExpress.Utils.Svg.SvgImage SvgImageChecked { get; set; }
-        public DevExpress.Utils.Svg.SvgImage SvgImageUnchecked { get; set; }
-        public Size SvgImageSize { get; set; }
     }
 
     public partial class RepositoryItemCheckedComboBoxEdit
@@ -244,14 +237,10 @@ namespace DevExpress.XtraEditors.Repository
         public SearchButton() : base(ButtonPredefines.Search) { }
     }
 
-    /// <summary>Settings of the search box: its buttons, the prompt and the delay before a search.</summary>
+    /// <summary>Settings of the search box: its search and clear buttons.</summary>
     public partial class RepositoryItemSearchControl : RepositoryItemButtonEdit
     {
         public RepositoryItemSearchControl() { Buttons.Add(new SearchButton()); Buttons.Add(new ClearButton()); }
-        public bool ShowSearchButton { get; set; } = true;
-        public bool ShowClearButton { get; set; } = true;
-        public bool ShowDefaultButtonsMode { get; set; }
-        public int FindDelay { get; set; } = 1000;
     }
 
     /// <summary>A combo whose items are the installed font family names.</summary>
@@ -262,6 +251,34 @@ namespace DevExpress.XtraEditors.Repository
             using (var fonts = new InstalledFontCollection())
                 foreach (var f in fonts.Families) Items.Add(f.Name);
         }
-        public bool ShowOnlyRegularStyle { get; set; }
+    }
+
+    /// <summary>The settings of the popup gallery editor: its gallery and the popup's size and buttons.</summary>
+    public partial class RepositoryItemPopupGalleryEdit : RepositoryItemPopupBase
+    {
+        PopupGalleryEditGallery gallery;
+        public PopupGalleryEditGallery Gallery => gallery ?? (gallery = CreateGallery());
+        protected virtual PopupGalleryEditGallery CreateGallery() => new PopupGalleryEditGallery(this);
+        public virtual string EditorTypeName => "PopupGalleryEdit";
+        public Size PopupFormMinSize { get; set; }
+        public bool ShowButtons { get; set; } = true;
+        public new PopupGalleryEdit OwnerEdit => base.OwnerEdit as PopupGalleryEdit;
+        internal bool SyncsByValue => GetType().GetMethod(nameof(SyncEditValue), System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).DeclaringType == typeof(RepositoryItemPopupGalleryEdit);
+        internal void RaiseSyncEditValue() => SyncEditValue();
+        /// <summary>Sets the owner's value from the gallery's checked item (a derived editor may encode it its own way).</summary>
+        protected virtual void SyncEditValue() { }
+        protected bool IsNullValue(object value) => value == null || value is DBNull;
+        /// <summary>Gives the text a value is shown with: the caption of its gallery item.</summary>
+        protected virtual void PreQueryDisplayText(QueryDisplayTextEventArgs e)
+        {
+            var item = Gallery.GetItemByValue(e.EditValue);
+            if (item != null) e.DisplayText = item.Caption;
+        }
+        public override string GetDisplayText(FormatInfo format, object editValue)
+        {
+            var e = new QueryDisplayTextEventArgs(editValue, Convert.ToString(editValue));
+            PreQueryDisplayText(e);
+            return e.DisplayText;
+        }
     }
 }

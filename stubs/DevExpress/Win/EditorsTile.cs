@@ -29,13 +29,8 @@ namespace DevExpress.XtraEditors.TableLayout
     public partial class TableColumnDefinition : TableDefinitionBase
     {
         public int PaddingLeft { get; set; }
-        public int PaddingRight { get; set; }
     }
-    public partial class TableRowDefinition : TableDefinitionBase
-    {
-        public int PaddingTop { get; set; }
-        public int PaddingBottom { get; set; }
-    }
+    public partial class TableRowDefinition : TableDefinitionBase { }
 
     /// <summary>A cell that covers several rows or columns.</summary>
     public partial class TableSpan
@@ -186,9 +181,6 @@ namespace DevExpress.XtraEditors
     public partial class TileItemAppearances
     {
         public AppearanceObject Normal { get; } = new AppearanceObject();
-        public AppearanceObject Hovered { get; } = new AppearanceObject();
-        public AppearanceObject Pressed { get; } = new AppearanceObject();
-        public AppearanceObject Selected { get; } = new AppearanceObject();
     }
     public partial class TileItemElementImageOptions
     {
@@ -219,7 +211,7 @@ namespace DevExpress.XtraEditors
             {
                 var cell = template.CellBounds(e.Bounds, el.RowIndex, el.ColumnIndex);
                 if (el.ImageOptions.Image != null) e.Graphics.DrawImage(el.ImageOptions.Image, cell.X + (cell.Width - el.ImageOptions.Image.Width) / 2, cell.Y + (cell.Height - el.ImageOptions.Image.Height) / 2);
-                if (el.TextVisible) TextRenderer.DrawText(e.Graphics, el.Text, el.Appearance.Normal.Font ?? e.Font, cell, e.ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis);
+                if (el.TextVisible) TextRenderer.DrawText(e.Graphics, el.Text, el.Appearance.Normal.Options.UseFont ? el.Appearance.Normal.Font : e.Font, cell, e.ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis);
             }
             if (ShowFocusRect) e.DrawFocusRectangle();
         }

@@ -11,6 +11,7 @@ using System.Drawing.Design;
 using System.Linq;
 using System.Windows.Forms;
 using System.Windows.Forms.Layout;
+using DevExpress.LookAndFeel;
 using DevExpress.Utils.Layout.Designer;
 
 namespace DevExpress.Utils.Layout
@@ -236,23 +237,7 @@ namespace DevExpress.Utils.Layout
         public bool UseSkinIndents { get; set; }
         AppearanceObject appearance;
         /// <summary>The panel's appearance: its font and colours are the panel's own.</summary>
-        public AppearanceObject Appearance
-        {
-            get
-            {
-                if (appearance == null)
-                {
-                    appearance = new AppearanceObject();
-                    appearance.Changed += (s, e) =>
-                    {
-                        if (appearance.Options.UseFont) Font = appearance.Font;
-                        if (!appearance.BackColor.IsEmpty) BackColor = appearance.BackColor;
-                        if (!appearance.ForeColor.IsEmpty) ForeColor = appearance.ForeColor;
-                    };
-                }
-                return appearance;
-            }
-        }
+        public AppearanceObject Appearance => appearance ?? (appearance = new AppearanceObject().Bind(this));
         /// <summary>The colour the panel shows behind its children: its own, or (when transparent) its parent's.</summary>
         public Color GetBackColor()
         {
@@ -305,6 +290,8 @@ namespace DevExpress.Utils.Layout
             var s = c.AutoSize ? c.GetPreferredSize(Size.Empty) : c.Size;
             return new Size(s.Width + c.Margin.Horizontal, s.Height + c.Margin.Vertical);
         }
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
     }
 
     /// <summary>A grid of rows and columns; each child sits in its cell (SetRow/SetColumn, spans by SetRowSpan/SetColumnSpan).</summary>

@@ -7,6 +7,7 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
+using DevExpress.LookAndFeel;
 using DevExpress.Utils;
 using DevExpress.XtraTreeList.Columns;
 using DevExpress.XtraTreeList.Nodes;
@@ -193,10 +194,15 @@ namespace DevExpress.XtraTreeList
             {
                 var a = new AppearanceObject();
                 CustomDrawNodeCell(this, new CustomDrawNodeCellEventArgs(n, a, n.Node.Text));
-                if (!a.ForeColor.IsEmpty) n.Node.ForeColor = a.ForeColor;
-                if (!a.BackColor.IsEmpty) n.Node.BackColor = a.BackColor;
-                if (a.Font != null) n.Node.NodeFont = a.Font;
+                ShowAppearance(n, a);
             }
+        }
+        /// <summary>Shows a node in the colours and font a handler set in the appearance.</summary>
+        void ShowAppearance(TreeListNode n, AppearanceObject a)
+        {
+            if (!a.ForeColor.IsEmpty) n.Node.ForeColor = a.ForeColor;
+            if (!a.BackColor.IsEmpty) n.Node.BackColor = a.BackColor;
+            if (a.Options.UseFont) n.Node.NodeFont = a.Font;
         }
         public TreeListHitInfo CalcHitInfo(Point pt)
         {
@@ -287,5 +293,7 @@ namespace DevExpress.XtraTab
             shown = SelectedTabPage;
             if (prev != shown) SelectedPageChanged?.Invoke(this, new TabPageChangedEventArgs(prev, shown));
         }
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
     }
 }

@@ -10,6 +10,7 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
+using DevExpress.LookAndFeel;
 using DevExpress.Utils;
 using DevExpress.XtraEditors;
 using DevExpress.XtraEditors.Repository;
@@ -23,7 +24,6 @@ namespace DevExpress.XtraTreeList.Columns
     {
         /// <summary>Sorts the nodes of each level by this column's values.</summary>
         public SortOrder SortOrder { get; set; }
-        public int SortIndex { get; set; } = -1;
     }
 }
 
@@ -45,7 +45,6 @@ namespace DevExpress.XtraTreeList.Nodes
         public int Count => nodes.Count;
         public TreeListNode this[int index] => (TreeListNode)nodes[index].Tag;
         public TreeListNode FirstNode => Count > 0 ? this[0] : null;
-        public TreeListNode LastNode => Count > 0 ? this[Count - 1] : null;
         IEnumerator<TreeListNode> IEnumerable<TreeListNode>.GetEnumerator() => nodes.Cast<TreeNode>().Select(n => (TreeListNode)n.Tag).GetEnumerator();
     }
 
@@ -195,7 +194,9 @@ namespace DevExpress.XtraTreeList
         public object GetDataRecordByNode(TreeListNode node) => node?.Record;
         public object GetFocusedRow() => GetDataRecordByNode(FocusedNode);
         /// <summary>The node that shows a record, or null.</summary>
-        public TreeListNode FindNodeByRecord(object record) => All(base.Nodes).FirstOrDefault(n => Equals(n.Record, record));
+        public TreeListNode FindNodeByRecord(object record) => AllNodes.FirstOrDefault(n => Equals(n.Record, record));
+        /// <summary>Every node of the tree, each before its children.</summary>
+        internal IEnumerable<TreeListNode> AllNodes => All(base.Nodes);
 
         protected override void OnAfterSelect(TreeViewEventArgs e)
         {
@@ -302,9 +303,7 @@ namespace DevExpress.XtraTreeList
             {
                 var a = new AppearanceObject();
                 NodeCellStyle(this, new GetCustomNodeCellStyleEventArgs(n, Columns.Cast<TreeListColumn>().FirstOrDefault(c => c.Visible), a));
-                if (!a.ForeColor.IsEmpty) n.Node.ForeColor = a.ForeColor;
-                if (!a.BackColor.IsEmpty) n.Node.BackColor = a.BackColor;
-                if (a.Font != null) n.Node.NodeFont = a.Font;
+                ShowAppearance(n, a);
             }
             if (GetStateImage != null) { var e = new GetStateImageEventArgs(n); GetStateImage(this, e); n.StateImageIndex = e.NodeImageIndex; }
         }
@@ -316,6 +315,8 @@ namespace DevExpress.XtraTreeList
         /// <summary>The area the nodes scroll in.</summary>
         protected virtual Rectangle CalcScrollClientRect() => ClientRectangle;
         protected override void OnSizeChanged(EventArgs e) { base.OnSizeChanged(e); ViewInfo.CalcViewInfo(); }
+        UserLookAndFeel lookAndFeel;
+        public UserLookAndFeel LookAndFeel => lookAndFeel ?? (lookAndFeel = new UserLookAndFeel(this));
     }
 
     /// <summary>A lookup editor whose drop-down is a tree list; EditValue is the chosen node's ValueMember.</summary>
@@ -365,8 +366,7 @@ namespace DevExpress.XtraEditors.Repository
             var c = TreeList.Columns.Cast<TreeListColumn>().FirstOrDefault(x => string.Equals(x.FieldName, member, StringComparison.OrdinalIgnoreCase));
             return c != null ? n.GetValue(c) : RepositoryItemLookUpEditBase.Field(TreeList.GetDataRecordByNode(n), member);
         }
-        static IEnumerable<TreeListNode> All(IEnumerable<TreeListNode> nodes) => nodes.SelectMany(n => new[] { n }.Concat(All(n.Nodes)));
-        internal TreeListNode FindNode(object value) => value == null ? null : All(TreeList.Nodes).FirstOrDefault(n => RepositoryItemLookUpEditBase.SameValue(ValueOf(n), value));
+        internal TreeListNode FindNode(object value) => value == null ? null : TreeList.AllNodes.FirstOrDefault(n => RepositoryItemLookUpEditBase.SameValue(ValueOf(n), value));
         public override string GetDisplayText(object editValue)
         {
             var n = FindNode(editValue);
