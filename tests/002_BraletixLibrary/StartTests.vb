@@ -110,15 +110,19 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub AnAddressIsGeocodedAndARouteDecoded()
-        LocalWeb.Route(Function(r) "<GeocodeResponse><result><geometry><location><lat>-37.81</lat><lng>144.96</lng></location></geometry></result></GeocodeResponse>",
-                       "https://maps.googleapis.com/")
+    Public Sub AddressesAreGeocodedInTurnWithTheRoutesBetweenAndARouteDecoded()
+        LocalWeb.Route(Function(r) If(r.Url.Contains("/directions/"), "{}", "<GeocodeResponse><result><geometry><location><lat>-37.8" & r.Url.Split("="c)(1)(0) &
+                                      "</lat><lng>144.96</lng></location></geometry></result></GeocodeResponse>"), "https://maps.googleapis.com/")
 
-        Dim place = GEOUtils.geoDecode("1 Main St, Kew")
-
-        Assert.Equal(-37.81, place.Lat)
-        Assert.Equal(144.96, place.Lng)
-        Assert.StartsWith("/maps.googleapis.com/maps/api/geocode/xml?address=1%20Main%20St%2C%20Kew&key=", LocalWeb.Requests.Single().Url)
+        Dim last As GEOLocation = Nothing
+        For n = 1 To 4
+            Dim place = GEOUtils.geoDecode(n & " Main St, Kew")
+            Assert.Equal(-37.8 - n / 100, place.Lat, 6)
+            Assert.Equal(144.96, place.Lng)
+            If last IsNot Nothing Then Assert.NotNull(GEOUtils.getDirection(last, place))
+            last = place
+        Next
+        Assert.StartsWith("/maps.googleapis.com/maps/api/geocode/xml?address=1%20Main%20St%2C%20Kew&key=", LocalWeb.Requests.First().Url)
         Dim route = GEOUtils.decodePolyline("_p~iF~ps|U_ulLnnqC_mqNvxq`@")
         Assert.Equal({38.5, 40.7, 43.252}, route.Select(Function(p) p.Lat))
         Assert.Equal({-120.2, -120.95, -126.453}, route.Select(Function(p) p.Lng))

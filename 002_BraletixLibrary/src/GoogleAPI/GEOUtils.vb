@@ -18,7 +18,10 @@ Public Class GEOUtils
         While True
             ret = Nothing
             Try
-                Dim xml = XDocument.Load(WebRequest.Create($"{GOOGLE_API}/maps/api/geocode/xml?address={Uri.EscapeDataString(address)}&key={GOOGLE_API_KEY}").GetResponse().GetResponseStream())
+                Dim xml As XDocument
+                Using response = WebRequest.Create($"{GOOGLE_API}/maps/api/geocode/xml?address={Uri.EscapeDataString(address)}&key={GOOGLE_API_KEY}").GetResponse()
+                    xml = XDocument.Load(response.GetResponseStream())
+                End Using
                 Dim resultElement = xml.Element("GeocodeResponse").Element("result")
                 Dim location = resultElement.Element("geometry").Element("location")
                 Dim lat As XElement = location.Element("lat")
@@ -85,7 +88,9 @@ Public Class GEOUtils
         While True
             ret = Nothing
             Try
-                ret = JsonConvert.DeserializeObject(Of GEODirection)(New StreamReader(WebRequest.Create($"{GOOGLE_API}/maps/api/directions/json?origin={fromAdddress.Lat},{fromAdddress.Lng}&destination={toAddress.Lat},{toAddress.Lng}&key={GOOGLE_API_KEY}").GetResponse().GetResponseStream()).ReadToEnd())
+                Using response = WebRequest.Create($"{GOOGLE_API}/maps/api/directions/json?origin={fromAdddress.Lat},{fromAdddress.Lng}&destination={toAddress.Lat},{toAddress.Lng}&key={GOOGLE_API_KEY}").GetResponse()
+                    ret = JsonConvert.DeserializeObject(Of GEODirection)(New StreamReader(response.GetResponseStream()).ReadToEnd())
+                End Using
             Catch ex As Exception
 
             End Try
