@@ -63,24 +63,30 @@ Public Class MessagingTests
         Assert.StartsWith("/api.smsbroadcast.com.au/api-adv.php?username=acct&password=pw&to=0400111222&from=Depot&message=Job+12+at+7am", sent.Url)
     End Sub
 
-    <Fact>
-    Public Sub ARestProvidersJsonReplyIsLoggedAsSent()
+    <Theory>
+    <InlineData("TEXTMAGIC", "{""id"":77,""href"":""/api/v2/messages/77"",""type"":""message""}")>
+    <InlineData("MESSAGEMEDIA", "{""messages"":[{""message_id"":""m-77"",""status"":""queued""}]}")>
+    Public Sub ARestProvidersJsonReplyIsLoggedAsSent(ByVal provider As String, ByVal reply As String)
         Dim db As New StandInDatabase()
-        db.Answer("SystemSetting", "SMSAppID,SMSAccountID,SMSUsername,SMSPassword", {"", "TEXTMAGIC", "acct", "key"})
-        LocalWeb.Route(Function(r) "{""id"":77,""href"":""/api/v2/messages/77"",""type"":""message""}", "https://rest.textmagic.com/")
+        db.Answer("SystemSetting", "SMSAppID,SMSAccountID,SMSUsername,SMSPassword", {"", provider, "acct", "key"})
+        LocalWeb.Route(Function(r) reply, "https://rest.textmagic.com/", "https://api.messagemedia.com/")
 
         Assert.True(SendSMS.doSendSMS(SmsTo("0400111222"), New Date(2025, 6, 1)))
 
+        Assert.Contains("@SMSSentStatus=true @", db.Executed)
         Assert.Contains("@isSent=True", db.Executed)
     End Sub
 
-    <Fact>
-    Public Sub AProviderRefusalIsNotSent()
+    <Theory>
+    <InlineData("SMSBROADCAST", "BAD:0400111222:Invalid Number")>
+    <InlineData("CLICKATEL", "ERR: 105, Invalid Destination Address")>
+    Public Sub AProviderRefusalIsNotSent(ByVal provider As String, ByVal reply As String)
         Dim db As New StandInDatabase()
-        db.Answer("SystemSetting", "SMSAppID,SMSAccountID,SMSUsername,SMSPassword", {"", "SMSBROADCAST", "acct", "pw"})
-        LocalWeb.Route(Function(r) "BAD:0400111222:Invalid Number", "https://api.smsbroadcast.com.au/")
+        db.Answer("SystemSetting", "SMSAppID,SMSAccountID,SMSUsername,SMSPassword", {"", provider, "acct", "pw"})
+        LocalWeb.Route(Function(r) reply, "https://api.smsbroadcast.com.au/", "https://api.clickatell.com/")
 
         Assert.False(SendSMS.doSendSMS(SmsTo("0400111222"), New Date(2025, 6, 1)))
+        Assert.Contains("@isSent=False", db.Executed)
     End Sub
 
     <Fact>

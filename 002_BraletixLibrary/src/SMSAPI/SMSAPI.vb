@@ -41,8 +41,8 @@ Friend Class SMSHttp
     End Function
 
     ''' <summary>
-    ''' The REST providers that answer a send with JSON that BookingSMS.Add does not read: their
-    ''' sends count as sent by the reply "true", and a failed call keeps its "ERROR: " text.
+    ''' The REST providers that answer a send with JSON, which is no status for BookingSMS.Add to
+    ''' log: their sends count as sent by the reply "true", and a failed call keeps its "ERROR: " text.
     ''' </summary>
     Friend Shared Function Sent(ByVal reply As String) As String
         Return If(reply.StartsWith("ERROR"), reply, "true")
@@ -122,20 +122,22 @@ Public Class MessageMediaAPI
         Dim headers As New Dictionary(Of String, String) From {
             {"Authorization", "Basic " & Convert.ToBase64String(Encoding.UTF8.GetBytes(user & ":" & password))}}
         Dim body As String = Newtonsoft.Json.JsonConvert.SerializeObject(New With {.messages = {New With {.content = text, .destination_number = sendTo, .source_number = from}}})
-        Return SMSHttp.Send("POST", If(System.Configuration.ConfigurationManager.AppSettings("MessageMediaURL"), "https://api.messagemedia.com") & "/v1/messages", body, "application/json", headers)
+        Return SMSHttp.Sent(SMSHttp.Send("POST", If(System.Configuration.ConfigurationManager.AppSettings("MessageMediaURL"), "https://api.messagemedia.com") & "/v1/messages", body, "application/json", headers))
     End Function
 End Class
 
 ''' <summary>
 ''' Clickatell HTTP API. Its callers pass no account, so the account comes from the SMS settings:
-''' SMSAppID is the API id.
+''' SMSAppID is the API id. A send answers "ID: reference"; a refusal ("ERR: code, reason") is
+''' returned as "ERROR: code, reason", which SendSMS counts as not sent.
 ''' </summary>
 Public Class ClickatelAPI
     Private Shared ReadOnly URL As String = If(System.Configuration.ConfigurationManager.AppSettings("ClickatellURL"), "https://api.clickatell.com") & "/http/"
 
     Public Shared Function SendSMS(ByVal from As String, ByVal sendTo As String, ByVal text As String) As String
         Dim sms As New SMS
-        Return SMSHttp.Send("GET", URL & "sendmsg?" & SMSHttp.Query("user", sms.SMSUsername, "password", sms.SMSPassword, "api_id", sms.AppId, "from", from, "to", sendTo, "text", text))
+        Dim reply As String = SMSHttp.Send("GET", URL & "sendmsg?" & SMSHttp.Query("user", sms.SMSUsername, "password", sms.SMSPassword, "api_id", sms.AppId, "from", from, "to", sendTo, "text", text))
+        Return If(reply.StartsWith("ERR:"), "ERROR" & reply.Substring(3), reply)
     End Function
 
     ''' <summary>
