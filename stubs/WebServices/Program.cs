@@ -36,6 +36,7 @@ namespace WebServicesStandIn
                 ["maps.googleapis.com"] = new GoogleMaps(data).Handle,
                 ["fileupload.storage.example"] = new StorageService(data).Handle,
                 ["api.jotform.com"] = new JotForm(data).Handle,
+                ["notify.bugsnag.com"] = new Bugsnag(data).Handle,
             };
             var listener = new HttpListener();
             listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
