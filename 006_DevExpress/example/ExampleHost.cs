@@ -76,6 +76,10 @@ namespace DesignerExample
 
         public IDesigner Designer(IComponent component) => Host.GetDesigner(component);
 
+        /// <summary>The IDE's property grid on the component, its editors opening from it. It sorts alphabetically: Mono's
+        /// grid, sorting by category, puts a category's properties under a property of the same name (Appearance).</summary>
+        public PropertyGrid PropertyGrid(IComponent component) => new PropertyGrid { PropertySort = PropertySort.Alphabetical, SelectedObject = component, Site = component.Site };
+
         /// <summary>The property's editor, opened as the property grid opens it; the value it gives is set.</summary>
         public object Edit(IComponent component, string property)
         {

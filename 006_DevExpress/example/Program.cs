@@ -172,7 +172,9 @@ namespace DesignerExample
         {
             using (var form = new Form { Text = "Designer: " + component.Site.Name, Size = new System.Drawing.Size(900, 600) })
             {
-                var grid = new PropertyGrid { Dock = DockStyle.Right, Width = 320, SelectedObject = component, Site = component.Site };
+                var grid = host.PropertyGrid(component);
+                grid.Dock = DockStyle.Right;
+                grid.Width = 320;
                 var view = (Control)host.View;
                 view.Dock = DockStyle.Fill;
                 form.Controls.Add(view);

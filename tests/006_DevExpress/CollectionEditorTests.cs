@@ -98,6 +98,9 @@ namespace DevExpress.Design.Tests
             {
                 var source = (ComparativeSource)host.Add(typeof(ComparativeSource));
                 source.CalculatedColumns.Add(new CalculatedColumn { Name = "rate", DisplayName = "Rate" });
+                var rows = (UnboundSource)host.Add(typeof(UnboundSource));
+                rows.Properties.Add(new UnboundSourceProperty("Hours", typeof(int)));
+                source.DataSource = rows;
                 string[] fields = null;
                 DialogSteps.Answer(() => host.Edit(source, "CalculatedColumns"), form =>
                 {
@@ -118,7 +121,7 @@ namespace DevExpress.Design.Tests
                     editor.OkButton.PerformClick();
                 });
 
-                Assert.Equal(new[] { "rate" }, fields); // the columns the expression may name: the others of the collection
+                Assert.Equal(new[] { "Hours", "rate" }, fields); // what the expression may name: the source's fields, the other columns
                 Assert.Equal(new[] { "rate", "calculatedColumn1" }, source.CalculatedColumns.Select(c => c.Name));
                 Assert.Equal("Calculated Column 1", source.CalculatedColumns[1].DisplayName);
                 Assert.Equal("[rate] * 8", source.CalculatedColumns[1].Expression);

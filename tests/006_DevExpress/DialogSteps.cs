@@ -64,6 +64,16 @@ namespace DevExpress.Design.Tests
             run.l.GetType().GetMethod(run.i.MemberName, BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance).Invoke(run.l, null);
         }
 
+        /// <summary>The types whose properties a property grid lists under its entry Appearance, once it is expanded.</summary>
+        public static Type[] AppearanceEntry(PropertyGrid grid)
+        {
+            GridItem root = grid.SelectedGridItem;
+            while (root.Parent != null) root = root.Parent;
+            var entry = root.GridItems.Cast<GridItem>().SelectMany(i => i.GridItemType == GridItemType.Category ? i.GridItems.Cast<GridItem>() : new[] { i }).Single(i => i.Label == "Appearance");
+            entry.Expanded = true;
+            return entry.GridItems.Cast<GridItem>().Select(i => i.PropertyDescriptor.ComponentType).Distinct().ToArray();
+        }
+
         /// <summary>Lets the forms work for the time given, or until done.</summary>
         public static void Pump(int milliseconds, Func<bool> done = null)
         {

@@ -80,8 +80,13 @@ namespace DevExpress.Design.Tests
                     if (!(form is DPIAwareImageCollectionEditorForm editor)) return;
                     var menu = (PopupMenu)DialogSteps.Find<DropDownButton>(editor, "Load Images").DropDownControl;
                     menu.LinksPersistInfo.Cast<LinkPersistInfo>().Select(l => l.Item).First(i => i.Caption == "From Disk...").PerformClick();
-                    editor.Controller.SelectedItem = editor.Controller.TreeItemList.First(i => i.Image.ImageKey == "red.png");
-                    editor.Controller.DeleteItem();
+                    // The red row picked in the grid (once it shows the rows loaded) enables Delete.
+                    var view = (XtraGrid.Views.Grid.GridView)DialogSteps.Find<XtraGrid.GridControl>(editor).MainView;
+                    DialogSteps.Pump(1000, () => view.RowCount == 2);
+                    view.FocusedRowHandle = view.GetRowHandle(editor.Controller.ItemList.IndexOf(editor.Controller.ItemList.First(i => i.Image.ImageKey == "red.png")));
+                    var delete = DialogSteps.Find<SimpleButton>(editor, "Delete");
+                    Assert.True(delete.Enabled);
+                    DialogSteps.Click(delete);
                     editor.Close();
                 });
                 Assert.Equal(new[] { "green.png" }, images.Images.Select(i => i.ImageKey));

@@ -2,6 +2,7 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Drawing.Design;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using DesignerExample;
 using DevExpress.LookAndFeel;
@@ -69,6 +70,7 @@ namespace DevExpress.Design.Tests
                 var button = (SimpleButton)host.Add(typeof(SimpleButton));
                 button.LookAndFeel.SetSkinStyle("Basic");
                 string skin = null;
+                bool closedByEnter = false;
 
                 // The editor works on a copy: what its grid changed goes when it is closed without Apply.
                 DialogSteps.Answer(() => host.Edit(button, "LookAndFeel"), form =>
@@ -81,9 +83,16 @@ namespace DevExpress.Design.Tests
                         skin = EditSkinName(host, lookAndFeel);
                         DialogSteps.Find<SimpleButton>(form, "Close").PerformClick();
                     }
-                    else form.Close();
+                    else
+                    {
+                        // Enter in the list takes the skin it shows checked, as a click does, and so closes the drop-down.
+                        typeof(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(DialogSteps.Find<SkinPopupControlContainer>(form), new object[] { new KeyEventArgs(Keys.Enter) });
+                        closedByEnter = form.DialogResult == DialogResult.OK;
+                        form.Close();
+                    }
                 });
 
+                Assert.True(closedByEnter);
                 Assert.Equal("The Bezier", skin);
                 Assert.Equal("Basic", button.LookAndFeel.ActiveSkinName);
             }

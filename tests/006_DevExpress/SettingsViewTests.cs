@@ -136,7 +136,12 @@ namespace DevExpress.Design.Tests
                 var button = (SimpleButton)host.Add(typeof(SimpleButton));
                 for (int i = 0; i < 2; i++)
                 {
-                    DialogSteps.Answer(() => host.Edit(button, "LookAndFeel"), form => DialogSteps.Click(DialogSteps.All(form).Single(c => c.Name == "projectSettingsHyperlink")));
+                    DialogSteps.Answer(() => host.Edit(button, "LookAndFeel"), form =>
+                    {
+                        var link = DialogSteps.All(form).Single(c => c.Name == "projectSettingsHyperlink");
+                        Assert.Equal(DialogSteps.Find<PropertyGrid>(form).Width, link.Width); // laid out across the dialog, as the grid under it
+                        DialogSteps.Click(link);
+                    });
                     DialogSteps.Pump(100);
                 }
             }

@@ -1,9 +1,11 @@
+using System;
 using System.ComponentModel;
 using System.ComponentModel.Design;
 using System.Linq;
 using System.Windows.Forms;
 using DesignerExample;
 using DevExpress.Data;
+using DevExpress.Utils;
 using DevExpress.Utils.Design;
 using DevExpress.XtraEditors;
 using Xunit;
@@ -63,6 +65,32 @@ namespace DevExpress.Design.Tests
                 Assert.Same(separator, shown);
                 Assert.Equal(3, separator.LineThickness);
                 Assert.DoesNotContain(host.ActionLists(source).Cast<DesignerActionList>().SelectMany(l => l.GetSortedActionItems().Cast<DesignerActionItem>()), i => i.DisplayName == PropertiesEditorActionList.ActionName);
+            }
+        }
+
+        [Fact]
+        public void ThePropertiesEditorListsTheControlsAppearancesAndItsGridsExpandTheAppearance()
+        {
+            using (var host = new ExampleHost(typeof(Form)))
+            {
+                var separator = (SeparatorControl)host.Add(typeof(SeparatorControl));
+                Type[] mainAppearance = null;
+                string[] appearances = null;
+                object shown = null;
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, separator, PropertiesEditorActionList.ActionName), form =>
+                {
+                    mainAppearance = DialogSteps.AppearanceEntry(DialogSteps.Find<PropertyGrid>(form));
+                    var editor = (PropertiesEditorForm)form;
+                    editor.ShowItem(editor.ActiveDesigner.Groups.AllItems.Single(i => i.Caption == "Appearances"));
+                    var page = DialogSteps.All(form).OfType<AppearancesFrame>().Single();
+                    appearances = DialogSteps.Find<ListBox>(page).Items.Cast<string>().ToArray();
+                    shown = page.PropertyGrid.SelectedObject;
+                    form.Close();
+                });
+
+                Assert.Equal(new[] { typeof(AppearanceObject) }, mainAppearance);
+                Assert.Equal(new[] { "Appearance" }, appearances);
+                Assert.Same(separator.Appearance, shown);
             }
         }
     }

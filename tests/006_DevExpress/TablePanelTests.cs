@@ -41,6 +41,20 @@ namespace DevExpress.Design.Tests
         }
 
         [Fact]
+        public void ThePanelsAppearanceExpandsToItsOwnPropertiesInTheDesignersPropertyGrid()
+        {
+            using (var host = new ExampleHost(typeof(Form)))
+            using (var form = new Form())
+            {
+                var grid = host.PropertyGrid(host.Add(typeof(TablePanel)));
+                form.Controls.Add(grid);
+                form.Show();
+
+                Assert.Equal(new[] { typeof(DevExpress.Utils.AppearanceObject) }, DialogSteps.AppearanceEntry(grid));
+            }
+        }
+
+        [Fact]
         public void TheRowMenuSetsTheRowsStyleAndDeletesItButNeverTheLastRow()
         {
             // The menu a right click on a row's drag glyph opens (the glyph needs BehaviorService: README).

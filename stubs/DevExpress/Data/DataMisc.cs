@@ -28,12 +28,13 @@ namespace DevExpress.Data
     [Designer("DevExpress.Utils.Design.ComparativeSourceDesigner, DevExpress.Design")]
     public class ComparativeSource : Component, IListSource
     {
+        public ComparativeSource() { CalculatedColumns = new CalculatedColumnCollection(this); }
         [AttributeProvider(typeof(IListSource)), DefaultValue(null), Category("Data")]
         public object DataSource { get; set; }
         [DefaultValue(ShowValues.All)]
         public ShowValues ShowValues { get; set; }
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
-        public CalculatedColumnCollection CalculatedColumns { get; } = new CalculatedColumnCollection();
+        public CalculatedColumnCollection CalculatedColumns { get; }
 
         bool IListSource.ContainsListCollection { get { return false; } }
 

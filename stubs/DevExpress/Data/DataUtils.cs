@@ -438,6 +438,10 @@ namespace DevExpress.Data
     [Editor("DevExpress.Utils.Design.CalculatedColumnCollectionEditor, DevExpress.Design", typeof(UITypeEditor))]
     public class CalculatedColumnCollection : Collection<CalculatedColumn>
     {
+        public CalculatedColumnCollection(ComparativeSource source) { Source = source; }
+        // The source whose rows the columns are calculated on.
+        public ComparativeSource Source { get; }
+
         // Makes the column one of this collection's: it sees its siblings' names (before or without being added).
         public void UpdateColumn(CalculatedColumn column)
         {
@@ -474,7 +478,8 @@ namespace DevExpress.Data.ExpressionEditor
         public abstract IEnumerable<string> GetFieldNames();
     }
 
-    // A calculated column's expression; its fields are the other columns of its collection.
+    // A calculated column's expression; its fields are those of its source's data source (a typed list's own) and the
+    // other columns of its collection.
     public class CalculatedColumnExpressionEditorLogic : ExpressionEditorLogic
     {
         readonly CalculatedColumn column;
@@ -490,7 +495,9 @@ namespace DevExpress.Data.ExpressionEditor
         public override IEnumerable<string> GetFieldNames()
         {
             if (column == null || column.Collection == null) return Enumerable.Empty<string>();
-            return column.Collection.Where(c => c != column).Select(c => c.Name).ToArray();
+            object data = column.Collection.Source?.DataSource;
+            var fields = (data as ITypedList)?.GetItemProperties(null) ?? ListBindingHelper.GetListItemProperties(data);
+            return fields.Cast<PropertyDescriptor>().Select(p => p.Name).Concat(column.Collection.Where(c => c != column).Select(c => c.Name)).ToArray();
         }
     }
 }

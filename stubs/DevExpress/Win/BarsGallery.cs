@@ -577,5 +577,11 @@ namespace DevExpress.XtraBars.Designer
                 if (item != null && !item.Checked) gallery.Gallery.SetItemCheck(item, true);
             }
         }
+        /// <summary>Enter takes the checked skin, as a click on it does.</summary>
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            base.OnKeyDown(e);
+            if (e.KeyCode == Keys.Enter) SelectedSkinName = selectedSkinName;
+        }
     }
 }

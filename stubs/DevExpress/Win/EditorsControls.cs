@@ -126,6 +126,9 @@ namespace DevExpress.XtraEditors
         public LineOrientation LineOrientation { get => lineOrientation; set { lineOrientation = value; Invalidate(); } }
         public Color LineColor { get; set; }
         public int LineThickness { get; set; } = 1;
+        AppearanceObject appearance;
+        /// <summary>The separator's appearance (its font and colours are the control's), which its properties editor lists.</summary>
+        public AppearanceObject Appearance => appearance ?? (appearance = new AppearanceObject().Bind(this));
         bool autoSizeMode;
         /// <summary>On: the separator's thickness (its height, or a vertical line's width) follows the line and the padding.</summary>
         [DefaultValue(false)]

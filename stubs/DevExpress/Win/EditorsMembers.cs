@@ -37,10 +37,18 @@ namespace DevExpress.XtraEditors
             int y = Math.Min(ClientSize.Height - 1, size.Height / 2);
             using (var pen = new Pen(SystemColors.ControlDark)) e.Graphics.DrawLine(pen, size.Width + 4, y, ClientSize.Width, y);
         }
+        int givenWidth;
+        /// <summary>Mono's auto-sized label asks for its preferred size before it takes the bounds it is given: the width
+        /// given is kept for a vertical auto-size.</summary>
+        protected override void SetBoundsCore(int x, int y, int width, int height, BoundsSpecified specified)
+        {
+            givenWidth = width;
+            base.SetBoundsCore(x, y, width, height, specified);
+        }
         public override Size GetPreferredSize(Size proposedSize)
         {
             if (autoSizeMode == LabelAutoSizeMode.Vertical) // the width stays; the height fits the text wrapped in it
-                return new Size(Width, TextRenderer.MeasureText(ShowsTags ? Text : StripTags(Text), Font, new Size(Math.Max(1, Width - Padding.Horizontal), 0), TextFormatFlags.WordBreak | TextFormatFlags.NoPrefix).Height + Padding.Vertical);
+                return new Size(givenWidth, TextRenderer.MeasureText(ShowsTags ? Text : StripTags(Text), Font, new Size(Math.Max(1, givenWidth - Padding.Horizontal), 0), TextFormatFlags.WordBreak | TextFormatFlags.NoPrefix).Height + Padding.Vertical);
             if (ShowsTags) return base.GetPreferredSize(proposedSize);
             var s = TextRenderer.MeasureText(StripTags(Text), Font);
             return new Size(s.Width + Padding.Horizontal, s.Height + Padding.Vertical);

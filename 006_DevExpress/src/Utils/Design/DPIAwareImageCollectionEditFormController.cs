@@ -154,6 +154,7 @@ namespace DevExpress.Utils.Design {
         void SelectedPreviewItemChanged() {
             RaisePropertyChanged("SelectedPreviewItem");
             RaisePropertyChanged("SelectedItem");
+            CanExecuteChanged();
         }
 
         void UpdateSelectedItem() {

@@ -239,9 +239,14 @@ namespace DevExpress.XtraEditors.Designer.Utils {
 		public virtual void InitComponent() { }
 	}
 	/// <summary>
-	/// The property grid of the designer pages; SelectSearchPanel puts the focus in it.
+	/// The property grid of the designer pages; SelectSearchPanel puts the focus in it. It sorts
+	/// alphabetically: Mono's grid, sorting by category, puts a category's properties under a
+	/// property of the same name (a control's Appearance).
 	/// </summary>
 	public class PropertyGridEx : PropertyGrid {
+		public PropertyGridEx() {
+			PropertySort = PropertySort.Alphabetical;
+		}
 		public void SelectSearchPanel() {
 			if(CanFocus) Focus();
 		}
