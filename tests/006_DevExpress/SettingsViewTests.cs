@@ -86,7 +86,10 @@ namespace DevExpress.Design.Tests
 
             Assert.Empty(messages);
             Assert.Single(DialogSteps.All(window).OfType<WinFormsSettingsView>());
-            Assert.Contains(DevExpress.VisualStudioInterop.Base.VisualStudioInterop.CurrentDTE.ActiveProject.ReferenceList, r => r.Name == typeof(PanelControl).Assembly.GetName().Name);
+            // The next open finds the libraries in the project file: the settings, not the empty page.
+            window.Dispose();
+            DevExpress.VisualStudioInterop.Base.VisualStudioInterop.OpenFolder(folder);
+            Assert.Single(DialogSteps.All(ShowSettings()).OfType<WinFormsSettingsView>());
         }
 
         [Fact]
