@@ -34,13 +34,13 @@ namespace DevExpress.Design.Tests
 
         /// <summary>Picks the files in Mono's open-file dialog: their names in the name box, then Open (once the dialog has
         /// drawn its thumbnails: Open stops their thread, which waits for the dialog's thread).</summary>
-        static void Pick(Form fileDialog, params string[] files)
+        internal static void Pick(Form fileDialog, params string[] files)
         {
             DialogSteps.Pump(1000);
             DialogSteps.All(fileDialog).OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = string.Join(" ", files.Select(f => "\"" + f + "\""));
             DialogSteps.Find<Button>(fileDialog, "Open").PerformClick();
         }
-        static bool IsFileDialog(Form form) => form.GetType().DeclaringType == typeof(CommonDialog) && DialogSteps.All(form).OfType<ComboBox>().Any();
+        internal static bool IsFileDialog(Form form) => form.GetType().DeclaringType == typeof(CommonDialog) && DialogSteps.All(form).OfType<ComboBox>().Any();
 
         [Fact]
         public void ImagesLoadedFromDiskInTheCollectionEditorAndOneRemovedAreTheImageCollections()

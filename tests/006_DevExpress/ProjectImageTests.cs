@@ -167,6 +167,52 @@ namespace DevExpress.Design.Tests
             }
         }
 
+        [Fact]
+        public void AnSvgImageAddedToTheResourcesIsTheSvgItIsUnderTheOfferedNameWithoutItsExtension()
+        {
+            string folder = NewProject();
+            using (var picker = new Picker(folder))
+            {
+                // The buttons at the top right, Help too, lie within their panel.
+                var buttons = DialogSteps.All(picker.View).First(c => c.Name == "windowsUIButtonPanel1");
+                Assert.All(buttons.Controls.Cast<Control>(), b => Assert.True(buttons.ClientRectangle.Contains(b.Bounds), b.Bounds + " lies outside " + buttons.ClientRectangle));
+                picker.Tab("SVG");
+                var gallery = (DevExpress.XtraBars.Ribbon.Gallery.GalleryControl)DialogSteps.All(picker.View).First(c => c.Name == "galleryControl");
+                DialogSteps.Pump(5000, () => gallery.Gallery.Groups.Count > 0);
+                gallery.Gallery.Groups[0].Items[0].Checked = true; // add.svg of the image library
+                DialogSteps.Answer(() => picker.Button("windowsUIButtonPanel1", "AddToResources"), Ok);
+            }
+            AddToResources(folder, "Star.svg", null); // a file of the Browse tab
+
+            foreach (var name in new[] { "add", "Star" })
+            {
+                var node = Nodes(Path.Combine(folder, "Properties", "Resources.resx")).Single(n => n.Name == name);
+                Assert.StartsWith(typeof(DevExpress.Utils.Svg.SvgImage).FullName + ",", node.FileRef.TypeName);
+                Assert.StartsWith("<svg", File.ReadAllText(node.FileRef.FileName));
+            }
+        }
+
+        [Fact]
+        public void ImportInFromProjectResourcesAddsTheChosenFileToTheResourceFileAndListsItToBeChecked()
+        {
+            string folder = NewProject(imagesInResx: true);
+            Save(Path.Combine(folder, "Green.png"), Color.Green);
+            IDE.OpenFolder(folder);
+            using (var host = new ExampleHost(typeof(Form)))
+            {
+                var images = (ImageCollection)host.Add(typeof(ImageCollection));
+                DialogSteps.Answer(() => DialogSteps.RunSmartTagItem(host, images, "From Project Resources..."), form =>
+                {
+                    if (ImageEditorTests.IsFileDialog(form)) { ImageEditorTests.Pick(form, Path.Combine(folder, "Green.png")); return; }
+                    DialogSteps.Click(DialogSteps.Find<SimpleButton>(form, "Import..."));
+                    PickResources(form, 2);
+                });
+
+                Assert.Equal(new[] { "Green" }, images.Images.Keys);
+                Assert.Equal(Color.Green.ToArgb(), ((Bitmap)images.Images["Green"]).GetPixel(8, 8).ToArgb());
+            }
+        }
+
         /// <summary>The image picker of the IDE, open beside a user control's designer of the project.</summary>
         sealed class Picker : IDisposable
         {
@@ -200,7 +246,8 @@ namespace DevExpress.Design.Tests
             }
         }
 
-        /// <summary>The picker's Browse tab: the image file chosen in the folder is added to the resources under the name typed.</summary>
+        /// <summary>The picker's Browse tab: the image file chosen in the folder is added to the resources under the name typed
+        /// (null: the name offered).</summary>
         static DialogResult AddToResources(string folder, string file, string name, Action<Form> message = null)
         {
             using (var picker = new Picker(folder))
@@ -212,7 +259,7 @@ namespace DevExpress.Design.Tests
                 DialogSteps.Answer(() => picker.Button("windowsUIButtonPanel1", "AddToResources"), form =>
                 {
                     if (!(DialogSteps.All(form).OfType<AddToResourceDialogControl>().Any())) { message?.Invoke(form); form.Close(); return; }
-                    DialogSteps.All(form).OfType<TextEdit>().Single(t => !(t is ComboBoxEdit)).Text = name;
+                    if (name != null) DialogSteps.All(form).OfType<TextEdit>().Single(t => !(t is ComboBoxEdit)).Text = name;
                     form.FormClosed += (s, e) => result = form.DialogResult;
                     Ok(form);
                 });

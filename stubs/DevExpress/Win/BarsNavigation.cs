@@ -209,7 +209,7 @@ namespace DevExpress.XtraBars.Docking2010
             Controls.Clear();
             foreach (var button in Buttons)
             {
-                var b = new Button { AutoSize = true, Margin = new Padding(ButtonInterval / 2) };
+                var b = new Button { AutoSize = true, AutoSizeMode = AutoSizeMode.GrowAndShrink, Margin = new Padding(ButtonInterval / 2) };
                 void Sync()
                 {
                     var w = button as WindowsUIButton;

@@ -199,7 +199,7 @@ namespace DevExpress.Utils.Design {
 		/// A local image comes from a file; project images are imported into the selected resource
 		/// file.
 		/// </summary>
-		void Import() {
+		protected virtual void Import() {
 			if(ViewModel == null) return;
 			if(ViewModel.UseLocalResource)
 				ViewModel.ImportLocalResource();

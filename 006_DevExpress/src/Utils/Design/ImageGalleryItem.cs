@@ -10,7 +10,8 @@ namespace DevExpress.Utils.Design {
 	/// <summary>
 	/// An image of an image gallery, kept by its URI: the key of the image in the image assembly, e.g.
 	/// "images/actions/add_16x16.png". Name is the file name ("add_16x16.png"); unless given, the category is the
-	/// folder ("Actions") and the friendly name the file name without its size and extension ("Add").
+	/// folder ("Actions") and the friendly name the key's last part, extension kept ("add_16x16.png"), the name a
+	/// picked image is offered and saved under.
 	/// </summary>
 	public abstract class ImageGalleryItem {
 		protected static readonly string[] ZeroTags = new string[0];
@@ -21,7 +22,7 @@ namespace DevExpress.Utils.Design {
 			Uri = uri ?? string.Empty;
 			ImageObject = image;
 			Name = Path.GetFileName(Uri.Replace('\\', '/'));
-			FriendlyName = friendlyName ?? ToFriendlyName(StripSize(Path.GetFileNameWithoutExtension(Name)));
+			FriendlyName = friendlyName ?? ImageGalleryHelper.BuildFriendlyName(Uri);
 			CategoryName = categoryName ?? ToFriendlyName(GetFolder(Uri));
 			this.tags = tags;
 		}
@@ -76,11 +77,6 @@ namespace DevExpress.Utils.Design {
 				case FilterMode.Contains: return text.Contains(filter);
 				default: return text.StartsWith(filter, StringComparison.Ordinal) || text.Split(' ', '_').Any(w => w.StartsWith(filter, StringComparison.Ordinal));
 			}
-		}
-		static string StripSize(string stem) {
-			foreach(string suffix in SizeSuffixes)
-				if(stem.EndsWith(suffix, StringComparison.OrdinalIgnoreCase)) return stem.Substring(0, stem.Length - suffix.Length);
-			return stem;
 		}
 		static string GetFolder(string uri) {
 			string[] parts = uri.Replace('\\', '/').Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries);

@@ -31,10 +31,9 @@ namespace DevExpress.Utils.Design {
 			ImageResourceCollection.Clear();
 			if(project == null) return;
 			var host = serviceProvider == null ? null : serviceProvider.GetService(typeof(IDesignerHost)) as IDesignerHost;
-			string rootNamespace = DTEHelper.GetPropertyValue(project, "RootNamespace");
 			Type wanted = SafeTypeResolver.GetKnownUserType(typeFullName, false);
 			foreach(var resx in project.Tools.GetProjectResXFileNames(host)) {
-				string className = (string.IsNullOrEmpty(rootNamespace) ? string.Empty : rootNamespace + ".") + GetClassName(resx.Key);
+				string className = GetClassName(project, resx.Key);
 				using(var reader = new ResXResourceReader(resx.Value) { UseResXDataNodes = true }) {
 					foreach(DictionaryEntry entry in reader) {
 						var node = (ResXDataNode)entry.Value;
@@ -50,6 +49,13 @@ namespace DevExpress.Utils.Design {
 			if(name == typeFullName) return true;
 			Type valueType = SafeTypeResolver.GetKnownUserType(name, false);
 			return wanted != null && valueType != null && wanted.IsAssignableFrom(valueType);
+		}
+		/// <summary>
+		/// The class of a resource file of the project: its root namespace, then the file's path as below.
+		/// </summary>
+		internal static string GetClassName(IProject project, string relativePath) {
+			string rootNamespace = DTEHelper.GetPropertyValue(project, "RootNamespace");
+			return (string.IsNullOrEmpty(rootNamespace) ? string.Empty : rootNamespace + ".") + GetClassName(relativePath);
 		}
 		/// <summary>
 		/// "Properties\Resources.resx" gives "Properties.Resources"; a VB project's "My Project" folder gives

@@ -79,6 +79,23 @@ namespace DevExpress.Utils.Design {
             InitResourceFileList(resouceList);
         }
         /// <summary>
+        /// Import... adds the chosen image files to the resource file shown (written at once, each file copied into the
+        /// project) and lists that file's images again.
+        /// </summary>
+        protected override void Import() {
+            string resourceName = ProjectResourceName;
+            using(OpenFileDialog dialog = OpenImageFileHelper.Factory[owner.Type == typeof(SvgImage) ? ImageCollectionItemKind.Svg : ImageCollectionItemKind.Image].CreateOpenDialog(true, true)) {
+                if(dialog.ShowDialog() != DialogResult.OK) return;
+                var helper = new ImagePickerAddon.ResourceHelper(owner.ServiceProvider);
+                helper.SelectedResource = helper.Resources.First(x => ImageResearcher.GetClassName(Project, x) == resourceName);
+                helper.ImportResources(dialog.FileNames);
+            }
+            LoadResources();
+            var resourceInfo = ((ProjectResourceCollection)resxCombo.Properties.DataSource).First(x => x.ResourceName == resourceName);
+            resxCombo.EditValue = resourceInfo;
+            InitImageList(resourceInfo); // the combo raises no change for a file of the name it shows
+        }
+        /// <summary>
         /// Resolved once from the IProjectItem service and cached. A null result is not cached, so
         /// the lookup runs again on the next access.
         /// </summary>

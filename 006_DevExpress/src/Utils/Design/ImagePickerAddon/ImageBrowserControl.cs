@@ -140,7 +140,8 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
 			base.Dispose(disposing);
 		}
 		/// <summary>
-		/// An image file added to the resources as it is (its name without the extension is the resource name).
+		/// An image file added to the resources as it is, offered under its file name (the resource name is that name
+		/// without the extension; the extension gives the resource's type).
 		/// </summary>
 		sealed class ImageFileResource : IImageResource {
 			readonly ImageFile file;
@@ -151,7 +152,7 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
 				imageOptions.Image = image.Image;
 				imageOptions.SvgImage = image.SvgImage;
 			}
-			string IImageResource.Name { get { return Path.GetFileNameWithoutExtension(file.Name); } }
+			string IImageResource.Name { get { return file.Name; } }
 			DevExpress.Utils.ImageOptions IImageResource.ImageOptions { get { return imageOptions; } }
 			bool IImageResource.Save(string filePath) {
 				if(!File.Exists(file.Path)) return false;
