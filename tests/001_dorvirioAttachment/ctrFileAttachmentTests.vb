@@ -142,4 +142,17 @@ Public Class ctrFileAttachmentTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The shared folder comes from the settings row, which the code names in lower case
+    ''' (systemsetting): the database finds names without regard to case.
+    ''' </summary>
+    <Fact>
+    Public Sub SharedFolderComesFromTheSettingsRow()
+        Using db As New AttachmentStandIn()
+            db.Answer("SystemSetting", "AttachmentLocation", New Object() {db.SharedFolder})
+            FileAttachment.g_ConnectionString = db.ConnectionString
+            Assert.Equal(db.SharedFolder, FileAttachmentExtended.getFileLocation())
+        End Using
+    End Sub
+
 End Class

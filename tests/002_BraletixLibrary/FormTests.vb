@@ -122,6 +122,7 @@ Public Class FormTests
         Dim db As New StandInDatabase()
         db.Answer("SystemSetting", StandInDatabase.Table("SystemSettingID:Int32", {1}))
         db.Answer("SystemSettingExt", StandInDatabase.Table("id:Int32", {1}))
+        db.Answer("User", "UserID:Int32,FullName,UpdatedBy:Int32", {1, "Admin", 1})
         db.Answer("spEmailAttachments.CustomerEmail", "SourceId,SourceType,filename,displayname", {7, "Booking", "docket.pdf", "Docket"})
         _dorvirio.Attachment.DAL.FileAttachment.g_ConnectionString = ""
         SharedModule.InitSharedModule("test", db.ConnectionString)

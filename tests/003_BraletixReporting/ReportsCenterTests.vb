@@ -291,10 +291,10 @@ Public Class ReportsCenterTests
 
     ''' <summary>
     ''' The preview's ribbon exports the shown report to PDF (its footer as the preview shows it, ©
-    ''' included) and xlsx, and prints its pages.
+    ''' included) and xlsx, prints its pages, and zooms its text, which still fills the viewer.
     ''' </summary>
     <Fact>
-    Public Sub PreviewRibbonExportsAndPrintsTheShownReport()
+    Public Sub PreviewRibbonExportsPrintsAndZoomsTheShownReport()
         Using db As New T()
             Arrange(db, "OffHireReport")
             Dim viewer = db.Centre.ctrPreview1
@@ -316,7 +316,64 @@ Public Class ReportsCenterTests
             AddHandler viewer.DocumentViewer1.PrintingSystem.StartPrint, Sub(s, e) printed = PrintedPages(e.PrintDocument)
             db.Run(Sub() command("Quick Print"))
             Assert.Equal(1, printed)
+
+            Dim shown = viewer.DocumentViewer1.Controls(0), size = shown.Font.Size
+            db.Run(Sub() command("Zoom In"))
+            Assert.True(shown.Font.Size > size)
+            Assert.Equal(viewer.DocumentViewer1.ClientSize, shown.Size)
             Assert.Empty(db.Dialogs)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The columns of an editor's text, left of its buttons, in which the screen shows ink.
+    ''' </summary>
+    Private Shared Function InkedColumns(edit As Control) As Integer
+        Using shot As New System.Drawing.Bitmap(edit.Width - 30, edit.Height), g = System.Drawing.Graphics.FromImage(shot)
+            g.CopyFromScreen(edit.PointToScreen(System.Drawing.Point.Empty), System.Drawing.Point.Empty, shot.Size)
+            Return Enumerable.Range(2, shot.Width - 2).Count(Function(x) Enumerable.Range(2, shot.Height - 4).Any(Function(y) shot.GetPixel(x, y).GetBrightness() < 0.5))
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' On a database with no rows, Monthly Summary opens with the year it runs for shown in its
+    ''' Year box, and runs an empty report.
+    ''' </summary>
+    <Fact>
+    Public Sub MonthlySummaryOpensWithItsYearShownAndRunsOnAnEmptyDatabase()
+        Using db As New T()
+            Dim viewer = db.Centre.ctrPreview1
+            db.Run(Sub() viewer.showreport("MonthlySummaryReport"))
+            Dim ctl = viewer.PanelControl1.Controls(0)
+            Dim year = DirectCast(Part(ctl, "spinYear"), SpinEdit)
+            Assert.Equal(CStr(Date.Now.Year), year.Text)
+            Assert.True(InkedColumns(year) > 5)
+            db.Run(Sub() DirectCast(Part(ctl, "btnRunReport"), SimpleButton).PerformClick())
+            Assert.Contains(String.Format("Monthly Summary - {0:00}/{1}", Date.Now.Month, Date.Now.Year), viewer.DocumentViewer1.Controls(0).Text)
+            Assert.Empty(db.Dialogs)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Plant Movement's tables grow with their rows, and each heading below a table moves down
+    ''' with it: the deliveries heading prints under the second job, not over it.
+    ''' </summary>
+    <Fact>
+    Public Sub PlantMovementHeadingsMoveDownUnderTheRowsAboveThem()
+        Using db As New T()
+            Dim jobs = T.Table("CustomerName,SiteName,StartDate:DateTime,EndDate:DateTime,DaysOfWork:Int32,StandDown:Int32",
+                               {"Acme", "Site 6", New Date(2025, 3, 3), New Date(2025, 3, 7), 5, 0}, {"Beta", "Site 7", New Date(2025, 3, 10), New Date(2025, 3, 14), 5, 0})
+            db.Answer("rptPlantMovement.report", jobs, T.Table(Moves), T.Table(Moves), T.Table(Moves))
+            Dim report As New rptPlantMovement()
+            report.runreport(New Date(2025, 3, 1), New Date(2025, 3, 31), DAL.ReportExtended.rptPlantMovement(7, New Date(2025, 3, 1), New Date(2025, 3, 31)), "A-7")
+            Dim pdf = Path.Combine(db.Folder, "moves.pdf")
+            report.ExportToPdf(pdf)
+            Using doc = PdfDocument.Open(pdf)
+                Dim words = doc.GetPage(1).GetWords().ToList()
+                Dim baseline = Function(text As String) words.First(Function(w) w.Text = text).BoundingBox.Bottom
+                ' PDF heights run upwards: the heading lies at least a row's height under the last job.
+                Assert.True(baseline("Beta") - baseline("Transportation") >= baseline("Acme") - baseline("Beta"))
+            End Using
         End Using
     End Sub
 

@@ -68,6 +68,30 @@ Public Class ReportsCentreStartTests
     End Sub
 
     ''' <summary>
+    ''' The shipped StandIn answers as a database with no rows: the report screens that read the
+    ''' current fiscal year or several result sets open on it, and every licence check refuses.
+    ''' </summary>
+    <Fact>
+    Public Sub ShippedStandInOpensTheReportScreensAndRefusesTheLicences()
+        Using db As New T()
+            For Each shipped In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "StandIn"), "*.xml")
+                File.Copy(shipped, Path.Combine(db.Folder, Path.GetFileName(shipped)), True)
+            Next
+            Dim viewer = db.Centre.ctrPreview1
+            For Each id In {"MontlyJobsReport", "TurnoverByMachineTypes", "TurnoverByAssetId", "YDTurnoverByCustomersReport", "FiscalYearByAsset",
+                            "SupplierPortfolioItemsMatrix", "OperatorSkillsMatrixFull", "AssetPortfolioMatrix", "AssetRegisterTraining"}
+                db.Run(Sub() viewer.showreport(id))
+                Assert.Equal(id, DirectCast(viewer.PanelControl1.Controls(0), IReport).reportId)
+            Next
+            Assert.Empty(db.Dialogs)
+            Assert.Equal(0, DAL.EquipOperatorLicense.fullLicense())
+            Assert.Equal(0, DAL.EquipOperatorLicense.TimeSheetLicense())
+            Assert.Equal(0, DAL.EquipOperatorLicense.getPayPerDocketCredit())
+            Assert.False(DAL.webExtended.CheckOperatorLicence(1))
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Braletix.exe reads AppConfigFiles/ConfigFile.xml beside it, whose connection names the
     ''' stand-in folder StandIn of the working folder, starts the shared module on it (which adds
     ''' the missing settings row) and keeps its Reports Centre open.
@@ -80,6 +104,7 @@ Public Class ReportsCentreStartTests
         Dim ds As New DataSet()
         ds.Tables.Add(T.Table("SystemSettingID:Int32"))
         ds.WriteXml(Path.Combine(standIn, "SystemSetting.xml"), XmlWriteMode.WriteSchema)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "StandIn", "User.xml"), Path.Combine(standIn, "User.xml"))
         Dim log = Path.Combine(standIn, "executed.log")
         Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Braletix.exe")
         Using p = Process.Start(New ProcessStartInfo("mono", """" & exe & """") With {.WorkingDirectory = work, .UseShellExecute = False})

@@ -21,6 +21,8 @@ Friend Class ReportsStandIn
         ' One SystemSetting row keeps SelectTopSystemSetting from inserting one.
         Answer("SystemSetting", Table("SystemSettingID:Int32", {1}))
         Answer("SystemSettingExt", Table("id:Int32", {1}))
+        ' The administrator the start takes as its user.
+        Answer("User", "UserID:Int32,FullName,UpdatedBy:Int32", {1, "Admin", 1})
         SharedModule.InitSharedModule("test", ConnectionString)
         ' The settings the reports read (IsFleet), without the settings row's hundred columns.
         GlobalApp.Settings = DirectCast(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(DAL.SystemSetting)), DAL.SystemSetting)

@@ -230,7 +230,13 @@ namespace DevExpress.XtraPrinting.Preview
 
         void ShowDocument(object sender, EventArgs e) => text.Text = (documentSource as XtraReport)?.Document?.ToText() ?? "";
 
-        internal void Zoom(float step) => text.Font = new Font(text.Font.FontFamily, Math.Max(4f, text.Font.Size + step));
+        /// <summary>Changes the text size only: Mono's text box sets its height back to an earlier one when its font
+        /// changes, so the viewer lays it out again over its whole area.</summary>
+        internal void Zoom(float step)
+        {
+            text.Font = new Font(text.Font.FontFamily, Math.Max(4f, text.Font.Size + step));
+            PerformLayout();
+        }
     }
 
     public partial class PrintPreviewRibbonPage : XtraBars.Ribbon.RibbonPage { }

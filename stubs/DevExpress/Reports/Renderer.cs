@@ -331,13 +331,17 @@ namespace DevExpress.XtraReports.UI
 
         static bool Prints(XRControl c) => c.Visible && c.RaiseBeforePrint() && c.Visible;
 
-        /// <summary>Lays out controls at their places (offset by ox, oy); returns the lowest bottom reached.</summary>
+        /// <summary>Lays out controls at their places (offset by ox, oy); returns the lowest bottom reached. A control that
+        /// grows (a table with the rows the code added, a text that does not fit) moves the controls below it down by as
+        /// much, as the report designer lays a band out.</summary>
         float RenderControls(IEnumerable<XRControl> controls, float ox, float oy, List<RenderedItem> items)
         {
             float lowest = 0;
+            var placed = new List<(float top, float bottom, float height, int first, int count)>();
             foreach (var c in controls.ToList())
             {
                 if (!Prints(c)) continue;
+                int first = items.Count;
                 float x = ox + c.LeftF * k, cy = oy + c.LocationFloat.Y * k, h = c.HeightF * k;
                 switch (c)
                 {
@@ -353,7 +357,16 @@ namespace DevExpress.XtraReports.UI
                     case XRPictureBox _: break;
                     default: h = Math.Max(h, AddText(c, x, cy, c.WidthF * k, h, items)); break;
                 }
-                lowest = Math.Max(lowest, cy + h);
+                placed.Add((cy, cy + ((c as XRTable)?.LaidOutHeight ?? c.HeightF) * k, h, first, items.Count - first));
+            }
+            // Top to bottom, each control moves by the most that a control above it (moved itself) has grown.
+            var moved = new List<(float bottom, float shift)>();
+            foreach (var p in placed.OrderBy(e => e.top))
+            {
+                float shift = moved.Where(m => m.bottom <= p.top + 0.01f).Select(m => m.shift).DefaultIfEmpty(0).Max();
+                for (int i = p.first; i < p.first + p.count; i++) items[i].Y += shift;
+                moved.Add((p.bottom, shift + Math.Max(0, p.top + p.height - p.bottom)));
+                lowest = Math.Max(lowest, p.top + shift + p.height);
             }
             return lowest;
         }

@@ -178,8 +178,11 @@ namespace DevExpress.XtraReports.UI
         public XRTableRowCollection Rows { get; }
 
         public void BeginInit() => initDepth++;
-        public void EndInit() { if (initDepth > 0) initDepth--; }
+        public void EndInit() { if (initDepth > 0 && --initDepth == 0) laidOutHeight = HeightF; }
         internal bool Initializing => initDepth > 0;
+        float laidOutHeight = -1;
+        /// <summary>The height the report's layout gave the table, before the code added or removed rows.</summary>
+        internal float LaidOutHeight => laidOutHeight >= 0 ? laidOutHeight : HeightF;
 
         /// <summary>Fits the width to the cells when every cell of a row has a width of its own.</summary>
         public void AdjustSize()

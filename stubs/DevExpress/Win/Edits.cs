@@ -218,7 +218,7 @@ namespace DevExpress.XtraEditors
 
     public partial class SpinEdit : ButtonEdit
     {
-        public SpinEdit() { SetEditValueSilently(0m); TextAlign = HorizontalAlignment.Right; }
+        public SpinEdit() { SetEditValueSilently(0m); }
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemSpinEdit();
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemSpinEdit Properties => (RepositoryItemSpinEdit)Item;

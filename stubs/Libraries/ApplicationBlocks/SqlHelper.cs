@@ -7,7 +7,9 @@
 // - ExecuteDataset, FillDataset, ExecuteScalar read <folder>/<name>.xml, a DataSet saved with its schema
 //   (DataSet.WriteXml(path, XmlWriteMode.WriteSchema)); <name>.<@mode value>.xml first when the call passes @mode.
 //   <name> is the stored procedure, or for a text command the first table (or procedure) it names, without
-//   schema and brackets. A missing file gives an empty DataSet, so ExecuteScalar gives Nothing.
+//   schema and brackets; names are matched without regard to case (SQL Server's default collation). A command with
+//   no answer file gets one empty table, as a database with the procedure and no rows answers, so ExecuteScalar
+//   gives Nothing.
 // - ExecuteNonQuery appends the command and its parameters to <folder>/executed.log and returns 1; ExecuteScalar
 //   appends them too (the callers insert and update through it) before it answers.
 // - ExecuteReader gives an empty reader: a SqlDataReader has no public constructor, so no rows can be handed out
@@ -188,13 +190,20 @@ namespace Microsoft.ApplicationBlocks.Data
         {
             var ds = new DataSet();
             string name = AnswerName(commandType, commandText);
-            if (name == null) return ds;
             SqlParameter mode = Given(commandParameters).FirstOrDefault(p => string.Equals(p.ParameterName, "@mode", StringComparison.OrdinalIgnoreCase));
-            string file = Path.Combine(folder, name + ".xml");
-            if (mode != null && mode.Value != null && mode.Value != DBNull.Value && File.Exists(Path.Combine(folder, name + "." + mode.Value + ".xml")))
-                file = Path.Combine(folder, name + "." + mode.Value + ".xml");
-            if (File.Exists(file)) ds.ReadXml(file, XmlReadMode.ReadSchema);
+            string file = name == null ? null
+                : mode != null && mode.Value != null && mode.Value != DBNull.Value ? AnswerFile(folder, name + "." + mode.Value) ?? AnswerFile(folder, name)
+                : AnswerFile(folder, name);
+            if (file != null) ds.ReadXml(file, XmlReadMode.ReadSchema);
+            else ds.Tables.Add();
             return ds;
+        }
+
+        // <folder>/<name>.xml found without regard to case, as SQL Server's default collation finds names; else null.
+        private static string AnswerFile(string folder, string name)
+        {
+            if (!Directory.Exists(folder)) return null;
+            return Directory.EnumerateFiles(folder, "*.xml").FirstOrDefault(f => string.Equals(Path.GetFileName(f), name + ".xml", StringComparison.OrdinalIgnoreCase));
         }
 
         private static readonly Regex NamedObject = new Regex(@"^\s*(?<name>[\w\[\]\.]+)\s*;?\s*$|\b(from|into|update|join|exec|execute)\s+(?<name>[\w\[\]\.]+)",
