@@ -63,8 +63,9 @@ Public Class ctlSupplierRates
             Else
                 mReport.setSupplierName(String.Format("Supplier: {0}", "[All]"))
                 Using ds As DataSet = DAL.SupplierExtended.SelectRates()
-                    ' mData keeps the first table so a later export reuses these rows.
-                    mData = ds.Tables(0)
+                    ' mData keeps the first table so a later export reuses these rows; with no rates
+                    ' SelectRates gives Nothing, and the report runs on no rows.
+                    mData = If(ds Is Nothing, New DataTable, ds.Tables(0))
                     mReport.DataSource = mData
                     rep.ShowReport(mReport)
                 End Using

@@ -337,10 +337,10 @@ Public Class ReportsCenterTests
 
     ''' <summary>
     ''' On a database with no rows, Monthly Summary opens with the year it runs for shown in its
-    ''' Year box, and runs an empty report.
+    ''' Year box, and it and Supplier Rates (whose rates come as no data set) run empty reports.
     ''' </summary>
     <Fact>
-    Public Sub MonthlySummaryOpensWithItsYearShownAndRunsOnAnEmptyDatabase()
+    Public Sub OnAnEmptyDatabaseMonthlySummaryShowsItsYearAndTheScreensRunEmptyReports()
         Using db As New T()
             Dim viewer = db.Centre.ctrPreview1
             db.Run(Sub() viewer.showreport("MonthlySummaryReport"))
@@ -350,6 +350,9 @@ Public Class ReportsCenterTests
             Assert.True(InkedColumns(year) > 5)
             db.Run(Sub() DirectCast(Part(ctl, "btnRunReport"), SimpleButton).PerformClick())
             Assert.Contains(String.Format("Monthly Summary - {0:00}/{1}", Date.Now.Month, Date.Now.Year), viewer.DocumentViewer1.Controls(0).Text)
+            db.Run(Sub() viewer.showreport("SupplierRatesReport"))
+            db.Run(Sub() DirectCast(Part(viewer.PanelControl1.Controls(0), "btnRunReport"), SimpleButton).PerformClick())
+            Assert.Contains("Supplier Rates - Supplier: [All]", viewer.DocumentViewer1.Controls(0).Text)
             Assert.Empty(db.Dialogs)
         End Using
     End Sub
