@@ -258,10 +258,13 @@ Public Class ReportsCenterTests
     End Function
 
     ''' <summary>
-    ''' Answers Mono's save dialog: the file name in its name box, then Save.
+    ''' Answers Mono's save dialog: its Personal place (the home folder), then the file name in its
+    ''' name box, then Save. The dialog opens in its last folder, or in a Desktop folder that a new
+    ''' machine lacks once that is gone, and refuses to save from a folder that is not there.
     ''' </summary>
     Private Shared Sub SaveAs(dialog As Form, file As String)
         Dim all = AllControls(dialog).ToList()
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(all.Single(Function(c) c.Text = "Personal"), {EventArgs.Empty})
         all.OfType(Of ComboBox)().First(Function(c) c.Text.EndsWith(Path.GetExtension(file))).Text = file
         all.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
     End Sub

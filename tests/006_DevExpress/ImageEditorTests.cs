@@ -32,18 +32,16 @@ namespace DevExpress.Design.Tests
         public void Dispose() => Directory.Delete(folder, true);
         string File(string name) => Path.Combine(folder, name);
 
-        /// <summary>Picks the files in Mono's open-file dialog: their folder in the name box, then Open, then their names,
-        /// then Open (each once the dialog has drawn its thumbnails: Open stops their thread, which waits for the dialog's
-        /// thread). The dialog opens in the last folder used, or in a Desktop folder a new machine lacks once that is gone.</summary>
+        /// <summary>Picks the files in Mono's open-file dialog: its Personal place (the home folder), then their names in the
+        /// name box, then Open (once the dialog has drawn its thumbnails: Open stops their thread, which waits for the dialog's
+        /// thread). The dialog opens in its last folder, or in a Desktop folder that a new machine lacks once that is gone, and
+        /// refuses to open from a folder that is not there.</summary>
         internal static void Pick(Form fileDialog, params string[] files)
         {
-            var name = DialogSteps.All(fileDialog).OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown);
-            foreach (string text in new[] { Path.GetDirectoryName(files[0]), string.Join(" ", files.Select(f => "\"" + f + "\"")) })
-            {
-                DialogSteps.Pump(1000);
-                name.Text = text;
-                DialogSteps.Find<Button>(fileDialog, "Open").PerformClick();
-            }
+            DialogSteps.Click(DialogSteps.All(fileDialog).Single(c => c.Text == "Personal"));
+            DialogSteps.Pump(1000);
+            DialogSteps.All(fileDialog).OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = string.Join(" ", files.Select(f => "\"" + f + "\""));
+            DialogSteps.Find<Button>(fileDialog, "Open").PerformClick();
         }
         internal static bool IsFileDialog(Form form) => form.GetType().DeclaringType == typeof(CommonDialog) && DialogSteps.All(form).OfType<ComboBox>().Any();
 
