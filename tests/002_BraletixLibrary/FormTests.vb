@@ -147,7 +147,11 @@ Public Class FormTests
         Using form As New frmSetSupplierRate(10)
             form.Show()
             Pump()
-            form.ctrSupplierRateMatrix1.spOverwriteRate.Value = 900D
+            Dim rate = form.ctrSupplierRateMatrix1.spOverwriteRate
+            rate.Value = 900D
+            ' The rate, right-aligned, ends where the spin buttons begin.
+            Dim spin = rate.GetChildAtPoint(New System.Drawing.Point(rate.Width - 8, rate.Height \ 2))
+            Assert.InRange(spin.Left - rate.GetPositionFromCharIndex(rate.Text.Length - 1).X, 1, 12)
             form.btnConfirm.PerformClick()
             Assert.Equal(DialogResult.OK, form.DialogResult)
         End Using

@@ -340,7 +340,8 @@ Public Class ReportsCenterTests
 
     ''' <summary>
     ''' On a database with no rows, Monthly Summary opens with the year it runs for shown in its
-    ''' Year box, and it and Supplier Rates (whose rates come as no data set) run empty reports.
+    ''' Year box, whose up button steps on from it, and it and Supplier Rates (whose rates come as no
+    ''' data set) run empty reports.
     ''' </summary>
     <Fact>
     Public Sub OnAnEmptyDatabaseMonthlySummaryShowsItsYearAndTheScreensRunEmptyReports()
@@ -351,8 +352,11 @@ Public Class ReportsCenterTests
             Dim year = DirectCast(Part(ctl, "spinYear"), SpinEdit)
             Assert.Equal(CStr(Date.Now.Year), year.Text)
             Assert.True(InkedColumns(year) > 5)
+            Dim spin = year.GetChildAtPoint(New System.Drawing.Point(year.Width - 10, year.Height \ 2))
+            db.Run(Sub() DirectCast(spin.GetChildAtPoint(New System.Drawing.Point(3, 3)), Button).PerformClick())
+            Assert.Equal(CStr(Date.Now.Year + 1), year.Text)
             db.Run(Sub() DirectCast(Part(ctl, "btnRunReport"), SimpleButton).PerformClick())
-            Assert.Contains(String.Format("Monthly Summary - {0:00}/{1}", Date.Now.Month, Date.Now.Year), viewer.DocumentViewer1.Controls(0).Text)
+            Assert.Contains(String.Format("Monthly Summary - {0:00}/{1}", Date.Now.Month, Date.Now.Year + 1), viewer.DocumentViewer1.Controls(0).Text)
             db.Run(Sub() viewer.showreport("SupplierRatesReport"))
             db.Run(Sub() DirectCast(Part(viewer.PanelControl1.Controls(0), "btnRunReport"), SimpleButton).PerformClick())
             Assert.Contains("Supplier Rates - Supplier: [All]", viewer.DocumentViewer1.Controls(0).Text)

@@ -8,6 +8,7 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Globalization;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using DevExpress.Utils;
 using Timer = System.Windows.Forms.Timer;
@@ -105,7 +106,7 @@ namespace DevExpress.XtraEditors
             base.OnKeyDown(e);
         }
 
-        /// <summary>Brings the settings (read-only, length, buttons) to the text box.</summary>
+        /// <summary>Brings the settings (read-only, length, buttons, appearance) to the text box.</summary>
         protected virtual void OnPropertiesChanged()
         {
             var t = item as RepositoryItemTextEdit;
@@ -114,6 +115,7 @@ namespace DevExpress.XtraEditors
             if (base.ReadOnly && !item.ReadOnly) BackColor = SystemColors.Window;
             if (t != null) MaxLength = t.MaxLength > 0 ? t.MaxLength : 32767;
             if (b != null) BuildButtons(b);
+            item.Appearance.ApplyTo(this);
             if (!settingText && IsHandleCreated) ShowDisplayText();
         }
         /// <summary>Editors whose text is only shown (lookups) keep the text box read-only.</summary>
@@ -136,7 +138,18 @@ namespace DevExpress.XtraEditors
             }
             buttonPanel.Width = x;
             buttonPanel.Visible = x > 0;
+            KeepTextOffButtons(x);
         }
+        /// <summary>Mono's text box right-aligns its text to its full width, under the buttons: its document's right margin takes them in.</summary>
+        void KeepTextOffButtons(int buttons)
+        {
+            var doc = typeof(TextBoxBase).GetField("document", BindingFlags.NonPublic | BindingFlags.Instance)?.GetValue(this);
+            var margin = doc?.GetType().GetField("right_margin", BindingFlags.NonPublic | BindingFlags.Instance);
+            if (margin == null) return;
+            textMargin = textMargin ?? (int)margin.GetValue(doc);
+            margin.SetValue(doc, textMargin + buttons);
+        }
+        int? textMargin;
         protected override void OnResize(EventArgs e)
         {
             base.OnResize(e);
@@ -223,6 +236,8 @@ namespace DevExpress.XtraEditors
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemSpinEdit Properties => (RepositoryItemSpinEdit)Item;
         protected override bool ParsesWhileTyping => false;
+        /// <summary>Text the code sets is the value it stands for, as typed text is once the editor is left.</summary>
+        public override string Text { get => base.Text; set { base.Text = value; EditValue = ParseText(value); } }
         static readonly EditorButton[] spinButtons = { new EditorButton(ButtonPredefines.SpinUp), new EditorButton(ButtonPredefines.SpinDown) };
         protected override IEnumerable<EditorButton> ShownButtons(EditorButtonCollection buttons) => spinButtons;
         public decimal Value
