@@ -239,7 +239,10 @@ Public Class ReportsCenterTests
                         Case "PriceListReport" : Part(ctl, "cmbParentPriceList").SelectedIndex = 1
                         Case "ProcessedDocket" : Part(ctl, "txtDocketNumber").Text = "D-55"
                     End Select
-                    db.Run(Sub() DirectCast(Part(ctl, "btnLoadReport"), SimpleButton).PerformClick())
+                    ' Run is as tall as the designs' buttons (22 or 28), not as a taller layout item.
+                    Dim run = DirectCast(Part(ctl, "btnLoadReport"), SimpleButton)
+                    Assert.InRange(run.Height, 20, 28)
+                    db.Run(Sub() run.PerformClick())
                 End If
             End If
             Assert.Empty(db.Dialogs)
@@ -340,7 +343,8 @@ Public Class ReportsCenterTests
 
     ''' <summary>
     ''' On a database with no rows, Monthly Summary opens with the year it runs for shown in its
-    ''' Year box, and it and Supplier Rates (whose rates come as no data set) run empty reports.
+    ''' Year box and its Export to Excel button as tall as designed (not as its taller layout item),
+    ''' and it and Supplier Rates (whose rates come as no data set) run empty reports.
     ''' </summary>
     <Fact>
     Public Sub OnAnEmptyDatabaseMonthlySummaryShowsItsYearAndTheScreensRunEmptyReports()
@@ -351,6 +355,7 @@ Public Class ReportsCenterTests
             Dim year = DirectCast(Part(ctl, "spinYear"), SpinEdit)
             Assert.Equal(CStr(Date.Now.Year), year.Text)
             Assert.True(InkedColumns(year) > 5)
+            Assert.Equal(22, DirectCast(Part(ctl, "SimpleButton2"), SimpleButton).Height)
             db.Run(Sub() DirectCast(Part(ctl, "btnRunReport"), SimpleButton).PerformClick())
             Assert.Contains(String.Format("Monthly Summary - {0:00}/{1}", Date.Now.Month, Date.Now.Year), viewer.DocumentViewer1.Controls(0).Text)
             db.Run(Sub() viewer.showreport("SupplierRatesReport"))

@@ -79,12 +79,13 @@ namespace DevExpress.XtraLayout
     {
         Control control;
         public LayoutControlItem() { }
-        public Control Control { get => control; set { control = value; Relayout(); } }
+        public Control Control { get => control; set { control = value; DesignHeight = 0; Relayout(); } }
         public Size MinSize { get; set; }
         public Size MaxSize { get; set; }
         public SizeConstraintsType SizeConstraintsType { get; set; }
         internal Label CaptionLabel;
         internal bool? Shown;
+        internal int DesignHeight;
         internal override bool FixedWidth =>
             (SizeConstraintsType == SizeConstraintsType.Custom && MaxSize.Width > 0 && MaxSize.Width <= Size.Width) || (control != null && control.MaximumSize.Width > 0);
         internal override bool FixedHeight
@@ -334,7 +335,11 @@ namespace DevExpress.XtraLayout
             var c = item.Control;
             if (c == null) return;
             if (c.Parent == null) Controls.Add(c);
-            if (c.Parent == this) c.SetBounds(r.X, r.Y, r.Width, r.Height);
+            // A control is no taller than its item allows: a Custom item's MaxSize (less its padding), else a control of one
+            // line its designed height. It keeps the item's top; the rest of a taller item stays empty.
+            if (item.DesignHeight == 0) item.DesignHeight = c.Height;
+            int most = item.SizeConstraintsType == SizeConstraintsType.Custom ? item.MaxSize.Height - pad.Top - pad.Bottom : item.FixedHeight ? item.DesignHeight : 0;
+            if (c.Parent == this) c.SetBounds(r.X, r.Y, r.Width, most > 0 ? Math.Min(r.Height, most) : r.Height);
             // The first pass only hides; later passes apply changes, so a control the code hid itself stays hidden.
             if (item.Shown != shown) { if (!shown || item.Shown != null) c.Visible = shown; item.Shown = shown; }
         }
