@@ -431,4 +431,45 @@ Public Class ReportsCenterTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' On Hire: the customer picked checks its default site in Site Address, which shows that
+    ''' site's name.
+    ''' </summary>
+    <Fact>
+    Public Sub OnHireShowsTheCustomersDefaultSite()
+        Using db As New T()
+            Arrange(db, "OnHireReport")
+            db.Answer("Proc_TruckBooking.SITE_ADDRESS", T.Table("SiteAddressID:Int32,Name", {5, "Yard 5"}, {6, "Site 6"}))
+            db.Run(Sub() db.Centre.ctrPreview1.showreport("OnHireReport"))
+            Dim ctl = db.Centre.ctrPreview1.PanelControl1.Controls(0)
+            db.Run(Sub() Part(ctl, "cboCustomer").EditValue = 4)
+            Assert.Equal("Site 6", Part(ctl, "cboSiteAddress").Text)
+            Assert.Empty(db.Dialogs)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Available Suppliers' radio groups fit their items to their size: each item is wide enough
+    ''' for its text, within the group and clear of the others; Availability's two stand on one line.
+    ''' </summary>
+    <Fact>
+    Public Sub AvailableSuppliersRadioItemsShowTheirTextsWhole()
+        Using db As New T()
+            Arrange(db, "SupplierByDateRangeReport")
+            db.Run(Sub() db.Centre.ctrPreview1.showreport("SupplierByDateRangeReport"))
+            Dim ctl = db.Centre.ctrPreview1.PanelControl1.Controls(0)
+            For Each name In {"rgVisibility", "rgAvailability"}
+                Dim group = DirectCast(Part(ctl, name), RadioGroup)
+                Dim items = group.Controls.Cast(Of RadioButton)().ToList()
+                For Each rb In items
+                    Assert.True(New RadioButton With {.Text = rb.Text, .Font = rb.Font, .AutoSize = True}.PreferredSize.Width <= rb.Width, rb.Text)
+                    Assert.True(group.ClientRectangle.Contains(rb.Bounds), rb.Text)
+                    Assert.False(items.Any(Function(other) other IsNot rb AndAlso other.Bounds.IntersectsWith(rb.Bounds)), rb.Text)
+                Next
+            Next
+            Assert.Single(DirectCast(Part(ctl, "rgAvailability"), RadioGroup).Controls.Cast(Of Control)().Select(Function(c) c.Top).Distinct())
+            Assert.Empty(db.Dialogs)
+        End Using
+    End Sub
+
 End Class

@@ -581,6 +581,7 @@ namespace DevExpress.XtraEditors
         protected override void OnEditValueChanged()
         {
             if (!Properties.SetCheckedFlags(EditValue)) Properties.SetChecked(EditValue);
+            ShowDisplayText();
             base.OnEditValueChanged();
         }
         protected override string GetDisplayText() => Properties.CheckedDisplayText();
@@ -764,8 +765,7 @@ namespace DevExpress.XtraEditors
         {
             building = true;
             Controls.Clear();
-            int n = item.Items.Count, cols = item.Columns > 0 ? item.Columns : Math.Max(1, n);
-            for (int i = 0; i < n; i++)
+            for (int i = 0; i < item.Items.Count; i++)
             {
                 int k = i;
                 var rb = new RadioButton { Text = item.Items[i].Description, Enabled = item.Items[i].Enabled && !item.ReadOnly, Checked = i == selectedIndex, Tag = item.Items[i].Value };
@@ -773,15 +773,32 @@ namespace DevExpress.XtraEditors
                 Controls.Add(rb);
             }
             building = false;
-            LayoutItems(cols);
+            LayoutItems();
         }
-        void LayoutItems(int cols)
+        void LayoutItems()
         {
             int n = Controls.Count; if (n == 0) return;
-            int rows = (n + cols - 1) / cols, w = Math.Max(1, ClientSize.Width / cols), h = Math.Max(18, ClientSize.Height / rows);
-            for (int i = 0; i < n; i++) Controls[i].SetBounds(i % cols * w + 2, i / cols * h, w - 2, Math.Min(h, 24));
+            var widths = ColumnWidths();
+            int cols = widths.Length, rows = (n + cols - 1) / cols, h = Math.Max(18, ClientSize.Height / rows);
+            for (int i = 0; i < n; i++) Controls[i].SetBounds(widths.Take(i % cols).Sum() + 2, i / cols * h, widths[i % cols] - 2, Math.Min(h, 24));
         }
-        protected override void OnResize(EventArgs e) { base.OnResize(e); LayoutItems(item.Columns > 0 ? item.Columns : Math.Max(1, Controls.Count)); }
+        /// <summary>Columns 0 fits the items to the editor's size: the rows its height holds (18 pixels a row) in as few columns
+        /// as they need, fewer while those do not stand side by side in its width, each column as wide as its widest item
+        /// (glyph and text) with the room left shared among them.</summary>
+        int[] ColumnWidths()
+        {
+            if (item.Columns > 0) return Enumerable.Repeat(Math.Max(1, ClientSize.Width / item.Columns), item.Columns).ToArray();
+            var need = Controls.Cast<Control>().Select(c => TextRenderer.MeasureText(c.Text, c.Font).Width + 22).ToArray();
+            int rowsHeld = Math.Max(1, ClientSize.Height / 18);
+            for (int cols = (need.Length + rowsHeld - 1) / rowsHeld; ; cols--)
+            {
+                var widths = Enumerable.Range(0, cols).Select(j => need.Where((w, i) => i % cols == j).Max()).ToArray();
+                int spare = ClientSize.Width - widths.Sum();
+                if (spare >= 0 || cols == 1) return widths.Select(w => Math.Max(1, w + spare / cols)).ToArray();
+            }
+        }
+        protected override void OnResize(EventArgs e) { base.OnResize(e); LayoutItems(); }
+        protected override void OnFontChanged(EventArgs e) { base.OnFontChanged(e); LayoutItems(); }
     }
 
     public partial class ProgressBarControl : ProgressBar
