@@ -86,6 +86,10 @@ namespace DevExpress.Design.Tests
                     // The red row picked in the grid (once it shows the rows loaded) enables Delete.
                     var view = (XtraGrid.Views.Grid.GridView)DialogSteps.Find<XtraGrid.GridControl>(editor).MainView;
                     DialogSteps.Pump(1000, () => view.RowCount == 2);
+                    // Each row's Icon column (a picture editor's) shows the row's own image.
+                    var rows = DialogSteps.Find<XtraGrid.GridControl>(editor).Rows.Cast<DataGridViewRow>();
+                    Assert.Equal(new[] { Color.Green.ToArgb(), Color.Red.ToArgb() }, rows.OrderBy(r => r.Cells["gridColImageKey"].FormattedValue)
+                        .Select(r => (Bitmap)r.Cells["gridColIcon"].FormattedValue).Select(i => i.GetPixel(i.Width / 2, i.Height / 2).ToArgb()));
                     view.FocusedRowHandle = view.GetRowHandle(editor.Controller.ItemList.IndexOf(editor.Controller.ItemList.First(i => i.Image.ImageKey == "red.png")));
                     var delete = DialogSteps.Find<SimpleButton>(editor, "Delete");
                     Assert.True(delete.Enabled);

@@ -44,6 +44,21 @@ namespace DevExpress.Design.Tests
         }
 
         [Fact]
+        public void TheBrowseTabListsTheSubfoldersAndImagesOfTheFolderBrowsedToAndShowsItOnTheNextOpen()
+        {
+            string folder = NewProject();
+            Directory.CreateDirectory(Path.Combine(folder, "Images", "Icons"));
+            for (int open = 0; open < 2; open++)
+                using (var picker = new Picker(folder))
+                {
+                    picker.Tab("Browse");
+                    if (open == 0) DialogSteps.Find<ImageBrowserControl>(picker.View).ShowFolder(Path.Combine(folder, "Images"));
+                    var shown = DialogSteps.Find<ListView>(picker.View).Items.Cast<ListViewItem>().Select(i => i.Text).ToList();
+                    Assert.Equal(new[] { "Icons", "Add.png", "Delete.png", "Star.svg" }, shown.Take(1).Concat(shown.Skip(1).OrderBy(n => n)));
+                }
+        }
+
+        [Fact]
         public void ThePickerRefusesANameWithAFolderAndKeepsEveryImageItAddsUnderANameOfItsOwn()
         {
             string folder = NewProject(resx: false);

@@ -112,21 +112,29 @@ namespace DevExpress.Utils.Helpers
             }
         }
 
-        // The shell's icon of a file at the size asked for; a folder, or a file whose icon the system cannot give, gets
-        // an empty image of fallbackSize.
+        // The shell's icon of a file or folder at the size asked for (a folder's is a plain drawn folder); a file whose icon
+        // the system cannot give gets an empty image of fallbackSize.
         public static Image GetImage(string path, IconSizeType size, Size fallbackSize)
         {
+            int side = GetSize(size);
+            if (Directory.Exists(path))
+            {
+                var folder = new Bitmap(side, side);
+                using (var g = Graphics.FromImage(folder))
+                using (var brush = new SolidBrush(Color.FromArgb(232, 184, 72)))
+                {
+                    g.FillRectangle(brush, 0, side / 8, side / 2, side / 4);
+                    g.FillRectangle(brush, 0, side / 4, side, side * 5 / 8);
+                }
+                return folder;
+            }
             if (File.Exists(path))
             {
                 try
                 {
                     using (Icon icon = Icon.ExtractAssociatedIcon(path))
                     {
-                        if (icon != null)
-                        {
-                            int side = GetSize(size);
-                            return new Bitmap(icon.ToBitmap(), side, side);
-                        }
+                        if (icon != null) return new Bitmap(icon.ToBitmap(), side, side);
                     }
                 }
                 catch (ArgumentException) { }

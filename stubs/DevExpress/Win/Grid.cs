@@ -608,6 +608,9 @@ namespace DevExpress.XtraGrid.Views.Grid
                 foreach (var i in cb.Items) combo.Items.Add(Convert.ToString(i));
                 col = combo;
             }
+            else if (item is RepositoryItemPictureEdit pe) // the image, sized as the picture editor sizes it
+                col = new DataGridViewImageColumn { ImageLayout = pe.SizeMode == XtraEditors.Controls.PictureSizeMode.Clip ? DataGridViewImageCellLayout.Normal
+                    : pe.SizeMode == XtraEditors.Controls.PictureSizeMode.Stretch ? DataGridViewImageCellLayout.Stretch : DataGridViewImageCellLayout.Zoom };
             else col = new DataGridViewTextBoxColumn();
             col.DataPropertyName = c.FieldName;
             col.Name = string.IsNullOrEmpty(c.Name) ? c.FieldName : c.Name;
@@ -887,7 +890,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             var column = ColumnAt(e.ColumnIndex);
             if (column == null) return;
             if (IsUnbound(column)) { e.Value = GetUnboundValue(e.RowIndex, column); e.FormattingApplied = grid.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn; }
-            if (!(grid.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn) && !(grid.Columns[e.ColumnIndex] is DataGridViewComboBoxColumn))
+            if (!(grid.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn || grid.Columns[e.ColumnIndex] is DataGridViewComboBoxColumn || grid.Columns[e.ColumnIndex] is DataGridViewImageColumn))
             {
                 e.Value = DisplayText(column, e.Value, e.RowIndex);
                 e.FormattingApplied = true;
