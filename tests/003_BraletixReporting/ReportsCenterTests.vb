@@ -460,6 +460,7 @@ Public Class ReportsCenterTests
     ''' <summary>
     ''' Available Suppliers' radio groups fit their items to their size: each item is wide enough
     ''' for its text, within the group and clear of the others; Availability's two stand on one line.
+    ''' Each group opens on its designed value, so Run at once lists the available suppliers.
     ''' </summary>
     <Fact>
     Public Sub AvailableSuppliersRadioItemsShowTheirTextsWhole()
@@ -477,6 +478,9 @@ Public Class ReportsCenterTests
                 Next
             Next
             Assert.Single(DirectCast(Part(ctl, "rgAvailability"), RadioGroup).Controls.Cast(Of Control)().Select(Function(c) c.Top).Distinct())
+            Assert.True(DirectCast(DirectCast(Part(ctl, "rgVisibility"), RadioGroup).Controls(0), RadioButton).Checked)
+            db.Run(Sub() DirectCast(Part(ctl, "btnLoadReport"), SimpleButton).PerformClick())
+            Assert.Contains("Available Suppliers", db.Centre.ctrPreview1.DocumentViewer1.Controls(0).Text)
             Assert.Empty(db.Dialogs)
         End Using
     End Sub

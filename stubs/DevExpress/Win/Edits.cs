@@ -774,10 +774,12 @@ namespace DevExpress.XtraEditors
         public object EditValue
         {
             get => selectedIndex >= 0 && selectedIndex < item.Items.Count ? item.Items[selectedIndex].Value : null;
-            set => SelectedIndex = item.Items.GetItemIndexByValue(value);
+            set { editValue = value; SelectedIndex = item.Items.GetItemIndexByValue(value); }
         }
+        object editValue; // a value set before its item is added (the designer sets it before the items) selects that item once it is
         void Build()
         {
+            if (selectedIndex < 0 && editValue != null) selectedIndex = item.Items.GetItemIndexByValue(editValue);
             building = true;
             Controls.Clear();
             for (int i = 0; i < item.Items.Count; i++)
