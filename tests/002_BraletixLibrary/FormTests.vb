@@ -152,12 +152,15 @@ Public Class FormTests
             ' The rate, right-aligned, ends where the spin buttons begin.
             Dim spin = rate.GetChildAtPoint(New System.Drawing.Point(rate.Width - 8, rate.Height \ 2))
             Assert.InRange(spin.Left - rate.GetPositionFromCharIndex(rate.Text.Length - 1).X, 1, 12)
+            ' A rate typed and confirmed by the button's shortcut, while the rate box keeps the focus.
+            rate.SelectAll()
+            rate.SelectedText = "12.5"
             form.btnConfirm.PerformClick()
             Assert.Equal(DialogResult.OK, form.DialogResult)
         End Using
 
         Assert.Contains("StoredProcedure spCivilProjects_SetSupplierRate", db.Executed)
-        Assert.Contains("@isOverrideSupplierRate=True @OverrideSupplierRate=900 @RateTypeID=2", db.Executed)
+        Assert.Contains("@isOverrideSupplierRate=True @OverrideSupplierRate=12.5 @RateTypeID=2", db.Executed)
         Assert.Contains("@CivilProjectsID=10 @userId=5", db.Executed)
     End Sub
     <Fact>

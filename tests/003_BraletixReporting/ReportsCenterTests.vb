@@ -343,9 +343,9 @@ Public Class ReportsCenterTests
 
     ''' <summary>
     ''' On a database with no rows, Monthly Summary opens with the year it runs for shown in its
-    ''' Year box, whose up button steps on from it, and its Export to Excel button as tall as designed
-    ''' (not as its taller layout item), and it and Supplier Rates (whose rates come as no data set)
-    ''' run empty reports.
+    ''' Year box, whose up button steps on from the year typed there, and its Export to Excel button
+    ''' as tall as designed (not as its taller layout item), and it and Supplier Rates (whose rates
+    ''' come as no data set) run empty reports.
     ''' </summary>
     <Fact>
     Public Sub OnAnEmptyDatabaseMonthlySummaryShowsItsYearAndTheScreensRunEmptyReports()
@@ -357,11 +357,13 @@ Public Class ReportsCenterTests
             Assert.Equal(CStr(Date.Now.Year), year.Text)
             Assert.True(InkedColumns(year) > 5)
             Dim spin = year.GetChildAtPoint(New System.Drawing.Point(year.Width - 10, year.Height \ 2))
+            year.SelectAll()
+            year.SelectedText = "2021"
             db.Run(Sub() DirectCast(spin.GetChildAtPoint(New System.Drawing.Point(3, 3)), Button).PerformClick())
-            Assert.Equal(CStr(Date.Now.Year + 1), year.Text)
+            Assert.Equal("2022", year.Text)
             Assert.Equal(22, DirectCast(Part(ctl, "SimpleButton2"), SimpleButton).Height)
             db.Run(Sub() DirectCast(Part(ctl, "btnRunReport"), SimpleButton).PerformClick())
-            Assert.Contains(String.Format("Monthly Summary - {0:00}/{1}", Date.Now.Month, Date.Now.Year + 1), viewer.DocumentViewer1.Controls(0).Text)
+            Assert.Contains(String.Format("Monthly Summary - {0:00}/2022", Date.Now.Month), viewer.DocumentViewer1.Controls(0).Text)
             db.Run(Sub() viewer.showreport("SupplierRatesReport"))
             db.Run(Sub() DirectCast(Part(viewer.PanelControl1.Controls(0), "btnRunReport"), SimpleButton).PerformClick())
             Assert.Contains("Supplier Rates - Supplier: [All]", viewer.DocumentViewer1.Controls(0).Text)
@@ -441,18 +443,30 @@ Public Class ReportsCenterTests
     End Sub
 
     ''' <summary>
-    ''' On Hire: the customer picked checks its default site in Site Address, which shows that
-    ''' site's name.
+    ''' On Hire: the customer picked from the drop-down's rows checks its default site in Site
+    ''' Address, which shows that site's name; the drop-down opens again on that customer.
     ''' </summary>
     <Fact>
     Public Sub OnHireShowsTheCustomersDefaultSite()
         Using db As New T()
             Arrange(db, "OnHireReport")
+            db.Answer("Proc_TruckQuote.CUSTOMER_LIST", T.Table("CustomerID:Int32,Name", {3, "Bayside"}, {4, "Acme"}, {7, "Eastern"}))
             db.Answer("Proc_TruckBooking.SITE_ADDRESS", T.Table("SiteAddressID:Int32,Name", {5, "Yard 5"}, {6, "Site 6"}))
             db.Run(Sub() db.Centre.ctrPreview1.showreport("OnHireReport"))
             Dim ctl = db.Centre.ctrPreview1.PanelControl1.Controls(0)
-            db.Run(Sub() Part(ctl, "cboCustomer").EditValue = 4)
+            Dim cbo = DirectCast(Part(ctl, "cboCustomer"), LookUpEdit)
+            Dim rows = Function() DirectCast(GetType(LookUpEdit).GetField("rowsView", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(cbo), DataGridView)
+            ' A click on the second row makes it current and closes the drop-down.
+            db.Run(Sub()
+                       cbo.ShowPopup()
+                       rows().CurrentCell = rows().Rows(1).Cells(0)
+                       cbo.ClosePopup()
+                   End Sub)
+            Assert.Equal("Acme", cbo.Text)
             Assert.Equal("Site 6", Part(ctl, "cboSiteAddress").Text)
+            db.Run(Sub() cbo.ShowPopup())
+            Assert.Equal(1, rows().CurrentRow.Index)
+            db.Run(Sub() cbo.ClosePopup())
             Assert.Empty(db.Dialogs)
         End Using
     End Sub

@@ -235,9 +235,10 @@ namespace DevExpress.XtraEditors
         protected override RepositoryItem CreateRepositoryItemCore() => new RepositoryItemSpinEdit();
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
         public new RepositoryItemSpinEdit Properties => (RepositoryItemSpinEdit)Item;
-        protected override bool ParsesWhileTyping => false;
-        /// <summary>Text the code sets is the value it stands for, as typed text is once the editor is left.</summary>
+        /// <summary>Text the code sets is the value it stands for, as typed text is.</summary>
         public override string Text { get => base.Text; set { base.Text = value; EditValue = ParseText(value); } }
+        /// <summary>The value follows the typing; once the editor is left it shows the value's text.</summary>
+        protected override void OnLeave(EventArgs e) { ShowDisplayText(); base.OnLeave(e); }
         static readonly EditorButton[] spinButtons = { new EditorButton(ButtonPredefines.SpinUp), new EditorButton(ButtonPredefines.SpinDown) };
         protected override IEnumerable<EditorButton> ShownButtons(EditorButtonCollection buttons) => spinButtons;
         public decimal Value
@@ -278,7 +279,7 @@ namespace DevExpress.XtraEditors
             Close();
             content.Size = size;
             var host = new ToolStripControlHost(content) { Margin = Padding.Empty, Padding = Padding.Empty, AutoSize = false, Size = size };
-            dropDown = new ToolStripDropDown { Padding = Padding.Empty, AutoClose = true };
+            dropDown = new KeysToContentDropDown { Padding = Padding.Empty, AutoClose = true };
             dropDown.Items.Add(host);
             var dd = dropDown;
             dd.Closing += (s, e) => { if (!forced && CanClose != null && !CanClose()) e.Cancel = true; };
@@ -296,6 +297,12 @@ namespace DevExpress.XtraEditors
         }
         public void Close() { if (IsOpen) dropDown.Close(ToolStripDropDownCloseReason.CloseCalled); }
         public void ForceClose() { forced = true; try { Close(); } finally { forced = false; } }
+        /// <summary>Mono's drop-down takes the keys while it is open, as a menu does (arrows and Enter choose its items):
+        /// here they go on to the content, and Escape still closes it.</summary>
+        sealed class KeysToContentDropDown : ToolStripDropDown
+        {
+            protected override bool ProcessDialogKey(Keys keyData) => keyData == Keys.Escape && base.ProcessDialogKey(keyData);
+        }
     }
 
     /// <summary>A text editor whose drop-down button (or click) opens a popup.</summary>
@@ -468,19 +475,25 @@ namespace DevExpress.XtraEditors
             {
                 ReadOnly = true, AllowUserToAddRows = false, AllowUserToDeleteRows = false, RowHeadersVisible = false, BorderStyle = BorderStyle.None,
                 SelectionMode = DataGridViewSelectionMode.FullRowSelect, MultiSelect = false, AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill,
-                ColumnHeadersVisible = Properties.ShowHeader && cols.Count > 1, BackgroundColor = SystemColors.Window
+                ColumnHeadersVisible = Properties.ShowHeader && cols.Count > 1, BackgroundColor = SystemColors.Window,
+                // A binding context of its own keeps the current row when the closing drop-down lets the grid go.
+                BindingContext = new BindingContext()
             };
             foreach (var c in cols) rowsView.Columns.Add(c.FieldName, c.Caption);
             foreach (var r in rows) rowsView.Rows.Add(cols.Select(c => (object)Properties.GetDisplayTextOf(r, c)).ToArray());
-            int sel = ItemIndex;
-            if (sel >= 0 && sel < rowsView.Rows.Count) rowsView.CurrentCell = rowsView.Rows[sel].Cells[0];
-            else rowsView.ClearSelection();
             rowsView.CellClick += (s, e) => { if (e.RowIndex >= 0) ClosePopup(); };
             rowsView.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) { e.Handled = true; ClosePopup(); } };
             rowsView.Height = Math.Min(Properties.DropDownRows, Math.Max(1, rows.Count)) * rowsView.RowTemplate.Height + (rowsView.ColumnHeadersVisible ? rowsView.ColumnHeadersHeight : 0) + 4;
             return rowsView;
         }
         protected override object GetPopupValue() => rowsView?.CurrentRow == null ? EditValue : Properties.GetKeyValue(rowsView.CurrentRow.Index);
+        /// <summary>The chosen row is made current once the grid is shown: Mono's grid makes its first row current as its handle is made.</summary>
+        public override void ShowPopup()
+        {
+            base.ShowPopup();
+            int sel = ItemIndex;
+            if (IsPopupOpen && sel >= 0 && sel < rowsView.Rows.Count) rowsView.CurrentCell = rowsView.Rows[sel].Cells[0];
+        }
     }
 
     /// <summary>A lookup whose drop-down is a grid showing Properties.PopupView's columns.</summary>
