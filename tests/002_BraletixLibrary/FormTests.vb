@@ -58,20 +58,35 @@ Public Class FormTests
         sheet.Columns.Add("Color")
         sheet.Columns.Add("Error")
         sheet.Columns.Add("Valid", GetType(Boolean))
-        sheet.Rows.Add("Crane hire", "Red")
+        sheet.Rows.Add("Mobile crane hire", "Red")
         Dim tables As New DataTable()
         tables.Columns.Add("id")
         tables.Columns.Add("name")
         tables.Rows.Add("SupplierType", "Supplier Types")
 
-        Using ctr As New ctrSheet() With {.ImportProc = "procImport"}
+        Using form As New Form() With {.Width = 900}, ctr As New ctrSheet() With {.ImportProc = "procImport", .Dock = DockStyle.Fill}
+            form.Controls.Add(ctr)
             ctr.InitMe(sheet, "Supplier Types", tables, {"Error", "Valid"})
+            form.Show()
+            Pump()
+            ' The colour reads as its name beside a swatch of it, and the names keep the width the best fit gave them
+            ' once the text colour column is hidden.
+            Dim grid = ctr.GridControl1
+            Dim colour = grid.Columns("colmycolor")
+            Assert.Equal("Red", grid.Rows(0).Cells(colour.Index).FormattedValue)
+            Using shot As New System.Drawing.Bitmap(grid.Width, grid.Height)
+                grid.DrawToBitmap(shot, New System.Drawing.Rectangle(0, 0, grid.Width, grid.Height))
+                Dim cell = grid.GetCellDisplayRectangle(colour.Index, 0, True)
+                Assert.Contains(System.Drawing.Color.Red.ToArgb(), From x In Enumerable.Range(cell.Left, cell.Width) From y In Enumerable.Range(cell.Top, cell.Height) Select shot.GetPixel(x, y).ToArgb())
+            End Using
+            Dim name = grid.Rows(0).Cells("colName")
+            Assert.True(name.OwningColumn.Width > TextRenderer.MeasureText(CStr(name.FormattedValue), name.InheritedStyle.Font).Width)
             Assert.Equal("", ctr.ValidateRows("Error", "Valid"))
             Assert.True(ctr.Import())
         End Using
 
         Dim log = db.Executed
-        Assert.Contains("StoredProcedure procSupplierTypeImport @mode=validate @submode=types @Name=Crane hire @Color=" & System.Drawing.Color.Red.ToArgb(), log)
+        Assert.Contains("StoredProcedure procSupplierTypeImport @mode=validate @submode=types @Name=Mobile crane hire @Color=" & System.Drawing.Color.Red.ToArgb(), log)
         Assert.Contains("<SupplierType ID=""7""><Color>-65536</Color></SupplierType>", log)
     End Sub
 

@@ -90,6 +90,9 @@ namespace DevExpress.Design.Tests
                     var rows = DialogSteps.Find<XtraGrid.GridControl>(editor).Rows.Cast<DataGridViewRow>();
                     Assert.Equal(new[] { Color.Green.ToArgb(), Color.Red.ToArgb() }, rows.OrderBy(r => r.Cells["gridColImageKey"].FormattedValue)
                         .Select(r => (Bitmap)r.Cells["gridColIcon"].FormattedValue).Select(i => i.GetPixel(i.Width / 2, i.Height / 2).ToArgb()));
+                    // Each 16x16 image ticks its Default (16x16) box (the box draws the cell's value) and no other DPI's.
+                    var dpis = new[] { "gridCol96DPI", "gridCol120DPI", "gridCol144DPI", "gridCol192DPI" };
+                    Assert.All(rows, r => Assert.Equal(new object[] { true, false, false, false }, dpis.Select(d => r.Cells[d].Value)));
                     view.FocusedRowHandle = view.GetRowHandle(editor.Controller.ItemList.IndexOf(editor.Controller.ItemList.First(i => i.Image.ImageKey == "red.png")));
                     var delete = DialogSteps.Find<SimpleButton>(editor, "Delete");
                     Assert.True(delete.Enabled);

@@ -422,6 +422,38 @@ namespace DevExpress.XtraGrid.Views.Grid
         public string GetListName(PropertyDescriptor[] listAccessors) => "";
     }
 
+    /// <summary>A cell of a colour editor's column: a swatch of the colour before its text; a name or #AARRGGBB typed in it
+    /// is taken back as the colour (its integer when the column holds integers).</summary>
+    internal sealed class ColorCell : DataGridViewTextBoxCell
+    {
+        const int Swatch = 22;
+        protected override void Paint(Graphics g, Rectangle clip, Rectangle bounds, int row, DataGridViewElementStates state, object value, object text,
+            string error, DataGridViewCellStyle style, DataGridViewAdvancedBorderStyle border, DataGridViewPaintParts parts)
+        {
+            var color = RepositoryItemColorEdit.ToColor(value);
+            bool draw = !color.IsEmpty && (parts & DataGridViewPaintParts.ContentForeground) != 0;
+            base.Paint(g, clip, bounds, row, state, value, text, error, style, border, draw ? parts & ~DataGridViewPaintParts.ContentForeground : parts);
+            if (!draw) return;
+            var box = new Rectangle(bounds.X + 4, bounds.Y + (bounds.Height - 12) / 2, 14, 12);
+            using (var b = new SolidBrush(color)) g.FillRectangle(b, box);
+            g.DrawRectangle(Pens.DimGray, box);
+            var fore = (state & DataGridViewElementStates.Selected) != 0 ? style.SelectionForeColor : style.ForeColor;
+            TextRenderer.DrawText(g, Convert.ToString(text), style.Font, new Rectangle(bounds.X + Swatch, bounds.Y, bounds.Width - Swatch - 2, bounds.Height - 1), fore,
+                TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPrefix);
+        }
+        protected override Size GetPreferredSize(Graphics g, DataGridViewCellStyle style, int row, Size constraint)
+        {
+            var size = base.GetPreferredSize(g, style, row, constraint);
+            return new Size(size.Width + Swatch, size.Height);
+        }
+        public override object ParseFormattedValue(object text, DataGridViewCellStyle style, System.ComponentModel.TypeConverter textConverter, System.ComponentModel.TypeConverter valueConverter)
+        {
+            var color = RepositoryItemColorEdit.ParseColor(Convert.ToString(text));
+            if (color.IsEmpty) return base.ParseFormattedValue(text, style, textConverter, valueConverter);
+            return ValueType == typeof(Color) ? (object)color : color.ToArgb();
+        }
+    }
+
     /// <summary>The grid view: columns, rows by handle, focus, editing and the events the code handles.</summary>
     public partial class GridView : ColumnView
     {
@@ -484,6 +516,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             g.CellBeginEdit += OnCellBeginEdit;
             g.CurrentCellDirtyStateChanged += OnDirtyStateChanged;
             g.CellFormatting += OnCellFormatting;
+            g.CellValueNeeded += OnCellValueNeeded;
             g.CellPainting += OnCellPainting;
             g.RowPostPaint += OnRowPostPaint;
             g.CellClick += OnCellClick;
@@ -501,6 +534,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             g.CellBeginEdit -= OnCellBeginEdit;
             g.CurrentCellDirtyStateChanged -= OnDirtyStateChanged;
             g.CellFormatting -= OnCellFormatting;
+            g.CellValueNeeded -= OnCellValueNeeded;
             g.CellPainting -= OnCellPainting;
             g.RowPostPaint -= OnRowPostPaint;
             g.CellClick -= OnCellClick;
@@ -608,6 +642,7 @@ namespace DevExpress.XtraGrid.Views.Grid
                 foreach (var i in cb.Items) combo.Items.Add(Convert.ToString(i));
                 col = combo;
             }
+            else if (item is RepositoryItemColorEdit) col = new DataGridViewTextBoxColumn { CellTemplate = new ColorCell() };
             else if (item is RepositoryItemPictureEdit pe) // the image, sized as the picture editor sizes it
                 col = new DataGridViewImageColumn { ImageLayout = pe.SizeMode == XtraEditors.Controls.PictureSizeMode.Clip ? DataGridViewImageCellLayout.Normal
                     : pe.SizeMode == XtraEditors.Controls.PictureSizeMode.Stretch ? DataGridViewImageCellLayout.Stretch : DataGridViewImageCellLayout.Zoom };
@@ -779,7 +814,17 @@ namespace DevExpress.XtraGrid.Views.Grid
             IsLoading = wasLoading;
         }
         public void PopulateColumns(object dataSource) { if (GridControl != null) GridControl.DataSource = dataSource; PopulateColumns(); }
-        public void BestFitColumns() { if (grid != null && !OptionsView.ColumnAutoWidth) grid.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells); }
+        /// <summary>Fits the view's columns to their texts (the grid is rebuilt first, so that it shows the columns the view
+        /// has now); the columns keep those widths when the grid is rebuilt again.</summary>
+        public void BestFitColumns()
+        {
+            if (grid == null || OptionsView.ColumnAutoWidth) return;
+            Rebuild();
+            grid.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells);
+            var wasLoading = IsLoading; IsLoading = true;
+            foreach (DataGridViewColumn col in grid.Columns) if (col.Tag is GridColumn c) c.Width = col.Width;
+            IsLoading = wasLoading;
+        }
         public void BestFitColumns(bool fast) => BestFitColumns();
         public void RefreshData() => Rebuild();
         public void ExpandAllGroups() { }

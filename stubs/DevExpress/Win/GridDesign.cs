@@ -156,5 +156,12 @@ namespace DevExpress.XtraGrid.Views.Grid
             CustomUnboundColumnData?.Invoke(this, e);
             return e.Value;
         }
+        /// <summary>The value of an unbound column's cell, which the grid asks for as it has no field to read (a check box
+        /// cell draws its value, not a formatted one).</summary>
+        void OnCellValueNeeded(object sender, DataGridViewCellValueEventArgs e)
+        {
+            var column = ColumnAt(e.ColumnIndex);
+            if (e.RowIndex < RowCount && IsUnbound(column)) e.Value = GetUnboundValue(e.RowIndex, column);
+        }
     }
 }

@@ -480,6 +480,24 @@ namespace DevExpress.XtraEditors.Repository
     {
         public bool StoreColorAsInteger { get; set; }
         public Color AutomaticColor { get; set; }
+        /// <summary>A colour is shown by its name, or as #AARRGGBB when it has none.</summary>
+        public override string GetDisplayText(object editValue)
+        {
+            var c = ToColor(editValue);
+            if (c.IsEmpty) return base.GetDisplayText(editValue);
+            var known = Enum.GetValues(typeof(KnownColor)).Cast<KnownColor>().Select(Color.FromKnownColor).FirstOrDefault(k => !k.IsSystemColor && k.ToArgb() == c.ToArgb());
+            return known.IsEmpty ? "#" + c.ToArgb().ToString("X8") : known.Name;
+        }
+        /// <summary>The colour of a value: a Color, or its ARGB integer (StoreColorAsInteger); Empty for anything else.</summary>
+        internal static Color ToColor(object value) => value is Color c ? c : value is int i ? Color.FromArgb(i) : Color.Empty;
+        /// <summary>The colour a shown text names (GetDisplayText's forms); Empty when it names none.</summary>
+        internal static Color ParseColor(string text)
+        {
+            text = (text ?? "").Trim();
+            if (text.StartsWith("#") && int.TryParse(text.Substring(1), System.Globalization.NumberStyles.HexNumber, null, out var argb)) return Color.FromArgb(argb);
+            var c = Color.FromName(text);
+            return c.IsKnownColor ? c : Color.Empty;
+        }
     }
     public partial class RepositoryItemColorPickEdit : RepositoryItemColorEdit { }
 
