@@ -35,6 +35,18 @@ Friend Module FormSteps
     End Sub
 
     ''' <summary>
+    ''' A click of the mouse at a point of a control, through the X server (xdotool), and what the forms do then.
+    ''' </summary>
+    Public Sub MouseClick(control As Control, at As System.Drawing.Point)
+        Dim p = control.PointToScreen(at)
+        Process.Start("xdotool", $"mousemove {p.X} {p.Y} click 1").WaitForExit()
+        For i As Integer = 1 To 30
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' The text of a message box: Mono's keeps it in the field msgbox_text.
     ''' </summary>
     Public Function MessageText(box As Form) As String

@@ -54,9 +54,12 @@ Public Class ctrFileAttachmentTests
     <Fact>
     Public Sub ListsTheActiveAttachmentsOfTheRecord()
         Using db As New AttachmentStandIn(), host As New Form()
+            db.Answer("spFileAttachment.document_type", "id:Int32,name", New Object() {4, "Compliance"}, New Object() {999, "N/A"})
             Dim ctr = Open(db, host, 9, Row(1, "a.pdf", False), Row(2, "b.pdf", True), Row(3, "c.txt", False))
             Assert.Equal(2, ctr.GetDocumentCount())
             Assert.Equal(3, Table(ctr).Rows.Count)
+            ' Document Type shows the type's name, not its id.
+            Assert.Equal("N/A", ctr.griAttachments.Rows(0).Cells("GridColumn6").FormattedValue)
         End Using
     End Sub
 

@@ -136,6 +136,54 @@ Public Class FormTests
             Next
         End Using
     End Sub
+
+    ''' <summary>
+    ''' The e-mail form's attachments: the size total stands in the footer row under Size (KB), clear of the
+    ''' headers, and the top row, "Click here to add new file", adds the file chosen through its Select file.
+    ''' </summary>
+    <Fact>
+    Public Sub EmailFormsAttachmentsShowTheirSizeTotalAndTheTopRowAddsAFile()
+        Dim db As New StandInDatabase()
+        db.Answer("SystemSetting", StandInDatabase.Table("SystemSettingID:Int32", {1}))
+        db.Answer("SystemSettingExt", StandInDatabase.Table("id:Int32", {1}))
+        db.Answer("User", "UserID:Int32,FullName,UpdatedBy:Int32", {1, "Admin", 1})
+        db.Answer("spEmailAttachments.CustomerEmail", "SourceId,SourceType,filename,displayname,SizeInKB", {7, "Booking", "docket.pdf", "Docket", 0.1D})
+        _dorvirio.Attachment.DAL.FileAttachment.g_ConnectionString = ""
+        SharedModule.InitSharedModule("test", db.ConnectionString)
+        Dim plan = Path.Combine(db.Folder, "plan.pdf")
+        File.WriteAllText(plan, "plan")
+
+        Using form As New frmEmail({Message(12, "site@mail.test", "Your docket")}.ToList(), SMSUtils.EmailAttachmentSources.Free, "")
+            ' No mail server is stored: the form's message box says so and is closed.
+            FormSteps.Click(Sub() form.Show(), Sub(box) box.Close())
+            Pump()
+            Dim ctr = DirectCast(form.XtraTabControl1.TabPages(0).Controls(0), ctrEmail)
+            Dim grid = ctr.griFile
+            Dim column = Function(name As String) grid.GetColumnDisplayRectangle(grid.Columns(name).Index, False)
+
+            Assert.Null(grid.GetChildAtPoint(New System.Drawing.Point(column("GridColumn1").X + 5, 5), GetChildAtPointSkip.Invisible))
+            Dim size = New System.Drawing.Point(column("GridColumn29").X + 5, grid.ClientSize.Height - 5)
+            Dim footer = grid.GetChildAtPoint(size, GetChildAtPointSkip.Invisible)
+            Assert.Equal("0.1", footer.GetChildAtPoint(New System.Drawing.Point(size.X - footer.Left, size.Y - footer.Top)).Text)
+
+            Dim top = New System.Drawing.Point(column("GridColumn3").X + 5, grid.ColumnHeadersHeight - 5)
+            Assert.Equal("Click here to add new file", grid.GetChildAtPoint(top, GetChildAtPointSkip.Invisible).Text)
+            FormSteps.Click(Sub()
+                                FormSteps.MouseClick(grid, top)
+                                ' Select file, the first button the click offers under the row
+                                FormSteps.MouseClick(grid, New System.Drawing.Point(top.X + 10, grid.ColumnHeadersHeight + 10))
+                            End Sub,
+                            Sub(dialog)
+                                ' Mono's file dialog: the file name is its one editable combo box.
+                                dialog.Controls.OfType(Of ComboBox)().Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = plan
+                                dialog.Controls.OfType(Of Button)().Single(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                            End Sub)
+            Dim files = DirectCast(grid.DataSource, DataTable).Rows.Cast(Of DataRow)()
+            Assert.Equal({"Docket", "plan.pdf"}, files.Select(Function(r) r("displayname")))
+            Assert.Equal(plan, files.Last()("filename"))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub AProjectsOverriddenSupplierRateIsSaved()
         Dim db As New StandInDatabase()

@@ -434,7 +434,12 @@ namespace DevExpress.XtraGrid.Views.Grid
         object lastRow;
         bool rebuilding, rebuildPending;
         IBindingList watched;
-        Label footer;
+        Panel footer;
+        Label newItemRow;
+        const int NewItemRowHandle = int.MinValue + 1; // the new-item row's handle while it has the focus
+        bool newItemFocused;
+        GridColumn newItemColumn;
+        int bandHeight, headersWithBand; // what the new-item row adds to the column headers' height, and that height
         public GridView() { columns = new GridColumnCollection(this); SortInfo.View = this; }
         public override GridColumnCollection Columns => columns;
         public GridOptionsView OptionsView { get; } = new GridOptionsView();
@@ -491,6 +496,10 @@ namespace DevExpress.XtraGrid.Views.Grid
             g.DoubleClick += OnDoubleClick;
             g.MouseDown += OnMouseDown;
             g.EditingControlShowing += OnEditingControlShowing;
+            g.Layout += OnGridLayout;
+            g.Resize += OnGridLayout;
+            g.Scroll += OnGridScroll;
+            g.ColumnWidthChanged += OnGridScroll;
         }
         internal void Detach()
         {
@@ -508,7 +517,12 @@ namespace DevExpress.XtraGrid.Views.Grid
             g.DoubleClick -= OnDoubleClick;
             g.MouseDown -= OnMouseDown;
             g.EditingControlShowing -= OnEditingControlShowing;
+            g.Layout -= OnGridLayout;
+            g.Resize -= OnGridLayout;
+            g.Scroll -= OnGridScroll;
+            g.ColumnWidthChanged -= OnGridScroll;
             if (footer != null) { g.Controls.Remove(footer); footer = null; }
+            if (newItemRow != null) { g.Controls.Remove(newItemRow); newItemRow = null; }
             Unwatch();
             g.BaseDataSource = null;
             g.Columns.Clear();
@@ -564,10 +578,11 @@ namespace DevExpress.XtraGrid.Views.Grid
                 {
                     bool allowNew = OptionsView.NewItemRowPosition != NewItemRowPosition.None && OptionsBehavior.AllowAddRows != DefaultBoolean.False && OptionsBehavior.Editable;
                     rows = new RowList(source, ShownItems(), allowNew);
-                    g.AllowUserToAddRows = rows.AllowNew;
+                    g.AllowUserToAddRows = rows.AllowNew && OptionsView.NewItemRowPosition != NewItemRowPosition.Top;
                     g.BaseDataSource = rows;
                 }
                 else { rows = null; g.AllowUserToAddRows = false; }
+                ShowNewItemRow(rows != null && rows.AllowNew && OptionsView.NewItemRowPosition == NewItemRowPosition.Top);
                 UpdateFooter();
             }
             finally { rebuilding = false; }
@@ -715,7 +730,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         // --- focus and selection --------------------------------------------------------------------------------------
         public int FocusedRowHandle
         {
-            get => grid?.CurrentCell != null && grid.CurrentCell.RowIndex < RowCount ? grid.CurrentCell.RowIndex : GridControl.InvalidRowHandle;
+            get => newItemFocused ? NewItemRowHandle : grid?.CurrentCell != null && grid.CurrentCell.RowIndex < RowCount ? grid.CurrentCell.RowIndex : GridControl.InvalidRowHandle;
             set
             {
                 if (grid == null || !IsValidRowHandle(value) || grid.Columns.Count == 0) return;
@@ -725,7 +740,7 @@ namespace DevExpress.XtraGrid.Views.Grid
                 try { grid.CurrentCell = grid.Rows[value].Cells[col]; } catch (InvalidOperationException) { }
             }
         }
-        public GridColumn FocusedColumn => grid?.CurrentCell?.OwningColumn?.Tag as GridColumn;
+        public GridColumn FocusedColumn => newItemFocused ? newItemColumn : grid?.CurrentCell?.OwningColumn?.Tag as GridColumn;
         public void MakeRowVisible(int rowHandle) { if (IsValidRowHandle(rowHandle) && grid.Rows[rowHandle].Visible) try { grid.FirstDisplayedScrollingRowIndex = rowHandle; } catch (InvalidOperationException) { } }
         public int[] GetSelectedRows()
         {
@@ -837,7 +852,9 @@ namespace DevExpress.XtraGrid.Views.Grid
         GridColumn ColumnAt(int index) => index >= 0 && grid != null && index < grid.Columns.Count ? grid.Columns[index].Tag as GridColumn : null;
         void OnCurrentCellChanged(object sender, EventArgs e)
         {
-            if (!rebuilding) NoteFocus();
+            if (rebuilding) return;
+            if (grid.CurrentCell != null) newItemFocused = false;
+            NoteFocus();
         }
         void OnCellValueChanged(object sender, DataGridViewCellEventArgs e)
         {
@@ -857,13 +874,14 @@ namespace DevExpress.XtraGrid.Views.Grid
                 if (buttons.Count > 0)
                 {
                     e.Cancel = true;
-                    ShowCellButtons(be, buttons);
+                    var r = grid.GetCellDisplayRectangle(grid.CurrentCell.ColumnIndex, grid.CurrentCell.RowIndex, false);
+                    ShowCellButtons(be, buttons, new Point(r.Left, r.Bottom));
                     return;
                 }
             }
         }
-        /// <summary>A button editor in a cell offers its buttons as a small menu at the cell.</summary>
-        void ShowCellButtons(RepositoryItemButtonEdit item, List<DevExpress.XtraEditors.Controls.EditorButton> buttons)
+        /// <summary>A button editor in a cell offers its buttons as a small menu at the cell (under at).</summary>
+        void ShowCellButtons(RepositoryItemButtonEdit item, List<DevExpress.XtraEditors.Controls.EditorButton> buttons, Point at)
         {
             var menu = new ContextMenuStrip();
             foreach (var b in buttons)
@@ -872,8 +890,7 @@ namespace DevExpress.XtraGrid.Views.Grid
                 var text = !string.IsNullOrEmpty(b.Caption) ? b.Caption : !string.IsNullOrEmpty(b.ToolTip) ? b.ToolTip : Convert.ToString(b.Tag ?? b.Kind);
                 menu.Items.Add(text, b.ImageOptions?.Image, (s, a) => item.RaiseButtonClick(item, new DevExpress.XtraEditors.Controls.ButtonPressedEventArgs(button))).Enabled = b.Enabled;
             }
-            var r = grid.GetCellDisplayRectangle(grid.CurrentCell.ColumnIndex, grid.CurrentCell.RowIndex, false);
-            menu.Show(grid, new Point(r.Left, r.Bottom));
+            menu.Show(grid, at);
         }
         /// <summary>A ticked check box is reported at once, as the in-place check editor does.</summary>
         void OnDirtyStateChanged(object sender, EventArgs e)
@@ -890,7 +907,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             var column = ColumnAt(e.ColumnIndex);
             if (column == null) return;
             if (IsUnbound(column)) { e.Value = GetUnboundValue(e.RowIndex, column); e.FormattingApplied = grid.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn; }
-            if (!(grid.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn || grid.Columns[e.ColumnIndex] is DataGridViewComboBoxColumn || grid.Columns[e.ColumnIndex] is DataGridViewImageColumn))
+            if (!(grid.Columns[e.ColumnIndex] is DataGridViewCheckBoxColumn || grid.Columns[e.ColumnIndex] is DataGridViewImageColumn))
             {
                 e.Value = DisplayText(column, e.Value, e.RowIndex);
                 e.FormattingApplied = true;
@@ -916,6 +933,14 @@ namespace DevExpress.XtraGrid.Views.Grid
         }
         void OnCellPainting(object sender, DataGridViewCellPaintingEventArgs e)
         {
+            if (e.RowIndex == -1 && e.ColumnIndex >= 0 && bandHeight > 0) // a header's caption stays above the new-item row
+            {
+                e.Paint(e.ClipBounds, DataGridViewPaintParts.All & ~DataGridViewPaintParts.ContentForeground);
+                TextRenderer.DrawText(e.Graphics, Convert.ToString(e.Value), e.CellStyle.Font, new Rectangle(e.CellBounds.X + 2, e.CellBounds.Y, e.CellBounds.Width - 4, e.CellBounds.Height - bandHeight),
+                    e.CellStyle.ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.Left | TextFormatFlags.EndEllipsis);
+                e.Handled = true;
+                return;
+            }
             if (CustomDrawCell == null || e.RowIndex < 0 || e.ColumnIndex < 0 || e.RowIndex >= RowCount) return;
             var column = ColumnAt(e.ColumnIndex);
             var a = new RowCellCustomDrawEventArgs(new GraphicsCache(e.Graphics), e.CellBounds, e.RowIndex, column, Convert.ToString(e.FormattedValue));
@@ -956,22 +981,85 @@ namespace DevExpress.XtraGrid.Views.Grid
         }
 
         // --- footer summaries -----------------------------------------------------------------------------------------
-        /// <summary>Computes the columns' summaries over the shown rows and shows them in a footer line.</summary>
+        /// <summary>Computes the columns' summaries over the shown rows and shows each under its column in a footer row
+        /// at the grid's bottom.</summary>
         void UpdateFooter()
         {
             if (grid == null) return;
-            var parts = new List<string>();
+            var footerTexts = new Dictionary<GridColumn, string>();
             if (OptionsView.ShowFooter)
                 foreach (var c in VisibleColumns())
                     foreach (GridSummaryItem s in c.Summary)
                     {
                         s.SummaryValue = Summarize(s, c);
-                        if (s.SummaryType != SummaryItemType.None) parts.Add(s.GetDisplayText(s.SummaryValue));
+                        if (s.SummaryType != SummaryItemType.None) footerTexts[c] = (footerTexts.TryGetValue(c, out var t) ? t + "  " : "") + s.GetDisplayText(s.SummaryValue);
                     }
-            if (parts.Count == 0) { if (footer != null) footer.Visible = false; return; }
-            if (footer == null) { footer = new Label { Dock = DockStyle.Bottom, Height = 20, TextAlign = ContentAlignment.MiddleRight, BackColor = SystemColors.Control, BorderStyle = BorderStyle.FixedSingle }; grid.Controls.Add(footer); }
-            footer.Text = string.Join("    ", parts);
+            if (footerTexts.Count == 0) { if (footer != null) footer.Visible = false; return; }
+            if (footer == null) { footer = new Panel { BackColor = SystemColors.Control, BorderStyle = BorderStyle.FixedSingle }; grid.Controls.Add(footer); }
+            while (footer.Controls.Count > 0) footer.Controls[0].Dispose();
+            foreach (DataGridViewColumn col in grid.Columns)
+                if (col.Tag is GridColumn c && footerTexts.TryGetValue(c, out var text))
+                    footer.Controls.Add(new Label { Text = text, Tag = c, Font = grid.Font, AutoEllipsis = true,
+                        TextAlign = col.DefaultCellStyle.Alignment == DataGridViewContentAlignment.NotSet ? ContentAlignment.MiddleLeft : (ContentAlignment)col.DefaultCellStyle.Alignment });
             footer.Visible = true;
+            PlaceBands();
+        }
+
+        // --- new-item row ---------------------------------------------------------------------------------------------
+        /// <summary>The new-item row at the top: a row under the column headers (which grow by its height) with the view's
+        /// NewItemRowText.</summary>
+        void ShowNewItemRow(bool show)
+        {
+            if (!show) newItemFocused = false;
+            if (show && newItemRow == null)
+            {
+                newItemRow = new Label { BackColor = SystemColors.Window, ForeColor = SystemColors.GrayText, TextAlign = ContentAlignment.MiddleCenter };
+                newItemRow.MouseClick += OnNewItemRowClick;
+                grid.Controls.Add(newItemRow);
+            }
+            int plain = grid.ColumnHeadersHeight == headersWithBand ? headersWithBand - bandHeight : grid.ColumnHeadersHeight;
+            bandHeight = show ? grid.RowTemplate.Height : 0;
+            grid.ColumnHeadersHeight = headersWithBand = plain + bandHeight;
+            if (newItemRow == null) return;
+            newItemRow.Text = NewItemRowText;
+            newItemRow.Font = grid.Font;
+            newItemRow.Visible = show;
+            PlaceBands();
+        }
+        /// <summary>A click on the new-item row focuses it in the column under the mouse; a button editor there offers its
+        /// buttons, as in a cell.</summary>
+        void OnNewItemRowClick(object sender, MouseEventArgs e)
+        {
+            var at = new Point(e.X + newItemRow.Left, e.Y + newItemRow.Top);
+            var column = ColumnAt(grid.HitTest(at.X, 1).ColumnIndex);
+            try { grid.CurrentCell = null; } catch (InvalidOperationException) { }
+            newItemFocused = true; newItemColumn = column;
+            NoteFocus();
+            if (column == null || grid.ReadOnly || !column.OptionsColumn.AllowEdit) return;
+            var item = CellItem(NewItemRowHandle, column) as RepositoryItemButtonEdit;
+            var buttons = item == null || item is RepositoryItemPopupBase ? null : item.Buttons.Cast<DevExpress.XtraEditors.Controls.EditorButton>().Where(b => b.Visible).ToList();
+            if (buttons?.Count > 0) ShowCellButtons(item, buttons, new Point(at.X, newItemRow.Bottom));
+        }
+        void OnGridLayout(object sender, EventArgs e) => PlaceBands();
+        void OnGridScroll(object sender, EventArgs e) => PlaceBands();
+        /// <summary>The new-item row goes under the column headers, the footer at the bottom above the scroll bar with each
+        /// summary under its column.</summary>
+        void PlaceBands()
+        {
+            var area = grid.ClientRectangle;
+            foreach (var bar in grid.Controls.OfType<ScrollBar>().Where(b => b.Visible)) if (bar is HScrollBar) area.Height -= bar.Height; else area.Width -= bar.Width;
+            int h = grid.RowTemplate.Height;
+            if (footer != null)
+            {
+                footer.Bounds = new Rectangle(area.Left, area.Bottom - h, area.Width, h);
+                foreach (Label cell in footer.Controls)
+                {
+                    var col = grid.Columns.Cast<DataGridViewColumn>().FirstOrDefault(x => x.Tag == cell.Tag); // none while the columns are rebuilt
+                    var r = col == null ? Rectangle.Empty : grid.GetColumnDisplayRectangle(col.Index, false);
+                    cell.Bounds = new Rectangle(r.Left - area.Left, 0, r.Width - 4, footer.ClientSize.Height);
+                }
+            }
+            if (newItemRow != null) newItemRow.Bounds = new Rectangle(area.Left, grid.ColumnHeadersHeight - bandHeight, area.Width, bandHeight);
         }
         object Summarize(GridSummaryItem s, GridColumn c)
         {
