@@ -76,6 +76,52 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub AMappingPickedUnderACaptionIsWhatTheSheetIsImportedBy()
+        Dim db As New StandInDatabase()
+        db.Answer("procImport.columns", "excelcol,par,isrequired", {"Name", "@Name", True}, {"Color", "@Color", False})
+        db.Answer("procImport.import", "sp,SubMode", {"procSupplierTypeImport", "types"})
+        Dim sheet As New DataTable()
+        sheet.Columns.Add("Title")
+        sheet.Columns.Add("Colour")
+        sheet.Columns.Add("Error")
+        sheet.Columns.Add("Valid", GetType(Boolean))
+        sheet.Rows.Add("Crane hire", "Red")
+        Dim tables As New DataTable()
+        tables.Columns.Add("id")
+        tables.Columns.Add("name")
+        tables.Rows.Add("SupplierType", "Supplier Types")
+        Dim texts As New List(Of String)
+        Dim runImport = Sub(ctr As ctrSheet) FormSteps.Click(Sub() ctr.Import(),
+                                                             Sub(box)
+                                                                 texts.Add(FormSteps.MessageText(box))
+                                                                 box.Close()
+                                                             End Sub)
+
+        Using form As New Form(), ctr As New ctrSheet() With {.ImportProc = "procImport", .Dock = DockStyle.Fill}
+            form.Controls.Add(ctr)
+            ctr.InitMe(sheet, "Old list", tables, {"Error", "Valid"})
+            form.Show()
+            Pump()
+            ' A click on the mapping editor under Title's caption opens it; "Name" is then picked.
+            Dim view = ctr.GridView1
+            Dim x = Enumerable.Range(0, ctr.GridControl1.Width).First(Function(i) view.CalcHitInfo(New System.Drawing.Point(i, 5)).Column Is view.Columns("Title"))
+            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctr.GridControl1, {New MouseEventArgs(MouseButtons.Left, 1, x + 10, view.ColumnPanelRowHeight - 10, 0)})
+            Dim editor = ctr.GridControl1.Controls.OfType(Of LookUpEdit)().Single()
+            editor.ClosePopup()
+            editor.EditValue = "@Name"
+            runImport(ctr)
+            Assert.Empty(texts)
+            Assert.Equal("", ctr.ValidateRows("Error", "Valid"))
+            Assert.Contains("StoredProcedure procSupplierTypeImport @mode=validate @submode=types @Name=Crane hire @isValid_", db.Executed)
+
+            ' Cleared again (as the editor's Backspace key clears it), the required Name has no mapping.
+            editor.EditValue = Nothing
+            runImport(ctr)
+            Assert.Equal({"Please select a mapping column for 'Name'"}, texts)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CheckedContactsMakeTheEmailList()
         Dim db As New StandInDatabase()
         db.Answer("CustomerContact_SelectAll_ByCustomerID", "CustomerContactId,ContactName,Email", {1, "Amy", "amy@mail.test"}, {2, "Bob", "bob@mail.test"})

@@ -394,6 +394,18 @@ namespace DevExpress.XtraGrid.Views.Grid
         public RepositoryItem RepositoryItem { get; set; }
     }
     public delegate void CustomRowCellEditEventHandler(object sender, CustomRowCellEditEventArgs e);
+    /// <summary>A column header being drawn: DefaultDraw draws it as the grid would; Handled keeps the grid from drawing it.</summary>
+    public partial class ColumnHeaderCustomDrawEventArgs : EventArgs
+    {
+        internal Action DefaultDrawAction;
+        public ColumnHeaderCustomDrawEventArgs(Graphics graphics, Rectangle bounds, GridColumn column) { Graphics = graphics; Bounds = bounds; Column = column; }
+        public Graphics Graphics { get; }
+        public Rectangle Bounds { get; }
+        public GridColumn Column { get; }
+        public bool Handled { get; set; }
+        public void DefaultDraw() => DefaultDrawAction?.Invoke();
+    }
+    public delegate void ColumnHeaderCustomDrawEventHandler(object sender, ColumnHeaderCustomDrawEventArgs e);
     public partial class ObjectPainter { public void DrawObject(object info) { } }
     public partial class RowIndicatorCustomDrawEventArgs : EventArgs
     {
@@ -432,7 +444,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         string findText = "";
         int lastFocused = GridControl.InvalidRowHandle;
         object lastRow;
-        bool rebuilding, rebuildPending;
+        bool rebuilding, rebuildPending, mouseHandled;
         IBindingList watched;
         Label footer;
         public GridView() { columns = new GridColumnCollection(this); SortInfo.View = this; }
@@ -460,6 +472,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public event RowCellStyleEventHandler RowCellStyle;
         public event RowStyleEventHandler RowStyle;
         public event RowCellCustomDrawEventHandler CustomDrawCell;
+        public event ColumnHeaderCustomDrawEventHandler CustomDrawColumnHeader;
         public event RowIndicatorCustomDrawEventHandler CustomDrawRowIndicator;
         public event CustomRowCellEditEventHandler CustomRowCellEdit;
         public event RowFilterEventHandler CustomRowFilter;
@@ -558,6 +571,9 @@ namespace DevExpress.XtraGrid.Views.Grid
                 g.AutoSizeRowsMode = OptionsView.RowAutoHeight ? DataGridViewAutoSizeRowsMode.AllCells : DataGridViewAutoSizeRowsMode.None;
                 if (RowHeight > 0) g.RowTemplate.Height = RowHeight;
                 if (Appearance.HeaderPanel.Options.UseFont) g.ColumnHeadersDefaultCellStyle.Font = Appearance.HeaderPanel.Font;
+                if (Appearance.HeaderPanel.Options.UseTextOptions)
+                    g.ColumnHeadersDefaultCellStyle.Alignment = (DataGridViewContentAlignment)AppearanceObject.ToContentAlignment(Appearance.HeaderPanel.TextOptions.HAlignment, Appearance.HeaderPanel.TextOptions.VAlignment);
+                if (ColumnPanelRowHeight > 0) { g.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing; g.ColumnHeadersHeight = ColumnPanelRowHeight; }
                 var fields = source == null ? null : ListBindingHelper.GetListItemProperties(source);
                 foreach (var c in VisibleColumns()) g.Columns.Add(MakeColumn(c, fields?.Find(c.FieldName, true)?.PropertyType));
                 if (source != null)
@@ -777,6 +793,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             foreach (PropertyDescriptor p in ListBindingHelper.GetListItemProperties(source))
                 columns.Add(new GridColumn { FieldName = p.Name, Name = "col" + p.Name, Caption = SplitCamel(p.Name), VisibleIndex = i++ });
             IsLoading = wasLoading;
+            if (!rebuilding) LayoutChangedSoon(); // the grid shows the new columns
         }
         public void PopulateColumns(object dataSource) { if (GridControl != null) GridControl.DataSource = dataSource; PopulateColumns(); }
         public void BestFitColumns() { if (grid != null && !OptionsView.ColumnAutoWidth) grid.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells); }
@@ -916,6 +933,13 @@ namespace DevExpress.XtraGrid.Views.Grid
         }
         void OnCellPainting(object sender, DataGridViewCellPaintingEventArgs e)
         {
+            if (CustomDrawColumnHeader != null && e.RowIndex == -1 && e.ColumnIndex >= 0)
+            {
+                var h = new ColumnHeaderCustomDrawEventArgs(e.Graphics, e.CellBounds, ColumnAt(e.ColumnIndex)) { DefaultDrawAction = () => e.Paint(e.ClipBounds, DataGridViewPaintParts.All) };
+                CustomDrawColumnHeader(this, h);
+                e.Handled = h.Handled;
+                return;
+            }
             if (CustomDrawCell == null || e.RowIndex < 0 || e.ColumnIndex < 0 || e.RowIndex >= RowCount) return;
             var column = ColumnAt(e.ColumnIndex);
             var a = new RowCellCustomDrawEventArgs(new GraphicsCache(e.Graphics), e.CellBounds, e.RowIndex, column, Convert.ToString(e.FormattedValue));
@@ -940,7 +964,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         void OnHeaderClick(object sender, DataGridViewCellMouseEventArgs e)
         {
             var c = ColumnAt(e.ColumnIndex);
-            if (e.Button != MouseButtons.Left || c == null || !OptionsCustomization.AllowSort || c.OptionsColumn.AllowSort == DefaultBoolean.False) return;
+            if (e.Button != MouseButtons.Left || c == null || mouseHandled || !OptionsCustomization.AllowSort || c.OptionsColumn.AllowSort == DefaultBoolean.False) return;
             bool keep = (Control.ModifierKeys & Keys.Shift) != 0;
             if (!keep) foreach (GridColumn o in columns) if (o != c && o.GroupIndex < 0) o.SortOrder = ColumnSortOrder.None;
             c.SortOrder = c.SortOrder == ColumnSortOrder.Ascending ? ColumnSortOrder.Descending : ColumnSortOrder.Ascending;
@@ -948,7 +972,13 @@ namespace DevExpress.XtraGrid.Views.Grid
             Rebuild();
         }
         void OnDoubleClick(object sender, EventArgs e) => DoubleClick?.Invoke(this, DXMouseEventArgs.GetMouseArgs(grid, e));
-        void OnMouseDown(object sender, MouseEventArgs e) => MouseDown?.Invoke(this, DXMouseEventArgs.GetMouseArgs(e));
+        /// <summary>A mouse-down the handler marks Handled is not the grid's: its header click does not sort.</summary>
+        void OnMouseDown(object sender, MouseEventArgs e)
+        {
+            var a = DXMouseEventArgs.GetMouseArgs(e);
+            MouseDown?.Invoke(this, a);
+            mouseHandled = a.Handled;
+        }
         void OnEditingControlShowing(object sender, DataGridViewEditingControlShowingEventArgs e)
         {
             var item = ColumnAt(grid.CurrentCell.ColumnIndex)?.ColumnEdit as RepositoryItemTextEdit;

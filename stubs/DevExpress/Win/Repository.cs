@@ -353,6 +353,11 @@ namespace DevExpress.XtraEditors.Repository
         public SearchMode SearchMode { get; set; }
         public bool ShowFooter { get; set; } = true;
         public bool ShowHeader { get; set; } = true;
+        public override void Assign(RepositoryItem item)
+        {
+            base.Assign(item);
+            if (item is RepositoryItemLookUpEditBase l) { dataSource = l.DataSource; displayMember = l.DisplayMember; valueMember = l.ValueMember; DropDownRows = l.DropDownRows; Appearance.Assign(l.Appearance); }
+        }
         /// <summary>The rows of the data source, as row objects (DataRowView for a table).</summary>
         internal IList Rows()
         {
