@@ -8,20 +8,28 @@ Public Class frmFileExplorerTests
     Public Sub SearchShowsTheResultAndASecondSearchRuns()
         Using db As New AttachmentStandIn()
             db.Answer("spFileExplorer.status", "id:Int32,name", New Object() {-1, "All"})
-            db.Answer("spFileExplorer.source", "id:Int32,name", New Object() {-1, "All"})
+            db.Answer("spFileExplorer.source", "id:Int32,name,allowPeriod:Boolean,allowRef:Boolean,refLabel", New Object() {-1, "All", True, True, "Ref.:"})
             db.Answer("spFileExplorer.porfolio_source", "id:Int32,name", New Object() {-1, "All"})
-            Dim found = New Object() {7L, 9, 9L, "a.pdf", "a", DateTime.Today, False, True, False, False, DBNull.Value, 1D, 999}
+            Dim found = New Object() {7L, 9, 9L, "insurance-2025.pdf", "Certificate of currency", DateTime.Today, False, True, False, False, DBNull.Value, 1D, 999}
             db.Answer("spFileExplorer.search", AttachmentStandIn.AttachmentColumns, found, found.Clone())
             Using form As New frmFileExplorer(3, db.SharedFolder, db.ConnectionString, FileLocationTypes.SharedServerFolder, Nothing)
                 form.Show()
                 FormSteps.Pump(Function() form.cboStatus.Properties.DataSource IsNot Nothing)
                 form.LoadFiles()
                 FormSteps.Pump(Function() TypeOf form.griAttachments.DataSource Is DataTable AndAlso CType(form.griAttachments.DataSource, DataTable).Rows.Count = 2)
+                ' Without the preview the grid takes the room of the preview and of the hidden filters; filters that do
+                ' not fit keep their size, the layout scrolling.
+                form.chkShowPreview.Checked = False
+                FormSteps.Pump(Function() Not form.Panel1.Visible)
+                Assert.InRange(form.griAttachments.Width, form.LayoutControl1.ClientSize.Width - 30, form.LayoutControl1.ClientSize.Width)
+                form.Width = 800
+                FormSteps.Pump(Function() form.LayoutControl1.Width < 800)
+                Assert.Equal({115, 109}, {form.dtFrom.Width, form.dtTo.Width})
 
                 db.Answer("spFileExplorer.search", AttachmentStandIn.AttachmentColumns, found)
                 form.LoadFiles()
                 FormSteps.Pump(Function() CType(form.griAttachments.DataSource, DataTable).Rows.Count = 1)
-                Assert.Equal("a.pdf", CType(form.griAttachments.DataSource, DataTable).Rows(0)("Name"))
+                Assert.Equal("insurance-2025.pdf", CType(form.griAttachments.DataSource, DataTable).Rows(0)("Name"))
             End Using
         End Using
     End Sub

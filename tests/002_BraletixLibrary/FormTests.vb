@@ -10,6 +10,13 @@ Public Class FormTests
             .SentTo = New List(Of MailboxAddress) From {New MailboxAddress(sendTo, sendTo)}}
     End Function
 
+    ''' <summary>
+    ''' The tabs a layout shows.
+    ''' </summary>
+    Private Shared Function Tabs(ByVal layout As Control) As String()
+        Return layout.Controls.OfType(Of TabControl)().Single().TabPages.Cast(Of TabPage)().Select(Function(p) p.Text).ToArray()
+    End Function
+
     Private Shared Sub Pump()
         For i As Integer = 1 To 20
             Application.DoEvents()
@@ -87,6 +94,9 @@ Public Class FormTests
         Using form As New frmSelectContact() With {.CustomerID = 4, .AllowMany = True, .ShowEmailTextbox = True, .Emails = "amy@mail.test"}
             form.Show()
             Pump()
+            ' Only the customer's tab, selected, for hidden pages have no tab.
+            Assert.Equal({"Customer Contacts"}, Tabs(form.LayoutControl1))
+            Assert.True(form.griCustomerContact.Visible)
             form.vwCustomerContact.SetRowCellValue(1, "chk", True)
             form.btnOk.PerformClick()
 
@@ -106,6 +116,11 @@ Public Class FormTests
         Using form As New frmEmail({Message(12, "site@mail.test", "Your docket")}.ToList(), SMSUtils.EmailAttachmentSources.Free, "", AutoloadAttachment:=False)
             form.Show()
             Pump()
+            ' The hidden WHS tabs and HTML content give their room: the attachments reach the bottom, Content
+            ' stands under Subject.
+            Dim email = DirectCast(form.XtraTabControl1.TabPages(0).Controls(0), ctrEmail)
+            Assert.InRange(email.LayoutControl1.ClientSize.Height - email.griFile.Bottom, 0, 40)
+            Assert.InRange(email.txtContent.Top - email.txtSubject.Bottom, 0, 30)
             form.cmdSend.PerformClick()
             Assert.Equal(DialogResult.OK, form.DialogResult)
         End Using
@@ -227,6 +242,7 @@ Public Class FormTests
         Dim db = PortfolioStandIn()
 
         Dim texts = SavePortfolio(0, Sub(form)
+                                         Assert.Equal({"Details", "Documents"}, Tabs(form.LayoutControl1))
                                          form.cboPortfolioType.SelectedIndex = 1
                                          form.txtName.Text = "Public liability"
                                          form.txtIdentifier.Text = "PL-1"
@@ -248,6 +264,9 @@ Public Class FormTests
                                           31L, 9L, 4, "Public liability", "PL-1", New Date(2026, 1, 31), False, True, "", 2, Date.Now, 2, New Byte() {7}))
 
         Dim texts = SavePortfolio(31, Sub(form)
+                                          Assert.Equal({"Details", "Documents", "Audit"}, Tabs(form.LayoutControl1))
+                                          ' Update stands next to Close, in the place of the hidden Save and keep open.
+                                          Assert.InRange(form.btnCancel.Left - form.cmdSave.Right, 0, 10)
                                           Assert.Equal("Public liability", form.txtName.Text)
                                           form.txtIdentifier.Text = "PL-2"
                                       End Sub)

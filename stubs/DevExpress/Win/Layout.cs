@@ -1,6 +1,8 @@
 // Stand-in for DevExpress (WinForms part): DevExpress.XtraLayout. LayoutControl places its items' controls where the
 // designer put them, and stretches the layout with the control: free space goes to the stretchable rows and columns
-// (those not held by an item of fixed size). Items show their caption; tabbed groups show a tab strip and their selected page.
+// (those not held by an item of fixed size); a hidden item gives its room to its neighbours, and items of fixed size that do
+// not fit keep their size, the layout scrolling. Items show their caption; tabbed groups show a tab strip of their shown
+// pages and their selected page.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -156,7 +158,12 @@ namespace DevExpress.XtraLayout
         public event LayoutTabPageChangedEventHandler SelectedPageChanged;
         public LayoutControlGroup SelectedTabPage
         {
-            get => selected ?? (TabPages.Count > 0 ? TabPages[0] : null);
+            get
+            {
+                // A hidden page is not shown as selected: the first page shown stands for it.
+                if (selected != null && selected.Visible) return selected;
+                return TabPages.Cast<LayoutControlGroup>().FirstOrDefault(p => p.Visible) ?? selected ?? (TabPages.Count > 0 ? TabPages[0] : null);
+            }
             set
             {
                 var prev = SelectedTabPage;
@@ -175,7 +182,8 @@ namespace DevExpress.XtraLayout
     public partial class LayoutControl : ContainerControl, ISupportInitialize
     {
         LayoutControlGroup root;
-        bool initializing, layingOut;
+        bool initializing, layingOut, headerSync;
+        Size reach, rootMargin;
         readonly List<(Rectangle rect, string text, Font font)> groupFrames = new List<(Rectangle, string, Font)>();
         public LayoutControl() { SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); }
         public LayoutControlGroup Root
@@ -195,15 +203,33 @@ namespace DevExpress.XtraLayout
             base.OnLayout(e);
             if (initializing || layingOut || root == null) return;
             layingOut = true;
+            Size before = AutoScrollMinSize, min;
             try
             {
-                groupFrames.Clear();
                 SuspendLayout();
-                PlaceGroup(root, ClientRectangle, true, true);
+                // What does not fit the client area scrolls: the layout is placed again over the size it needs, less the
+                // scroll bars, which Mono puts over the client area.
+                var view = ClientSize;
+                var need = Place(view);
+                bool across = need.Width > view.Width, down = need.Height > view.Height;
+                if (across) view.Height -= SystemInformation.HorizontalScrollBarHeight;
+                if (down) view.Width -= SystemInformation.VerticalScrollBarWidth;
+                if (across || down) need = Place(new Size(across ? need.Width : view.Width, down ? need.Height : view.Height));
+                min = new Size(need.Width > view.Width ? need.Width : 0, need.Height > view.Height ? need.Height : 0);
+                if (before != min) AutoScrollMinSize = min;
                 ResumeLayout(false);
                 Invalidate();
             }
             finally { layingOut = false; }
+            // The scroll bars follow the controls as now placed.
+            if (min != Size.Empty || before != min) base.OnLayout(e);
+        }
+        Size Place(Size size)
+        {
+            groupFrames.Clear();
+            reach = Size.Empty;
+            PlaceGroup(root, new Rectangle(AutoScrollPosition, size), true, true);
+            return reach + rootMargin;
         }
         protected override void OnPaint(PaintEventArgs e)
         {
@@ -226,6 +252,7 @@ namespace DevExpress.XtraLayout
             int top = framed && g.TextVisible ? Math.Max(0, my - mx) : my / 2, bottom = my - top;
             if (framed && shown && g.Visible) groupFrames.Add((rect, g.TextVisible ? g.Text : "", g.AppearanceGroup.Options.UseFont ? g.AppearanceGroup.Font : null));
             var content = new Rectangle(rect.X + mx, rect.Y + top, Math.Max(0, rect.Width - 2 * mx), Math.Max(0, rect.Height - top - bottom));
+            if (isRoot) rootMargin = new Size(mx, bottom);
             PlaceItems(items, design, content, shown && g.Visible);
         }
         static Size Extent(List<BaseLayoutItem> items) =>
@@ -234,11 +261,14 @@ namespace DevExpress.XtraLayout
         /// <summary>Maps the items' designed rectangles onto the content area, stretching the stretchable spans.</summary>
         void PlaceItems(List<BaseLayoutItem> items, Size design, Rectangle content, bool shown)
         {
-            var mapX = Axis(items, design.Width, content.Width, i => i.Location.X, i => i.Size.Width, i => i.FixedWidth);
-            var mapY = Axis(items, design.Height, content.Height, i => i.Location.Y, i => i.Size.Height, i => i.FixedHeight);
+            var rects = items.ToDictionary(i => i, i => new Rectangle(i.Location, i.Size));
+            var laid = items.Where(i => i.Visible).ToList();
+            if (laid.Count < items.Count) Collapse(laid, rects, new Rectangle(Point.Empty, design));
+            var mapX = Axis(laid, design.Width, content.Width, i => rects[i].X, i => rects[i].Width, i => i.FixedWidth);
+            var mapY = Axis(laid, design.Height, content.Height, i => rects[i].Y, i => rects[i].Height, i => i.FixedHeight);
             foreach (var i in items)
             {
-                int x0 = mapX(i.Location.X), x1 = mapX(i.Location.X + i.Size.Width), y0 = mapY(i.Location.Y), y1 = mapY(i.Location.Y + i.Size.Height);
+                int x0 = mapX(rects[i].X), x1 = mapX(rects[i].Right), y0 = mapY(rects[i].Y), y1 = mapY(rects[i].Bottom);
                 var r = new Rectangle(content.X + x0, content.Y + y0, Math.Max(0, x1 - x0), Math.Max(0, y1 - y0));
                 bool visible = shown && i.Visible;
                 switch (i)
@@ -268,25 +298,61 @@ namespace DevExpress.XtraLayout
                 if (flexible[k - 1] && flexLength > 0) d = Math.Max(0, d + extra * d / flexLength);
                 mapped[k] = mapped[k - 1] + d;
             }
-            // Too little room even with the stretchable spans at nothing: everything shrinks in proportion.
-            if (extra < 0 && mapped[edges.Length - 1] > actual + 1 && design > 0)
-                for (int k = 0; k < edges.Length; k++) mapped[k] = edges[k] * (double)actual / design;
             return v => { int k = Array.BinarySearch(edges, v); return k >= 0 ? (int)Math.Round(mapped[k]) : v; };
+        }
+        /// <summary>Closes up the room of hidden items: the visible items' rectangles, cut into the rows (else the columns) they
+        /// stand in, each row laid out the same way inside, close up from the area's start and stretch over it again.</summary>
+        static void Collapse(List<BaseLayoutItem> items, Dictionary<BaseLayoutItem, Rectangle> rects, Rectangle area)
+        {
+            foreach (bool rows in new[] { true, false })
+            {
+                Func<Rectangle, int> start = r => rows ? r.Y : r.X, end = r => rows ? r.Bottom : r.Right;
+                int from = rows ? area.Y : area.X, length = rows ? area.Height : area.Width, last = int.MinValue;
+                var bands = new List<List<BaseLayoutItem>>();
+                foreach (var i in items.OrderBy(i => start(rects[i])))
+                {
+                    if (start(rects[i]) >= last) bands.Add(new List<BaseLayoutItem>());
+                    bands[bands.Count - 1].Add(i);
+                    last = Math.Max(last, end(rects[i]));
+                }
+                if (bands.Count == 0 || bands.Count == 1 && start(rects[bands[0][0]]) == from && last == from + length) continue;
+                int at = from;
+                foreach (var band in bands)
+                {
+                    int b0 = band.Min(i => start(rects[i])), b1 = band.Max(i => end(rects[i]));
+                    foreach (var i in band) rects[i] = rows ? new Rectangle(rects[i].X, rects[i].Y + at - b0, rects[i].Width, rects[i].Height) : new Rectangle(rects[i].X + at - b0, rects[i].Y, rects[i].Width, rects[i].Height);
+                    Collapse(band, rects, rows ? new Rectangle(area.X, at, area.Width, b1 - b0) : new Rectangle(at, area.Y, b1 - b0, area.Height));
+                    at += b1 - b0;
+                }
+                var map = Axis(items, at - from, length, i => start(rects[i]) - from, i => end(rects[i]) - start(rects[i]), i => rows ? i.FixedHeight : i.FixedWidth);
+                foreach (var i in items)
+                {
+                    var r = rects[i];
+                    int a = from + map(start(r) - from), b = from + map(end(r) - from);
+                    rects[i] = rows ? new Rectangle(r.X, a, r.Width, b - a) : new Rectangle(a, r.Y, b - a, r.Height);
+                }
+                return;
+            }
         }
         void PlaceTabs(TabbedControlGroup tab, Rectangle rect, bool shown)
         {
             var pages = tab.TabPages.Cast<LayoutControlGroup>().ToList();
+            // A hidden page has no tab.
+            Func<List<LayoutControlGroup>> tabbed = () => tab.TabPages.Cast<LayoutControlGroup>().Where(p => p.Visible).ToList();
             if (tab.Header == null)
             {
                 tab.Header = new TabControl { TabStop = false };
-                tab.Header.SelectedIndexChanged += (s, e) => { var h = (TabControl)s; if (h.SelectedIndex >= 0 && h.SelectedIndex < tab.TabPages.Count) tab.SelectedTabPage = tab.TabPages[h.SelectedIndex]; };
+                tab.Header.SelectedIndexChanged += (s, e) => { var h = (TabControl)s; var t = tabbed(); if (!headerSync && h.SelectedIndex >= 0 && h.SelectedIndex < t.Count) tab.SelectedTabPage = t[h.SelectedIndex]; };
                 Controls.Add(tab.Header);
             }
             var header = tab.Header;
-            if (header.TabPages.Count != pages.Count || pages.Where((p, k) => header.TabPages[k].Text != p.Text).Any())
+            var shownPages = tabbed();
+            if (header.TabPages.Count != shownPages.Count || shownPages.Where((p, k) => header.TabPages[k].Text != p.Text).Any())
             {
+                headerSync = true;
                 header.TabPages.Clear();
-                foreach (var p in pages) header.TabPages.Add(new TabPage(p.Text));
+                foreach (var p in shownPages) header.TabPages.Add(new TabPage(p.Text));
+                headerSync = false;
             }
             var design = new Size(pages.Select(p => p.Size.Width).DefaultIfEmpty(0).Max(), pages.Select(p => p.Size.Height).DefaultIfEmpty(0).Max());
             int mx = Math.Max(0, (tab.Size.Width - design.Width) / 2), top = Math.Max(24, tab.Size.Height - design.Height - mx);
@@ -294,7 +360,7 @@ namespace DevExpress.XtraLayout
             bool visible = shown && tab.Visible && pages.Count > 0;
             header.Visible = visible && tab.ShowTabHeader;
             header.SetBounds(rect.X, rect.Y, rect.Width, Math.Min(rect.Height, top - 2));
-            int index = pages.IndexOf(selected);
+            int index = shownPages.IndexOf(selected);
             if (index >= 0 && header.SelectedIndex != index) header.SelectedIndex = index;
             var content = new Rectangle(rect.X + mx, rect.Y + top, Math.Max(0, rect.Width - 2 * mx), Math.Max(0, rect.Height - top - mx));
             foreach (var p in pages) PlaceGroup(p, content, visible && p == selected, false);
@@ -303,6 +369,7 @@ namespace DevExpress.XtraLayout
         }
         void PlaceItem(LayoutControlItem item, Rectangle rect, bool shown)
         {
+            if (shown) reach = new Size(Math.Max(reach.Width, rect.Right - AutoScrollPosition.X), Math.Max(reach.Height, rect.Bottom - AutoScrollPosition.Y));
             var pad = item.Padding;
             var r = new Rectangle(rect.X + pad.Left, rect.Y + pad.Top, Math.Max(0, rect.Width - pad.Left - pad.Right), Math.Max(0, rect.Height - pad.Top - pad.Bottom));
             bool caption = item.TextVisible && !string.IsNullOrEmpty(item.Text) && !(item is EmptySpaceItem) && !(item is SplitterItem);
