@@ -46,6 +46,19 @@ Friend Module FormSteps
         Next
     End Sub
 
+    Public Function AllControls(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+    ''' <summary>
+    ''' Sends Mono's file dialog to its Personal place (the home folder), as a user goes there: the
+    ''' dialog opens in its last folder, or in a Desktop folder that a new machine lacks once that is
+    ''' gone, and refuses to open or save from a folder that is not there.
+    ''' </summary>
+    Public Sub GoHome(dialog As Form)
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(AllControls(dialog).Single(Function(c) c.Text = "Personal"), {EventArgs.Empty})
+    End Sub
+
     ''' <summary>
     ''' The text of a message box: Mono's keeps it in the field msgbox_text.
     ''' </summary>

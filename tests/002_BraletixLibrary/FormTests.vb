@@ -250,6 +250,7 @@ Public Class FormTests
                                 FormSteps.MouseClick(grid, New System.Drawing.Point(top.X + 10, grid.ColumnHeadersHeight + 10))
                             End Sub,
                             Sub(dialog)
+                                FormSteps.GoHome(dialog)
                                 ' Mono's file dialog: the file name is its one editable combo box.
                                 dialog.Controls.OfType(Of ComboBox)().Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = plan
                                 dialog.Controls.OfType(Of Button)().Single(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()

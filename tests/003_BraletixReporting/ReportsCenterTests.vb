@@ -256,18 +256,14 @@ Public Class ReportsCenterTests
         End Using
     End Sub
 
-    Private Shared Function AllControls(parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
-    End Function
-
     ''' <summary>
     ''' Answers Mono's save dialog: its Personal place (the home folder), then the file name in its
     ''' name box, then Save. The dialog opens in its last folder, or in a Desktop folder that a new
     ''' machine lacks once that is gone, and refuses to save from a folder that is not there.
     ''' </summary>
     Private Shared Sub SaveAs(dialog As Form, file As String)
-        Dim all = AllControls(dialog).ToList()
-        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(all.Single(Function(c) c.Text = "Personal"), {EventArgs.Empty})
+        FormSteps.GoHome(dialog)
+        Dim all = FormSteps.AllControls(dialog).ToList()
         all.OfType(Of ComboBox)().First(Function(c) c.Text.EndsWith(Path.GetExtension(file))).Text = file
         all.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
     End Sub
