@@ -19,6 +19,10 @@ Public Class ColumnInplaceEditorHelper
     Public Sub New(ByVal column As GridColumn, ByVal editor As RepositoryItemLookUpEdit)
         gridColumn = column
         mEditor = editor
+        ' The column is at least as wide as the editor drawn in its header needs for its NullText
+        ' beside its button.
+        Dim needed As Integer = TextRenderer.MeasureText(editor.NullText, editor.Appearance.Font).Width + editor.Appearance.Font.Height + 18
+        If column.Width < needed Then column.Width = needed
         Dim view As GridView = CType(column.View, GridView)
         AddHandler view.CustomDrawColumnHeader, AddressOf view_CustomDrawColumnHeader
         AddHandler view.MouseDown, AddressOf view_MouseDown

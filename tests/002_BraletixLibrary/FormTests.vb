@@ -131,7 +131,15 @@ Public Class FormTests
             Dim editor = ctr.GridControl1.Controls.OfType(Of LookUpEdit)().Single()
             editor.ClosePopup()
             editor.EditValue = "@Name"
+            ' The editor's "(select a mapping column)" has room beside its button; a width the user
+            ' drags stays through the import.
+            Dim title = Function() ctr.GridControl1.Columns.Cast(Of DataGridViewColumn)().Single(Function(c) c.Tag Is view.Columns("Title"))
+            Assert.True(title().Width - ctr.cboColumns.Appearance.Font.Height > TextRenderer.MeasureText(ctr.cboColumns.NullText, ctr.cboColumns.Appearance.Font).Width)
+            title().Width += 40
+            Dim dragged = title().Width
             runImport(ctr)
+            Pump()
+            Assert.Equal(dragged, title().Width)
             Assert.Empty(texts)
             Assert.Equal("", ctr.ValidateRows("Error", "Valid"))
             Assert.Contains("StoredProcedure procSupplierTypeImport @mode=validate @submode=types @Name=Crane hire @isValid_", db.Executed)

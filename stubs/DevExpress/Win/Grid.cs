@@ -545,7 +545,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             g.Layout += OnGridLayout;
             g.Resize += OnGridLayout;
             g.Scroll += OnGridScroll;
-            g.ColumnWidthChanged += OnGridScroll;
+            g.ColumnWidthChanged += OnColumnWidthChanged;
         }
         internal void Detach()
         {
@@ -567,7 +567,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             g.Layout -= OnGridLayout;
             g.Resize -= OnGridLayout;
             g.Scroll -= OnGridScroll;
-            g.ColumnWidthChanged -= OnGridScroll;
+            g.ColumnWidthChanged -= OnColumnWidthChanged;
             if (footer != null) { g.Controls.Remove(footer); footer = null; }
             if (newItemRow != null) { g.Controls.Remove(newItemRow); newItemRow = null; }
             Unwatch();
@@ -853,9 +853,6 @@ namespace DevExpress.XtraGrid.Views.Grid
             if (grid == null || OptionsView.ColumnAutoWidth) return;
             Rebuild();
             grid.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells);
-            var wasLoading = IsLoading; IsLoading = true;
-            foreach (DataGridViewColumn col in grid.Columns) if (col.Tag is GridColumn c) c.Width = col.Width;
-            IsLoading = wasLoading;
         }
         public void BestFitColumns(bool fast) => BestFitColumns();
         public void RefreshData() => Rebuild();
@@ -1117,6 +1114,18 @@ namespace DevExpress.XtraGrid.Views.Grid
         }
         void OnGridLayout(object sender, EventArgs e) => PlaceBands();
         void OnGridScroll(object sender, EventArgs e) => PlaceBands();
+        /// <summary>A column's new width (its edge dragged, a best fit) is the view's column's, so that the grid keeps it when
+        /// it is rebuilt.</summary>
+        void OnColumnWidthChanged(object sender, DataGridViewColumnEventArgs e)
+        {
+            if (!rebuilding && !OptionsView.ColumnAutoWidth && e.Column.Tag is GridColumn c)
+            {
+                var wasLoading = IsLoading; IsLoading = true;
+                c.Width = e.Column.Width;
+                IsLoading = wasLoading;
+            }
+            PlaceBands();
+        }
         /// <summary>The new-item row goes under the column headers, the footer at the bottom above the scroll bar with each
         /// summary under its column.</summary>
         void PlaceBands()
