@@ -53,23 +53,33 @@ Public Class FormTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub SheetRowsAreMappedToTheImportProcedure()
-        Dim db As New StandInDatabase()
+    ''' <summary>
+    ''' The Supplier Types import (columns Name, required, and Color) and a sheet of one row under
+    ''' the captions given, with the Error and Valid columns the validation fills.
+    ''' </summary>
+    Private Shared Sub SupplierTypesImport(db As StandInDatabase, captions As String(), row As Object(), ByRef sheet As DataTable, ByRef tables As DataTable)
         db.Answer("procImport.columns", "excelcol,par,isrequired", {"Name", "@Name", True}, {"Color", "@Color", False})
         db.Answer("procImport.import", "sp,SubMode", {"procSupplierTypeImport", "types"})
-        db.Answer("procSupplierTypeImport.import", "tablename,id,color", {"SupplierType", 7, "-65536"})
-        db.Answer("SystemSetting", "SystemColors", {""})
-        Dim sheet As New DataTable()
-        sheet.Columns.Add("Name")
-        sheet.Columns.Add("Color")
+        sheet = New DataTable()
+        For Each caption In captions
+            sheet.Columns.Add(caption)
+        Next
         sheet.Columns.Add("Error")
         sheet.Columns.Add("Valid", GetType(Boolean))
-        sheet.Rows.Add("Mobile crane hire", "Red")
-        Dim tables As New DataTable()
+        sheet.Rows.Add(row)
+        tables = New DataTable()
         tables.Columns.Add("id")
         tables.Columns.Add("name")
         tables.Rows.Add("SupplierType", "Supplier Types")
+    End Sub
+
+    <Fact>
+    Public Sub SheetRowsAreMappedToTheImportProcedure()
+        Dim db As New StandInDatabase()
+        Dim sheet As DataTable = Nothing, tables As DataTable = Nothing
+        SupplierTypesImport(db, {"Name", "Color"}, {"Mobile crane hire", "Red"}, sheet, tables)
+        db.Answer("procSupplierTypeImport.import", "tablename,id,color", {"SupplierType", 7, "-65536"})
+        db.Answer("SystemSetting", "SystemColors", {""})
 
         Using form As New Form() With {.Width = 900}, ctr As New ctrSheet() With {.ImportProc = "procImport", .Dock = DockStyle.Fill}
             form.Controls.Add(ctr)
@@ -100,18 +110,8 @@ Public Class FormTests
     <Fact>
     Public Sub AMappingPickedUnderACaptionIsWhatTheSheetIsImportedBy()
         Dim db As New StandInDatabase()
-        db.Answer("procImport.columns", "excelcol,par,isrequired", {"Name", "@Name", True}, {"Color", "@Color", False})
-        db.Answer("procImport.import", "sp,SubMode", {"procSupplierTypeImport", "types"})
-        Dim sheet As New DataTable()
-        sheet.Columns.Add("Title")
-        sheet.Columns.Add("Colour")
-        sheet.Columns.Add("Error")
-        sheet.Columns.Add("Valid", GetType(Boolean))
-        sheet.Rows.Add("Crane hire", "Red")
-        Dim tables As New DataTable()
-        tables.Columns.Add("id")
-        tables.Columns.Add("name")
-        tables.Rows.Add("SupplierType", "Supplier Types")
+        Dim sheet As DataTable = Nothing, tables As DataTable = Nothing
+        SupplierTypesImport(db, {"Title", "Colour"}, {"Crane hire", "Red"}, sheet, tables)
         Dim texts As New List(Of String)
         Dim runImport = Sub(ctr As ctrSheet) FormSteps.Click(Sub() ctr.Import(),
                                                              Sub(box)
