@@ -544,7 +544,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             g.EditingControlShowing += OnEditingControlShowing;
             g.Layout += OnGridLayout;
             g.Resize += OnGridLayout;
-            g.Scroll += OnGridScroll;
+            g.Scroll += OnGridLayout;
             g.ColumnWidthChanged += OnColumnWidthChanged;
         }
         internal void Detach()
@@ -566,7 +566,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             g.EditingControlShowing -= OnEditingControlShowing;
             g.Layout -= OnGridLayout;
             g.Resize -= OnGridLayout;
-            g.Scroll -= OnGridScroll;
+            g.Scroll -= OnGridLayout;
             g.ColumnWidthChanged -= OnColumnWidthChanged;
             if (footer != null) { g.Controls.Remove(footer); footer = null; }
             if (newItemRow != null) { g.Controls.Remove(newItemRow); newItemRow = null; }
@@ -1112,8 +1112,8 @@ namespace DevExpress.XtraGrid.Views.Grid
             var buttons = item == null || item is RepositoryItemPopupBase ? null : item.Buttons.Cast<DevExpress.XtraEditors.Controls.EditorButton>().Where(b => b.Visible).ToList();
             if (buttons?.Count > 0) ShowCellButtons(item, buttons, new Point(at.X, newItemRow.Bottom));
         }
+        /// <summary>The grid laid out, resized or scrolled: its bands follow.</summary>
         void OnGridLayout(object sender, EventArgs e) => PlaceBands();
-        void OnGridScroll(object sender, EventArgs e) => PlaceBands();
         /// <summary>A column's new width (its edge dragged, a best fit) is the view's column's, so that the grid keeps it when
         /// it is rebuilt.</summary>
         void OnColumnWidthChanged(object sender, DataGridViewColumnEventArgs e)
