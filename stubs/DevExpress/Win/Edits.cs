@@ -141,15 +141,36 @@ namespace DevExpress.XtraEditors
             KeepTextOffButtons(x);
         }
         /// <summary>Mono's text box right-aligns its text to its full width, under the buttons: its document's right margin takes them in.</summary>
-        void KeepTextOffButtons(int buttons)
+        void KeepTextOffButtons(int buttons) => SetTextMargin("right_margin", ref textMargin, buttons);
+        /// <summary>Sets a margin of Mono's text box document to its own plus <paramref name="extra"/> and lays the text out again.</summary>
+        void SetTextMargin(string name, ref int? own, int extra)
         {
             var doc = typeof(TextBoxBase).GetField("document", BindingFlags.NonPublic | BindingFlags.Instance)?.GetValue(this);
-            var margin = doc?.GetType().GetField("right_margin", BindingFlags.NonPublic | BindingFlags.Instance);
+            var margin = doc?.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance);
             if (margin == null) return;
-            textMargin = textMargin ?? (int)margin.GetValue(doc);
-            margin.SetValue(doc, textMargin + buttons);
+            own = own ?? (int)margin.GetValue(doc);
+            margin.SetValue(doc, own + extra);
+            typeof(TextBoxBase).GetMethod("CalculateDocument", BindingFlags.NonPublic | BindingFlags.Instance)?.Invoke(this, null);
         }
-        int? textMargin;
+        int? textMargin, leftTextMargin;
+        PictureBox errorIcon;
+        ToolTip errorTip;
+        /// <summary>The error DXErrorProvider sets on the editor: its icon inside the editor at its left (ErrorIconAlignment MiddleLeft),
+        /// the text moved right of it, the error as the icon's tooltip; an empty error takes the icon away.</summary>
+        internal void ShowError(Icon icon, string errorText)
+        {
+            bool show = !string.IsNullOrEmpty(errorText);
+            if (errorIcon == null && !show) return;
+            if (errorIcon == null)
+            {
+                errorIcon = new PictureBox { Dock = DockStyle.Left, Width = icon.Width + 2, SizeMode = PictureBoxSizeMode.CenterImage, Image = icon.ToBitmap(), Cursor = Cursors.Default };
+                errorTip = new ToolTip { ShowAlways = true };
+                Controls.Add(errorIcon);
+            }
+            errorTip.SetToolTip(errorIcon, show ? errorText : null);
+            errorIcon.Visible = show;
+            SetTextMargin("left_margin", ref leftTextMargin, show ? errorIcon.Width : 0);
+        }
         protected override void OnResize(EventArgs e)
         {
             base.OnResize(e);

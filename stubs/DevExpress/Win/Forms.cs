@@ -154,7 +154,7 @@ namespace DevExpress.XtraEditors.DXErrorProvider
 {
     public enum ErrorType { None, Default, Information, Warning, Critical }
 
-    /// <summary>The Windows Forms error provider, with DevExpress's error types and ClearErrors.</summary>
+    /// <summary>The Windows Forms error provider, with DevExpress's error types and ClearErrors; an editor (BaseEdit) shows its error's icon inside it, at its left.</summary>
     public partial class DXErrorProvider : ErrorProvider, ISupportInitialize
     {
         readonly System.Collections.Generic.HashSet<Control> withErrors = new System.Collections.Generic.HashSet<Control>();
@@ -165,10 +165,10 @@ namespace DevExpress.XtraEditors.DXErrorProvider
         {
             if (control == null) return;
             if (string.IsNullOrEmpty(errorText)) withErrors.Remove(control); else withErrors.Add(control);
-            base.SetError(control, errorText ?? "");
+            if (control is BaseEdit edit) edit.ShowError(Icon, errorText); else base.SetError(control, errorText ?? "");
         }
         public Control[] GetControlsWithError() { var a = new Control[withErrors.Count]; withErrors.CopyTo(a); return a; }
-        public void ClearErrors() { foreach (var c in GetControlsWithError()) base.SetError(c, ""); withErrors.Clear(); }
+        public void ClearErrors() { foreach (var c in GetControlsWithError()) SetError(c, "", ErrorType.None); }
         public void BeginInit() { }
         public void EndInit() { }
     }
