@@ -151,10 +151,13 @@ Public Class FormTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Each tick and untick of a contact, clicked with the mouse, shows in the Emails box at once.
+    ''' </summary>
     <Fact>
     Public Sub CheckedContactsMakeTheEmailList()
         Dim db As New StandInDatabase()
-        db.Answer("CustomerContact_SelectAll_ByCustomerID", "CustomerContactId,ContactName,Email", {1, "Amy", "amy@mail.test"}, {2, "Bob", "bob@mail.test"})
+        db.Answer("CustomerContact_SelectAll_ByCustomerID", "CustomerContactId,ContactName,Email", {1, "Amy", "amy@mail.test"}, {2, "Ben", "ben@mail.test"}, {3, "Cat", "cat@mail.test"})
         Dim customer = StartTests.RowFor(Sub(r)
                                              Dim c As New DAL.Customer(r)
                                          End Sub, "CustomerID,Name,IsIndividual,LastName,LastUpdated,UpdatedBy,UpdateVer,PriceListID", 4, "Bayside Civil", False, "", Date.Now, 1, New Byte() {1}, 8)
@@ -165,12 +168,20 @@ Public Class FormTests
             Pump()
             ' Only the customer's tab, selected, for hidden pages have no tab.
             Assert.Equal({"Customer Contacts"}, Tabs(form.LayoutControl1))
-            Assert.True(form.griCustomerContact.Visible)
-            form.vwCustomerContact.SetRowCellValue(1, "chk", True)
+            Dim grid = form.griCustomerContact
+            Assert.True(grid.Visible)
+            Dim tick = Function(row As Integer)
+                           Dim cell = grid.GetCellDisplayRectangle(grid.Columns("GridColumn4").Index, row, False)
+                           Return New System.Drawing.Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2)
+                       End Function
+            FormSteps.MouseClick(grid, tick(1))
+            Assert.Equal("amy@mail.test;ben@mail.test", form.Emails)
+            FormSteps.MouseClick(grid, tick(0))
+            Assert.Equal("ben@mail.test", form.Emails)
             form.btnOk.PerformClick()
 
-            Assert.Equal("amy@mail.test;bob@mail.test", form.Emails)
-            Assert.Equal("1,2", form.SelectedCustomerContactIds)
+            Assert.Equal("ben@mail.test", form.Emails)
+            Assert.Equal("2", form.SelectedCustomerContactIds)
             Assert.Equal(DialogResult.OK, form.DialogResult)
         End Using
     End Sub

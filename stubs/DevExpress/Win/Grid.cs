@@ -533,6 +533,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             g.CellValueChanged += OnCellValueChanged;
             g.CellBeginEdit += OnCellBeginEdit;
             g.CurrentCellDirtyStateChanged += OnDirtyStateChanged;
+            g.CellContentClick += OnDirtyStateChanged;
             g.CellFormatting += OnCellFormatting;
             g.CellValueNeeded += OnCellValueNeeded;
             g.CellPainting += OnCellPainting;
@@ -555,6 +556,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             g.CellValueChanged -= OnCellValueChanged;
             g.CellBeginEdit -= OnCellBeginEdit;
             g.CurrentCellDirtyStateChanged -= OnDirtyStateChanged;
+            g.CellContentClick -= OnDirtyStateChanged;
             g.CellFormatting -= OnCellFormatting;
             g.CellValueNeeded -= OnCellValueNeeded;
             g.CellPainting -= OnCellPainting;
@@ -803,10 +805,10 @@ namespace DevExpress.XtraGrid.Views.Grid
         }
 
         // --- editing --------------------------------------------------------------------------------------------------
-        /// <summary>Saves the open editor's value to the row; the editor stays open.</summary>
+        /// <summary>Saves the open editor's value to the row, which raises CellValueChanged; the editor stays open.</summary>
         public bool PostEditor()
         {
-            if (grid == null || !grid.IsCurrentCellDirty) return true;
+            if (grid == null || !grid.IsCurrentCellInEditMode) return true;
             return grid.CommitEdit(DataGridViewDataErrorContexts.Commit);
         }
         public void CloseEditor() { if (grid != null && grid.IsCurrentCellInEditMode) { PostEditor(); grid.EndEdit(); } }
@@ -918,14 +920,18 @@ namespace DevExpress.XtraGrid.Views.Grid
         void OnCellValueChanged(object sender, DataGridViewCellEventArgs e)
         {
             if (rebuilding || e.RowIndex < 0 || e.RowIndex >= RowCount) return;
+            var cell = grid[e.ColumnIndex, e.RowIndex];
+            if (cell == editedCell && cell.IsInEditMode) { if (Equals(cell.Value, editedValue)) return; editedValue = cell.Value; }
             CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(e.RowIndex, ColumnAt(e.ColumnIndex)));
             if (OptionsView.ShowFooter) UpdateFooter();
         }
+        DataGridViewCell editedCell; object editedValue; // the cell in edit and its value last reported: Mono's grid reports each commit (PostEditor, then leaving the cell)
         void OnCellBeginEdit(object sender, DataGridViewCellCancelEventArgs e)
         {
             var c = new CancelEventArgs();
             ShowingEditor?.Invoke(this, c);
             if (c.Cancel) { e.Cancel = true; return; }
+            editedCell = grid[e.ColumnIndex, e.RowIndex]; editedValue = editedCell.Value;
             var item = CellItem(e.RowIndex, ColumnAt(e.ColumnIndex));
             if (item is RepositoryItemButtonEdit be && !(item is RepositoryItemPopupBase))
             {
@@ -951,10 +957,11 @@ namespace DevExpress.XtraGrid.Views.Grid
             }
             menu.Show(grid, at);
         }
-        /// <summary>A ticked check box is reported at once, as the in-place check editor does.</summary>
+        /// <summary>A ticked check box is reported at once, as the in-place check editor does (Mono's grid marks no cell
+        /// dirty: its box is ticked by the content click).</summary>
         void OnDirtyStateChanged(object sender, EventArgs e)
         {
-            if (grid.CurrentCell is DataGridViewCheckBoxCell && grid.IsCurrentCellDirty)
+            if (grid.CurrentCell is DataGridViewCheckBoxCell box && box.IsInEditMode && !Equals(box.EditedFormattedValue, box.Value))
             {
                 var item = ColumnAt(grid.CurrentCell.ColumnIndex)?.ColumnEdit as RepositoryItemCheckEdit;
                 if (item != null) item.RaiseCheckedChanged(item, EventArgs.Empty); else PostEditor();
