@@ -64,8 +64,11 @@ Public Class ColumnInplaceEditorHelper
         e.DefaultDraw()
         Dim font As Font = mEditor.Appearance.Font
         Dim height As Integer = font.Height + 6
-        mBounds = New Rectangle(e.Bounds.Left + 3, e.Bounds.Bottom - height - 3, e.Bounds.Width - 6, height)
-        If mEdit IsNot Nothing AndAlso mEdit.Visible Then mEdit.Bounds = mBounds
+        Dim bounds As New Rectangle(e.Bounds.Left + 3, e.Bounds.Bottom - height - 3, e.Bounds.Width - 6, height)
+        ' The open editor follows the header only when the header has moved: a move lays out and
+        ' repaints the grid.
+        If mEdit IsNot Nothing AndAlso mEdit.Visible AndAlso bounds <> mBounds Then mEdit.Bounds = bounds
+        mBounds = bounds
         Dim value As Object = EditValue
         If value IsNot Nothing AndAlso value.ToString = "" Then value = Nothing
         e.Graphics.FillRectangle(SystemBrushes.Window, mBounds)

@@ -124,13 +124,30 @@ Public Class FormTests
             ctr.InitMe(sheet, "Old list", tables, {"Error", "Valid"})
             form.Show()
             Pump()
-            ' A click on the mapping editor under Title's caption opens it; "Name" is then picked.
+            ' A mouse click on the mapping editor under Title's caption opens it, and a click on its first row picks
+            ' "Name", which then shows there. The grid paints when something changes, not again and again while the
+            ' editor stands in the header: past 100 paints the editor is hidden, so that such a loop fails the count
+            ' here instead of keeping the click from returning.
             Dim view = ctr.GridView1
             Dim x = Enumerable.Range(0, ctr.GridControl1.Width).First(Function(i) view.CalcHitInfo(New System.Drawing.Point(i, 5)).Column Is view.Columns("Title"))
-            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctr.GridControl1, {New MouseEventArgs(MouseButtons.Left, 1, x + 10, view.ColumnPanelRowHeight - 10, 0)})
+            Dim paints = 0
+            AddHandler ctr.GridControl1.Paint, Sub()
+                                                   paints += 1
+                                                   If paints > 100 Then ctr.GridControl1.Controls.OfType(Of LookUpEdit)().ToList().ForEach(Sub(c) c.Hide())
+                                               End Sub
+            FormSteps.MouseClick(ctr.GridControl1, New System.Drawing.Point(x + 10, view.ColumnPanelRowHeight - 10))
+            Assert.InRange(paints, 0, 5)
             Dim editor = ctr.GridControl1.Controls.OfType(Of LookUpEdit)().Single()
-            editor.ClosePopup()
-            editor.EditValue = "@Name"
+            Assert.True(editor.IsPopupOpen)
+            FormSteps.MouseClick(editor, New System.Drawing.Point(10, editor.Height + 8))
+            Assert.Equal("Name", editor.Text)
+            paints = 0
+            Dim second = DateTime.Now.AddSeconds(1)
+            While DateTime.Now < second
+                Application.DoEvents()
+                Threading.Thread.Sleep(10)
+            End While
+            Assert.InRange(paints, 0, 5)
             ' The editor's "(select a mapping column)" has room beside its button; a width the user
             ' drags stays through the import.
             Dim title = Function() ctr.GridControl1.Columns.Cast(Of DataGridViewColumn)().Single(Function(c) c.Tag Is view.Columns("Title"))
