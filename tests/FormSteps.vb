@@ -53,9 +53,15 @@ Friend Module FormSteps
     ''' <summary>
     ''' Sends Mono's file dialog to its Personal place (the home folder), as a user goes there: the
     ''' dialog opens in its last folder, or in a Desktop folder that a new machine lacks once that is
-    ''' gone, and refuses to open or save from a folder that is not there.
+    ''' gone, and refuses to open or save from a folder that is not there. It first draws the
+    ''' thumbnails of a last folder that holds pictures: leaving the folder stops their thread, which
+    ''' waits for the dialog's.
     ''' </summary>
     Public Sub GoHome(dialog As Form)
+        For i As Integer = 1 To 100
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
         GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(AllControls(dialog).Single(Function(c) c.Text = "Personal"), {EventArgs.Empty})
     End Sub
 
