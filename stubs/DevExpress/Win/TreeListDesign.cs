@@ -1,7 +1,7 @@
 // Stand-in for DevExpress (WinForms part): the DevExpress.XtraTreeList members the design-time code (006) uses besides
 // those the VB parts use: a tree bound to a list (KeyFieldName/ParentFieldName/RootValue, kept in step with the list's
-// changes) or built by the virtual-tree events, focus by node, node records, column sorting, the node style and state
-// image events and the tree-list lookup editor.
+// changes) or built by the virtual-tree events, focus by node, node records, column sorting, the node style event, state
+// images (their room, CustomDrawNodeImages, else the image drawn) and the tree-list lookup editor.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -173,7 +173,7 @@ namespace DevExpress.XtraTreeList
         public RepositoryItemCollection RepositoryItems { get; } = new RepositoryItemCollection();
         public bool EnableImprovedColumnSizing { get; set; }
         public TreeListViewStyle ViewStyle { get; set; }
-        public object StateImageList { get; set; }
+        public new object StateImageList { get; set; }
         public object ColumnsImageList { get; set; }
         public string ImageIndexFieldName { get; set; } = "ImageIndex";
         public int RowHeight { get => ItemHeight; set { if (value > 0) ItemHeight = value; } }
@@ -306,6 +306,31 @@ namespace DevExpress.XtraTreeList
                 ShowAppearance(n, a);
             }
             if (GetStateImage != null) { var e = new GetStateImageEventArgs(n); GetStateImage(this, e); n.StateImageIndex = e.NodeImageIndex; }
+            ShowStateImageRoom(n);
+        }
+        /// <summary>A node with a state image gets its room before the text: the tree view's own state image, a blank
+        /// of the state images' size, which OnPaint draws over.</summary>
+        void ShowStateImageRoom(TreeListNode n)
+        {
+            bool room = StateImageList != null && n.StateImageIndex >= 0;
+            if (room && base.StateImageList == null) base.StateImageList = new ImageList { ColorDepth = ColorDepth.Depth32Bit, ImageSize = StateImageSize, Images = { new Bitmap(StateImageSize.Width, StateImageSize.Height) } };
+            n.Node.StateImageIndex = room ? 0 : -1;
+        }
+        Size StateImageSize => StateImageList is ImageList l ? l.ImageSize : StateImageList is ImageCollection c ? c.ImageSize : new Size(16, 16);
+        /// <summary>Draws the state image of each shown node in its room, unless a CustomDrawNodeImages handler did.</summary>
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            if (StateImageList == null) return;
+            var size = StateImageSize;
+            using (var cache = new GraphicsCache(e))
+                foreach (var n in AllNodes.Where(x => x.StateImageIndex >= 0 && x.Node.IsVisible))
+                {
+                    var b = n.Node.Bounds;
+                    var a = new CustomDrawNodeImagesEventArgs(cache, n, new Rectangle(b.X - size.Width - 1, b.Y + (b.Height - size.Height) / 2, size.Width, size.Height));
+                    CustomDrawNodeImages?.Invoke(this, a);
+                    if (!a.Handled) cache.Paint.DrawImage(cache.Graphics, ImageCollection.GetImageListImage(StateImageList, n.StateImageIndex), a.Bounds);
+                }
         }
 
         public DevExpress.XtraTreeList.ViewInfo.TreeListViewInfo ViewInfo => viewInfo ?? (viewInfo = CreateViewInfo());
