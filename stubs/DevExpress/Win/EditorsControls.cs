@@ -228,8 +228,10 @@ namespace DevExpress.XtraEditors
     }
 
     /// <summary>Shows the text of its HTML template (tags taken out; no HTML engine, no styles are applied).</summary>
-    public partial class HtmlContentControl : Control
+    public partial class HtmlContentControl : Control, ISupportInitialize
     {
+        void ISupportInitialize.BeginInit() { }
+        void ISupportInitialize.EndInit() { }
         public HtmlTemplate HtmlTemplate { get; } = new HtmlTemplate();
         public HtmlContentControl() { HtmlTemplate.Changed += (s, e) => Invalidate(); }
         protected override void OnPaint(PaintEventArgs e)
