@@ -233,7 +233,7 @@ namespace DevExpress.XtraEditors
         void ISupportInitialize.BeginInit() { }
         void ISupportInitialize.EndInit() { }
         public HtmlTemplate HtmlTemplate { get; } = new HtmlTemplate();
-        public HtmlContentControl() { HtmlTemplate.Changed += (s, e) => Invalidate(); }
+        public HtmlContentControl() { SetStyle(ControlStyles.SupportsTransparentBackColor, true); HtmlTemplate.Changed += (s, e) => Invalidate(); }
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);
