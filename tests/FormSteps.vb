@@ -17,6 +17,17 @@ Friend Module FormSteps
     End Sub
 
     ''' <summary>
+    ''' Lets the forms work for a while.
+    ''' </summary>
+    Public Sub Wait(milliseconds As Integer)
+        Dim until = DateTime.Now.AddMilliseconds(milliseconds)
+        While DateTime.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    ''' <summary>
     ''' Runs click on the test thread; each modal dialog that it opens goes to answer, once, from the
     ''' dialog's own message loop (so that a dialog the answer opens is answered too).
     ''' </summary>
@@ -40,10 +51,7 @@ Friend Module FormSteps
     Public Sub MouseClick(control As Control, at As System.Drawing.Point)
         Dim p = control.PointToScreen(at)
         Process.Start("xdotool", $"mousemove {p.X} {p.Y} click 1").WaitForExit()
-        For i As Integer = 1 To 30
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Next
+        Wait(300)
     End Sub
 
     Public Function AllControls(parent As Control) As IEnumerable(Of Control)
@@ -58,10 +66,7 @@ Friend Module FormSteps
     ''' waits for the dialog's.
     ''' </summary>
     Public Sub GoHome(dialog As Form)
-        For i As Integer = 1 To 100
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Next
+        Wait(1000)
         GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(AllControls(dialog).Single(Function(c) c.Text = "Personal"), {EventArgs.Empty})
     End Sub
 

@@ -142,11 +142,7 @@ Public Class FormTests
             FormSteps.MouseClick(editor, New System.Drawing.Point(10, editor.Height + 8))
             Assert.Equal("Name", editor.Text)
             paints = 0
-            Dim second = DateTime.Now.AddSeconds(1)
-            While DateTime.Now < second
-                Application.DoEvents()
-                Threading.Thread.Sleep(10)
-            End While
+            FormSteps.Wait(1000)
             Assert.InRange(paints, 0, 5)
             ' The editor's "(select a mapping column)" has room beside its button; a width the user
             ' drags stays through the import.
