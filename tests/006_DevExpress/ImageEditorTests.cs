@@ -34,8 +34,8 @@ namespace DevExpress.Design.Tests
 
         /// <summary>Picks the files in Mono's open-file dialog: its Personal place (the home folder), then their names in the
         /// name box, then Open, each once the dialog has drawn the thumbnails of the folder it shows (leaving the folder and Open
-        /// stop their thread, which waits for the dialog's thread). The dialog opens in its last folder, or in a Desktop folder that a new machine lacks once that is gone, and
-        /// refuses to open from a folder that is not there.</summary>
+        /// stop their thread, which waits for the dialog's thread). The dialog opens in its last folder, or in a Desktop folder
+        /// that a new machine lacks once that is gone, and refuses to open from a folder that is not there.</summary>
         internal static void Pick(Form fileDialog, params string[] files)
         {
             DialogSteps.Pump(1000);
