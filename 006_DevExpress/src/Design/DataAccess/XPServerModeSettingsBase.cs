@@ -35,7 +35,7 @@ namespace DevExpress.Design.DataAccess {
         /// Reads the description of the current selection, so it changes whenever SelectedType
         /// does.
         /// </summary>
-        public string Note { get { return SelectedType.Description; } }
+        public string Note { get { return SelectedType != null ? SelectedType.Description : null; } }
         /// <summary>
         /// Runs after SelectedType changes so bindings to Note refresh; overrides should call the
         /// base.
