@@ -26,14 +26,14 @@ namespace DevExpress.Design.Filtering {
         }
 
         /// <summary>
-        /// Only false is listed as a default value, matching the single default returned below.
+        /// Only true is listed as a default value, matching the single default returned below.
         /// </summary>
         protected override bool[] GetDefaultValues() {
-            return new bool[] { false };
+            return new bool[] { true };
         }
 
         protected override bool GetDefaultValue() {
-            return false;
+            return true;
         }
     }
     #endregion
