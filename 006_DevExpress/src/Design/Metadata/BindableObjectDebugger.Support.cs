@@ -36,14 +36,16 @@ namespace DevExpress.Design.Metadata {
                 yield break;
             }
             // Only project assemblies are kept, as judged by the platform from each assembly name.
-            assemblyCache = new List<System.Reflection.Assembly>();
+            var cache = new List<System.Reflection.Assembly>();
             var assemblies = GetAllAssemblies();
             for(int i = 0; i < assemblies.Length; i++) {
                 if(Design.UI.Platform.IsProjectAssembly(assemblies[i].GetName())) {
-                    assemblyCache.Add(assemblies[i]);
-                    yield return assemblies[i];
+                    cache.Add(assemblies[i]);
                 }
             }
+            assemblyCache = cache;
+            foreach(var item in cache)
+                yield return item;
         }
         public static IEnumerable<System.Type> All(IEnumerable<System.Reflection.Assembly> assemblies, Predicate<System.Type> match) {
             // An assembly whose types fail to load is skipped entirely, unlike Safe, which keeps
