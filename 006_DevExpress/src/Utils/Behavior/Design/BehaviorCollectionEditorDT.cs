@@ -123,9 +123,9 @@ namespace DevExpress.Utils.Behavior.Design {
             if(propertiesWithEvents != null) {
                 propertiesWithEvents.SetEventsStorage(propertiesWithEvents.CreateEventsStorage());
                 // For the manager the first free component is taken as target; if none is left,
-                // target is null and the next line throws.
+                // the storage is sited through the manager's container.
                 IComponent target = IsManager ? GetManagerDefaultTarget(behaviorType) : behaviorOwner;
-                target.Site.Container.Add(propertiesWithEvents.GetEventsStorage());
+                (target ?? manager).Site.Container.Add(propertiesWithEvents.GetEventsStorage());
                 var designer = DevExpress.Utils.Design.EditorContextHelper.GetDesigner(manager) as BehaviorManagerDesigner;
                 designer.AddUsedComponentsDT(propertiesWithEvents.GetEventsStorage());
                 return new BehaviorWrapperWithEvents(behaviorType, propertiesWithEvents, IsManager ? GetManagerDefaultTarget(behaviorType) : behaviorOwner, IsManager, manager, true, this);
