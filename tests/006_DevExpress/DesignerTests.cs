@@ -79,6 +79,12 @@ namespace DevExpress.Design.Tests
                 Assert.Same(form, manager.GetAttachedComponent(attached));
                 Assert.Equal(typeof(Form), attached.SourceType);
                 Assert.Contains(Storage.File, (object[])attached.GetSerializerParameters()[2]);
+
+                // A control taken off the surface takes its behaviors with it.
+                var list = host.Add(typeof(ListBox));
+                manager.SetBehaviors(list, new[] { DevExpress.Utils.Behaviors.Behavior.Create(typeof(ScrollAnnotationsBehavior), typeof(ListBox)) });
+                host.Host.DestroyComponent(list);
+                Assert.Same(attached, Assert.Single(manager.GetAllBehaviors()));
             }
         }
 

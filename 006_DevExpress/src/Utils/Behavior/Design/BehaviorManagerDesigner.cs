@@ -123,10 +123,12 @@ namespace DevExpress.Utils.Behavior.Design {
 					var list = behaviors2.ToList();
 					list.Remove(toRemove);
 					Manager.SetBehaviors(comp, list.ToArray());
+					return;
 				}
 
-			} else {
-				// This branch runs only when e.Component is null.
+			}
+			if(e.Component != null) {
+				// This branch runs when the removed component is not a behavior's events storage.
 				DevExpress.Utils.Behaviors.Behavior[] behaviors = Manager.GetBehaviors(e.Component);
 				if(behaviors == null || behaviors.Length == 0)
 					return;
@@ -142,7 +144,9 @@ namespace DevExpress.Utils.Behavior.Design {
 	/// </summary>
 	public class BehaviorManagerTypeConverter : TypeConverter {
 		public override PropertyDescriptorCollection GetProperties(ITypeDescriptorContext context, object value, Attribute[] attributes) {
-			PropertyDescriptorCollection properties = base.GetProperties(context, value, attributes);
+			PropertyDescriptorCollection properties = new PropertyDescriptorCollection(null);
+			foreach(PropertyDescriptor pd in TypeDescriptor.GetProperties(value, attributes))
+				properties.Add(pd);
 			properties.Add(new BehaviorArrayPropertyDescriptor(value as DevExpress.Utils.Behaviors.BehaviorManager));
 			return properties;
 		}
