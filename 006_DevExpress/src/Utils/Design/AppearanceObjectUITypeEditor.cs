@@ -40,7 +40,7 @@ namespace DevExpress.Utils.Design {
             form.Init(value, provider, currentAppearanceName);
             if (iWindowsFormsEditorService.ShowDialog(form) == DialogResult.OK)
             {
-                context.OnComponentChanging();
+                if (context != null) context.OnComponentChanging();
                 // Reset before Assign so properties the result leaves unset do not survive from
                 // the old value.
                 appearance.Reset();
@@ -55,7 +55,7 @@ namespace DevExpress.Utils.Design {
                         val.Assign(appearance);
                     }
                 }
-                context.OnComponentChanged();
+                if (context != null) context.OnComponentChanged();
             }
             return value;
         }
