@@ -154,6 +154,7 @@ namespace DevExpress.Utils.Design {
 				// dragging until the next press.
 				oldIndex = layout.Grid.GetCell(MousePosition)
 					.Return(x => GetEntityIndex(x), -1);
+				newIndex = oldIndex;
 			}
 			return true;
 		}
