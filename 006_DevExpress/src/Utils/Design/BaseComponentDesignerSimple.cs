@@ -206,9 +206,10 @@ namespace DevExpress.Utils.Design {
 					ComponentSmartTagProvider.Dispose();
 				}
 				if(componentChangeServiceCore != null) ComponentChangeService.ComponentChanged -= ComponentChangeService_ComponentChanged;
-				// base.Dispose is not called here, unlike the control designer.
+				// base.Dispose is called after this block, as in the control designer.
 				componentSmartTagProviderCore = null;
 			}
+			base.Dispose(disposing);
 		}
 		void ComponentSmartTagSelectionChanged(object sender, SelectionChangedEventArgs args) {
 			// Glyphs are recomputed on a real selection change; any other selection state removes
