@@ -135,6 +135,8 @@ namespace DevExpress.Utils.Design {
                 ListBox listBox = (ListBox)sender;
                 // Setting Value writes the shared drop-down's field, so EditValue reads the choice
                 // after the drop-down closes.
+                if(listBox.SelectedItem == null)
+                    return;
                 Value = (Color)listBox.SelectedItem;
                 editorService.CloseDropDown();
             }
