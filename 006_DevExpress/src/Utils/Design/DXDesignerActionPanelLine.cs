@@ -59,7 +59,7 @@ namespace DevExpress.Utils.Design {
 			int nextTabIndex = FirstControlTabIndex;
 			// Controls stays null until GetControls runs, so that must come first.
 			foreach(Control ctrl in Controls) {
-				if(!ctrl.TabStop) {
+				if(ctrl.TabStop) {
 					ctrl.TabIndex = nextTabIndex;
 					nextTabIndex++;
 				}
