@@ -16,10 +16,10 @@ namespace DevExpress.Utils.Design {
 		static Timer CreateTimer(Action<object> callback, object state, int delay) {
 			var uiTimer = new Timer();
 			uiTimer.Tick += (sender, e) => {
-				// Release disposes the timer before the callback runs, so each timer invokes its
+				// The timer is disposed before the callback runs, so each timer invokes its
 				// callback at most once.
-				if(Timer == null) return;
-				Release();
+				if(Timer == uiTimer) Release();
+				else uiTimer.Dispose();
 				callback(state);
 			};
 			uiTimer.Interval = delay;
