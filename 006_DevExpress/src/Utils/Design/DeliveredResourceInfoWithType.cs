@@ -37,8 +37,8 @@ namespace DevExpress.Utils.Design {
                 if(ImageData == null)
                     return null;
                 if(image == null) {
-                    using(MemoryStream ms = new MemoryStream(ImageData))
-                        image = Image.FromStream(ms);
+                    MemoryStream ms = new MemoryStream(ImageData);
+                    image = Image.FromStream(ms);
                 }
                 return image;
             }
