@@ -307,7 +307,7 @@ namespace DevExpress.Utils.Design {
 		}
 		/// <summary>
 		/// Keeps the matching prefix of old lines, then reuses any other equal old line for the
-		/// rest. Returns false with nothing changed when every new line matches the old prefix.
+		/// rest. Returns false with nothing changed when the new lines match all old lines.
 		/// Unused old lines have their controls cleared.
 		/// </summary>
 		internal bool Recreate(DesignerActionListCollection lists, DesignerActionListCollection serviceLists) {
@@ -325,7 +325,7 @@ namespace DevExpress.Utils.Design {
 					newLines[i] = oldLines[i];
 					lastIndex = i;
 				}
-				if(lastIndex == newLines.Count - 1)
+				if(lastIndex == newLines.Count - 1 && newLines.Count == oldLines.Count)
 					return false;
 				// The reused prefix is dropped from oldLines so those lines are neither matched
 				// again nor cleared.
