@@ -87,7 +87,7 @@ namespace DevExpress.Utils.Design
 					return ii.Name;
 				// With no name, the image converter's text is used; if that is empty too, the
 				// item's type name is shown instead.
-				string res = TypeDescriptor.GetConverter(ii.Image).ConvertToString(ii.Image);
+				string res = ii.Image != null ? TypeDescriptor.GetConverter(ii.Image).ConvertToString(ii.Image) : null;
 				if (!string.IsNullOrEmpty(res))
 					return res;
 				return value.GetType().Name;
