@@ -133,9 +133,9 @@ namespace DevExpress.Utils.Design {
                     form.InitServices(context.DescriptorContext, uiWrapper);
                     if(service.ShowDialog(form) == DialogResult.OK) {
                         var galleryPage = form.ActivePage as ImagePickerGalleryVectorPage;
-                        // Names are made unique against the target collection as the sequence is
-                        // enumerated.
-                        imageInfos = CreateGalleryImageInfosFrom(galleryPage, ((IEnumerable<object>)galleryPage.GetValue()).Cast<VectorImageGalleryItem>(), (SvgImageInfoCollection)context.ImageInfos);
+                        // Names are made unique against the target collection and each other while the
+                        // form is still open.
+                        imageInfos = CreateGalleryImageInfosFrom(galleryPage, ((IEnumerable<object>)galleryPage.GetValue()).Cast<VectorImageGalleryItem>(), (SvgImageInfoCollection)context.ImageInfos).ToList();
                         return true;
                     }
                 }
@@ -144,11 +144,13 @@ namespace DevExpress.Utils.Design {
         }
         /// <summary>
         /// Lazy: names are resolved at enumeration time, so each is checked against the collection
-        /// as it stands then.
+        /// as it stands then and against the names already produced.
         /// </summary>
         static IEnumerable<SvgImageInfo> CreateGalleryImageInfosFrom(ImagePickerGalleryVectorPage page, IEnumerable<VectorImageGalleryItem> galleryItems, SvgImageInfoCollection collection) {
+            var usedNames = collection.Select(x => x.Name).ToList();
             foreach(var galleryItem in galleryItems) {
-                string name = GetUniqueImageName(System.IO.Path.GetFileNameWithoutExtension(galleryItem.Name), collection);
+                string name = GetUniqueImageName(System.IO.Path.GetFileNameWithoutExtension(galleryItem.Name), usedNames);
+                usedNames.Add(name);
                 yield return page.CreateCollectionImageInfo(galleryItem, name, new SvgBitmap(galleryItem.SvgImage), BuildUri(galleryItem.Uri));
             }
         }
