@@ -307,10 +307,10 @@ namespace DevExpress.Utils.Design {
 				CheckAllItem.CheckState = CheckState.Unchecked;
 				return;
 			}
-			// Drops a leading item entry so that only category values are counted. The comparison
+			// Drops a leading non-category entry so that only category values are counted. The comparison
 			// with Items.Count - 1 excludes the Select All row. With 5 categories (6 rows), 5
 			// checked gives Checked and 3 gives Indeterminate.
-			if (values[0] is CheckedListBoxItem) {
+			if (!(values[0] is DXImageGalleryCategory)) {
 				values.RemoveAt(0);
 			}
 			CheckAllItem.CheckState = values.Count == Categories.Items.Count - 1 ? CheckState.Checked : CheckState.Indeterminate;
