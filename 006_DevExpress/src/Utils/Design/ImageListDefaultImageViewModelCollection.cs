@@ -39,10 +39,10 @@ namespace DevExpress.Utils.Design {
         }
 
         void UpdateViewModel(DPIAwareImage awareImage) {
-            // First throws if no row holds the variant, for example when its parent was filtered
+            // No row may hold the variant, for example when its parent was filtered
             // out by size.
-            var viewModel = this.First(x => x.Image.ImageList.Contains(awareImage));
-            viewModel.Update();
+            var viewModel = this.FirstOrDefault(x => x.Image.ImageList.Contains(awareImage));
+            if(viewModel != null) viewModel.Update();
         }
 
         static ImageListDefaultImageViewModel CreateViewModel(DefaultImage image) {
