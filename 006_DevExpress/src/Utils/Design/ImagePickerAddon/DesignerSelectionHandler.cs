@@ -33,6 +33,10 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
 
         public void Dispose()
         {
+            if(fActiveHost != null) {
+                UnSubscribeHost(fActiveHost);
+                fActiveHost = null;
+            }
             if(fDTE != null) {
                 fDTE.Events.WindowEvents.WindowClosing -= new WindowClosingEventHandler(WindowEvents_WindowClosing);
                 fDTE.Events.WindowEvents.WindowActivated -= new WindowActivatedEventHandler(WindowEvents_WindowActivated);                
