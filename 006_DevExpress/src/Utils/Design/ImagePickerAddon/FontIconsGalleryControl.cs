@@ -122,9 +122,19 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
 			// Loading can finish after the control is closed, and a disposed control cannot
 			// marshal the call.
 			if(IsDisposed) return;
+			// Without a handle nothing can be posted yet, so the update waits for the handle.
+			if(!IsHandleCreated) {
+				HandleCreated += OnHandleCreatedAfterLoad;
+				if(!IsHandleCreated) return;
+				HandleCreated -= OnHandleCreatedAfterLoad;
+			}
 			// LoadComplete may arrive off the UI thread, so gallery updates are posted to the
 			// control's thread.
 			BeginInvoke(new Action(OnLoadCompleteCore));
+		}
+		void OnHandleCreatedAfterLoad(object sender, EventArgs e) {
+			HandleCreated -= OnHandleCreatedAfterLoad;
+			OnLoadCompleteCore();
 		}
 		void OnLoadCompleteCore() {
 			Gallery.Populate(null);
