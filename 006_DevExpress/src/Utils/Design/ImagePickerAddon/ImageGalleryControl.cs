@@ -256,7 +256,7 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
         void Storage_LoadComplete(object sender, EventArgs e) {
             // Unsubscribe first so each LoadAsync call is handled exactly once. LoadStorage
             // subscribes again on the next load.
-            Storage.LoadComplete -= Storage_LoadComplete;
+            ((DevExpress.Utils.Design.ImageGalleryStorage)sender).LoadComplete -= Storage_LoadComplete;
             if(IsDisposed) return;
             Action a = OnLoadComplete;
             // LoadComplete may be raised off the UI thread, so the rest of the work is marshalled
