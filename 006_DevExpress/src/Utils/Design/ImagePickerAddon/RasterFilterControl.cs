@@ -41,7 +41,7 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
 			this.selectAllItem = new FilterSelectAllItem(model, items, "Select All");
 			// The "Select All" row goes first but stays out of items, so UpdateState counts only
 			// real categories.
-			this.checkedListCategories.DataSource = new List<CategoryFilterItem>(){ selectAllItem }.Concat(items);
+			this.checkedListCategories.DataSource = new List<CategoryFilterItem>(){ selectAllItem }.Concat(items).ToList();
 
 			var collectionItems = new List<CollectionFilterItem>();
 			foreach(DXImageGalleryItemType collectionType in Enum.GetValues(typeof(DXImageGalleryItemType))) {
