@@ -74,6 +74,13 @@ namespace DevExpress.Design.Tests
             var nodes = Nodes(Path.Combine(folder, "Resource1.resx"));
             Assert.Equal(new[] { "Add", "Add1" }, nodes.Select(n => n.Name).OrderBy(n => n));
             Assert.Equal(File.ReadAllBytes(Path.Combine(folder, "Images", "Delete.png")), File.ReadAllBytes(nodes.Single(n => n.Name == "Add1").FileRef.FileName));
+
+            // A name that an image of the resource file has is numbered too.
+            folder = NewProject(imagesInResx: true);
+            AddToResources(folder, "Delete.png", "Add");
+            nodes = Nodes(Path.Combine(folder, "Properties", "Resources.resx"));
+            Assert.Equal(new[] { "Add", "Add1", "Delete", "Star", "Title" }, nodes.Select(n => n.Name).OrderBy(n => n));
+            Assert.Equal(File.ReadAllBytes(Path.Combine(folder, "Images", "Delete.png")), File.ReadAllBytes(nodes.Single(n => n.Name == "Add1").FileRef.FileName));
         }
 
         [Fact]

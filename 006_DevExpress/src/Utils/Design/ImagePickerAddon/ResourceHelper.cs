@@ -22,13 +22,13 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
 
         IIResXResourceService resxServiceCore;
 
-        readonly Type[] assignableTypes = new Type[] { };
+        readonly Type[] assignableTypes = new Type[] { typeof(Image), typeof(SvgImage) };
 
         Dictionary<string, string> resXFilePathsCore;
         Dictionary<string, StringCollection> existingResourcesCore;
         /// <summary>
         /// Keyed by .resx name, then by resource name. This holds imports made through this
-        /// instance, which are listed alongside the names read from the file.
+        /// instance not yet written to the file, which are listed alongside the names read from the file.
         /// </summary>
         protected Dictionary<string, Dictionary<string, ImportedResourceInfo>> importedResources;
 
@@ -117,7 +117,7 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
         /// exceptions propagate; any other failure counts as invalid.
         /// </summary>
         bool IsResXValid(string resxName) {
-            if(!resXFilePathsCore.ContainsKey(resxName)) return false;
+            if(resxName == null || !resXFilePathsCore.ContainsKey(resxName)) return false;
             IResourceReader reader = null;
             try {
                 reader = resxServiceCore.GetResXResourceReader(resXFilePathsCore[resxName], true);
@@ -167,12 +167,14 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
                 // Dictionary.Add throws ArgumentException if this name is already recorded for the
                 // same .resx.
                 dictionary.Add(names[i++] = resource.Name, resource);
+                RefreshItems();
             }
             return names;
         }
         public string[] ImportResources(string[] fileNames) {
             var result = ImportResourceCore(fileNames);
             WriteImportedResourceRefs();
+            RefreshItems();
             return result;
         }
         void WriteImportedResourceRefs() {
@@ -197,8 +199,8 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
                         if(resourceWriter != null)
                             resourceWriter.AddResource(node.Name, node);
 
-                    // The resource name is taken from the path the project returns for the added
-                    // file, not from resource.Name.
+                    // The resource name is taken from resource.Name, not from the path the project
+                    // returns for the added file.
                     foreach(KeyValuePair<string, ImportedResourceInfo> item in dict) {
                         ImportedResourceInfo resource = item.Value;
                         string projFileName = resourceProjectHepler.AddFileToProject(resource.FileName); // import resource to the same project where resx file is located
@@ -206,13 +208,16 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
                             // The reference records the value type, Bitmap or SvgImage by
                             // extension, so the designer can load the file later.
                             ResXFileRef resxFileRef = new ResXFileRef(projFileName, GetEditValueType(projFileName).AssemblyQualifiedName);
-                            string itemName = Path.GetFileNameWithoutExtension(projFileName);
+                            string itemName = resource.Name;
                             resourceWriter.AddResource(itemName, new ResXDataNode(itemName, resxFileRef));
                         }
                     }
                     // Writes the collected nodes to resxPath before the writer is disposed.
                     resourceWriter.Generate();
                 }
+                dict.Clear();
+                StringCollection writtenNames = GetResourceNames(pair.Key);
+                if(writtenNames != null) existingResourcesCore[pair.Key] = writtenNames;
             }
         }
 
