@@ -101,12 +101,12 @@ namespace DevExpress.Utils.Design {
 			}
 		}
 		/// <summary>
-		/// Only a single selected item is imported, and never when the target is the form;
+		/// Only a single selected item is imported, and only when the target is the project;
 		/// multi-select results go through GetValue instead.
 		/// </summary>
 		public override void ApplyChanged() {
 			if(Options.AllowGalleryMultiSelect) return;
-			if(Options.ResourceType == DXImageGalleryResourceType.Form) return;
+			if(Options.ResourceType != DXImageGalleryResourceType.Project) return;
 			if(Options.SelectedItem == null) return;
 			Controller.EditorView.ImportToProject(new DXImageGalleryItem[] { GetItemToImport() });
 		}
@@ -147,7 +147,7 @@ namespace DevExpress.Utils.Design {
 		}
 		TablePanelColumn ColumnMain {
 			get {
-				if(columnMain == null) columnMain = new TablePanelColumn(TablePanelEntityStyle.AutoSize, 1f);
+				if(columnMain == null) columnMain = new TablePanelColumn(TablePanelEntityStyle.Relative, 1f);
 				return columnMain;
 			}
 		}
