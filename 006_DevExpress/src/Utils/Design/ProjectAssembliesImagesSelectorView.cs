@@ -163,7 +163,7 @@ namespace DevExpress.Utils.Design {
 					string ext = Path.GetExtension(resName);
 					// Only leaf nodes carry an extension; folder nodes are ignored here so images
 					// are not added twice through their parents.
-					if(!string.IsNullOrEmpty(ext) && this.Extensions.Contains(ext.Remove(0, 1))) {
+					if(!string.IsNullOrEmpty(ext) && this.Extensions.Contains(ext.Remove(0, 1).ToLowerInvariant())) {
 						// AssociatedImages is iterated as an assembly-keyed map even though the
 						// node was built from one assembly's image dictionary.
 						var allImages = (node.Tag as ImageNodeInfo).AssociatedImages;
@@ -225,8 +225,8 @@ namespace DevExpress.Utils.Design {
 					if(string.IsNullOrEmpty(ext))
 						continue;
 					ext = ext.Remove(0, 1);
-					// The extension is lower-cased here but SelectedImages compares it as written,
-					// so "Icon.PNG" is loaded but its node is never returned as selected.
+					// The extension is lower-cased here and in SelectedImages, so "Icon.PNG" is
+					// loaded and its node is returned as selected.
 					if(!Extensions.Contains(ext.ToLowerInvariant())) {
 						continue;
 					}
