@@ -91,7 +91,11 @@ namespace DevExpress.Design.Tests
                 Assert.Equal(new[] { typeof(AppearanceObject) }, mainAppearance);
                 Assert.Equal(new[] { "Appearance" }, appearances);
                 Assert.Same(separator.Appearance, shown);
+                // An unset property whose name holds "Appearance" is not walked as the control again.
+                Assert.Equal(new[] { "Appearance" }, AppearancesCollection.PopulateFrom(new NamedSeparator()).AppearanceNames);
             }
         }
+
+        public class NamedSeparator : SeparatorControl { public string AppearanceName { get; set; } }
     }
 }

@@ -219,7 +219,9 @@ namespace DevExpress.Utils.Design {
                         || depthLevel > 0) {
                         // depthLevel drops by one per level, so the default of 2 explores two
                         // plain levels below the root besides appearance paths.
-                        List<AppearanceInfo> apps = RetrieveAppearances(root, GetPropertyValue(pd, @object), depthLevel - 1, newPath);
+                        object value = GetPropertyValue(pd, @object);
+                        if (value == null) continue;
+                        List<AppearanceInfo> apps = RetrieveAppearances(root, value, depthLevel - 1, newPath);
                         foreach (var item in apps) AddAppearanceInfo(item, appearances);
                     }
                 }
