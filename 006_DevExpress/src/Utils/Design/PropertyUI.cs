@@ -320,11 +320,11 @@ namespace DevExpress.Utils.Design {
 			if(value == null) return;
 			int imageCount = DevExpress.Utils.ImageCollection.GetImageListImageCount(value);
 			// The empty key stands for no image and shows image index -1. Each item's value is the
-			// loop index i, not the key string.
+			// key string, and its image is the loop index i.
 			imageCombo.Properties.Items.Add(new ImageComboBoxItem("(none)", string.Empty, -1));
 			for(int i = 0; i < imageCount; i++) {
 				string text = DevExpress.Utils.ImageCollection.GetImageCollectionImageKey(value, i);
-				imageCombo.Properties.Items.Add(new ImageComboBoxItem(text, i));
+				imageCombo.Properties.Items.Add(new ImageComboBoxItem(text, text, i));
 			}
 		}
 		void UpdateObjectSelectionEditor(BaseEdit edit) {
