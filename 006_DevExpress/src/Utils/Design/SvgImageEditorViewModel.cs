@@ -377,7 +377,7 @@ namespace DevExpress.Utils.Design {
             value = null;
             try {
                 value = GetValueFromFile(filePath);
-                return true;
+                return value != null;
             } catch(Exception e) {
                 if(filePath.EndsWith(".svg") && ProjectUtilities.IsCriticalException(e) && !(e is OutOfMemoryException))
                     throw;
@@ -430,7 +430,8 @@ namespace DevExpress.Utils.Design {
             // If the item is not in the existing entries, for example a newly imported file, an
             // empty key is passed on.
             string keyName = string.Empty;
-            string resxPath = ResXFilePathsCore[resFile];
+            string resxPath;
+            ResXFilePathsCore.TryGetValue(resFile, out resxPath);
             DeliveredResourceInfoWithType resInfo;
             if((resxPath != null) && ExistingResourcesCore.ContainsKey(resxPath) && ExistingResourcesCore[resxPath].TryGetValue(resName, out resInfo))
                 keyName = resInfo.ValidIdentifier;
