@@ -23,7 +23,7 @@ namespace DevExpress.Utils.Design {
         /// </summary>
         public void Populate() {
             if (this.Items.Count != 0) {
-                this.Items.Clear();
+                this.Clear();
             }
             this.PopulateCore();
         }
