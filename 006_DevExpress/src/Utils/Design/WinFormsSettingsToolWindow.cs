@@ -85,7 +85,7 @@ namespace DevExpress.Utils.Design {
             /// solution are ignored.
             /// </summary>
             void OnProjectRemoved(IProject project) {
-                if(project.Unwrap() == this.project)
+                if(project.Unwrap() == this.project.Unwrap())
                     toolWindow?.CloseFrame();
             }
             void OnSolutionClosing() {
