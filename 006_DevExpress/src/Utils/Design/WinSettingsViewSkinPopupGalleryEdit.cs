@@ -92,7 +92,7 @@ namespace DevExpress.Utils.Design {
 		}
 		GalleryItem FindOriginalGalleryItemCore(Predicate<WinSettingsViewSkinGalleryItem> findPredicate) {
 			foreach(GalleryItemGroup gr in Properties.Gallery.Groups) {
-				foreach(WinSettingsViewSkinGalleryItem item in gr.Items) {
+				foreach(WinSettingsViewSkinGalleryItem item in gr.Items.OfType<WinSettingsViewSkinGalleryItem>()) {
 					if(findPredicate(item)) return item;
 				}
 			}
@@ -121,7 +121,7 @@ namespace DevExpress.Utils.Design {
 				var checkedItem = OwnerGalleryEdit.CheckedItems.OfType<WinSettingsViewSkinGalleryItem>().SingleOrDefault();
 				if(checkedItem == null) return;
 				foreach(GalleryItemGroup gr in GalleryControl.Gallery.Groups) {
-					foreach(WinSettingsViewSkinGalleryItem item in gr.Items) {
+					foreach(WinSettingsViewSkinGalleryItem item in gr.Items.OfType<WinSettingsViewSkinGalleryItem>()) {
 						item.Checked = WinSettingsViewSkinGalleryItem.Match(checkedItem, item);
 					}
 				}
