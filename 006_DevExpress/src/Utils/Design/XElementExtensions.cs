@@ -46,7 +46,7 @@ namespace DevExpress.Utils.Design {
 		}
 		public static XAttribute GetAttribute(this XElement @this, String xName) {
 			if (@this == null) return null;
-			return @this.Attribute(@this.GetRootNamespace() + xName);
+			return @this.Attribute(xName);
 		}
 		/// <summary>
 		/// There is no null guard here, but GetAttribute returns null for a null element, so the
