@@ -18,6 +18,7 @@ namespace DevExpress.Design.Tests.Model
     public class CustomerViewModel { }
     public class OrderDocument : UserControl { }
     public sealed class SealedDocument : UserControl { }
+    public abstract class DraftDocument : UserControl { }
     public class MainWindow : Form { }
     public class ReportWindow : Form { }
     class PlainMaskManager : DevExpress.Data.Mask.MaskManager { }
@@ -174,11 +175,11 @@ namespace DevExpress.Design.Tests
                 var document = (DevExpress.XtraBars.Docking2010.Views.BaseDocument)host.Add(typeof(DevExpress.XtraBars.Docking2010.Views.BaseDocument));
                 var context = host.Context(document, "ControlType");
 
-                Assert.Equal(new[] { "(none)", "OrderDocument" }, Values(context));
+                Assert.Equal(new[] { "(none)", "OrderDocument", "SealedDocument" }, Values(context));
                 document.Manager = new DevExpress.XtraBars.Docking2010.Views.DocumentManager { MdiParent = new Form() };
                 Assert.Contains("ReportWindow", Values(context));
                 Assert.Equal(typeof(Model.ReportWindow), FromText(context, "ReportWindow"));
-                Assert.ThrowsAny<NotSupportedException>(() => FromText(context, "SealedDocument"));
+                Assert.ThrowsAny<NotSupportedException>(() => FromText(context, "DraftDocument"));
             }
         }
 

@@ -22,8 +22,8 @@ namespace DevExpress.XtraBars.Design {
 		/// </summary>
 		public DocumentControlTypeConverter() : base(new Type[0]) { }
 		protected bool IsValidType(Type type, string rootTypeName, string projectAssemblyName, bool mdiMode) {
-			// Sealed types and open generic types are never offered.
-			if(type == null || type.IsSealed || type.ContainsGenericParameters)
+			// Abstract types and open generic types are never offered.
+			if(type == null || type.IsAbstract || type.ContainsGenericParameters)
 				return false;
 			// With no known project assembly this filter is skipped and every assembly's types
 			// pass.
