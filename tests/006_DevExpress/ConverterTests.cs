@@ -21,8 +21,8 @@ namespace DevExpress.Design.Tests.Model
     public abstract class DraftDocument : UserControl { }
     public class MainWindow : Form { }
     public class ReportWindow : Form { }
-    class PlainMaskManager : DevExpress.Data.Mask.MaskManager { }
-    class SignedMaskManager : DevExpress.Data.Mask.MaskManager { public SignedMaskManager() { } public SignedMaskManager(bool signed) { } }
+    public class PlainMaskManager : DevExpress.Data.Mask.MaskManager { }
+    public class SignedMaskManager : DevExpress.Data.Mask.MaskManager { public SignedMaskManager() { } public SignedMaskManager(bool signed) { } }
 }
 
 namespace DevExpress.Design.Tests

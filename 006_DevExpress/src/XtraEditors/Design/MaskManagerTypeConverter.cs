@@ -87,7 +87,7 @@ namespace DevExpress.XtraEditors.Design {
             try {
                 string rootNamespace = ViewModelSourceObjectTypeConverter.GetRootNamespace(context);
                 foreach(var type in ViewModelSourceObjectTypeConverter.GetAllTypes(context, null)) {
-                    if(type == null || type.IsPublic)
+                    if(type == null || !type.IsPublic)
                         continue;
                     if(typeof(MaskManager).IsAssignableFrom(type)) {
                         if(registeredTypes.Add(type))
