@@ -299,7 +299,7 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
 		/// </summary>
 		IWindow FindDesignerWindow() {
 			foreach(IWindow window in dte.Windows) {
-				if(closingWindow != null && (object)window.Object == (object)closingWindow.Object) continue;
+				if(closingWindow != null && window.Object == closingWindow.Object) continue;
 				var host = window.GetDesignerHost();
 				if(host != null && host.RootComponent is Control) {
 					return window;
