@@ -391,9 +391,9 @@ Partial Public Class frmFileExplorer
                     End If
 
 
-                    ' Location type 0 opens the file in place, so the menu item is captioned Open
-                    ' rather than Download.
-                    If mLocationType = 0 Then
+                    ' The shared server folder opens the file in place, so the menu item is captioned
+                    ' Open rather than Download.
+                    If mLocationType = DAL.FileLocations.FileLocationTypes.SharedServerFolder Then
                         cmdDownload.Caption = "Open file ..."
                     Else
                         cmdDownload.Caption = "Download file ..."
