@@ -209,11 +209,11 @@ Partial Public Class frmFileExplorer
 
             Else
                 If Not DBNull.Value.Equals(ldr.Item("FullSourceFile")) AndAlso ldr.Item("FullSourceFile").ToString.Length > 0 Then
-                    Dim extension As String = ldr.Item("FullSourceFile").ToString
-                    If IO.File.Exists(extension) Then
-                        Process.Start(extension)
+                    Dim sourceFile As String = ldr.Item("FullSourceFile").ToString
+                    If IO.File.Exists(sourceFile) Then
+                        Process.Start(sourceFile)
                     Else
-                        DevExpress.XtraEditors.XtraMessageBox.Show("The file no longer exists in the specified location!" & vbCrLf & extension, "Invalid", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        DevExpress.XtraEditors.XtraMessageBox.Show("The file no longer exists in the specified location!" & vbCrLf & sourceFile, "Invalid", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
                     End If
                 End If
