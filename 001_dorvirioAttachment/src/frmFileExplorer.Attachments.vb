@@ -196,7 +196,7 @@ Partial Public Class frmFileExplorer
                         Try
                             dblSize = Utils.SizeInKB(strSave)
                             ldr.Item("SizeInKB") = dblSize
-                            DAL.FileAttachmentExtended.UpdateFileSize(CLng(ldr.Item("FileAttachmentId")), dblSize, CInt(DAL.FileAttachment.g_UserID))
+                            DAL.FileAttachmentExtended.UpdateFileSize(CLng(ldr.Item("FileAttachmentId")), dblSize, DAL.FileAttachment.g_UserID)
                         Catch ex As Exception
                             If writeLog IsNot Nothing Then writeLog(ex)
                         End Try
@@ -516,7 +516,7 @@ Partial Public Class frmFileExplorer
                     ' Rows without a stored attachment are marked archived in the grid only.
                     If ldr.Item("FileAttachmentId") > 0 Then
 
-                        DAL.FileAttachmentExtended.archiveFile(CLng(ldr.Item("FileAttachmentId")), True, CInt(DAL.FileAttachment.g_UserID))
+                        DAL.FileAttachmentExtended.archiveFile(CLng(ldr.Item("FileAttachmentId")), True, DAL.FileAttachment.g_UserID)
 
                     End If
                     ldr.Item("isArchive") = True
@@ -552,7 +552,7 @@ Partial Public Class frmFileExplorer
                     NotArchivedFlag = (Not DBNull.Value.Equals(ldr.Item("isArchive")) AndAlso Not ldr.Item("isArchive"))
                     If NotArchivedFlag Then Continue For
                     If ldr.Item("FileAttachmentId") > 0 Then
-                        DAL.FileAttachmentExtended.archiveFile(CLng(ldr.Item("FileAttachmentId")), False, CInt(DAL.FileAttachment.g_UserID))
+                        DAL.FileAttachmentExtended.archiveFile(CLng(ldr.Item("FileAttachmentId")), False, DAL.FileAttachment.g_UserID)
 
                     End If
                     ldr.Item("isArchive") = False
@@ -585,7 +585,7 @@ Partial Public Class frmFileExplorer
                 Dim ldr As DataRow = vwAttachments.GetDataRow(iRow)
                 If ldr IsNot Nothing Then
                     If ldr.Item("FileAttachmentId") > 0 Then
-                        DAL.FileAttachmentExtended.updateViewable(CLng(ldr.Item("FileAttachmentId")), True, CInt(DAL.FileAttachment.g_UserID))
+                        DAL.FileAttachmentExtended.updateViewable(CLng(ldr.Item("FileAttachmentId")), True, DAL.FileAttachment.g_UserID)
                     End If
                     ldr.Item("isViewable") = True
                 End If
