@@ -1003,18 +1003,17 @@ Public Class ctrFileAttachment
                             fileName = Path.GetFileName(dr("FullSourceFile"))
                             Try
                                 Dim isSignable As Boolean = False
-                                ' impact carries isViewable into the save call; DBNull counts as
-                                ' False for all three flags.
-                                Dim impact As Boolean = False
+                                ' DBNull counts as False for all three flags.
+                                Dim isViewable As Boolean = False
                                 Dim addToInvoice As Boolean = False
                                 If Not DBNull.Value.Equals(dr("AddToInvoice")) Then addToInvoice = dr("AddToInvoice")
                                 If Not DBNull.Value.Equals(dr("isSignable")) Then isSignable = dr("isSignable")
-                                If Not DBNull.Value.Equals(dr("isViewable")) Then impact = dr("isViewable")
+                                If Not DBNull.Value.Equals(dr("isViewable")) Then isViewable = dr("isViewable")
                                 Dim newFileName As String = dr("FullSourceFile").ToString()
                                 Dim sSize As Decimal = Utils.SizeInKB(newFileName)
                                 ' Appending "" turns a DBNull description into an empty string.
                                 ' The stored documentType is always NA here.
-                                fileAttachmentId = DAL.FileAttachment.save_FileAttachment(fileAttachmentId, m_SourceType, SourceID, fileName, dr("Description") & "", DAL.FileAttachment.g_UserID, impact, DAL.DocumentType.NA, addToInvoice, isSignable, sSize)
+                                fileAttachmentId = DAL.FileAttachment.save_FileAttachment(fileAttachmentId, m_SourceType, SourceID, fileName, dr("Description") & "", DAL.FileAttachment.g_UserID, isViewable, DAL.DocumentType.NA, addToInvoice, isSignable, sSize)
                                 If fileAttachmentId > 0 Then
                                     dr("FileAttachmentId") = fileAttachmentId
                                     dr.AcceptChanges()
