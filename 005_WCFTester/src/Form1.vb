@@ -88,9 +88,9 @@ Public Class Form1
             ' which opens the channel.
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
-            Dim myBool As String = remoteServiceClient.AH_SendJobDetails(1001377)
+            Dim str As String = remoteServiceClient.AH_SendJobDetails(1001377)
 
-            MessageBox.Show(myBool.ToString)
+            MessageBox.Show(str.ToString)
         Catch ex As Exception
 
         End Try
@@ -103,17 +103,17 @@ Public Class Form1
             Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
-            Dim myBool As Byte() = remoteServiceClient.QR_GetAssetInformation(37)
+            Dim data As Byte() = remoteServiceClient.QR_GetAssetInformation(37)
 
-            If myBool IsNot Nothing Then
-                Dim resultsDS As DataSet = DecompressQueryData(myBool)
+            If data IsNot Nothing Then
+                Dim resultsDS As DataSet = DecompressQueryData(data)
                 If Not resultsDS Is Nothing Then
 
                 End If
 
             End If
 
-            MessageBox.Show(myBool.ToString)
+            MessageBox.Show(data.ToString)
 
 
         Catch ex As Exception
@@ -154,10 +154,10 @@ Public Class Form1
             Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
-            Dim myBool As Byte() = remoteServiceClient.GetServiceSchedule(1234)
+            Dim data As Byte() = remoteServiceClient.GetServiceSchedule(1234)
 
-            If myBool IsNot Nothing Then
-                Dim resultsDS As DataSet = DecompressQueryData(myBool)
+            If data IsNot Nothing Then
+                Dim resultsDS As DataSet = DecompressQueryData(data)
                 If Not resultsDS Is Nothing Then
 
 
@@ -165,7 +165,7 @@ Public Class Form1
 
             End If
 
-            MessageBox.Show(myBool.ToString)
+            MessageBox.Show(data.ToString)
 
 
         Catch ex As Exception
