@@ -57,7 +57,7 @@ Public Class ctlAssetPortfolioExpiring
                     ' each item must begin with a two-digit month.
                     If IsNumeric(comboMonth.Text.Substring(0, 2)) Then
                         Dim intYear As Integer = CInt(spinYear.Text)
-                        Dim intMonth As Integer = CInt(CInt(comboMonth.Text.Substring(0, 2)))
+                        Dim intMonth As Integer = CInt(comboMonth.Text.Substring(0, 2))
                         ' Both ends of the range are day 1 of the chosen month, e.g. month 3
                         ' becomes the 1st of March.
                         fDate = New DateTime(intYear, intMonth, 1)
@@ -81,7 +81,7 @@ Public Class ctlAssetPortfolioExpiring
                 If cboToMonth.Text.Length > 0 Then
                     If IsNumeric(cboToMonth.Text.Substring(0, 2)) Then
                         Dim intYear As Integer = CInt(spToYear.Text)
-                        Dim intMonth As Integer = CInt(CInt(cboToMonth.Text.Substring(0, 2)))
+                        Dim intMonth As Integer = CInt(cboToMonth.Text.Substring(0, 2))
                         tDate = New DateTime(intYear, intMonth, 1)
                     Else
                         errorProvider.SetError(cboToMonth, "System error getting month value.")

@@ -53,7 +53,7 @@ Public Class ctlAssetPortfolioItemsMatrix
             'Get all the selected suppliers for this item
             For Each Item As DevExpress.XtraEditors.Controls.CheckedListBoxItem In cboSupplier.Properties.GetItems()
                 ' Only Unchecked (0) is skipped, so an indeterminate item counts as selected.
-                If Item.CheckState = 0 Then
+                If Item.CheckState = CheckState.Unchecked Then
                     Continue For
                 End If
 
@@ -66,7 +66,7 @@ Public Class ctlAssetPortfolioItemsMatrix
             'Get the selected asset types
             For Each Item As DevExpress.XtraEditors.Controls.CheckedListBoxItem In cboAssetTypes.Properties.GetItems()
                 'If item is not checked then continue on to the next item
-                If Item.CheckState = 0 Then
+                If Item.CheckState = CheckState.Unchecked Then
                     Continue For
                 End If
 
