@@ -331,8 +331,7 @@ Partial Public Class Data : Implements IService1
     End Function
 
     Public Function PO_UpdateJobForAssetOperator(JobID As Integer, SupplierMachineID As Integer, SupplierContactID As Integer) As Boolean Implements IService1.PO_UpdateJobForAssetOperator
-        Dim ds As Boolean = DAL.webExtended.UpdateJobForAssetOperator(JobID, SupplierMachineID, SupplierContactID)
-        Return ds
+        Return DAL.webExtended.UpdateJobForAssetOperator(JobID, SupplierMachineID, SupplierContactID)
     End Function
 
     Public Function PO_GetCustomerContacts(CustomerID As Integer) As Byte() Implements IService1.PO_GetCustomerContacts
@@ -543,14 +542,13 @@ Partial Public Class Data : Implements IService1
     Function AH_ExtendJob(BookingiD As Integer, DateFrom As String, DateTo As String) As Boolean Implements IService1.AH_ExtendJob
         Try
             m_log.Info("AH_ExtendJob :: BOOKING ID :: " & CStr(BookingiD))
-            m_log.Info("AH_ExtendJob :: FROM :: " & CStr(DateFrom))
-            m_log.Info("AH_ExtendJob :: TO :: " & CStr(DateTo))
+            m_log.Info("AH_ExtendJob :: FROM :: " & DateFrom)
+            m_log.Info("AH_ExtendJob :: TO :: " & DateTo)
             DateFrom = Date.ParseExact(DateFrom, "d/M/yyyy", System.Globalization.CultureInfo.InvariantCulture).ToString("d/M/yyyy")
             DateTo = Date.ParseExact(DateTo, "d/M/yyyy", System.Globalization.CultureInfo.InvariantCulture).ToString("d/M/yyyy")
             Dim extendedDates As Date() = Enumerable.Range(0, (CDate(DateTo) - CDate(DateFrom)).Days + 1).Select(Function(day) CDate(DateFrom).AddDays(day)).ToArray()
             DAL.BookingExtended.ExtendJob(DAL.Booking.SelectBooking(BookingiD), extendedDates, True)
-            Dim result As Boolean = True
-            Return result
+            Return True
         Catch ex As Exception
             m_log.Error("AH_ExtendJob :: ", ex)
             Return False
