@@ -66,7 +66,7 @@ Partial Public Class PortfolioForm
 
 			' Source 0 is handled as the operator portfolio. Any value not matched here leaves the
 			' list as Nothing, so only the placeholder item is offered.
-			If mPortfolioSource = 0 Then
+			If mPortfolioSource = PortfolioSource.OperatorPortfolio Then
 				tPortfolioTypes = PortfolioType.SelectAllAsListPortfolioType_Operator
 			ElseIf mPortfolioSource = PortfolioSource.AssetPortfolio Then
 				tPortfolioTypes = PortfolioType.SelectAllAsListPortfolioType_Asset()
@@ -114,7 +114,7 @@ Partial Public Class PortfolioForm
 			End If
 			errorProvider.SetError(txtName, String.Empty)
 
-			If mPortfolioSource = 0 AndAlso cboOperator.EditValue Is Nothing Then
+			If mPortfolioSource = PortfolioSource.OperatorPortfolio AndAlso cboOperator.EditValue Is Nothing Then
 				errorProvider.SetError(cboOperator, "Please select an operator")
 				cboOperator.Focus()
 				Return False
@@ -169,7 +169,7 @@ Partial Public Class PortfolioForm
 
 			' Only the owner ID matching the source is set; the other three stay 0. For a source
 			' outside these four, all four IDs are passed as 0.
-			If mPortfolioSource = 0 Then
+			If mPortfolioSource = PortfolioSource.OperatorPortfolio Then
 
 				tOperatorID = cboOperator.EditValue
 				tSupplierID = 0
@@ -292,7 +292,7 @@ Partial Public Class PortfolioForm
 				Dim tMachineID As Long = 0
 				Dim tCustomerID As Long = 0
 
-				If mPortfolioSource = 0 Then
+				If mPortfolioSource = PortfolioSource.OperatorPortfolio Then
 					tOperatorID = cboOperator.EditValue
 					tSupplierID = 0
 					tMachineID = 0
@@ -484,7 +484,7 @@ Partial Public Class PortfolioForm
 	End Sub
 
 	Private Sub loadComboxBox()
-		If mPortfolioSource = 0 Then
+		If mPortfolioSource = PortfolioSource.OperatorPortfolio Then
 
 			Dim tTable As DataTable = OperatorPortfolioExtended.Compliance_GetList(m_SupplierID, m_operatorPortfolioID, "operator_list")
 
