@@ -270,27 +270,27 @@ Public Class MyMessage
 
                 Dim supContact As Braletix.Library.DAL.SupplierContact = Braletix.Library.DAL.SupplierContact.SelectSupplierContact(CInt(SupplierContactID))
                 If (Not supContact Is Nothing) Then
-                    If (supContact.Preference = 0) Then
+                    If (supContact.Preference = DAL.OperatorComunicationPreference.SMSOnly) Then
 
                         sendPushAsSMS = True
                         sendPushAsPush = False
 
-                    ElseIf (supContact.Preference = 1) Then
+                    ElseIf (supContact.Preference = DAL.OperatorComunicationPreference.PUSHNotificationOnly) Then
 
                         sendPushAsSMS = False
                         sendPushAsPush = True
 
-                    ElseIf (supContact.Preference = 2) Then
+                    ElseIf (supContact.Preference = DAL.OperatorComunicationPreference.SMSAndPush) Then
 
                         sendPushAsSMS = True
                         sendPushAsPush = True
 
-                    ElseIf (supContact.Preference = 3) Then
+                    ElseIf (supContact.Preference = DAL.OperatorComunicationPreference.EmailOnly) Then
                         supplierEmail = supContact.ContactEmail
                         sendPushAsSMS = False
                         sendPushAsPush = False
                         isEmail = True
-                    ElseIf (supContact.Preference = 4) Then   'push messages and email
+                    ElseIf (supContact.Preference = DAL.OperatorComunicationPreference.PUSHAndEmail) Then   'push messages and email
                         sendPushAsSMS = False
                         sendPushAsPush = True
 
@@ -411,12 +411,12 @@ Public Class MyMessage
 
                 Dim supContact As Braletix.Library.DAL.SupplierContact = Braletix.Library.DAL.SupplierContact.SelectSupplierContact(CInt(SupplierContactID))
                 If (Not supContact Is Nothing) Then
-                    If (supContact.Preference = 0) Then
+                    If (supContact.Preference = DAL.OperatorComunicationPreference.SMSOnly) Then
 
                         sendPushAsSMS = True
                         sendPushAsPush = False
 
-                    ElseIf (supContact.Preference = 1) Then
+                    ElseIf (supContact.Preference = DAL.OperatorComunicationPreference.PUSHNotificationOnly) Then
 
                         sendPushAsSMS = False
                         sendPushAsPush = True
