@@ -8,12 +8,12 @@ Public Class rptPreStart
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        Dim sbltolls As Boolean
+        Dim isShowToll As Boolean
         Try
             ' With no docket rows, both flags keep their False default, so tolls and the internal
             ' job number stay hidden.
             If data.Tables.Item(0).Rows.Count > 0 Then
-                sbltolls = data.Tables.Item(0).Rows.Item(0)("isShowToll")
+                isShowToll = data.Tables.Item(0).Rows.Item(0)("isShowToll")
             End If
             Dim ShowInternalJobNumber As Boolean
             If data.Tables.Item(0).Rows.Count > 0 Then
@@ -23,7 +23,7 @@ Public Class rptPreStart
 
             ' The flags reach the sub-report only through its constructor, so they must be read
             ' first.
-            Dim prestartsub As New rptPreStart_Sub1(signature, sbltolls, ShowInternalJobNumber)
+            Dim prestartsub As New rptPreStart_Sub1(signature, isShowToll, ShowInternalJobNumber)
             prestartsub.DataSource = data
 
             ' An empty table hides its matching section.
