@@ -110,27 +110,27 @@ Public Class GEOUtils
         If polyline Is Nothing OrElse polyline = "" Then
             Return Nothing
         End If
-        Dim ress As Char() = polyline.ToCharArray()
+        Dim polylineChars As Char() = polyline.ToCharArray()
 
-        Dim currentPosition As New List(Of GEOLocation)()
+        Dim points As New List(Of GEOLocation)()
         Dim Lat = 0
         Dim Lng = 0
         Dim shift As Integer
         Dim [next] As Integer
         Dim b As Integer
-        Dim result As Integer = 0
-        While result < ress.Length
+        Dim index As Integer = 0
+        While index < polylineChars.Length
             [next] = 0
             shift = 0
 
             Do
-                result += 1
-                b = AscW(ress(result - 1)) - 63
+                index += 1
+                b = AscW(polylineChars(index - 1)) - 63
                 [next] = [next] Or ((b And &H1F) << shift)
                 shift += 5
-            Loop While b >= 32 AndAlso result < ress.Length
+            Loop While b >= 32 AndAlso index < polylineChars.Length
 
-            If result >= ress.Length Then
+            If index >= polylineChars.Length Then
                 Exit While
             End If
             Lat = Lat + (If(([next] And 1) = 1, Not ([next] >> 1), [next] >> 1))
@@ -138,26 +138,26 @@ Public Class GEOUtils
             shift = 0
 
             Do
-                result += 1
-                b = AscW(ress(result - 1)) - 63
+                index += 1
+                b = AscW(polylineChars(index - 1)) - 63
                 [next] = [next] Or ((b And &H1F) << shift)
                 shift += 5
-            Loop While b >= 32 AndAlso result < ress.Length
+            Loop While b >= 32 AndAlso index < polylineChars.Length
 
-            If result >= ress.Length AndAlso b >= 32 Then
+            If index >= polylineChars.Length AndAlso b >= 32 Then
                 Exit While
             End If
             Lng = Lng + (If(([next] And 1) = 1, Not ([next] >> 1), [next] >> 1))
 
             Dim latitude As Double = Convert.ToDouble(Lat) / 100000R
             Dim longitude As Double = Convert.ToDouble(Lng) / 100000R
-            Dim tem = New GEOLocation()
-            tem.Lat = latitude
-            tem.Lng = longitude
-            currentPosition.Add(tem)
+            Dim point = New GEOLocation()
+            point.Lat = latitude
+            point.Lng = longitude
+            points.Add(point)
         End While
 
-        Return currentPosition
+        Return points
     End Function
 
 End Class
