@@ -418,7 +418,7 @@ Public Class ctrSupplierRateMatrix
                                                 End If
 
                                                 Dim machNode As TreeListNode = treeSupplierRatesMatrix.AppendNode(New Object() {supplierID, supplierMachineID, -1, "Asset #:" & row1("AssetID"), String.Empty, String.Empty, String.Empty, String.Empty}, supplierRateRootNode)
-                                                Dim asset As String = ""
+                                                Dim unit As String = ""
 
                                                 For Each SupplierRate As DAL.SupplierRates In newSupplierRates
                                                     ' -1 is the "-- View All --" item added in
@@ -431,20 +431,20 @@ Public Class ctrSupplierRateMatrix
                                                         Else
                                                             rateTypeName = String.Empty
                                                         End If
-                                                        asset = ""
+                                                        unit = ""
                                                         ' The unit suffix comes from the rate type name.
                                                         ' UnitsIncluded 8 on an hourly type shows "8 hrs", 1
                                                         ' shows "1 hr", and 0 or less shows nothing.
                                                         If rateTypeName.ToLower.Contains("hourly") Then
-                                                            asset = "hr"
+                                                            unit = "hr"
                                                         ElseIf rateTypeName.ToLower.Contains("daily") Then
-                                                            asset = "day"
+                                                            unit = "day"
                                                         End If
                                                         If SupplierRate.UnitsIncluded > 0 Then
                                                             If SupplierRate.UnitsIncluded > 1 Then
-                                                                UnitsDisplay = String.Format("{0:#,##0.##} {1}", SupplierRate.UnitsIncluded, IIf(asset.Length > 0, asset & "s", ""))
+                                                                UnitsDisplay = String.Format("{0:#,##0.##} {1}", SupplierRate.UnitsIncluded, IIf(unit.Length > 0, unit & "s", ""))
                                                             Else
-                                                                UnitsDisplay = String.Format("{0:#,##0.##} {1}", SupplierRate.UnitsIncluded, asset)
+                                                                UnitsDisplay = String.Format("{0:#,##0.##} {1}", SupplierRate.UnitsIncluded, unit)
                                                             End If
                                                         Else
                                                             UnitsDisplay = ""
