@@ -20,7 +20,7 @@ Public Class GlobalApp
     ''' Fixed once at type initialisation from the startup folder. It ends with a separator so
     ''' XmlConnectionFileName can be appended directly.
     ''' </summary>
-    Private Shared _xmlConnectionFilePath As String = Application.StartupPath.ToString + Path.DirectorySeparatorChar + "AppConfigFiles" + Path.DirectorySeparatorChar
+    Private Shared _xmlConnectionFilePath As String = Application.StartupPath + Path.DirectorySeparatorChar + "AppConfigFiles" + Path.DirectorySeparatorChar
     Private Shared _xmlConnectionFileName As String = "ConfigFile.xml"
     Private Shared _xmlUserSettingsElementName As String = "UserSettings"
     Private Shared _xmlApplicationSettingsElementName As String = "ApplicationSettings"
