@@ -237,7 +237,7 @@ Public Class FilterInfo
                     ' and "J12" gives "Internal Job Number Contains 'J12'".
                     Dim searchType As String = ""
                     If FilterByText IsNot Nothing Then
-                        searchType = GetEnumDescription(CType(FilterByText.searchOption, [Enum]))
+                        searchType = GetEnumDescription(FilterByText.searchOption)
                     End If
                     Dim filterTypeDesc = GetEnumDescription(Me.FilterType)
                     If FilterByText Is Nothing Then

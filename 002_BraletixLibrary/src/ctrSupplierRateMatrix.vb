@@ -252,7 +252,7 @@ Public Class ctrSupplierRateMatrix
             If booking.RateTypeID > 0 Then
                 cboOverWriteRateType.EditValue = booking.RateTypeID
             End If
-            spOverwriteRate.Value = CType(booking.OverrideSupplierRate, Decimal)
+            spOverwriteRate.Value = booking.OverrideSupplierRate
             spOverwriteRate.Properties.ReadOnly = False
         Else
             cboOverWriteRateType.Properties.ReadOnly = True
