@@ -27,7 +27,7 @@ namespace DevExpress.Design.Tests.Model
 
 namespace DevExpress.Design.Tests
 {
-    /// <summary>Job 5: the type converters of the run-time classes, found through TypeDescriptor and handed the
+    /// <summary>The type converters of the run-time classes, found through TypeDescriptor and handed the
     /// property grid's context by the example host.</summary>
     public class ConverterTests
     {

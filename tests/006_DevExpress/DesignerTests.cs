@@ -19,7 +19,7 @@ using Xunit;
 
 namespace DevExpress.Design.Tests
 {
-    /// <summary>Issue 17, job 1: the designers of the components and panels created on the design surface.</summary>
+    /// <summary>The designers of the components and panels created on the design surface.</summary>
     public class DesignerTests
     {
         [Fact]

@@ -15,7 +15,7 @@ using Xunit;
 
 namespace DevExpress.Design.Tests
 {
-    /// <summary>Issue 16, jobs 1, 2 and 7: image collections, the image of a property, the SVG image box.</summary>
+    /// <summary>Image collections, the image of a property, the SVG image box.</summary>
     public class ImageEditorTests : IDisposable
     {
         readonly string folder = Path.Combine(Path.GetTempPath(), "ImageEditorTests" + Guid.NewGuid().ToString("N"));

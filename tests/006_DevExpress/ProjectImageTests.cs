@@ -22,7 +22,7 @@ using IDE = DevExpress.VisualStudioInterop.Base.VisualStudioInterop;
 namespace DevExpress.Design.Tests
 {
     /// <summary>
-    /// Issue 16 job 6: the images of the IDE's project (a folder of images with a .resx and a referenced image library)
+    /// The images of the IDE's project (a folder of images with a .resx and a referenced image library)
     /// through the image picker and the image collections' "From Referenced Assemblies..." and "From Project Resources...".
     /// </summary>
     public class ProjectImageTests : IDisposable

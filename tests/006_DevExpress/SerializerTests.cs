@@ -13,7 +13,7 @@ using Xunit;
 
 namespace DevExpress.Design.Tests
 {
-    /// <summary>Job 6: components written as CodeDom statements through the serializers their [DesignerSerializer]
+    /// <summary>Components written as CodeDom statements through the serializers their [DesignerSerializer]
     /// attributes name, as the example host's serialization manager finds them.</summary>
     public class SerializerTests
     {

@@ -15,7 +15,7 @@ using Xunit;
 
 namespace DevExpress.Design.Tests
 {
-    /// <summary>Issue 17, job 2: the TablePanel and StackPanel designers, their smart tags, menus and hit tests.</summary>
+    /// <summary>The TablePanel and StackPanel designers, their smart tags, menus and hit tests.</summary>
     public class TablePanelTests
     {
         [Fact]
