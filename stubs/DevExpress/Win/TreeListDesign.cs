@@ -247,8 +247,7 @@ namespace DevExpress.XtraTreeList
         object Field(object record, string name) => string.IsNullOrEmpty(name) ? null : RepositoryItemLookUpEditBase.Field(record, name);
         TreeListNode MakeNode(object record, Func<TreeListColumn, object> value)
         {
-            var node = new TreeListNode(this, Columns.Cast<TreeListColumn>().Select(value).ToArray()) { Record = record };
-            return node;
+            return new TreeListNode(this, Columns.Cast<TreeListColumn>().Select(value).ToArray()) { Record = record };
         }
         void BuildBound(IList list)
         {

@@ -257,8 +257,7 @@ namespace DevExpress.Utils.Menu
         protected virtual void OnClick() => Click?.Invoke(this, EventArgs.Empty);
         internal virtual ToolStripItem ToToolStripItem()
         {
-            var t = new ToolStripMenuItem(Caption, Image ?? ImageOptions.GetImage((DevExpress.Utils.Design.ISvgPaletteProvider)null), (s, e) => PerformClick()) { Enabled = Enabled, Visible = Visible, Tag = Tag };
-            return t;
+            return new ToolStripMenuItem(Caption, Image ?? ImageOptions.GetImage((DevExpress.Utils.Design.ISvgPaletteProvider)null), (s, e) => PerformClick()) { Enabled = Enabled, Visible = Visible, Tag = Tag };
         }
     }
     public partial class DXMenuCheckItem : DXMenuItem
