@@ -1,6 +1,6 @@
 ''' <summary>
 ''' A folder for one test: the SQL Server stand-in's catalog (one DataSet XML file per procedure
-''' and mode, see PLAN.md) and, inside it, the shared attachment folder.
+''' and mode, see README) and, inside it, the shared attachment folder.
 ''' </summary>
 Friend Class AttachmentStandIn
     Inherits StandInDatabase

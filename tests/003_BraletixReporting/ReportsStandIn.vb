@@ -4,7 +4,7 @@ Imports Braletix.Reporting
 
 ''' <summary>
 ''' A SQL Server stand-in folder for one test (one DataSet XML file per procedure and mode, see
-''' PLAN.md), reached the way the program's start reaches its database, and a Reports Centre shown
+''' README), reached the way the program's start reaches its database, and a Reports Centre shown
 ''' on it. A modal dialog that a step opens is closed and its text kept, so a test fails on it
 ''' instead of waiting.
 ''' </summary>

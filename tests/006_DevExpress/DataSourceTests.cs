@@ -177,7 +177,7 @@ namespace DevExpress.Design.Tests
         public void AConnectionStringAddedToAProjectWithoutSettingsMakesItsAppsettingsJson()
         {
             // Reading and writing the JSON goes through Newtonsoft.Json by reflection, whose enum-typed members Mono
-            // will not bind to 006's own enums (README): here, the project side of the job.
+            // will not bind to 006's own enums (README): here, the project side of adding a connection string.
             string folder = ProjectImageTests.NewProject(resx: false);
             var project = Ide.OpenFolder(folder);
             try
