@@ -58,10 +58,10 @@ namespace DevExpress.Utils
         DpiProvider()
         {
             try { using (var g = Graphics.FromHwnd(IntPtr.Zero)) Dpi = g.DpiX; }
-            catch (Exception e) when (e is ArgumentException || e is ExternalException || e is OutOfMemoryException) { Dpi = 96; }
+            catch (Exception e) when (e is ArgumentException || e is ExternalException || e is OutOfMemoryException) { Dpi = DPIAwareInvariants.DefaultDPI; }
         }
         public float Dpi { get; }
-        public float DpiScaleFactor => Dpi / 96f;
+        public float DpiScaleFactor => Dpi / DPIAwareInvariants.DefaultDPI;
     }
 }
 

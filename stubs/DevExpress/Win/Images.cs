@@ -361,7 +361,7 @@ namespace DevExpress.Utils
         public DPIAwareImageList ImageList { get; } = new DPIAwareImageList();
         public bool ContainsImage(DPIAwareImageBase image) => image == this || image is DPIAwareImage a && ImageList.Contains(a);
         /// <summary>The image for a DPI: the variant made for it, or this image at 96 DPI.</summary>
-        public DPIAwareImageBase GetAwareImage(int dpi) => (DPIAwareImageBase)ImageList.FirstOrDefault(i => i.DPI == dpi) ?? (dpi == 96 ? this : null);
+        public DPIAwareImageBase GetAwareImage(int dpi) => (DPIAwareImageBase)ImageList.FirstOrDefault(i => i.DPI == dpi) ?? (dpi == DPIAwareInvariants.DefaultDPI ? this : null);
         public bool IsSupportedDPI(int dpi) => GetAwareImage(dpi) != null;
         Image IImagePreviewSupports.CreatePreview() => ImageInfo?.Image == null ? null : new Bitmap(ImageInfo.Image, 16, 16);
     }
