@@ -125,10 +125,10 @@ namespace WebServicesStandIn
                 call.Json(400, new { code = 400, message = "Validation Failed", errors = new { fields = new { phones = new[] { "Invalid phone number or not enough credit" } } } });
                 return true;
             }
-            string session = "";
-            foreach (string phone in phones) session = Send(account, "", phone, form["text"]);
+            string lastMessageId = "";
+            foreach (string phone in phones) lastMessageId = Send(account, "", phone, form["text"]);
             long id = DateTime.Now.Ticks;
-            call.Json(201, new { id, href = "/api/v2/sessions/" + id, type = "session", sessionId = id, bulkId = (long?)null, messageId = session, scheduleId = (long?)null });
+            call.Json(201, new { id, href = "/api/v2/sessions/" + id, type = "session", sessionId = id, bulkId = (long?)null, messageId = lastMessageId, scheduleId = (long?)null });
             return true;
         }
 
