@@ -330,7 +330,7 @@ namespace DevExpress.Design.Tests
         /// </summary>
         internal static string NewProject(bool resx = true, bool imagesInResx = false, bool library = false)
         {
-            string folder = Path.Combine(Path.GetTempPath(), "j4-" + Guid.NewGuid().ToString("N"), "Shop");
+            string folder = Path.Combine(Path.GetTempPath(), "project-" + Guid.NewGuid().ToString("N"), "Shop");
             Directory.CreateDirectory(Path.Combine(folder, "Images"));
             Directory.CreateDirectory(Path.Combine(folder, "Properties"));
             Directory.CreateDirectory(Path.Combine(folder, "lib"));
