@@ -36,8 +36,7 @@ Friend Module FormSteps
         Using t As New Timer() With {.Interval = 50}
             AddHandler t.Tick, Sub()
                                    For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.IsHandleCreated AndAlso answered.Add(x)).ToList()
-                                       Dim dialog = f
-                                       f.BeginInvoke(New Action(Sub() answer(dialog)))
+                                       f.BeginInvoke(New Action(Sub() answer(f)))
                                    Next
                                End Sub
             t.Start()

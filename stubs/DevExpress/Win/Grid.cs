@@ -951,9 +951,8 @@ namespace DevExpress.XtraGrid.Views.Grid
             var menu = new ContextMenuStrip();
             foreach (var b in buttons)
             {
-                var button = b;
                 var text = !string.IsNullOrEmpty(b.Caption) ? b.Caption : !string.IsNullOrEmpty(b.ToolTip) ? b.ToolTip : Convert.ToString(b.Tag ?? b.Kind);
-                menu.Items.Add(text, b.ImageOptions?.Image, (s, a) => item.RaiseButtonClick(item, new DevExpress.XtraEditors.Controls.ButtonPressedEventArgs(button))).Enabled = b.Enabled;
+                menu.Items.Add(text, b.ImageOptions?.Image, (s, a) => item.RaiseButtonClick(item, new DevExpress.XtraEditors.Controls.ButtonPressedEventArgs(b))).Enabled = b.Enabled;
             }
             menu.Show(grid, at);
         }
