@@ -138,7 +138,7 @@ namespace DevExpress.XtraVerticalGrid
     /// <summary>A property grid; a design-time site given as ServiceProvider answers the editors' services.</summary>
     public partial class PropertyGridControl : PropertyGrid
     {
-        public new BorderStyles BorderStyle { get; set; }
+        public BorderStyles BorderStyle { get; set; }
         public IServiceProvider ServiceProvider { get => Site; set => Site = value as ISite ?? (value == null ? null : new ProviderSite(value, this)); }
         sealed class ProviderSite : ISite
         {

@@ -36,7 +36,7 @@ namespace DevExpress.XtraTab
         public XtraTabControl() { TabPages = new XtraTabPageCollection(this); }
         internal TabPageCollection BasePages => base.TabPages;
         public new XtraTabPageCollection TabPages { get; }
-        public new XtraTabPage SelectedTabPage { get => (XtraTabPage)base.SelectedTab; set => base.SelectedTab = value; }
+        public XtraTabPage SelectedTabPage { get => (XtraTabPage)base.SelectedTab; set => base.SelectedTab = value; }
         public ClosePageButtonShowMode ClosePageButtonShowMode { get; set; }
         /// <summary>False hides the tab headers (the pages stay).</summary>
         public DefaultBoolean ShowTabHeader
