@@ -52,7 +52,7 @@ namespace DevExpress.Design.DataAccess {
 		}
 		#region IEnumerable implementation
 		public IEnumerator<TypeConstraint> GetEnumerator() {
-			return ((IEnumerable<TypeConstraint>)Constraints).GetEnumerator();
+			return Constraints.GetEnumerator();
 		}
 		IEnumerator IEnumerable.GetEnumerator() {
 			return GetEnumerator();

@@ -85,7 +85,7 @@ namespace DevExpress.Utils.Design {
         /// provider.
         /// </summary>
         public ImageCollectionDesignTimeContextBase(IComponent component, bool isReadOnly, bool inCollectionEditor)
-            : this(component, (IServiceProvider)component.Site, isReadOnly, inCollectionEditor) { }
+            : this(component, component.Site, isReadOnly, inCollectionEditor) { }
         public bool InCollectionEditor {
             get { return isCollectionEditor; }
             set { isCollectionEditor = value; }

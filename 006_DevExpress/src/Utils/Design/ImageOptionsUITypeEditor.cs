@@ -78,7 +78,7 @@ namespace DevExpress.Utils.Design {
 	internal class ImageOptionsEditor : ImageOptionsUITypeEditorBase<ImageOptionsEditorForm, ImageOptions> {
 		protected override void InitializeForm(ImageOptionsEditorForm editorForm) {
 			// An SVG image takes precedence over a raster one when both are set.
-			object val = (object)Value.SvgImage ?? (object)Value.Image;
+			object val = (object)Value.SvgImage ?? Value.Image;
 			editorForm.Init(Context, Provider, val);
 		}
 		protected override void BeforeApplyChanges(IComponent component) {
@@ -125,7 +125,7 @@ namespace DevExpress.Utils.Design {
 				prop.SetValue(Value, newValue);
 				// The raster image goes to Image or LargeImage depending on the gallery options;
 				// only then is the SVG cleared, because the two are exclusive.
-				RelatedPropertyResolver.Check((ImagePickerFormOptions)editorForm.Options, Value, prop, Provider, newValue);
+				RelatedPropertyResolver.Check(editorForm.Options, Value, prop, Provider, newValue);
 				Value.SvgImage = null;
 			} else {
 				throw new NotSupportedException(newValue.GetType().FullName);

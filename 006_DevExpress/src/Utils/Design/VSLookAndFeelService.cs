@@ -30,7 +30,7 @@ namespace DevExpress.Utils.Design {
             // existing one.
             if(host != null && host.GetService(typeof(ILookAndFeelService)) == null) {
                 var vsLookAndFeelService = new VSLookAndFeelService2(host);
-                ((IServiceContainer)host).AddService(typeof(ILookAndFeelService), vsLookAndFeelService);
+                host.AddService(typeof(ILookAndFeelService), vsLookAndFeelService);
             }
         }
     }

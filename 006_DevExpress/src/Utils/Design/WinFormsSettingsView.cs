@@ -186,7 +186,7 @@ namespace DevExpress.Utils.Design {
                 skinName = SkinEngineHelper.DecodeSkinName(skinName, out compact);
                 var skin = DefaultWinFormsProjectSettings.IsDefaultSkin(skinName) ? DefaultWinFormsProjectSettings.Skin :
                     Controller.Skins.GetSkin(skinName, () => Controller.Skins.First());
-                cevent.Value = compact ? (SkinItem)new CompactSkinItem(skin) : skin;
+                cevent.Value = compact ? new CompactSkinItem(skin) : skin;
             }
         }
         void PaletteItemToPaletteNameConvertHandler(object sender, ConvertEventArgs cevent) {

@@ -45,7 +45,7 @@ namespace DevExpress.Utils.Design.ImagePickerAddon
             // Select All has no category of its own and starts checked only when every category is
             // checked. With no categories it starts checked, because 0 of 0 counts as all.
             selectAllItem = new FilterSelectAllItem(filterModel, categories) { Name = "Select All" };
-            var selectAllEnumerable = new List<FilterItem>() { (FilterItem)selectAllItem };
+            var selectAllEnumerable = new List<FilterItem>() { selectAllItem };
             listBoxControl1.DataSource = selectAllEnumerable.Concat(categories);
         }
         private void ListBoxControl1_CustomizeItem(object sender, CustomizeTemplatedItemEventArgs e)

@@ -40,7 +40,7 @@ namespace DevExpress.Utils.Design.NetCore {
             var info = GetConnections().Where(c => c.Name == connectionStringName).FirstOrDefault();
             if(info == null)
                 throw new InvalidOperationException(string.Format("Can't find connection {0} in appsettings.json file", connectionStringName));
-            return (IConnectionStringInfo)info;
+            return info;
         }
         public IConnectionStringInfo[] GetConnections()
         {
