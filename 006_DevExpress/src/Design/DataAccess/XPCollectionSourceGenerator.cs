@@ -87,8 +87,7 @@ namespace DevExpress.Design.DataAccess {
         static IModelItem CreateViewProperty(IDataSourceGeneratorContext context, PropertyDescriptor pd) {
             // A view property stores the field in "Name", whereas a sort property uses
             // "PropertyName".
-            var viewProperty = SetNameAndCriteria(pd, context.CreateDataSource(XPODataSourceHelper.GetXPOViewPropertyType()), "Name");
-            return viewProperty;
+            return SetNameAndCriteria(pd, context.CreateDataSource(XPODataSourceHelper.GetXPOViewPropertyType()), "Name");
         }
         static IModelItem CreateSortProperty(IDataSourceGeneratorContext context, PropertySortDescription sd, PropertyDescriptorCollection properties) {
             IModelItem sortProperty = context.CreateDataSource(typeof(DevExpress.Xpo.SortProperty));

@@ -90,8 +90,7 @@ namespace DevExpress.Design.Internal {
             if(view == null) return null;
             var method = view.GetType().GetMethod("GetAllGridEntries", BindingFlags.NonPublic | BindingFlags.Instance, null, Type.EmptyTypes, null);
             if(method != null) {
-                var entriesCollection = method.Invoke(view, null) as GridItemCollection;
-                return entriesCollection;
+                return method.Invoke(view, null) as GridItemCollection;
             }
             return null;
         }

@@ -76,10 +76,9 @@ namespace DevExpress.Utils.Design
 			}
 		}
 	  protected virtual void InitLookAndFeelFromEnvironment() {
-		IServiceProvider sp = serviceProvider;
 		ILookAndFeelService service = null;
-		if(sp!=null) {
-		  service = sp.GetService(typeof(ILookAndFeelService)) as ILookAndFeelService;
+		if(serviceProvider!=null) {
+		  service = serviceProvider.GetService(typeof(ILookAndFeelService)) as ILookAndFeelService;
 		}
 		// Falls back to the control's own GetService when the supplied provider has no
 		// look-and-feel service.

@@ -95,8 +95,7 @@ namespace DevExpress.Utils.Design {
 	public class ResourcePickerUIWrapper : ResourcePickerUIWrapperBase {
 		public ResourcePickerUIWrapper(object value, Type type, IServiceProvider provider) : base(value, type, provider) { }
 		protected override ImageEditorView CreateEditorView() {
-			var editor = new ImageEditorView() { Dock = DockStyle.Fill, RegistryStoreRelativePath = @"DXImageEditor" };
-			return editor;
+			return new ImageEditorView() { Dock = DockStyle.Fill, RegistryStoreRelativePath = @"DXImageEditor" };
 		}
 		protected override SvgImageEditorViewModel CreateViewModel(object value, Type propertyType, IServiceProvider serviceProvider) {
 			// Only value and serviceProvider reach the view model; propertyType is not passed on.
@@ -106,8 +105,7 @@ namespace DevExpress.Utils.Design {
 	public class SvgResourcePickerUIWrapper:ResourcePickerUIWrapperBase{
 		public SvgResourcePickerUIWrapper(object value, Type type, IServiceProvider provider) : base(value, type, provider) { }
 		protected override ImageEditorView CreateEditorView() {
-			var editor = new ImageEditorView() { Dock = DockStyle.Fill, RegistryStoreRelativePath = @"SvgImageEditor" };
-			return editor;
+			return new ImageEditorView() { Dock = DockStyle.Fill, RegistryStoreRelativePath = @"SvgImageEditor" };
 		}
 		protected override SvgImageEditorViewModel CreateViewModel(object value, Type propertyType, IServiceProvider serviceProvider) {
 			return VS2022Proxy.ResolveShellAssemblyIfRequired<SvgImageEditorViewModel>(() => POCOSource.Create<SvgImageEditorViewModel>(() => new SvgImageEditorViewModel(value, serviceProvider)));
@@ -116,8 +114,7 @@ namespace DevExpress.Utils.Design {
 	public class AllResourcePickerUIWrapper : ResourcePickerUIWrapperBase {
 		public AllResourcePickerUIWrapper(object value, Type type, IServiceProvider provider) : base(value, type, provider) { }
 		protected override ImageEditorView CreateEditorView() {
-			var editor = new ImageEditorView() { Dock = DockStyle.Fill, RegistryStoreRelativePath = @"ImageOptionsEditor" };
-			return editor;
+			return new ImageEditorView() { Dock = DockStyle.Fill, RegistryStoreRelativePath = @"ImageOptionsEditor" };
 		}
 		protected override SvgImageEditorViewModel CreateViewModel(object value, Type propertyType, IServiceProvider serviceProvider) {
 			return VS2022Proxy.ResolveShellAssemblyIfRequired<ImageOptionsEditorViewModel>(() => POCOSource.Create<ImageOptionsEditorViewModel>(() => new ImageOptionsEditorViewModel(value, serviceProvider)));

@@ -11,8 +11,7 @@ namespace DevExpress.Utils.Design {
 				return false;
 			}
 			// Only monikers beginning with ".NETCoreApp", in any case, count as .NET Core.
-			var result = targetFx.StartsWith(".netcoreapp", StringComparison.OrdinalIgnoreCase);
-			return result;
+			return targetFx.StartsWith(".netcoreapp", StringComparison.OrdinalIgnoreCase);
 		}
 	}
 }

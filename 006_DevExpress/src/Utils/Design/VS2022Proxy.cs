@@ -32,12 +32,10 @@ namespace DevExpress.Utils.Design {
             // request gets the loaded Shell.15.0, and Shell.14.0 gets Shell.12.0. Null means no
             // match, and the load fails as usual.
             if(e.Name.StartsWith("Microsoft.VisualStudio.Shell,", StringComparison.OrdinalIgnoreCase)) {
-                Assembly asm = GetAssemblyFromAppDomain("Microsoft.VisualStudio.Shell.15.0");
-                return asm;
+                return GetAssemblyFromAppDomain("Microsoft.VisualStudio.Shell.15.0");
             }
             if(e.Name.StartsWith("Microsoft.VisualStudio.Shell.14.0,", StringComparison.OrdinalIgnoreCase)) {
-                Assembly asm = GetAssemblyFromAppDomain("Microsoft.VisualStudio.Shell.12.0");
-                return asm;
+                return GetAssemblyFromAppDomain("Microsoft.VisualStudio.Shell.12.0");
             }
             return null;
         }

@@ -62,8 +62,7 @@ namespace DevExpress.Utils.Design.NetCore {
             // FirstOrDefault takes the first match.
             var nestedAppSettings = new AppsettingsJsonModifier().GetConnectonStrings(GetNestedConfigData()).
                 Select(p => new ConnectionStringInfo() { Name = p.Key, RunTimeConnectionString = p.Value }).ToArray();
-            var union = appSettings.Concat(nestedAppSettings).ToArray();
-            return union;
+            return appSettings.Concat(nestedAppSettings).ToArray();
         }
         public void AddConnectionString(string connectionName, string connectionString)
         {
