@@ -135,7 +135,6 @@ namespace DevExpress.Utils.Design {
 
 		public override object Serialize(IDesignerSerializationManager manager, object value) {
 			CodeStatementCollection statements = null;
-			PropertyDescriptorCollection properties = TypeDescriptor.GetProperties(value);
 			// A value already serialized is referenced by its existing expression rather than
 			// emitted again.
 			if(this.IsSerialized(manager, value)) return this.GetExpression(manager, value);
@@ -149,8 +148,6 @@ namespace DevExpress.Utils.Design {
 				return statements;
 			}
 			statements = new CodeStatementCollection();
-			CodeTypeDeclaration typeDecl = manager.Context[typeof(CodeTypeDeclaration)] as CodeTypeDeclaration;
-			RootContext rootCxt = manager.Context[typeof(RootContext)] as RootContext;
 			CodeExpression typeExpr = null;
 			bool cleanupExpressionContext = false;
 			typeExpr = GetExpression(manager, value);
@@ -175,7 +172,6 @@ namespace DevExpress.Utils.Design {
 					SetExpression(manager, value, typeExpr);
 				}
 				if(typeExpr != null && !cleanupExpressionContext) {
-					IDesignerSerializationManager idm = manager.GetService(typeof(IDesignerSerializationManager)) as IDesignerSerializationManager;
 					SerializePropertiesToResources(manager, statements, value, designTimeFilter);
 					SerializeProperties(manager, statements, value, runTimeFilter);
 					SerializeEvents(manager, statements, value, null);

@@ -131,7 +131,6 @@ namespace DevExpress.Utils.Design {
         public static void SaveConnectionAsXml(string name, string configFileName, ConnectionStringSettings connectionSettings, IServiceProvider serviceProvider) {
             var filePath = GetFullPathToProjectItemByName(configFileName, serviceProvider);
             var xDoc = SafeXml.CreateDocument(SafeXml.CreateReader(filePath), null);
-            var dd = new ConnectionStringSettingsCollection();
             var connLists = xDoc.GetElementsByTagName("connectionStrings");
             if(connLists.Count == 0) {
                 return;
