@@ -142,12 +142,12 @@ namespace DevExpress.Design.Internal {
             var list = new List<PropertyDescriptor>();
             foreach(PropertyDescriptor pd in source) {
                 if(IsNestedProperty(pd)) {
-                    var fu = new ExtenderFilterDescriptor(pd, sourceObject, filter);
-                    if(fu.HasProperties(attributes, level+1) || MatchFilter(fu) || ParentMatchedFilter) {
+                    var wrapper = new ExtenderFilterDescriptor(pd, sourceObject, filter);
+                    if(wrapper.HasProperties(attributes, level+1) || MatchFilter(wrapper) || ParentMatchedFilter) {
                         // With useOnlyDefaultDescriptors the original descriptor is kept, so
                         // expanding it shows every child. Otherwise the wrapper keeps the children
                         // filtered too.
-                        list.Add(useOnlyDefaultDescriptors ? pd : fu);
+                        list.Add(useOnlyDefaultDescriptors ? pd : wrapper);
                     }
                 } else {
                     if(MatchFilter(pd) || ParentMatchedFilter) list.Add(pd);

@@ -78,12 +78,12 @@ namespace DevExpress.Utils.Design {
             if (fillTreeMethod == null)
                 return null;
             fillTreeMethod.Invoke(Editor, new object[] { selector, Context, Provider });
-            TreeNodeCollection tmp = selector.Nodes;
+            TreeNodeCollection nodes = selector.Nodes;
             // The image list is handed to the tree list before the selector is disposed.
             Properties.TreeList.StateImageList = selector.ImageList;
             Properties.TreeList.ColumnsImageList = selector.ImageList;
             selector.Dispose();
-            return tmp;
+            return nodes;
         }
         internal void RefreshData() {
             Nodes = GetNodes();

@@ -108,10 +108,10 @@ namespace DevExpress.Utils.Design {
         public static ConnectionStringSettingsCollection GetConnectionCollectionFromXml(IServiceProvider serviceProvider, string configFileName) {
             var filePath = GetFullPathToProjectItemByName(configFileName, serviceProvider);
             var xDoc = SafeXml.CreateDocument(SafeXml.CreateReader(filePath), null);
-            var dd = new ConnectionStringSettingsCollection();
+            var connections = new ConnectionStringSettingsCollection();
             var connLists = xDoc.GetElementsByTagName("connectionStrings");
             if(connLists.Count == 0) {
-                return dd;
+                return connections;
             }
             foreach(XmlNode connElement in connLists.Item(0).ChildNodes) {
                 var name = connElement.Attributes["name"]?.Value;
@@ -119,10 +119,10 @@ namespace DevExpress.Utils.Design {
                 var providerName = connElement.Attributes["providerName"]?.Value;
                 if(!string.IsNullOrWhiteSpace(name) && !string.IsNullOrWhiteSpace(connectionString)) {
                     var connSettings = new ConnectionStringSettings(name, connectionString, providerName);
-                    dd.Add(connSettings);
+                    connections.Add(connSettings);
                 }
             }
-            return dd;
+            return connections;
         }
         /// <summary>
         /// Appends an "add" element to the first connectionStrings element. Does nothing if the
