@@ -17,11 +17,11 @@ Imports System.Globalization
 Namespace DAL
 Partial Public Class webExtended
 
-    Private Shared _cnnIxvaTor As String
+    Private Shared _connectionString As String
 
     Public Shared Function CreateDocketFromFormData(ByVal JSONString As String, Optional ByVal BookingID As Integer = 0) As String
         Try
-            _cnnIxvaTor = Utils.ConnectionString
+            _connectionString = Utils.ConnectionString
             Dim template365 As String = getAppPath()
 
             Dim tmpPath As String = getTMPFolder()
@@ -553,7 +553,7 @@ Partial Public Class webExtended
         param(0) = New SqlParameter("@FormSubmissionID", SqlDbType.VarChar)
         param(0).Direction = ParameterDirection.Input
         param(0).Value = FormSubmissionID
-        SqlHelper.ExecuteNonQuery(_cnnIxvaTor, CommandType.StoredProcedure, "Forms_Update_JobForm", param)
+        SqlHelper.ExecuteNonQuery(_connectionString, CommandType.StoredProcedure, "Forms_Update_JobForm", param)
     End Sub
 
     Private Shared Function IsPathInsideFolder(ByVal folder As String, ByVal filePath As String) As Boolean
@@ -610,7 +610,7 @@ Partial Public Class webExtended
                         param(5).Direction = ParameterDirection.Input
                         param(5).Value = quantity
                         '
-                        SqlHelper.ExecuteNonQuery(_cnnIxvaTor, CommandType.StoredProcedure, "save_APPSWelds", param)
+                        SqlHelper.ExecuteNonQuery(_connectionString, CommandType.StoredProcedure, "save_APPSWelds", param)
                     Catch ex As Exception
                         LogError.Write(ex)
                     End Try
@@ -650,7 +650,7 @@ Partial Public Class webExtended
                 param(5).Direction = ParameterDirection.Input
                 param(5).Value = timeSheet.Travel
                 '
-                SqlHelper.ExecuteNonQuery(_cnnIxvaTor, CommandType.StoredProcedure, "spCreateTimeSheetFromFormData", param)
+                SqlHelper.ExecuteNonQuery(_connectionString, CommandType.StoredProcedure, "spCreateTimeSheetFromFormData", param)
             Catch ex As Exception
                 LogError.Write(ex)
             End Try
@@ -730,7 +730,7 @@ Partial Public Class webExtended
             param(8).Value = CustomerOrderNumber
             '
             Dim dts10 As DataSet
-            dts10 = SqlHelper.ExecuteDataset(_cnnIxvaTor, CommandType.StoredProcedure, "createJobAndDocketFromFormData", param)
+            dts10 = SqlHelper.ExecuteDataset(_connectionString, CommandType.StoredProcedure, "createJobAndDocketFromFormData", param)
             If dts10.Tables(0).Rows.Count > 0 Then
                 Return dts10.Tables(0).Rows(0)("DocketNumber").ToString
             End If
