@@ -52,8 +52,7 @@ Public Class AccountingInterpreter
     ''' Appends the item to the list for its PurchaseID, creating that list on first use; an equal
     ''' item already in the list is replaced in place.
     ''' </summary>
-    Private Shared Sub AddPurchaseItem(ByVal item As PurchaseItem)
-        Dim newItem = CType(item, PurchaseItem)
+    Private Shared Sub AddPurchaseItem(ByVal newItem As PurchaseItem)
         If m_PurchaseTable.ContainsKey(newItem.PurchaseID) Then
             If m_PurchaseTable(newItem.PurchaseID).Contains(newItem) Then
                 m_PurchaseTable(newItem.PurchaseID)(m_PurchaseTable(newItem.PurchaseID).IndexOf(newItem)) = newItem
@@ -72,8 +71,7 @@ Public Class AccountingInterpreter
     ''' <summary>
     ''' Same grouping as purchase items, keyed by SaleID.
     ''' </summary>
-    Private Shared Sub AddSaleItem(ByVal item As SaleItem)
-        Dim newItem = CType(item, SaleItem)
+    Private Shared Sub AddSaleItem(ByVal newItem As SaleItem)
         If m_SalesTable.ContainsKey(newItem.SaleID) Then
             If m_SalesTable(newItem.SaleID).Contains(newItem) Then
                 m_SalesTable(newItem.SaleID)(m_SalesTable(newItem.SaleID).IndexOf(newItem)) = newItem

@@ -368,7 +368,7 @@ Namespace DAL
             If Not EstimatedDate.HasValue Then
                 parameters(9).Value = DBNull.Value
             Else
-                parameters(9).Value = CType(EstimatedDate.Value, DateTime)
+                parameters(9).Value = EstimatedDate.Value
             End If
             ' EstimatedTime goes as datetime, so its date part travels too. Datetime stores time
             ' in 1/300-second steps, so milliseconds come back ending in .000, .003 or .007.
@@ -377,7 +377,7 @@ Namespace DAL
             If Not EstimatedTime.HasValue Then
                 parameters(10).Value = DBNull.Value
             Else
-                parameters(10).Value = CType(EstimatedTime.Value, DateTime)
+                parameters(10).Value = EstimatedTime.Value
             End If
 
             ' @ActualDate and @ActualTime become NULL only when the Nullable has no value. The

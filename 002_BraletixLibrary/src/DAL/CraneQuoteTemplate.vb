@@ -90,7 +90,7 @@ Public Class CraneQuoteTemplate
                 ' The template bytes go to a temp file named after the quote id with the
                 ' template's own extension, so LoadDocument can read it as a file of that type.
                 Using localFileStream As New IO.FileStream(n, IO.FileMode.Create, IO.FileAccess.Write)
-                    localFileStream.Write(CType(content, [Byte]()), 0, content.Length)
+                    localFileStream.Write(content, 0, content.Length)
                 End Using
                 Dim richEdit = New RichEditControl
                 ' Batches all tag replacements into one update until EndUpdate.

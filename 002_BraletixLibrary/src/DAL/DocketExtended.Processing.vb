@@ -236,7 +236,7 @@ Partial Public Class DocketExtended
                     If SpecialPricing Then _price /= 5.0
                     ' A machine line is a duration line and carries the SupplierMachineID from the
                     ' row as its ID.
-                    If InitializeDocketItem(_docketItem, _pl.AccountItemID, _offHireDate, _tmpDescription, CDbl(_price), units, True, -1, 0, row("SupplierMachineID"), DocketItemExtended.DocketItemType.Machine) = False Then
+                    If InitializeDocketItem(_docketItem, _pl.AccountItemID, _offHireDate, _tmpDescription, _price, units, True, -1, 0, row("SupplierMachineID"), DocketItemExtended.DocketItemType.Machine) = False Then
                         _success = False
                         Exit For
                     End If
@@ -257,7 +257,7 @@ Partial Public Class DocketExtended
                                 If SpecialPricing Then _price /= 5.0
                                 ' Attachment lines are dated with the booking start date, not the
                                 ' off-hire date.
-                                If InitializeDocketItem(_docketItem, _pl.AccountItemID, bookingDate, _tmpDescription, CDbl(_price), units, True, -1, 0, _attachment.AttachmentID, DocketItemExtended.DocketItemType.Attachment) = False Then
+                                If InitializeDocketItem(_docketItem, _pl.AccountItemID, bookingDate, _tmpDescription, _price, units, True, -1, 0, _attachment.AttachmentID, DocketItemExtended.DocketItemType.Attachment) = False Then
                                     _success = False
                                     Exit For
                                 End If

@@ -71,12 +71,12 @@ Namespace DAL
                     rch.LoadDocument(TempFileName)
                     ' Response tables and signatures go in first, then image tags, then the
                     ' booking tags, all on the same document before EndUpdate.
-                    processJSAResponses(BookingId, DirectCast(rch.Document, Document))
-                    processJSASignees(BookingId, DirectCast(rch.Document, Document))
+                    processJSAResponses(BookingId, rch.Document)
+                    processJSASignees(BookingId, rch.Document)
 
                     Dim tags As String() = BookingTagsTranslation.getAllImageTags(BookingId).ToArray
-                    BookingTagsTranslation.translateImageTags(tags, DS.Tables(0), DirectCast(rch.Document, Document))
-                    BookingTagsTranslation.Translate(BookingId, 0, CType(Nothing, BookingMessage), DirectCast(rch.Document, Document), False, 0)
+                    BookingTagsTranslation.translateImageTags(tags, DS.Tables(0), rch.Document)
+                    BookingTagsTranslation.Translate(BookingId, 0, CType(Nothing, BookingMessage), rch.Document, False, 0)
                     rch.EndUpdate()
                     If File.Exists(TempFileName) Then File.Delete(TempFileName)
 

@@ -55,7 +55,7 @@ Public Class QuoteTemplate
 
                 ' The temp file keeps the template's extension so the loaded document format
                 ' matches the stored template.
-                Dim TempFileName As String = _dorvirio.Attachment.Utils.getFileTempPath(CStr(QuoteId & ExtFileName))
+                Dim TempFileName As String = _dorvirio.Attachment.Utils.getFileTempPath(QuoteId & ExtFileName)
                 Dim QuoteNumber As String = QuoteExtended.getQuoteNumber(QuoteId)
                 If AskSavePDF Then
 

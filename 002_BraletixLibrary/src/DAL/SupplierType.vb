@@ -224,7 +224,7 @@ Namespace DAL
 
                         sqlparams(1) = New SqlParameter("@isShow", SqlDbType.Bit)
                         sqlparams(1).Direction = ParameterDirection.Input
-                        sqlparams(1).Value = CBool(True)
+                        sqlparams(1).Value = True
                         SqlHelper.ExecuteNonQuery(ConnectionString, CommandType.Text, "Update SupplierType set isShow = @isShow where SupplierTypeID=@SupplierTypeID", sqlparams)
                     End If
                 End If

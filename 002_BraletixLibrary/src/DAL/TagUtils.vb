@@ -244,7 +244,7 @@ Namespace DAL
                 ' Tables(0) throws.
                 ds.Tables(0).TableName = "Tags"
 
-                For Each row As DataRow In CType(ds.Tables(0), DataTable).Rows
+                For Each row As DataRow In ds.Tables(0).Rows
 
                     'Split the tags
                     Dim tags As String() = row.Item("tags").ToString().Split(";"c)

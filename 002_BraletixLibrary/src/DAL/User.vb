@@ -230,7 +230,7 @@ Namespace DAL
                 Return Me.m_UserID
             End Get
             Set(ByVal value As Integer)
-                Me.m_UserID = CInt(value)
+                Me.m_UserID = value
             End Set
         End Property
         Public Property UserName() As String
@@ -246,7 +246,7 @@ Namespace DAL
                 Return Me.m_Position
             End Get
             Set(ByVal value As String)
-                Me.m_Position = CStr(value)
+                Me.m_Position = value
             End Set
         End Property
         Public Property Extension() As String
@@ -254,7 +254,7 @@ Namespace DAL
                 Return Me.m_Extension
             End Get
             Set(ByVal value As String)
-                Me.m_Extension = CStr(value)
+                Me.m_Extension = value
             End Set
         End Property
         Public Property Prefix() As String
@@ -262,7 +262,7 @@ Namespace DAL
                 Return Me.m_Prefix
             End Get
             Set(ByVal value As String)
-                Me.m_Prefix = CStr(value)
+                Me.m_Prefix = value
             End Set
         End Property
         Public Property Password() As String

@@ -161,7 +161,7 @@ Partial Public Class webExtended
                                     For i = 0 To timeSheetJsonArray.Count - 1
                                         timeSheetTextBookingTypeName = ""
                                         If timeSheetJsonArray(i)("Worker Type") IsNot Nothing Then
-                                            timeSheetTextBookingTypeName = CStr(timeSheetJsonArray(i)("Worker Type").ToString)
+                                            timeSheetTextBookingTypeName = timeSheetJsonArray(i)("Worker Type").ToString
                                             workSheet.Cells("A" & rowIndex).Value = timeSheetJsonArray(i)("Worker Type").ToString()
                                         End If
                                         If timeSheetJsonArray(i)("Employee") IsNot Nothing Then

@@ -179,7 +179,7 @@ Partial Public Class webExtended
                                     Integer.TryParse(timeParts(0), Hours)
                                     Dim Minutes As Integer = 0
                                     Integer.TryParse(timeParts(1), Minutes)
-                                    decimalLapsed = Hours + Math.Round(CDbl(Minutes / 60), 2, MidpointRounding.AwayFromZero)
+                                    decimalLapsed = Hours + Math.Round(Minutes / 60, 2, MidpointRounding.AwayFromZero)
                                 End If
 
                                 params(4).Value = decimalLapsed

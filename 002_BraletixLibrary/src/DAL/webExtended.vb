@@ -334,7 +334,7 @@ Partial Public Class webExtended
             ' the original dates.
             DocketID = existingDocket.DocketID
             webDocket.UpdatewebDocket(DocketID, CInt(SupplierContactID), CInt(bookingID), CInt(MachineID), "", "", Convert.ToDouble(LunchTime), Convert.ToDouble(TravelTime),
-                                      data.ponumber, data.workdescription, data.contactname, data.contactemail, data.imagedata, CType(existingDocket, webDocket).DateAdded, Date.Now, False, "", CType(existingDocket, webDocket).DateSubmitted, Convert.ToDouble(GpsLat), Convert.ToDouble(GpsLong), "", "", "", "", If(data.jobNotes, ""), If(data.jobNumber, ""), "", "", "")
+                                      data.ponumber, data.workdescription, data.contactname, data.contactemail, data.imagedata, existingDocket.DateAdded, Date.Now, False, "", existingDocket.DateSubmitted, Convert.ToDouble(GpsLat), Convert.ToDouble(GpsLong), "", "", "", "", If(data.jobNotes, ""), If(data.jobNumber, ""), "", "", "")
 
         Else
             ' DocketID starts at 0 and is passed to the insert; whatever it holds afterwards is
@@ -695,7 +695,7 @@ Partial Public Class webExtended
             ' value is stored as an empty string.
             webDocket.UpdatewebDocket(DocketID, CInt(SupplierContactID), CInt(bookingID), CInt(MachineID), If(data.started, ""), If(data.finished, ""),
                                       Convert.ToDouble(LunchTime), Convert.ToDouble(TravelTime), data.poNumber, data.workDescription, data.contactName, data.contactEmail, data.signatureImageData,
-                                      CType(existingDocket, webDocket).DateAdded, Date.Now, False, "", CType(existingDocket, webDocket).DateSubmitted, Convert.ToDouble(GpsLat), Convert.ToDouble(GpsLong),
+                                      existingDocket.DateAdded, Date.Now, False, "", existingDocket.DateSubmitted, Convert.ToDouble(GpsLat), Convert.ToDouble(GpsLong),
                                       "", "", If(data.depotReturn, ""),
                                       If(data.leaveDepot, ""),
                                       If(data.jobNotes, ""),

@@ -168,13 +168,13 @@ Namespace DAL.EmailClients
                 Dim mimMessage = New MimeKit.MimeMessage()
                 ' Cuts a display name at its first "@", so "name@domain" becomes "name"; a leading
                 ' "@" (index 0) leaves the name unchanged.
-                If CType(Message.SentFrom, MimeKit.InternetAddress).Name.IndexOf("@") > 0 Then CType(Message.SentFrom, MimeKit.InternetAddress).Name = CType(Message.SentFrom, MimeKit.InternetAddress).Name.Substring(0, CType(Message.SentFrom, MimeKit.InternetAddress).Name.IndexOf("@"))
-                mimMessage.From.Add(CType(Message.SentFrom, MimeKit.InternetAddress))
+                If Message.SentFrom.Name.IndexOf("@") > 0 Then Message.SentFrom.Name = Message.SentFrom.Name.Substring(0, Message.SentFrom.Name.IndexOf("@"))
+                mimMessage.From.Add(Message.SentFrom)
                 For Each address As MailboxAddress In Message.SentTo
                     ' A recipient goes into To only if its name or its address contains "@"; any
                     ' other recipient is dropped without an error.
                     If address.Name.ToString.Contains("@") Or address.Address.ToString.Contains("@") Then
-                        mimMessage.[To].Add(CType(address, MimeKit.InternetAddress))
+                        mimMessage.[To].Add(address)
                     End If
                 Next
 

@@ -372,7 +372,7 @@ Namespace DAL.EmailClients
                     ' A recipient is kept when either its display name or its address contains
                     ' "@", but only the address is sent. Or evaluates both sides, so Name must not
                     ' be Nothing.
-                    If (CType(t, InternetAddress).Name.ToString.Contains("@") Or t.Address.ToString.Contains("@")) Then
+                    If (t.Name.ToString.Contains("@") Or t.Address.ToString.Contains("@")) Then
                         sendTos.Add(t.Address)
                     End If
                 Next
