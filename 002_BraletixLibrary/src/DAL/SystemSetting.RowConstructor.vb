@@ -546,7 +546,7 @@ Partial Public Class SystemSetting
             mAllowTBCWithConfirmed = CBool(Data("AllowTBCWithConfirmed"))
         End If
 
-        m_FileLocationType = 0
+        m_FileLocationType = _dorvirio.Attachment.DAL.FileLocations.FileLocationTypes.SharedServerFolder
         If Data.Table.Columns.Contains("FileLocationType") AndAlso
             Not TypeOf Data("FileLocationType") Is DBNull Then
 

@@ -401,7 +401,7 @@ Partial Public Class webExtended
 
                 ' This runs whether or not the file exists. A failure here is ignored and does not
                 ' stop the backup copies.
-                attachmentId = _dorvirio.Attachment.DAL.FileAttachment.save_FileAttachment(attachmentId, 0, BookingID, _FileNameOnly, _FileNameOnly, 1, True, 3, False, 0, _FileSize)
+                attachmentId = _dorvirio.Attachment.DAL.FileAttachment.save_FileAttachment(attachmentId, _dorvirio.Attachment.DAL.SourceType.Booking, BookingID, _FileNameOnly, _FileNameOnly, 1, True, _dorvirio.Attachment.DAL.DocumentType.Prestart, False, 0, _FileSize)
 
             Catch ex As Exception
 

@@ -511,7 +511,7 @@ Namespace DAL.EmailClients
                             Return String.Empty
                         Else
                             ' This will catche SPF does not pass error, DKIM error, or error at google server
-                            If attempt = 3 Then
+                            If attempt = maxRetries Then
                                 LogError.Write(response.Content)
                                 Return $"Error: Send email error ({response.StatusCode}): {response.Content}"
                             Else
@@ -522,7 +522,7 @@ Namespace DAL.EmailClients
 
                     Catch ex As Exception
                         LogError.Write(ex)
-                        If attempt = 3 Then
+                        If attempt = maxRetries Then
                             Throw
                         Else
                             Thread.Sleep(SLEEP)
