@@ -154,10 +154,10 @@ Partial Public Class webExtended
                                     Dim TotalHoursWorked As Decimal
                                     Dim BreaksHours As Decimal
                                     Dim TravelHours As Decimal
-                                    Dim TravelHours61 As Decimal = Decimal.Zero
+                                    Dim EnteredTravelHours As Decimal = Decimal.Zero
 
                                     Dim clientCode As String = ""
-                                    Dim OperatorName1 As String = ""
+                                    Dim OperatorName As String = ""
                                     For i = 0 To timeSheetJsonArray.Count - 1
                                         timeSheetTextBookingTypeName = ""
                                         If timeSheetJsonArray(i)("Worker Type") IsNot Nothing Then
@@ -165,7 +165,7 @@ Partial Public Class webExtended
                                             workSheet.Cells("A" & rowIndex).Value = timeSheetJsonArray(i)("Worker Type").ToString()
                                         End If
                                         If timeSheetJsonArray(i)("Employee") IsNot Nothing Then
-                                            OperatorName1 = timeSheetJsonArray(i)("Employee").ToString.Trim
+                                            OperatorName = timeSheetJsonArray(i)("Employee").ToString.Trim
                                             If timeSheetTextBookingTypeName.Length > 0 Then
                                                 timeSheetTextBookingTypeName = timeSheetTextBookingTypeName & " (" & timeSheetJsonArray(i)("Employee").ToString & ")"
                                             Else
@@ -176,7 +176,7 @@ Partial Public Class webExtended
                                         TotalHoursWorked = Decimal.Zero
                                         BreaksHours = Decimal.Zero
                                         TravelHours = Decimal.Zero
-                                        TravelHours61 = Decimal.Zero
+                                        EnteredTravelHours = Decimal.Zero
                                         clientCode = ""
 
                                         If timeSheetJsonArray(i)("Total Hours") IsNot Nothing Then
@@ -193,7 +193,7 @@ Partial Public Class webExtended
 
                                         If timeSheetJsonArray(i)("Travel (hours)") IsNot Nothing Then
                                             Decimal.TryParse(timeSheetJsonArray(i)("Travel (hours)").ToString, TravelHours)
-                                            TravelHours61 = TravelHours
+                                            EnteredTravelHours = TravelHours
                                             TravelHours = Decimal.Subtract(TravelHours, 1)
 
                                             If TravelHours < Decimal.Zero Then
@@ -216,13 +216,13 @@ Partial Public Class webExtended
                                             LabourList = String.Format("{0}@@@{1}$$${2}", timeSheetTextBookingTypeName, (Decimal.Subtract(TotalHoursWorked, BreaksHours)), clientCode)
                                         End If
 
-                                        If OperatorName1.Length > 0 Then
-                                            Dim timeSheets61 As TimeSheetFromFormData = New TimeSheetFromFormData()
-                                            timeSheets61.EmployeeName = OperatorName1
-                                            timeSheets61.Hours = TotalHoursWorked
-                                            timeSheets61.Breaks = BreaksHours
-                                            timeSheets61.Travel = TravelHours61
-                                            timeSheets.Add(timeSheets61)
+                                        If OperatorName.Length > 0 Then
+                                            Dim employeeTimeSheet As TimeSheetFromFormData = New TimeSheetFromFormData()
+                                            employeeTimeSheet.EmployeeName = OperatorName
+                                            employeeTimeSheet.Hours = TotalHoursWorked
+                                            employeeTimeSheet.Breaks = BreaksHours
+                                            employeeTimeSheet.Travel = EnteredTravelHours
+                                            timeSheets.Add(employeeTimeSheet)
                                         End If
 
                                         rowIndex = rowIndex + 1
@@ -239,9 +239,9 @@ Partial Public Class webExtended
                     Dim rowIndex2 As Integer
                     If answersNode IsNot Nothing Then
                         If answersNode("28") IsNot Nothing AndAlso answersNode("28")("answer") IsNot Nothing Then
-                            Dim equipmentResponse61 As String = answersNode("28")("answer").ToString
-                            If equipmentResponse61 IsNot Nothing AndAlso equipmentResponse61.Length > 0 Then
-                                Dim equipmentResponseJSON As String = equipmentResponse61
+                            Dim equipmentResponse As String = answersNode("28")("answer").ToString
+                            If equipmentResponse IsNot Nothing AndAlso equipmentResponse.Length > 0 Then
+                                Dim equipmentResponseJSON As String = equipmentResponse
                                 Dim equipmentJsonArray As JArray = JArray.Parse(equipmentResponseJSON)
                                 If equipmentJsonArray IsNot Nothing Then
                                     rowIndex2 = 32
@@ -729,10 +729,10 @@ Partial Public Class webExtended
             param(8).Direction = ParameterDirection.Input
             param(8).Value = CustomerOrderNumber
             '
-            Dim dts10 As DataSet
-            dts10 = SqlHelper.ExecuteDataset(_connectionString, CommandType.StoredProcedure, "createJobAndDocketFromFormData", param)
-            If dts10.Tables(0).Rows.Count > 0 Then
-                Return dts10.Tables(0).Rows(0)("DocketNumber").ToString
+            Dim ds As DataSet
+            ds = SqlHelper.ExecuteDataset(_connectionString, CommandType.StoredProcedure, "createJobAndDocketFromFormData", param)
+            If ds.Tables(0).Rows.Count > 0 Then
+                Return ds.Tables(0).Rows(0)("DocketNumber").ToString
             End If
 
         Catch ex As Exception
