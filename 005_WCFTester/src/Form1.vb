@@ -90,7 +90,7 @@ Public Class Form1
 
             Dim str As String = remoteServiceClient.AH_SendJobDetails(1001377)
 
-            MessageBox.Show(str.ToString)
+            MessageBox.Show(str)
         Catch ex As Exception
 
         End Try
