@@ -216,7 +216,6 @@ Namespace DAL
             paramCollection(3).Value = userId
 
             SqlHelper.ExecuteNonQuery(FileAttachment.g_ConnectionString, CommandType.StoredProcedure, "spFileAttachment", paramCollection)
-            SqlHelper.ExecuteNonQuery(FileAttachment.g_ConnectionString, CommandType.StoredProcedure, "spFileAttachment", paramCollection)
         End Sub
 
         Public Shared Sub updateSignable(ByVal id As Long, ByVal isSignable As Boolean, ByVal userId As Integer)
