@@ -103,8 +103,8 @@ Namespace DAL.FileLocations
         End Sub
         Public ReadOnly Property isAppValid As Boolean
             Get
-                ' Needs all three values loaded. Length on a value left as Nothing throws.
-                Return ClientId.Length > 0 AndAlso scopes.Length > 0 AndAlso RedirectUrl.Length > 0
+                ' Needs all three values loaded. A value left as Nothing counts as missing.
+                Return Not String.IsNullOrEmpty(ClientId) AndAlso Not String.IsNullOrEmpty(scopes) AndAlso Not String.IsNullOrEmpty(RedirectUrl)
             End Get
         End Property
         Public ReadOnly Property isready As Boolean
@@ -455,7 +455,7 @@ Namespace DAL.FileLocations
                     toFolder = "/" & toFolder
                 End If
 
-                toFolder = "/" + toFolder
+                toFolder = "/" + toFolder.TrimStart("/"c)
                 ' Backslashes become slashes so that Windows-style paths can be used in the Graph
                 ' path address.
                 toFolder = toFolder.Replace("\", "/")
@@ -474,6 +474,12 @@ Namespace DAL.FileLocations
                     ' Only the last path segment is created, so its parent folders must already
                     ' exist.
                     toFolderID = createFolder(path, foldername)
+                    If toFolderID.Length = 0 Then
+                        toFolderID = getFolderId(toFolder)
+                    End If
+                    If toFolderID.Length = 0 OrElse toFolderID.StartsWith("Error") Then
+                        Return If(toFolderID.Length = 0, "Error: folder not found " & toFolder, toFolderID)
+                    End If
                 End If
 
                 Dim rs = copyFile(fileId, from_fileName, toFolderID)
@@ -584,6 +590,12 @@ Namespace DAL.FileLocations
                                         Return item.id
                                     End If
                                 Next
+                                Dim nextLink = JObject.Parse(response.Content)("@odata.nextLink")
+                                If nextLink IsNot Nothing AndAlso nextLink.ToString().Length > 0 Then
+                                    requestUri = nextLink.ToString()
+                                    retryCount = 0
+                                    Continue For
+                                End If
                                 Return "Error: file not found" & vbCrLf & fileName
                             Else
                                 Return "Error: file not found" & vbCrLf & fileName
@@ -694,7 +706,7 @@ Namespace DAL.FileLocations
                     ' Graph's error body carries the code itemNotFound, which is replaced here
                     ' with a readable message naming the path.
                     If fileId.Contains("itemNotFound") Then
-                        fileId = $"File not found: {full_path}/{fileName}"
+                        fileId = $"Error: File not found: {full_path}/{fileName}"
                     End If
                     Return fileId
                 End If
@@ -711,9 +723,13 @@ Namespace DAL.FileLocations
                         request.AddHeader("Authorization", $"Bearer {access_token}")
                         request.AddHeader("accept", "application/json")
 
-                        ' Nothing means no body came back, which is treated as a failure and
-                        ' retried.
-                        Dim fileContent As Byte() = client.DownloadData(request)
+                        ' Nothing means no body came back or the status was not OK, which is
+                        ' treated as a failure and retried.
+                        Dim dlResponse As IRestResponse = client.Execute(request)
+                        If dlResponse.ErrorException IsNot Nothing Then
+                            Throw dlResponse.ErrorException
+                        End If
+                        Dim fileContent As Byte() = If(dlResponse.StatusCode = HttpStatusCode.OK, dlResponse.RawBytes, Nothing)
 
                         If fileContent IsNot Nothing Then
                             ' Save the downloaded file to the local disk
