@@ -59,7 +59,8 @@ Public Class ctrPreview
         PdfViewer1.Dock = DockStyle.Fill
         PdfViewer1.Visible = True
 
-        PdfViewer1.LoadDocument(tempPdf)
+        PdfViewer1.LoadDocument(New MemoryStream(File.ReadAllBytes(tempPdf)))
+        File.Delete(tempPdf)
 
     End Sub
 
@@ -71,7 +72,8 @@ Public Class ctrPreview
 
         PdfViewer1.Dock = DockStyle.Fill
         PdfViewer1.Visible = True
-        PdfViewer1.LoadDocument(tempPdf)
+        PdfViewer1.LoadDocument(New MemoryStream(File.ReadAllBytes(tempPdf)))
+        File.Delete(tempPdf)
 
     End Sub
 
@@ -103,9 +105,8 @@ Public Class ctrPreview
 
         ' Reading all the bytes first means the image does not keep the file open.
         Dim imgBytes As Byte() = File.ReadAllBytes(path)
-        Using ms As New MemoryStream(imgBytes)
-            PictureEdit1.Image = Image.FromStream(ms)
-        End Using
+        Dim ms As New MemoryStream(imgBytes)
+        PictureEdit1.Image = Image.FromStream(ms)
 
 
         PictureEdit1.Properties.AllowZoom = DevExpress.Utils.DefaultBoolean.True
@@ -153,12 +154,15 @@ Public Class ctrPreview
 
             ' Save the document to a file.
             processor.SaveDocument(tempPdf)
+            gfx.Dispose()
+            textFont.Dispose()
         End Using
 
         PdfViewer1.Dock = DockStyle.Fill
         PdfViewer1.Visible = True
 
-        PdfViewer1.LoadDocument(tempPdf)
+        PdfViewer1.LoadDocument(New MemoryStream(File.ReadAllBytes(tempPdf)))
+        File.Delete(tempPdf)
     End Sub
 
     ''' <summary>

@@ -25,10 +25,19 @@ namespace DevExpress.XtraPdfViewer
         public bool AllowCommentSorting { get; set; } = true;
         public bool ReadOnly { get; set; }
 
-        public void LoadDocument(string path)
+        public void LoadDocument(string path) => LoadDocument(File.ReadAllBytes(path));
+
+        public void LoadDocument(Stream stream)
+        {
+            var copy = new MemoryStream();
+            stream.CopyTo(copy);
+            LoadDocument(copy.ToArray());
+        }
+
+        void LoadDocument(byte[] bytes)
         {
             var sb = new StringBuilder();
-            using (var doc = UglyToad.PdfPig.PdfDocument.Open(File.ReadAllBytes(path)))
+            using (var doc = UglyToad.PdfPig.PdfDocument.Open(bytes))
             {
                 foreach (var page in doc.GetPages())
                 {
