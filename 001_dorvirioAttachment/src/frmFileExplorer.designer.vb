@@ -462,7 +462,7 @@ Partial Class frmFileExplorer
         'colAttachDate
         '
         Me.colAttachDate.Caption = "Added"
-        Me.colAttachDate.DisplayFormat.FormatString = "dd/MM/yyyy hh:mm:ss"
+        Me.colAttachDate.DisplayFormat.FormatString = "dd/MM/yyyy HH:mm:ss"
         Me.colAttachDate.DisplayFormat.FormatType = DevExpress.Utils.FormatType.Custom
         Me.colAttachDate.FieldName = "AttachDate"
         Me.colAttachDate.MinWidth = 23
