@@ -44,6 +44,9 @@ Public Class ConnectionHandler
             response.GetResponseStream().Close()
         Catch ex As System.Net.WebException
             Dim e As String = ex.Message
+            If ex.Response IsNot Nothing Then
+                ex.Response.Close()
+            End If
             isConnected = False
         Catch ex As Exception
             Dim e As String = ex.Message
