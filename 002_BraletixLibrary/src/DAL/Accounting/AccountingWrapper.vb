@@ -39,8 +39,8 @@ Public Class AccountingWrapper
     ''' Appends to today's file, creating it first if absent. Exceptions are logged, not raised.
     ''' </summary>
     Public Shared Sub WriteErrors(ByVal errors As String())
+        Dim writer As StreamWriter = Nothing
         Try
-            Dim writer As StreamWriter = Nothing
             If File.Exists(FilePath) Then
                 writer = New StreamWriter(FilePath, True)
             Else
@@ -56,11 +56,11 @@ Public Class AccountingWrapper
                     ' only the time is written because the day is in the file name.
                     writer.WriteLine(p_Error & vbTab & Now.ToString("hh:mm:ss tt"))
                 Next
-                writer.Close()
             End If
-            writer = Nothing
         Catch ex As Exception
             LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
+        Finally
+            If writer IsNot Nothing Then writer.Close()
         End Try
     End Sub
 
