@@ -145,7 +145,7 @@ Public Class AccountingPackage
         sqlParams(0).Value = AccountingPackageID
 
         Try
-            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "AccountingPackage_Update",
+            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "AccountingPackage_Delete",
                                   sqlParams)
             Return 0
         Catch
