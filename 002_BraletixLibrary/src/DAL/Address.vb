@@ -17,7 +17,7 @@ Partial Public Class Address
             Dim x As String = m_StreetNo.Trim
             ' The corner parts appear only when isCorner is set and a second street name exists.
             If m_isCorner = True AndAlso m_SecondSteetName <> "" Then
-                x = x & " cnr "
+                x = x & " cnr"
             End If
             If m_StreetName.Trim <> "" Then
                 x = x & IIf(x <> "", " ", "") & m_StreetName.Trim
@@ -26,7 +26,7 @@ Partial Public Class Address
                 x = x & IIf(x <> "", " ", "") & m_AddressType.Trim
             End If
             If m_isCorner = True AndAlso m_SecondSteetName <> "" Then
-                x = x & " & "
+                x = x & " &"
                 x = x & IIf(x <> "", " ", "") & m_SecondSteetName.Trim
                 If m_SecondAddressType.Trim <> "" Then
                     x = x & IIf(x <> "", " ", "") & m_SecondAddressType.Trim
@@ -70,7 +70,7 @@ Partial Public Class Address
             Try
                 Dim x As String = m_StreetNo.Trim
                 If m_isCorner = True AndAlso m_SecondSteetName <> "" Then
-                    x = x & " cnr "
+                    x = x & " cnr"
                 End If
                 If m_StreetName.Trim <> "" Then
                     x = x & IIf(x <> "", " ", "") & m_StreetName.Trim
@@ -80,7 +80,7 @@ Partial Public Class Address
                 End If
 
                 If m_isCorner = True AndAlso m_SecondSteetName <> "" Then
-                    x = x & " & "
+                    x = x & " &"
                     x = x & IIf(x <> "", " ", "") & m_SecondSteetName.Trim
                     If m_SecondAddressType.Trim <> "" Then
                         x = x & IIf(x <> "", " ", "") & m_SecondAddressType.Trim
