@@ -147,7 +147,7 @@ Public Class Alert
         If Not DueDate Is Nothing Then
             params(3).Value = DueDate
         Else
-            params(3).Value = Nothing
+            params(3).Value = DBNull.Value
         End If
         ' Priority and Type are sent as TinyInt, so their values must lie between 0 and 255.
         params(4) = New SqlParameter("@Priority", SqlDbType.TinyInt, 1)
@@ -193,7 +193,7 @@ Public Class Alert
         params(0).Direction = ParameterDirection.Input
         params(0).Value = Id
         Try
-            SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "Alert_Update", params)
+            SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "Alert_Delete", params)
             Return 0
         Catch ex As Exception
             Return -1
