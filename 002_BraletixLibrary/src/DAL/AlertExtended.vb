@@ -188,7 +188,7 @@ Namespace DAL
 
         ''' <summary>
         ''' There are four passes in a fixed order: operators, suppliers, assets, customers. Each
-        ''' pass has its own Try, so a failing pass is skipped without any report and the later
+        ''' pass has its own Try, so a failing pass is logged and skipped and the later
         ''' passes still run. They are separate calls with no shared transaction, so a partial run
         ''' leaves the earlier passes committed.
         ''' </summary>
@@ -202,7 +202,7 @@ Namespace DAL
         End Sub
 
         ''' <summary>
-        ''' The mode is "customers". Any exception is swallowed without logging.
+        ''' The mode is "customers". Any exception is logged and then swallowed.
         ''' </summary>
         Private Shared Sub CreateComplianceAlertCustomer(userID As Integer)
 
@@ -218,6 +218,7 @@ Namespace DAL
 
                 SqlHelper.ExecuteNonQuery(ConnectionString, CommandType.StoredProcedure, "spCreateComplienceAlert", params)
             Catch ex As Exception
+                Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
             End Try
 
         End Sub
@@ -235,6 +236,7 @@ Namespace DAL
 
                 SqlHelper.ExecuteNonQuery(ConnectionString, CommandType.StoredProcedure, "spCreateComplienceAlert", params)
             Catch ex As Exception
+                Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
             End Try
 
         End Sub
@@ -252,6 +254,7 @@ Namespace DAL
 
                 SqlHelper.ExecuteNonQuery(ConnectionString, CommandType.StoredProcedure, "spCreateComplienceAlert", params)
             Catch ex As Exception
+                Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
             End Try
 
         End Sub
@@ -270,6 +273,7 @@ Namespace DAL
 
                 SqlHelper.ExecuteNonQuery(ConnectionString, CommandType.StoredProcedure, "spCreateComplienceAlert", params)
             Catch ex As Exception
+                Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
             End Try
 
         End Sub
