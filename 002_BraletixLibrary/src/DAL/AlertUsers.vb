@@ -108,7 +108,7 @@ Public Class AlertUsers
 		params(1).Direction = ParameterDirection.Input
 		params(1).Value = UserID
 		Try
-			SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "AlertUsers_Update", params)
+			SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "AlertUsers_Delete", params)
 			Return 0
 		Catch ex As Exception
 			Return -1
