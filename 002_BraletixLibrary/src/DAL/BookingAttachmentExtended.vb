@@ -224,7 +224,7 @@ Public Class BookingAttachmentExtended
 
     ''' <summary>
     ''' Returns Nothing, not an empty list, both when there are no rows and when anything throws.
-    ''' Unlike GetBookingAttachments, nothing is logged here. If every lookup returns Nothing, the
+    ''' As in GetBookingAttachments, any exception is logged. If every lookup returns Nothing, the
     ''' result is an empty list.
     ''' </summary>
     Public Shared Function SelectBookingAttachmentsAsList(ByVal bookingID As Integer) As List(Of Attachment)
@@ -247,6 +247,8 @@ Public Class BookingAttachmentExtended
                 Return Nothing
             End If
         Catch ex As Exception
+            LogError.Write(ex.Message & ControlChars.CrLf & ex.StackTrace, ex)
+
             Return Nothing
         End Try
     End Function
