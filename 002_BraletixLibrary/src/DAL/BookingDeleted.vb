@@ -158,7 +158,7 @@ Namespace DAL
             cmdParms(0).Value = BookingDeleteID
 
             Try
-                Dim newID As Object = SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "BookingDeleted_Update", cmdParms)
+                Dim newID As Object = SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "BookingDeleted_Delete", cmdParms)
                 Return Nothing
             Catch ex As Exception
                 Return -1
