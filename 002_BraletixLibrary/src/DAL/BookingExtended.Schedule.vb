@@ -377,8 +377,11 @@ Partial Public Class BookingExtended
         Dim ds As DataSet = New DataSet
         ' Fill leaves a connection in the state it found it. The explicit Open means the Close
         ' below is needed to release it.
-        da.Fill(ds)
-        conn.Close()
+        Try
+            da.Fill(ds)
+        Finally
+            conn.Close()
+        End Try
 
         Return ds
     End Function
