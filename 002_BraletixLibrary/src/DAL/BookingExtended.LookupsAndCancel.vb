@@ -214,8 +214,8 @@ Partial Public Class BookingExtended
 
     ''' <summary>
     ''' Only the first matching row is used. With no ORDER BY, the row SQL Server returns when
-    ''' several bookings share both numbers is not fixed. Any exception is swallowed without
-    ''' logging, so Nothing means either no match or a failure.
+    ''' several bookings share both numbers is not fixed. Any exception is logged, and Nothing
+    ''' means either no match or a failure.
     ''' </summary>
     Public Shared Function SelectBookingByInvoiceNumAndDocketNum(invoiceNum As String, docketNum As String) As Booking
         Try
@@ -236,13 +236,14 @@ Partial Public Class BookingExtended
             End If
 
         Catch ex As Exception
+            Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
             Return Nothing
         End Try
     End Function
 
     ''' <summary>
     ''' Returns the raw DataSet with a BookingID column, using the same deleted and archived filter.
-    ''' Any error gives Nothing without logging.
+    ''' Any error is logged and gives Nothing.
     ''' </summary>
     Public Shared Function GetAllBookingIDByInvoiceNumber(InvNum As String) As DataSet
         Try
@@ -255,6 +256,7 @@ Partial Public Class BookingExtended
 
             Return ds
         Catch ex As Exception
+            Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
             Return Nothing
         End Try
     End Function
