@@ -184,9 +184,9 @@ Namespace DAL
 
             Dim params(0) As SqlParameter
 
-            ' The ID list must fit in 255 characters. SqlClient cuts an input value at the
-            ' declared size, so any IDs past that point are dropped without an error.
-            params(0) = New SqlParameter("@IDs", SqlDbType.VarChar, 255)
+            ' No size is given, so SqlClient sizes the parameter from the ID list and sends it
+            ' whole.
+            params(0) = New SqlParameter("@IDs", SqlDbType.VarChar)
             params(0).Direction = ParameterDirection.Input
             params(0).Value = IDs
 
