@@ -436,7 +436,7 @@ Namespace DAL
         ''' Sets the docket number on the starting booking, then on its recurring bookings that fall
         ''' in the chosen months and on or before the end date. Returns False if the booking is
         ''' missing or any step throws. Updates already written stay in place, and the exception is
-        ''' not logged.
+        ''' logged.
         ''' </summary>
         Public Overloads Shared Function UpdateBookingAndRecurringAndSetDocketNumber(ByVal bookingID As Integer, ByVal docketNumber As String, ByVal MonthValue As Int32, ByVal bookingDate As Date, ByVal bookingEndDate As Date, ByRef EndBookingID As Integer, ByVal previousmonth As Boolean) As Boolean
 
@@ -488,6 +488,7 @@ Namespace DAL
                 End If
                 Return True
             Catch ex As Exception
+                Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
                 Return False
             End Try
 
