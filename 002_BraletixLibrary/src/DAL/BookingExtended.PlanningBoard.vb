@@ -71,6 +71,7 @@ Partial Public Class BookingExtended
         params(2).Value = userId
 
         SqlHelper.ExecuteNonQuery(ConnectionString, CommandType.StoredProcedure, "Booking_Update_Note_ByBookingIdS", params)
+        Return True
 
     End Function
 
@@ -166,9 +167,8 @@ Partial Public Class BookingExtended
 
     Public Shared Sub BulkChangeStartTime(ByVal BookingIDSepatatedByComma As String, ByVal startime As DateTime)
         Dim params(2) As SqlParameter
-        ' The ID list is limited to 1000 characters. A longer list is cut at the client, so
-        ' bookings past the cut are left unchanged.
-        params(0) = New SqlParameter("@BookingIDs", SqlDbType.VarChar, 1000)
+        ' The ID list is sent at its full length; no size limit is set at the client.
+        params(0) = New SqlParameter("@BookingIDs", SqlDbType.VarChar)
         params(0).Direction = ParameterDirection.Input
         params(0).Value = BookingIDSepatatedByComma
 
