@@ -53,8 +53,8 @@ Namespace DAL
         ''' <summary>
         ''' This runs a text query on the scalar function dbo.Booking_getMachineLinked. A SELECT
         ''' without FROM always returns one row, so Rows(0) exists. A NULL result becomes an empty
-        ''' string through DBNull.ToString, and any exception also returns an empty string, so
-        ''' callers cannot tell a failure from a booking with no links.
+        ''' string through DBNull.ToString, and any exception is logged and also returns an empty
+        ''' string.
         ''' </summary>
         Public Shared Function getBookingMachineLinks(BookingID As Long) As String
 
@@ -68,6 +68,7 @@ Namespace DAL
 
                 Return machinesLinked
             Catch ex As Exception
+                Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
             End Try
 
             Return ""
