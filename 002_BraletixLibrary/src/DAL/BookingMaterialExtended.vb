@@ -81,7 +81,7 @@ Namespace DAL
 
         ''' <summary>
         ''' Reloads each material by its ID from the listing rows and skips any that come back
-        ''' Nothing. Any exception returns Nothing instead of a list, and nothing is logged.
+        ''' Nothing. Any exception is logged and returns Nothing instead of a list.
         ''' </summary>
         Public Shared Function SelectBookingMaterialsAsList(bookingID As Integer) As List(Of Braletix.Library.DAL.BookingMaterial)
             Try
@@ -100,6 +100,9 @@ Namespace DAL
                 End Using
                 Return result
             Catch ex As Exception
+
+                ' Log the exception
+                LogError.Write(ex.Message + ControlChars.NewLine + ex.StackTrace, ex)
 
             End Try
             Return Nothing
