@@ -146,8 +146,8 @@ Namespace DAL
                                 i -= 1
                             End If
                         End While
-                        ' Tries later occurrences in order until one has a "[" before it. If none
-                        ' has, the pass ends with no change.
+                        ' Tries later occurrences in order until one is inside a field. If none
+                        ' is, the pass ends with no change.
                         If indexStartBracket = -1 Then
                             'not found ... let find next
                             Dim matches As MatchCollection = System.Text.RegularExpressions.Regex.Matches(source, String.Format("\b{0}\b", tagName))
@@ -161,6 +161,8 @@ Namespace DAL
                                         While i >= 0
                                             If source.Substring(i, 1) = "[" Then
                                                 indexStartBracket = i
+                                                Exit While
+                                            ElseIf source.Substring(i, 1) = "]" Then
                                                 Exit While
                                             End If
                                             i -= 1
