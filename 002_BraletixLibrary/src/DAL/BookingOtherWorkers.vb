@@ -75,8 +75,8 @@ Public Class BookingOtherWorkers
     End Function
 
     ''' <summary>
-    ''' Nothing covers three cases: no result set, no matching row, and an exception. Callers cannot
-    ''' tell them apart.
+    ''' Nothing covers three cases: no result set, no matching row, and an exception, which is
+    ''' logged.
     ''' </summary>
     Public Shared Function SelectBookingOtherWorkers(ByVal BookingOtherWorkersID As Integer) As BookingOtherWorkers
         Dim params(0) As SqlParameter
@@ -98,6 +98,7 @@ Public Class BookingOtherWorkers
 
             Return New BookingOtherWorkers(ds.Tables(0).Rows(0))
         Catch ex As System.Exception
+            LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
             Return Nothing
         End Try
     End Function
