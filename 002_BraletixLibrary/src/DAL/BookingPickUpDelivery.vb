@@ -1234,6 +1234,7 @@ Namespace DAL
             parameters(2).Direction = ParameterDirection.Input
             parameters(2).Value = BpudID
             SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "BookingPickUpDelivery_AddOrChangeMachine", parameters)
+            Return True
         End Function
         Public Shared Sub updateSMSStatus(ByVal BpudID As Integer, SentSMS As Boolean)
             Dim parameters(1) As SqlParameter
