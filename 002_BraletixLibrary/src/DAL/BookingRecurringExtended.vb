@@ -532,7 +532,7 @@ Public Class BookingRecurringExtended
                     Dim _BookingDate As Date = _dRow("BookingDate")
                     If DateAndTime.Month(_BookingDate) = MonthValue AndAlso DateAndTime.Year(_BookingDate) = YearValue Then
                         _LatestBookingID = Integer.Parse(_dRow("BookingID"))
-                    ElseIf DateAndTime.Month(_BookingDate) = MonthValue + 1 AndAlso DateAndTime.Year(_BookingDate) = YearValue Then
+                    ElseIf DateAndTime.Month(_BookingDate) = (MonthValue Mod 12) + 1 AndAlso DateAndTime.Year(_BookingDate) = YearValue + (MonthValue \ 12) Then
                         If _LatestBookingID = -1 Then
                             Return Integer.Parse(_dRow("BookingID"))
                         Else
