@@ -132,7 +132,7 @@ Namespace DAL
 
             arParams(1) = New SqlParameter("@todate", SqlDbType.DateTime)
             arParams(1).Direction = ParameterDirection.Input
-            If (fromDate.Year > 1900) Then
+            If (todate.Year > 1900) Then
                 arParams(1).Value = todate
             Else
                 arParams(1).Value = DBNull.Value
@@ -266,7 +266,7 @@ Namespace DAL
             Dim strSQL As String = "select 1 from BookingSMS where BookingID=@BookingID and SupplierContactID=@OperatorID"
 
             Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, strSQL, arParams)
-            Return (ds.Tables(0).Rows.Count > 1)
+            Return (ds.Tables(0).Rows.Count > 0)
         End Function
 
         ''' <summary>
@@ -542,6 +542,7 @@ Namespace DAL
 
                 ' Any failure returns an empty summary, so callers cannot tell an error from a
                 ' booking with no attachments.
+                Errors.LogError.Write(ex)
                 Return ""
 
             End Try
