@@ -703,6 +703,7 @@ Public Class BookingTagsTranslation
                 Dim im As Image = Utils.ConvertBytes2Image(imageBytes)
                 If im IsNot Nothing Then
                     Dim thumbnail As Image = WHS.ResizeImage(im, New System.Drawing.Size(ImageWidth, ImageHeight), True)
+                    im.Dispose()
                     replaceAnImageTagInRFTDocument(Tag.ToUpper, New System.Drawing.Bitmap() {thumbnail}, RTFDocument)
                 Else
                     replaceATagInRFTDocument(Tag.ToUpper, "", RTFDocument)
@@ -723,6 +724,7 @@ Public Class BookingTagsTranslation
                 Dim im As Image = Utils.convertBased642Image(ImageString)
                 If im IsNot Nothing Then
                     Dim thumbnail As Image = WHS.ResizeImage(im, New System.Drawing.Size(ImageWidth, ImageHeight), True)
+                    im.Dispose()
                     replaceAnImageTagInRFTDocument(Tag.ToUpper, New System.Drawing.Bitmap() {thumbnail}, RTFDocument)
                 Else
                     replaceATagInRFTDocument(Tag.ToUpper, "", RTFDocument)
@@ -810,7 +812,7 @@ Public Class BookingTagsTranslation
     Public Shared Sub replaceAnImageTagInRFTDocument(ByVal tag As String, ByVal imgs() As System.Drawing.Bitmap, ByVal doc As DevExpress.XtraRichEdit.API.Native.SubDocument, Optional ByVal replaceHeaderFooter As Boolean = True)
         If doc Is Nothing OrElse imgs Is Nothing OrElse imgs.Length = 0 Then Return
         ' Every image in the array is inserted at the start of every occurrence of the tag. The
-        ' tag text itself is removed only by the ReplaceAll at the end.
+        ' tag text itself is removed by ReplaceAll after the images are inserted.
         Dim ranges As DocumentRange() = doc.FindAll(String.Format("[{0}]", tag), SearchOptions.WholeWord)
 
         If ranges.Length > 0 Then
@@ -840,6 +842,7 @@ Public Class BookingTagsTranslation
                                 Next
                             Next
                         End If
+                        sd.ReplaceAll(String.Format("[{0}]", tag), String.Empty, SearchOptions.WholeWord)
 
                         ' Text boxes are searched two levels deep: shapes in the document, then
                         ' shapes inside those text boxes. Anything nested more deeply keeps its
@@ -856,6 +859,7 @@ Public Class BookingTagsTranslation
                                         Next
                                     Next
                                 End If
+                                sdChild.ReplaceAll(String.Format("[{0}]", tag), String.Empty, SearchOptions.WholeWord)
                             End If
 
                         Next
