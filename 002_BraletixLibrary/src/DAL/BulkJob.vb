@@ -295,6 +295,7 @@ Public Class BulkJob
             Return (0)
         Catch ex As Exception
             'Quash
+            Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
         End Try
         Return (-1)
     End Function
@@ -420,6 +421,7 @@ Public Class BulkJob
             Return (0)
         Catch ex As Exception
             'Quash
+            Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
         End Try
         Return (-1)
     End Function
