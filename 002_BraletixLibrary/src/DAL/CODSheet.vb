@@ -75,7 +75,7 @@ Public Class CODSheet
 
 	Public Shared Function getExistingCODSheetID(bookingIDs As String) As DataTable
 		Dim params(1) As SqlParameter
-		params(0) = New SqlParameter("@BookingIds", SqlDbType.VarChar, 255)
+		params(0) = New SqlParameter("@BookingIds", SqlDbType.VarChar)
 		params(0).Direction = ParameterDirection.Input
 		params(0).Value = bookingIDs
 
@@ -91,7 +91,7 @@ Public Class CODSheet
 
 	Public Shared Function createNewSheet(CodSheetID As Long, isAppendNewBooking As Boolean, Rebuild As Boolean, bookingIDs As String) As DataSet
 		Dim params(4) As SqlParameter
-		params(0) = New SqlParameter("@BookingIds", SqlDbType.VarChar, 255)
+		params(0) = New SqlParameter("@BookingIds", SqlDbType.VarChar)
 		params(0).Direction = ParameterDirection.Input
 		params(0).Value = bookingIDs
 
@@ -130,7 +130,7 @@ Public Class CODSheet
 
 	Public Shared Function Save(cod As CODSheet, userid As Integer) As Integer
 		Dim param(20) As SqlParameter
-		param(0) = New SqlParameter("@BookingIDs", SqlDbType.VarChar, 255)
+		param(0) = New SqlParameter("@BookingIDs", SqlDbType.VarChar)
 		param(0).Direction = ParameterDirection.Input
 		param(0).Value = cod.BookingIds
 
