@@ -18,13 +18,13 @@ Partial Public Class ClientApp
 
 		sqlParams(1) = New SqlParameter("@GPSLat", SqlDbType.Float)
 		sqlParams(1).Direction = ParameterDirection.Input
-		' Double.Parse uses the current thread culture and runs outside the Try. Null, empty or
+		' Double.Parse uses the invariant culture and runs outside the Try. Null, empty or
 		' non-numeric coordinates throw before the database is called.
-		sqlParams(1).Value = Double.Parse(GPSLat)
+		sqlParams(1).Value = Double.Parse(GPSLat, System.Globalization.CultureInfo.InvariantCulture)
 
 		sqlParams(2) = New SqlParameter("@GPSLong", SqlDbType.Float)
 		sqlParams(2).Direction = ParameterDirection.Input
-		sqlParams(2).Value = Double.Parse(GPSLong)
+		sqlParams(2).Value = Double.Parse(GPSLong, System.Globalization.CultureInfo.InvariantCulture)
 
 		Try
 			SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "web_Docket_UpdateGeoLocation", sqlParams)
@@ -101,26 +101,26 @@ Partial Public Class ClientApp
 				preStartHasCritical = 0
 				If Not DBNull.Value.Equals(row("ResponseJSON")) AndAlso row("ResponseJSON").ToString.Length > 0 Then
 					JSONString = row("ResponseJSON").ToString
-					' Malformed JSON is swallowed here, so that row keeps both flags at 0. A null
-					' response on an answer also throws here: flags already set for the row stay,
-					' and the remaining answers are skipped.
+					' Malformed JSON is logged here, so that row keeps both flags at 0. A null
+					' response on an answer counts as not OK.
 					Try
 						Dim header = JsonConvert.DeserializeObject(Of PrestartHeader)(JSONString)
 						If header IsNot Nothing AndAlso header.answers IsNot Nothing Then
 							For Each answer As PrestartAnswer In header.answers
+								Dim answerResponse As String = If(answer.response, String.Empty)
 								'calculate yes no - Warning
-								If Not answer.isMandatory AndAlso answer.response <> "1" AndAlso answer.response.ToLower <> "yes" AndAlso answer.response.ToLower <> "ok" AndAlso answer.response.ToLower <> "true" Then
+								If Not answer.isMandatory AndAlso answerResponse <> "1" AndAlso answerResponse.ToLower <> "yes" AndAlso answerResponse.ToLower <> "ok" AndAlso answerResponse.ToLower <> "true" Then
 									preStartHasWarning = 1
 								End If
 
 								'calculate yes no - Critical
-								If answer.isMandatory AndAlso answer.response <> "1" AndAlso answer.response.ToLower <> "yes" AndAlso answer.response.ToLower <> "ok" AndAlso answer.response.ToLower <> "true" Then
+								If answer.isMandatory AndAlso answerResponse <> "1" AndAlso answerResponse.ToLower <> "yes" AndAlso answerResponse.ToLower <> "ok" AndAlso answerResponse.ToLower <> "true" Then
 									preStartHasCritical = 1
 								End If
 							Next
 						End If
 					Catch ex As Exception
-
+						Errors.LogError.Write(ex.Message + vbCrLf + ex.StackTrace, ex)
 					End Try
 				End If
 
