@@ -43,14 +43,14 @@ Partial Public Class ClientApp
         array_sqlParam(4).Direction = ParameterDirection.Input
         ' The parameters are built before the Try, so any exception raised while preparing them
         ' reaches the caller instead of being logged and turned into Nothing.
-        If (DateFrom.CompareTo("#12:00:00 AM#")) = 0 Then
+        If (DateFrom.CompareTo(#12:00:00 AM#)) = 0 Then
             array_sqlParam(4).Value = DBNull.Value
         Else
             array_sqlParam(4).Value = DateFrom
         End If
         array_sqlParam(5) = New SqlParameter("@DateTo", SqlDbType.DateTime, 0)
         array_sqlParam(5).Direction = ParameterDirection.Input
-        If (DateTo.CompareTo("#12:00:00 AM#")) = 0 Then
+        If (DateTo.CompareTo(#12:00:00 AM#)) = 0 Then
             array_sqlParam(5).Value = DBNull.Value
         Else
             array_sqlParam(5).Value = DateTo
@@ -89,14 +89,14 @@ Partial Public Class ClientApp
         array_sqlParam(0).Value = ContactID
         array_sqlParam(1) = New SqlParameter("@DateFrom", System.Data.SqlDbType.DateTime, 0)
         array_sqlParam(1).Direction = ParameterDirection.Input
-        If (DateFrom.CompareTo("#12:00:00 AM#")) = 0 Then
+        If (DateFrom.CompareTo(#12:00:00 AM#)) = 0 Then
             array_sqlParam(1).Value = DBNull.Value
         Else
             array_sqlParam(1).Value = DateFrom
         End If
         array_sqlParam(2) = New SqlParameter("@DateTo", System.Data.SqlDbType.DateTime, 0)
         array_sqlParam(2).Direction = ParameterDirection.Input
-        If (DateTo.CompareTo("#12:00:00 AM#")) = 0 Then
+        If (DateTo.CompareTo(#12:00:00 AM#)) = 0 Then
             array_sqlParam(2).Value = DBNull.Value
         Else
             array_sqlParam(2).Value = DateTo
@@ -188,14 +188,14 @@ Partial Public Class ClientApp
         array_sqlParam(3).Value = MachineID
         array_sqlParam(4) = New SqlParameter("@DateFrom", SqlDbType.DateTime, 0)
         array_sqlParam(4).Direction = ParameterDirection.Input
-        If (DateFrom.CompareTo("#12:00:00 AM#")) = 0 Then
+        If (DateFrom.CompareTo(#12:00:00 AM#)) = 0 Then
             array_sqlParam(4).Value = DBNull.Value
         Else
             array_sqlParam(4).Value = DateFrom
         End If
         array_sqlParam(5) = New SqlParameter("@DateTo", SqlDbType.DateTime, 0)
         array_sqlParam(5).Direction = ParameterDirection.Input
-        If (DateTo.CompareTo("#12:00:00 AM#")) = 0 Then
+        If (DateTo.CompareTo(#12:00:00 AM#)) = 0 Then
             array_sqlParam(5).Value = DBNull.Value
         Else
             array_sqlParam(5).Value = DateTo
