@@ -575,6 +575,10 @@ Partial Public Class ClientApp
             sqlParams(4).Direction = ParameterDirection.Input
             sqlParams(4).Value = "SEARCH"
 
+            sqlParams(5) = New SqlParameter("@Status", SqlDbType.Int)
+            sqlParams(5).Direction = ParameterDirection.Input
+            sqlParams(5).Value = Status
+
             ds = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "SearchMobileDocketing", sqlParams)
         Catch ex As Exception
             Throw ex
@@ -593,7 +597,7 @@ Partial Public Class ClientApp
     ''' <summary>
     ''' Existing values for customer, updater, version, mobile-docket and administrator flags are
     ''' read first and passed back unchanged, so only name, number, email, position and password
-    ''' change. An exception is swallowed and the function falls off its end, returning Integer's
+    ''' change. An exception is logged and the function falls off its end, returning Integer's
     ''' default 0, the same value as "contact not found".
     ''' </summary>
     Public Shared Function UpdateCustomerContact(ByVal CustomerContactID As Integer, ByVal ContactName As String, ByVal ContactNumber As String, ByVal Email As String, ByVal Position As String, ByVal Password As String) As Integer
@@ -607,6 +611,7 @@ Partial Public Class ClientApp
                 Return 0
             End If
         Catch ex As Exception
+            LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
         End Try
 
     End Function
