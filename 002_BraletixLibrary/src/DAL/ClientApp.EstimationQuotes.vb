@@ -311,7 +311,7 @@ Partial Public Class ClientApp
             ' parameter.
             QuoteDetailID = CType(SQLparams(7).Value, Integer)
         Catch ex As Exception
-            QuoteDetailID = CInt(ex.ToString)
+            Throw
         End Try
 
         Return QuoteDetailID
@@ -347,6 +347,7 @@ Partial Public Class ClientApp
                     Dim tempFileName As String = _dorvirio.Attachment.Utils.getFileTempPath(String.Format("{0}.pdf", dr("Quote_Number")))
 
                     Dim rpt As New rptQuoteMobile(GlobalApp.UsUserID)
+                    Try
                     ' The table name must match DataMember so the report binds to this table.
                     dt.TableName = "QuoteMobile"
                     rpt.DataSource = dt
@@ -369,10 +370,16 @@ Partial Public Class ClientApp
                     $"NER Contract Cartage Quotation -{dr("SiteName")}",
                     "", TeamMember.Email, TeamMember.FullName,
                     {tempFileName}, GlobalApp.UsUserID, 0L, 0L, MessageTypeExt.NA, CancellationToken.None, ""))
+                    If Not sendResult Then
+                        EmailEstimationQuote = False
+                        Exit Function
+                    End If
 
-                    ' The report is released only after the send call has returned.
+                    ' The report is released once the export and send have finished or failed.
+                    Finally
                     rpt.Dispose()
                     rpt = Nothing
+                    End Try
                 End If
             End If
 
@@ -538,12 +545,13 @@ Partial Public Class ClientApp
             Return Nothing
         Else
             ' The report is built for the user who added the quote, not the session user.
-            Dim rpt As New rptQuoteMobile(EQuote.AddedBy)
+            Using rpt As New rptQuoteMobile(EQuote.AddedBy)
             dt.TableName = "QuoteMobile"
             rpt.DataSource = dt
             rpt.DataMember = "QuoteMobile"
             rpt.CreateDocument()
             rpt.ExportToPdf(fname)
+            End Using
         End If
         Return fname
     End Function
