@@ -103,7 +103,7 @@ Namespace DAL
 
                 'Read Carrier Contact Details
                 Dim carrier = SupplierContact.SelectSupplierContact(carrierBooking.SupplierContactID)
-                ReceiverNumber = carrier.ContactNumber
+                If carrier IsNot Nothing Then ReceiverNumber = carrier.ContactNumber
 
                 ' CInt narrows the Int64 booking ID. A value above 2,147,483,647 throws
                 ' OverflowException, and the Catch returns that exception's text instead of a
@@ -224,7 +224,7 @@ Namespace DAL
 
                 'Read Carrier Contact Details
                 Dim carrier = SupplierContact.SelectSupplierContact(carrierBooking.SupplierContactID)
-                ReceiverNumber = carrier.ContactNumber
+                If carrier IsNot Nothing Then ReceiverNumber = carrier.ContactNumber
 
                 ' The same CInt narrowing applies here. A booking ID above Int32.MaxValue ends in
                 ' the Catch.
@@ -279,9 +279,9 @@ Namespace DAL
                 If EnableSMS Then
                     msgToSend.MsgType = MessageType.SMS
                     msgToSend.MsgTypeExt = MessageTypeExt.OperatorSMS
-                    ' The SMS send passes today's local date at midnight. The push below passes
-                    ' the server date read into NowDate.
-                    If SendSMS.doSendSMS(msgToSend, Date.Now.Date) Then
+                    ' The SMS send and the push below both pass the server date read into
+                    ' NowDate.
+                    If SendSMS.doSendSMS(msgToSend, NowDate) Then
                         Return "OK"
                     End If
                 End If
