@@ -179,7 +179,7 @@ Public Class CraneJob
 
             ' Optional columns follow this pattern: set a default first, then overwrite it only
             ' when the result set carries the column. Contains checks only that the column exists,
-            ' so a NULL in a present column still throws.
+            ' so a NULL in a present column still throws unless the read also tests IsDBNull.
             _Crane_ChargeLiftStudy = 0
 
             If r.Table.Columns.Contains("Crane_ChargeLiftStudy") Then
@@ -190,7 +190,7 @@ Public Class CraneJob
             ' CraneWorkingMode is kept as it is.
             m_WorkingMode = r("Crane_WorkingMode")
 
-            If ds.Tables(0).Columns.Contains("TypeOfWorkId") Then
+            If ds.Tables(0).Columns.Contains("TypeOfWorkId") AndAlso Not IsDBNull(r("TypeOfWorkId")) Then
                 _TypeOfWorkId = r("TypeOfWorkId")
             End If
 
@@ -201,7 +201,7 @@ Public Class CraneJob
             End If
 
             ' A depot of 0 stands for none, and save turns it into NULL.
-            If ds.Tables(0).Columns.Contains("DepotId") Then
+            If ds.Tables(0).Columns.Contains("DepotId") AndAlso Not IsDBNull(r("DepotId")) Then
                 mDepotID = r("DepotId")
             Else
                 mDepotID = 0
