@@ -78,7 +78,7 @@ Public Class CraneQuoteTemplate
                     Dim PDfFileName As String = Path.GetFileNameWithoutExtension(DR.Item("TemplateName").ToString)
                     PDfFileName = Utils.MakeSureFileNameIsValid(QuoteNumber, "")
                     ' For quote number Q-100 this gives "Quote No. Q-100.pdf".
-                    FileName = String.Format("Quote No. {0}.pdf", QuoteNumber)
+                    FileName = String.Format("Quote No. {0}.pdf", PDfFileName)
                 Else
                     ' For quote id 1234 this gives "1234.pdf".
                     FileName = String.Format("{0}.pdf", QuoteId)
@@ -86,13 +86,14 @@ Public Class CraneQuoteTemplate
                 FileName = Utils.EnsureFileNameDoesNotExist(_dorvirio.Attachment.Utils.getTMPFolder(), FileName, True)
                 If File.Exists(FileName) Then File.Delete(FileName)
             End If
+            Dim richEdit As RichEditControl = Nothing
             Try
                 ' The template bytes go to a temp file named after the quote id with the
                 ' template's own extension, so LoadDocument can read it as a file of that type.
                 Using localFileStream As New IO.FileStream(n, IO.FileMode.Create, IO.FileAccess.Write)
                     localFileStream.Write(content, 0, content.Length)
                 End Using
-                Dim richEdit = New RichEditControl
+                richEdit = New RichEditControl
                 ' Batches all tag replacements into one update until EndUpdate.
                 richEdit.BeginUpdate()
                 richEdit.LoadDocument(n)
@@ -125,6 +126,9 @@ Public Class CraneQuoteTemplate
                 Return FileName
             Catch ex2 As Exception
                 Return "ERROR:" + ex2.Message
+            Finally
+                If richEdit IsNot Nothing Then richEdit.Dispose() : richEdit = Nothing
+                If File.Exists(n) Then File.Delete(n)
             End Try
         Catch ex As Exception
             Return "ERROR:" + ex.Message
