@@ -35,12 +35,13 @@ Public Class CustomerExtended
                     Dim oc As New Customer
                     Dim properties() As PropertyInfo = oc.[GetType]().GetProperties()
                     If properties IsNot Nothing Then
-                        m_Properties = New List(Of PropertyInfo)
+                        Dim list As New List(Of PropertyInfo)
                         For Each p As PropertyInfo In properties
                             If p.MemberType = MemberTypes.[Property] Then
-                                m_Properties.Add(p)
+                                list.Add(p)
                             End If
                         Next
+                        m_Properties = list
 
                     End If
 
@@ -581,7 +582,7 @@ Public Class CustomerExtended
     Public Shared Function SelectAllCustomerFromMYOB(ByVal SearchText As String) As DataSet
         Try
             Dim myDataSet As New DataSet
-            Dim myODBCConn As New System.Data.Odbc.OdbcConnection("DSN=EMS")
+            Using myODBCConn As New System.Data.Odbc.OdbcConnection("DSN=EMS")
             myODBCConn.Open()
             Dim command As String
             ' In Visual Basic a Nothing string also equals "", so a Nothing SearchText takes this
@@ -605,6 +606,7 @@ Public Class CustomerExtended
             If myDataSet.Tables(0).Rows.Count < 1 Then Return Nothing
 
             Return myDataSet
+            End Using
         Catch ex As Exception
             LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
         End Try
@@ -711,7 +713,7 @@ Public Class CustomerExtended
     Public Shared Function SelectAllCustomerFromMYOB() As DataSet
         Try
             Dim myDataSet As New DataSet
-            Dim myODBCConn As New System.Data.Odbc.OdbcConnection("DSN=EMS")
+            Using myODBCConn As New System.Data.Odbc.OdbcConnection("DSN=EMS")
             myODBCConn.Open()
             Dim command As String
             command = "Select CustomerID, LastName, FirstName from Customers"
@@ -726,6 +728,7 @@ Public Class CustomerExtended
             If myDataSet.Tables(0).Rows.Count < 1 Then Return Nothing
 
             Return myDataSet
+            End Using
         Catch ex As Exception
             LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
         End Try
@@ -822,7 +825,7 @@ Public Class CustomerExtended
     Public Shared Function SelectCustomerMYOBDetailsByMYOBCardID(ByVal MYOBCardID As Integer) As DataSet
         Try
             Dim myDataSet As New DataSet
-            Dim myODBCConn As New System.Data.Odbc.OdbcConnection("DSN=EMS")
+            Using myODBCConn As New System.Data.Odbc.OdbcConnection("DSN=EMS")
             myODBCConn.Open()
             Dim command As String
             command = "Select [Name], CreditLimit, OnHold, CurrentBalance, CustomerSince, CustomerID,PaymentCardNumber, PaymentNameOnCard, PaymentExpirationDate,MethodOfPaymentID from Customers Where CardRecordID=" & MYOBCardID
@@ -836,6 +839,7 @@ Public Class CustomerExtended
             If myDataSet.Tables(0).Rows.Count < 1 Then Return Nothing
 
             Return myDataSet
+            End Using
         Catch ex As Exception
             LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
         End Try
@@ -848,7 +852,7 @@ Public Class CustomerExtended
     Public Shared Function SelectCustomerMYOBDetailsForBooking(ByVal CustomerID As Integer) As DataSet
         Try
             Dim myDataSet As New DataSet
-            Dim myODBCConn As New System.Data.Odbc.OdbcConnection("DSN=EMS")
+            Using myODBCConn As New System.Data.Odbc.OdbcConnection("DSN=EMS")
             myODBCConn.Open()
             Dim command As String
             command = "Select OnHold, MethodOfPaymentID, PaymentCardNumber, PaymentNameOnCard, PaymentExpirationDate from Customers Where CardRecordID=" & CustomerID
@@ -862,6 +866,7 @@ Public Class CustomerExtended
             If myDataSet.Tables(0).Rows.Count < 1 Then Return Nothing
 
             Return myDataSet
+            End Using
         Catch ex As Exception
             LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
         End Try
@@ -889,7 +894,7 @@ Public Class CustomerExtended
         Try
 
             Dim myDataSet As New DataSet
-            Dim myODBCConn As New System.Data.Odbc.OdbcConnection("DSN=EMS")
+            Using myODBCConn As New System.Data.Odbc.OdbcConnection("DSN=EMS")
             myODBCConn.Open()
             Dim command As String
             command = "SELECT PaymentMethod, MethodType FROM PaymentMethods Where PaymentMethodID=" & MethodOfPaymentID
@@ -904,6 +909,7 @@ Public Class CustomerExtended
             If myDataSet.Tables(0).Rows.Count < 1 Then Return Nothing
 
             Return myDataSet.Tables(0).Rows(0)
+            End Using
         Catch ex As Exception
             LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
         End Try
