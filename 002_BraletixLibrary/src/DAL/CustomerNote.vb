@@ -76,6 +76,7 @@ Namespace DAL
                     End If
                 End If
             Catch ex As Exception
+                LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
             End Try
             Return False
         End Function
