@@ -505,8 +505,12 @@ Namespace DAL
 
                 ' CInt reads the first cell of the first row. No rows raises IndexOutOfRange and a
                 ' DBNull cell raises InvalidCast, and both fall into the Catch and give 0. So 0
-                ' means either nothing found or the call failed.
+                ' means either nothing found or the call failed. A database failure is logged first.
                 Return CInt(dsData.Tables(0).Rows(0)(0))
+            Catch ex As SqlException
+                LogError.Write("CheckWebDocketSubmission :: " + JobID.ToString())
+                LogError.Write(ex.Message + vbCr + vbLf + ex.StackTrace, ex)
+                Return 0
             Catch ex As Exception
                 Return 0
             End Try
