@@ -6,7 +6,7 @@ Namespace DAL
     Public Class DPISubrubs
 
         ''' <summary>
-        ''' Any failure returns Nothing without logging or a message.
+        ''' Any failure is logged and returns Nothing.
         ''' </summary>
         Public Shared Function SelectAll() As DataSet
 
@@ -15,6 +15,7 @@ Namespace DAL
                 Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "DPISubrubs_SelectAll", Nothing)
 
             Catch ex As Exception
+                Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
             End Try
 
             Return Nothing
