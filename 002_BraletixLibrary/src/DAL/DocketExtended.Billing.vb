@@ -297,7 +297,7 @@ step1:
                                     sendResult(message)
                                     result.ListOfDocketProcessResult.Add(New DocketProcessResult(recurrentBookings(temp).StartBookingID, message, True))
                                     Continue For
-                                ElseIf Month(RecurrentBooking.StartDate) = (MonthValue - 1) AndAlso Month(RecurrentBooking.EndDate) = MonthValue + 1 Then
+                                ElseIf Month(RecurrentBooking.StartDate) = (((MonthValue + 10) Mod 12) + 1) AndAlso Month(RecurrentBooking.EndDate) = ((MonthValue Mod 12) + 1) Then
                                     dr.BeginEdit()
                                     dr("BookingID") = RecurrentBooking.StartBookingID
                                     dr("BookingDate") = RecurrentBooking.StartDate
@@ -408,6 +408,7 @@ step1:
                                             ' step3.
                                             If (jobOffHired AndAlso DoBooking.EndBookingID <> lastBookingIDInMonth) Then
                                                 canCreateDocket = True
+                                                If Not hasNextMonth Then lastBookingDateInMonth = prevMonthLastIDIncludeCancelled
                                                 currentMonthBookingDate = BookingRecurringExtended.GetNextBooking(DoBooking.EndBookingID).BookingDate
                                                 firstBookingIDInMonth = BookingRecurringExtended.GetNextBooking(DoBooking.EndBookingID).BookingID
                                             End If
@@ -559,6 +560,7 @@ step3:
                         If JobInvoiced(firstBookingIDInMonth, invoiced, docketNo) Then
                             dr("InvNum") = invoiced
                             dr("DocketNum") = docketNo
+                            dr.EndEdit()
                             message = "Job is docketed or invoiced, job id:" & firstBookingIDInMonth
                             sendResult(message)
                             result.ListOfDocketProcessResult.Add(New DocketProcessResult(firstBookingIDInMonth, message, True))
