@@ -140,7 +140,7 @@ Namespace DAL
                         firstID = -1
                         lastDocketedRecurrentBooking = Nothing
                         nextRecurrentBooking = Nothing
-                        bookingID = Integer.Parse(row("BookingID"))
+                        Integer.TryParse(row("BookingID").ToString(), bookingID)
 
                         If CheckBookingID(row, bookingID, result, sendResult) Then
                             If GetCustomerDetails(row, bookingID, result, sendResult, jobCustomer) Then
@@ -398,8 +398,11 @@ Namespace DAL
                 ' still returned.
                 Return True
             Catch ex As Exception
-                ' An unexpected exception stops all remaining rows; result keeps the counts
-                ' reached so far.
+                ' An unexpected exception stops all remaining rows; it is logged and recorded as
+                ' one failed entry, and result keeps the counts reached so far.
+                Call LogError.Write("System error creating dockets.", "Creating dockets - operation was interrupted due to a system error.", "Please check the error below and try again.", ex, MessageBoxButtons.OK, MessageBoxIcon.Error, HandledExceptionManager.UserErrorDefaultButton.Default)
+                result.ListOfDocketProcessResult.Add(New DocketProcessResult(-1, "Docket creation was interrupted due to a system error: " & ex.Message, False))
+                result.NoOfJobsFailed = result.NoOfJobsFailed + 1
                 Return False
             End Try
         End Function
