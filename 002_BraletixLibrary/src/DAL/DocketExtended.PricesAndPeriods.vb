@@ -60,7 +60,7 @@ Namespace DAL
                 Dim ErrorMessage As String
                 ' A value that does not parse as an integer, including an empty string, fails the
                 ' job before any lookup.
-                If Not Integer.TryParse(row.Item("CustomerID"), customerId) Then
+                If Not Integer.TryParse(row.Item("CustomerID").ToString(), customerId) Then
                     ErrorMessage = "Invalid customer or no customer:" & row.Item("CustomerID")
                     sendResult("Job ID:" & bookingID & ". " & ErrorMessage)
                     result.ListOfDocketProcessResult.Add(New DocketProcessResult(bookingID, ErrorMessage, False))
@@ -286,16 +286,14 @@ Namespace DAL
 
                     ElseIf DateDiff(DateInterval.Day, bookingEndDate, RealLastDay) >= DaysNeeded Then
                         'move forward
-                        Dim EndDate As Date = DateAdd(DateInterval.Day, DaysNeeded, bookingEndDate)
-                        Dim StartDate As Date = EndDate
+                        Dim EndDate As Date = DateAdd(DateInterval.Day, 1, bookingEndDate)
                         Dim DaysBack As Integer = 0
                         Dim Done As Boolean = False
-                        ' Only weekend days at the new end move EndDate forward, each adding one
-                        ' to the count. Once the range from StartDate holds a weekday, every pass
-                        ' takes the Else branch without moving EndDate, so the loop ends after
-                        ' DaysNeeded such passes.
+                        ' EndDate walks forward one day at a time. Weekend days add one to the
+                        ' count without counting towards DaysNeeded, and the loop ends on the
+                        ' DaysNeeded-th weekday.
                         Do Until Done
-                            If WeekDaysBetweenDates(StartDate, EndDate) = 0 Then
+                            If WeekDaysBetweenDates(EndDate, EndDate) = 0 Then
                                 'its the weekend, add it and move on
                                 EndDate = DateAdd(DateInterval.Day, 1, EndDate)
                                 noOfDaysInWeek = noOfDaysInWeek + 1
@@ -318,6 +316,8 @@ Namespace DAL
                                             noOfDaysInWeek = 20
                                     End Select
 
+                                Else
+                                    EndDate = DateAdd(DateInterval.Day, 1, EndDate)
                                 End If
                             End If
                         Loop
