@@ -465,11 +465,11 @@ Namespace DAL
 
                                         'This is a temporary fix
                                         docketItemDescription = "Delivery"
-                                        ' This delivery test compares against DateTime.MinValue,
-                                        ' while the pick-up tests check for a year after 1900. A
-                                        ' date in or before 1900 that is not MinValue therefore
-                                        ' counts as set here only.
-                                        If item.ActualDate <> DateTime.MinValue Then
+                                        ' This delivery test, like the pick-up tests, treats only
+                                        ' a year after 1900 as a recorded actual date. Otherwise
+                                        ' the estimate is used, and failing that the booking
+                                        ' start.
+                                        If item.ActualDate.Year > 1900 Then
                                             deliveryDate = item.ActualDate
                                         ElseIf item.EstimatedDate.HasValue Then
                                             deliveryDate = item.EstimatedDate.Value
