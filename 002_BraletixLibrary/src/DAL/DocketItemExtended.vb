@@ -56,7 +56,7 @@ Namespace DAL
                         If dsDocketitems Is Nothing OrElse
                         dsDocketitems.Tables.Count = 0 OrElse
                         dsDocketitems.Tables(0).Rows.Count = 0 Then
-                            Return Nothing
+                            Continue For
                         End If
                         Dim docketitemRow As DataRow
                         For Each docketitemRow In dsDocketitems.Tables(0).Rows
