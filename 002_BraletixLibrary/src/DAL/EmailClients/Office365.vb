@@ -115,6 +115,10 @@ Namespace DAL.EmailClients
                         Dim tk As EmailToken = getTokenFromRefreshToken(refreshtoken)
                         If tk IsNot Nothing AndAlso tk.access_token IsNot Nothing AndAlso tk.access_token.Length > 0 Then
                             access_token = tk.access_token
+                            If tk.refresh_token IsNot Nothing AndAlso tk.refresh_token.Length > 0 AndAlso tk.refresh_token <> refreshtoken Then
+                                refreshtoken = tk.refresh_token
+                                save()
+                            End If
                         End If
                     End If
                 Else
@@ -138,11 +142,11 @@ Namespace DAL.EmailClients
         End Sub
         ''' <summary>
         ''' Only checks that the values are non-empty. A property left Nothing by loadExistingConfig
-        ''' makes this getter throw instead of returning False.
+        ''' counts as missing.
         ''' </summary>
         Public ReadOnly Property isAppValid As Boolean
             Get
-                Return ClientId.Length > 0 AndAlso scopes.Length > 0 AndAlso RedirectUrl.Length > 0
+                Return Not String.IsNullOrEmpty(ClientId) AndAlso Not String.IsNullOrEmpty(scopes) AndAlso Not String.IsNullOrEmpty(RedirectUrl)
             End Get
         End Property
 
