@@ -60,7 +60,7 @@ Public Class EquipmentRegister
 
         params(1) = New SqlParameter("@mode", SqlDbType.VarChar)
         params(1).Direction = ParameterDirection.Input
-        params(1).Value = "get_byoperator"
+        params(1).Value = "get_byid"
 
         Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spEquipmentRegister", params).Tables(0)
     End Function
