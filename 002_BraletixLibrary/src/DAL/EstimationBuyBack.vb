@@ -54,14 +54,14 @@ Public Class EstimationBuyBack
     End Sub
 
     ''' <summary>
-    ''' Every column must be present and not null. A missing column throws ArgumentException, and
+    ''' Every column must be present and, except ClientContactID, not null. A missing column throws ArgumentException, and
     ''' DBNull does not convert to Int32, Date or Boolean, so it throws InvalidCastException.
     ''' </summary>
     Public Sub New(ByVal Data As DataRow)
         m_BuyBackID = Data("BuyBackID")
         m_QuoteID = Data("QuoteID")
         m_ClientID = Data("ClientID")
-        m_ClientContactID = Data("ClientContactID")
+        If Not Data.IsNull("ClientContactID") Then m_ClientContactID = Data("ClientContactID")
         m_LastUpdated = Data("LastUpdated")
         m_UpdatedBy = Data("UpdatedBy")
         m_DateAdded = Data("DateAdded")
