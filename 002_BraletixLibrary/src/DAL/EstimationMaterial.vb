@@ -183,7 +183,7 @@ Namespace DAL
             ' 0 means the call ran without an exception. It does not show that a row matched,
             ' because the scalar result is not examined. Any exception gives -1.
             Try
-                SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "EstimationMaterial_Update", params)
+                SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "EstimationMaterial_Delete", params)
                 Return 0
             Catch ex As Exception
             End Try
