@@ -375,9 +375,12 @@ Namespace DAL
 
             arParams(19) = New SqlParameter("@StartTime", SqlDbType.DateTime)
             arParams(19).Direction = ParameterDirection.Input
-            ' StartTime is passed exactly as given, without the year check that Insert applies.
-            ' The caller must therefore supply a date that the SQL datetime type accepts.
-            arParams(19).Value = StartTime
+            ' Any year of 1900 or earlier is stored as NULL, as Insert does.
+            If StartTime.Year <= 1900 Then
+                arParams(19).Value = DBNull.Value
+            Else
+                arParams(19).Value = StartTime
+            End If
 
             ' FromAddressID has no zero-to-NULL mapping, so 0 is stored as 0 rather than as NULL.
             arParams(20) = New SqlParameter("@FromAddressID", SqlDbType.BigInt)
