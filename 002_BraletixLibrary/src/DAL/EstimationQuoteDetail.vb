@@ -53,8 +53,8 @@ Public Class EstimationQuoteDetail
 
 
 	''' <summary>
-	''' Expects a row carrying every column named below. Only DumpSiteID and QuoteType are checked
-	''' for DBNull. The other columns are converted directly, so a NULL in any of them throws an
+	''' Expects a row carrying every column named below. Only MaterialTypeID, ToAddressID, DumpSiteID
+	''' and QuoteType are checked for DBNull. The other columns are converted directly, so a NULL in any of them throws an
 	''' InvalidCastException instead of leaving the default.
 	''' </summary>
 	Public Sub New(ByVal Data As DataRow)
@@ -63,9 +63,13 @@ Public Class EstimationQuoteDetail
 		Me.m_QuoteDetailID = Data("QuoteDetailID")
 		Me.m_QuoteID = Data("QuoteID")
 		Me.m_AccessDetail = Data("AccessDetail")
-		Me.m_MaterialTypeID = Data("MaterialTypeID")
+		If (Not TypeOf Data("MaterialTypeID") Is System.DBNull) Then
+			Me.m_MaterialTypeID = Data("MaterialTypeID")
+		End If
 		Me.m_AddressName = Data("AddressName")
-		Me.m_ToAddressID = Data("ToAddressID")
+		If (Not TypeOf Data("ToAddressID") Is System.DBNull) Then
+			Me.m_ToAddressID = Data("ToAddressID")
+		End If
 		If (Not TypeOf Data("DumpSiteID") Is System.DBNull) Then
 			Me.m_DumpSiteID = Data("DumpSiteID")
 		End If
@@ -153,7 +157,7 @@ Public Class EstimationQuoteDetail
 		params(0).Value = QuoteDetailID
 
 		Try
-			SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "EstimationQuoteDetail_Update", params)
+			SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "EstimationQuoteDetail_Delete", params)
 
 			Return 0
 		Catch ex As Exception
@@ -184,8 +188,8 @@ Public Class EstimationQuoteDetail
 		params(2).Value = AccessDetail
 		params(3) = New SqlParameter("@MaterialTypeID", SqlDbType.Int)
 		params(3).Direction = ParameterDirection.Input
-		' MaterialTypeID 0 is stored as NULL. The DataRow constructor does not accept a NULL in
-		' that column when the row is read back.
+		' MaterialTypeID 0 is stored as NULL. The DataRow constructor reads a NULL in that column
+		' back as 0.
 		If (MaterialTypeID > 0) Then
 			params(3).Value = MaterialTypeID
 		Else
@@ -268,7 +272,7 @@ Public Class EstimationQuoteDetail
 
         params(19) = New SqlParameter("@DisposalSiteType", SqlDbType.SmallInt)
         params(19).Direction = ParameterDirection.Input
-        If (CartageTruckTypeID > 0) Then
+        If (DisposalSiteType > 0) Then
             params(19).Value = DisposalSiteType
         Else
             params(19).Value = System.DBNull.Value
