@@ -66,10 +66,10 @@ Namespace DAL.Exporting
 
                         If xdoc IsNot Nothing Then
                             If xdoc.HasChildNodes Then
-                                ' The first child of the document is treated as the root. Example:
+                                ' The document's root element holds the map. Example:
                                 ' <map><InvoiceNo><DocketNum/></InvoiceNo></map> copies DocketNum
                                 ' into InvoiceNo.
-                                For Each node As Xml.XmlNode In xdoc.ChildNodes(0)
+                                For Each node As Xml.XmlNode In xdoc.DocumentElement
                                     ' Elements with no child are skipped.
                                     If node.HasChildNodes Then
                                         Dim childNode As Xml.XmlNode = node.ChildNodes(0)
