@@ -62,7 +62,7 @@ Namespace DAL.Exporting
                             If xdoc.HasChildNodes Then
                                 ' Each child of the root names an export property. Its first child
                                 ' names the PreAccountingClass property to copy from.
-                                For Each node As Xml.XmlNode In xdoc.ChildNodes(0)
+                                For Each node As Xml.XmlNode In xdoc.DocumentElement
                                     If node.HasChildNodes Then
                                         Dim childNode As Xml.XmlNode = node.ChildNodes(0)
                                         TranslateField(node, childNode)
