@@ -52,15 +52,15 @@ Namespace DAL
 					Next row
 				End Using
 
-                ' The list returned after a caught error holds only the rows added before the
-                ' failure, possibly none.
+                ' A caught error is logged and rethrown, so no partial list is returned.
                 Return List
             Catch ex As Exception
 				'trace Error here
 				Call LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
+				Throw
 			End Try
 
-			' Reached only after an exception has been logged.
+			' Not reached; an exception is rethrown after it has been logged.
 			Return List
 		End Function
 
