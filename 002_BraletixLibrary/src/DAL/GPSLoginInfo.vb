@@ -192,7 +192,7 @@ Namespace DAL
                 Throw e
             End Try
 
-            Return False
+            Return True
         End Function
 
         ''' <summary>
