@@ -131,6 +131,7 @@ Namespace DAL.Importing
 
 		Public Function Import(ByRef failed As Integer, ByRef succeeded As Integer) As Boolean
 
+			Dim failedAtStart As Integer = failed
 			' Does nothing until Add has stored at least one entry.
 			If UBDRefCollection IsNot Nothing Then
 
@@ -159,6 +160,7 @@ Namespace DAL.Importing
 
 			End If
 
+			Return failed = failedAtStart
 		End Function
 
 #End Region
