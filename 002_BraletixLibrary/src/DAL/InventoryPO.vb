@@ -57,13 +57,14 @@ Namespace DAL
                 If DS Is Nothing Then Return "ERROR:Cannot find the PO"
                 If DS.Tables(0).Rows.Count = 0 Then Return "ERROR:Cannot find the PO"
 
+                Dim rch As RichEditControl = Nothing
                 Try
                     'read the file and save as pdf
                     Using fileStream As FileStream = New FileStream(TempFileName, FileMode.Create, FileAccess.Write)
                         fileStream.Write(FileData, 0, FileData.Length)
                     End Using
 
-                    Dim rch As New RichEditControl
+                    rch = New RichEditControl
                     rch.BeginUpdate()
                     rch.LoadDocument(TempFileName)
 
@@ -144,6 +145,7 @@ Namespace DAL
                                 Next
 
                             Catch ex As Exception
+                                Throw
                             Finally
                                 t.EndUpdate()
                             End Try
@@ -170,6 +172,9 @@ Namespace DAL
                     Return PDFFileName
                 Catch ee As Exception
                     Return "ERROR:" & ee.Message
+                Finally
+                    If rch IsNot Nothing Then rch.Dispose()
+                    If File.Exists(TempFileName) Then File.Delete(TempFileName)
                 End Try
 
 
