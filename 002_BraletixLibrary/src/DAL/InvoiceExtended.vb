@@ -691,26 +691,31 @@ Public Class InvoiceExtended
 
     ''' <summary>
     ''' Reads the next number straight from a scalar database function. The value is 1 until the
-    ''' read succeeds, so 1 is what comes back when it fails.
+    ''' read succeeds, and a failed read is logged and thrown to the caller.
     ''' </summary>
     Public Shared Function GetNextInvoiceNumber() As String
         Dim NextInvoiceNo As Integer = 1
 
         Try
-            Dim cn As New SqlConnection(ConnectionString)
-            cn.Open()
-            Dim cmd As New SqlCommand
-            With cmd
-                .CommandText = "Select dbo.[GetNextInvoiceNumber]()"
-                .CommandType = CommandType.Text
-                .Connection = cn
-            End With
-            Dim dr As SqlDataReader = cmd.ExecuteReader
-            dr.Read()
-            NextInvoiceNo = dr.Item(0)
-            dr.Close()
-            cn.Close()
+            Using cn As New SqlConnection(ConnectionString)
+                cn.Open()
+                Using cmd As New SqlCommand
+                    With cmd
+                        .CommandText = "Select dbo.[GetNextInvoiceNumber]()"
+                        .CommandType = CommandType.Text
+                        .Connection = cn
+                    End With
+                    Using dr As SqlDataReader = cmd.ExecuteReader
+                        dr.Read()
+                        NextInvoiceNo = dr.Item(0)
+                        dr.Close()
+                    End Using
+                End Using
+                cn.Close()
+            End Using
         Catch ex As Exception
+            LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
+            Throw
         End Try
 
         Return NextInvoiceNo.ToString
