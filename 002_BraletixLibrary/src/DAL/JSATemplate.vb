@@ -60,13 +60,14 @@ Namespace DAL
                 ' required.
                 If DS.Tables(0).Rows.Count = 0 Then Return "ERROR:Invalid Booking ID or this Booking has no JSA"
 
+                Dim rch As RichEditControl = Nothing
                 Try
                     'read the file and save as pdf
                     Using fileStream As FileStream = New FileStream(TempFileName, FileMode.Create, FileAccess.Write)
                         fileStream.Write(FileData, 0, FileData.Length)
                     End Using
 
-                    Dim rch As New RichEditControl
+                    rch = New RichEditControl
                     rch.BeginUpdate()
                     rch.LoadDocument(TempFileName)
                     ' Response tables and signatures go in first, then image tags, then the
@@ -90,6 +91,9 @@ Namespace DAL
                     Return PDFFileName
                 Catch ee As Exception
                     Return "ERROR:" & ee.Message
+                Finally
+                    If rch IsNot Nothing Then rch.Dispose()
+                    If File.Exists(TempFileName) Then File.Delete(TempFileName)
                 End Try
 
 
