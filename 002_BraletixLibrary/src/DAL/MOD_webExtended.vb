@@ -140,7 +140,8 @@ Namespace DAL
                 End If
             Catch ex As Exception
                 ' Any exception, including a failed connection or a rejected date, comes back as
-                ' Nothing, the same as an empty board. Nothing is written to LogError here.
+                ' Nothing, the same as an empty board. The exception is written to LogError first.
+                LogError.Write(ex)
                 Return Nothing
 
             End Try
@@ -149,7 +150,7 @@ Namespace DAL
 
         ''' <summary>
         ''' The procedure takes no parameters, so Nothing is passed for the array. Returns Nothing
-        ''' on an empty first table or on any exception, unlogged.
+        ''' on an empty first table or on any exception, which is logged.
         ''' </summary>
         Public Shared Function AH_GetSubcontractorBoardOptions() As DataSet
 
@@ -171,6 +172,7 @@ Namespace DAL
                     End If
                 End If
             Catch ex As Exception
+                LogError.Write(ex)
                 Return Nothing
 
             End Try
@@ -219,6 +221,7 @@ Namespace DAL
                     End If
                 End If
             Catch ex As Exception
+                LogError.Write(ex)
                 Return Nothing
 
             End Try
@@ -226,7 +229,7 @@ Namespace DAL
         End Function
 
         ''' <summary>
-        ''' Returns Nothing on an empty first table or on any exception, unlogged.
+        ''' Returns Nothing on an empty first table or on any exception, which is logged.
         ''' </summary>
         Public Shared Function AH_GetWorkerTypes() As DataSet
 
@@ -248,6 +251,7 @@ Namespace DAL
                     End If
                 End If
             Catch ex As Exception
+                LogError.Write(ex)
                 Return Nothing
 
             End Try
@@ -351,7 +355,8 @@ Namespace DAL
                 params(0).Value = SupplierMachineID
 
                 Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "web_GetSupplierMachineInfo", params)
-            Catch
+            Catch ex As Exception
+                LogError.Write(ex)
                 Return Nothing
             End Try
 
