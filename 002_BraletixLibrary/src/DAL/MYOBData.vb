@@ -487,9 +487,13 @@ Public Class MYOBData
 
         myParam(3) = New SqlParameter("@CustomerSince", SqlDbType.DateTime, 0)
         myParam(3).Direction = ParameterDirection.Input
-        ' CustomerSince is also sent unchecked, unlike in Update. The same rule applies: the value
-        ' must lie within the SQL datetime range, so the year-1 default cannot be passed here.
-        myParam(3).Value = CustomerSince
+        ' As in Update, any year up to and including 1900 becomes NULL, so the year-1 default is
+        ' sent as NULL.
+        If CustomerSince.Year > 1900 Then
+            myParam(3).Value = CustomerSince
+        Else
+            myParam(3).Value = DBNull.Value
+        End If
 
         myParam(4) = New SqlParameter("@PaymentDue", SqlDbType.Money, 0)
         myParam(4).Direction = ParameterDirection.Input
