@@ -31,7 +31,7 @@ Public Class MYOBDataExtended
     Public Shared Function GetMYOBAddressInformation(CardRecordID As Integer) As DataSet
         Try
             Dim dsAddress As New DataSet
-            Dim Connection As New OdbcConnection(GlobalApp.ConnectionString)
+            Using Connection As New OdbcConnection(GlobalApp.ConnectionString)
             Connection.Open()
             Dim SqlStatement As String
             SqlStatement = "Select * from Address WHERE Location=1 AND CardRecordID=" & CardRecordID
@@ -40,6 +40,7 @@ Public Class MYOBDataExtended
             Connection.Close()
             Connection.Dispose()
             Return dsAddress
+            End Using
         Catch ex As Exception
             LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
             MsgBox("Error retreiving address: " & ex.ToString, MsgBoxStyle.Critical, "Error")
