@@ -377,7 +377,8 @@ Namespace DAL
                     If Long.TryParse(idPart.Trim(), idValue) Then idList.Add(idValue.ToString())
                 Next
             End If
-            Dim qry As String = String.Format("delete from MachineOffHireInspection where MachineId={0} and Id not in (" + String.Join(",", idList) + ")", MachineID)
+            Dim qry As String = String.Format("delete from MachineOffHireInspection where MachineId={0}", MachineID)
+            If idList.Count > 0 Then qry &= " and Id not in (" + String.Join(",", idList) + ")"
             SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.Text, qry, Nothing)
 
         End Sub
