@@ -104,7 +104,7 @@ Public Class MachineLink
         params(0).Value = MachineLinkID
 
         Try
-            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "MachineLink_Update", params)
+            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "MachineLink_Delete", params)
             Return 0
         Catch ex As Exception
         End Try
