@@ -28,8 +28,8 @@ Namespace DAL
 		End Sub
 
 		''' <summary>
-		''' Any exception returns Nothing without logging, so a failure looks the same to the caller
-		''' as no data.
+		''' Any exception is written to LogError and returns Nothing, so a failure looks the same
+		''' to the caller as no data.
 		''' </summary>
 		Public Shared Function MachineSearchInclusion_SelectAll() As DataSet
 
@@ -39,7 +39,7 @@ Namespace DAL
 					"MachineSearchInclusion_SelectAll")
 
 			Catch ex As Exception
-
+				Errors.LogError.Write(ex)
 			End Try
 
 			Return Nothing
@@ -74,6 +74,7 @@ Namespace DAL
 
 				Return New MachineSearchInclusion(Data.Tables(0).Rows(0))
 			Catch ex As Exception
+				Errors.LogError.Write(ex)
 			End Try
 
 			Return Nothing
