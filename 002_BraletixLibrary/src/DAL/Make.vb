@@ -26,7 +26,7 @@ Namespace DAL
             m_MakeName = Data("MakeName")
         End Sub
         ''' <summary>
-        ''' Any failure is swallowed and gives Nothing, so Nothing means either an error or no
+        ''' Any failure is logged and gives Nothing, so Nothing means either an error or no
         ''' result.
         ''' </summary>
         Public Shared Function SelectAllMake() As DataSet
@@ -34,6 +34,7 @@ Namespace DAL
                 Dim Result As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "Make_SelectAll")
                 Return Result
             Catch Ex As Exception
+                Errors.LogError.Write(Ex)
             End Try
             Return Nothing
         End Function
@@ -50,6 +51,7 @@ Namespace DAL
                 Next
                 Return allMakeList
             Catch Ex As Exception
+                Errors.LogError.Write(Ex)
             End Try
             Return Nothing
         End Function
@@ -65,6 +67,7 @@ Namespace DAL
                 If Result.Tables(0).Rows.Count < 1 Then Return Nothing
                 Return New Make(Result.Tables(0).Rows(0))
             Catch Ex As Exception
+                Errors.LogError.Write(Ex)
             End Try
             Return Nothing
         End Function
