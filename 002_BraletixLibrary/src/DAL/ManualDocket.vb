@@ -11,7 +11,7 @@ Namespace DAL
 
         ''' <summary>
         ''' Sends the docket header to save_ManuallyWebDocket as twenty named inputs. The scalar
-        ''' that ExecuteScalar returns is not read here.
+        ''' that ExecuteScalar returns is the docket id handed back to the caller.
         ''' </summary>
         Public Shared Function saveManualWebDocket(ByVal BookingId As Integer, ByVal SupplierContactID As Integer, ByVal MachineID As Integer, ByVal SupplierMachineId As Integer, ByVal StartTime As String, ByVal FinishTime As String, ByVal Lunch As Double, ByVal TravelTime As Double, ByVal PONumber As String, ByVal WorkDescription As String, ByVal DocketNum As String, _
                                                    ByVal depotReturn As String, ByVal leaveDepot As String, ByVal JobNotes As String, ByVal JobNumber As String, ByVal EstDuration As Decimal, ByVal TravelOption As Integer, ByVal userId As Integer, ByVal TruckLoadValue As Decimal, ByVal isHourly As Decimal) As Integer
@@ -108,7 +108,7 @@ Namespace DAL
             sqlPara(19).Direction = ParameterDirection.Input
             sqlPara(19).Value = isHourly
 
-            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "save_ManuallyWebDocket", sqlPara)
+            ParentDocketId = Convert.ToInt32(SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "save_ManuallyWebDocket", sqlPara))
             Return ParentDocketId
 
         End Function
