@@ -38,8 +38,7 @@ Public Class ModelExtended
     End Sub
 
     ''' <summary>
-    ''' Returns Nothing for an empty result as well as for any exception, so "no models" and "query
-    ''' failed" cannot be told apart.
+    ''' Returns Nothing for an empty result. Any SQL error propagates to the caller.
     ''' </summary>
     Public Shared Function SelectAllModel_By_MakeID(ByVal MakeID As Integer) As DataSet
 
@@ -68,7 +67,7 @@ Public Class ModelExtended
 
             Return ds
         Catch ex As Exception
-
+            Throw
         End Try
 
         Return Nothing
