@@ -171,7 +171,7 @@ Public Class Notification
         Params(0).Value = NotificationID
 
         Try
-            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "Notification_Update", Params)
+            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "Notification_Delete", Params)
             Return 0
         Catch ex As Exception
         End Try
