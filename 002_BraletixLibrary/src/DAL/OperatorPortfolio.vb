@@ -358,7 +358,7 @@ Public Class OperatorPortfolio
         Else
             parameters(15).Value = System.DBNull.Value
         End If
-        parameters(16) = New SqlParameter("@SupplierMachineId", SqlDbType.Int)
+        parameters(16) = New SqlParameter("@SupplierMachineId", SqlDbType.BigInt, 8)
         parameters(16).Direction = ParameterDirection.Input
         If SupplierMachineId > 0 Then
             parameters(16).Value = SupplierMachineId
