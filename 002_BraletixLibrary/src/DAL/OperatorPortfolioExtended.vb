@@ -346,9 +346,9 @@ Public Class OperatorPortfolioExtended
         arParams(0).Direction = ParameterDirection.Input
         arParams(0).Value = ExpiryDate
 
-        ' Every failure path returns Nothing: no DataSet, no table, no rows, or any exception from
-        ' the call, which the empty Catch discards. Callers cannot tell a month with no items from
-        ' a database error. They must test for Nothing before indexing Tables.
+        ' An empty result returns Nothing: no DataSet, no table or no rows. Any exception from the
+        ' call is rethrown to the caller, so a database error is not taken for a month with no
+        ' items. Callers must test for Nothing before indexing Tables.
         Try
             Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "OperatorPortfolio_SelectAll_By_ExpiryMonth", arParams)
             If ds Is Nothing Then
@@ -365,7 +365,7 @@ Public Class OperatorPortfolioExtended
 
             Return ds
         Catch
-
+            Throw
         End Try
 
         Return Nothing
