@@ -476,13 +476,14 @@ Public Class PaymentType
         ' The bulk copy uses GlobalApp.ConnectionString, while the procedure calls use
         ' ConnectionString. The data table must contain columns named code, name and id, and only
         ' those three are copied.
-        Dim bulk As New SqlClient.SqlBulkCopy(GlobalApp.ConnectionString)
+        Using bulk As New SqlClient.SqlBulkCopy(GlobalApp.ConnectionString)
         bulk.DestinationTableName = "Account_imp"
         bulk.ColumnMappings.Add("code", "code")
         bulk.ColumnMappings.Add("name", "name")
         bulk.ColumnMappings.Add("id", "id")
         bulk.WriteToServer(data)
         bulk.Close()
+        End Using
 
         ' The "import" step runs only after every row has been written to Account_imp.
         params(0) = New SqlClient.SqlParameter("@mode", SqlDbType.VarChar)
@@ -490,6 +491,7 @@ Public Class PaymentType
         params(0).Value = "import"
 
         SqlHelper.ExecuteNonQuery(ConnectionString, CommandType.StoredProcedure, "spImportPaymentTerm", params)
+        Return True
     End Function
 End Class
 End Namespace
