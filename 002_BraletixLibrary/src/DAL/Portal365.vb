@@ -138,9 +138,9 @@ Public Class Portal365
         jsonObject = "{"
 
         jsonObject &= """ClientIdentifier"":""" & GlobalApp.ActiveConnection.ClientID & ""","
-        jsonObject &= """FirstName"":""" & ContactName & ""","
+        jsonObject &= """FirstName"":""" & HttpUtility.JavaScriptStringEncode(ContactName) & ""","
         jsonObject &= """LastName"":""" & lastName & ""","
-        jsonObject &= """Email"":""" & Email & ""","
+        jsonObject &= """Email"":""" & HttpUtility.JavaScriptStringEncode(Email) & ""","
         ' Role is 1 in customer links and 0 in supplier links.
         jsonObject &= """Role"":" & 1 & ","
         jsonObject &= """AllocateId"":" & customerRecord.CustomerID & ","
@@ -149,11 +149,11 @@ Public Class Portal365
 
         jsonObject &= "}"
 
-        ' Encoding.ASCII turns any non-ASCII character in a name or email into '?' before
+        ' Encoding.UTF8 keeps any non-ASCII character in a name or email before
         ' encoding. For example, the text {} becomes e30=.
-        Dim jsonObjectBase64 = Convert.ToBase64String(Encoding.ASCII.GetBytes(jsonObject))
+        Dim jsonObjectBase64 = Convert.ToBase64String(Encoding.UTF8.GetBytes(jsonObject))
 
-        Dim portalLink As String = "https://auth.portal-login.example/account/onboarding?code=" & jsonObjectBase64
+        Dim portalLink As String = "https://auth.portal-login.example/account/onboarding?code=" & Uri.EscapeDataString(jsonObjectBase64)
 
         source = source.Replace("[PORTALLINK]", portalLink)
 
@@ -185,7 +185,7 @@ Public Class Portal365
         Dim jsonObject As String
         jsonObject = "{"
 
-        jsonObject &= """Email"":""" & Email & ""","
+        jsonObject &= """Email"":""" & HttpUtility.JavaScriptStringEncode(Email) & ""","
         jsonObject &= """ClientIdentifier"":""" & GlobalApp.ActiveConnection.ClientID & ""","
         ' In supplier links, UserId holds the supplier's ID rather than a contact ID.
         jsonObject &= """Role"":" & 0 & ","
@@ -199,7 +199,7 @@ Public Class Portal365
 
         Dim jsonObjectBase64 = Convert.ToBase64String(Encoding.ASCII.GetBytes(jsonObject))
 
-        Dim portalLink As String = "https://auth.portal-login.example/account/onboarding?code=" & jsonObjectBase64
+        Dim portalLink As String = "https://auth.portal-login.example/account/onboarding?code=" & Uri.EscapeDataString(jsonObjectBase64)
 
         source = source.Replace("[PORTALLINK]", portalLink)
 
