@@ -123,9 +123,10 @@ Public Class PreStartTemplate
                                     ' PreStartImageID 7 give "<base>\PreStartImages\42\7.jpeg".
                                     imageNotExistsFilename = String.Format("{0}\{1}\{2}.jpeg", prestartattachedfilebasefolder, tmpDataRow("JobID"), tmpDataRow("PreStartImageID"))
                                     If IO.File.Exists(imageNotExistsFilename) Then
-                                        Dim fileImage = Image.FromFile(imageNotExistsFilename)
-                                        Dim img = WHS.ResizeImage(fileImage, New Size(200, 100), True)
-                                        imgList.Add(img)
+                                        Using fileImage = Image.FromFile(imageNotExistsFilename)
+                                            Dim img = WHS.ResizeImage(fileImage, New Size(200, 100), True)
+                                            imgList.Add(img)
+                                        End Using
                                     End If
                                 End If
 
@@ -172,9 +173,10 @@ Public Class PreStartTemplate
                                 ' "<base>\TipImages\<DocketID>\<DocketDumpSiteID>.jpeg".
                                 imageNotExistsFilename = String.Format("{0}\{1}\{2}.jpeg", AttachmentLocation, tmpDataRow("DocketID"), tmpDataRow("DocketDumpSiteID"))
                                 If IO.File.Exists(imageNotExistsFilename) Then
-                                    Dim fileImage = Image.FromFile(imageNotExistsFilename)
-                                    Dim img = WHS.ResizeImage(fileImage, New Size(200, 100), True)
-                                    imgList.Add(img)
+                                    Using fileImage = Image.FromFile(imageNotExistsFilename)
+                                        Dim img = WHS.ResizeImage(fileImage, New Size(200, 100), True)
+                                        imgList.Add(img)
+                                    End Using
                                 End If
                             End If
                         Next
@@ -268,6 +270,7 @@ Public Class PreStartTemplate
             Dim dtPreStartImages As DataTable = ds.Tables(2)
             Dim dtTipImages As DataTable = ds.Tables(3)
 
+            Dim richControl As RichEditControl = Nothing
             Try
 
 
@@ -277,7 +280,7 @@ Public Class PreStartTemplate
 
                 ' BeginUpdate and EndUpdate bracket all edits. EndUpdate must run before
                 ' ExportToPdf.
-                Dim richControl As RichEditControl = New RichEditControl()
+                richControl = New RichEditControl()
 
                 Dim pdfOptions As PdfExportOptions
 
@@ -325,6 +328,9 @@ Public Class PreStartTemplate
             Catch ex As Exception
                 Return "ERROR:" & ex.Message
 
+            Finally
+                If richControl IsNot Nothing Then richControl.Dispose()
+                If File.Exists(rtfFileName) Then File.Delete(rtfFileName)
             End Try
 
         Catch ex As Exception
@@ -390,7 +396,7 @@ Public Class PreStartTemplate
 
             rtfFileName = IO.Path.Combine(outFolder, System.Guid.NewGuid.ToString & ext)
 
-
+            Dim richControl As RichEditControl = Nothing
             Try
 
 
@@ -398,7 +404,7 @@ Public Class PreStartTemplate
                     FileStream.Write(TemplateContent, 0, TemplateContent.Length)
                 End Using
 
-                Dim richControl As RichEditControl = New RichEditControl()
+                richControl = New RichEditControl()
 
                 Dim pdfOptions As PdfExportOptions
 
@@ -601,6 +607,9 @@ Public Class PreStartTemplate
             Catch ex As Exception
                 Return "ERROR:" & ex.Message
 
+            Finally
+                If richControl IsNot Nothing Then richControl.Dispose()
+                If File.Exists(rtfFileName) Then File.Delete(rtfFileName)
             End Try
 
         Catch ex As Exception
