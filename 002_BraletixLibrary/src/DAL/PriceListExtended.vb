@@ -82,8 +82,7 @@ Public Class PriceListExtended
 
 
         ' Every failure ends in -1, the same value as "not found", so a caller cannot tell the two
-        ' apart. This includes a Nothing listName, or a list whose name is Nothing, which stops
-        ' the search at that list.
+        ' apart. This includes a Nothing listName. A list whose name is Nothing is skipped.
         Try
             Dim aryPricelists As List(Of PriceList) = DataLayer.PriceList.SelectAllAsListPriceList
 
@@ -91,14 +90,14 @@ Public Class PriceListExtended
                 For Each pl As PriceList In aryPricelists
                     ' Matching ignores case and surrounding spaces, and the first match wins. Two
                     ' lists that differ only in case or padding therefore resolve to the same ID.
-                    If pl.ListName.ToLower.Trim = listName.ToLower.Trim Then
+                    If pl.ListName IsNot Nothing AndAlso pl.ListName.ToLower.Trim = listName.ToLower.Trim Then
                         Return pl.PriceListID
                     End If
                 Next
             End If
 
         Catch ex As Exception
-
+            Errors.LogError.Write(ex)
         End Try
         Return -1
     End Function
@@ -338,8 +337,7 @@ Public Class PriceListExtended
 
 
         Try
-            SqlHelper.ExecuteScalar(Connection.Utils.ConnectionString, CommandType.StoredProcedure, "BulkChangePrice", Params)
-            Return Params(0).Value
+            Return SqlHelper.ExecuteScalar(Connection.Utils.ConnectionString, CommandType.StoredProcedure, "BulkChangePrice", Params)
         Catch ex As Exception
             Throw ex
         End Try
