@@ -2,8 +2,8 @@ Imports Microsoft.ApplicationBlocks.Data
 
 Namespace DAL
 ''' <summary>
-''' One extra charge item with a name, description, default price and default pay rate. Most methods
-''' here catch errors without logging them and report failure only as Nothing or -1.
+''' One extra charge item with a name, description, default price and default pay rate. Several methods
+''' here catch errors and report failure only as Nothing or -1.
 ''' </summary>
 Public Class PriceListMisc
 
@@ -200,16 +200,15 @@ Public Class PriceListMisc
 
       Return New PriceListMisc(ds.Tables(0).Rows(0))
     Catch ex As Exception
+      Throw
     End Try
 
-    ' Reached only after an exception, which is discarded, so a failed lookup looks the same as a
-    ' missing name.
+    ' Not reached, since the Try block either returns or rethrows.
     Return Nothing
 
   End Function
   ''' <summary>
-  ''' Returns Nothing when no row matches or when the call fails, and the two cases cannot be told
-  ''' apart.
+  ''' Returns Nothing when no row matches. A failed call throws to the caller.
   ''' </summary>
   Public Shared Function SelectPriceListMisc(ByVal PriceListMiscID As Integer) As PriceListMisc
 
@@ -235,6 +234,7 @@ Public Class PriceListMisc
 
       Return New PriceListMisc(ds.Tables(0).Rows(0))
     Catch ex As Exception
+      Throw
     End Try
 
     Return Nothing
@@ -243,7 +243,7 @@ Public Class PriceListMisc
 
   ''' <summary>
   ''' Returns 0 when the procedure runs without error and -1 when it throws. The exception is
-  ''' discarded, and the scalar result is not checked.
+  ''' logged, and the scalar result is not checked.
   ''' </summary>
   Public Shared Function UpdatePriceListMisc(ByVal PriceListMiscID As Integer, ByVal Name As String, ByVal Description As String, ByVal DefaultPrice As Double, ByVal AccountItemID As String, ByVal UpdatedBy As Integer, ByVal DefaultPayRate As Double) As Integer
 
@@ -281,6 +281,7 @@ Public Class PriceListMisc
       SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "PriceListMisc_Update", sqlParameters)
       Return 0
     Catch ex As Exception
+      Errors.LogError.Write(ex)
     End Try
 
     Return -1
@@ -307,6 +308,7 @@ Public Class PriceListMisc
       SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "PriceListMisc_Delete", sqlParameters)
       Return 0
     Catch ex As Exception
+      Errors.LogError.Write(ex)
     End Try
 
     Return -1
@@ -358,6 +360,7 @@ Public Class PriceListMisc
       PriceListMiscID = sqlParameters(5).Value
       Return 0
     Catch ex As Exception
+      Errors.LogError.Write(ex)
     End Try
 
     Return -1
