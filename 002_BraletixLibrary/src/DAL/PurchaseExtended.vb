@@ -28,6 +28,7 @@ Namespace DAL
             Params(3).Value = InvoiceID
 
             SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "spExportInvoice", Params)
+            Return True
         End Function
 
         Public Shared Function updatePO_SupplierInvoice(PurchaseID As Long, InvoiceNumber As String) As Boolean
@@ -45,6 +46,7 @@ Namespace DAL
             Params(2).Value = "update_po_supplierNum"
 
             SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "spExportInvoice", Params)
+            Return True
         End Function
 
         ''' <summary>
