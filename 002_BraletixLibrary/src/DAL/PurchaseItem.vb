@@ -77,8 +77,8 @@ Public Class PurchaseItem
     End Sub
 
 	''' <summary>
-	''' Returns Nothing both when no row matches and when the call fails. Exceptions are swallowed
-	''' without logging, so callers cannot tell the two cases apart.
+	''' Returns Nothing when no row matches. Exceptions from the call are rethrown, so callers can
+	''' tell a failed call apart from a missing row.
 	''' </summary>
 	Public Shared Function SelectPurchaseItem(ByVal PurchaseItemID As Integer) As PurchaseItem
 
@@ -98,6 +98,7 @@ Public Class PurchaseItem
 			Return New PurchaseItem(ds.Tables(0).Rows(0))
 
 		Catch Ex As Exception
+			Throw
 		End Try
 
 		Return Nothing
@@ -105,7 +106,7 @@ Public Class PurchaseItem
 	End Function
 
 	''' <summary>
-	''' Unlike the select, this does not catch, so database errors reach the caller.
+	''' Like the select, this lets database errors reach the caller.
 	''' </summary>
 	Public Shared Function PurchaseItem_Save(ByVal PurchaseItemID As Integer, ByVal PurchaseID As Integer, ByVal DocketItemID As Integer, ByVal Price As Double, ByVal UpdatedBy As Integer, ByVal AccountID As String, ByVal Description As String, ByVal Unit As Double, ByVal QuickBookClass As String) As Integer
 
