@@ -33,7 +33,7 @@ Public Class PurchaseItemExtended
 
     ''' <summary>
     ''' Matches on both docket item and supplier. When several rows match, only the first is used.
-    ''' Returns Nothing for no match or for any failure, without logging.
+    ''' Returns Nothing for no match; any failure is passed on to the caller.
     ''' </summary>
     Public Shared Function SelectPurchaseItemByDocketItemID(ByVal DocketItemID As Integer, ByVal SupplierID As Integer) As DAL.PurchaseItem
 
@@ -57,7 +57,7 @@ Public Class PurchaseItemExtended
             Return New DAL.PurchaseItem(ds.Tables(0).Rows(0))
 
         Catch Ex As Exception
-            Return Nothing
+            Throw
         End Try
     End Function
 
