@@ -57,13 +57,14 @@ Namespace DAL
                     If File.Exists(PDFFileName) Then File.Delete(PDFFileName)
                 End If
 
+                Dim rch As DevExpress.XtraRichEdit.RichEditControl = Nothing
                 Try
                     'read the file and save as pdf
                     Using fileStream As FileStream = New FileStream(TempFileName, FileMode.Create, FileAccess.Write)
                         fileStream.Write(FileData, 0, FileData.Length)
                     End Using
 
-                    Dim rch As New DevExpress.XtraRichEdit.RichEditControl
+                    rch = New DevExpress.XtraRichEdit.RichEditControl
                     rch.BeginUpdate()
                     rch.LoadDocument(TempFileName)
 
@@ -122,6 +123,9 @@ Namespace DAL
                     Return PDFFileName
                 Catch ee As Exception
                     Return "ERROR:" & ee.Message
+                Finally
+                    If rch IsNot Nothing Then rch.Dispose()
+                    If File.Exists(TempFileName) Then File.Delete(TempFileName)
                 End Try
             Catch ex As Exception
                 Return "ERROR:" & ex.Message
