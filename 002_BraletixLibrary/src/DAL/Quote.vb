@@ -129,9 +129,8 @@ Namespace DAL
         End Sub
 
         ''' <summary>
-        ''' Returns Nothing when there is no dataset, no table or no row. It also returns Nothing
-        ''' when the call or the row mapping throws, so callers cannot tell a missing quote from a
-        ''' failure.
+        ''' Returns Nothing when there is no dataset, no table or no row. When the call or the row
+        ''' mapping throws, the exception reaches the caller.
         ''' </summary>
         Public Shared Function SelectQuote(ByVal QuoteID As Integer) As Quote
             Dim params(0) As SqlClient.SqlParameter
@@ -149,6 +148,7 @@ Namespace DAL
                 ' Only the first row is mapped, even if the procedure returns more.
                 Return New Quote(ds.Tables(0).Rows(0))
             Catch ex As Exception
+                Throw
             End Try
 
             Return Nothing
@@ -177,6 +177,7 @@ Namespace DAL
 
                 Return New Quote(ds.Tables(0).Rows(0))
             Catch ex As Exception
+                Throw
             End Try
 
             Return Nothing
@@ -242,10 +243,14 @@ Namespace DAL
             params(6).Value = Status
 
             ' The date must lie within SQL Server's datetime range, which starts in 1753.
-            ' DateTime.MinValue, the unset value, lies outside it, and the call would fail.
+            ' DateTime.MinValue, the unset value, lies outside it, so it is sent as NULL.
             params(7) = New SqlClient.SqlParameter("@ExpiryDate", SqlDbType.DateTime, 8)
             params(7).Direction = ParameterDirection.Input
-            params(7).Value = ExpiryDate
+            If ExpiryDate = DateTime.MinValue Then
+                params(7).Value = DBNull.Value
+            Else
+                params(7).Value = ExpiryDate
+            End If
 
             params(8) = New SqlClient.SqlParameter("@PreparedByID", SqlDbType.Int, 4)
             params(8).Direction = ParameterDirection.Input
@@ -324,8 +329,8 @@ Namespace DAL
         End Function
 
         ''' <summary>
-        ''' Runs Quote_Delete and discards ExecuteScalar's result. Unlike the select methods, this
-        ''' has no Try, so failures reach the caller.
+        ''' Runs Quote_Delete and discards ExecuteScalar's result. Like the select methods, it lets
+        ''' failures reach the caller.
         ''' </summary>
         Public Shared Sub DeleteQuote(ByVal QuoteID As Integer)
             Dim params(0) As SqlClient.SqlParameter
