@@ -110,7 +110,7 @@ Public Class QuoteItem
         p(0).Value = QuoteItemID
 
         Try
-            SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "QuoteItem_Update", p)
+            SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "QuoteItem_Delete", p)
             Return 0
         Catch ex As Exception
         End Try
