@@ -76,7 +76,7 @@ Public Class QuoteTemplate
                         Dim FileNameFromTemplate As String = IO.Path.GetFileNameWithoutExtension(DRotemplate("TemplateName").ToString())
                         FileNameFromTemplate = Utils.MakeSureFileNameIsValid(QuoteNumber, "")
                         ' For quote number 1042, this gives "Quote No. 1042.pdf".
-                        pdfFileName = String.Format("Quote No. {0}.pdf", QuoteNumber)
+                        pdfFileName = String.Format("Quote No. {0}.pdf", FileNameFromTemplate)
 
                     Else
                         ' For QuoteId 57, this gives "57.pdf".
@@ -88,6 +88,7 @@ Public Class QuoteTemplate
                     End If
                 End If
 
+                Dim myControl As DevExpress.XtraRichEdit.RichEditControl = Nothing
                 Try
 
 
@@ -95,7 +96,7 @@ Public Class QuoteTemplate
                         fs.Write(TmplbyteArray, 0, TmplbyteArray.Length)
                     End Using
 
-                    Dim myControl As New DevExpress.XtraRichEdit.RichEditControl
+                    myControl = New DevExpress.XtraRichEdit.RichEditControl
 
                     ' Updates are batched so the tag replacements below do not refresh the control
                     ' one by one.
@@ -143,6 +144,9 @@ Public Class QuoteTemplate
 
                 Catch ex As Exception
                     Return "ERROR:" & ex.Message
+                Finally
+                    If myControl IsNot Nothing Then myControl.Dispose()
+                    If System.IO.File.Exists(TempFileName) Then System.IO.File.Delete(TempFileName)
                 End Try
             End If
         Catch ex As Exception
