@@ -149,7 +149,7 @@ Namespace DAL
             parameters(7).Value = isFixedPrice
 
 
-            SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "save_QuoteTemplateItem", parameters)
+            Return SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "save_QuoteTemplateItem", parameters)
 
 
         End Function
