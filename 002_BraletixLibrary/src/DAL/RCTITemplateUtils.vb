@@ -205,6 +205,7 @@ Namespace DAL
             ' The template bytes go to a uniquely named temp file because the document is loaded
             ' from a path. The .rtf extension tells the loader which format to read.
             Dim templateFile As String = _dorvirio.Attachment.Utils.getFileTempPath($"{Guid.NewGuid.ToString()}{ext}")
+            Try
             Using fs As New FileStream(templateFile, FileMode.Create, FileAccess.Write)
                 fs.Write(templateContent, 0, templateContent.Length)
             End Using
@@ -471,7 +472,7 @@ Namespace DAL
                                 ' not tax recomputed on the total.
                                 extax = Math.Round(extax, 2, MidpointRounding.AwayFromZero)
 
-                                gst = Math.Round((extax * gstpercent) / 100.0, 2, MidpointRounding.AwayFromZero)
+                                gst = Math.Round((extax * gstpercent) / 100D, 2, MidpointRounding.AwayFromZero)
 
                                 instert = richeditor.Document.InsertSingleLineText(oTable(rowIdx, 4).Range.Start, $"{qty:0.00}")
                                 paragraphProperties = richeditor.Document.BeginUpdateParagraphs(instert)
@@ -583,7 +584,7 @@ Namespace DAL
                         richeditor.Document.EndUpdateCharacters(characterProperties)
 
                     Catch ex As Exception
-
+                        Throw
                     Finally
                         oTable.EndUpdate()
                     End Try
@@ -610,6 +611,9 @@ Namespace DAL
                 options.ConvertImagesToJpeg = False
                 richeditor.ExportToPdf(PDFFileName, options)
             End Using
+            Finally
+                If File.Exists(templateFile) Then File.Delete(templateFile)
+            End Try
         End Sub
     End Class
 End Namespace
