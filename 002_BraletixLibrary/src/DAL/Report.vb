@@ -158,7 +158,7 @@ Public Class ReportGroup
         params(1).Value = ReportGroupID
 
         Try
-            SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "Report_Insert", params)
+            SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "ReportGroup_Insert", params)
             ' Read only after the call returns, once the output value has been copied back into
             ' the parameter.
             ReportGroupID = CType(params(1).Value, Integer)
