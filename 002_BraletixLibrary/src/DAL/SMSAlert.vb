@@ -2,8 +2,8 @@ Imports System.Data.SqlClient
 Imports Microsoft.ApplicationBlocks.Data
 Namespace DAL
    ''' <summary>
-   ''' Holds one row of the SMSAlert table. The shared methods wrap stored procedures and swallow
-   ''' every exception without logging it, so failures come back only as Nothing or -1.
+   ''' Holds one row of the SMSAlert table. The shared methods wrap stored procedures and log
+   ''' every exception instead of throwing it, so failures come back only as Nothing or -1.
    ''' </summary>
    Public Class SMSAlert
       Private m_SMSAlertID As Integer = 0
@@ -44,6 +44,7 @@ Namespace DAL
          Try
             Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "SMSAlert_SelectAll", Nothing)
          Catch ex As Exception
+            Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
          End Try
          Return Nothing
       End Function
@@ -61,6 +62,7 @@ Namespace DAL
             Next
             Return Ret
          Catch ex As Exception
+            Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
          End Try
          Return Nothing
       End Function
@@ -78,6 +80,7 @@ Namespace DAL
             If Ds.Tables(0).Rows.Count < 1 Then Return Nothing
             Return New SMSAlert(Ds.Tables(0).Rows(0))
          Catch ex As Exception
+            Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
          End Try
          Return Nothing
       End Function
@@ -97,6 +100,7 @@ Namespace DAL
             SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "SMSAlert_Update", sqlPrms)
             Return 0
          Catch ex As Exception
+            Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
          End Try
          Return -1
       End Function
@@ -106,9 +110,10 @@ Namespace DAL
          sqlPrms(0) = New SqlParameter("@SMSAlertID", SqlDbType.Int, 0, ParameterDirection.Input, False, 0, 0, Nothing, DataRowVersion.Default, SMSAlertID)
          sqlPrms(1) = New SqlParameter("@UpdateVer", SqlDbType.Timestamp, 8, ParameterDirection.Input, False, 0, 0, Nothing, DataRowVersion.Default, UpdateVer)
          Try
-            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "SMSAlert_Update", sqlPrms)
+            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "SMSAlert_Delete", sqlPrms)
             Return 0
          Catch ex As Exception
+            Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
          End Try
          Return -1
       End Function
@@ -130,12 +135,14 @@ Namespace DAL
          Try
             SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "SMSAlert_Insert", sqlPrms)
             ' If the procedure leaves an output as DBNull, the conversion throws and the method
-            ' returns -1. In that case UpdateVer may already have been overwritten before
-            ' SMSAlertID fails.
-            UpdateVer = sqlPrms(3).Value
-            SMSAlertID = sqlPrms(4).Value
+            ' returns -1. Both outputs are converted before either ByRef value is written.
+            Dim NewUpdateVer() As Byte = sqlPrms(3).Value
+            Dim NewSMSAlertID As Integer = sqlPrms(4).Value
+            UpdateVer = NewUpdateVer
+            SMSAlertID = NewSMSAlertID
             Return 0
          Catch ex As Exception
+            Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
          End Try
          Return -1
       End Function
