@@ -232,7 +232,7 @@ Public Class SMTPSetting
         xmlDoc = obj.ExistCreateAndLoadXMLDoc(path, "ConfigFile.xml")
 
         xmlElements = obj.findElements(xmlDoc, GlobalApp.XmlApplicationSettingsElementName)
-        xmlElement = xmlElements.Item(0)
+        xmlElement = If(xmlElements.Count > 0, xmlElements.Item(0), Nothing)
         Dim attString As String = String.Empty
         If (Not xmlElement Is Nothing) Then
 
