@@ -121,7 +121,7 @@ Public Class Sale
 
 	''' <summary>
 	''' UpdateVer is sent as an 8-byte Timestamp. Returns 0 when the procedure runs without error,
-	''' and -1 on any exception, which is swallowed without logging.
+	''' and -1 on any exception, which is logged first.
 	''' </summary>
 	Public Shared Function DeleteSale(ByVal SaleID As Integer, ByVal UpdateVer() As Byte) As Integer
 
@@ -141,6 +141,7 @@ Public Class Sale
 			Return 0
 
 		Catch Ex As Exception
+            Errors.LogError.Write(Ex.Message & vbCrLf & Ex.StackTrace, Ex)
 		End Try
 
 		Return -1
