@@ -120,7 +120,7 @@ Public Class SaleItem
     End Function
 
     ''' <summary>
-    ''' Returns Nothing when no row matches or the call fails. If more than one row comes back, only
+    ''' Returns Nothing when no row matches; a failed call throws. If more than one row comes back, only
     ''' the first is used.
     ''' </summary>
     Public Shared Function SelectSaleItem(ByVal SaleItemID As Integer) As SaleItem
@@ -138,7 +138,7 @@ Public Class SaleItem
 
             Return New SaleItem(ds.Tables(0).Rows(0))
         Catch ex As Exception
-
+            Throw
         End Try
 
         Return Nothing
