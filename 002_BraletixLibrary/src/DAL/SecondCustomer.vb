@@ -160,13 +160,14 @@ Public Class SecondCustomer
                                                                          CommandType.StoredProcedure,
                                                                          "SecondCustomer_SelectAll", Nothing)
             ' No rows give an empty list. One row with NULL in a required column stops the loop,
-            ' and the whole call then returns Nothing, not the rows already read.
+            ' and the whole call then throws, not returning the rows already read.
             For Each row As DataRow In SecondCustomerData.Tables(0).Rows
                 SecondCustomers.Add(New SecondCustomer(row))
             Next
 
             Return SecondCustomers
         Catch
+            Throw
         End Try
 
         Return Nothing
@@ -181,13 +182,14 @@ Public Class SecondCustomer
         Try
             Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, _
                     "SecondCustomer_Select", Params)
-            ' Nothing covers a missing result, no table, no matching row and a failed call alike.
+            ' Nothing covers a missing result, no table and no matching row alike; a failed call throws.
             If ds Is Nothing Then Return Nothing
             If ds.Tables.Count < 1 Then Return Nothing
             If ds.Tables(0).Rows.Count < 1 Then Return Nothing
             ' Only the first row is used.
             Return New SecondCustomer(ds.Tables(0).Rows(0))
         Catch
+            Throw
         End Try
 
         Return Nothing
@@ -347,7 +349,7 @@ Public Class SecondCustomer
         Try
             ' Execute the command
             SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure,
-                   "SecondCustomer_Update", Params)
+                   "SecondCustomer_Delete", Params)
             ' 0 if the call completes, -1 if it throws; the error is discarded.
             Return 0
         Catch
