@@ -43,8 +43,9 @@ Public Class SecondCustomerExtended
                 Return SecondCustomer.SelectSecondCustomer(ds.Tables(0).Rows(0)("SecondCustomerID"))
             End If
         Catch ex As Exception
-            ' Nothing stands both for "no second customer" and for a failed call, and the error is
-            ' discarded.
+            ' Nothing stands both for "no second customer" and for a failed call; the error is
+            ' logged.
+            LogError.Write(ex)
             Return Nothing
         End Try
 
@@ -63,6 +64,7 @@ Public Class SecondCustomerExtended
                 Return ds.Tables(0).Rows(0)
             End If
         Catch ex As Exception
+            LogError.Write(ex)
             Return Nothing
         End Try
 
@@ -118,8 +120,8 @@ Public Class SecondCustomerExtended
             SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure,
                    "SecondCustomer_UpdateWhenIssueDocket", Params)
 
-            ' 0 means the procedure ran and -1 means it threw. This is the only method in these
-            ' classes that logs the error.
+            ' 0 means the procedure ran and -1 means it threw. The error is logged before -1 is
+            ' returned.
             Return 0
         Catch ex As Exception
             LogError.Write(ex)
