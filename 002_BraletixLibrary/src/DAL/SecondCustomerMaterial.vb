@@ -37,10 +37,14 @@ Public Class SecondCustomerMaterial
 		m_SellPrice = Data("SellPrice")
 	End Sub
 
+	''' <summary>
+	''' Gives Nothing on any failure, so callers must check for it. The exception is logged.
+	''' </summary>
 	Public Shared Function SelectAllSecondCustomerMaterial() As DataSet
 		Try
 			Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "SecondCustomerMaterial_SelectAll", Nothing)
 		Catch ex As Exception
+			Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
 		End Try
 		Return Nothing
 	End Function
