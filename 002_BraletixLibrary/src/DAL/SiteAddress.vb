@@ -79,7 +79,7 @@ Public Class SiteAddress
     ''' </summary>
     Public Function AddressAsString() As String
         Try
-            Dim strAddress As String = m_StreetNum    ' FUll address
+            Dim strAddress As String = m_StreetNum.Trim    ' FUll address
             If m_StreetName.Trim <> "" Then
                 strAddress = strAddress & IIf(strAddress <> "", " ", "") & m_StreetName.Trim
             End If
