@@ -140,8 +140,8 @@ Namespace DAL
 			Microsoft.ApplicationBlocks.Data.SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "spSiteAddressContact", para)
 		End Sub
 
-		Dim m_SiteAddressID As Integer = 0
-		Dim m_ID As Integer = 0
+		Dim m_SiteAddressID As Long = 0
+		Dim m_ID As Long = 0
 		Dim m_Name As String = ""
 		Dim m_Email As String = ""
 		Dim m_Phone As String = ""
