@@ -170,7 +170,7 @@ Namespace DAL
          Dim sqlPrms(0) As SqlParameter
          sqlPrms(0) = New SqlParameter("@StateID", SqlDbType.Int, 0, ParameterDirection.Input, False, 0, 0, Nothing, DataRowVersion.Default, StateID)
          Try
-            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "State_Update", sqlPrms)
+            SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.Text, "delete from [State] where StateID=@StateID", sqlPrms)
             Return 0
          Catch ex As Exception
             Library.Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
