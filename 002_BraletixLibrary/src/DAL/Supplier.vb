@@ -536,7 +536,7 @@ Public Class Supplier
         params(11) = New SqlParameter("@SMSMobile", SqlDbType.VarChar, 40)
         params(11).Direction = ParameterDirection.Input
         params(11).Value = SMSMobile
-        params(12) = New SqlParameter("@Phone", SqlDbType.NVarChar, 20)
+        params(12) = New SqlParameter("@Phone", SqlDbType.NVarChar, 40)
         params(12).Direction = ParameterDirection.Input
         params(12).Value = Phone
         params(13) = New SqlParameter("@Fax", SqlDbType.Char, 20)
@@ -553,10 +553,18 @@ Public Class Supplier
         params(16).Value = VolumeDiscount
         params(17) = New SqlParameter("@LastSync", SqlDbType.DateTime, 0)
         params(17).Direction = ParameterDirection.Input
-        params(17).Value = LastSync
+        If LastSync.Year > 1900 Then
+            params(17).Value = LastSync
+        Else
+            params(17).Value = Convert.DBNull
+        End If
         params(18) = New SqlParameter("@LastUpdated", SqlDbType.DateTime, 0)
         params(18).Direction = ParameterDirection.Input
-        params(18).Value = LastUpdated
+        If LastUpdated.Year > 1900 Then
+            params(18).Value = LastUpdated
+        Else
+            params(18).Value = Convert.DBNull
+        End If
         params(19) = New SqlParameter("@UpdatedBy", SqlDbType.Int, 0)
         params(19).Direction = ParameterDirection.Input
         params(19).Value = UpdatedBy
