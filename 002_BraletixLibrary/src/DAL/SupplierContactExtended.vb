@@ -354,10 +354,9 @@ Namespace DAL
         Public Shared Function IsOperatorAvailable(bookingID As Integer, bookingDate As DateTime, SupplierContactID As Integer) As Boolean
             Try
                 ' Any nonzero status counts as an existing booking.
-                ' CheckIfSupplierContactHasBooking catches its own errors and returns 0, so a
-                ' failed database call reaches this point as "no booking" and the operator is
-                ' reported available. The Catch below only sees exceptions that escape that
-                ' method.
+                ' CheckIfSupplierContactHasBooking catches its own errors and returns -1, so a
+                ' failed database call counts as a booking and the operator is reported
+                ' unavailable.
                 Dim alreadyHasBooking As Integer = CheckIfSupplierContactHasBooking(bookingID, bookingDate, SupplierContactID)
                 If alreadyHasBooking Then Return False
                 Return True
@@ -475,6 +474,8 @@ Namespace DAL
                 Return resultStatus
 
             Catch ex As Exception
+                ' A failed check counts as a booking, so the operator is not double-booked.
+                resultStatus = -1
                 Try
                     If TypeOf ex Is Threading.ThreadAbortException = False Then
                         LogError.Write("System error retrieving grid bookings", "Retrieving bookings for the current grid was not finished due to a system error.", "Please check the error below and try again.", ex, MessageBoxButtons.OK, MessageBoxIcon.Error, HandledExceptionManager.UserErrorDefaultButton.Default)
