@@ -108,8 +108,8 @@ Public Class SupplierContactMachineLinkExtended
     End Function
 
     ''' <summary>
-    ''' Returns Nothing when there is no DataSet, no table, or an empty first table. It also returns
-    ''' Nothing on any exception, which is not logged. Callers must test for Nothing, not for a row
+    ''' Returns Nothing when there is no DataSet, no table, or an empty first table. Any exception is
+    ''' logged and passed on to the caller. Callers must test for Nothing, not for a row
     ''' count.
     ''' </summary>
     Public Shared Function SelectSupplierContactMachineLink_ByMachineID(MachineID As Integer) As DataSet
@@ -136,7 +136,8 @@ Public Class SupplierContactMachineLinkExtended
 
             Return ds
         Catch ex As Exception
-
+            LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
+            Throw
         End Try
 
         Return Nothing
