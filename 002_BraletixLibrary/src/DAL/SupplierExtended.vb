@@ -262,12 +262,13 @@ Namespace DAL
                 params(0).Direction = ParameterDirection.Input
                 params(0).Value = accountingID
                 ' ExecuteScalar gives Nothing when there are no rows, which converts to 0. A
-                ' failure is logged and the function falls off its end, which also returns 0. So 0
-                ' does not tell a missing supplier apart from an error.
+                ' failure is logged and then passed on to the caller, so 0 always means no
+                ' matching supplier.
                 Return SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "Supplier_SelectBy_AccountingID", params)
 
             Catch ex As Exception
                 LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
+                Throw
             End Try
         End Function
 
@@ -565,7 +566,7 @@ Namespace DAL
                 ' including a DBNull that cannot convert to Integer, ends in the Catch and gives
                 ' 0.
                 Dim dr As SqlClient.SqlDataReader
-                dr = SqlHelper.ExecuteReader(ConnectionString, CommandType.Text, "GetNumberOfSupplierContacts", params)
+                dr = SqlHelper.ExecuteReader(ConnectionString, CommandType.StoredProcedure, "GetNumberOfSupplierContacts", params)
                 dr.Read()
                 dr.Close()
 
