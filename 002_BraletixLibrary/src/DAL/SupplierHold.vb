@@ -32,15 +32,15 @@ Public Class SupplierHold
     End Sub
 
     ''' <summary>
-    ''' Reason is the only column allowed to be DBNull, and it becomes "". A DBNull in any other
-    ''' column makes CType throw.
+    ''' Reason, OperatorID and SupplierMachineID may be DBNull; Reason becomes "" and the IDs become 0.
+    ''' A DBNull in any other column makes CType throw.
     ''' </summary>
     Public Sub New(ByVal Data As DataRow)
         m_SupplierHoldID = CType(Data("SupplierHoldID"), Int32)
         m_JobID = CType(Data("JobID"), Int32)
         m_SupplierID = CType(Data("SupplierID"), Int32)
-        m_OperatorID = CType(Data("OperatorID"), Int32)
-        m_SupplierMachineID = CType(Data("SupplierMachineID"), Int32)
+        m_OperatorID = If(System.DBNull.Value.Equals(Data("OperatorID")), 0, CType(Data("OperatorID"), Int32))
+        m_SupplierMachineID = If(System.DBNull.Value.Equals(Data("SupplierMachineID")), 0, CType(Data("SupplierMachineID"), Int32))
         m_HoldDate = CType(Data("HoldDate"), DateTime)
         m_AddedBy = CType(Data("AddedBy"), Int32)
         If Not System.DBNull.Value.Equals(Data("Reason")) Then
