@@ -52,9 +52,10 @@ Public Class SupplierMachine
 
     Public Shared Function SelectAllSupplierMachine() As DataSet
         Try
-            ' Any exception returns Nothing instead of a DataSet, and nothing is logged.
+            ' Any exception is logged and returns Nothing instead of a DataSet.
             Return SqlHelper.ExecuteDataset((ConnectionString), CommandType.StoredProcedure, "SupplierMachine_SelectAll")
         Catch ex As Exception
+            LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
             Return Nothing
         End Try
 
@@ -72,6 +73,7 @@ Public Class SupplierMachine
 
             Return list
         Catch ex As Exception
+            LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
             Return Nothing
         End Try
 
@@ -157,6 +159,7 @@ Public Class SupplierMachine
             Return 0
 
         Catch ex As Exception
+            LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
             Return -1
         End Try
 
@@ -204,6 +207,7 @@ Public Class SupplierMachine
             Return 0
 
         Catch ex As Exception
+            LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
             Return -1
         End Try
 
