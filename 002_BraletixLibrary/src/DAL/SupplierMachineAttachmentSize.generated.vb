@@ -173,7 +173,7 @@ Namespace DAL
 			args(1).Value = UpdateVer
 
 			Try
-				SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "SupplierMachineAttachmentSize_Update", args)
+				SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "SupplierMachineAttachmentSize_Delete", args)
 				Return 0
 			Catch ex As Exception
 				LogError.Write(ex.Message & ControlChars.NewLine & ex.StackTrace, ex)
