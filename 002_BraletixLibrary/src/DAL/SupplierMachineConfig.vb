@@ -592,7 +592,7 @@ Public Class SupplierMachineConfig
 
     Public Property RegoStateId As Integer
         Get
-            Return mRegoStateId
+            Return mRegoStateId.GetValueOrDefault()
         End Get
         Set(AssetRating As Integer)
             mRegoStateId = AssetRating
