@@ -128,7 +128,7 @@ Public Class SupplierMachineConfigExtended
             Return New SupplierMachineConfig(ds.Tables(0).Rows(0))
 
         Catch ex As Exception
-
+            Errors.LogError.Write(ex)
         End Try
         Return Nothing
     End Function
@@ -148,7 +148,7 @@ Public Class SupplierMachineConfigExtended
             Return ds
 
         Catch ex As Exception
-
+            Errors.LogError.Write(ex)
         End Try
         Return Nothing
     End Function
@@ -180,7 +180,7 @@ Public Class SupplierMachineConfigExtended
             Return ds
 
         Catch ex As Exception
-
+            Errors.LogError.Write(ex)
         End Try
         Return Nothing
     End Function
@@ -305,7 +305,7 @@ Public Class SupplierMachineConfigExtended
             Return ds
 
         Catch ex As Exception
-
+            Errors.LogError.Write(ex)
         End Try
         Return Nothing
     End Function
@@ -388,13 +388,13 @@ Public Class SupplierMachineConfigExtended
         params(1).Direction = ParameterDirection.Input
         params(1).Value = MachineID
 
-        ' With Size 255, SqlClient truncates a longer ID list to its first 255 characters before
-        ' sending it. The same applies to @AttachmentSizeIDs.
-        params(2) = New SqlParameter("@AttachmentIDs", SqlDbType.VarChar, 255)
+        ' With no size given, SqlClient sizes the VarChar from the value. The same applies to
+        ' @AttachmentSizeIDs.
+        params(2) = New SqlParameter("@AttachmentIDs", SqlDbType.VarChar)
         params(2).Direction = ParameterDirection.Input
         params(2).Value = attachmentIDs
 
-        params(3) = New SqlParameter("@AttachmentSizeIDs", SqlDbType.VarChar, 255)
+        params(3) = New SqlParameter("@AttachmentSizeIDs", SqlDbType.VarChar)
         params(3).Direction = ParameterDirection.Input
         params(3).Value = attachmentSizeIDs
 
@@ -424,11 +424,11 @@ Public Class SupplierMachineConfigExtended
         params(0).Direction = ParameterDirection.Input
         params(0).Value = SupplierID
 
-        params(1) = New SqlParameter("@AttachmentIDs", SqlDbType.VarChar, 255)
+        params(1) = New SqlParameter("@AttachmentIDs", SqlDbType.VarChar)
         params(1).Direction = ParameterDirection.Input
         params(1).Value = attachmentIDs
 
-        params(2) = New SqlParameter("@AttachmentSizeIDs", SqlDbType.VarChar, 255)
+        params(2) = New SqlParameter("@AttachmentSizeIDs", SqlDbType.VarChar)
         params(2).Direction = ParameterDirection.Input
         params(2).Value = attachmentSizeIDs
 
