@@ -136,7 +136,7 @@ Public Class SupplierMachineConfigLink
         arParams(0).Value = SupplierMachineConfigLinkID
 
         Try
-            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "SupplierMachineConfigLink_Update", arParams)
+            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "SupplierMachineConfigLink_Delete", arParams)
             Return 0
         Catch ex As Exception
         End Try
