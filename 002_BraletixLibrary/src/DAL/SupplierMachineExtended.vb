@@ -454,7 +454,7 @@ Namespace DAL
                     count = CInt(params(2).Value)
                 End If
                 Return count
-            Catch ex As Exception ''--> Do nothing. Due to some reason, angular will send duplicate request and cancel the first one. This will be continually happen
+            Catch ex As Exception ''--> Due to some reason, angular will send duplicate request and cancel the first one. This will be continually happen
                 Try
                     If CType(ex, Threading.ThreadAbortException) Is Nothing Then
                         'Log the error
@@ -463,6 +463,7 @@ Namespace DAL
                 Catch ex1 As Exception
                     LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
                 End Try
+                Throw
             End Try
 
             Return count
@@ -615,9 +616,8 @@ Namespace DAL
 #Region " Group BookingID by Internal Job"
         Public Shared Function SupplierMachine_Select_GroupingByInternalJobNumber(ByVal ListBofBookingIds As String) As String
             Dim params(0) As SqlParameter
-            ' The parameter is declared with a size of 2000, so a longer list of IDs is cut at
-            ' that length before it is sent.
-            params(0) = New SqlParameter("@BookingIds", SqlDbType.NVarChar, 2000)
+            ' The parameter is declared with the maximum size, so the whole list of IDs is sent.
+            params(0) = New SqlParameter("@BookingIds", SqlDbType.NVarChar, -1)
             params(0).Direction = ParameterDirection.Input
             params(0).Value = ListBofBookingIds
 
