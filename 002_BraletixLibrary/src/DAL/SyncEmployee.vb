@@ -19,7 +19,7 @@ Public Class SyncEmployee
     ''' </summary>
     Public Shared Sub saveEmployees(ByVal data As DataTable, ByVal source As String, AccountingPackageId As Integer)
 
-        Dim BulkCopy As SqlBulkCopy = New SqlBulkCopy(Braletix.Library.Utils.ConnectionString)
+        Using BulkCopy As SqlBulkCopy = New SqlBulkCopy(Braletix.Library.Utils.ConnectionString)
         BulkCopy.DestinationTableName = "tmp_Sync_Employee"
         For Each dc As DataColumn In data.Columns
             BulkCopy.ColumnMappings.Add(dc.ColumnName, dc.ColumnName)
@@ -27,6 +27,7 @@ Public Class SyncEmployee
 
         BulkCopy.WriteToServer(data)
         BulkCopy.Close()
+        End Using
         Dim p(1) As SqlClient.SqlParameter
         p(0) = New SqlParameter("@source", SqlDbType.VarChar)
         p(0).Direction = ParameterDirection.Input
