@@ -18,7 +18,7 @@ Public Class SyncPayrollCategory
     ''' save_Sync_PayrollCategory runs only after WriteToServer has returned without an exception.
     ''' </summary>
     Public Shared Sub save(ByVal data As DataTable, ByVal source As String, AccountingPackageId As Integer)
-        Dim BulkCopy As SqlBulkCopy = New SqlBulkCopy(Braletix.Library.Utils.ConnectionString)
+        Using BulkCopy As SqlBulkCopy = New SqlBulkCopy(Braletix.Library.Utils.ConnectionString)
         BulkCopy.DestinationTableName = "tmp_sync_Category"
         For Each dc As DataColumn In data.Columns
             BulkCopy.ColumnMappings.Add(dc.ColumnName, dc.ColumnName)
@@ -26,6 +26,7 @@ Public Class SyncPayrollCategory
 
         BulkCopy.WriteToServer(data)
         BulkCopy.Close()
+        End Using
         Dim p(1) As SqlClient.SqlParameter
         p(0) = New SqlParameter("@source", SqlDbType.VarChar)
         p(0).Direction = ParameterDirection.Input
