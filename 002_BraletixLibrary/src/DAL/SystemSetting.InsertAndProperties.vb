@@ -731,8 +731,8 @@ Namespace DAL
                 Try
                     Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text,
                                                  "select top 1 SupplierRequest from SystemSetting  ", Nothing)
-                    ' If the query throws, control goes straight to the empty catch, and "" is
-                    ' returned.
+                    ' If the query throws, the catch logs the error and rethrows it to the
+                    ' caller.
                     If ds.Tables(0).Rows.Count > 0 Then
                         ' Appending "" turns a DBNull column value into an empty string, so
                         ' callers never receive DBNull.
@@ -740,7 +740,8 @@ Namespace DAL
 
                     End If
                 Catch ex As Exception
-
+                    LogError.Write(ex)
+                    Throw
                 End Try
 
                 Return iret
