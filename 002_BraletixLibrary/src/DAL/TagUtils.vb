@@ -249,9 +249,10 @@ Namespace DAL
                     'Split the tags
                     Dim tags As String() = row.Item("tags").ToString().Split(";"c)
                     For Each tag In tags
-                        If dtTags.Select("Name='" & tag.Replace("'", "''''") & "'").Length = 0 Then
+                        Dim tagName As String = String.Format("[{0}]", tag.ToUpper())
+                        If dtTags.Select("Name='" & tagName.Replace("'", "''") & "'").Length = 0 Then
                             row = dtTags.NewRow
-                            row.Item("Name") = String.Format("[{0}]", tag.ToUpper())
+                            row.Item("Name") = tagName
                             dtTags.Rows.Add(row)
                         End If
                     Next
