@@ -264,8 +264,8 @@ Public Class TimeSheet
 
             ds = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "TimeSheet_Select", Parameters)
 
-            ' A missing record and a failed query both end in Nothing, so callers cannot tell them
-            ' apart.
+            ' A missing record ends in Nothing, and a failed query passes its exception to the
+            ' caller.
             If ds Is Nothing Then
                 Return Nothing
             End If
@@ -281,6 +281,7 @@ Public Class TimeSheet
             Return New TimeSheet(ds.Tables(0).Rows(0))
 
         Catch ex As System.Exception
+            Throw
         End Try
 
         Return Nothing
@@ -311,7 +312,7 @@ Public Class TimeSheet
         Try
             ' Returns 0 when the call completes and -1 when it throws. The exception itself is
             ' discarded.
-            SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "TimeSheet_Update", Parameters)
+            SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "TimeSheet_Delete", Parameters)
 
             Return 0
         Catch ex As System.Exception
