@@ -271,7 +271,7 @@ Namespace DAL
             myParameters(0).Value = Id
             Try
                 SqlHelper.ExecuteScalar(Utils.ConnectionString, _
-                    CommandType.StoredProcedure, "TimeSheetDetail_Update", _
+                    CommandType.StoredProcedure, "TimeSheetDetail_Delete", _
                     myParameters)
                 Return 0
             Catch ex As Exception
