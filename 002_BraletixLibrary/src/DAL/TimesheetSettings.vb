@@ -8,8 +8,8 @@ Namespace DAL
 
     ''' <summary>
     ''' Returns the first SystemSettingExt row's LeaveRequestAlertUserIds as stored. It returns an
-    ''' empty string when there is no row, when the column is NULL, or when any exception is raised,
-    ''' since the Catch block handles every error the same way.
+    ''' empty string when there is no row or when the column is NULL; any exception raised while
+    ''' reading is passed on to the caller.
     ''' </summary>
     Public Shared Function LeaveRequestAlertUserIds() As String
       Try
@@ -18,7 +18,7 @@ Namespace DAL
           Return dsStatus.Tables(0).Rows.Item(0).Item("LeaveRequestAlertUserIds").ToString()
         End If
       Catch ex As Exception
-
+        Throw
       End Try
       Return String.Empty
     End Function
