@@ -21,14 +21,14 @@ Namespace DAL
                 ' Cancelling the dialog returns an empty string. An empty template also returns an
                 ' empty string, so callers cannot tell the two apart.
                 If ShowSMSOnSend Then
-                    Dim frmChangeSMS As New frmChangeSMSMessage("Tip SMS", smsBody, MessageTypeExt.NA, "")
+                    Using frmChangeSMS As New frmChangeSMSMessage("Tip SMS", smsBody, MessageTypeExt.NA, "")
                     If frmChangeSMS.ShowDialog() = DialogResult.OK Then
                         ' Only the first message from the dialog is used.
                         smsBody = frmChangeSMS.Messages(0).Content
                     Else
                         smsBody = ""
                     End If
-                    frmChangeSMS = Nothing
+                    End Using
                 End If
 
                 Return smsBody
