@@ -91,6 +91,7 @@ Namespace DAL
                 m_dsUser = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "User_SelectAll", Nothing)
                 Return m_dsUser
             Catch ex As Exception
+                Throw
             End Try
             Return Nothing
         End Function
@@ -104,6 +105,7 @@ Namespace DAL
                 Next
                 Return m_list
             Catch ex As Exception
+                Throw
             End Try
             Return Nothing
         End Function
