@@ -108,6 +108,7 @@ Public Class UserCustomizeFunction
         parameter(6).Value = isBeginGroup
 
         SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "UserView_CustomizeFunctions", parameter)
+        Return True
 
     End Function
     Public Shared Function CreateCustomizeFunctions(ByVal functionid As String, ByVal FunctionName As String, ByVal DisplayOrd As Integer,
@@ -142,6 +143,7 @@ Public Class UserCustomizeFunction
         parameter(5).Value = FunctionGroup
 
         SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "UserView_CustomizeFunctions", parameter)
+        Return True
 
     End Function
 End Class
