@@ -376,9 +376,8 @@ Namespace DAL
             arParams(1) = New SqlParameter("@IP", SqlDbType.VarChar, 100)
             arParams(1).Direction = ParameterDirection.Input
             arParams(1).Value = IP
-            ' Port is sent as SmallInt, so only values from -32768 to 32767 fit. A port such as
-            ' 50000 fails in the call, is logged, and -1 is returned.
-            arParams(2) = New SqlParameter("@Port", SqlDbType.SmallInt, 8)
+            ' Port is sent as Int, so ports above 32767 such as 50000 fit as well.
+            arParams(2) = New SqlParameter("@Port", SqlDbType.Int, 4)
             arParams(2).Direction = ParameterDirection.Input
             arParams(2).Value = Port
             Try
