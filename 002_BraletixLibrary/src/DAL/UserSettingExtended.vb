@@ -222,8 +222,8 @@ Namespace DAL
             Return Nothing
         End Function
         ''' <summary>
-        ''' Returns Nothing on no row or on any error. Errors are not logged, so Nothing does not
-        ''' tell the two apart.
+        ''' Returns Nothing on no row or on any error. Errors are logged first, but Nothing alone
+        ''' does not tell the two apart.
         ''' </summary>
         Public Shared Function getSMTPSetting(userId As Integer) As DataRow
             Try
@@ -240,6 +240,7 @@ Namespace DAL
                     Return ds.Tables(0).Rows(0)
                 End If
             Catch ex As Exception
+                LogError.Write(ex)
             End Try
             Return Nothing
         End Function
