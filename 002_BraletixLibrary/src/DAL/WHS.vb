@@ -445,6 +445,10 @@ Namespace DAL
                     Return OutputPDFFilePath
                 Catch ex As Exception
                     Return "ERROR:" & ex.Message
+                Finally
+                    If IO.File.Exists(WHSFilePath) Then
+                        IO.File.Delete(WHSFilePath)
+                    End If
                 End Try
 
             Catch ex As Exception
@@ -680,6 +684,10 @@ Namespace DAL
                     Return OutputPDFFilePath
                 Catch ex As Exception
                     Return "ERROR:" & ex.Message
+                Finally
+                    If IO.File.Exists(WHSFilePath) Then
+                        IO.File.Delete(WHSFilePath)
+                    End If
                 End Try
 
             Catch ex As Exception
