@@ -68,7 +68,7 @@ Public Class WorkspaceVerification
     ''' here, even when the value is null, or the indexer throws before anything is sent.
     ''' </summary>
     Public Shared Function approveAsset(row As DataRow, userid As Integer) As DataRow
-        Dim param(20) As SqlClient.SqlParameter
+        Dim param(21) As SqlClient.SqlParameter
         param(0) = New SqlClient.SqlParameter("@mode", SqlDbType.VarChar)
         param(0).Direction = ParameterDirection.Input
         param(0).Value = "SaveAsset"
@@ -187,9 +187,9 @@ Public Class WorkspaceVerification
         End If
 
 
-        param(16) = New SqlClient.SqlParameter("@SupplierMachineID", SqlDbType.BigInt)
-        param(16).Direction = ParameterDirection.Input
-        param(16).Value = row("SupplierMachineID")
+        param(21) = New SqlClient.SqlParameter("@SupplierMachineID", SqlDbType.BigInt)
+        param(21).Direction = ParameterDirection.Input
+        param(21).Value = row("SupplierMachineID")
 
         param(17) = New SqlClient.SqlParameter("@verifyID", SqlDbType.BigInt)
         param(17).Direction = ParameterDirection.Input
