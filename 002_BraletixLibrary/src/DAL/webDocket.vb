@@ -356,8 +356,7 @@ Namespace DAL
 
 
         ''' <summary>
-        ''' Any error is swallowed and Nothing is returned, so callers must check for Nothing before
-        ''' using the DataSet.
+        ''' Any error is passed on to the caller.
         ''' </summary>
         Public Shared Function SelectAllwebDocket() As DataSet
 
@@ -365,6 +364,7 @@ Namespace DAL
                 Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "webDocket_SelectAll", Nothing)
 
             Catch ex As Exception
+                Throw
             End Try
 
             Return Nothing
@@ -373,8 +373,8 @@ Namespace DAL
 
 
         ''' <summary>
-        ''' On any error this returns Nothing, not an empty list. One row that fails to convert
-        ''' discards the whole result. When the query returns no rows, the result is an empty list.
+        ''' Any error is passed on to the caller. One row that fails to convert fails the whole
+        ''' call. When the query returns no rows, the result is an empty list.
         ''' </summary>
         Public Shared Function SelectAllAsListwebDocket() As List(Of webDocket)
 
@@ -384,14 +384,15 @@ Namespace DAL
 
                 Dim DS As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "webDocket_SelectAll", Nothing)
 
-                ' A result without a first table throws here, and the Catch turns that into
-                ' Nothing.
+                ' A result without a first table throws here, and the Catch passes that on to the
+                ' caller.
                 For Each dr As DataRow In DS.Tables(0).Rows
                     mList.Add(New webDocket(dr))
                 Next
                 Return mList
 
             Catch ex As Exception
+                Throw
             End Try
 
             Return Nothing
@@ -400,8 +401,8 @@ Namespace DAL
 
 
         ''' <summary>
-        ''' Returns Nothing when the ID is not found and also on any error, so the two cases cannot
-        ''' be told apart. Only the first returned row is used.
+        ''' Returns Nothing when the ID is not found; any error is passed on to the caller. Only
+        ''' the first returned row is used.
         ''' </summary>
         Public Shared Function SelectwebDocket(ByVal DocketID As Integer) As webDocket
 
@@ -429,14 +430,14 @@ Namespace DAL
                 Return New webDocket(DS.Tables(0).Rows(0))
 
             Catch ex As Exception
-                Return Nothing
+                Throw
             End Try
 
         End Function
         ''' <summary>
         ''' The JobID column is matched against the booking ID. If several dockets share a JobID,
         ''' only the first row is returned, and with no ORDER BY which one comes first is not fixed.
-        ''' Returns Nothing when there is no match or on error.
+        ''' Returns Nothing when there is no match; any error is passed on to the caller.
         ''' </summary>
         Public Shared Function SelectwebDocketByBookingID(ByVal BookingID As Integer) As webDocket
 
@@ -464,7 +465,7 @@ Namespace DAL
                 Return New webDocket(DS.Tables(0).Rows(0))
 
             Catch ex As Exception
-                Return Nothing
+                Throw
             End Try
 
         End Function
