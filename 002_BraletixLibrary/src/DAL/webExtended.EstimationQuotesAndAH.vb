@@ -184,7 +184,7 @@ Partial Public Class webExtended
             Return Nothing
         End If
 
-        Dim xtraReport As New rptQuoteMobile(quote.AddedBy)
+        Using xtraReport As New rptQuoteMobile(quote.AddedBy)
         ' TableName and DataMember must stay equal so the report binds to this table.
         dt.TableName = "QuoteMobile"
         xtraReport.DataSource = dt
@@ -194,6 +194,7 @@ Partial Public Class webExtended
 
 
         xtraReport.ExportToPdf(pdfFileLocation)
+        End Using
 
         Return pdfFileLocation
     End Function
@@ -413,7 +414,7 @@ Partial Public Class webExtended
                 userMobile = usr.Mobile
 
                 Dim spc As SupplierContact = DAL.SupplierContact.SelectSupplierContact(b.SupplierContactID)
-                operatorMobile = spc.ContactNumber
+                If Not spc Is Nothing Then operatorMobile = spc.ContactNumber
 
                 Dim message As String = BookingSMSExtended.GetSMSMessage(SystemSettingsExtended.BookingMessage.CancelledSMS, BookingID, False, False, "")
 
@@ -466,9 +467,8 @@ Partial Public Class webExtended
                     MSG.MsgType = MessageType.SMS
                     MSG.MsgTypeExt = MessageTypeExt.OperatorSMS
                     ' Push is tried only when SMS is not selected or doSendSMS returns False. A
-                    ' successful SMS returns "OK" at once. The SMS date here is the local
-                    ' machine's date at midnight, not the server date used for push.
-                    If SendSMS.doSendSMS(MSG, Date.Now.Date) Then
+                    ' successful SMS returns "OK" at once. SMS and push both pass the server date.
+                    If SendSMS.doSendSMS(MSG, NZTime) Then
                         Return "OK"
                     End If
                 End If
@@ -527,7 +527,7 @@ Partial Public Class webExtended
                 userMobile = usr.Mobile.Replace(" ", "").Trim()
 
                 Dim spc As SupplierContact = DAL.SupplierContact.SelectSupplierContact(b.SupplierContactID)
-                operatorMobile = spc.ContactNumber.Replace(" ", "").Trim()
+                If Not spc Is Nothing Then operatorMobile = spc.ContactNumber.Replace(" ", "").Trim()
 
                 Dim message As String = BookingSMSExtended.GetSMSMessage(SystemSettingsExtended.BookingMessage.JobSMS, BookingID, False, False, "")
 
