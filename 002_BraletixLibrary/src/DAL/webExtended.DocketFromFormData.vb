@@ -67,7 +67,7 @@ Partial Public Class webExtended
                         End If
                     End If
                     JobNumber = JobNumber.Split(" ")(0)
-                    JobDescription = JobDescription.Replace(JobNumber, "").Trim 'remove job number
+                    JobDescription = If(JobNumber.Length > 0, JobDescription.Replace(JobNumber, ""), JobDescription).Trim 'remove job number
                     If JobDescription.StartsWith("-") Then
                         JobDescription = JobDescription.Substring(1).Trim
                     End If
@@ -605,7 +605,7 @@ Partial Public Class webExtended
                         param(4).Value = j("Fitting Type").ToString
                         '
                         Dim quantity As Integer = 0
-                        Integer.TryParse(j("Quantity").ToString, quantity)
+                        If j("Quantity") IsNot Nothing Then Integer.TryParse(j("Quantity").ToString, quantity)
                         param(5) = New SqlParameter("@quantity", SqlDbType.Int)
                         param(5).Direction = ParameterDirection.Input
                         param(5).Value = quantity
