@@ -74,11 +74,12 @@ Namespace DAL
         ''' <summary>
         ''' Returns True only when the header and every child list were written. It returns False
         ''' when the JSON deserializes to Nothing, when the timesheet is already approved, or on any
-        ''' exception, which is logged. Each stored procedure call runs separately with no
-        ''' transaction around them, so a failure partway leaves the rows from earlier calls in
-        ''' place.
+        ''' exception, which is logged. The stored procedure calls share one transaction, so a
+        ''' failure partway rolls back the rows from earlier calls.
         ''' </summary>
         Public Shared Function SubmitTimesheet(ByVal JSONString As String) As Boolean
+            ' Read committed, as each call ran without the transaction, and the longest time allowed.
+            Dim scope As New Transactions.TransactionScope(Transactions.TransactionScopeOption.Required, New Transactions.TransactionOptions With {.IsolationLevel = Transactions.IsolationLevel.ReadCommitted, .Timeout = Transactions.TransactionManager.MaximumTimeout})
             Try
                 Dim timesheet As WebTimeSheet = JsonConvert.DeserializeObject(Of WebTimeSheet)(JSONString)
                 If Not timesheet Is Nothing Then
@@ -171,6 +172,7 @@ Namespace DAL
                     ' False, the same result as an error.
                     Dim isApproved As Boolean = ds.Tables(0).Rows(0)("isApproved")
                     If isApproved = True Then
+                        scope.Complete()
                         Return False
                     End If
 
@@ -337,10 +339,13 @@ Namespace DAL
                             SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "SubmitTimeSheetDetailGPS", GPSTrackingParam)
                         Next
                     End If
+                    scope.Complete()
                     Return True
                 End If
             Catch ex As Exception
                 LogError.Write(ex)
+            Finally
+                scope.Dispose()
             End Try
             Return False
         End Function
