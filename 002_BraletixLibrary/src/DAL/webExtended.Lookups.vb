@@ -542,13 +542,13 @@ Partial Public Class webExtended
         params(0).Value = DocketID
         params(1) = New SqlParameter("@GPSLat", SqlDbType.Float)
         params(1).Direction = ParameterDirection.Input
-        ' Double.Parse uses the current thread culture, so a string such as "-33.86" parses as
-        ' expected only where the decimal separator is a period. A null or non-numeric string
+        ' Double.Parse uses the invariant culture, so a string such as "-33.86" is read with a
+        ' period as the decimal separator whatever the thread culture. A null or non-numeric string
         ' throws here, before the Try block, and no docket is updated.
-        params(1).Value = Double.Parse(GPSLat)
+        params(1).Value = Double.Parse(GPSLat, System.Globalization.CultureInfo.InvariantCulture)
         params(2) = New SqlParameter("@GPSLong", SqlDbType.Float)
         params(2).Direction = ParameterDirection.Input
-        params(2).Value = Double.Parse(GPSLong)
+        params(2).Value = Double.Parse(GPSLong, System.Globalization.CultureInfo.InvariantCulture)
         Try
             SqlHelper.ExecuteNonQuery(ConnectionString, _
                            CommandType.StoredProcedure, _
