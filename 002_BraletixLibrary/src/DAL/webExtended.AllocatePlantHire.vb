@@ -128,6 +128,9 @@ Namespace DAL
                 args(4).Direction = ParameterDirection.Input
                 ' From here the procedure is always called in "SEARCH" mode.
                 args(4).Value = "SEARCH"
+                args(5) = New SqlParameter("@Status", SqlDbType.Int)
+                args(5).Direction = ParameterDirection.Input
+                args(5).Value = Status
                 Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "SearchMobileDocketing", args)
             Catch ex As Exception
                 Throw ex
@@ -523,7 +526,7 @@ Namespace DAL
                 Return CInt(args(7).Value)
 
             Catch ex As Exception
-                Return CInt(ex.ToString)
+                Throw ex
             End Try
         End Function
 
@@ -550,6 +553,7 @@ Namespace DAL
                 Dim pdfPath As String = _dorvirio.Attachment.Utils.getFileTempPath(String.Format("{0}.pdf", dr("Quote_Number")))
 
                 Dim rep = New rptQuoteMobile(GlobalApp.UsUserID)
+                Try
                 ' The table name must match DataMember so that the report binds to this table.
                 dt.TableName = "QuoteMobile"
                 rep.DataSource = dt
@@ -560,7 +564,8 @@ Namespace DAL
 
                 rep.ExportToPdf(pdfPath)
 
-                EmailUtils.SendEmail("As requested, Northgate Equipment (NGE) has pleasure in submitting the attached quotation for above mentioned project." & vbCrLf &
+                ' SendEmail answers an empty string when the message went out.
+                Return String.IsNullOrEmpty(EmailUtils.SendEmail("As requested, Northgate Equipment (NGE) has pleasure in submitting the attached quotation for above mentioned project." & vbCrLf &
                             "If you have any further queries, please do not hesitate contacting me to discuss." & vbCrLf & vbCrLf &
                            "Kind regards," & vbCrLf &
                            UserDetail.FullName & vbCrLf &
@@ -570,12 +575,11 @@ Namespace DAL
                           dr("Customer_Contact_Email").ToString,
                          $"NGE Contract Cartage Quotation -{dr("SiteName")}", "", UserDetail.Email,
                                     UserDetail.FullName,
-                                    {pdfPath}, GlobalApp.UsUserID, 0L, 0L, SMSUtils.MessageTypeExt.NA, Nothing, "")
-
-
-                rep.Dispose()
-                rep = Nothing
-                Return True
+                                    {pdfPath}, GlobalApp.UsUserID, 0L, 0L, SMSUtils.MessageTypeExt.NA, Nothing, ""))
+                Finally
+                    rep.Dispose()
+                    rep = Nothing
+                End Try
             Catch ex As Exception
 
             End Try
