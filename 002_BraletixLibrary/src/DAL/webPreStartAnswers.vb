@@ -153,7 +153,7 @@ Public Class webPreStartAnswers
         sqlParams(0).Value = AnswerID
 
         Try
-            SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "webPreStartAnswers_Update", sqlParams)
+            SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "webPreStartAnswers_Delete", sqlParams)
             Return 0
         Catch ex As Exception
         End Try
