@@ -122,7 +122,7 @@ Namespace DAL
 			parameters(0).Direction = ParameterDirection.Input
 			parameters(0).Value = FaultID
 			Try
-				SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "webPreStartFault_Update", parameters)
+				SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "webPreStartFault_Delete", parameters)
 				Return 0
 			Catch ex As Exception
 				Return -1
