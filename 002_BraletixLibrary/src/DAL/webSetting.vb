@@ -348,7 +348,7 @@ Public Class webSetting
       cmdParms(0).Value = SettingID
 
       Try
-         SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure,"webSetting_Update", cmdParms)
+         SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure,"webSetting_Delete", cmdParms)
          Return 0
       Catch
       End Try
