@@ -190,7 +190,7 @@ Public Class webToll
         sqlParams(0).Direction = ParameterDirection.Input
         sqlParams(0).Value = TollID
         SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "webToll_Delete", sqlParams)
-        Return False
+        Return True
     End Function
 
     ''' <summary>
