@@ -14,7 +14,11 @@ Public Class EMSTypeConverter
             Dim toInstanceType As Type = toType.GetValue(toTypeObject, Nothing).GetType()
             Dim sourceInstanceType As Type = toType.GetValue(toTypeObject, Nothing).GetType().BaseType
 
-            oReturnObject = Activator.CreateInstance(toInstanceType, sourceInstanceType)
+            Try
+                oReturnObject = Activator.CreateInstance(toInstanceType, sourceInstanceType)
+            Catch exMissing As MissingMethodException
+                oReturnObject = Activator.CreateInstance(toInstanceType)
+            End Try
             If oReturnObject IsNot Nothing Then
                 oReturnObject = value
             End If
