@@ -49,9 +49,8 @@ Public Class Security
             frech = True
         End If
         If frech Then
-            mLastCheckedPermissionUserId = userId
-
             _AllUserPermission = allPermissions(userId, "all_user_permissions")
+            mLastCheckedPermissionUserId = userId
             mLastRefreshPermission = DateTime.Now
 
         End If
@@ -106,10 +105,10 @@ Public Class Security
             strCode = tag
         End If
 
-        ' Administrators pass every check except function names starting with "Disable". Those are
-        ' still looked up, so an administrator can be denied them like anyone else. StartsWith
-        ' here is case-sensitive.
-        If GlobalApp.isAdministrator AndAlso Not strFunctionName.StartsWith("Disable") Then
+        ' Administrators checking their own rights pass every check except function names
+        ' starting with "Disable". Those are still looked up, so an administrator can be denied
+        ' them like anyone else. StartsWith here is case-sensitive.
+        If GlobalApp.isAdministrator AndAlso (userId <= 0 OrElse userId = GlobalApp.UsUserID) AndAlso Not strFunctionName.StartsWith("Disable") Then
             Return True
         End If
 
