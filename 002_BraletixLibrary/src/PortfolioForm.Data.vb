@@ -476,9 +476,11 @@ Partial Public Class PortfolioForm
 				SetViewOnly()
 			End If
 
-		Catch
+		Catch ex As Exception
+			Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
+			XtraMessageBox.Show("System error loading portfolio.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 		Finally
-			mIsLoading = True
+			mIsLoading = False
 			Cursor.Current = Cursors.Default
 		End Try
 	End Sub
@@ -547,7 +549,7 @@ Partial Public Class PortfolioForm
 			' hide asset combobox
 			layoutMachine.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Never
 		Else
-			' In Load this exception is swallowed by the Catch, so the setup steps after
+			' In Load this exception is caught and logged by the Catch, so the setup steps after
 			' loadComboxBox are skipped.
 			Throw New Exception("Invalid Portfolio Type")
 		End If
