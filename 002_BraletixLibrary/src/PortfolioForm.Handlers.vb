@@ -79,9 +79,10 @@ Partial Public Class PortfolioForm
                     ' Hidden once the record exists, leaving only the Update button.
                     layoutSaveAndKeep.Visibility = LayoutVisibility.Never
                     Me.cmdSave.Text = "Update"
+                    saveCompetencies(m_operatorPortfolioID)
                 End If
-            Else
-                UpdatePortfolio()
+            ElseIf UpdatePortfolio() Then
+                saveCompetencies(m_operatorPortfolioID)
             End If
             FileAttachment1.SourceId = m_operatorPortfolioID
 
@@ -151,9 +152,11 @@ Partial Public Class PortfolioForm
     ''' With no type selected, empties the list and clears the selection.
     ''' </summary>
     Private Sub bindCompetencies()
-        If cboPortfolioType.SelectedItem Is Nothing AndAlso cboCompetencies.Properties.DataSource IsNot Nothing Then
-            CType(cboCompetencies.Properties.DataSource, DataTable).Rows.Clear()
-            cboCompetencies.SetEditValue("")
+        If cboPortfolioType.SelectedItem Is Nothing Then
+            If cboCompetencies.Properties.DataSource IsNot Nothing Then
+                CType(cboCompetencies.Properties.DataSource, DataTable).Rows.Clear()
+                cboCompetencies.SetEditValue("")
+            End If
             Exit Sub
         End If
         Dim ds As DataTable = PortfolioTypeRequirements.CompetenciesByType(TryCast(cboPortfolioType.SelectedItem, PortofolioItem).PortfolioTypeID)
