@@ -43,6 +43,7 @@ Public Class SendSMS
     Public Shared Function doSendSMS(ByVal Message As MyMessage, UserSentDate As Date) As Boolean
         Dim ErrorMsg As String = ""
         Dim smsSuccess As Boolean = False
+        Dim FirstFailure As String = Nothing
         Try
             ' Whitespace-only content is rejected before the provider lookup. The exception is
             ' caught below and logged as an "ERROR:" result.
@@ -54,8 +55,8 @@ Public Class SendSMS
                 Throw New System.Exception("NO SMS Provider")
             End If
 
-            ' Each recipient gets a separate provider call, but ErrorMsg is overwritten on every
-            ' pass. Only the last recipient's reply decides success and is logged. SentToAsList
+            ' Each recipient gets a separate provider call. The first failing reply is kept; if none
+            ' fails, the last recipient's reply decides success and is logged. SentToAsList
             ' returns Nothing when SentTo is unset, which throws here and ends up in the Catch.
             For Each SentTo As String In Message.SentToAsList()
                 If sms.ProviderId = SMSAPI.enuSMSServices.SMSGLOBAL.ToString Then
@@ -73,7 +74,13 @@ Public Class SendSMS
                 Else
                     Throw New Exception("SMS Provider Not Supported")
                 End If
+                If FirstFailure Is Nothing AndAlso ErrorMsg IsNot Nothing AndAlso (ErrorMsg.Contains("BAD") OrElse ErrorMsg.StartsWith("ERROR")) Then
+                    FirstFailure = ErrorMsg
+                End If
             Next
+            If FirstFailure IsNot Nothing Then
+                ErrorMsg = FirstFailure
+            End If
             ' Success is assumed unless the reply contains "BAD" or starts with "ERROR". A Nothing
             ' reply, or no recipients at all, counts as success.
             smsSuccess = True
