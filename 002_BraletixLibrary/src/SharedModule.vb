@@ -18,11 +18,11 @@ Public Class SharedModule
         _dorvirio.Attachment.DAL.FileAttachment.g_ConnectionString = cnn
 
         Braletix.Library.GlobalApp.Settings = DAL.SystemSettingsExtended.SelectTopSystemSetting()
-        ' The current user becomes the administrator with the lowest UserId. At least one
-        ' administrator row is required for Rows(0).
+        ' The current user becomes the administrator with the lowest UserId. With no
+        ' administrator row the current user is left unset.
         Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select top 1 * from [User] where isAdministrator=1 order by [UserId]")
 
-        If ds.Tables.Count > 0 Then
+        If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             GlobalApp.currentUser = New Braletix.Library.DAL.User(ds.Tables(0).Rows(0))
         End If
 
