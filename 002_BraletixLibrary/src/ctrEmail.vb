@@ -801,7 +801,7 @@ Public Class ctrEmail
     Private Sub griFile_DragEnter(sender As Object, e As DragEventArgs) Handles griFile.DragEnter
         If e.Data.GetDataPresent(DataFormats.FileDrop, False) Then
             ' Only the path is recorded, so the source file is never moved.
-            e.Effect = DragDropEffects.Move
+            e.Effect = DragDropEffects.Copy
         Else
             e.Effect = DragDropEffects.None
         End If
@@ -840,7 +840,9 @@ Public Class ctrEmail
                 ' existing zip of the same name is replaced first. If the zip is still over the
                 ' limit the whole call fails instead of skipping the file.
                 Dim zipName As String = Path.GetFileNameWithoutExtension(fi.Name) & ".zip"
-                Dim zipPath As String = Path.Combine(tmpFld, zipName)
+                Dim zipDir As String = Path.Combine(tmpFld, Guid.NewGuid().ToString("N"))
+                Directory.CreateDirectory(zipDir)
+                Dim zipPath As String = Path.Combine(zipDir, zipName)
 
                 If File.Exists(zipPath) Then File.Delete(zipPath)
                 Using archive As ZipArchive = ZipFile.Open(zipPath, ZipArchiveMode.Create)
