@@ -10,13 +10,15 @@ Public Class frmFileExplorerTests
             db.Answer("spFileExplorer.status", "id:Int32,name", New Object() {-1, "All"})
             db.Answer("spFileExplorer.source", "id:Int32,name,allowPeriod:Boolean,allowRef:Boolean,refLabel", New Object() {-1, "All", True, True, "Ref.:"})
             db.Answer("spFileExplorer.porfolio_source", "id:Int32,name", New Object() {-1, "All"})
-            Dim found = New Object() {7L, 9, 9L, "insurance-2025.pdf", "Certificate of currency", DateTime.Today, False, True, False, False, DBNull.Value, 1D, 999}
+            Dim found = New Object() {7L, 9, 9L, "insurance-2025.pdf", "Certificate of currency", DateTime.Today.AddHours(15.5), False, True, False, False, DBNull.Value, 1D, 999}
             db.Answer("spFileExplorer.search", AttachmentStandIn.AttachmentColumns, found, found.Clone())
             Using form As New frmFileExplorer(3, db.SharedFolder, db.ConnectionString, FileLocationTypes.SharedServerFolder, Nothing)
                 form.Show()
                 FormSteps.Pump(Function() form.cboStatus.Properties.DataSource IsNot Nothing)
                 form.LoadFiles()
                 FormSteps.Pump(Function() TypeOf form.griAttachments.DataSource Is DataTable AndAlso CType(form.griAttachments.DataSource, DataTable).Rows.Count = 2)
+                ' An afternoon upload shows its time on the 24-hour clock.
+                Assert.EndsWith(" 15:30:00", CStr(form.griAttachments.Rows(0).Cells("colAttachDate").FormattedValue))
                 ' Without the preview the grid takes the room of the preview and of the hidden filters; filters that do
                 ' not fit keep their size, the layout scrolling.
                 form.chkShowPreview.Checked = False

@@ -403,6 +403,29 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub SaveAndKeepOpenSavesTheChosenCompetenciesWithTheNewItem()
+        Dim db = PortfolioStandIn()
+        Dim texts As New List(Of String)
+        Using form As New PortfolioForm(0, 9, 0, 0, DAL.PortfolioSource.SupplierPortfolio, 0)
+            FormSteps.Click(Sub()
+                                form.Show()
+                                FormSteps.Pump(Function() form.FileAttachment1.griAttachments.DataSource IsNot Nothing)
+                                form.cboPortfolioType.SelectedIndex = 1
+                                form.txtName.Text = "Public liability"
+                                form.cboCompetencies.SetEditValue("3")
+                                form.cmdSaveAndKeep.PerformClick()
+                            End Sub,
+                            Sub(box)
+                                texts.Add(FormSteps.MessageText(box))
+                                box.Close()
+                            End Sub)
+        End Using
+
+        Assert.Equal({"Portfolio item saved successfully."}, texts)
+        Assert.Contains("@mode=save_competencies_portfolio @competencies=3", db.Executed)
+    End Sub
+
+    <Fact>
     Public Sub AnEditedComplianceItemIsUpdatedInPlace()
         Dim db = PortfolioStandIn()
         db.Answer("OperatorPortfolio_Select", StartTests.RowFor(Function(r) New DAL.OperatorPortfolio(r), "OperatorPortfolioID,SupplierID,PortfolioTypeID,Name,Identifier,ExpiryDate,SMSExpiryReminder,BookingReminder,GeneralNotes,AddedBy,LastUpdated,UpdatedBy,UpdateVer",

@@ -90,6 +90,19 @@ Public Class MessagingTests
     End Sub
 
     <Fact>
+    Public Sub ARefusalForAnEarlierRecipientIsNotHiddenByALaterSend()
+        Dim db As New StandInDatabase()
+        db.Answer("SystemSetting", "SMSAppID,SMSAccountID,SMSUsername,SMSPassword", {"", "SMSBROADCAST", "acct", "pw"})
+        LocalWeb.Route(Function(r) If(r.Url.Contains("to=0400111222"), "BAD:0400111222:Invalid Number", "OK: 0400333444: 99"), "https://api.smsbroadcast.com.au/")
+        Dim msg = SmsTo("0400111222")
+        msg.SentTo.Add(New MailboxAddress("0400333444", "0400333444"))
+
+        Assert.False(SendSMS.doSendSMS(msg, New Date(2025, 6, 1)))
+        Assert.Equal(2, LocalWeb.Requests.Count)
+        Assert.Contains("@isSent=False", db.Executed)
+    End Sub
+
+    <Fact>
     Public Sub PushGoesToOneSignalWithThePushAccount()
         Dim db As New StandInDatabase()
         Dim app = Guid.NewGuid()
