@@ -23,6 +23,14 @@ Public Class BookingTests
     End Sub
 
     <Fact>
+    Public Sub OperatorsJobsAreLoadedForADateRange()
+        Dim db As New StandInDatabase()
+        db.Answer("web_GetJobsForOperator", "BookingID,CustomerName", {12, "Acme"})
+        Dim jobs = ClientApp.GetJobsForOperator(0, 3, 9, 0, New Date(2025, 3, 1), New Date(2025, 3, 31))
+        Assert.Equal(12, jobs.Tables(0).Rows(0)("BookingID"))
+    End Sub
+
+    <Fact>
     Public Sub MissingBookingGivesNothing()
         Dim db As New StandInDatabase()
         Assert.Null(Booking.SelectBooking(7))

@@ -33,4 +33,12 @@ Public Class DocketBillingTests
         Assert.Contains("@Description=A-7 - Excavator, From: 06/May/2025 To: 06/May/2025 at 3 Main St, Kew @Unit=1 @Price=50 @AccountID=HIRE ", log)
         Assert.Contains("StoredProcedure Booking_UpdateDocketNumber_ByBookingID @BookingID=21 @DocketNumber=21 @userId=5", log)
     End Sub
+
+    <Fact>
+    Public Sub LastJobOfAMonthWithoutJobsIsTheFirstOfTheNextMonth()
+        Dim db As New StandInDatabase()
+        db.Answer("BookingRecurring_SelectAll_ByBookingID", "BookingID,BookingDate",
+                  {40, New Date(2025, 11, 28)}, {41, New Date(2026, 1, 5)}, {42, New Date(2026, 1, 12)})
+        Assert.Equal(41, BookingRecurringExtended.GetLastIDInMonth(12, 2025, 40))
+    End Sub
 End Class
