@@ -35,4 +35,14 @@ Public Class BookingTests
         Dim db As New StandInDatabase()
         Assert.Null(Booking.SelectBooking(7))
     End Sub
+
+    <Fact>
+    Public Sub CraneJobSavedWithoutDepotOrTypeOfWorkLoadsAgain()
+        Dim db As New StandInDatabase()
+        db.Answer("spCraneJob.get", "RequirePaperWork,JobChecked,LiftingGearRequired,LiftStudyRequired,TravelOption,isNotChargeable,isCraneSetupComplete,Crane_WorkingMode,TypeOfWorkId:Int64,DepotId:Int64",
+                  {False, True, False, False, 1, False, True, 0, DBNull.Value, DBNull.Value})
+        Dim job As New CraneJob(21)
+        Assert.Equal(0, job.DepotID)
+        Assert.Equal(0L, job.TypeOfWorkId)
+    End Sub
 End Class

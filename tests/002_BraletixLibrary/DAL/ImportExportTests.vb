@@ -20,6 +20,12 @@ Public Class ImportExportTests
         Exporting.Sale.TranslateSaleFields(export, source)
         Assert.Equal("PO-55", export.Reference)
         Assert.Null(export.Started)
+
+        db.Answer("FieldMapTemplate_Select", "FieldMapTemplateID,FieldMapType,MapObjectType,Name,FieldMap,LastUpdated,UpdatedBy,UpdateVer",
+                  {4, 1, 1, "Sales", "<?xml version=""1.0""?><Map><Reference><CustOrderNum/></Reference></Map>", Date.Now, 1, New Byte() {1}})
+        export = New InvoiceExport()
+        Exporting.Sale.TranslateSaleFields(export, source)
+        Assert.Equal("PO-55", export.Reference)
     End Sub
 
     <Fact>
@@ -32,7 +38,7 @@ Public Class ImportExportTests
         batch.Add(known)
         batch.Add(New UBDRef With {.StreetName = "Acacia", .StreetType = "Ave", .Suburb = "Wyndham", .Page = "3", .Loc1 = "A"})
         Dim failed, succeeded As Integer
-        batch.Import(failed, succeeded)
+        Assert.True(batch.Import(failed, succeeded))
         Assert.Equal(0, failed)
         Assert.Equal(2, succeeded)
         Assert.Equal(12, known.UBDRefID)
