@@ -6,6 +6,7 @@ Public Class ImportExportTests
     Public Class InvoiceExport
         Public Property Reference As Object
         Public Property Started As Object
+        Public Property Invoice As Object
     End Class
 
     <Fact>
@@ -13,13 +14,15 @@ Public Class ImportExportTests
         Dim db As New StandInDatabase()
         db.Answer("SystemSetting", "SalesFieldMap", {4})
         db.Answer("FieldMapTemplate_Select", "FieldMapTemplateID,FieldMapType,MapObjectType,Name,FieldMap,LastUpdated,UpdatedBy,UpdateVer",
-                  {4, 1, 1, "Sales", "<Map><Reference><CustOrderNum/></Reference><Unknown><Notes/></Unknown></Map>", Date.Now, 1, New Byte() {1}})
+                  {4, 1, 1, "Sales", "<Map><Reference><CustOrderNum/></Reference><Unknown><Notes/></Unknown><Invoice><InvoiceID/></Invoice></Map>", Date.Now, 1, New Byte() {1}})
         db.Answer("Booking_Select", "BookingID,CustOrderNum", {9, "PO-55"})
         Dim export As Object = New InvoiceExport()
         Dim source As New Exporting.PreAccountingClass(9, 0)
         Exporting.Sale.TranslateSaleFields(export, source)
         Assert.Equal("PO-55", export.Reference)
         Assert.Null(export.Started)
+        ' The next invoice number cannot be read here, which must not give invoice 0.
+        Assert.Null(export.Invoice)
 
         db.Answer("FieldMapTemplate_Select", "FieldMapTemplateID,FieldMapType,MapObjectType,Name,FieldMap,LastUpdated,UpdatedBy,UpdateVer",
                   {4, 1, 1, "Sales", "<?xml version=""1.0""?><Map><Reference><CustOrderNum/></Reference></Map>", Date.Now, 1, New Byte() {1}})
