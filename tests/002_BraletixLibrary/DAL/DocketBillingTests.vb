@@ -41,4 +41,11 @@ Public Class DocketBillingTests
                   {40, New Date(2025, 11, 28)}, {41, New Date(2026, 1, 5)}, {42, New Date(2026, 1, 12)})
         Assert.Equal(41, BookingRecurringExtended.GetLastIDInMonth(12, 2025, 40))
     End Sub
+
+    <Fact>
+    Public Sub ManualDocketSaveGivesBackTheNewDocketId()
+        Dim db As New StandInDatabase()
+        db.Answer("save_ManuallyWebDocket", "ID", {71})
+        Assert.Equal(71, ManualDocket.saveManualWebDocket(21, 3, 6, 15, "07:00", "15:30", 0.5, 1, "PO-3", "Dig", "", "06:30", "16:00", "", "J-21", 8D, 0, 5, 0D, 0D))
+    End Sub
 End Class
