@@ -146,6 +146,7 @@ Public Class DataServiceTests
         Assert.Equal("%PDF", result(1))
         Assert.Contains("spCreateTimeSheetFromFormData @BookingDate=03/05/2024 00:00:00 @OperatorName=Alex Op @Hours=8 @Breaks=0.5 @Project=J-42 @Travel=1.5", result(2))
         Assert.Contains("Forms_Update_JobForm @FormSubmissionID=5001", result(2))
+        Assert.EndsWith(".pdf", result(3))
     End Sub
 
     Private Shared Sub FileAppDocket()
@@ -158,7 +159,10 @@ Public Class DataServiceTests
             Dim pdf = test.service.APP_CreateDocketFromFormData("{""id"":""5001"",""answers"":{""46"":{""answer"":""J-42 - Main St relining""},""19"":{""prettyFormat"":""05-03-2024""}," &
                                                                 """49"":{""answer"":""[{\""Employee\"":\""Alex Op\"",\""Total Hours\"":\""8\"",\""Breaks (hours)\"":\""0.5\"",\""Travel (hours)\"":\""1.5\""}]""}}}")
             Dim header = If(File.Exists(filed), Text.Encoding.ASCII.GetString(File.ReadAllBytes(filed), 0, 4), "")
-            AppDomain.CurrentDomain.SetData("result", {pdf, header, test.db.Executed})
+            ' A form whose job question was left unanswered.
+            Dim noJob = test.service.APP_CreateDocketFromFormData("{""id"":""5002"",""answers"":{""19"":{""prettyFormat"":""05-03-2024""}," &
+                                                                  """49"":{""answer"":""[{\""Employee\"":\""Alex Op\"",\""Total Hours\"":\""8\""}]""}}}")
+            AppDomain.CurrentDomain.SetData("result", {pdf, header, test.db.Executed, noJob})
         End Using
     End Sub
 
