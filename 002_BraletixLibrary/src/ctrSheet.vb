@@ -342,8 +342,7 @@ Public Class ctrSheet
                 'this store support bulk-insert
                 Microsoft.ApplicationBlocks.Data.SqlHelper.ExecuteDataset(Utils.ConnectionString,
                                CommandType.Text, "truncate table import_UBDRef", Nothing)
-                Dim bulkInsert As SqlBulkCopy
-                bulkInsert = New SqlBulkCopy(Utils.ConnectionString)
+                Using bulkInsert As New SqlBulkCopy(Utils.ConnectionString)
                 bulkInsert.DestinationTableName = "import_UBDRef"
                 ' A timeout of 0 lets SqlBulkCopy run without a time limit for large sheets.
                 bulkInsert.BulkCopyTimeout = 0
@@ -356,6 +355,7 @@ Public Class ctrSheet
                 Next
                 bulkInsert.WriteToServer(Me.mData)
                 bulkInsert.Close()
+                End Using
                 Dim bulkParam As List(Of System.Data.SqlClient.SqlParameter) = New List(Of SqlParameter)
                 Dim itemParams As System.Data.SqlClient.SqlParameter
 

@@ -23,7 +23,7 @@ Namespace DAL
 
             ' The bulk copy opens its own connection, so the delete, the copy and the procedure
             ' call do not share a transaction.
-            Dim copy As New SqlBulkCopy(Utils.ConnectionString) With {
+            Using copy As New SqlBulkCopy(Utils.ConnectionString) With {
                 .DestinationTableName = "Tmp_ImportSupplierRates"
             }
             ' Mappings match columns by name. The source table must carry every column listed
@@ -45,6 +45,7 @@ Namespace DAL
             ' which rows to import through @UserId.
             copy.WriteToServer(data)
             copy.Close()
+            End Using
 
             Dim parasql2(1) As SqlParameter
             parasql2(0) = New SqlParameter("@UserId", SqlDbType.Int, 4)
