@@ -836,15 +836,14 @@ Public Class ctrEmail
 
             ' If file alone exceeds max size, compress it to TMP
             If fi.Length > maxBytes Then
-                ' A file larger than the limit is zipped on its own into the temp folder, and any
-                ' existing zip of the same name is replaced first. If the zip is still over the
+                ' A file larger than the limit is zipped on its own into a new folder of the temp
+                ' folder, so files of the same name never share a zip. If the zip is still over the
                 ' limit the whole call fails instead of skipping the file.
                 Dim zipName As String = Path.GetFileNameWithoutExtension(fi.Name) & ".zip"
                 Dim zipDir As String = Path.Combine(tmpFld, Guid.NewGuid().ToString("N"))
                 Directory.CreateDirectory(zipDir)
                 Dim zipPath As String = Path.Combine(zipDir, zipName)
 
-                If File.Exists(zipPath) Then File.Delete(zipPath)
                 Using archive As ZipArchive = ZipFile.Open(zipPath, ZipArchiveMode.Create)
                     archive.CreateEntryFromFile(fi.FullName, fi.Name, CompressionLevel.Optimal)
                 End Using
