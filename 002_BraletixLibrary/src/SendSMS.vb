@@ -74,7 +74,7 @@ Public Class SendSMS
                 Else
                     Throw New Exception("SMS Provider Not Supported")
                 End If
-                If FirstFailure Is Nothing AndAlso ErrorMsg IsNot Nothing AndAlso (ErrorMsg.Contains("BAD") OrElse ErrorMsg.StartsWith("ERROR")) Then
+                If FirstFailure Is Nothing AndAlso IsFailedReply(ErrorMsg) Then
                     FirstFailure = ErrorMsg
                 End If
             Next
@@ -83,15 +83,7 @@ Public Class SendSMS
             End If
             ' Success is assumed unless the reply contains "BAD" or starts with "ERROR". A Nothing
             ' reply, or no recipients at all, counts as success.
-            smsSuccess = True
-            If Not (ErrorMsg Is Nothing) Then
-                If ErrorMsg.Contains("BAD") Then
-                    smsSuccess = False
-                End If
-                If ErrorMsg.StartsWith("ERROR") Then
-                    smsSuccess = False
-                End If
-            End If
+            smsSuccess = Not IsFailedReply(ErrorMsg)
         Catch ex As Exception
             ' The "ERROR:" prefix makes failures from exceptions look the same in the log as
             ' provider errors.
@@ -102,6 +94,10 @@ Public Class SendSMS
             Braletix.Library.DAL.BookingSMSExtended.saveSentResult(Message, ErrorMsg, SMSUtils.SMSLogMsgType.SMS, UserSentDate)
         End Try
         Return smsSuccess
+    End Function
+
+    Private Shared Function IsFailedReply(ByVal reply As String) As Boolean
+        Return reply IsNot Nothing AndAlso (reply.Contains("BAD") OrElse reply.StartsWith("ERROR"))
     End Function
 
 End Class
