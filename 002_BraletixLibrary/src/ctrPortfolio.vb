@@ -35,7 +35,6 @@ Public Class ctrPortfolio
         End Get
         Set(value As Boolean)
             _isReadOnly = value
-            _isReadOnly = False
         End Set
     End Property
 
@@ -296,6 +295,7 @@ Public Class ctrPortfolio
                         End If
                     End If
                 Catch ex As Exception
+                    XtraMessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
         End If
@@ -508,6 +508,9 @@ Public Class ctrPortfolio
                                                                 End If
                                                             End If
                                                         Catch ex As Exception
+                                                            Me.BeginInvoke(CType(Sub()
+                                                                                     XtraMessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                                                                 End Sub, MethodInvoker))
                                                         Finally
                                                             m_isInprogress = False
                                                         End Try
