@@ -115,7 +115,7 @@ Public Class ctrSheet
         Me.GridControl1.ForceInitialize()
         Me.GridView1.PopulateColumns(mData)
         Me.GridView1.BestFitColumns(True)
-        If mData.Columns.Contains("Color") Then
+        If mData.Columns.Contains("Color") AndAlso mData.Columns.Contains("mycolor") Then
             Me.GridView1.Columns("Color").Visible = False
             Me.GridView1.Columns("Color").OptionsColumn.ShowInCustomizationForm = False
             ' The colour column now has the caption "Color", so performAutoMapColumn matches it to
@@ -147,7 +147,7 @@ Public Class ctrSheet
                 If sColor.Length > 0 Then
                     Try
                         Dim colorItem As Color = Color.FromName(sColor)
-                        If colorItem.IsEmpty Then colorItem = Color.Black
+                        If colorItem.IsEmpty OrElse Not colorItem.IsKnownColor Then colorItem = Color.Black
                         row("mycolor") = colorItem.ToArgb
                     Catch ex As Exception
 
@@ -220,6 +220,7 @@ Public Class ctrSheet
     Private Sub cboTable_EditValueChanged(sender As Object, e As System.EventArgs) Handles cboTable.EditValueChanged
         mColumns = Nothing
         If Me.cboTable.EditValue IsNot Nothing Then
+            getImportStoreProcedure()
             mColumns = getTableColumns(Me.cboTable.EditValue.ToString)
             If mColumns IsNot Nothing Then
                 Me.cboColumns.DataSource = mColumns
@@ -262,6 +263,7 @@ Public Class ctrSheet
                 Return False
             End If
             '---check requirement parameters match.
+            If mColumns Is Nothing Then Return True
             For Each row As DataRow In mColumns.Rows
                 If CBool(row("isrequired")) = True Then
                     Dim mapping As ColumnInplaceEditorHelper = getColumnMapping(row("par").ToString)
@@ -286,6 +288,7 @@ Public Class ctrSheet
     End Function
 
     Private Sub cmdImport_Click(sender As System.Object, e As System.EventArgs) Handles cmdImport.Click
+        Me.cmdImport.Enabled = False
         Try
             If Import() = True Then
                 XtraMessageBox.Show(String.Format("{0} were imported successfully!", Me.mExcelSheetName),
@@ -294,11 +297,13 @@ Public Class ctrSheet
             End If
         Catch ex As Exception
             XtraMessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            Me.cmdImport.Enabled = True
         End Try
     End Sub
     ''' <summary>
-    ''' m_StoreProcedure and m_Submode are read once, for the table chosen during InitMe. Choosing
-    ''' another table later reloads only the column list, not these two values.
+    ''' m_StoreProcedure and m_Submode are read for the table chosen during InitMe. Choosing
+    ''' another table later reloads these two values along with the column list.
     ''' </summary>
     Private Sub getImportStoreProcedure()
         Dim param() As System.Data.SqlClient.SqlParameter = New SqlParameter(1) {}
@@ -535,14 +540,17 @@ Public Class ctrSheet
         If m_StoreProcedure.Length = 0 Then
             Return String.Format("Import is not supported for table {0}", Me.cboTable.Text)
         End If
+        If Not Me.isValid Then
+            Return String.Format("Invalid settings for sheet {0}", mExcelSheetName)
+        End If
         For Each row As DataRow In mData.Rows
             ValidateRow(row, errorColumn, isValidateColumn)
         Next
         Return ""
     End Function
     Public Sub ValidateRow(ByVal ValidatedRow As DataRow, ByVal errorColumn As String, ByVal isValidateColumn As String)
-        ' Checked for every row, so an invalid mapping shows its message box once per row when
-        ' called from ValidateRows.
+        ' Checked for every row; ValidateRows checks it once before its loop, so an invalid
+        ' mapping shows its message box only once there.
         If Not Me.isValid Then Return
         If Not mData.Columns.Contains(errorColumn) Then
             XtraMessageBox.Show(String.Format("Column Not Found {0}", errorColumn),
