@@ -167,6 +167,11 @@ Public Class ctrSupplierRateMatrix
                 ' 0.
                 Dim rateString As String = txtSelectRate.Text.Trim().Replace("$", "").Trim()
 
+                Dim lineEnd As Integer = rateString.IndexOfAny(New Char() {ControlChars.Cr, ControlChars.Lf})
+                If lineEnd >= 0 Then
+                    rateString = rateString.Substring(0, lineEnd)
+                End If
+
                 If rateString.Contains("-") Then
                     rateString = rateString.Substring(0, rateString.IndexOf("-") - 1)
                 End If
@@ -363,6 +368,7 @@ Public Class ctrSupplierRateMatrix
                     Dim supplierRateRootNode As TreeListNode = Nothing
 
                     treeSupplierRatesMatrix.BeginUnboundLoad()
+                    Try
                     'for each supplier and machine
                     For Each row As DataRow In ds.Tables(0).Rows
                         Dim supplierMachineID As Int32 = CType(row("SupplierMachineID"), Int32)
@@ -411,7 +417,7 @@ Public Class ctrSupplierRateMatrix
                                         If (dt IsNot Nothing) Then
                                             For Each row1 As DataRow In dt.Tables(0).Rows
                                                 Dim itemText As String
-                                                If Not String.IsNullOrEmpty(CType(row1("Year"), String)) Then
+                                                If Not String.IsNullOrEmpty(row1("Year").ToString) Then
                                                     If Integer.Parse(CType(row1("Year"), String)) <> 0 Then
                                                         itemText = row1("Year").ToString
                                                     End If
@@ -492,7 +498,9 @@ Public Class ctrSupplierRateMatrix
                             End If
                         End If
                     Next
-                    treeSupplierRatesMatrix.EndUnboundLoad()
+                    Finally
+                        treeSupplierRatesMatrix.EndUnboundLoad()
+                    End Try
                     treeSupplierRatesMatrix.ExpandAll()
                     treeSupplierRatesMatrix.BestFitColumns()
                 End If
