@@ -50,12 +50,23 @@ Public Class frmChangeSMSMessage
         Dim bkIds = Me.BookingIds()
         Try
             Me.XtraTabControl1.BeginUpdate()
+            Dim oldTabs As New List(Of DevExpress.XtraTab.XtraTabPage)
             For Each tb As DevExpress.XtraTab.XtraTabPage In Me.XtraTabControl1.TabPages
                 ' Assumes the scroll control is the tab's first child, as createNewTab adds it.
-                CType(tb.Controls(0), XtraScrollableControl).Controls.Clear()
+                Dim oldScr = CType(tb.Controls(0), XtraScrollableControl)
+                Dim oldCtls = oldScr.Controls.Cast(Of Control)().ToList()
+                oldScr.Controls.Clear()
                 tb.Controls.Clear()
+                For Each c As Control In oldCtls
+                    c.Dispose()
+                Next
+                oldScr.Dispose()
+                oldTabs.Add(tb)
             Next
             Me.XtraTabControl1.TabPages.Clear()
+            For Each tb As DevExpress.XtraTab.XtraTabPage In oldTabs
+                tb.Dispose()
+            Next
             For Each bk As Long In bkIds
                 Dim scr = CType(createNewTab(bk).Controls(0), XtraScrollableControl)
                 scr.MinimumSize = New Size(50, 150)
