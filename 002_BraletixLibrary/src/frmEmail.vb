@@ -306,9 +306,14 @@ Public Class frmEmail
                                 Dim msgSent As String = Me.SendEmail(ctr.Emails, CCs, String.Format("{0} - Part {1} of {2}", ctr.Subject, i, TakeAttachment.Count), Body, attchList.ToArray, BookingID, SupplierContactId, BCCs)
                                 If msgSent.Length > 0 Then
                                     XtraMessageBox.Show(msgSent, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                                    ' Returning here skips EmailSent and closing even when earlier
-                                    ' parts or tabs already went out; the Finally still re-enables
-                                    ' Send.
+                                    ' When earlier parts or tabs already went out, EmailSent is
+                                    ' raised and the dialog closes; otherwise it stays open and the
+                                    ' Finally re-enables Send.
+                                    If Sent > 0 Then
+                                        RaiseEvent EmailSent()
+                                        Me.DialogResult = DialogResult.Abort
+                                        Me.Close()
+                                    End If
                                     Return
                                 End If
                                 i = i + 1
@@ -322,6 +327,11 @@ Public Class frmEmail
                             Dim msgSent As String = Me.SendEmail(ctr.Emails, CCs, ctr.Subject, Body, ctr.Attachments, BookingID, SupplierContactId, BCCs)
                             If msgSent.Length > 0 Then
                                 XtraMessageBox.Show(msgSent, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                If Sent > 0 Then
+                                    RaiseEvent EmailSent()
+                                    Me.DialogResult = DialogResult.Abort
+                                    Me.Close()
+                                End If
                                 Return
                             Else
                                 Sent = Sent + 1
