@@ -149,9 +149,9 @@ Public Class frmSelectContact
             For Each row As DataRow In Me.mSiteAddressContact.Rows
                 row("chk") = False
             Next
-            ' Rows are pre-checked here only while the e-mail box is shown. The other three
-            ' loaders pre-check regardless of ShowEmailTextbox.
-            If txtEmails.Text.Trim.Length > 0 AndAlso mShowEmailTextbox Then
+            ' Rows are pre-checked here regardless of ShowEmailTextbox, as in the other three
+            ' loaders.
+            If txtEmails.Text.Trim.Length > 0 Then
                 Dim EmailArr() As String = Me.txtEmails.Text.Trim.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
                 Dim rdx() As DataRow = Nothing
                 For Each Email As String In EmailArr
@@ -437,9 +437,9 @@ Public Class frmSelectContact
                 If cnt <> e.RowHandle Then
                     otherrow = view.GetDataRow(cnt)
                     If otherrow IsNot Nothing AndAlso CBool(otherrow("chk")) Then
-                        ' The row value is set straight on the DataRow, so this block leaves
-                        ' txtEmails unchanged.
-                        otherrow("chk") = False
+                        ' The value is set through the view, so CellValueChanged runs for that
+                        ' row and removes its address from txtEmails.
+                        view.SetRowCellValue(cnt, "chk", False)
                         otherrow.AcceptChanges()
                     End If
                 End If
@@ -453,22 +453,20 @@ Public Class frmSelectContact
             If EmailStr.Length > 0 Then
                 If Not CBool(row("chk")) Then
                     If Me.txtEmails.Text.Trim.Length > 0 Then
-                        ' Removes every occurrence of the address text, then the leading or
-                        ' trailing separator it leaves. For example, "a@x;b@y" with a@x unchecked
-                        ' becomes ";b@y" and then "b@y".
-                        Me.txtEmails.Text = Me.txtEmails.Text.Replace(EmailStr, "")
-                        ' Split without RemoveEmptyEntries, so empty entries survive the re-join.
-                        ' Only the first and last separator are trimmed below.
-                        Dim EmailArr As String() = Me.txtEmails.Text.Trim.Split(";")
+                        ' Removes every entry equal to the address, then the empty entries. For
+                        ' example, "a@x;;b@y" with a@x unchecked becomes ";b@y" and then "b@y".
+                        Me.txtEmails.Text = String.Join(";", Array.FindAll(Me.txtEmails.Text.Split(";"c), Function(s) s.Trim <> EmailStr.Trim))
+                        ' Split with RemoveEmptyEntries, so empty entries do not survive the re-join.
+                        Dim EmailArr As String() = Me.txtEmails.Text.Trim.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
                         Dim str = String.Join(";", EmailArr).Trim
                         If str.StartsWith(";") Then str = str.Substring(1)
                         If str.EndsWith(";") Then str = str.Substring(0, str.Length - 1)
                         Me.txtEmails.Text = str
                     End If
                 Else
-                    ' This is a substring test, so an address already contained in a longer one
-                    ' counts as present and is not appended.
-                    If Me.txtEmails.Text.IndexOf(EmailStr) < 0 Then
+                    ' An address counts as present only if an entry equals it; otherwise it is
+                    ' appended.
+                    If Array.FindIndex(Me.txtEmails.Text.Split(";"c), Function(s) s.Trim = EmailStr.Trim) < 0 Then
                         Me.txtEmails.Text = Me.txtEmails.Text + ";" + EmailStr
                         ' Appending always adds a ";" first. Splitting with RemoveEmptyEntries and
                         ' re-joining drops the empty entry, so an empty box gives "a@x" and not
