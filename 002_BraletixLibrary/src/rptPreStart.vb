@@ -47,7 +47,7 @@ Public Class rptPreStart
             XrSubreport1.ReportSource = prestartsub
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
