@@ -54,7 +54,7 @@ Public Class rptWebDocketSummary
 
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
