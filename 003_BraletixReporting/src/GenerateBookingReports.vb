@@ -171,7 +171,7 @@ Public Class GenerateBookingReports
                 ' as "No Attachments Required".
                 Return "No Attachments Required"
             Finally
-                drAttachments.Close()
+                If drAttachments IsNot Nothing Then drAttachments.Close()
             End Try
 
         Catch ex As Exception
