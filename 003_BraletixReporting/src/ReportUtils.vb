@@ -58,22 +58,22 @@ Public Class ReportUtils
             diag.DefaultExt = "xlsx"
             If diag.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 Dim tmp = diag.FileName
-                Dim grid As New DevExpress.XtraGrid.GridControl
-                Dim view As New DevExpress.XtraGrid.Views.Grid.GridView
-                grid.MainView = view
-                ' The grid is not placed on a form, so it needs its own BindingContext before
-                ' the data source can bind.
-                grid.BindingContext = New BindingContext()
-                grid.ViewCollection.AddRange({view})
-                view.GridControl = grid
-                view.OptionsPrint.ShowPrintExportProgress = True
-                grid.DataSource = data
-                ' One column is created per DataTable column.
-                view.PopulateColumns()
-                ' Forces the grid to load its data before the export runs.
-                grid.ForceInitialize()
-                grid.ExportToXlsx(tmp)
-                grid = Nothing
+                Using grid As New DevExpress.XtraGrid.GridControl
+                    Dim view As New DevExpress.XtraGrid.Views.Grid.GridView
+                    grid.MainView = view
+                    ' The grid is not placed on a form, so it needs its own BindingContext
+                    ' before the data source can bind.
+                    grid.BindingContext = New BindingContext()
+                    grid.ViewCollection.AddRange({view})
+                    view.GridControl = grid
+                    view.OptionsPrint.ShowPrintExportProgress = True
+                    grid.DataSource = data
+                    ' One column is created per DataTable column.
+                    view.PopulateColumns()
+                    ' Forces the grid to load its data before the export runs.
+                    grid.ForceInitialize()
+                    grid.ExportToXlsx(tmp)
+                End Using
                 If File.Exists(tmp) Then
                     If XtraMessageBox.Show("Would you like to open this file?", "Open File", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                         Try
