@@ -103,7 +103,7 @@ Partial Class ctlAccumulatedSupplierHours
         Me.BaseButton1.StyleController = Me.LayoutControl1
         Me.BaseButton1.TabIndex = 7
         Me.BaseButton1.Text = "Reset"
-        Me.BaseButton1.TranslationName = "btnRunReport"
+        Me.BaseButton1.TranslationName = "btnReset"
         '
         'btnLoadReport
         '
