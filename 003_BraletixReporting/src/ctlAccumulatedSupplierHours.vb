@@ -58,7 +58,9 @@ Public Class ctlAccumulatedSupplierHours
             End If
 
             mReport.runreport(dtFrom.DateTime, dtTo.DateTime, supplierIds)
-            frm.ShowReport(mReport)
+            If frm IsNot Nothing Then
+                frm.ShowReport(mReport)
+            End If
             ' Rows are kept so export can reuse them without querying again.
             mData = mReport.Data
         Catch ex As Exception
