@@ -111,7 +111,9 @@ Public Class ctlAssetPortfolioExpiring
             mreport.DataSource = mData
             mreport.DataMember = "AssetPortfolioExpiring"
 
-            rc.ShowReport(mreport)
+            If Not rc Is Nothing Then
+                rc.ShowReport(mreport)
+            End If
         Catch ex As Exception
             If Not rc Is Nothing Then
                 rc.closeWF()
