@@ -92,7 +92,9 @@ Public Class ctlAssetPortfolioItemsMatrix
 
             mReport.runreport(ds)
 
-            parent.ShowReport(mReport)
+            If Not parent Is Nothing Then
+                parent.ShowReport(mReport)
+            End If
 
         Catch ex As Exception
             If Not parent Is Nothing Then
