@@ -87,7 +87,7 @@ Public Class ctlComplianceRegister
             mReport.DataSource = mData
             mReport.DataMember = "AssetRegister"
 
-            parent.ShowReport(mReport)
+            If parent IsNot Nothing Then parent.ShowReport(mReport)
         Catch ex As Exception
             If parent IsNot Nothing Then parent.closeWF()
             Throw ex
