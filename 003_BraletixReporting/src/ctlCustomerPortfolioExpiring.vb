@@ -101,7 +101,7 @@ Public Class ctlCustomerPortfolioExpiring
             mReport.DataSource = mData
             ' DataMember must match the TableName set just above.
             mReport.DataMember = mData.TableName
-            parentForm.ShowReport(mReport)
+            If Not parentForm Is Nothing Then parentForm.ShowReport(mReport)
 
         Catch ex As Exception
             If Not parentForm Is Nothing Then parentForm.closeWF()
