@@ -132,7 +132,7 @@ Public Class ctlEquipmentRequirementForecast
             mReport.lblTitle.Text = String.Format("From {0:dd/MM/yyyy} to {1:dd/MM/yyyy}", start_date, end_date)
             mReport.DataSource = mData
 
-            parent.ShowReport(mReport)
+            If parent IsNot Nothing Then parent.ShowReport(mReport)
 
 
         Catch Exp As Exception
