@@ -86,7 +86,9 @@ Public Class ctlExpenditure : Inherits BaseUserControl : Implements IReport
             End If
 
             mReport.runreport(thedate)
-            parent.ShowReport(mReport)
+            If Not parent Is Nothing Then
+                parent.ShowReport(mReport)
+            End If
 
         Catch ex As Exception
             If Not parent Is Nothing Then
