@@ -76,6 +76,9 @@ Public Class ctlExpiringRentals
             Dim toDate As Date
             Dim fromDate As Date
 
+            errorProvider.SetError(cboMonth, "")
+            errorProvider.SetError(spYear, "")
+
             ' Index 0 is "Month" and index 1 is "Date Range", in the order of the designer item
             ' list.
             If cboReportType.SelectedIndex = 0 Then
@@ -128,7 +131,9 @@ Public Class ctlExpiringRentals
             mReport.DataSource = mData
             mReport.DataMember = "ExpiringRental"
 
-            ctlParent.ShowReport(mReport)
+            If ctlParent IsNot Nothing Then
+                ctlParent.ShowReport(mReport)
+            End If
 
         Catch ex As Exception
             If ctlParent IsNot Nothing Then
