@@ -57,7 +57,9 @@ Public Class ctlFiscalYearByAsset : Inherits BaseUserControl : Implements IRepor
             mReport.DataSource = mData
             mReport.DataMember = mData.TableName
 
-            frm.ShowReport(mReport)
+            If frm IsNot Nothing Then
+                frm.ShowReport(mReport)
+            End If
 
         Catch ex As Exception
             If frm IsNot Nothing Then
