@@ -94,7 +94,9 @@ Public Class ctlJobAllocatedWithExpiredItem : Inherits Braletix.Library.BaseUser
             mReport.runreport(period)
             mReport.DataSource = mData
             mReport.DataMember = "JobAllocatedWithExpiredItem"
-            parent.ShowReport(mReport)
+            If parent IsNot Nothing Then
+                parent.ShowReport(mReport)
+            End If
 
 
         Catch ex As Exception
