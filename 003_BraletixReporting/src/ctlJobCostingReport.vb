@@ -84,7 +84,7 @@ Partial Public Class ctlJobCostingReport
 
             ' The preview is cleared before the old report is disposed, so it is never left
             ' holding a disposed report.
-            frm.ctrPreview1.clearReport()
+            If frm IsNot Nothing Then frm.ctrPreview1.clearReport()
             If mReport IsNot Nothing Then mReport.Dispose()
             mReport = Nothing
             mReport = New rptJobCostingReport
@@ -98,7 +98,7 @@ Partial Public Class ctlJobCostingReport
             mReport.DataMember = "JobCostReport"
 
 
-            frm.ShowReport(mReport)
+            If frm IsNot Nothing Then frm.ShowReport(mReport)
 
         Catch ex As Exception
             If frm IsNot Nothing Then frm.closeWF()
