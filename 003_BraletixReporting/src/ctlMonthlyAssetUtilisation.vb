@@ -94,7 +94,9 @@ Public Class ctlMonthlyAssetUtilisation
             mReport.DataSource = mData
             mReport.DataMember = "MonthlyAssetUtilisation"
 
-            parent.ShowReport(mReport)
+            If parent IsNot Nothing Then
+                parent.ShowReport(mReport)
+            End If
         Catch ex As Exception
             If parent IsNot Nothing Then
                 parent.closeWF()
