@@ -60,6 +60,9 @@ Public Class ctlMonthlyJobs
 
   Private Function getSelectedSummaries() As String
     Dim dt As DataTable = CType(Me.griSummary.DataSource, DataTable)
+    If dt Is Nothing Then
+      Return ""
+    End If
     ' Ticked rows give their ids joined by commas, e.g. ids 3 and 7 give "3,7"; with none ticked
     ' the list is an empty string.
     Dim sel() As DataRow = dt.Select("chk=1")
@@ -87,7 +90,9 @@ Public Class ctlMonthlyJobs
               app.showWF()
             End If
             mReport = New rptMontlyJobsReport(CShort(tYear), CShort(tMonth), sumList, Convert.ToInt32(spTop.Value))
-            app.ShowReport(mReport)
+            If app IsNot Nothing Then
+              app.ShowReport(mReport)
+            End If
           Else
             errorProvider.SetError(Me.comboMonth, "System error getting month value.")
             Me.comboMonth.Focus()
