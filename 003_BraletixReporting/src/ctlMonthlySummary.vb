@@ -116,8 +116,7 @@ Public Class ctlMonthlySummary
                 rc.ShowReport(mReportNonFleet)
             End If
         Catch ex As Exception
-            If rc IsNot Nothing Then rc.closeWF()
-            Throw ex
+            Throw
         Finally
             If rc IsNot Nothing Then rc.closeWF()
         End Try
