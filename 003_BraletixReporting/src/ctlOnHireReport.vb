@@ -83,7 +83,7 @@ Public Class ctlOnHireReport
             mReport.DataSource = ds.Tables(0)
             mReport.DataMember = "OnHire"
             mReport.runreport(iDate)
-            owner.ShowReport(mReport)
+            If Not owner Is Nothing Then owner.ShowReport(mReport)
         Catch ex As Exception
             If Not owner Is Nothing Then owner.closeWF()
             Throw ex
