@@ -140,7 +140,7 @@ Public Class ctlOperatorPortfolioExpiring
             ' table.
             mReport.DataMember = mData.TableName
 
-            parent.ShowReport(mReport)
+            If parent IsNot Nothing Then parent.ShowReport(mReport)
 
         Catch ex As Exception
             If parent IsNot Nothing Then parent.closeWF()
