@@ -87,7 +87,9 @@ Public Class ctlOperatorSkillsMatrixFull
         ds.Tables(3).TableName = "Portfolio"
         ds.Tables(4).TableName = "AssetOperated"
         mReport.runreport(ds)
-        p.ShowReport(mReport)
+        If Not p Is Nothing Then
+            p.ShowReport(mReport)
+        End If
     End Sub
 
     Private Sub ctlOperatorSkillsMatrix_Load(sender As Object, e As EventArgs) Handles MyBase.Load
