@@ -79,10 +79,6 @@ Public Class ctlPriceList
             ' child combo through LoadChildPriceLists.
             cmbParentPriceList.SelectedItem = item
 
-            item = New PriceItem(_defaultPriceListID, _defaultPriceListName)
-            cmbPriceList.Properties.Items.Add(item)
-            cmbPriceList.SelectedItem = item
-
             Dim dt As List(Of PriceList) = PriceListExtended.SelectAllParentsAsListPriceList()
             ' With no parent lists, both combos keep just their selected placeholders.
             If dt Is Nothing OrElse dt.Count = 0 Then Return
@@ -93,7 +89,7 @@ Public Class ctlPriceList
 
             dt = Nothing
         Catch ex As Exception
-
+            LogError.Write("System error loading parent price lists.", "Loading parent price lists - operation was interrupted due to a system error.", "Please check the error below and try again.", ex, MessageBoxButtons.OK, MessageBoxIcon.Hand, HandledExceptionManager.UserErrorDefaultButton.Default)
         End Try
     End Sub
 
