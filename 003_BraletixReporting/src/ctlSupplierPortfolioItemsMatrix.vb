@@ -94,7 +94,9 @@ Public Class ctlSupplierPortfolioItemsMatrix
             reportDs.Tables(2).TableName = "Compliance"
 
             mReport.runreport(reportDs)
-            reportViewer.ShowReport(mReport)
+            If reportViewer IsNot Nothing Then
+                reportViewer.ShowReport(mReport)
+            End If
         Catch ex As Exception
             If reportViewer IsNot Nothing Then
                 reportViewer.closeWF()
