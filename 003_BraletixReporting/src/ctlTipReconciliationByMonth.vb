@@ -83,7 +83,7 @@ Public Class ctlTipReconciliationByMonth
             mData = DumpSiteExtended.SelectAll_ByMonth_ForTipReconciliation(myMonth)
 
             mReport.DataSource = mData
-            parent.ShowReport(mReport)
+            If parent IsNot Nothing Then parent.ShowReport(mReport)
 
         Catch ex As Exception
             If parent IsNot Nothing Then
