@@ -66,7 +66,7 @@ Public Class ctlTotalHires
 
             If parent IsNot Nothing Then parent.showWF()
             mReport.runreport(startDate)
-            parent.ShowReport(mReport)
+            If parent IsNot Nothing Then parent.ShowReport(mReport)
         Catch ex As Exception
             If parent IsNot Nothing Then parent.closeWF()
             Throw ex
