@@ -126,7 +126,7 @@ Public Class ctlWorkOrderByMonth
       mReport.DataSource = mData
 
       ' Show report...
-      pParent.ShowReport(mReport)
+      If pParent IsNot Nothing Then pParent.ShowReport(mReport)
 
     Catch ex As Exception
       ' Close wait form...
