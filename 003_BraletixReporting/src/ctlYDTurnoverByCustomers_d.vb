@@ -67,6 +67,8 @@ Partial Public Class ctlYDTurnoverByCustomers
             End If
 
             Me.errorProvider.SetError(spFiscalYear, String.Empty)
+            Me.errorProvider.SetError(Me.dtFrom, String.Empty)
+            Me.errorProvider.SetError(Me.dtTo, String.Empty)
 
             If Not parentReportWF Is Nothing Then
                 parentReportWF.showWF()
@@ -87,7 +89,9 @@ Partial Public Class ctlYDTurnoverByCustomers
             End If
             mReport.DataSource = mData
             Me.mReport.setTitle(header)
-            parentReportWF.ShowReport(mReport)
+            If Not parentReportWF Is Nothing Then
+                parentReportWF.ShowReport(mReport)
+            End If
 
 
         Catch ex As Exception
