@@ -52,6 +52,7 @@ Public Class ctlYDTurnoverByMachineTypes
     Private Sub GenerateReport()
         Dim parent As ReportsCenter = Me.getParent()
         Try
+            Me.errorProvider.ClearErrors()
             ' Index 1 is "Date Range" in the designer's item list. Only that mode needs both
             ' dates; Yearly uses the spin edit only.
             If cboReportType.SelectedIndex = 1 Then
