@@ -33,7 +33,7 @@ Public Class rptAssetPortfolioItemsMatrix
             Me.tbDetailCompliance.BeginInit()
             BuildHeader(data)
         Catch ex As Exception
-
+            Throw
         Finally
             Me.tbCompliance.EndInit()
             Me.tbDetailCompliance.EndInit()
@@ -64,10 +64,10 @@ Public Class rptAssetPortfolioItemsMatrix
             '--- handle Type dataTable
             Dim tblShow As DataTable = data.Tables("PortfolioType")
 
-            ' Up to 19 types, the columns share the fixed 1100 width. With 10 types: (1100 -
-            ' 237.44 - 20) / 10 = 84.26 each. Above 19, they stay 30 wide and the page widens
-            ' instead.
-            If tblShow.Rows.Count <= 19 Then
+            ' From 1 to 19 types, the columns share the fixed 1100 width. With 10 types: (1100
+            ' - 237.44 - 20) / 10 = 84.26 each. Above 19, they stay 30 wide and the page widens
+            ' instead; with none, the empty table keeps the fixed width.
+            If tblShow.Rows.Count > 0 AndAlso tblShow.Rows.Count <= 19 Then
                 CellSize = (1100 - Me.tbCompliance.LeftF - Margins.Right) / tblShow.Rows.Count
             End If
 
@@ -134,7 +134,7 @@ Public Class rptAssetPortfolioItemsMatrix
             Me.tbReportHeader.WidthF = Me.PageWidth - Me.Margins.Left - Margins.Right - tbReportHeader.LeftF
             Me.lbSupplier.WidthF = tbDetailCompliance.WidthF + tbMachine.WidthF
         Catch ex As Exception
-
+            Throw
         Finally
 
         End Try
