@@ -26,7 +26,7 @@ Public Class rptOperatorSkillsMatrixFull
             Me.tbDetailCompliance.BeginInit()
             Me.BuildHeader(data)
         Catch ex As Exception
-
+            Throw
         Finally
             Me.tbAsset.EndInit()
             Me.tbCompliance.EndInit()
@@ -161,7 +161,7 @@ Public Class rptOperatorSkillsMatrixFull
             tbReportHeader.WidthF = Me.PageWidth - (Me.Margins.Left + Me.Margins.Right) - tbReportHeader.LeftF
 
         Catch ex As Exception
-
+            Throw
         Finally
 
         End Try
