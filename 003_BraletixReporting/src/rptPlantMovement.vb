@@ -43,7 +43,7 @@ Public Class rptPlantMovement
             LoadSiteMoves(data.Tables(3))
 
         Catch ex As Exception
-
+            Throw
         Finally
             EndUpdate()
         End Try
