@@ -86,7 +86,7 @@ Public Class rptSupplierByDateRangeReport
         Try
             Using ds = DAL.SupplierExtended.SelectAllSuppliersAvailableByDatesAndSupplierTypeID(dateFrom, dateTo, supplierTypeIDs, m_showOnlyAvailable, m_visibility)
                 ' If no data set comes back, or the call throws, the binding source keeps its
-                ' previous data and the error is only logged.
+                ' previous data; an error is logged and shown to the user.
                 If ds IsNot Nothing Then
                     bs_Suppliers.DataSource = ds
                     bs_Suppliers.DataMember = ds.Tables(0).TableName
@@ -95,6 +95,7 @@ Public Class rptSupplierByDateRangeReport
 
         Catch ex As Exception
             Errors.LogError.Write(ex)
+            XtraMessageBox.Show("An error occurred: " & ex.Message)
         End Try
     End Sub
 
@@ -141,6 +142,7 @@ Public Class rptSupplierByDateRangeReport
             End If
         Catch ex As Exception
             Errors.LogError.Write(ex)
+            e.Cancel = True
         End Try
     End Sub
 
