@@ -46,10 +46,10 @@ Public Class rptSupplierPortfolioItemsMatrix
             Dim lblFont = New Font("Arial Unicode MS", 9)
             Dim dWidth As Double = 120
             Dim dataTable = data.Tables("PortfolioType")
-            ' With 19 or fewer types the columns share the space right of tbReportHeader.LeftF;
+            ' With 1 to 19 types the columns share the space right of tbReportHeader.LeftF;
             ' e.g. (1100 - 217.67 - 20 - 20) / 10 types ≈ 84.2 each. Past 19 each column keeps 120
             ' and the page widens below.
-            If dataTable.Rows.Count <= 19 Then
+            If dataTable.Rows.Count > 0 AndAlso dataTable.Rows.Count <= 19 Then
                 dWidth = (PageWidth - tbReportHeader.LeftF - Margins.Left - Margins.Right) / dataTable.Rows.Count
             End If
             Dim rptWidth As Single
@@ -90,7 +90,7 @@ Public Class rptSupplierPortfolioItemsMatrix
                 End With
                 rowComplianceDetail.Cells.Add(cellDetail)
             Next
-            tbCompliance.WidthF = PageWidth - Margins.Left - Margins.Right - tbCompliance.LeftF
+            tbCompliance.WidthF = Math.Max(PageWidth - Margins.Left - Margins.Right - tbCompliance.LeftF, CSng(dWidth * dataTable.Rows.Count))
             tbCompliance.AdjustSize()
 
             tbDetailCompliance.WidthF = tbCompliance.WidthF
