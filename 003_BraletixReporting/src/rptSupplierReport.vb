@@ -32,6 +32,10 @@ Public Class rptSupplierReport
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
 
+        ' The shared header is sized to the width of its container slot, which is 787 units.
+        CType(XrSubreport3.ReportSource, rptReportsHeader).PageWidth = CInt(XrSubreport3.WidthF)
+
+        lblReportFooter.Text = GlobalApp.ReportFooterBrandName
 
 
     End Sub
@@ -83,6 +87,7 @@ Public Class rptSupplierReport
             SqlHelper.FillDataset(Utils.ConnectionString, CommandType.Text, sqlquery, DS_SupplierReport1,
                                   tableName)
         Catch ex As Exception
+            Throw
         End Try
 
 
