@@ -20,6 +20,7 @@ Public Class rptTrainingComplianceRegister
             tbDetailCompliance.BeginInit()
             Me.BuildHeader(data)
         Catch ex As Exception
+            Throw
         Finally
             ' EndInit runs in Finally so the tables leave initialization even if building the
             ' header fails.
@@ -97,6 +98,7 @@ Public Class rptTrainingComplianceRegister
             Me.lblHeader.WidthF = Me.lblSupplier.WidthF
             Me.tbReportHeader.WidthF = Me.PageWidth - Me.Margins.Left - Me.Margins.Right - Me.tbReportHeader.LeftF
         Catch ex As Exception
+            Throw
         Finally
         End Try
 
