@@ -102,7 +102,7 @@ Public Partial Class Data
                 Braletix.Library.DAL.BookingSMSExtended.GetEstimationQuoteEmailMessages(quoteID, quote.AddedBy, strMessage, strSubject)
 
                 ' Send email to client.
-                Dim message As New MailMessage(New MailAddress("noreply@mailer.example"), New MailAddress(clientEmailaddress))
+                Using message As New MailMessage(New MailAddress("noreply@mailer.example"), New MailAddress(clientEmailaddress))
                 message.Subject = strSubject
                 message.Body = strMessage
                 message.IsBodyHtml = False
@@ -114,7 +114,7 @@ Public Partial Class Data
 
                 End If
                 ' Send the quote
-                Dim mailClient = New SmtpClient()
+                Using mailClient = New SmtpClient()
                 mailClient.UseDefaultCredentials = False
                 mailClient.Credentials = New System.Net.NetworkCredential("info@mailer.example", "<SMTP_PASSWORD>")
                 Dim UseSSL As String = System.Configuration.ConfigurationManager.AppSettings("UseSSL")
@@ -123,6 +123,8 @@ Public Partial Class Data
                 mailClient.Port = System.Configuration.ConfigurationManager.AppSettings("SMTPPort")
 
                 mailClient.Send(message)
+                End Using
+                End Using
 
 
                 ' Indicate the quote has now been sent.
@@ -467,6 +469,7 @@ Public Partial Class Data
             Try
                 result = Braletix.Library.DAL.webExtended.ParseBookingEquipmentJSON(BookingEquipmentJSON)
             Catch ex As Exception
+                m_log.Error("Submit Booking Equipment :: PARSE ERROR :: ", ex)
                 result = 2
             End Try
 
