@@ -83,7 +83,7 @@ Partial Public Class Data
         Try
             Dim rowsaffected As Integer = 0
             DAL.BookingExtended.doCancelBooking(jobID, -1, -1, False, DAL.BookingExtended.CancelBookingOptions.User, "")
-            Return False
+            Return True
         Catch ex As Exception
             m_log.Error("CancelJob ::   ", ex)
             Return False
@@ -383,9 +383,12 @@ Partial Public Class Data
                 Try
                     If Not String.IsNullOrEmpty(docketPDF) Then
                         m_log.Info("Customer Email ::" + CustomerEmail)
-                        SendCustomerEmail(DocketID, webDoc.JobID, CustomerEmail, docketPDF)
-                        m_log.Info("Supplier Email ::" + SubbyEmail)
-                        SendSupplierEmail(DocketID, webDoc.JobID, SubbyEmail, docketPDF)
+                        Try
+                            SendCustomerEmail(DocketID, webDoc.JobID, CustomerEmail, docketPDF)
+                        Finally
+                            m_log.Info("Supplier Email ::" + SubbyEmail)
+                            SendSupplierEmail(DocketID, webDoc.JobID, SubbyEmail, docketPDF)
+                        End Try
                     Else
                         m_log.Info("CreateDocketWithEmail :: PDF DOCKET IS EMPTY")
                     End If
@@ -449,7 +452,7 @@ Partial Public Class Data
             Dim questionAnswerID As Integer = 0
             For Each item As String In stepResponseList
                 Dim stepResponse As String() = Split(item, ",") '0 = questionID, 1 = N/A, 2 = FaultID, 3 = Fault
-                If stepResponse.Count > 0 Then
+                If stepResponse.Count > 1 Then
                     Dim answer As Boolean = True
                     Select Case CInt(stepResponse(1))
                         Case 0
@@ -461,7 +464,7 @@ Partial Public Class Data
                     'save question response
                     DAL.webPreStartAnswers.InsertwebPreStartAnswers(JobID, SupplierContactID, CInt(stepResponse(0)), answer, Now, questionAnswerID)
 
-                    If answer = False Then
+                    If answer = False AndAlso stepResponse.Count > 3 Then
                         'update answer with fault 
                         Dim FaultID As String = stepResponse(2)
                         Dim FaultMessage As String = Replace(stepResponse(3), """", "") 'remove double tick
@@ -538,7 +541,9 @@ Partial Public Class Data
                             m_log.[Error]("SubmitPreStart :: ERROR :: SUBMITTING PRE START JSON")
                         End If
                         'send contact pre start
-                        SendContactPreStart("prestart@tenant.example", result)
+                        If result > 0 Then
+                            SendContactPreStart("prestart@tenant.example", result)
+                        End If
                     Else
                         If result > 0 Then
                             'create PDF and Email
