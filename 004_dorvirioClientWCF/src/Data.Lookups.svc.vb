@@ -37,6 +37,7 @@ Partial Public Class Data
                 If CreatedOK Then
                     Return BookingID
                 End If
+                Return -3
             Else
                 Return -1
             End If
@@ -632,6 +633,7 @@ Partial Public Class Data
             Dim emptyDs As New DataSet("EMPTY")
             Return Utils.CompressDataSet(emptyDs)
         Catch ex As Exception
+            m_log.Error("PO_GetSupplierMachine :: ", ex)
             Return Nothing
         End Try
     End Function
