@@ -238,8 +238,12 @@ Partial Public Class Data
                     If Not String.IsNullOrEmpty(FileName) Then
 
                         m_log.Info("EmergencyResend :: SENDING EMAILS")
-                        SendCustomerEmail(DocketID, _docket.JobID, _customer_email, FileName)
-                        SendSupplierEmail(DocketID, _docket.JobID, _sub_email, FileName)
+                        Try
+                            SendCustomerEmail(DocketID, _docket.JobID, _customer_email, FileName)
+                        Finally
+                            SendSupplierEmail(DocketID, _docket.JobID, _sub_email, FileName)
+                        End Try
+                        Return True
 
                     Else
                         m_log.Info("EmergencyResend :: PDF DOCKET IS EMPTY")
@@ -253,6 +257,7 @@ Partial Public Class Data
         Catch ex As Exception
             m_log.Error("EmergencyResend :: ERROR : ", ex)
         End Try
+        Return False
     End Function
 
     Public Function GetDocketPDF(DocketID As Integer) As Byte() Implements IService1.GetDocketPDF
