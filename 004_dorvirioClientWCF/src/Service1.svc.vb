@@ -176,7 +176,11 @@ Partial Public Class Data
             Dim Filename As String = GetWebDocketPDF(DocketID, JobID)
             Try
                 If Not String.IsNullOrEmpty(Filename) Then
-                    SendCustomerEmail(DocketID, JobID, ContactEmail, Filename)
+                    Try
+                        SendCustomerEmail(DocketID, JobID, ContactEmail, Filename)
+                    Catch ex As Exception
+                        m_log.Error("SubmitJob :: EMAIL ERROR : ", ex)
+                    End Try
                     SendSupplierEmail(DocketID, JobID, Subby, Filename)
                 Else
                     m_log.Info("SubaccountsmitJob :: PDF DOCKET IS EMPTY")
@@ -407,10 +411,13 @@ Partial Public Class Data
             client.Host = System.Configuration.ConfigurationManager.AppSettings("SMTPServer")
             client.Port = System.Configuration.ConfigurationManager.AppSettings("SMTPPort")
             client.Send(message)
+            message.Dispose()
+            client.Dispose()
             m_log.Info("SendContactPreStart :: Step 7")
 
         Catch ex As Exception
             m_log.Error("SendContactPreStart :: ERROR : ", ex)
+            Throw
         End Try
 
     End Sub
@@ -505,9 +512,12 @@ Partial Public Class Data
             client.Port = System.Configuration.ConfigurationManager.AppSettings("SMTPPort")
             client.Send(mail)
             mail.Attachments.Dispose()
+            mail.Dispose()
+            client.Dispose()
 
         Catch ex As Exception
             m_log.Error("SendCustomerEmail :: ERROR : ", ex)
+            Throw
         End Try
 
     End Sub
@@ -586,6 +596,8 @@ Partial Public Class Data
 
             client.Send(message)
             message.Attachments.Dispose()
+            message.Dispose()
+            client.Dispose()
 
         Catch ex As Exception
             m_log.Error("SendSupplierEmail :: ERROR : ", ex)
@@ -614,9 +626,11 @@ Partial Public Class Data
                 End If
 
             End If
+            Return True
 
         Catch ex As Exception
             m_log.Error("SaveSitePhoto :: ", ex)
+            Return False
         End Try
 
     End Function
