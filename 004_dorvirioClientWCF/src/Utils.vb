@@ -138,6 +138,7 @@ Public Class Utils
             StreamFile = FileByteArray
         Catch ex As Exception
             ' Error Converting File
+            Utils.m_log.Error("StreamFile :: ERROR : " & ex.ToString() & " : ", ex)
         Finally
             'close file reader
             fs.Close()
@@ -221,6 +222,8 @@ Public Class Utils
 
         Catch ex As Exception
 
+            Utils.m_log.Error("CreateBooking :: ERROR : " & ex.ToString() & " : ", ex)
+
             Return False
 
         End Try
@@ -249,7 +252,7 @@ Public Class Utils
 
         For Each dt As DataTable In ds.Tables
 
-            Dim arr(dt.Rows.Count) As Object
+            Dim arr(dt.Rows.Count - 1) As Object
 
             For i As Integer = 0 To dt.Rows.Count - 1
                 arr(i) = dt.Rows(i).ItemArray
