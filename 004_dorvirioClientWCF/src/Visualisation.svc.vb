@@ -297,8 +297,10 @@ Partial Public Class Data
             Return Utils.CompressDataSet(ds_empty)
 
         Catch ex As Exception
-            ' Errors also return the "EMPTY" set, and this catch logs nothing, so the client
-            ' cannot tell a failure from no attachment.
+            m_log.Error("GetFileAttachment :: ", ex)
+
+            ' Errors also return the "EMPTY" set, so the client cannot tell a failure from no
+            ' attachment.
             Dim ds_empty = New DataSet("EMPTY")
 
             Return Utils.CompressDataSet(ds_empty)
@@ -328,7 +330,7 @@ Partial Public Class Data
         Catch ex As Exception
             m_log.Error("GetLeaveRequests :: ", ex)
 
-            ' As in GetFileAttachment, a failure returns "EMPTY", but here it is logged first.
+            ' A failure is logged and then returns "EMPTY".
             Dim ds_empty = New DataSet("EMPTY")
             Return Utils.CompressDataSet(ds_empty)
         End Try
