@@ -165,6 +165,30 @@ Public Class FormTests
     End Sub
 
     ''' <summary>
+    ''' A sheet of another name keeps its Color column as text, and its rows go to the procedure of the
+    ''' table picked for it.
+    ''' </summary>
+    <Fact>
+    Public Sub AnotherSheetsColourGoesToTheProcedureOfTheTablePicked()
+        Dim db As New StandInDatabase()
+        Dim sheet As DataTable = Nothing, tables As DataTable = Nothing
+        SupplierTypesImport(db, {"Name", "Color"}, {"Crane hire", "Red"}, sheet, tables)
+        tables.Rows.Add("MachineType", "Machine Types")
+
+        Using form As New Form(), ctr As New ctrSheet() With {.ImportProc = "procImport", .Dock = DockStyle.Fill}
+            form.Controls.Add(ctr)
+            ctr.InitMe(sheet, "Old list", tables, {"Error", "Valid"})
+            form.Show()
+            Pump()
+            db.Answer("procImport.import", "sp,SubMode", {"procMachineTypeImport", "machines"})
+            ctr.cboTable.EditValue = "MachineType"
+            Assert.Equal("", ctr.ValidateRows("Error", "Valid"))
+        End Using
+
+        Assert.Contains("StoredProcedure procMachineTypeImport @mode=validate @submode=machines @Name=Crane hire @Color=Red", db.Executed)
+    End Sub
+
+    ''' <summary>
     ''' Each tick and untick of a contact, clicked with the mouse, shows in the Emails box at once.
     ''' </summary>
     <Fact>
@@ -199,6 +223,37 @@ Public Class FormTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' With one contact allowed, ticking another takes the first's address out of the Emails box; an address
+    ''' is found in the box only as a whole entry, not inside a longer one.
+    ''' </summary>
+    <Fact>
+    Public Sub TickedContactsChangeTheEmailListByWholeAddresses()
+        Dim db As New StandInDatabase()
+        db.Answer("CustomerContact_SelectAll_ByCustomerID", "CustomerContactId,ContactName,Email", {1, "Amy", "amy@mail.test"}, {2, "Ben", "ben@mail.test"}, {3, "Tamy", "tamy@mail.test"})
+        Dim customer = StartTests.RowFor(Sub(r)
+                                             Dim c As New DAL.Customer(r)
+                                         End Sub, "CustomerID,Name,IsIndividual,LastName,LastUpdated,UpdatedBy,UpdateVer,PriceListID", 4, "Bayside Civil", False, "", Date.Now, 1, New Byte() {1}, 8)
+        db.Answer("Customer_Select", customer)
+        Dim emails = Function(allowMany As Boolean, preset As String, ticks As Integer()) As String
+                         Using form As New frmSelectContact() With {.CustomerID = 4, .AllowMany = allowMany, .ShowEmailTextbox = True, .Emails = preset}
+                             form.Show()
+                             ' Long enough after the last form's click for this one not to make a double click.
+                             FormSteps.Wait(600)
+                             Dim grid = form.griCustomerContact
+                             For Each row In ticks
+                                 Dim cell = grid.GetCellDisplayRectangle(grid.Columns("GridColumn4").Index, row, False)
+                                 FormSteps.MouseClick(grid, New System.Drawing.Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2))
+                             Next
+                             Return form.Emails
+                         End Using
+                     End Function
+
+        Assert.Equal("ben@mail.test", emails(False, "", {0, 1}))
+        Assert.Equal("tamy@mail.test;amy@mail.test", emails(True, "tamy@mail.test", {0}))
+        Assert.Equal("tamy@mail.test", emails(True, "tamy@mail.test;amy@mail.test", {0}))
+    End Sub
+
     <Fact>
     Public Sub EmailFormSendsEachBookingsMail()
         Dim db As New StandInDatabase()
@@ -223,6 +278,31 @@ Public Class FormTests
         Assert.Contains("MAIL FROM:<depot@mail.test>", text)
         Assert.Contains("RCPT TO:<site@mail.test>", text)
         Assert.Contains("Subject: Booking 12", text)
+    End Sub
+
+    ''' <summary>
+    ''' When a later booking's mail fails after an earlier one went out, the form tells of the sent mail and
+    ''' closes, so Send cannot send the first again.
+    ''' </summary>
+    <Fact>
+    Public Sub EmailFormClosesWhenALaterBookingsMailFails()
+        Dim db As New StandInDatabase()
+        ' The server takes one session, so the second booking's mail finds no server.
+        MessagingTests.StoredSmtpServer(db, 5)
+        db.Answer("User_Select", "UserID,FullName,Email,UpdatedBy", {5, "Depot Office", "depot@mail.test", 1})
+        GlobalApp.currentUser = New DAL.User With {.UserID = 5}
+        Dim sent = 0
+
+        Using form As New frmEmail({Message(12, "site@mail.test", "Your docket"), Message(15, "yard@mail.test", "Your docket")}.ToList(), SMSUtils.EmailAttachmentSources.Free, "", AutoloadAttachment:=False)
+            AddHandler form.EmailSent, Sub() sent += 1
+            form.Show()
+            Pump()
+            ' The failure's message box is closed as a user would.
+            FormSteps.Click(Sub() form.cmdSend.PerformClick(), Sub(box) box.Close())
+            Assert.Equal(DialogResult.Abort, form.DialogResult)
+        End Using
+
+        Assert.Equal(1, sent)
     End Sub
 
     <Fact>
