@@ -495,4 +495,27 @@ Public Class ReportsCenterTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Expiring Rentals flags an empty Year on Run, and takes the flag away once a Run with a year
+    ''' goes through.
+    ''' </summary>
+    <Fact>
+    Public Sub ExpiringRentalsClearsTheYearErrorOnceTheYearIsEntered()
+        Using db As New T()
+            Arrange(db, "ExpiringRental")
+            db.Run(Sub() db.Centre.ctrPreview1.showreport("ExpiringRental"))
+            Dim ctl = db.Centre.ctrPreview1.PanelControl1.Controls(0)
+            Dim year = DirectCast(Part(ctl, "spYear"), SpinEdit)
+            Dim errors = DirectCast(Part(ctl, "errorProvider"), DevExpress.XtraEditors.DXErrorProvider.DXErrorProvider)
+            Dim run = DirectCast(Part(ctl, "btnLoadReport"), SimpleButton)
+            year.Text = ""
+            db.Run(Sub() run.PerformClick())
+            Assert.Equal(New Control() {year}, errors.GetControlsWithError())
+            year.Text = CStr(Date.Now.Year)
+            db.Run(Sub() run.PerformClick())
+            Assert.Empty(errors.GetControlsWithError())
+            Assert.Empty(db.Dialogs)
+        End Using
+    End Sub
+
 End Class
