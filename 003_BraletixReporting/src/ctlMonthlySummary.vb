@@ -103,7 +103,7 @@ Public Class ctlMonthlySummary
                 mReportFleet.DataSource = mData
                 mReportFleet.DataMember = "DT_MonthlyValues"
                 mReportFleet.setdate(year, month)
-                rc.ShowReport(mReportFleet)
+                If rc IsNot Nothing Then rc.ShowReport(mReportFleet)
             Else
 
                 Dim ds As DataSet = DAL.SupplierExtended.SelectMonthlySummary_BySupplierIDYearAndMonth(supplierId, year, month, False)
@@ -113,7 +113,7 @@ Public Class ctlMonthlySummary
                 mReportNonFleet.setDate(year, month)
                 mReportNonFleet.DataSource = mData
                 mReportNonFleet.DataMember = "rptSupplierSummaryNonFleet"
-                rc.ShowReport(mReportNonFleet)
+                If rc IsNot Nothing Then rc.ShowReport(mReportNonFleet)
             End If
         Catch ex As Exception
             Throw
