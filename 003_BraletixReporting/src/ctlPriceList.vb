@@ -166,7 +166,7 @@ Public Class ctlPriceList
             mReport.DataSource = mData
             mReport.DataMember = mData.TableName
 
-            i.ShowReport(mReport)
+            If Not i Is Nothing Then i.ShowReport(mReport)
         Catch ex As Exception
             If Not i Is Nothing Then i.closeWF()
             Throw ex
