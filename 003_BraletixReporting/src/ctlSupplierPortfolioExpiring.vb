@@ -161,7 +161,7 @@ Public Class ctlSupplierPortfolioExpiring
             Me.mReport.runreport(fromDate, toDate)
             Me.mReport.DataSource = Me.mdata
             Me.mReport.DataMember = "SupplierPortfolioExpiring"
-            parent.ShowReport(Me.mReport)
+            If (Not (parent Is Nothing)) Then parent.ShowReport(Me.mReport)
         Catch ex As Exception
             If (Not (parent Is Nothing)) Then
                 parent.closeWF()
