@@ -93,7 +93,7 @@ Public Class ctlYDTurnoverByMachineTypes
 
         mReport.DataSource = mData
         DirectCast(mReport, rptYDTurnoverByMachineTypes).setTitle(strTitle)
-        p.ShowReport(mReport)
+        If p IsNot Nothing Then p.ShowReport(mReport)
     End Sub
 
     Private Sub turnOverByAssetID(ByVal p As ReportsCenter)
@@ -108,7 +108,7 @@ Public Class ctlYDTurnoverByMachineTypes
 
         mReport.DataSource = mData
         DirectCast(mReport, rptYDTurnoverByAssetId).setTitle(strTitle)
-        p.ShowReport(mReport)
+        If p IsNot Nothing Then p.ShowReport(mReport)
     End Sub
 
     Private Sub ctlYDTurnoverByMachineTypes_Load(sender As Object, e As EventArgs) Handles Me.Load
