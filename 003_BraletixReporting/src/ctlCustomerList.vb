@@ -84,7 +84,7 @@ Public Class ctlCustomerList
             ' DataMember must match the TableName set above, or the report will not bind to this
             ' table.
             mReport.DataMember = "DT_Customer"
-            dlgWait.ShowReport(mReport)
+            If Not dlgWait Is Nothing Then dlgWait.ShowReport(mReport)
         Catch ex As Exception
             If Not dlgWait Is Nothing Then
                 dlgWait.closeWF()
