@@ -102,7 +102,7 @@ Public Class ctlMonthlyCartage : Inherits Library.BaseUserControl
                 frmParent.showWF()
             End If
             mReport.runreport(genDate, supplierIDs)
-            frmParent.ShowReport(mReport)
+            If frmParent IsNot Nothing Then frmParent.ShowReport(mReport)
         Catch ex As Exception
             If frmParent IsNot Nothing Then
                 frmParent.closeWF()
