@@ -92,7 +92,7 @@ Public Class ctlPlantMovement
             ' cboAsset.Text is the displayed AssetID, passed as the report's asset label.
             mReport.runreport(dateFrom.DateTime.Date, dateTo.DateTime.Date, ds, cboAsset.Text)
 
-            parent.ShowReport(mReport)
+            If Not parent Is Nothing Then parent.ShowReport(mReport)
 
         Catch ex As Exception
             If Not parent Is Nothing Then
