@@ -77,7 +77,7 @@ Public Class ctlProcessedDocket
             mReport.DataSource = returnDT
             mReport.DataMember = returnDT.TableName
 
-            reportsCenter.ShowReport(mReport)
+            If Not reportsCenter Is Nothing Then reportsCenter.ShowReport(mReport)
 
         Catch ex As Exception
             If Not reportsCenter Is Nothing Then reportsCenter.closeWF()
