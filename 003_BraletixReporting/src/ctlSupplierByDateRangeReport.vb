@@ -129,12 +129,12 @@ Public Class ctlSupplierByDateRangeReport
 
             If Not mReportFleet Is Nothing Then
                 mReportFleet.runreport(dateStart, dateEnd, strSupplierType, strSupplierTypeID, showMachine, visibility)
-                parent.ShowReport(mReportFleet)
+                If parent IsNot Nothing Then parent.ShowReport(mReportFleet)
             Else
                 ' The general report gets only the dates; supplier type, availability and
                 ' visibility are not passed to it.
                 mReportGeneral.runreport(dateStart, dateEnd)
-                parent.ShowReport(mReportGeneral)
+                If parent IsNot Nothing Then parent.ShowReport(mReportGeneral)
             End If
 
         Catch ex As Exception
