@@ -59,7 +59,7 @@ Public Class ctlSupplierRates
                 mReport.setSupplierName(String.Format("Supplier: {0}", cboSupplier.Text))
                 mData = DAL.SupplierExtended.SelectRates_BySupplierID(supfID)
                 mReport.DataSource = mData
-                rep.ShowReport(mReport)
+                If rep IsNot Nothing Then rep.ShowReport(mReport)
             Else
                 mReport.setSupplierName(String.Format("Supplier: {0}", "[All]"))
                 Using ds As DataSet = DAL.SupplierExtended.SelectRates()
@@ -67,7 +67,7 @@ Public Class ctlSupplierRates
                     ' SelectRates gives Nothing, and the report runs on no rows.
                     mData = If(ds Is Nothing, New DataTable, ds.Tables(0))
                     mReport.DataSource = mData
-                    rep.ShowReport(mReport)
+                    If rep IsNot Nothing Then rep.ShowReport(mReport)
                 End Using
             End If
 
