@@ -93,7 +93,7 @@ Public Class ctlSupplierReconciliation
             If parent IsNot Nothing Then parent.showWF()
 
             mReport.runreport(reportMonthDate, selectedSuppliers)
-            parent.ShowReport(mReport)
+            If parent IsNot Nothing Then parent.ShowReport(mReport)
 
         Catch ex As Exception
             If parent IsNot Nothing Then parent.closeWF()
