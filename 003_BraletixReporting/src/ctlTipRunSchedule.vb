@@ -132,7 +132,7 @@ Public Class ctlTipRunSchedule
             mReport.DataSource = mData
             mReport.DataMember = "TipRunSchedule"
 
-            parent.ShowReport(mReport)
+            If Not parent Is Nothing Then parent.ShowReport(mReport)
 
         Catch ex As Exception
             If Not parent Is Nothing Then
