@@ -122,7 +122,7 @@ Public Class ctlTrainingComplianceRegister
 
          mReport.runreport(DSSupplier)
 
-         parentCenter.ShowReport(mReport)
+         If parentCenter IsNot Nothing Then parentCenter.ShowReport(mReport)
 
       Catch ex As Exception
          If parentCenter IsNot Nothing Then
