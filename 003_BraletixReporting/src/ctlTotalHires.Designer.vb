@@ -96,7 +96,7 @@ Partial Class ctlTotalHires
         Me.BaseButton1.StyleController = Me.LayoutControl1
         Me.BaseButton1.TabIndex = 4
         Me.BaseButton1.Text = "Reset"
-        Me.BaseButton1.TranslationName = "btnRunReport"
+        Me.BaseButton1.TranslationName = "btnReset"
         '
         'btnLoadReport
         '
