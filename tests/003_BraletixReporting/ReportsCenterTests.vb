@@ -496,22 +496,41 @@ Public Class ReportsCenterTests
     End Sub
 
     ''' <summary>
-    ''' Expiring Rentals flags an empty Year on Run, and takes the flag away once a Run with a year
-    ''' goes through.
+    ''' Price List opens with its "Select Price List" entry once in the price list drop-down.
     ''' </summary>
     <Fact>
-    Public Sub ExpiringRentalsClearsTheYearErrorOnceTheYearIsEntered()
+    Public Sub PriceListOpensWithOneSelectEntry()
         Using db As New T()
-            Arrange(db, "ExpiringRental")
-            db.Run(Sub() db.Centre.ctrPreview1.showreport("ExpiringRental"))
+            Arrange(db, "PriceListReport")
+            db.Run(Sub() db.Centre.ctrPreview1.showreport("PriceListReport"))
+            Dim items = DirectCast(Part(db.Centre.ctrPreview1.PanelControl1.Controls(0), "cmbPriceList"), ComboBoxEdit).Properties.Items
+            Assert.Single(items.Cast(Of Object)(), Function(i) i.ToString() = "Select Price List")
+            Assert.Empty(db.Dialogs)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A field left empty is marked when Run is clicked; once it is filled in, the next Run takes
+    ''' the mark away.
+    ''' </summary>
+    <Theory>
+    <InlineData("ExpiringRental", "spYear")>
+    <InlineData("SupplierPortfolioExpiring", "spToYear")>
+    <InlineData("YDTurnoverByCustomersReport", "dtFrom")>
+    <InlineData("TurnoverByMachineTypes", "dtTo")>
+    Public Sub AFieldFilledInLosesItsErrorMarkOnTheNextRun(reportId As String, field As String)
+        Using db As New T()
+            Arrange(db, reportId)
+            db.Run(Sub() db.Centre.ctrPreview1.showreport(reportId))
             Dim ctl = db.Centre.ctrPreview1.PanelControl1.Controls(0)
-            Dim year = DirectCast(Part(ctl, "spYear"), SpinEdit)
+            Dim edit = DirectCast(Part(ctl, field), BaseEdit), value = edit.EditValue
             Dim errors = DirectCast(Part(ctl, "errorProvider"), DevExpress.XtraEditors.DXErrorProvider.DXErrorProvider)
             Dim run = DirectCast(Part(ctl, "btnLoadReport"), SimpleButton)
-            year.Text = ""
+            If field.StartsWith("dt") Then Part(ctl, "cboReportType").SelectedIndex = 1
+            edit.EditValue = Nothing
             db.Run(Sub() run.PerformClick())
-            Assert.Equal(New Control() {year}, errors.GetControlsWithError())
-            year.Text = CStr(Date.Now.Year)
+            Assert.Equal({edit}, errors.GetControlsWithError())
+            edit.EditValue = value
             db.Run(Sub() run.PerformClick())
             Assert.Empty(errors.GetControlsWithError())
             Assert.Empty(db.Dialogs)
