@@ -66,7 +66,7 @@ Public Class ReportsCenterTests
             Case "TotalHires" : db.Answer("rptSupplierTotalHires", T.Table("Hires", {"Hires 9"}))
             Case "SupplierPortfolioItemsMatrix"
                 db.Answer("SupplierType_SelectAll", T.Table(SupplierTypes, {1, "Crane"}))
-                db.Answer("rptSupplierPortfolioItemsMatrix", T.Table("SupplierID:Int32,SupplierName", {5, "Matrix Hire Co"}), T.Table("id:Int32,name", {1, "Insurance"}), T.Table("SupplierID:Int32,PortfolioTypeID:Int32,isExpired:Boolean", {5, 1, False}))
+                db.Answer("rptSupplierPortfolioItemsMatrix", T.Table("Id:Int32,SupplierName", {5, "Matrix Hire Co"}), T.Table("PortfolioTypeID:Int32,TypeName", {1, "Insurance"}), T.Table("Id:Int32,PortfolioTypeID:Int32,isExpired:Boolean", {5, 1, False}))
             Case "OperatorPortfolioExpiringReport" : db.Answer("rpt_OperatorsPortfolioExpiring", T.Table("Portfolio", {"Licence expiring"}))
             Case "OperatorSkillsMatrixReport"
                 db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}))
@@ -122,7 +122,7 @@ Public Class ReportsCenterTests
             Case "AssetPortfolioMatrix"
                 db.Answer("Machine_SelectAll_NameAndId", T.Table("MachineID:Int32,MachineName", {2, "Excavator"}))
                 db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}))
-                db.Answer("rptAssetPortfolioItemsMatrix", T.Table("SupplierMachineConfigID:Int32,MachineName,AssetID,SupplierName", {7, "Excavator", "Matrix asset M-2", "Hire Co"}), T.Table("id:Int32,name", {1, "Registration"}), T.Table("SupplierMachineConfigID:Int32,PortfolioTypeID:Int32,isExpired:Boolean", {7, 1, False}))
+                db.Answer("rptAssetPortfolioItemsMatrix", T.Table("SupplierMachineID:Int32,MachineName,AssetID,SupplierName", {7, "Excavator", "Matrix asset M-2", "Hire Co"}), T.Table("PortfolioTypeID:Int32,TypeName", {1, "Registration"}), T.Table("Id:Int32,PortfolioTypeID:Int32,isExpired:Boolean", {7, 1, False}))
             Case "PlantMovement"
                 db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}))
                 db.Answer("rptPlantMovement.machine_by_supplier", T.Table("MachineID:Int64,MachineName", {2L, "Excavator"}))
@@ -134,7 +134,7 @@ Public Class ReportsCenterTests
                 db.Answer("rptAssetRegister", T.Table("AssetID", {"Registered asset R-1"}))
             Case "AssetRegisterTraining"
                 db.Answer("SupplierType_SelectAll", T.Table(SupplierTypes, {1, "Crane"}))
-                db.Answer("rptTrainingAndComplienceRegister", T.Table("SupplierContactID:Int32,ContactName,SupplierName", {8, "Trained Op Ng", "Hire Co"}), T.Table("id:Int32,name", {1, "Licence"}), T.Table("SupplierContactID:Int32,PortfolioTypeID:Int32,isExpired:Boolean", {8, 1, False}))
+                db.Answer("rptTrainingAndComplienceRegister", T.Table("SupplierContactID:Int32,ContactName,SupplierName", {8, "Trained Op Ng", "Hire Co"}), T.Table("PortfolioTypeID:Int32,TypeName", {1, "Licence"}), T.Table("SupplierContactID:Int32,PortfolioTypeID:Int32,isExpired:Boolean", {8, 1, False}))
             Case "FiscalYearByAsset"
                 db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}))
                 db.Answer("rptTurnOverReport.current_fiscal_year", FiscalYear)
