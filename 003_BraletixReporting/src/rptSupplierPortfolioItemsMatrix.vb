@@ -29,6 +29,7 @@ Public Class rptSupplierPortfolioItemsMatrix
             tbDetailCompliance.BeginInit()
             BuildHeader(data)
         Catch ex As Exception
+            Throw
         Finally
             tbCompliance.EndInit()
             tbDetailCompliance.EndInit()
@@ -102,6 +103,7 @@ Public Class rptSupplierPortfolioItemsMatrix
             lblHeader.WidthF = PageWidth - Margins.Left - Margins.Right
             tbReportHeader.WidthF = PageWidth - Margins.Left - Margins.Right - tbReportHeader.LeftF
         Catch ex As Exception
+            Throw
         Finally
 
         End Try
