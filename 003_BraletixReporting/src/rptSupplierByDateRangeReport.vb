@@ -156,6 +156,7 @@ Public Class rptSupplierByDateRangeReport
             End If
         Catch ex As Exception
             Errors.LogError.Write(ex)
+            e.Cancel = True
         End Try
     End Sub
 
