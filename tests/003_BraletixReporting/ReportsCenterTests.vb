@@ -391,6 +391,21 @@ Public Class ReportsCenterTests
     End Sub
 
     ''' <summary>
+    ''' A skills matrix whose type columns cannot be laid out (a type without a name) tells its
+    ''' caller, rather than printing the matrix without that column and the ones after it.
+    ''' </summary>
+    <Fact>
+    Public Sub SkillsMatrixTellsItsCallerOfATypeItCannotLayOut()
+        Using db As New T()
+            Dim types = T.Table("id:Int32,name", {1, Nothing}, {2, "Licence"})
+            types.TableName = "PortfolioType"
+            Dim data As New DataSet()
+            data.Tables.Add(types)
+            Assert.Throws(Of InvalidCastException)(Sub() Call New rptOperatorSkillsMatrixFull().runreport(data))
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The supplier drop-down of a report screen lists the suppliers, and the one picked becomes
     ''' the supplier the report runs for; the drop-down's controls go with it when it closes.
     ''' </summary>
