@@ -290,6 +290,8 @@ Partial Public Class Data
             client.Port = System.Configuration.ConfigurationManager.AppSettings("SMTPPort")
 
             client.Send(message)
+            message.Dispose()
+            client.Dispose()
 
             Return "EMAIL SENT :: " & ContactEmail
 
