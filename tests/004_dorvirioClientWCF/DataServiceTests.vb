@@ -273,6 +273,41 @@ Public Class DataServiceTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' With no web settings the docket PDF is not filed, so no e-mail can carry it and EmailDocket
+    ''' says so.
+    ''' </summary>
+    <Fact>
+    Public Sub DocketThatWasNotFiledIsNotReportedAsEmailed()
+        Dim result = InOwnDomain(AddressOf MailUnfiledDocket, "<add key=""SendCustomerEmailFrom"" value=""service@localhost"" />")
+        Assert.Equal("False", result(0))
+    End Sub
+
+    Private Shared Sub MailUnfiledDocket()
+        Using test As New DataServiceTests()
+            test.db.Answer("web_JobInfo_SelectByBookingID", "BookingID,DocketNum", {2001, 1038})
+            Dim json = "{""jobID"":""2001"",""contactemail"":""sam@site.example"",""contactname"":""Sam Site""}"
+            AppDomain.CurrentDomain.SetData("result", {test.service.EmailDocket(json).ToString()})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CancelledJobAndSavedSitePhotosReportSuccess()
+        db.Answer("Booking_Cancel", "cancelledIds,NewIds", {"2001", ""})
+        Assert.True(service.CancelJob(2001))
+        Assert.True(service.SaveSitePhoto(2001, "{sitephotos: [front.jpg,back.jpg]}"))
+        Assert.Contains("webSitePhoto_Insert @JobID=2001 @ImageString=back.jpg", db.Executed)
+    End Sub
+
+    ''' <summary>
+    ''' A question answered No without a fault reported carries two fields only.
+    ''' </summary>
+    <Fact>
+    Public Sub PreStartWithANoAnswerAndNoFaultIsSubmittedWhole()
+        Assert.Equal(1, service.SubmitPreStartV2("[""4,0;5,1;""]", 2001, 3, "", "", "", "", "", "120"))
+        Assert.Contains("web_UpdateMachineHours @BookingID=2001 @Hours=120", db.Executed)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         factory.Abort()
         host.Close()
