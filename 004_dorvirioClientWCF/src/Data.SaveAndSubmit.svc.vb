@@ -383,12 +383,9 @@ Partial Public Class Data
                 Try
                     If Not String.IsNullOrEmpty(docketPDF) Then
                         m_log.Info("Customer Email ::" + CustomerEmail)
-                        Try
-                            SendCustomerEmail(DocketID, webDoc.JobID, CustomerEmail, docketPDF)
-                        Finally
-                            m_log.Info("Supplier Email ::" + SubbyEmail)
-                            SendSupplierEmail(DocketID, webDoc.JobID, SubbyEmail, docketPDF)
-                        End Try
+                        SendCustomerEmail(DocketID, webDoc.JobID, CustomerEmail, docketPDF)
+                        m_log.Info("Supplier Email ::" + SubbyEmail)
+                        SendSupplierEmail(DocketID, webDoc.JobID, SubbyEmail, docketPDF)
                     Else
                         m_log.Info("CreateDocketWithEmail :: PDF DOCKET IS EMPTY")
                     End If

@@ -238,12 +238,9 @@ Partial Public Class Data
                     If Not String.IsNullOrEmpty(FileName) Then
 
                         m_log.Info("EmergencyResend :: SENDING EMAILS")
-                        Try
-                            SendCustomerEmail(DocketID, _docket.JobID, _customer_email, FileName)
-                        Finally
-                            SendSupplierEmail(DocketID, _docket.JobID, _sub_email, FileName)
-                        End Try
-                        Return True
+                        Dim customerSent As Boolean = SendCustomerEmail(DocketID, _docket.JobID, _customer_email, FileName)
+                        SendSupplierEmail(DocketID, _docket.JobID, _sub_email, FileName)
+                        Return customerSent
 
                     Else
                         m_log.Info("EmergencyResend :: PDF DOCKET IS EMPTY")

@@ -176,11 +176,7 @@ Partial Public Class Data
             Dim Filename As String = GetWebDocketPDF(DocketID, JobID)
             Try
                 If Not String.IsNullOrEmpty(Filename) Then
-                    Try
-                        SendCustomerEmail(DocketID, JobID, ContactEmail, Filename)
-                    Catch ex As Exception
-                        m_log.Error("SubmitJob :: EMAIL ERROR : ", ex)
-                    End Try
+                    SendCustomerEmail(DocketID, JobID, ContactEmail, Filename)
                     SendSupplierEmail(DocketID, JobID, Subby, Filename)
                 Else
                     m_log.Info("SubaccountsmitJob :: PDF DOCKET IS EMPTY")
@@ -336,8 +332,7 @@ Partial Public Class Data
         End If
         Dim Filename As String = GetWebDocketPDF(docketID, jobID)
         Try
-            SendCustomerEmail(docketID, jobID, emailAddress, Filename)
-            Return True
+            Return SendCustomerEmail(docketID, jobID, emailAddress, Filename)
         Catch ex As Exception
             m_log.Error("EmailDocket :: ", ex)
             Return False
@@ -424,7 +419,7 @@ Partial Public Class Data
 
     End Sub
 
-    Private Sub SendCustomerEmail(ByVal DocketID As Integer, ByVal JobID As Integer, ByVal ContactEmail As String, ByVal Filename As String)
+    Private Function SendCustomerEmail(ByVal DocketID As Integer, ByVal JobID As Integer, ByVal ContactEmail As String, ByVal Filename As String) As Boolean
         Try
             ServicePointManager.SecurityProtocol = ServicePointManager.SecurityProtocol Or SecurityProtocolType.Tls12
             m_log.Info("SendCustomerEmail :: PREPARING EMAIL : JOB ID : " & JobID)
@@ -516,13 +511,14 @@ Partial Public Class Data
             mail.Attachments.Dispose()
             mail.Dispose()
             client.Dispose()
+            Return True
 
         Catch ex As Exception
             m_log.Error("SendCustomerEmail :: ERROR : ", ex)
-            Throw
+            Return False
         End Try
 
-    End Sub
+    End Function
     Private Sub SendSupplierEmail(ByVal DocketID As Integer, ByVal JobID As Integer, ByVal SupplierEmail As String, ByVal Filename As String)
         Try
             ServicePointManager.SecurityProtocol = ServicePointManager.SecurityProtocol Or SecurityProtocolType.Tls12
