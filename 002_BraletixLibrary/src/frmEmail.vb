@@ -306,14 +306,8 @@ Public Class frmEmail
                                 Dim msgSent As String = Me.SendEmail(ctr.Emails, CCs, String.Format("{0} - Part {1} of {2}", ctr.Subject, i, TakeAttachment.Count), Body, attchList.ToArray, BookingID, SupplierContactId, BCCs)
                                 If msgSent.Length > 0 Then
                                     XtraMessageBox.Show(msgSent, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                                    ' When earlier parts or tabs already went out, EmailSent is
-                                    ' raised and the dialog closes; otherwise it stays open and the
-                                    ' Finally re-enables Send.
-                                    If Sent > 0 Then
-                                        RaiseEvent EmailSent()
-                                        Me.DialogResult = DialogResult.Abort
-                                        Me.Close()
-                                    End If
+                                    ' When the dialog stays open, the Finally re-enables Send.
+                                    closeIfAnySent(Sent)
                                     Return
                                 End If
                                 i = i + 1
@@ -327,11 +321,7 @@ Public Class frmEmail
                             Dim msgSent As String = Me.SendEmail(ctr.Emails, CCs, ctr.Subject, Body, ctr.Attachments, BookingID, SupplierContactId, BCCs)
                             If msgSent.Length > 0 Then
                                 XtraMessageBox.Show(msgSent, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                                If Sent > 0 Then
-                                    RaiseEvent EmailSent()
-                                    Me.DialogResult = DialogResult.Abort
-                                    Me.Close()
-                                End If
+                                closeIfAnySent(Sent)
                                 Return
                             Else
                                 Sent = Sent + 1
@@ -357,6 +347,18 @@ Public Class frmEmail
             Finally
                 Me.cmdSend.Enabled = True
             End Try
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' After a failed mail: when earlier parts or tabs already went out, EmailSent is raised and the
+    ''' dialog closes with Abort; otherwise it stays open.
+    ''' </summary>
+    Private Sub closeIfAnySent(ByVal sent As Integer)
+        If sent > 0 Then
+            RaiseEvent EmailSent()
+            Me.DialogResult = DialogResult.Abort
+            Me.Close()
         End If
     End Sub
 
