@@ -453,11 +453,9 @@ Public Class frmSelectContact
             If EmailStr.Length > 0 Then
                 If Not CBool(row("chk")) Then
                     If Me.txtEmails.Text.Trim.Length > 0 Then
-                        ' Removes every entry equal to the address, then the empty entries. For
-                        ' example, "a@x;;b@y" with a@x unchecked becomes ";b@y" and then "b@y".
-                        Me.txtEmails.Text = String.Join(";", Array.FindAll(Me.txtEmails.Text.Split(";"c), Function(s) s.Trim <> EmailStr.Trim))
-                        ' Split with RemoveEmptyEntries, so empty entries do not survive the re-join.
-                        Dim EmailArr As String() = Me.txtEmails.Text.Trim.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
+                        ' Keeps every entry other than the address and drops the empty ones. For
+                        ' example, "a@x;;b@y" with a@x unchecked gives "b@y".
+                        Dim EmailArr As String() = Array.FindAll(Me.txtEmails.Text.Trim.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries), Function(s) s.Trim <> EmailStr.Trim)
                         Dim str = String.Join(";", EmailArr).Trim
                         If str.StartsWith(";") Then str = str.Substring(1)
                         If str.EndsWith(";") Then str = str.Substring(0, str.Length - 1)
