@@ -189,16 +189,24 @@ Public Class FormTests
     End Sub
 
     ''' <summary>
-    ''' Each tick and untick of a contact, clicked with the mouse, shows in the Emails box at once.
+    ''' Customer 4 with the contacts Amy, Ben and Tamy.
     ''' </summary>
-    <Fact>
-    Public Sub CheckedContactsMakeTheEmailList()
+    Private Shared Function CustomerWithContacts() As StandInDatabase
         Dim db As New StandInDatabase()
-        db.Answer("CustomerContact_SelectAll_ByCustomerID", "CustomerContactId,ContactName,Email", {1, "Amy", "amy@mail.test"}, {2, "Ben", "ben@mail.test"}, {3, "Cat", "cat@mail.test"})
+        db.Answer("CustomerContact_SelectAll_ByCustomerID", "CustomerContactId,ContactName,Email", {1, "Amy", "amy@mail.test"}, {2, "Ben", "ben@mail.test"}, {3, "Tamy", "tamy@mail.test"})
         Dim customer = StartTests.RowFor(Sub(r)
                                              Dim c As New DAL.Customer(r)
                                          End Sub, "CustomerID,Name,IsIndividual,LastName,LastUpdated,UpdatedBy,UpdateVer,PriceListID", 4, "Bayside Civil", False, "", Date.Now, 1, New Byte() {1}, 8)
         db.Answer("Customer_Select", customer)
+        Return db
+    End Function
+
+    ''' <summary>
+    ''' Each tick and untick of a contact, clicked with the mouse, shows in the Emails box at once.
+    ''' </summary>
+    <Fact>
+    Public Sub CheckedContactsMakeTheEmailList()
+        Dim db = CustomerWithContacts()
 
         Using form As New frmSelectContact() With {.CustomerID = 4, .AllowMany = True, .ShowEmailTextbox = True, .Emails = "amy@mail.test"}
             form.Show()
@@ -229,12 +237,7 @@ Public Class FormTests
     ''' </summary>
     <Fact>
     Public Sub TickedContactsChangeTheEmailListByWholeAddresses()
-        Dim db As New StandInDatabase()
-        db.Answer("CustomerContact_SelectAll_ByCustomerID", "CustomerContactId,ContactName,Email", {1, "Amy", "amy@mail.test"}, {2, "Ben", "ben@mail.test"}, {3, "Tamy", "tamy@mail.test"})
-        Dim customer = StartTests.RowFor(Sub(r)
-                                             Dim c As New DAL.Customer(r)
-                                         End Sub, "CustomerID,Name,IsIndividual,LastName,LastUpdated,UpdatedBy,UpdateVer,PriceListID", 4, "Bayside Civil", False, "", Date.Now, 1, New Byte() {1}, 8)
-        db.Answer("Customer_Select", customer)
+        Dim db = CustomerWithContacts()
         Dim emails = Function(allowMany As Boolean, preset As String, ticks As Integer()) As String
                          Using form As New frmSelectContact() With {.CustomerID = 4, .AllowMany = allowMany, .ShowEmailTextbox = True, .Emails = preset}
                              form.Show()
