@@ -5,6 +5,10 @@ Imports System.Web.Script
 Imports _dorvirio.Utilities
 Imports Newtonsoft.Json
 ' NOTE: You can use the "Rename" command on the "Refactor" menu to change the interface name "IService1" in both code and config file together.
+''' <summary>
+''' Clients bind to these operation names and parameter lists; renaming a method or reordering or
+''' retyping a parameter changes the published contract and breaks existing clients.
+''' </summary>
 <ServiceContract()>
 Public Interface IService1
 
@@ -582,9 +586,15 @@ Public Interface IService1
     <OperationContract()>
     Function AH_GetJobDataForCalendar(FromDate As Date, Todate As Date, Mode As String, Status As String, Groups As String) As Byte()
 
+    ''' <summary>
+    ''' Returns the DAL's result, or the string "ERROR" when the call fails.
+    ''' </summary>
     <OperationContract()>
     Function APP_CreateDocketFromFormData(FormData As String) As String
 
+    ''' <summary>
+    ''' Returns a plain string, not a compressed DataSet.
+    ''' </summary>
     <OperationContract()>
     Function FORMS_GetJotFormIDs() As String
 
@@ -619,6 +629,10 @@ Public Interface IService1
     <OperationContract()>
     Function AH_AllocateCrew(BookingID As Integer, Type As Integer, SupplierContactID As Integer) As Boolean
 
+    ''' <summary>
+    ''' Every Byte() operation returns a DataSet compressed by Utils.CompressDataSet; clients must
+    ''' decompress it and treat a set named "EMPTY" as no rows.
+    ''' </summary>
     <OperationContract()>
     Function AH_GetAvailableSupplierAssetsMode2(BookingID As Integer) As Byte()
 
@@ -840,6 +854,9 @@ Public Interface IService1
     <OperationContract()>
     Function RemoteGetFilters() As Byte()
 
+    ''' <summary>
+    ''' A server exception also arrives here as False, the same as a create that did not succeed.
+    ''' </summary>
     <OperationContract()>
     Function RemoteCreateVisualisationBoardFilter(machineTypes As String, supplierTypes As String, suppliers As String, filterName As String, isAsset As Boolean, isDay As Boolean, addedBy As Integer) As Boolean
 
