@@ -444,8 +444,7 @@ Partial Public Class Data : Implements IService1
         Try
             m_log.Info("AH_EditJob :: USER ID :: " & UserID.ToString())
             m_log.Info("AH_EditJob :: JOB JSON :: " & JobJSON)
-            Dim jobID As Integer = DAL.webExtended.UpdateJob(JobJSON, UserID)
-            Return jobID
+            Return DAL.webExtended.UpdateJob(JobJSON, UserID)
         Catch ex As Exception
             m_log.Error("AH_EditJob :: ", ex)
             Return 0
@@ -456,8 +455,7 @@ Partial Public Class Data : Implements IService1
         Try
             m_log.Info("AH_CreateJob :: USER ID :: " & UserID.ToString())
             m_log.Info("AH_CreateJob :: JOB JSON :: " & JobJSON)
-            Dim jobID As Integer = DAL.webExtended.CreateJob(JobJSON, UserID)
-            Return jobID
+            Return DAL.webExtended.CreateJob(JobJSON, UserID)
         Catch ex As Exception
             m_log.Error("AH_CreateJob :: ", ex)
             Return 0
@@ -518,8 +516,7 @@ Partial Public Class Data : Implements IService1
         Try
             m_log.Info("AH_UpdateBookingMode1 :: Booking ID :: " & CStr(BookingiD))
             m_log.Info("AH_UpdateBookingMode1 :: Supplier Contact ID :: " & CStr(SupplierContactID))
-            Dim result As Boolean = DAL.webExtended.AH_UpdateJobMode1(BookingiD, SupplierContactID)
-            Return result
+            Return DAL.webExtended.AH_UpdateJobMode1(BookingiD, SupplierContactID)
         Catch ex As Exception
             m_log.Error("AH_UpdateBookingMode1 :: ", ex)
             Return False
@@ -531,8 +528,7 @@ Partial Public Class Data : Implements IService1
             m_log.Info("AH_UpdateBookingMode2 :: Booking ID :: " & CStr(BookingiD))
             m_log.Info("AH_UpdateBookingMode2 :: Supplier Contact ID :: " & CStr(SupplierContactID))
             m_log.Info("AH_UpdateBookingMode2 :: Supplier Machine ID :: " & CStr(SupplierMachineID))
-            Dim result As Boolean = DAL.webExtended.AH_UpdateJobMode2(BookingiD, SupplierContactID, SupplierMachineID)
-            Return result
+            Return DAL.webExtended.AH_UpdateJobMode2(BookingiD, SupplierContactID, SupplierMachineID)
         Catch ex As Exception
             m_log.Error("AH_UpdateBookingMode2 :: ", ex)
             Return False
