@@ -228,9 +228,7 @@ Partial Public Class Data
 
     Public Function CheckDocketSubmitted(JobID As Integer, SupplierContactID As Integer) As Boolean Implements IService1.CheckDocketSubmitted
         Try
-            Dim result As Boolean = DAL.webExtended.CheckDocketSubmitted(JobID, SupplierContactID)
-
-            Return result
+            Return DAL.webExtended.CheckDocketSubmitted(JobID, SupplierContactID)
         Catch ex As Exception
             m_log.Error("CheckDocketSubmitted :: ", ex)
             Return False
@@ -258,9 +256,7 @@ Partial Public Class Data
 
     Public Function CheckPreStartSubmitted(JobID As Integer, SupplierContactID As Integer) As Boolean Implements IService1.CheckPreStartSubmitted
         Try
-            Dim result As Boolean = DAL.webExtended.CheckPreStartSubmitted(JobID, SupplierContactID)
-
-            Return result
+            Return DAL.webExtended.CheckPreStartSubmitted(JobID, SupplierContactID)
         Catch ex As Exception
             m_log.Error("SubmitPreStart :: ", ex)
             Return False
@@ -269,9 +265,7 @@ Partial Public Class Data
 
     Public Function CheckDBYDSubmitted(JobID As Integer, SupplierContactID As Integer) As Boolean Implements IService1.CheckDBYDSubmitted
         Try
-            Dim result As Boolean = DAL.webExtended.CheckDBYDSubmitted(JobID, SupplierContactID)
-
-            Return result
+            Return DAL.webExtended.CheckDBYDSubmitted(JobID, SupplierContactID)
         Catch ex As Exception
             m_log.Error("CheckDBYDSubmitted :: ", ex)
             Return False
@@ -586,10 +580,7 @@ Partial Public Class Data
 
     Public Function PO_SubmitJobRequest(customerContactID As Integer, requestJSON As String) As Integer Implements IService1.PO_SubmitJobRequest
         Try
-            Dim res As Integer = DAL.ClientApp.SubmitJobRequest(customerContactID, requestJSON)
-
-
-            Return res
+            Return DAL.ClientApp.SubmitJobRequest(customerContactID, requestJSON)
         Catch ex As Exception
             m_log.Error("PO_SubmitJobRequest :: ", ex)
             Return 0
