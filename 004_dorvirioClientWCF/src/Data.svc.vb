@@ -182,8 +182,7 @@ Partial Public Class Data
 
     Public Function GetOperatorNotificationCount(SupplierContactID As Integer) As Integer Implements IService1.GetOperatorNotificationCount
         Try
-            Dim _count As Integer = DAL.webExtended.GetNotificationCountByOperatorID(SupplierContactID)
-            Return _count
+            Return DAL.webExtended.GetNotificationCountByOperatorID(SupplierContactID)
 
         Catch ex As Exception
             m_log.Error("GetOperatorNotificationCount :: ", ex)
