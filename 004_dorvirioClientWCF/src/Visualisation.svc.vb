@@ -221,10 +221,8 @@ Partial Public Class Data
         Try
 
             'get the data usings some code in the DAL, which queries the DB
-            Dim ds As Boolean = DAL.webExtended.RemoteCreateVisualisationBoardFilter(machineTypes, supplierTypes, suppliers, filterName, isAsset, isDay, addedBy)
-
             ' The DAL result is passed to the client unchanged.
-            Return ds
+            Return DAL.webExtended.RemoteCreateVisualisationBoardFilter(machineTypes, supplierTypes, suppliers, filterName, isAsset, isDay, addedBy)
 
         Catch ex As Exception
 
@@ -241,9 +239,7 @@ Partial Public Class Data
         Try
 
             'get the data usings some code in the DAL, which queries the DB
-            Dim ds As Boolean = DAL.webExtended.RemoteArchiveBoardFilter(filterId)
-
-            Return ds
+            Return DAL.webExtended.RemoteArchiveBoardFilter(filterId)
 
         Catch ex As Exception
 
@@ -260,9 +256,7 @@ Partial Public Class Data
 
         Try
 
-            Dim allocated = False
-
-            Return allocated
+            Return False
 
         Catch ex As Exception
 
@@ -339,8 +333,7 @@ Partial Public Class Data
 
     Public Function FORMS_GetJotFormIDs() As String Implements IService1.FORMS_GetJotFormIDs
         ' No Try here, so a DAL exception reaches the client as a fault.
-        Dim FormIDs As String = DAL.webExtended.Forms_Get_JotFormIDs
-        Return FormIDs
+        Return DAL.webExtended.Forms_Get_JotFormIDs
     End Function
 
 
