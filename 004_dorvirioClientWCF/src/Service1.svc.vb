@@ -424,7 +424,7 @@ Partial Public Class Data
             ServicePointManager.SecurityProtocol = ServicePointManager.SecurityProtocol Or SecurityProtocolType.Tls12
             m_log.Info("SendCustomerEmail :: PREPARING EMAIL : JOB ID : " & JobID)
 
-            Dim body As String = Filename
+            Dim attachmentPath As String = Filename
             Dim webSetting As webSetting = DAL.webSetting.SelectwebSetting(1)
             Dim EmailSubject As String = ""
             If Not webSetting Is Nothing Then
@@ -480,7 +480,7 @@ Partial Public Class Data
                 mail.CC.Add(CC)
             End If
 
-            mail.Attachments.Add(New System.Net.Mail.Attachment(body))
+            mail.Attachments.Add(New System.Net.Mail.Attachment(attachmentPath))
 
             Dim client As New SmtpClient()
 
@@ -525,7 +525,7 @@ Partial Public Class Data
             m_log.Info("SendSupplierEmail :: PREPARING EMAIL : JOB ID : " & JobID)
             m_log.Info("Subby Email :: " & SupplierEmail)
 
-            Dim body As String = Filename
+            Dim attachmentPath As String = Filename
             Dim webSetting As webSetting = DAL.webSetting.SelectwebSetting(1)
             Dim EmailSubject As String = ""
             If Not webSetting Is Nothing Then
@@ -537,9 +537,9 @@ Partial Public Class Data
 
             Dim toEmailAddress As String = SupplierEmail
 
-            Dim body2 As String = ""
-            body2 = BookingSMSExtended.getMessage(SystemSettingsExtended.BookingMessage.Subconsultant, JobID)
-            body2 = body2.Replace("    ", vbLf)
+            Dim body As String = ""
+            body = BookingSMSExtended.getMessage(SystemSettingsExtended.BookingMessage.Subconsultant, JobID)
+            body = body.Replace("    ", vbLf)
 
             ' Send the message
 
@@ -579,8 +579,8 @@ Partial Public Class Data
                 message.CC.Add(CCSupplier)
             End If
 
-            If Not String.IsNullOrEmpty(body2) Then
-                message.Body = body2
+            If Not String.IsNullOrEmpty(body) Then
+                message.Body = body
             Else
                 Dim emailBody As String = HttpContext.Current.Server.MapPath("/EmailTemplates/supplierEmail.txt")
                 message.Body = IO.File.ReadAllText(emailBody)
@@ -590,7 +590,7 @@ Partial Public Class Data
 
             ' Now set Attachment
 
-            message.Attachments.Add(New System.Net.Mail.Attachment(body))
+            message.Attachments.Add(New System.Net.Mail.Attachment(attachmentPath))
 
             client.Send(message)
             message.Attachments.Dispose()
