@@ -208,12 +208,12 @@ Partial Public Class Data
     Public Function GetSettings() As Byte() Implements IService1.GetSettings
 
         Try
-            Dim translation As DataSet
-            translation = DAL.webExtended.GetSettings()
+            Dim ds As DataSet
+            ds = DAL.webExtended.GetSettings()
 
-            If (Not translation Is Nothing) Then
-                If (translation.Tables(0).Rows.Count > 0) Then
-                    Return Utils.CompressDataSet(translation)
+            If (Not ds Is Nothing) Then
+                If (ds.Tables(0).Rows.Count > 0) Then
+                    Return Utils.CompressDataSet(ds)
                 End If
             End If
 
@@ -237,12 +237,12 @@ Partial Public Class Data
 
     Public Function GetAvailableAssetsBySupplier(SupplierID As Integer, SearchDate As Date, Mode As Integer) As Byte() Implements IService1.GetAvailableAssetsBySupplier
         Try
-            Dim translation As DataSet
-            translation = DAL.webExtended.GetAvailableAssetsBySupplier(SupplierID, SearchDate, Mode)
+            Dim ds As DataSet
+            ds = DAL.webExtended.GetAvailableAssetsBySupplier(SupplierID, SearchDate, Mode)
 
-            If (Not translation Is Nothing) Then
-                If (translation.Tables(0).Rows.Count > 0) Then
-                    Return Utils.CompressDataSet(translation)
+            If (Not ds Is Nothing) Then
+                If (ds.Tables(0).Rows.Count > 0) Then
+                    Return Utils.CompressDataSet(ds)
                 End If
             End If
 
@@ -600,11 +600,11 @@ Partial Public Class Data
     Public Function GetCustomerNotes(CustomerID As Integer) As Byte() Implements IService1.GetCustomerNotes
         Try
 
-            Dim translation As DataSet
-            translation = Braletix.Library.DAL.CustomerExtended.SelectAllCustomerNotesByCustomer(CustomerID)
-            If (Not translation Is Nothing) Then
-                If (translation.Tables(0).Rows.Count > 0) Then
-                    Return Utils.CompressDataSet(translation)
+            Dim ds As DataSet
+            ds = Braletix.Library.DAL.CustomerExtended.SelectAllCustomerNotesByCustomer(CustomerID)
+            If (Not ds Is Nothing) Then
+                If (ds.Tables(0).Rows.Count > 0) Then
+                    Return Utils.CompressDataSet(ds)
                 End If
             End If
 
@@ -621,11 +621,11 @@ Partial Public Class Data
             m_log.Info("GetEquipmentTypesByBookingID :: " & BookingID)
 
 
-            Dim translation As DataSet
-            translation = Braletix.Library.DAL.webExtended.GetEquipmentTypesByBookingID(BookingID)
-            If (Not translation Is Nothing) Then
-                If (translation.Tables(0).Rows.Count > 0) Then
-                    Return Utils.CompressDataSet(translation)
+            Dim ds As DataSet
+            ds = Braletix.Library.DAL.webExtended.GetEquipmentTypesByBookingID(BookingID)
+            If (Not ds Is Nothing) Then
+                If (ds.Tables(0).Rows.Count > 0) Then
+                    Return Utils.CompressDataSet(ds)
                 End If
             End If
 
@@ -642,11 +642,11 @@ Partial Public Class Data
             m_log.Info("GetEquipmentByEquipmentTypeAndSupplierId :: " & EquipmentTypeID & " :: " & SupplierID)
 
 
-            Dim translation As DataSet
-            translation = Braletix.Library.DAL.webExtended.GetEquipmentByEquipmentTypeAndSupplierId(EquipmentTypeID, SupplierID)
-            If (Not translation Is Nothing) Then
-                If (translation.Tables(0).Rows.Count > 0) Then
-                    Return Utils.CompressDataSet(translation)
+            Dim ds As DataSet
+            ds = Braletix.Library.DAL.webExtended.GetEquipmentByEquipmentTypeAndSupplierId(EquipmentTypeID, SupplierID)
+            If (Not ds Is Nothing) Then
+                If (ds.Tables(0).Rows.Count > 0) Then
+                    Return Utils.CompressDataSet(ds)
                 End If
             End If
 
