@@ -13,16 +13,16 @@ Partial Public Class Data : Implements IService1
 #Region "PORTAL OPERATOR"
 
     Public Function PO_GetCustomerContactByID(CustomerContactID As Integer) As CustomerContactVerification Implements IService1.PO_GetCustomerContactByID
-        Dim dblCustomerTable As DataSet = DAL.webExtended.GetCustomerContactByID(CustomerContactID)
-        If dblCustomerTable IsNot Nothing Then
-            If dblCustomerTable.Tables(0).Rows.Count > 0 Then
-                Return New CustomerContactVerification(CustomerContactID, CStr(dblCustomerTable.Tables(0).Rows(0).Item("ContactName")),
-                                                           CStr(dblCustomerTable.Tables(0).Rows(0).Item("Phone")),
-                                                           CStr(dblCustomerTable.Tables(0).Rows(0).Item("Email")),
-                                                           CStr(dblCustomerTable.Tables(0).Rows(0).Item("Position")),
-                                                           CStr(dblCustomerTable.Tables(0).Rows(0).Item("CustomerName")),
-                                                           CBool(dblCustomerTable.Tables(0).Rows(0).Item("IsAdministrator")),
-                                                           CStr(dblCustomerTable.Tables(0).Rows(0).Item("Password")), 1)
+        Dim ds As DataSet = DAL.webExtended.GetCustomerContactByID(CustomerContactID)
+        If ds IsNot Nothing Then
+            If ds.Tables(0).Rows.Count > 0 Then
+                Return New CustomerContactVerification(CustomerContactID, CStr(ds.Tables(0).Rows(0).Item("ContactName")),
+                                                           CStr(ds.Tables(0).Rows(0).Item("Phone")),
+                                                           CStr(ds.Tables(0).Rows(0).Item("Email")),
+                                                           CStr(ds.Tables(0).Rows(0).Item("Position")),
+                                                           CStr(ds.Tables(0).Rows(0).Item("CustomerName")),
+                                                           CBool(ds.Tables(0).Rows(0).Item("IsAdministrator")),
+                                                           CStr(ds.Tables(0).Rows(0).Item("Password")), 1)
             Else
                 Return Nothing
             End If
