@@ -195,7 +195,7 @@ Partial Public Class Data
             m_log.Info("WHSIDs :: " & WHSIDs)
             Dim WHSObjects = WHSIDs.Split(","c)
             Dim FolderPath As String = System.Web.HttpContext.Current.Server.MapPath("~") & "WHS\" & BookingID.ToString & "\"
-            Dim FolderPath2 As String = System.Web.HttpContext.Current.Server.MapPath("~") & "WHS\"
+            Dim WHSFolderPath As String = System.Web.HttpContext.Current.Server.MapPath("~") & "WHS\"
             IO.Directory.CreateDirectory(FolderPath)
 
             For Each object_id In WHSObjects
@@ -206,11 +206,11 @@ Partial Public Class Data
 
             Dim _filename As String = String.Format("WHS-{0}.{1}", BookingID, "zip")
 
-            If IO.File.Exists(FolderPath2 & "\" & _filename) Then
-                IO.File.Delete(FolderPath2 & "\" & _filename)
+            If IO.File.Exists(WHSFolderPath & "\" & _filename) Then
+                IO.File.Delete(WHSFolderPath & "\" & _filename)
 
             End If
-            IO.Compression.ZipFile.CreateFromDirectory(FolderPath, FolderPath2 & "\" & _filename, IO.Compression.CompressionLevel.Optimal, False)
+            IO.Compression.ZipFile.CreateFromDirectory(FolderPath, WHSFolderPath & "\" & _filename, IO.Compression.CompressionLevel.Optimal, False)
             Return _filename
         Catch ex As Exception
             m_log.Error("GetWHSPDF :: ", ex)
