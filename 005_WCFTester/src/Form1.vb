@@ -292,10 +292,10 @@ Public Class Form1
             Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
-            Dim lst As Byte() = remoteServiceClient.GetEquipmentByEquipmentTypeAndSupplierId(1, 3236)
+            Dim data As Byte() = remoteServiceClient.GetEquipmentByEquipmentTypeAndSupplierId(1, 3236)
 
-            If lst IsNot Nothing Then
-                Dim resultsDS As DataSet = DecompressQueryData(lst)
+            If data IsNot Nothing Then
+                Dim resultsDS As DataSet = DecompressQueryData(data)
                 If Not resultsDS Is Nothing Then
                     ' Throws if the reply has no tables or no rows. The Catch below then shows the
                     ' exception.
@@ -305,7 +305,7 @@ Public Class Form1
             End If
 
             ' If the reply was Nothing this throws, and the exception is shown instead.
-            MessageBox.Show(lst.ToString)
+            MessageBox.Show(data.ToString)
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
         End Try
@@ -318,17 +318,17 @@ Public Class Form1
             Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
-            Dim lst As Byte() = remoteServiceClient.GetCustomerContacts(35255)
+            Dim data As Byte() = remoteServiceClient.GetCustomerContacts(35255)
 
-            If lst IsNot Nothing Then
-                Dim resultsDS As DataSet = DecompressQueryData(lst)
+            If data IsNot Nothing Then
+                Dim resultsDS As DataSet = DecompressQueryData(data)
                 If Not resultsDS Is Nothing Then
                     MessageBox.Show(resultsDS.Tables(0).Rows(0).Item(0).ToString)
                 End If
 
             End If
 
-            MessageBox.Show(lst.ToString)
+            MessageBox.Show(data.ToString)
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
         End Try
