@@ -258,8 +258,7 @@ Partial Public Class Data
 
     Public Function GetDocketPDF(DocketID As Integer) As Byte() Implements IService1.GetDocketPDF
         Try
-            Dim _response As IO.FileStream = DAL.webExtended.CreateWebDocket(DocketID)
-            Return StreamFile(_response)
+            Return StreamFile(DAL.webExtended.CreateWebDocket(DocketID))
 
         Catch ex As Exception
             m_log.Error("GetDocketPDF :: ERROR CREATING FILE : DOCKET ID : " & DocketID.ToString & " : ", ex)
