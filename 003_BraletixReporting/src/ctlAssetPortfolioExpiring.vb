@@ -140,7 +140,7 @@ Public Class ctlAssetPortfolioExpiring
 
     End Sub
 
-    Private Sub ctlOperatorPortfolioExpiring_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ctlAssetPortfolioExpiring_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LoadMonths()
     End Sub
 
