@@ -109,7 +109,7 @@ Public Class ctlAssetPortfolioItemsMatrix
         End Try
     End Sub
 
-    Private Sub ctlSupplierByDateRangeReport_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub ctlAssetPortfolioItemsMatrix_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         ReportUtils.populateSupplierCombox(Me.cboSupplier)
         ReportUtils.populateAssetTypesCombox(Me.cboAssetTypes)
