@@ -96,7 +96,7 @@ Public Class ctlComplianceRegister
             If parent IsNot Nothing Then parent.closeWF()
         End Try
     End Sub
-    Private Sub ctlSupplierByDateRangeReport_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub ctlComplianceRegister_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         LoadSupplierType()
     End Sub
 
