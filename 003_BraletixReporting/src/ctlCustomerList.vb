@@ -107,7 +107,7 @@ Public Class ctlCustomerList
     ''' *** Description: Control load event
     ''' *** Return:      None
     ''' ***************************************************************************************************
-    Private Sub ctlCODPaymentsOutstanding_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ctlCustomerList_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub
 
