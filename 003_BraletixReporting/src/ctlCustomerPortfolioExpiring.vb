@@ -124,7 +124,7 @@ Public Class ctlCustomerPortfolioExpiring
 #End Region
 #Region "event handlers"
 
-    Private Sub ctlOperatorPortfolioExpiring_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub ctlCustomerPortfolioExpiring_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         LoadMonths()
     End Sub
 
