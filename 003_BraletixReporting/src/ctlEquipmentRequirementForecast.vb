@@ -150,7 +150,7 @@ Public Class ctlEquipmentRequirementForecast
 
 #Region "Event Handlers"
 
-    Private Sub ctlCODPaymentsOutstanding_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ctlEquipmentRequirementForecast_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         LoadCustomers()
         LoadSupplierType()
