@@ -107,7 +107,7 @@ Public Class ctlExpenditure : Inherits BaseUserControl : Implements IReport
         End Try
     End Sub
 
-    Private Sub ctlAccumulatedSupplierHours_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub ctlExpenditure_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         'Populating the cboMonth
         ReportUtils.PopulateMonthCbombox(Me.comboMonth)
