@@ -86,7 +86,7 @@ Public Class ctlFiscalYearByAsset : Inherits BaseUserControl : Implements IRepor
         Return selectedIds
     End Function
 
-    Private Sub ctlYDTurnoverByMachineTypes_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub ctlFiscalYearByAsset_Load(sender As Object, e As EventArgs) Handles Me.Load
         'populate suppliers combo
         ReportUtils.populateSupplierCombox(cboSupplier)
         defaultValues()
