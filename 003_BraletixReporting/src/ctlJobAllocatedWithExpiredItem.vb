@@ -113,7 +113,7 @@ Public Class ctlJobAllocatedWithExpiredItem : Inherits Braletix.Library.BaseUser
 
     End Sub
 
-    Private Sub ctlMonthlySummary_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ctlJobAllocatedWithExpiredItem_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LoadMonths()
     End Sub
 
