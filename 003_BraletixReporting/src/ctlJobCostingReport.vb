@@ -154,7 +154,7 @@ Partial Public Class ctlJobCostingReport
         Next
         Return s
     End Function
-    Private Sub ctlOperatorPortfolioExpiring_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub ctlJobCostingReport_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         BindCustomer()
         defaultValues()
     End Sub
