@@ -149,7 +149,7 @@ Public Class ctlMonthlyAssetUtilisation
         Return ids
     End Function
 
-    Private Sub ctlOperatorPortfolioExpiring_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub ctlMonthlyAssetUtilisation_Load(sender As Object, e As EventArgs) Handles Me.Load
         LoadMonths()
         BindSuppliers()
         BindMachine()
