@@ -130,7 +130,7 @@ Public Class ctlMonthlyCartage : Inherits Library.BaseUserControl
 #End Region
 
 
-    Private Sub ctlAccumulatedSupplierHours_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub ctlMonthlyCartage_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ReportUtils.populateSupplierCombox(cboSupplier)
         LoadMonths()
 
