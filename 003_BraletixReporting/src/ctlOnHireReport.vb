@@ -141,7 +141,7 @@ Public Class ctlOnHireReport
         End Try
     End Sub
 
-    Private Sub ctlSiteReport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ctlOnHireReport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.LoadMonths()
         Me.LoadCustomer()
 
