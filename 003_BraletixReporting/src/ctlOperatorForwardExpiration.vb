@@ -92,7 +92,7 @@ Public Class ctlOperatorForwardExpiration
 #End Region
 
 #Region "Control Events"
-    Private Sub ctlOperatorPortfolioExpiring_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub ctlOperatorForwardExpiration_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' This replaces the designer's initial value of 1990 with 30.
         spDays.Value = 30
     End Sub
