@@ -92,7 +92,7 @@ Public Class ctlOperatorSkillsMatrixFull
         End If
     End Sub
 
-    Private Sub ctlOperatorSkillsMatrix_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub ctlOperatorSkillsMatrixFull_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ReportUtils.populateSupplierCombox(Me.cboSupplier)
         Me.cboSupplier.EditValue = Nothing
         ' The combo is disabled here directly because SelectedIndexChanged does not fire when the
