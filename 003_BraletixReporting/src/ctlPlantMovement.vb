@@ -122,7 +122,7 @@ Public Class ctlPlantMovement
     End Sub
 
 
-    Private Sub ctlSiteReport_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub ctlPlantMovement_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         LoadMonths()
         BindSupplier()
     End Sub
