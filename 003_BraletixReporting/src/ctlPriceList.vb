@@ -176,7 +176,7 @@ Public Class ctlPriceList
     End Sub
 
 
-    Private Sub ctlAccumulatedSupplierHours_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ctlPriceList_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LoadParentPriceLists()
     End Sub
 
