@@ -187,7 +187,7 @@ Public Class ctlSupplierPortfolioExpiring
     End Sub
 
 
-    Private Sub ctlOperatorPortfolioExpiring_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ctlSupplierPortfolioExpiring_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.LoadSupplierType()
         Me.LoadMonths()
 
