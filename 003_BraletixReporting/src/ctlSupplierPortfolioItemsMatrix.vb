@@ -117,7 +117,7 @@ Public Class ctlSupplierPortfolioItemsMatrix
 #End Region
 
 
-    Private Sub ctlSupplierByDateRangeReport_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub ctlSupplierPortfolioItemsMatrix_Load(sender As Object, e As EventArgs) Handles Me.Load
         LoadSupplierType()
 
     End Sub
