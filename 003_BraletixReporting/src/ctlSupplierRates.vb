@@ -79,7 +79,7 @@ Public Class ctlSupplierRates
         End Try
     End Sub
 
-    Private Sub ctlSupplierFleet_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub ctlSupplierRates_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         ReportUtils.populateSupplierCombox(Me.cboSupplier)
     End Sub
 
