@@ -105,7 +105,7 @@ Public Class ctlSupplierReconciliation
         End Try
     End Sub
 
-    Private Sub ctlAccumulatedSupplierHours_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub ctlSupplierReconciliation_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ReportUtils.PopulateMonthCbombox(comboMonth)
         ReportUtils.populateSupplierCombox(cboSupplier)
         ' Index 0 is taken as January, so March selects index 2.
