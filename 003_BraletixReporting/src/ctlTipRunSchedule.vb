@@ -149,7 +149,7 @@ Public Class ctlTipRunSchedule
 
 #Region "Control Events"
 
-    Private Sub ctlSupplierAvailabilityByRangeDate_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ctlTipRunSchedule_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Defaults to today through tomorrow so the first run passes the date order check.
         dateFrom.DateTime = Now()
         dateTo.DateTime = Now().AddDays(1)
