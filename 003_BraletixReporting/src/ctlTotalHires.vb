@@ -75,7 +75,7 @@ Public Class ctlTotalHires
         End Try
     End Sub
 
-    Private Sub ctlAccumulatedSupplierHours_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub ctlTotalHires_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         ReportUtils.PopulateMonthCbombox(comboMonth)
         ' The index is the month minus one, so the items must be in calendar order from January;
         ' March selects index 2.
