@@ -143,7 +143,7 @@ Public Class ctlTrainingComplianceRegister
 
 #Region "Event Handlers"
 
-   Private Sub ctlSupplierByDateRangeReport_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+   Private Sub ctlTrainingComplianceRegister_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
       LoadSupplierType()
    End Sub
 
