@@ -111,7 +111,7 @@ Partial Public Class ctlYDTurnoverByCustomers
 
     End Sub
 
-    Private Sub ctlYDTurnoverByMachineTypes_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ctlYDTurnoverByCustomers_d_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.defaultValues()
 
     End Sub
