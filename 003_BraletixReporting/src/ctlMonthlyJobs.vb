@@ -133,11 +133,11 @@ Public Class ctlMonthlyJobs
     LoadMonths()
   End Sub
 
-  Private Sub btnLoadReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRun.Click
+  Private Sub cmdRun_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRun.Click
     Me.GetData()
   End Sub
 
-  Private Sub SimpleButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdReset.Click
+  Private Sub cmdReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdReset.Click
     Me.comboMonth.SelectedIndex = CInt(Now.Month - 1)
     Me.spinYear.Text = Now.Year.ToString
   End Sub
