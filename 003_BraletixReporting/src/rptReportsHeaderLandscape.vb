@@ -1,7 +1,7 @@
 Public Class rptReportsHeaderLandscape
     Private m_info As Braletix.Library.DAL.SystemSetting
 
-    Private Sub rptReportsHeader_BeforePrint(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.BeforePrint
+    Private Sub rptReportsHeaderLandscape_BeforePrint(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.BeforePrint
         Try
             m_info = Braletix.Library.DAL.SystemSettingsExtended.SelectTopSystemSetting()
             ' If the settings are missing or the lookup throws, the cells keep their designer text
