@@ -125,7 +125,7 @@ Public Class ctlMonthlyJobs
     ReportUtils.PopulateMonthCbombox(Me.comboMonth)
     ' The index is the month minus one, so the month list must hold the months in calendar order
     ' from index 0.
-    Me.comboMonth.SelectedIndex = CInt(Now.Month - 1)
+    Me.comboMonth.SelectedIndex = Now.Month - 1
     Me.spinYear.Text = Now.Year.ToString
   End Sub
 
@@ -138,7 +138,7 @@ Public Class ctlMonthlyJobs
   End Sub
 
   Private Sub cmdReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdReset.Click
-    Me.comboMonth.SelectedIndex = CInt(Now.Month - 1)
+    Me.comboMonth.SelectedIndex = Now.Month - 1
     Me.spinYear.Text = Now.Year.ToString
   End Sub
 
