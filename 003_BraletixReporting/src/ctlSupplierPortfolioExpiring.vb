@@ -131,7 +131,7 @@ Public Class ctlSupplierPortfolioExpiring
                 If (Not (item.CheckState = CheckState.Unchecked) AndAlso Not (item.Value Is Nothing)) Then
                     ' The ids are joined with commas and no spaces, so checking types 1, 4 and 7
                     ' sends "1,4,7" to the data call.
-                    sIds = sIds & IIf(sIds.Length > 0, ",", "") & CType(item.Value, Object).ToString()
+                    sIds = sIds & IIf(sIds.Length > 0, ",", "") & item.Value.ToString()
                     sNames = sNames & IIf(sNames.Length > 0, ",", "") & item.Description
                     iItems += 1
                 End If
