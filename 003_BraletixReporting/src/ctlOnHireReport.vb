@@ -106,7 +106,7 @@ Public Class ctlOnHireReport
     Private Sub LoadCustomer()
         Try
             Dim dt As DataTable = Braletix.Library.DAL.TruckQuote.GetCustomerList(0)
-            CType(cboCustomer.Properties, RepositoryItemLookUpEdit).DataSource = dt
+            cboCustomer.Properties.DataSource = dt
             cboCustomer.Properties.Columns("Name").Caption = "Customer"
         Catch ex As Exception
             Braletix.Library.Errors.LogError.Write(ex)
