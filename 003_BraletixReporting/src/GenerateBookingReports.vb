@@ -181,10 +181,8 @@ Public Class GenerateBookingReports
 
     End Function
     Private Function GetBookingMachineAttachmentsFieldValue(bookingID As Integer) As String
-        Dim strBookingMachineAttachments As String = String.Empty
         Try
-            strBookingMachineAttachments = GetAttachmentString(bookingID)
-            Return strBookingMachineAttachments
+            Return GetAttachmentString(bookingID)
         Catch ex As Exception
             LogError.Write(ex.Message & vbNewLine & ex.StackTrace)
             Return String.Empty
