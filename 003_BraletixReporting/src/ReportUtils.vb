@@ -23,17 +23,17 @@ Public Class ReportUtils
             diag.Filter = "Excel|*.xlsx"
             diag.DefaultExt = "xlsx"
             If diag.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                Dim tmp = diag.FileName
+                Dim fileName = diag.FileName
                 ' Passing Nothing uses the default xlsx export options.
-                report.ExportToXlsx(tmp, Nothing)
+                report.ExportToXlsx(fileName, Nothing)
                 ' The offer to open the file is made only when the export actually produced
                 ' it.
-                If File.Exists(tmp) Then
+                If File.Exists(fileName) Then
                     If XtraMessageBox.Show("Would you like to open this file?", "Open File", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                         Try
                             ' Opens the file with its associated application; failures are
                             ' ignored so a missing viewer raises no error.
-                            System.Diagnostics.Process.Start(tmp)
+                            System.Diagnostics.Process.Start(fileName)
                         Catch ex As Exception
                         End Try
                     End If
@@ -57,7 +57,7 @@ Public Class ReportUtils
             diag.Filter = "Excel|*.xlsx"
             diag.DefaultExt = "xlsx"
             If diag.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                Dim tmp = diag.FileName
+                Dim fileName = diag.FileName
                 Using grid As New DevExpress.XtraGrid.GridControl
                     Dim view As New DevExpress.XtraGrid.Views.Grid.GridView
                     grid.MainView = view
@@ -72,12 +72,12 @@ Public Class ReportUtils
                     view.PopulateColumns()
                     ' Forces the grid to load its data before the export runs.
                     grid.ForceInitialize()
-                    grid.ExportToXlsx(tmp)
+                    grid.ExportToXlsx(fileName)
                 End Using
-                If File.Exists(tmp) Then
+                If File.Exists(fileName) Then
                     If XtraMessageBox.Show("Would you like to open this file?", "Open File", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                         Try
-                            System.Diagnostics.Process.Start(tmp)
+                            System.Diagnostics.Process.Start(fileName)
                         Catch ex As Exception
                         End Try
                     End If
