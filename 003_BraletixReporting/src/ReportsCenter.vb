@@ -28,14 +28,14 @@ Public Class ReportsCenter
 
     Private Sub RunReport()
         Try
-            Dim mymr As DataRow = vwReport.GetDataRow(vwReport.FocusedRowHandle)
+            Dim reportRow As DataRow = vwReport.GetDataRow(vwReport.FocusedRowHandle)
             ' Group rows have negative handles and return no DataRow, so focusing a group header
             ' or an emptied list clears the preview instead of loading one.
-            If mymr Is Nothing OrElse vwReport.FocusedRowHandle < 0 Then
+            If reportRow Is Nothing OrElse vwReport.FocusedRowHandle < 0 Then
                 ctrPreview1.resetMe()
                 Exit Sub
             End If
-            ctrPreview1.showreport(mymr("reportid").ToString())
+            ctrPreview1.showreport(reportRow("reportid").ToString())
         Catch ex As Exception
             closeWF()
             Library.Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace)
