@@ -45,19 +45,19 @@ Public Class ctlSupplierRates
     Private Sub GenerateReport()
         Dim rep As ReportsCenter = Me.getParent
         Try
-            Dim supfID As Integer = 0
+            Dim supplierID As Integer = 0
             If cboSupplier.EditValue IsNot Nothing Then
-                ' TryParse leaves supfID at 0 when the value is blank or not a number, so an empty
+                ' TryParse leaves supplierID at 0 when the value is blank or not a number, so an empty
                 ' or reset selection reports all suppliers.
-                Integer.TryParse(cboSupplier.EditValue.ToString, supfID)
+                Integer.TryParse(cboSupplier.EditValue.ToString, supplierID)
             End If
 
 
             If rep IsNot Nothing Then rep.showWF()
 
-            If supfID > 0 Then
+            If supplierID > 0 Then
                 mReport.setSupplierName(String.Format("Supplier: {0}", cboSupplier.Text))
-                mData = DAL.SupplierExtended.SelectRates_BySupplierID(supfID)
+                mData = DAL.SupplierExtended.SelectRates_BySupplierID(supplierID)
                 mReport.DataSource = mData
                 If rep IsNot Nothing Then rep.ShowReport(mReport)
             Else
