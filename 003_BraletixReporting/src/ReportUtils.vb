@@ -90,7 +90,7 @@ Public Class ReportUtils
     End Sub
 
     'used for populating the month combox
-    Public Shared Sub PopulateMonthCbombox(cbo As ComboBoxEdit)
+    Public Shared Sub PopulateMonthCombobox(cbo As ComboBoxEdit)
         Dim months = {"01 - January", "02 - February", "03 - March", "04 - April", "05 - May", "06 - June", "07 - July", "08 - August", "09 - September", "10 - October", "11 - November", "12 - December"}
         cbo.Properties.Items.AddRange(months)
         ' Twelve rows, so every month shows without scrolling.

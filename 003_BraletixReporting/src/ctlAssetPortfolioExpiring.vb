@@ -128,8 +128,8 @@ Public Class ctlAssetPortfolioExpiring
     End Sub
 
     Private Sub LoadMonths()
-        Call ReportUtils.PopulateMonthCbombox(Me.comboMonth)
-        Call ReportUtils.PopulateMonthCbombox(Me.cboToMonth)
+        Call ReportUtils.PopulateMonthCombobox(Me.comboMonth)
+        Call ReportUtils.PopulateMonthCombobox(Me.cboToMonth)
 
         ' Index 0 must be January, so the combo items must run January to December.
         Me.comboMonth.SelectedIndex = DateTime.Now.Month - 1

@@ -112,8 +112,8 @@ Public Class ctlCustomerPortfolioExpiring
         End Try
     End Sub
     Private Sub LoadMonths()
-        ReportUtils.PopulateMonthCbombox(comboMonth)
-        ReportUtils.PopulateMonthCbombox(cboToMonth)
+        ReportUtils.PopulateMonthCombobox(comboMonth)
+        ReportUtils.PopulateMonthCombobox(cboToMonth)
         ' The index is the current month minus one, which relies on the list running January to
         ' December from index 0; in June this selects index 5.
         comboMonth.SelectedIndex = Date.Now.Month - 1

@@ -110,7 +110,7 @@ Public Class ctlExpenditure : Inherits BaseUserControl : Implements IReport
     Private Sub ctlExpenditure_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         'Populating the cboMonth
-        ReportUtils.PopulateMonthCbombox(Me.comboMonth)
+        ReportUtils.PopulateMonthCombobox(Me.comboMonth)
 
         ' Month is 1-based and SelectedIndex is 0-based, so March selects index 2; the list must
         ' hold the months in calendar order.

@@ -150,7 +150,7 @@ Public Class ctlExpiringRentals
     End Sub
     Private Sub LoadMonths()
 
-        ReportUtils.PopulateMonthCbombox(cboMonth)
+        ReportUtils.PopulateMonthCombobox(cboMonth)
         ' The index is the month minus one, so the list must run January to December from index 0.
         cboMonth.SelectedIndex = Date.Now.Month - 1
         spYear.Text = Date.Now.Year.ToString

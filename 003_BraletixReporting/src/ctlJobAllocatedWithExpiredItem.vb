@@ -31,7 +31,7 @@ Public Class ctlJobAllocatedWithExpiredItem : Inherits Braletix.Library.BaseUser
     Private Sub LoadMonths()
         ' The combo must be filled before SelectedIndex is set, or the index has no item to
         ' select.
-        ReportUtils.PopulateMonthCbombox(comboMonth)
+        ReportUtils.PopulateMonthCombobox(comboMonth)
         comboMonth.SelectedIndex = Date.Now.Month - 1  ' NOTE: Numbering string position vs. Month starts with 0, BUT Month number starts with 1
         spinYear.Text = Date.Now.Year.ToString
     End Sub

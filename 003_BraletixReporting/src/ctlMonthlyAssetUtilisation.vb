@@ -111,7 +111,7 @@ Public Class ctlMonthlyAssetUtilisation
     End Sub
 
     Private Sub LoadMonths()
-        ReportUtils.PopulateMonthCbombox(cboMonth)
+        ReportUtils.PopulateMonthCombobox(cboMonth)
         ' This assumes the list starts with January at index 0.
         cboMonth.SelectedIndex = Date.Now.Month - 1
         spToYear.Text = Date.Now.Year.ToString

@@ -119,7 +119,7 @@ Public Class ctlMonthlyCartage : Inherits Library.BaseUserControl
     End Sub
 
     Private Sub LoadMonths()
-        ReportUtils.PopulateMonthCbombox(comboMonth)
+        ReportUtils.PopulateMonthCombobox(comboMonth)
 
         ' This assumes the month items run in calendar order with January at index 0.
         comboMonth.SelectedIndex = Date.Now.Month - 1

@@ -122,7 +122,7 @@ Public Class ctlMonthlyJobs
   End Sub
 
   Private Sub LoadMonths()
-    ReportUtils.PopulateMonthCbombox(Me.comboMonth)
+    ReportUtils.PopulateMonthCombobox(Me.comboMonth)
     ' The index is the month minus one, so the month list must hold the months in calendar order
     ' from index 0.
     Me.comboMonth.SelectedIndex = Now.Month - 1

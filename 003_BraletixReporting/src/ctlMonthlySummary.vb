@@ -41,7 +41,7 @@ Public Class ctlMonthlySummary
         End Get
     End Property
     Private Sub LoadMonths()
-        ReportUtils.PopulateMonthCbombox(Me.comboMonth)
+        ReportUtils.PopulateMonthCombobox(Me.comboMonth)
         ' Month - 1 assumes the list holds the months in calendar order from January, so index 2
         ' means March.
         Me.comboMonth.SelectedIndex = DateTime.Now.Month - 1

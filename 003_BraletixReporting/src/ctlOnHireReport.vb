@@ -92,7 +92,7 @@ Public Class ctlOnHireReport
         End Try
     End Sub
     Private Sub LoadMonths()
-        ReportUtils.PopulateMonthCbombox(Me.cboMonth)
+        ReportUtils.PopulateMonthCombobox(Me.cboMonth)
         ' Assumes the list holds the months in order with January at index 0.
         cboMonth.SelectedIndex = Date.Now.Month - 1
         spYear.Text = Date.Now.Year.ToString()

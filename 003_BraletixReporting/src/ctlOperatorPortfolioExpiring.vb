@@ -154,8 +154,8 @@ Public Class ctlOperatorPortfolioExpiring
     End Sub
 
     Private Sub LoadMonths()
-        ReportUtils.PopulateMonthCbombox(comboMonth)
-        ReportUtils.PopulateMonthCbombox(cboToMonth)
+        ReportUtils.PopulateMonthCombobox(comboMonth)
+        ReportUtils.PopulateMonthCombobox(cboToMonth)
 
         ' Month index is zero-based, so March (month 3) selects index 2.
         comboMonth.SelectedIndex = Date.Now.Month - 1

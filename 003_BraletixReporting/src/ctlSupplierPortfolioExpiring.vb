@@ -175,8 +175,8 @@ Public Class ctlSupplierPortfolioExpiring
         End Try
     End Sub
     Private Sub LoadMonths()
-        ReportUtils.PopulateMonthCbombox(Me.comboMonth)
-        ReportUtils.PopulateMonthCbombox(Me.cboToMonth)
+        ReportUtils.PopulateMonthCombobox(Me.comboMonth)
+        ReportUtils.PopulateMonthCombobox(Me.cboToMonth)
         ' Month - 1 assumes the list holds twelve months in calendar order starting with January,
         ' so July selects index 6.
         Me.comboMonth.SelectedIndex = DateTime.Now.Month - 1

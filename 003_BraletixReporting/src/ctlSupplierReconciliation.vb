@@ -106,7 +106,7 @@ Public Class ctlSupplierReconciliation
     End Sub
 
     Private Sub ctlSupplierReconciliation_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        ReportUtils.PopulateMonthCbombox(comboMonth)
+        ReportUtils.PopulateMonthCombobox(comboMonth)
         ReportUtils.populateSupplierCombox(cboSupplier)
         ' Index 0 is taken as January, so March selects index 2.
         comboMonth.SelectedIndex = Date.Now.Month - 1

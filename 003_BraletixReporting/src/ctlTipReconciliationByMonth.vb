@@ -102,7 +102,7 @@ Public Class ctlTipReconciliationByMonth
     End Sub
 
     Private Sub LoadMonths()
-        ReportUtils.PopulateMonthCbombox(comboMonth)
+        ReportUtils.PopulateMonthCombobox(comboMonth)
 
         ' This assumes twelve entries listed January first, so in March the index is 3 - 1 = 2.
         comboMonth.SelectedIndex = Date.Now.Month - 1

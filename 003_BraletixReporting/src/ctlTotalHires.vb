@@ -76,7 +76,7 @@ Public Class ctlTotalHires
     End Sub
 
     Private Sub ctlTotalHires_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
-        ReportUtils.PopulateMonthCbombox(comboMonth)
+        ReportUtils.PopulateMonthCombobox(comboMonth)
         ' The index is the month minus one, so the items must be in calendar order from January;
         ' March selects index 2.
         comboMonth.SelectedIndex = Date.Now.Month - 1

@@ -143,7 +143,7 @@ Public Class ctlWorkOrderByMonth
   End Sub
 
   Private Sub LoadMonths()
-    ReportUtils.PopulateMonthCbombox(Me.comboMonth)
+    ReportUtils.PopulateMonthCombobox(Me.comboMonth)
     ' Index is month - 1, so the list must hold the months in order, with January at index 0.
     Me.comboMonth.SelectedIndex = Now.Month - 1
     Me.spinYear.Text = Now.Year.ToString()
