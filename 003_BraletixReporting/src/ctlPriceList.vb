@@ -22,7 +22,7 @@ Public Class ctlPriceList
     ''' Combo item pairing a list ID with its name. ToString supplies the text the combo displays.
     ''' </summary>
     Private Class PriceItem
-        Private _priceListID As Integer = -1
+        Private _priceListID As Integer = _defaultPriceListID
         Private _listName As String = String.Empty
 
         Public Sub New(ByVal priceListID As Integer, ByVal listName As String)
