@@ -136,7 +136,7 @@ Public Class ctlPriceList
     End Sub
 
     Private Sub GenerateReport()
-        Dim i As ReportsCenter = getParent()
+        Dim parentCenter As ReportsCenter = getParent()
         Try
             Dim selectedItem As PriceItem = TryCast(cmbPriceList.SelectedItem, PriceItem)
 
@@ -156,7 +156,7 @@ Public Class ctlPriceList
 
             ' The wait form opened here is closed in Finally on every path, including validation
             ' failure.
-            If Not i Is Nothing Then i.showWF()
+            If Not parentCenter Is Nothing Then parentCenter.showWF()
 
 
             mData = BookingExtended.rptPriceList(selectedItem.PriceListID)
@@ -166,12 +166,12 @@ Public Class ctlPriceList
             mReport.DataSource = mData
             mReport.DataMember = mData.TableName
 
-            If Not i Is Nothing Then i.ShowReport(mReport)
+            If Not parentCenter Is Nothing Then parentCenter.ShowReport(mReport)
         Catch ex As Exception
-            If Not i Is Nothing Then i.closeWF()
+            If Not parentCenter Is Nothing Then parentCenter.closeWF()
             Throw ex
         Finally
-            If Not i Is Nothing Then i.closeWF()
+            If Not parentCenter Is Nothing Then parentCenter.closeWF()
         End Try
     End Sub
 
