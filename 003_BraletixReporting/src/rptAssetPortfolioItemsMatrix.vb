@@ -82,14 +82,14 @@ Public Class rptAssetPortfolioItemsMatrix
                     .Dpi = 254
                     .Font = wFont
 
-                    CType(cell, DevExpress.XtraReports.UI.XRLabel).Multiline = True
+                    cell.Multiline = True
                     .StylePriority.UseBorders = False
                     .StylePriority.UseFont = False
                     .StylePriority.UseTextAlignment = False
 
                     .TextAlignment = DevExpress.XtraPrinting.TextAlignment.MiddleCenter
                     ' Type names are printed vertically to fit the narrow columns.
-                    CType(cell, DevExpress.XtraReports.UI.XRLabel).Angle = 90
+                    cell.Angle = 90
                     .WidthF = CellSize
                     .Padding = New DevExpress.XtraPrinting.PaddingInfo(2, 2, 2, 2)
                 End With
@@ -103,7 +103,7 @@ Public Class rptAssetPortfolioItemsMatrix
 
                     .Dpi = 254
                     .Font = wFont
-                    CType(cellDt, DevExpress.XtraReports.UI.XRLabel).Multiline = False
+                    cellDt.Multiline = False
                     .StylePriority.UseBorders = False
                     .StylePriority.UseFont = False
                     .StylePriority.UseTextAlignment = False
