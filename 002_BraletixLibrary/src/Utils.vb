@@ -298,8 +298,7 @@ Public Class Utils
             Dim imageBytes As Byte() = ms.ToArray()
 
             ' Convert byte[] to Base64 String
-            Dim base64String As String = Convert.ToBase64String(imageBytes)
-            Return base64String
+            Return Convert.ToBase64String(imageBytes)
         End Using
     End Function
 
