@@ -226,8 +226,7 @@ Public Class MicsoftSSO
             request.AddParameter("redirect_uri", Me.RedirectUrl)
             request.AddParameter("grant_type", "authorization_code")
             Dim response As IRestResponse = restClient.Execute(request)
-        Dim tokenObj As Token = JsonConvert.DeserializeObject(Of Token)(response.Content)
-        Return tokenObj
+        Return JsonConvert.DeserializeObject(Of Token)(response.Content)
     End Function
 
 End Class
