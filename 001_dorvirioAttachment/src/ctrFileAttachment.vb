@@ -528,7 +528,7 @@ Public Class ctrFileAttachment
 
     End Sub
 
-    Private Sub ShowPrevieww()
+    Private Sub RefreshPreview()
         Try
 
             ' Called on every focus, row-count, filter and data-source change, so nothing is
@@ -724,11 +724,11 @@ Public Class ctrFileAttachment
 
     Private Sub chkShowPreview_CheckedChanged(sender As Object, e As EventArgs) Handles chkShowPreview.CheckedChanged
         ' Splitter and preview are shown together. The preview is filled at once because
-        ' ShowPrevieww skips its work while hidden.
+        ' RefreshPreview skips its work while hidden.
         SplitterControl1.Visible = chkShowPreview.Checked
         pePreview.Visible = chkShowPreview.Checked
         If pePreview.Visible Then
-            ShowPrevieww()
+            RefreshPreview()
         End If
     End Sub
 
@@ -1072,19 +1072,19 @@ Public Class ctrFileAttachment
     End Sub
 
     Private Sub gvAttachments_DataSourceChanged(sender As Object, e As EventArgs) Handles vwAttachments.DataSourceChanged
-        ShowPrevieww()
+        RefreshPreview()
     End Sub
 
     Private Sub vwAttachments_RowCountChanged(sender As Object, e As EventArgs) Handles vwAttachments.RowCountChanged
-        ShowPrevieww()
+        RefreshPreview()
     End Sub
 
     Private Sub gvAttachments_FocusedRowChanged(sender As Object, e As DevExpress.XtraGrid.Views.Base.FocusedRowChangedEventArgs) Handles vwAttachments.FocusedRowChanged
-        ShowPrevieww()
+        RefreshPreview()
     End Sub
 
     Private Sub gvAttachments_ColumnFilterChanged(sender As Object, e As EventArgs) Handles vwAttachments.ColumnFilterChanged
-        ShowPrevieww()
+        RefreshPreview()
     End Sub
 
     Private Sub gvAttachments_DoubleClick(sender As Object, e As EventArgs) Handles vwAttachments.DoubleClick

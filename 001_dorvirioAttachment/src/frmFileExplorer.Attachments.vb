@@ -157,7 +157,7 @@ Partial Public Class frmFileExplorer
 
         If mDetails IsNot Nothing Then
 
-            ' ViewAttachment and ShowPrevieww read FullSourceFile for rows whose FileAttachmentId
+            ' ViewAttachment and RefreshPreview read FullSourceFile for rows whose FileAttachmentId
             ' is not positive; the column is added when the search result lacks it, so those reads
             ' do not throw.
             If mDetails.Columns.Contains("FullSourceFile") = False Then
@@ -424,7 +424,7 @@ Partial Public Class frmFileExplorer
 
     Private Sub PictureEdit1_MouseWheel(sender As Object, e As MouseEventArgs) Handles pePreview.MouseWheel
     End Sub
-    Private Sub ShowPrevieww()
+    Private Sub RefreshPreview()
         Try
             ' Returns at once when the preview is off, so no download happens for a hidden panel.
             If chkShowPreview.Checked = False Then Return
@@ -498,7 +498,7 @@ Partial Public Class frmFileExplorer
         End If
 
         ' The preview is loaded only when the panel is being shown.
-        If chkShowPreview.Checked Then ShowPrevieww()
+        If chkShowPreview.Checked Then RefreshPreview()
     End Sub
     Private Sub cmdArchive_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles cmdArchive.ItemClick
         Try

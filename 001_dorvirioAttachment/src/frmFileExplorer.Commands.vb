@@ -36,19 +36,19 @@ Partial Public Class frmFileExplorer
     ''' matches the focused row.
     ''' </summary>
     Private Sub gvAttachments_DataSourceChanged(sender As Object, e As EventArgs) Handles vwAttachments.DataSourceChanged
-        ShowPrevieww()
+        RefreshPreview()
     End Sub
 
     Private Sub vwAttachments_RowCountChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles vwAttachments.RowCountChanged
-        ShowPrevieww()
+        RefreshPreview()
     End Sub
 
     Private Sub gvAttachments_FocusedRowChanged(sender As Object, e As DevExpress.XtraGrid.Views.Base.FocusedRowChangedEventArgs) Handles vwAttachments.FocusedRowChanged
-        ShowPrevieww()
+        RefreshPreview()
     End Sub
 
     Private Sub gvAttachments_ColumnFilterChanged(ByVal sender As Object, ByVal e As EventArgs) Handles vwAttachments.ColumnFilterChanged
-        ShowPrevieww()
+        RefreshPreview()
     End Sub
 
     Private Sub gvAttachments_DoubleClick(sender As Object, e As EventArgs) Handles vwAttachments.DoubleClick
