@@ -30,25 +30,25 @@ Public Class Security
         If userId <= 0 Then
             userId = GlobalApp.UsUserID
         End If
-        Dim frech As Boolean = False
+        Dim mustRefresh As Boolean = False
         ' Setting _AllUserPermission to Nothing from outside forces the next check to reload from
         ' the database.
         If Not mLastRefreshPermission.HasValue OrElse _AllUserPermission Is Nothing Then
-            frech = True
+            mustRefresh = True
         End If
 
         ' Cached permissions are reloaded once DateDiff reports four or more hours since the last
         ' load, so a change to group rights can take up to that long to show for a user who keeps
         ' the cache.
-        If (Not frech) AndAlso mLastRefreshPermission.HasValue AndAlso DateDiff(DateInterval.Hour, mLastRefreshPermission.Value, DateTime.Now) >= 4 Then
-            frech = True
+        If (Not mustRefresh) AndAlso mLastRefreshPermission.HasValue AndAlso DateDiff(DateInterval.Hour, mLastRefreshPermission.Value, DateTime.Now) >= 4 Then
+            mustRefresh = True
         End If
         ' Only one user's permissions are cached at a time. Checking a different user replaces the
         ' cache, so calls that alternate between users query the database on every check.
         If mLastCheckedPermissionUserId <> userId Then
-            frech = True
+            mustRefresh = True
         End If
-        If frech Then
+        If mustRefresh Then
             _AllUserPermission = allPermissions(userId, "all_user_permissions")
             mLastCheckedPermissionUserId = userId
             mLastRefreshPermission = DateTime.Now
