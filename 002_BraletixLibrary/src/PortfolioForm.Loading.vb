@@ -184,19 +184,19 @@ Partial Public Class PortfolioForm
         ' If the type id is not found, the type combo is left as it was.
         Dim dpt As DAL.PortfolioType = DAL.PortfolioType.SelectPortfolioType(CInt(dr.Item("PortfolioTypeID")))
         If dpt Is Nothing = False Then
-          Dim slctct As Boolean = False
+          Dim selected As Boolean = False
           ' Every item in the type list must be a PortofolioItem, or this loop throws
           ' InvalidCastException.
-          For Each prtfty As PortofolioItem In cboPortfolioType.Properties.Items
-            If prtfty.PortfolioTypeID = dpt.PortfolioTypeID Then
-              cboPortfolioType.SelectedItem = prtfty
-              slctct = True
+          For Each typeItem As PortofolioItem In cboPortfolioType.Properties.Items
+            If typeItem.PortfolioTypeID = dpt.PortfolioTypeID Then
+              cboPortfolioType.SelectedItem = typeItem
+              selected = True
               Exit For
             End If
           Next
           ' A type the user cannot normally pick is added to the list, so an existing record still
           ' shows its own type.
-          If slctct = False Then
+          If selected = False Then
             'not in list add it here
             Dim pt As New PortfolioForm.PortofolioItem(dpt.PortfolioTypeID, dpt.TypeName, dpt.ShowBroker)
             cboPortfolioType.Properties.Items.Add(pt)
@@ -314,15 +314,15 @@ Partial Public Class PortfolioForm
 
           Dim dpt As DAL.PortfolioType = DAL.PortfolioType.SelectPortfolioType(po.PortfolioTypeID)
           If dpt Is Nothing = False Then
-            Dim slctct As Boolean = False
-            For Each prtfty As PortofolioItem In cboPortfolioType.Properties.Items
-              If prtfty.PortfolioTypeID = dpt.PortfolioTypeID Then
-                cboPortfolioType.SelectedItem = prtfty
-                slctct = True
+            Dim selected As Boolean = False
+            For Each typeItem As PortofolioItem In cboPortfolioType.Properties.Items
+              If typeItem.PortfolioTypeID = dpt.PortfolioTypeID Then
+                cboPortfolioType.SelectedItem = typeItem
+                selected = True
                 Exit For
               End If
             Next
-            If slctct = False Then
+            If selected = False Then
               'not in list add it here
               Dim pt As New PortfolioForm.PortofolioItem(dpt.PortfolioTypeID, dpt.TypeName, dpt.ShowBroker)
               cboPortfolioType.Properties.Items.Add(pt)
