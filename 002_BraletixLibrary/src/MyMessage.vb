@@ -222,13 +222,13 @@ Public Class MyMessage
         End Set
     End Property
 
-    Private m_type1 As SMSUtils.MessageTypeExt
+    Private m_typeExt As SMSUtils.MessageTypeExt
     Public Property MsgTypeExt As SMSUtils.MessageTypeExt
         Get
-            Return m_type1
+            Return m_typeExt
         End Get
         Set(value As SMSUtils.MessageTypeExt)
-            m_type1 = value
+            m_typeExt = value
         End Set
     End Property
 
