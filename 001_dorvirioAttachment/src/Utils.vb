@@ -108,8 +108,8 @@ Public Class Utils
 
     ''' <summary>
     ''' Divides by 1024 while the quotient is still above 1024, and counts each extra division in
-    ''' step1. For example, 5,242,880 bytes gives 5120 (step1 = 1) and then 5, so tempSize = 5 and
-    ''' step1 = 1. step1 = 0 means tempSize is in KB, 1 in MB, and so on, so FileSizeType's numeric
+    ''' sizeUnit. For example, 5,242,880 bytes gives 5120 (sizeUnit = 1) and then 5, so tempSize = 5 and
+    ''' sizeUnit = 1. sizeUnit = 0 means tempSize is in KB, 1 in MB, and so on, so FileSizeType's numeric
     ''' values must follow that same order.
     ''' </summary>
     Private Shared Function CompareContentSize(attachmentFileSize As Byte(), compareSize As Decimal, sizeType As DAL.FileSizeType) As FileSizeCompareResponse
@@ -122,7 +122,7 @@ Public Class Utils
             Dim fileSize As Decimal = length
             Dim tempSize As Decimal = 0
             Dim flag As Boolean = True
-            Dim step1 As Integer = 0
+            Dim sizeUnit As Integer = 0
 
             Do While flag
                 tempSize = fileSize / 1024
@@ -131,12 +131,12 @@ Public Class Utils
                 If tempSize > 1024 Then
                     flag = True
                     fileSize = tempSize
-                    step1 += 1
+                    sizeUnit += 1
                 Else
                     flag = False
                 End If
             Loop
-            If step1 = sizeType Then
+            If sizeUnit = sizeType Then
                 ' Rounding to two decimals is only used for the equality test. The Larger/Smaller
                 ' test compares the unrounded value.
                 If Math.Round(tempSize, 2) = compareSize Then
@@ -146,9 +146,9 @@ Public Class Utils
                 End If
             Else
                 ' When the units differ, the unit alone decides the result. For example, 2048
-                ' bytes (2 KB, step1 = 0) against a 1 MB limit is Smaller, whatever the numbers
+                ' bytes (2 KB, sizeUnit = 0) against a 1 MB limit is Smaller, whatever the numbers
                 ' are.
-                Return IIf(step1 > sizeType, FileSizeCompareResponse.Larger, FileSizeCompareResponse.Smaller)
+                Return IIf(sizeUnit > sizeType, FileSizeCompareResponse.Larger, FileSizeCompareResponse.Smaller)
             End If
         Catch ex As Exception
             Return FileSizeCompareResponse.Unknown
