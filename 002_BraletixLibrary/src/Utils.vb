@@ -336,16 +336,16 @@ Public Class Utils
 
             Dim fileByteLength As Decimal = New Decimal(attachmentFileSize.LongLength)
             Dim fileConvertedSize As Decimal = New Decimal(0)
-            Dim loop1 As Boolean = True
+            Dim keepDividing As Boolean = True
             Dim iterator As Integer = 0
-            While (loop1)
+            While (keepDividing)
                 fileConvertedSize = (fileByteLength / 1024)
                 If fileConvertedSize > 1024 Then
-                    loop1 = True
+                    keepDividing = True
                     fileByteLength = fileConvertedSize
                     iterator += 1
                 Else
-                    loop1 = False
+                    keepDividing = False
                 End If
             End While
 
