@@ -610,7 +610,7 @@ Public Class ctrFileAttachment
 
         Try
             ' Cleared on every press, so a drag can only start from the row hit by this press.
-            m_HitAssetDrag = Nothing
+            m_HitAttachmentDrag = Nothing
             mDragFileName = ""
             ' Dragging files out only works when attachments sit on the local file system, since
             ' the path built below must be a real file.
@@ -637,8 +637,8 @@ Public Class ctrFileAttachment
                         If File.Exists(sourceFile) Then
                             mDragFileName = sourceFile
 
-                            If imageHelperAsset Is Nothing Then imageHelperAsset = New DragImageHelper(vwAttachments)
-                            m_HitAssetDrag = info
+                            If imageHelper Is Nothing Then imageHelper = New DragImageHelper(vwAttachments)
+                            m_HitAttachmentDrag = info
 
                         End If
                     End If
@@ -650,22 +650,22 @@ Public Class ctrFileAttachment
         End Try
     End Sub
 
-    Private m_HitAssetDrag As GridHitInfo = Nothing
-    Private imageHelperAsset As DragImageHelper
+    Private m_HitAttachmentDrag As GridHitInfo = Nothing
+    Private imageHelper As DragImageHelper
     Private Sub griAttachments_MouseMove(sender As Object, e As MouseEventArgs) Handles griAttachments.MouseMove
 
 
-        If (e.Button = MouseButtons.Left AndAlso Not m_HitAssetDrag Is Nothing) Then
+        If (e.Button = MouseButtons.Left AndAlso Not m_HitAttachmentDrag Is Nothing) Then
             Try
                 Dim dragSize As System.Drawing.Size = System.Windows.Forms.SystemInformation.DragSize
                 ' The drag only starts once the pointer leaves a DragSize box centred on the press
                 ' point. With a 4x4 DragSize and a press at (100, 50), the box covers x 98 to 101
                 ' and y 48 to 51, so a move to (103, 50) starts the drag.
-                Dim dragRect As System.Drawing.Rectangle = New System.Drawing.Rectangle(New System.Drawing.Point((m_HitAssetDrag.HitPoint.X - (dragSize.Width \ 2)), (m_HitAssetDrag.HitPoint.Y - (dragSize.Height \ 2))), dragSize)
+                Dim dragRect As System.Drawing.Rectangle = New System.Drawing.Rectangle(New System.Drawing.Point((m_HitAttachmentDrag.HitPoint.X - (dragSize.Width \ 2)), (m_HitAttachmentDrag.HitPoint.Y - (dragSize.Height \ 2))), dragSize)
                 Dim mainView As GridView = TryCast(TryCast(sender, GridControl).DefaultView, GridView)
                 If Not dragRect.Contains(New Point(e.X, e.Y)) Then
-                    _dragRowCursor = imageHelperAsset.GetDragCursor(m_HitAssetDrag.RowHandle, e.Location)
-                    Dim dr As DataRow = mainView.GetDataRow(m_HitAssetDrag.RowHandle)
+                    _dragRowCursor = imageHelper.GetDragCursor(m_HitAttachmentDrag.RowHandle, e.Location)
+                    Dim dr As DataRow = mainView.GetDataRow(m_HitAttachmentDrag.RowHandle)
 
                     Dim fileAtt As New List(Of String)
 
@@ -686,9 +686,9 @@ Public Class ctrFileAttachment
     End Sub
     Private _dragRowCursor As Cursor
     Private Sub griAttachments_MouseUp(sender As Object, e As MouseEventArgs) Handles griAttachments.MouseUp
-        m_HitAssetDrag = Nothing
+        m_HitAttachmentDrag = Nothing
         ' The helper is dropped on release and rebuilt by the next MouseDown that hits a row.
-        imageHelperAsset = Nothing
+        imageHelper = Nothing
         Cursor.Current = System.Windows.Forms.Cursors.[Default]
 
     End Sub
@@ -697,7 +697,7 @@ Public Class ctrFileAttachment
         ' The custom drag cursor is used only while adding is allowed and a row drag started in
         ' this control.
         If bbiAdd.Enabled Then
-            If (Not m_HitAssetDrag Is Nothing) Then
+            If (Not m_HitAttachmentDrag Is Nothing) Then
                 'USES CUSTOM CURSOR FOR DRAGGING
                 e.UseDefaultCursors = False
                 Cursor.Current = _dragRowCursor
@@ -714,7 +714,7 @@ Public Class ctrFileAttachment
     ''' </summary>
     Private Sub fileDropFinish(ByVal sender As Object, ByVal e As DragEventArgs)
         Cursor.Current = System.Windows.Forms.Cursors.[Default]
-        m_HitAssetDrag = Nothing
+        m_HitAttachmentDrag = Nothing
         RemoveHandler Me.DragDrop, AddressOf Me.fileDropFinish
     End Sub
     Private Sub ctrFileAttachment_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
@@ -954,7 +954,7 @@ Public Class ctrFileAttachment
 
                     End Try
                 Else
-                    m_HitAssetDrag = Nothing
+                    m_HitAttachmentDrag = Nothing
                 End If
             End If
         End If
