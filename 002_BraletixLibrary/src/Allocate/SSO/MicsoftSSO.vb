@@ -181,8 +181,7 @@ Public Class MicsoftSSO
             request.AddParameter("redirect_uri", Me.RedirectUrl)
             request.AddParameter("grant_type", "refresh_token")
             Dim response As IRestResponse = restClient.Execute(request)
-            Dim tokenObj as Token = JsonConvert.DeserializeObject(Of Token)(response.Content)
-            return tokenObj
+            Return JsonConvert.DeserializeObject(Of Token)(response.Content)
         Catch ex As Exception
         End Try
         Return Nothing
