@@ -39,8 +39,7 @@ Public Class Utils
         Dim ansiBytes As Byte() = System.Text.Encoding.Convert(unicodeEncoding, asciiEncoding, uniBytes)
         Dim ansiChars As Char() = New Char(asciiEncoding.GetCharCount(ansiBytes, 0, ansiBytes.Length) - 1) {}
         asciiEncoding.GetChars(ansiBytes, 0, ansiBytes.Length, ansiChars, 0)
-        Dim asciiString As New System.String(ansiChars)
-        Return asciiString
+        Return New System.String(ansiChars)
 
     End Function
 
