@@ -296,7 +296,7 @@ Partial Public Class DocketExtended
 
                         ' Type 2 is a delivery and Type 1 is a pick-up. Rows of any other type add
                         ' nothing.
-                        If _btd.Type = 2 Then 'deliveries
+                        If _btd.Type = BookingPickUpDelivery.TypeEnum.Delivery Then 'deliveries
                             If NoDelivery = False Then
 
                                 ' ID -2 marks the delivery line, so the list only ever holds one
@@ -362,7 +362,7 @@ Partial Public Class DocketExtended
 
                                 End If
                             End If
-                        ElseIf _btd.Type = 1 Then 'pickups
+                        ElseIf _btd.Type = BookingPickUpDelivery.TypeEnum.PickUp Then 'pickups
                             If NoPickup = False Then
                                 ' ID -3 marks the pick-up line, and only one pick-up line is
                                 ' added, in the same way as the delivery line.

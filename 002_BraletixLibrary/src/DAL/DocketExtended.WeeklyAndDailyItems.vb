@@ -155,7 +155,7 @@ Namespace DAL
                             priceListItemTransport = Nothing
                             priceTransport = 0
                             accountTransport = String.Empty
-                            If item.Type = 2 Then
+                            If item.Type = BookingPickUpDelivery.TypeEnum.Delivery Then
                                 ' This is a delivery
                                 If NoDelivery Then 'skip the delivery
                                 Else
@@ -229,7 +229,7 @@ Namespace DAL
                             priceListItemTransport = Nothing
                             priceTransport = 0
                             accountTransport = String.Empty
-                            If item.Type = 1 Then
+                            If item.Type = BookingPickUpDelivery.TypeEnum.PickUp Then
                                 If NoPickup Then 'skip the pickup
                                 Else
                                     ' ID -3 marks the pick-up line. As with delivery, at most one
@@ -429,7 +429,7 @@ Namespace DAL
                             priceListItemTransport = Nothing
                             priceTransport = 0
                             accountTransport = String.Empty
-                            If item.Type = 2 Then
+                            If item.Type = BookingPickUpDelivery.TypeEnum.Delivery Then
                                 ' This is a delivery
                                 If NoDelivery Then 'skip the delivery
                                 Else
@@ -480,7 +480,7 @@ Namespace DAL
                                         listOfDocketItems.Add(newDocketItem)
                                     End If
                                 End If
-                            ElseIf item.Type = 1 Then
+                            ElseIf item.Type = BookingPickUpDelivery.TypeEnum.PickUp Then
                                 ' This is a pickup
                                 If NoPickup Then 'skip the pickup
                                 Else
@@ -556,7 +556,7 @@ Namespace DAL
                                 priceTransport = 0
                                 accountTransport = String.Empty
 
-                                If item.Type = 1 Then
+                                If item.Type = BookingPickUpDelivery.TypeEnum.PickUp Then
                                     If NoPickup Then 'skip the pickup
                                     Else
                                         Dim CheckPickupItemList = (From f In listOfDocketItems Where f.ID.Equals(-3) Select f)
