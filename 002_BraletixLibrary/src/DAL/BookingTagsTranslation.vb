@@ -71,7 +71,7 @@ Public Class BookingTagsTranslation
             Dim bpud As BookingPickUpDelivery = BookingPickUpDelivery.SelectBookingPickUpDelivery(BpudID)
             ' Without a booking, type 1 uses the record's SiteAddressID. Other types use
             ' SiteAddressID_To, and only when it is positive.
-            If bpud.Type = 1 Then
+            If bpud.Type = BookingPickUpDelivery.TypeEnum.PickUp Then
                 SiteAddressId = bpud.SiteAddressID
             ElseIf bpud.SiteAddressID_To > 0 Then
                 SiteAddressId = bpud.SiteAddressID_To
