@@ -13,8 +13,7 @@ Namespace DAL
             ' stored on the link.
             sql = sql & " order by v1.DisplayOrder "
             Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, sql)
-            Dim dt As DataTable = ds.Tables(0)
-            Return dt
+            Return ds.Tables(0)
         End Function
         ''' <summary>
         ''' An ID of 0 or below returns every group. The extra bit column "changed" is always 0 when
@@ -24,8 +23,7 @@ Namespace DAL
             Dim sql As String = "select * , cast(0 as bit) as changed from AssetGroup order by displayOrder"
             If ID > 0 Then sql = "select * , cast(0 as bit) as changed from AssetGroup Where AssetGroupID=" & ID.ToString & " order by displayOrder"
             Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, sql)
-            Dim dt As DataTable = ds.Tables(0)
-            Return dt
+            Return ds.Tables(0)
         End Function
 
         ''' <summary>
