@@ -14,8 +14,7 @@ Public Class AssetScreen
         sParams(1) = New SqlParameter("@mode", SqlDbType.VarChar)
         sParams(1).Direction = ParameterDirection.Input
         sParams(1).Value = "assets"
-        Dim dt = SqlHelper.ExecuteDataset(Braletix.Library.Utils.ConnectionString, CommandType.StoredProcedure, "spAssetScreen", sParams).Tables(0)
-        Return dt
+        Return SqlHelper.ExecuteDataset(Braletix.Library.Utils.ConnectionString, CommandType.StoredProcedure, "spAssetScreen", sParams).Tables(0)
     End Function
 
     Public Shared Function Atatchments(ByVal MachineID As Integer, ByVal SupplierMachineID As Integer) As DataSet
@@ -58,8 +57,7 @@ Public Class AssetScreen
         sParams(3).Value = SupplierContactID
 
         ' Only the first result table is returned, and any further result sets are dropped.
-        Dim dt = SqlHelper.ExecuteDataset(Braletix.Library.Utils.ConnectionString, CommandType.StoredProcedure, "spAssetScreen", sParams).Tables(0)
-        Return dt
+        Return SqlHelper.ExecuteDataset(Braletix.Library.Utils.ConnectionString, CommandType.StoredProcedure, "spAssetScreen", sParams).Tables(0)
     End Function
 End Class
 
