@@ -41,8 +41,7 @@ Namespace DAL
         ''' </summary>
         Public Shared Function SelectAllAttachmentSize() As DataSet
             Try
-                Dim response As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "AttachmentSize_SelectAll", Nothing)
-                Return response
+                Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "AttachmentSize_SelectAll", Nothing)
 
             Catch ex As System.Exception
                 Errors.LogError.Write(ex.Message & ControlChars.NewLine & ex.StackTrace, ex)
