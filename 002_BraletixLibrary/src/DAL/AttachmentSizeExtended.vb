@@ -16,8 +16,7 @@ Namespace DAL
             args(0).Direction = ParameterDirection.Input
             args(0).Value = AttachmentID
             Try
-                Dim response As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "AttachmentSize_SelectAll_ByAttachmentID", args)
-                Return response
+                Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "AttachmentSize_SelectAll_ByAttachmentID", args)
 
             Catch ex As System.Exception
                 Errors.LogError.Write(ex.Message & ControlChars.NewLine & ex.StackTrace, ex)
