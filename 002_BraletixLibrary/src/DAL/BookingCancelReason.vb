@@ -107,8 +107,7 @@ Public Class BookingCancelReason
         End If
 
         Try
-            Dim result As Integer = CInt(SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "Save_BookingCancelReason", params).Tables(0).Rows(0)("id"))
-            Return result
+            Return CInt(SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "Save_BookingCancelReason", params).Tables(0).Rows(0)("id"))
         Catch ex As Exception
             Throw ex
         End Try
