@@ -971,9 +971,7 @@ Public Class CustomerExtended
         params(0).Direction = ParameterDirection.Input
         params(0).Value = CustomerID
         Dim ds As DataSet = Microsoft.ApplicationBlocks.Data.SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, "select 1 from CustomerNote where CustomerID=@CustomerID", params)
-        Dim cv As Boolean = (ds.Tables(0).Rows.Count > 0)
-
-        Return cv
+        Return ds.Tables(0).Rows.Count > 0
     End Function
 
     ''' <summary>
