@@ -506,9 +506,7 @@ Namespace DAL
             dsBooking = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, sSQL, parameter)
 
             If (dsBooking.Tables(0).Rows.Count > 0) Then
-                Dim dbo As Nullable(Of DateTime) = CType(dsBooking.Tables(0).Rows(0).Item("BookingDate"), Nullable(Of DateTime))
-
-                Return dbo
+                Return CType(dsBooking.Tables(0).Rows(0).Item("BookingDate"), Nullable(Of DateTime))
             End If
 
             ' In a function returning Nullable(Of DateTime), Return Nothing gives a value with
