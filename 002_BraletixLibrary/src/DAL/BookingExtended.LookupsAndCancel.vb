@@ -252,9 +252,7 @@ Partial Public Class BookingExtended
             sqlParams(0).Direction = ParameterDirection.Input
             sqlParams(0).Value = InvNum
             Dim sql As String = "select BookingID from Booking (nolock) where isnull(isDeleted,0)=0 and isnull(IsArchived,0)=0 and InvNum=@InvNum"
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, sql, sqlParams)
-
-            Return ds
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, sql, sqlParams)
         Catch ex As Exception
             Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
             Return Nothing
