@@ -92,9 +92,7 @@ Public Class Attachment
     ''' </summary>
     Public Shared Function SelectAllAttachment() As DataSet  'Returns all rows from a table in a database
       Try
-        Dim results As DataSet  'Holds the dataset returned by stored procedure
-        results = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "Attachment_SelectAll", CType(Nothing, SqlParameter()))
-        Return results
+        Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "Attachment_SelectAll", CType(Nothing, SqlParameter()))
       Catch ex As Exception
         LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
       End Try
