@@ -159,14 +159,12 @@ Namespace DAL
         ''' Exceptions reach the caller here, unlike the list and single-site selects.
         ''' </summary>
         Public Shared Function SelectAllDumpSite(Optional filterMode As Integer = 1) As DataSet
-            Dim ret As DataSet
             Dim Params(0) As SqlParameter
             Params(0) = New SqlParameter("@filterMode", SqlDbType.Int, 4)
             Params(0).Direction = ParameterDirection.Input
             Params(0).Value = filterMode
             Try
-                ret = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "DumpSite_SelectAll", Params)
-                Return ret
+                Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "DumpSite_SelectAll", Params)
             Catch ex As Exception
                 Throw ex
             End Try
@@ -176,16 +174,13 @@ Namespace DAL
         ''' Sorted by DumpSiteName, not DisplayOrder. Exceptions reach the caller.
         ''' </summary>
         Public Shared Function SelectAllDumpSiteByCategory(ByVal CategoryID As Integer) As DataSet
-            Dim ret As DataSet
-
             Try
                 Dim Params(0) As SqlParameter
                 Params(0) = New SqlParameter("@CategoryID", SqlDbType.Int)
                 Params(0).Direction = ParameterDirection.Input
                 Params(0).Value = CategoryID
                 Dim sql As String = "SELECT * FROM	[dbo].[DumpSite] where CategoryID=@CategoryID	ORDER BY DumpSiteName ASC"
-                ret = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, sql, Params)
-                Return ret
+                Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, sql, Params)
             Catch ex As Exception
                 Throw ex
             End Try
