@@ -57,12 +57,10 @@ Public Class DumpSiteExtended
         End If
 
         Dim ds As DataSet
-        Dim dt As DataTable
 
         Try
             ds = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "Dumpsite_Search", sqlParams)
-            dt = ds.Tables(0)
-            Return dt
+            Return ds.Tables(0)
         Catch ex As Exception
             Throw ex
         End Try
@@ -79,9 +77,7 @@ Public Class DumpSiteExtended
         sqlParams(1).Direction = ParameterDirection.Input
         sqlParams(1).Value = BookingIds
 
-        Dim ds As DataSet
-        ds = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "MaterialGuide", sqlParams)
-        Return ds
+        Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "MaterialGuide", sqlParams)
     End Function
     Public Shared Function SelectAllDumpSitesByName(SearchText As String, Optional ActiveOnly As Boolean = False) As DataSet
         Dim sqlParams(1) As SqlParameter
