@@ -44,11 +44,8 @@ Public Class DumpSiteSuppplierLink
     ''' </summary>
     Public Shared Function SelectAllDumpSiteSuppplierLink() As DataSet
 
-        Dim ds As DataSet
-
         Try
-            ds = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "DumpSiteSuppplierLink_SelectAll")
-            Return ds
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "DumpSiteSuppplierLink_SelectAll")
         Catch ex As Exception
             LogError.Write(ex)
         End Try
