@@ -71,7 +71,6 @@ Partial Public Class DocketExtended
             ' keeps it equal to the row's position even when a row ends in Continue For, which is
             ' what the removal at the end relies on.
             Dim index As Integer = -1
-            Dim DocketedRecurrentBookings As List(Of DocketedRecurrentBooking)
             Dim newID As Integer
             Dim rowToBeRemove As New List(Of Integer)
             For Each dr As DataRow In ds.Tables(0).Rows
