@@ -321,7 +321,6 @@ Partial Public Class BookingExtended
                 End If
 
                 Dim newBookingID As Integer = 0
-                Dim dp As Byte() = New Byte() {}
 
                 ' Keeps the source booking's time of day on the new date. For example, a 07:30:00
                 ' job extended to the 10th starts at 07:30:00 on the 10th.
