@@ -32,23 +32,23 @@ Namespace DAL
             ' If no Customer row matches, every flag keeps its default of False and no error is
             ' raised. Save would then update zero rows.
             If ds.Tables(0).Rows.Count > 0 Then
-                Dim dt0 As DataRow = ds.Tables(0).Rows(0)
+                Dim customerRow As DataRow = ds.Tables(0).Rows(0)
                 ' A NULL column leaves its flag False, so NULL and 0 load the same way. Save
                 ' always writes an explicit bit, so a NULL read here comes back as 0.
-                If Not DBNull.Value.Equals(dt0("DontSendInvoice")) Then
-                    DontSendInvoice = dt0("DontSendInvoice")
+                If Not DBNull.Value.Equals(customerRow("DontSendInvoice")) Then
+                    DontSendInvoice = customerRow("DontSendInvoice")
                 End If
-                If Not DBNull.Value.Equals(dt0("DontAddSubStatement")) Then
-                    DontAddSubStatement = dt0("DontAddSubStatement")
+                If Not DBNull.Value.Equals(customerRow("DontAddSubStatement")) Then
+                    DontAddSubStatement = customerRow("DontAddSubStatement")
                 End If
-                If Not DBNull.Value.Equals(dt0("DontAttachDocket")) Then
-                    DontAttachDocket = dt0("DontAttachDocket")
+                If Not DBNull.Value.Equals(customerRow("DontAttachDocket")) Then
+                    DontAttachDocket = customerRow("DontAttachDocket")
                 End If
-                If Not DBNull.Value.Equals(dt0("NewPurchasePerDocket")) Then
-                    NewPurchasePerDocket = dt0("NewPurchasePerDocket")
+                If Not DBNull.Value.Equals(customerRow("NewPurchasePerDocket")) Then
+                    NewPurchasePerDocket = customerRow("NewPurchasePerDocket")
                 End If
-                If Not DBNull.Value.Equals(dt0("CombineInvoiceAndDockets")) Then
-                    CombineInvoiceAndDockets = dt0("CombineInvoiceAndDockets")
+                If Not DBNull.Value.Equals(customerRow("CombineInvoiceAndDockets")) Then
+                    CombineInvoiceAndDockets = customerRow("CombineInvoiceAndDockets")
                 End If
             End If
         End Sub
@@ -70,9 +70,9 @@ Namespace DAL
                                         " FROM Customer where CustomerId=@CustomerId",
                                         paramsCustomer)
                 If ds.Tables(0).Rows.Count > 0 Then
-                    Dim dt0 As DataRow = ds.Tables(0).Rows(0)
-                    If Not DBNull.Value.Equals(dt0("NewPurchasePerDocket")) Then
-                        Return dt0("NewPurchasePerDocket")
+                    Dim customerRow As DataRow = ds.Tables(0).Rows(0)
+                    If Not DBNull.Value.Equals(customerRow("NewPurchasePerDocket")) Then
+                        Return customerRow("NewPurchasePerDocket")
                     End If
                 End If
             Catch ex As Exception
