@@ -55,7 +55,7 @@ Public Class CraneQuoteTemplate
             If DR Is Nothing Then Return "ERROR:Cannot find template"
             Dim content As Byte() = DR.Item("TemplateContent")
             Dim sTokenExt As String = Path.GetExtension(DR.Item("TemplateName")).ToLower
-            Dim n As String = _dorvirio.Attachment.Utils.getFileTempPath(QuoteId.ToString + sTokenExt)
+            Dim templateTempPath As String = _dorvirio.Attachment.Utils.getFileTempPath(QuoteId.ToString + sTokenExt)
 
             Dim QuoteNumber As String = ""
             Dim qDS As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select QuoteNumber from CraneQuote where Id=" + QuoteId.ToString, Nothing)
@@ -90,13 +90,13 @@ Public Class CraneQuoteTemplate
             Try
                 ' The template bytes go to a temp file named after the quote id with the
                 ' template's own extension, so LoadDocument can read it as a file of that type.
-                Using localFileStream As New IO.FileStream(n, IO.FileMode.Create, IO.FileAccess.Write)
+                Using localFileStream As New IO.FileStream(templateTempPath, IO.FileMode.Create, IO.FileAccess.Write)
                     localFileStream.Write(content, 0, content.Length)
                 End Using
                 richEdit = New RichEditControl
                 ' Batches all tag replacements into one update until EndUpdate.
                 richEdit.BeginUpdate()
-                richEdit.LoadDocument(n)
+                richEdit.LoadDocument(templateTempPath)
 
                 BookingTagsTranslation.translateCompanyTags(Nothing, richEdit.Document)
                 translateQuoteTags(Nothing, QuoteId, "Translate_Crane_Quote", richEdit.Document)
@@ -105,7 +105,7 @@ Public Class CraneQuoteTemplate
                 richEdit.EndUpdate()
                 ' The document is already loaded into the control, so the temp template copy is no
                 ' longer needed.
-                If File.Exists(n) Then File.Delete(n)
+                If File.Exists(templateTempPath) Then File.Delete(templateTempPath)
                 Dim pdfExportOptions As New DevExpress.XtraPrinting.PdfExportOptions()
                 pdfExportOptions.Compressed = True
                 pdfExportOptions.ImageQuality = DevExpress.XtraPrinting.PdfJpegImageQuality.High
@@ -128,7 +128,7 @@ Public Class CraneQuoteTemplate
                 Return "ERROR:" + ex2.Message
             Finally
                 If richEdit IsNot Nothing Then richEdit.Dispose() : richEdit = Nothing
-                If File.Exists(n) Then File.Delete(n)
+                If File.Exists(templateTempPath) Then File.Delete(templateTempPath)
             End Try
         Catch ex As Exception
             Return "ERROR:" + ex.Message
