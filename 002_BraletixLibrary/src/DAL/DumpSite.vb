@@ -187,13 +187,13 @@ Namespace DAL
         End Function
 
         Public Shared Function SelectAllAsListDumpSite() As System.Collections.Generic.List(Of DumpSite)
-            Dim abg As New List(Of DumpSite)
+            Dim dumpSites As New List(Of DumpSite)
             Try
                 Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "DumpSite_SelectAll", Nothing)
                 For Each row As DataRow In ds.Tables(0).Rows
-                    abg.Add(New DumpSite(row))
+                    dumpSites.Add(New DumpSite(row))
                 Next
-                Return abg
+                Return dumpSites
             Catch
             End Try
             Return Nothing
