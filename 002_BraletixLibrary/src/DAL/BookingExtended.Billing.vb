@@ -441,15 +441,15 @@ Namespace DAL
         Public Overloads Shared Function UpdateBookingAndRecurringAndSetDocketNumber(ByVal bookingID As Integer, ByVal docketNumber As String, ByVal MonthValue As Int32, ByVal bookingDate As Date, ByVal bookingEndDate As Date, ByRef EndBookingID As Integer, ByVal previousmonth As Boolean) As Boolean
 
             Try
-                Dim lo As Booking
-                lo = Booking.SelectBooking(bookingID)
-                If lo Is Nothing Then
+                Dim bookingToUpdate As Booking
+                bookingToUpdate = Booking.SelectBooking(bookingID)
+                If bookingToUpdate Is Nothing Then
                     Return False
                 End If
-                lo.DocketNum = docketNumber
+                bookingToUpdate.DocketNum = docketNumber
                 ' The starting booking is written before the recurring check, so it gets the
                 ' docket number even when it is not recurring.
-                DocketExtended.UpdateDocketNumberByBookingID(lo.BookingID, docketNumber, GlobalApp.UsUserID)
+                DocketExtended.UpdateDocketNumberByBookingID(bookingToUpdate.BookingID, docketNumber, GlobalApp.UsUserID)
                 Dim previousmonthvalue As Int32 = 0
                 ' When previousmonth is False this stays 0, and Month() never returns 0, so that
                 ' comparison never matches. January wraps to December: MonthValue 1 gives 12, and
@@ -465,23 +465,23 @@ Namespace DAL
                 ' reaches its last bookings.
                 Dim endmonth As Int32 = Month(bookingEndDate)
                 If BookingRecurringExtended.CheckIfBookingRecurring(bookingID) Then
-                    For Each lo In BookingRecurringExtended.SelectAllBookingRecurringAsBookingsList(bookingID, False)
+                    For Each bookingToUpdate In BookingRecurringExtended.SelectAllBookingRecurringAsBookingsList(bookingID, False)
                         ' Only the starting booking and higher-numbered bookings qualify. Only the
                         ' month number is compared, not the year, so the date check below is what
                         ' excludes later bookings. Or evaluates all three comparisons, which is
                         ' harmless because none has side effects.
-                        If lo.BookingID >= bookingID AndAlso (Month(lo.BookingDate) = MonthValue Or Month(lo.BookingDate) = previousmonthvalue Or Month(lo.BookingDate) = endmonth) Then
+                        If bookingToUpdate.BookingID >= bookingID AndAlso (Month(bookingToUpdate.BookingDate) = MonthValue Or Month(bookingToUpdate.BookingDate) = previousmonthvalue Or Month(bookingToUpdate.BookingDate) = endmonth) Then
                             ' DateDiff counts calendar days from BookingDate to bookingEndDate. A
                             ' booking on the 10th with an end date of the 12th gives 2 and is
                             ' updated, while one on the 13th gives -1 and is skipped.
-                            If DateDiff(DateInterval.Day, lo.BookingDate, bookingEndDate) >= 0 Then
-                                lo.DocketNum = docketNumber
-                                DocketExtended.UpdateDocketNumberByBookingID(lo.BookingID, docketNumber, GlobalApp.UsUserID)
+                            If DateDiff(DateInterval.Day, bookingToUpdate.BookingDate, bookingEndDate) >= 0 Then
+                                bookingToUpdate.DocketNum = docketNumber
+                                DocketExtended.UpdateDocketNumberByBookingID(bookingToUpdate.BookingID, docketNumber, GlobalApp.UsUserID)
                             End If
                             ' EndBookingID is only assigned when a booking lands exactly on the
                             ' end date. Otherwise the caller's value is left as it was.
-                            If DateDiff(DateInterval.Day, lo.BookingDate, bookingEndDate) = 0 Then
-                                EndBookingID = lo.BookingID
+                            If DateDiff(DateInterval.Day, bookingToUpdate.BookingDate, bookingEndDate) = 0 Then
+                                EndBookingID = bookingToUpdate.BookingID
                             End If
                         End If
                     Next
