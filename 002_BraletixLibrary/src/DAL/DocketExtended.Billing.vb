@@ -544,8 +544,7 @@ step3:
                         ' priced in months from here. For example, 1 month and 2 weeks becomes 6
                         ' weeks and 0 months.
                         If (noOfMonthsForInvoice > 0) Then
-                            Dim temp As Integer = noOfWeeksForInvoice
-                            noOfWeeksForInvoice = (noOfMonthsForInvoice * 4) + temp
+                            noOfWeeksForInvoice = (noOfMonthsForInvoice * 4) + noOfWeeksForInvoice
                             noOfMonthsForInvoice = 0
                         End If
 
