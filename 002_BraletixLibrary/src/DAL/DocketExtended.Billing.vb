@@ -258,10 +258,10 @@ Partial Public Class DocketExtended
 step1:
 
                                 ' Because recurrentBookings(0) already ends in MonthValue, the
-                                ' loop below always stops at temp = 0. The row therefore reports
+                                ' loop below always stops at periodIndex = 0. The row therefore reports
                                 ' the first docketed period.
                                 If Month(RecurrentBooking.EndDate) = MonthValue And Not isTrue Then
-                                    Dim temp As Integer = 0
+                                    Dim periodIndex As Integer = 0
                                     For Each DoBooking As DocketedRecurrentBooking In recurrentBookings
                                         If MonthValue = Month(DoBooking.EndDate) Then
                                             dr.BeginEdit()
@@ -278,13 +278,13 @@ step1:
                                             dr.EndEdit()
                                             Exit For
                                         End If
-                                        temp += 1
+                                        periodIndex += 1
                                     Next
                                     dr.BeginEdit()
-                                    dr("BookingID") = recurrentBookings(temp).StartBookingID
-                                    dr("BookingDate") = recurrentBookings(temp).StartDate
-                                    dr("EndDate") = recurrentBookings(temp).EndDate
-                                    If JobInvoiced(recurrentBookings(temp).StartBookingID, invoiced, docketNo) Then
+                                    dr("BookingID") = recurrentBookings(periodIndex).StartBookingID
+                                    dr("BookingDate") = recurrentBookings(periodIndex).StartDate
+                                    dr("EndDate") = recurrentBookings(periodIndex).EndDate
+                                    If JobInvoiced(recurrentBookings(periodIndex).StartBookingID, invoiced, docketNo) Then
                                         dr("InvNum") = invoiced
                                         dr("DocketNum") = docketNo
                                     Else
@@ -292,9 +292,9 @@ step1:
                                         dr("DocketNum") = docketNo
                                     End If
                                     dr.EndEdit()
-                                    message = "C. Docket already processed, job id:" & recurrentBookings(temp).StartBookingID
+                                    message = "C. Docket already processed, job id:" & recurrentBookings(periodIndex).StartBookingID
                                     sendResult(message)
-                                    result.ListOfDocketProcessResult.Add(New DocketProcessResult(recurrentBookings(temp).StartBookingID, message, True))
+                                    result.ListOfDocketProcessResult.Add(New DocketProcessResult(recurrentBookings(periodIndex).StartBookingID, message, True))
                                     Continue For
                                 ElseIf Month(RecurrentBooking.StartDate) = (((MonthValue + 10) Mod 12) + 1) AndAlso Month(RecurrentBooking.EndDate) = ((MonthValue Mod 12) + 1) Then
                                     dr.BeginEdit()
