@@ -189,9 +189,8 @@ Namespace DAL
                 params.Add(vhead)
             End If
 
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                          sp, params.ToArray())
-            Return ds
 
         End Function
 
@@ -221,10 +220,8 @@ Namespace DAL
                 params.Add(vhead)
             End If
 
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         sp, params.ToArray())
-
-            Return ds
         End Function
 
         Public Shared Function Search_ByInternalJobNumber(ByVal InternalJobNumber As String, LastRowIndex As Integer) As DataSet
@@ -241,10 +238,8 @@ Namespace DAL
             objParams(2).Direction = ParameterDirection.Input
             objParams(2).Value = GlobalApp.UsUserID
 
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
-
-            Return ds
         End Function
 
         Public Shared Function Search_ByInvoiceNum(ByVal InvocieNum As String, LastRowIndex As Integer) As DataSet
@@ -261,10 +256,8 @@ Namespace DAL
             objParams(2).Direction = ParameterDirection.Input
             objParams(2).Value = GlobalApp.UsUserID
 
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
-
-            Return ds
         End Function
         Public Shared Function Search_ByDocketNum(ByVal DocketNum As String, LastRowIndex As Integer) As DataSet
             Dim objParams(2) As SqlParameter
@@ -280,10 +273,8 @@ Namespace DAL
             objParams(2).Direction = ParameterDirection.Input
             objParams(2).Value = GlobalApp.UsUserID
 
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
-
-            Return ds
         End Function
 
         Public Shared Function Search_byCustomerAndSiteAddressId(ByVal customerId As Integer, ByVal siteAddressId As Integer, LastRowIndex As Integer) As DataSet
@@ -303,10 +294,8 @@ Namespace DAL
             objParams(3).Direction = ParameterDirection.Input
             objParams(3).Value = GlobalApp.UsUserID
 
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
-
-            Return ds
         End Function
 
         Public Shared Function Search_AdvancedFind(fromDate As Date?, toDate As Date?, opt As BookingAdvanceFindCriteria, LastRowIndex As Integer) As DataSet
@@ -357,10 +346,8 @@ Namespace DAL
             objParams(8).Direction = ParameterDirection.Input
             objParams(8).Value = opt.AttachmentIds
 
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
-
-            Return ds
         End Function
 
         Public Shared Function Search_ByCustomerOrderNumber(ByVal CustOrderNum As String, LastRowIndex As Integer) As DataSet
@@ -377,10 +364,8 @@ Namespace DAL
             objParams(2).Direction = ParameterDirection.Input
             objParams(2).Value = GlobalApp.UsUserID
 
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
-
-            Return ds
         End Function
 
         Public Shared Function Search_ByWorkOrderNumber(ByVal WorkOrderNumber As String, LastRowIndex As Integer) As DataSet
@@ -397,10 +382,8 @@ Namespace DAL
             objParams(2).Direction = ParameterDirection.Input
             objParams(2).Value = GlobalApp.UsUserID
 
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
-
-            Return ds
         End Function
 
         Public Shared Function Search_ByOffHireNumber(ByVal OffHireNumber As String, LastRowIndex As Integer) As DataSet
@@ -417,10 +400,8 @@ Namespace DAL
             objParams(2).Direction = ParameterDirection.Input
             objParams(2).Value = GlobalApp.UsUserID
 
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
-
-            Return ds
         End Function
 
         Public Shared Function Search_ByCustomerAbbreviation(ByVal custAbbreviation As String, LastRowIndex As Integer) As DataSet
@@ -437,10 +418,8 @@ Namespace DAL
             objParams(2).Direction = ParameterDirection.Input
             objParams(2).Value = GlobalApp.UsUserID
 
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
-
-            Return ds
         End Function
 
         Public Shared Function Search_AssetIDAndDateRange(DateFrom As DateTime, DateTo As DateTime, AssetID As String, LastRowIndex As Integer) As DataSet
@@ -474,10 +453,8 @@ Namespace DAL
             objParams(4).Direction = ParameterDirection.Input
             objParams(4).Value = GlobalApp.UsUserID
 
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                          "Booking_Search", objParams)
-
-            Return ds
         End Function
 
         Public Shared Function Search_DumpSiteMaterial(FromDate As Object, ToDate As Object, ByVal CustomerIDs As String, ByVal DumpSiteIDs As String, ByVal DumpSiteMaterialIDs As String, LastRowIndex As Integer) As DataSet
@@ -522,9 +499,8 @@ Namespace DAL
                 objParams(6).Direction = ParameterDirection.Input
                 objParams(6).Value = GlobalApp.UsUserID
 
-                Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
+                Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                         "Booking_Search", objParams)
-                Return ds
             Catch ex As Exception
                 Throw ex
             End Try
@@ -562,10 +538,8 @@ Namespace DAL
             objParams(4).Direction = ParameterDirection.Input
             objParams(4).Value = GlobalApp.UsUserID
 
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure,
                                                          "Booking_Search", objParams)
-
-            Return ds
         End Function
         Public Shared Function FutureOrders() As DataTable
 
