@@ -27,11 +27,9 @@ Namespace DAL
             params(1).Value = supplierIds
 
             ' Only the first result table is returned.
-            Dim oDataTable As DataTable = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, _
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, _
                                                                    "rptFiscalYearByAsset", params). _
                                                                    Tables(0)
-
-            Return oDataTable
 
 
         End Function
@@ -233,12 +231,9 @@ Namespace DAL
             Dim sqlStatement As String = "spSchedule2024_operator"
 
             ' Tables(0) is read without a check, so a procedure returning no table throws here.
-            Dim oDataTable As DataTable = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, _
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, _
                                                                    sqlStatement, params). _
                                                                    Tables(0)
-
-
-            Return oDataTable
         End Function
 
         Public Overloads Shared Sub changeisSubContractor(ByVal BookingID As Long, ByVal isSubContractor As Boolean)
