@@ -516,11 +516,9 @@ Public Class CustomerExtended
         params(1).Value = IncludePotential
 
         Try
-            Dim ds As DataSet = Microsoft.ApplicationBlocks.Data.SqlHelper.ExecuteDataset(Utils.ConnectionString, _
+            Return Microsoft.ApplicationBlocks.Data.SqlHelper.ExecuteDataset(Utils.ConnectionString, _
                                      CommandType.StoredProcedure, _
                                      "Customer_SelectAll_Active_NameAndId", params)
-
-            Return ds
         Catch ex As Exception
             Throw ex
         End Try
