@@ -194,10 +194,9 @@ Namespace DAL
             Try
                 ' On failure the error is logged and Nothing is returned. Callers must check for
                 ' Nothing, because an empty table is a normal result distinct from a failure.
-                Dim ds As DataSet = SqlHelper.ExecuteDataset(
+                Return SqlHelper.ExecuteDataset(
                     Utils.ConnectionString(), CommandType.StoredProcedure,
                     "CustomerNote_SelectAll", Nothing)
-                Return ds
             Catch ex As Exception
                 LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
             End Try
