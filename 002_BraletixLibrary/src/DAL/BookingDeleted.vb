@@ -139,7 +139,7 @@ Namespace DAL
             cmdParms(4).Value = DeletedDate
 
             Try
-                Dim newID As Object = SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "BookingDeleted_Update", cmdParms)
+                SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "BookingDeleted_Update", cmdParms)
                 Return Nothing
             Catch ex As Exception
                 Return -1
@@ -158,7 +158,7 @@ Namespace DAL
             cmdParms(0).Value = BookingDeleteID
 
             Try
-                Dim newID As Object = SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "BookingDeleted_Delete", cmdParms)
+                SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "BookingDeleted_Delete", cmdParms)
                 Return Nothing
             Catch ex As Exception
                 Return -1
@@ -198,7 +198,7 @@ Namespace DAL
             cmdParms(4).Value = BookingDeleteID
 
             Try
-                Dim newID As Object = SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "BookingDeleted_Insert", cmdParms)
+                SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "BookingDeleted_Insert", cmdParms)
                 ' If the procedure leaves the output NULL, this conversion throws, so the method
                 ' returns -1 with BookingDeleteID unchanged.
                 BookingDeleteID = CType(cmdParms(4).Value, Long)
