@@ -585,7 +585,7 @@ Namespace DAL
             parameters(4).Direction = ParameterDirection.Input
             parameters(4).Value = CivilProjectsID
 
-            Dim returnValue As Integer = SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "save_BookingPickUpDeliveryBookings", parameters)
+            SqlHelper.ExecuteNonQuery(Utils.ConnectionString, CommandType.StoredProcedure, "save_BookingPickUpDeliveryBookings", parameters)
         End Sub
 
         ''' <summary>
@@ -1246,7 +1246,7 @@ Namespace DAL
             parameters(1).Direction = ParameterDirection.Input
             parameters(1).Value = SentSMS
 
-            Dim Data As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, "update BookingPickUpDelivery set SentSMS=@SentSMS where BpudID=@BpudID", parameters)
+            SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, "update BookingPickUpDelivery set SentSMS=@SentSMS where BpudID=@BpudID", parameters)
         End Sub
 
         Public Shared Sub updateStatus(ByVal Id As Integer, ByVal status As Integer, ByVal transportType As BookingPickUpDelivery.TypeEnum, sourceDataType As BookingPickUpDelivery.TransportDataTypes)
