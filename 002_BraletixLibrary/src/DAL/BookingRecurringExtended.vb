@@ -114,7 +114,6 @@ Public Class BookingRecurringExtended
                         ' returns rows. The third row gives 3. Returns -1 for ID 0, a
                         ' non-recurring booking, no match, or an error.
                         Dim counter As Integer = 1
-                        Dim maxCount As Integer = _rs.Tables(0).Rows.Count
                         For Each r As DataRow In _rs.Tables(0).Rows
                             If CInt(r("BookingID")) = bookingID Then
                                 Return counter
