@@ -46,7 +46,7 @@ Namespace DAL
             SQLParams(1) = New SqlParameter("@mode", SqlDbType.VarChar)
             SQLParams(1).Direction = ParameterDirection.Input
             SQLParams(1).Value = "disconnect"
-            Dim objDS As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure,
+            SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure,
                             "spBusinessCentral", SQLParams)
         End Sub
         ''' <summary>
