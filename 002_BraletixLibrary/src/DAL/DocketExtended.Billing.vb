@@ -616,7 +616,7 @@ step3:
                                 ' followed by each short date and ", ".
                                 Dim standDownDays As String = "Stand Downs (" & StandDownCount.ToString & ") Days - "
                                 For Each d As Date In StandDownList
-                                    standDownDays = standDownDays & FormatDateTime(d, DateFormat.ShortDate).ToString & ", "
+                                    standDownDays = standDownDays & FormatDateTime(d, DateFormat.ShortDate) & ", "
                                 Next
                                 If Not AddStandDownsToDocketList(standDownDays, DocketItems, sendResult, StandDownCount) Then
                                     message = "There was a problem and the docket item was not initialized for stand-downs."

@@ -449,7 +449,7 @@ Namespace DAL
             ' The note is dated with today's short date in the current culture's format. It is
             ' added even when initialisation reports failure, and that failure shows only in the
             ' False return.
-            If Not DocketExtended.InitializeDocketItem(item, "NOTES", FormatDateTime(Now, DateFormat.ShortDate).ToString, listName, 0, 1, True, -1, 0, -1, DocketItemExtended.DocketItemType.Notes) Then
+            If Not DocketExtended.InitializeDocketItem(item, "NOTES", FormatDateTime(Now, DateFormat.ShortDate), listName, 0, 1, True, -1, 0, -1, DocketItemExtended.DocketItemType.Notes) Then
                 booReturnVal = False
             End If
 
@@ -465,7 +465,7 @@ Namespace DAL
 
             ' Works like the hire-not-complete note, but uses the given text and passes Days where
             ' that note passes 1.
-            If Not DocketExtended.InitializeDocketItem(item, "NOTES", FormatDateTime(Now, DateFormat.ShortDate).ToString, listName, 0, Days, True, -1, 0, -1, DocketItemExtended.DocketItemType.Notes) Then
+            If Not DocketExtended.InitializeDocketItem(item, "NOTES", FormatDateTime(Now, DateFormat.ShortDate), listName, 0, Days, True, -1, 0, -1, DocketItemExtended.DocketItemType.Notes) Then
                 booReturnVal = False
             End If
 
