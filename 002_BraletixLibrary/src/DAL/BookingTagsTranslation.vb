@@ -1005,7 +1005,7 @@ Public Class BookingTagsTranslation
             Dim values As Array = [Enum].GetValues(GetType(DevExpress.XtraRichEdit.API.Native.TableBorderLineStyle))
 
             For Each value As DevExpress.XtraRichEdit.API.Native.TableBorderLineStyle In values
-                If value.ToString() = style.ToString() Then
+                If value.ToString() = style Then
                     Return value
                 End If
             Next
@@ -1025,7 +1025,7 @@ Public Class BookingTagsTranslation
 
             For Each value As DevExpress.XtraRichEdit.API.Native.ParagraphAlignment In values
 
-                If value.ToString() = Alignment.ToString() Then
+                If value.ToString() = Alignment Then
                     Return value
                 End If
             Next
