@@ -321,12 +321,10 @@ Namespace DAL
                     If TypeOf ex Is System.Threading.ThreadAbortException = False Then
                         LogError.Write(ex.Message & ControlChars.CrLf & ex.StackTrace, ex)
                     End If
-                    ds = Nothing
-                    Return ds
+                    Return Nothing
                 Catch exx As Exception
                     LogError.Write(ex.Message & ControlChars.CrLf & ex.StackTrace, ex)
-                    ds = Nothing
-                    Return ds
+                    Return Nothing
                 End Try
             End Try
         End Function
@@ -353,12 +351,10 @@ Namespace DAL
                     If TypeOf ex Is System.Threading.ThreadAbortException = False Then
                         LogError.Write(ex.Message & ControlChars.CrLf & ex.StackTrace, ex)
                     End If
-                    ds = Nothing
-                    Return ds
+                    Return Nothing
                 Catch exx As Exception
                     LogError.Write(ex.Message & ControlChars.CrLf & ex.StackTrace, ex)
-                    ds = Nothing
-                    Return ds
+                    Return Nothing
                 End Try
             End Try
         End Function
@@ -385,12 +381,10 @@ Namespace DAL
                     If TypeOf ex Is System.Threading.ThreadAbortException = False Then
                         LogError.Write(ex.Message & ControlChars.CrLf & ex.StackTrace, ex)
                     End If
-                    ds = Nothing
-                    Return ds
+                    Return Nothing
                 Catch exx As Exception
                     LogError.Write(ex.Message & ControlChars.CrLf & ex.StackTrace, ex)
-                    ds = Nothing
-                    Return ds
+                    Return Nothing
                 End Try
             End Try
         End Function
@@ -432,12 +426,10 @@ Namespace DAL
                     If TypeOf ex Is System.Threading.ThreadAbortException = False Then
                         LogError.Write(ex.Message & ControlChars.CrLf & ex.StackTrace, ex)
                     End If
-                    ds = Nothing
-                    Return ds
+                    Return Nothing
                 Catch exx As Exception
                     LogError.Write(ex.Message & ControlChars.CrLf & ex.StackTrace, ex)
-                    ds = Nothing
-                    Return ds
+                    Return Nothing
                 End Try
             End Try
 
@@ -465,12 +457,10 @@ Namespace DAL
                     If TypeOf ex Is System.Threading.ThreadAbortException = False Then
                         LogError.Write(ex.Message & ControlChars.CrLf & ex.StackTrace, ex)
                     End If
-                    ds = Nothing
-                    Return ds
+                    Return Nothing
                 Catch exx As Exception
                     LogError.Write(ex.Message & ControlChars.CrLf & ex.StackTrace, ex)
-                    ds = Nothing
-                    Return ds
+                    Return Nothing
                 End Try
             End Try
 

@@ -236,12 +236,10 @@ Partial Public Class BookingExtended
             End If
 
         Catch exaThread As ThreadAbortException
-            ds = Nothing
-            Return ds
+            Return Nothing
         Catch ex As Exception
             LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
-            ds = Nothing
-            Return ds
+            Return Nothing
         End Try
 
     End Function
