@@ -387,8 +387,7 @@ Namespace DAL
 
             Catch ex As Exception
                 Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
-                myRet = Nothing
-                Return myRet
+                Return Nothing
             End Try
 
         End Function
@@ -416,8 +415,7 @@ Namespace DAL
 
             Catch ex As Exception
                 Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
-                myRet = Nothing
-                Return myRet
+                Return Nothing
             End Try
 
         End Function
@@ -445,8 +443,7 @@ Namespace DAL
 
             Catch ex As Exception
                 Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
-                myRet = Nothing
-                Return myRet
+                Return Nothing
             End Try
 
         End Function
@@ -474,8 +471,7 @@ Namespace DAL
 
             Catch ex As Exception
                 Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
-                myRet = Nothing
-                Return myRet
+                Return Nothing
             End Try
 
         End Function

@@ -73,8 +73,7 @@ Partial Public Class ClientApp
             End If
         Catch ex As Exception
             Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
-            li_ds = Nothing
-            Return li_ds
+            Return Nothing
         End Try
     End Function
 
@@ -115,8 +114,7 @@ Partial Public Class ClientApp
             End If
         Catch ex As Exception
             Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
-            li_ds = Nothing
-            Return li_ds
+            Return Nothing
         End Try
     End Function
 
@@ -144,8 +142,7 @@ Partial Public Class ClientApp
             End If
         Catch ex As Exception
             Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
-            li_ds = Nothing
-            Return li_ds
+            Return Nothing
         End Try
     End Function
 
@@ -218,8 +215,7 @@ Partial Public Class ClientApp
             ' itself, so a failing filter combination can be reproduced.
             Errors.LogError.Write("GetJobsForOperator :: " & SupplierContactID.ToString & " :: DATE FROM : " & DateFrom.ToString & " :: DATE TO : " & DateTo.ToString)
             Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
-            li_ds = Nothing
-            Return li_ds
+            Return Nothing
         End Try
     End Function
 

@@ -224,8 +224,7 @@ Partial Public Class ClientApp
 			Return ds
 		Catch ex As Exception
 			Errors.LogError.Write(ex.Message + vbCrLf + ex.StackTrace, ex)
-			ds = Nothing
-			Return ds
+			Return Nothing
 		End Try
 	End Function
 
@@ -255,8 +254,7 @@ Partial Public Class ClientApp
 			Return ds
 		Catch ex As Exception
 			Errors.LogError.Write(ex.Message + vbCrLf + ex.StackTrace, ex)
-			ds = Nothing
-			Return ds
+			Return Nothing
 		End Try
 	End Function
 
@@ -286,8 +284,7 @@ Partial Public Class ClientApp
 			Return ds
 		Catch ex As Exception
 			Errors.LogError.Write(ex.Message + vbCrLf + ex.StackTrace, ex)
-			ds = Nothing
-			Return ds
+			Return Nothing
 		End Try
 	End Function
 
@@ -317,8 +314,7 @@ Partial Public Class ClientApp
 			Return ds
 		Catch ex As Exception
 			Errors.LogError.Write(ex.Message + vbCrLf + ex.StackTrace, ex)
-			ds = Nothing
-			Return ds
+			Return Nothing
 		End Try
 	End Function
 
@@ -348,8 +344,7 @@ Partial Public Class ClientApp
 			Return ds
 		Catch ex As Exception
 			Errors.LogError.Write(ex.Message + vbCrLf + ex.StackTrace, ex)
-			ds = Nothing
-			Return ds
+			Return Nothing
 		End Try
 	End Function
 

@@ -254,8 +254,7 @@ Namespace DAL
                 End If
             Catch ex As Exception
                 Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
-                ds = Nothing
-                Return ds
+                Return Nothing
             End Try
         End Function
 
@@ -281,8 +280,7 @@ Namespace DAL
                 End If
             Catch ex As Exception
                 Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
-                ds = Nothing
-                Return ds
+                Return Nothing
             End Try
         End Function
 
@@ -308,8 +306,7 @@ Namespace DAL
                 End If
             Catch ex As Exception
                 Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
-                ds = Nothing
-                Return ds
+                Return Nothing
             End Try
         End Function
 
@@ -331,8 +328,7 @@ Namespace DAL
                 End If
             Catch ex As Exception
                 Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
-                ds = Nothing
-                Return ds
+                Return Nothing
             End Try
         End Function
 
@@ -376,8 +372,7 @@ Namespace DAL
                 End If
             Catch ex As Exception
                 Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
-                ds = Nothing
-                Return ds
+                Return Nothing
             End Try
         End Function
 
@@ -401,8 +396,7 @@ Namespace DAL
                 End If
             Catch ex As Exception
                 Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
-                ds = Nothing
-                Return ds
+                Return Nothing
             End Try
         End Function
 
@@ -424,8 +418,7 @@ Namespace DAL
                 End If
             Catch ex As Exception
                 Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
-                ds = Nothing
-                Return ds
+                Return Nothing
             End Try
         End Function
 
@@ -448,8 +441,7 @@ Namespace DAL
                 End If
             Catch ex As Exception
                 Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
-                ds = Nothing
-                Return ds
+                Return Nothing
             End Try
         End Function
 
@@ -471,8 +463,7 @@ Namespace DAL
                 End If
             Catch ex As Exception
                 Errors.LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
-                ds = Nothing
-                Return ds
+                Return Nothing
             End Try
         End Function
 
