@@ -326,8 +326,7 @@ Namespace DAL
                 Return result
             Catch ex As System.Exception
                 LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
-                result = Nothing
-                Return result
+                Return Nothing
             End Try
         End Function
 #End Region
