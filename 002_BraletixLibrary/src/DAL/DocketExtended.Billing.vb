@@ -27,9 +27,6 @@ Partial Public Class DocketExtended
             ' removed.
             result = New DocketSilentCreationProcessResult
             result.NoOfJobs = ds.Tables(0).Rows.Count
-            Dim noOfDays As Integer = 0
-            Dim noOfWeeks As Integer = 0
-            Dim noOfMonths As Integer = 0
             ' The templates are read once per call, not once per job.
             Dim DocketTemplateMachine As String = SystemSettingsExtended.SelectDocketMessage(SystemSettingsExtended.DocketTemplate.Machine)
             Dim DocketTemplateAttachment As String = SystemSettingsExtended.SelectDocketMessage(SystemSettingsExtended.DocketTemplate.MachineAttachment)
@@ -47,26 +44,16 @@ Partial Public Class DocketExtended
             Dim noOfMonthsForInvoice As Integer = 0
             Dim firstBookingIDInMonth As Integer = 0
             Dim lastBookingIDInMonth As Integer = 0
-            Dim firstBookingDateInMonth As Date = Nothing
-            Dim noOfDaysInMonth As Integer = 0
             Dim lastBookingDateInMonth As Date = Nothing
             Dim RecurrentBooking As DocketedRecurrentBooking = Nothing
             Dim previousMonthBooking As Booking = Nothing
             Dim currentMonthBookingDate As Date = Nothing
-            Dim previousMonthBookingDate As Date = Nothing
             Dim prevMonthFirstID As Integer = 0
             Dim prevMonthLastID As Integer = 0
-            Dim prevMonthLastIDNotReplacedByRecurring As Integer = 0
             Dim prevMonthFirstIDIncludeCancelled As Date = Nothing
             Dim prevMonthLastIDIncludeCancelled As Date = Nothing
             Dim invoiced As String = ""
             Dim docketNo As String = ""
-            Dim failedDocketIDList As New List(Of Integer)
-            Dim isBarTypeMachineAndDocketed As Boolean = False
-            Dim lastDayOfJobOffHired As Boolean = False
-            Dim currentMonthOffHireDate As Date = Nothing
-            Dim hasPreviousMonthOffHire As Boolean = False
-            Dim currentMonthOffHired As Boolean = False
             ' index starts at -1 and is incremented before anything else in the loop body. This
             ' keeps it equal to the row's position even when a row ends in Continue For, which is
             ' what the removal at the end relies on.
