@@ -207,8 +207,6 @@ Partial Public Class DocketExtended
             Dim _listOfBookingPickUpDeliveries As List(Of BookingPickUpDelivery) = Nothing
 
             Dim _bookingInfo As Booking = Booking.SelectBooking(bookingID)
-            Dim weeklyCharge = _bookingInfo?.WeeklyCharge ' Check for empty/NULL value
-            Dim dailyCharge = _bookingInfo?.DailyCharge ' Check for empty/NULL value
 
 
             For Each _pl As PriceListItem In _listOfPriceListItems
