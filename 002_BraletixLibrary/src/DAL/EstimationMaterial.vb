@@ -120,8 +120,7 @@ Namespace DAL
             ' Any exception yields Nothing, so callers must check for Nothing. A successful call
             ' that finds no rows still returns a DataSet.
             Try
-                Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "EstimationMaterial_SelectAll")
-                Return ds
+                Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "EstimationMaterial_SelectAll")
             Catch ex As Exception
             End Try
             Return Nothing
