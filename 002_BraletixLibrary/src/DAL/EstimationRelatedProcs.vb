@@ -513,8 +513,7 @@ Public Class EstimationRelatedProcs
         Params(1).Direction = ParameterDirection.Input
         Params(1).Value = userid
 
-        Dim recvalue As Integer = CInt(SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "EstimationMaterial_Clone", Params).Tables(0).Rows(0).Item("id"))
-        Return recvalue
+        Return CInt(SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "EstimationMaterial_Clone", Params).Tables(0).Rows(0).Item("id"))
 
     End Function
 End Class
