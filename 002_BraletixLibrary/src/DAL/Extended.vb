@@ -99,8 +99,7 @@ Namespace DAL
 
             ' Tables(0) is read without a count check, so the procedure must return at least one
             ' result set in this mode.
-            Dim dt As DataTable = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "spSupplierRate", arParams).Tables(0)
-            Return dt
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "spSupplierRate", arParams).Tables(0)
 
         End Function
 
