@@ -80,8 +80,7 @@ Public Class UBDRef
         Try
 
             ' Returns Nothing on any error, so callers must check before using Tables(0).
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "UBDRef_SelectAll")
-            Return ds
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "UBDRef_SelectAll")
 
         Catch ex As Exception
             ' Log any error and continue
