@@ -69,8 +69,7 @@ Namespace DAL
         ''' </summary>
         Public Shared Function SelectAllMachineAvailability() As DataSet
             Try
-                Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "MachineAvailability_SelectAll")
-                Return ds
+                Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "MachineAvailability_SelectAll")
             Catch ex As Exception
                 LogError.Write(ex.Message + vbCrLf + ex.StackTrace, ex)
                 Return Nothing
