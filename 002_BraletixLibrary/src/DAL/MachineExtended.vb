@@ -216,8 +216,7 @@ Namespace DAL
         ''' </summary>
         Public Shared Function SelectAllMachine_OwnFleet() As DataSet
             Try
-                Dim Result As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "Machine_SelectAll_OwnFleet")
-                Return Result
+                Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "Machine_SelectAll_OwnFleet")
             Catch Ex As Exception
                 LogError.Write(Ex.Message & vbNewLine & Ex.StackTrace, Ex)
             End Try
