@@ -62,8 +62,7 @@ Namespace DAL
         Public Shared Function SelectAllMachineSetup() As DataSet
 
             Try
-                Dim res As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "MachineSetup_SelectAll")
-                Return res
+                Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "MachineSetup_SelectAll")
             Catch ex As Exception
                 LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
             End Try
