@@ -50,8 +50,7 @@ Namespace DAL
         Public Shared Function SelectAllMachineSize() As DataSet
 
             Try
-                Dim res As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "MachineSize_SelectAll")
-                Return res
+                Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "MachineSize_SelectAll")
             Catch ex As Exception
                 LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
             End Try
