@@ -14,8 +14,7 @@ Namespace DAL
             args(0).Value = AttachmentID
 
             Try
-                Dim res As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "MachineSize_SelectAll_By_MachineID", args)
-                Return res
+                Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "MachineSize_SelectAll_By_MachineID", args)
             Catch ex As Exception
                 LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
             End Try
