@@ -31,8 +31,7 @@ Namespace DAL
         ''' </summary>
         Public Shared Function SelectAllMake() As DataSet
             Try
-                Dim Result As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "Make_SelectAll")
-                Return Result
+                Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "Make_SelectAll")
             Catch Ex As Exception
                 Errors.LogError.Write(Ex)
             End Try
