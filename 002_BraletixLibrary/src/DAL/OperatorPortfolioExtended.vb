@@ -672,8 +672,7 @@ Public Class OperatorPortfolioExtended
 
         Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spCompliance", arParams)
 
-        Dim dt As DataTable = ds.Tables(0)
-        Return dt
+        Return ds.Tables(0)
     End Function
 
     ''' <summary>
@@ -718,8 +717,7 @@ Public Class OperatorPortfolioExtended
         arParams(0).Direction = ParameterDirection.Input
         arParams(0).Value = supplierTypeIds
 
-        Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rptAssetRegister", arParams)
-        Return ds
+        Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rptAssetRegister", arParams)
     End Function
 
     Public Shared Function rptTrainingAndComplienceRegister(ByVal supplierTypeIds As String) As DataSet
@@ -728,8 +726,7 @@ Public Class OperatorPortfolioExtended
         arParams(0).Direction = ParameterDirection.Input
         arParams(0).Value = supplierTypeIds
 
-        Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rptTrainingAndComplienceRegister", arParams)
-        Return ds
+        Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rptTrainingAndComplienceRegister", arParams)
     End Function
 
     Public Shared Function rptSupplierPortfolioItemsMatrixByVal(ByVal supplierTypeIds As String) As DataSet
@@ -738,8 +735,7 @@ Public Class OperatorPortfolioExtended
         arParams(0).Direction = ParameterDirection.Input
         arParams(0).Value = supplierTypeIds
 
-        Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rptSupplierPortfolioItemsMatrix", arParams)
-        Return ds
+        Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rptSupplierPortfolioItemsMatrix", arParams)
     End Function
 
     Public Shared Function AssetPortfolio(ByVal SupplierMachineId As Integer, ByVal OperatorPortfolioID As Integer, ByVal LinkedSupplierMachineConfigIds As String,
@@ -780,8 +776,7 @@ Public Class OperatorPortfolioExtended
         Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spPortfolio", arParams)
 
 
-        Dim dt As DataTable = ds.Tables(0)
-        Return dt
+        Return ds.Tables(0)
     End Function
 
 
@@ -811,8 +806,7 @@ Public Class OperatorPortfolioExtended
 
         Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spPortfolio", arParams)
 
-        Dim dt As DataTable = ds.Tables(0)
-        Return dt
+        Return ds.Tables(0)
     End Function
 
     Public Shared Function OperatorPortfolio(ByVal SupplierContactId As Integer, ByVal OperatorPortfolioID As Integer,
@@ -841,8 +835,7 @@ Public Class OperatorPortfolioExtended
 
         Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spPortfolio", arParams)
 
-        Dim dt As DataTable = ds.Tables(0)
-        Return dt
+        Return ds.Tables(0)
     End Function
 
 
@@ -872,8 +865,7 @@ Public Class OperatorPortfolioExtended
 
         Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spPortfolio", arParams)
 
-        Dim dt As DataTable = ds.Tables(0)
-        Return dt
+        Return ds.Tables(0)
     End Function
 
   
