@@ -128,8 +128,7 @@ Public Class PaymentType
     ''' No error handling, so exceptions reach the caller.
     ''' </summary>
     Public Shared Function SelectAllPaymentType() As DataSet
-        Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "PaymentType_SelectAll", Nothing)
-        Return ds
+        Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "PaymentType_SelectAll", Nothing)
     End Function
 
     ''' <summary>
