@@ -153,8 +153,7 @@ Public Class PortfolioTypeRequirements
         params(7).Value = competencyIds
 
         Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "spPortfolioRequirement", params)
-        Dim id As Long = CLng(ds.Tables(0).Rows(0)("id"))
-        Return id
+        Return CLng(ds.Tables(0).Rows(0)("id"))
     End Function
 
 End Class
