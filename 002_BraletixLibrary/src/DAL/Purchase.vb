@@ -175,8 +175,7 @@ Namespace DAL
             Params(10).Value = PurchaseDate
 
             Dim dstable = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "Purchase_save", Params)
-            Dim iRowsAffected = dstable.Tables(0).Rows(0).Item("id")
-            Return iRowsAffected
+            Return dstable.Tables(0).Rows(0).Item("id")
         End Function
 
         Public Property PurchaseDate As Date
