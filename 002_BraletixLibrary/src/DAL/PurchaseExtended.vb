@@ -267,8 +267,7 @@ Namespace DAL
             params(2).Direction = ParameterDirection.Input
             params(2).Value = "search"
 
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spPurchaseInvoice", params)
-            Return ds
+            Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spPurchaseInvoice", params)
         End Function
 
         ''' <summary>
