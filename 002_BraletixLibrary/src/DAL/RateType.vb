@@ -61,8 +61,7 @@ Namespace DAL
         ''' </summary>
         Public Shared Function SelectAllRateType() As DataSet
             Try
-                Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "RateType_SelectAll")
-                Return ds
+                Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "RateType_SelectAll")
             Catch ex As Exception
                 Return Nothing
             End Try
