@@ -11,8 +11,7 @@ Public Class ReckonAccounting
     ''' </summary>
     Public Shared Function getConfig() As DataRow
         Dim sSQL As String = "select * from ReckonAccounting"
-        Dim dr As DataRow = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, sSQL, Nothing).Tables(0).Rows(0)
-        Return dr
+        Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, sSQL, Nothing).Tables(0).Rows(0)
     End Function
 
     Public Shared Sub UpdateToken(ByVal AccessToken As String)
