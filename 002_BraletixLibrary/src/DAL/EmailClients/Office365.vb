@@ -261,10 +261,10 @@ Namespace DAL.EmailClients
 
                     Dim response = ws.Execute(rest_request)
                     If response.ErrorException IsNot Nothing Then Throw response.ErrorException
-                    Dim ttk = JsonConvert.DeserializeObject(Of EmailToken)(response.Content)
+                    Dim tokenData = JsonConvert.DeserializeObject(Of EmailToken)(response.Content)
                     ' Non-JSON content makes JObject.Parse throw, which counts as a failed attempt
                     ' like any other.
-                    If ttk Is Nothing OrElse ttk.access_token Is Nothing Then
+                    If tokenData Is Nothing OrElse tokenData.access_token Is Nothing Then
                         ' Parse the error response if it’s a 400 or other HTTP error
                         Dim errorResponse = JObject.Parse(response.Content)
                         If errorResponse.ContainsKey("error_description") Then
@@ -273,7 +273,7 @@ Namespace DAL.EmailClients
                             Throw New Exception(response.Content)
                         End If
                     End If
-                    Return ttk
+                    Return tokenData
                 Catch ex As Exception
                     LogError.Write(ex)
                     ' Every failure, including a rejected refresh token, is retried. A final error
