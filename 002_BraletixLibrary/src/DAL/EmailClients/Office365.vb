@@ -349,9 +349,9 @@ Namespace DAL.EmailClients
         ''' Timeout is in milliseconds, so 10 seconds per request.
         ''' </summary>
         Private Function createClient(url As String) As RestClient
-            Dim tz = New RestClient(url)
-            tz.Timeout = 10000
-            Return tz
+            Dim client = New RestClient(url)
+            client.Timeout = 10000
+            Return client
         End Function
         ''' <summary>
         ''' Returns an empty string on success and error text otherwise.
