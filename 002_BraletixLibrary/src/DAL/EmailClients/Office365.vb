@@ -382,9 +382,9 @@ Namespace DAL.EmailClients
                 Next
 
                 If Me.Message.CC IsNot Nothing AndAlso Me.Message.CC.Length > 0 Then
-                    Dim whois = Me.Message.CC.Split(";")
+                    Dim addresses = Me.Message.CC.Split(";")
 
-                    For Each i As String In whois
+                    For Each i As String In addresses
                         If i.Trim <> "" Then
                             ccs.Add(i)
                         End If
@@ -392,9 +392,9 @@ Namespace DAL.EmailClients
                 End If
 
                 If Me.Message.BCCs IsNot Nothing AndAlso Me.Message.BCCs.Length > 0 Then
-                    Dim whois = Me.Message.BCCs.Split(";")
+                    Dim addresses = Me.Message.BCCs.Split(";")
 
-                    For Each i As String In whois
+                    For Each i As String In addresses
                         If i.Trim <> "" Then
                             bccs.Add(i)
                         End If
