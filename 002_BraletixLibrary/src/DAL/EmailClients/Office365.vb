@@ -460,11 +460,11 @@ Namespace DAL.EmailClients
                             ' Built as a JObject because "@odata.type" cannot be a member name of
                             ' a VB anonymous type. Graph uses it to tell a file attachment from
                             ' other kinds.
-                            Dim stz = New JObject(
+                            Dim fileAttachment = New JObject(
                                 New JProperty("@odata.type", "#microsoft.graph.fileAttachment"),
                                 New JProperty("name", fileName),
                                 New JProperty("contentBytes", base64Content))
-                            attachmentList.Add(stz)
+                            attachmentList.Add(fileAttachment)
                         End If
                     Next
                 End If
