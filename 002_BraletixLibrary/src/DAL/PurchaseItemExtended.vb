@@ -21,8 +21,8 @@ Public Class PurchaseItemExtended
             Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "PurchaseItem_SelectAll_ByPurchaseID", m_spArgs)
 
             For Each dr As DataRow In ds.Tables(0).Rows
-                Dim dai As New DAL.PurchaseItem(dr)
-                result.Add(dai)
+                Dim item As New DAL.PurchaseItem(dr)
+                result.Add(item)
             Next
 
             Return result
