@@ -18,10 +18,10 @@ Public Class QuoteTemplate
         sqlParams(2).Value = GlobalApp.UsUserID
 
         Dim dataTable As DataTable = Microsoft.ApplicationBlocks.Data.SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spTagProcessing", sqlParams).Tables(0)
-        Dim ReourceMessages As New List(Of BookingMessage)
+        Dim messages As New List(Of BookingMessage)
         ' Wrapped in a list because the translator works on a list of messages.
-        ReourceMessages.Add(message)
-        BookingTagsTranslation.TranslateFromDataTable(dataTable, ReourceMessages, RTFDocument, Nothing)
+        messages.Add(message)
+        BookingTagsTranslation.TranslateFromDataTable(dataTable, messages, RTFDocument, Nothing)
     End Sub
 
     ''' <summary>
