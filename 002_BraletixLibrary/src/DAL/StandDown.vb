@@ -55,8 +55,7 @@ Public Class StandDown
     ''' </summary>
     Public Shared Function SelectAllStandDown() As DataSet
         Try
-            Dim Data As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "StandDown_SelectAll", Nothing)
-            Return Data
+            Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "StandDown_SelectAll", Nothing)
         Catch ex As Exception
             LogError.Write(ex)
         End Try
