@@ -84,8 +84,7 @@ Public Class StandDownReason
 
     Public Shared Function SelectAllStandDownReason() As DataSet
         Try
-            Dim Data As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "StandDownReason_SelectAll", Nothing)
-            Return Data
+            Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "StandDownReason_SelectAll", Nothing)
         Catch ex As Exception
             LogError.Write(ex)
         End Try
