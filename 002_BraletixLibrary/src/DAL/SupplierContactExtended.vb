@@ -222,8 +222,7 @@ Namespace DAL
 
             ' Unlike the other selects, there is no Try and no empty check. Errors reach the
             ' caller, and the DataSet may hold empty tables.
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "SupplierContact_SelectAll_BySupplierID_NameAndId", params)
-            Return ds
+            Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "SupplierContact_SelectAll_BySupplierID_NameAndId", params)
         End Function
         Public Shared Function SelectAllSuppliersContactsWithMachine(SupplierID As Integer, MachineID As Integer) As DataSet
             Dim params(1) As SqlParameter
