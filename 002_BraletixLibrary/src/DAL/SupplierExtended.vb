@@ -487,8 +487,7 @@ Namespace DAL
 
             Try
                 ' A missing scalar converts to 0. An error is logged and also returns 0.
-                Dim i As Integer = SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "Supplier_SelectAvailable_ByDate", params)
-                Return i
+                Return SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "Supplier_SelectAvailable_ByDate", params)
             Catch ex As Exception
                 LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
                 Return 0
