@@ -268,8 +268,7 @@ Public Class SupplierMachineConfig
     ''' </summary>
     Public Shared Function SelectAllSupplierMachineConfig() As DataSet
         Try
-            Dim dta As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "SupplierMachineConfig_SelectAll", Nothing)
-            Return dta
+            Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "SupplierMachineConfig_SelectAll", Nothing)
         Catch ex As Exception
             LogError.Write(ex)
         End Try
