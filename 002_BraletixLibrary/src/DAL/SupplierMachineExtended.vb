@@ -410,8 +410,7 @@ Namespace DAL
             Try
                 ' Only the first row of the first table is used. An empty result throws, takes the
                 ' Catch path below and returns Nothing.
-                Dim result As DataRow = Microsoft.ApplicationBlocks.Data.SqlHelper.ExecuteDataset(Braletix.Library.Utils.ConnectionString, CommandType.StoredProcedure, "SupplierMachine_HasBooking_ByDateForVisualEX", params).Tables(0).Rows(0)
-                Return result
+                Return Microsoft.ApplicationBlocks.Data.SqlHelper.ExecuteDataset(Braletix.Library.Utils.ConnectionString, CommandType.StoredProcedure, "SupplierMachine_HasBooking_ByDateForVisualEX", params).Tables(0).Rows(0)
             Catch ex As Exception
                 Try
                     If Not TypeOf ex Is Threading.ThreadAbortException Then
