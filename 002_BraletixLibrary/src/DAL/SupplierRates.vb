@@ -113,8 +113,7 @@ Public Class SupplierRates
 	Public Shared Function SelectAllSupplierRates() As DataSet
 		' Any exception is caught and Nothing is returned, so callers get no error detail.
 		Try
-			Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "SupplierRates_SelectAll", Nothing)
-			Return ds
+			Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "SupplierRates_SelectAll", Nothing)
 		Catch ex As Exception
 			Return Nothing
 		End Try
