@@ -14,8 +14,7 @@ Public Class TruckBooking
 
         ' Every result set of rptTipPurchaseOrder is returned unchanged, and callers choose the
         ' tables.
-        Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "rptTipPurchaseOrder", sqlParams)
-        Return ds
+        Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "rptTipPurchaseOrder", sqlParams)
 
     End Function
 
@@ -818,9 +817,7 @@ Public Class TruckBooking
         sqlParams(10).Direction = ParameterDirection.Input
         sqlParams(10).Value = CopyNotes
 
-        Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "Duplicate_Forward_TruckJob", sqlParams)
-
-        Return ds
+        Return SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "Duplicate_Forward_TruckJob", sqlParams)
 
     End Function
 
