@@ -80,8 +80,7 @@ Namespace DAL
                 arParams(1) = New SqlParameter("@userId", SqlDbType.BigInt)
                 arParams(1).Direction = ParameterDirection.Input
                 arParams(1).Value = userId
-                Dim ds As DataSet = SqlHelper.ExecuteDataset(utils.ConnectionString, CommandType.StoredProcedure, "UserLogged_SelectAllLoggedWithDetails", arParams)
-                Return ds
+                Return SqlHelper.ExecuteDataset(utils.ConnectionString, CommandType.StoredProcedure, "UserLogged_SelectAllLoggedWithDetails", arParams)
             Catch oEx As Exception
                 LogError.Write(oEx)
             End Try
@@ -295,8 +294,7 @@ Namespace DAL
 
         Public Shared Function SelectAllUserLogged() As DataSet
             Try
-                Dim ds As DataSet = SqlHelper.ExecuteDataset(utils.ConnectionString, CommandType.StoredProcedure, "UserLogged_SelectAll", Nothing)
-                Return ds
+                Return SqlHelper.ExecuteDataset(utils.ConnectionString, CommandType.StoredProcedure, "UserLogged_SelectAll", Nothing)
             Catch oEx As Exception
                 LogError.Write(oEx)
             End Try
