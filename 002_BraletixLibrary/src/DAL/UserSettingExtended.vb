@@ -212,8 +212,7 @@ Namespace DAL
 
                 Dim ds = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spUserSetting", parameters)
                 If ds.Tables(0).Rows.Count > 0 Then
-                    Dim userSetting = New UserSetting(ds.Tables(0).Rows(0))
-                    Return userSetting
+                    Return New UserSetting(ds.Tables(0).Rows(0))
                 End If
             Catch ex As Exception
                 LogError.Write(ex)
