@@ -63,8 +63,7 @@ Public Class ZENROLORReports
         End If
 
         Try
-            Dim dt As DataTable = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rpt_ZENROLORTheSpreadSheet", params).Tables(0)
-            Return dt
+            Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rpt_ZENROLORTheSpreadSheet", params).Tables(0)
         Catch ex As Exception
             Throw ex
         End Try
@@ -121,8 +120,7 @@ Public Class ZENROLORReports
         End If
 
         Try
-            Dim dt As DataTable = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rpt_ZENROLORTipReconciliation", params).Tables(0)
-            Return dt
+            Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rpt_ZENROLORTipReconciliation", params).Tables(0)
         Catch ex As Exception
             Throw ex
         End Try
@@ -179,8 +177,7 @@ Public Class ZENROLORReports
         End If
 
         Try
-            Dim dt As DataTable = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rpt_ZENROLORFloatReconciliation", params).Tables(0)
-            Return dt
+            Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rpt_ZENROLORFloatReconciliation", params).Tables(0)
         Catch ex As Exception
             Throw ex
         End Try
@@ -197,8 +194,7 @@ Public Class ZENROLORReports
         params(0).Value = PortfolioTypeIDs
 
         Try
-            Dim dt As DataTable = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rpt_ZENROLORExpiredPortfoliosbyPortfolioType", params).Tables(0)
-            Return dt
+            Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rpt_ZENROLORExpiredPortfoliosbyPortfolioType", params).Tables(0)
         Catch ex As Exception
             Throw ex
         End Try
@@ -215,8 +211,7 @@ Public Class ZENROLORReports
         params(0).Value = PortfolioTypeIDs
 
         Try
-            Dim dt As DataTable = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rpt_ZENROLORMissingDocumentsbyPortfolioType", params).Tables(0)
-            Return dt
+            Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rpt_ZENROLORMissingDocumentsbyPortfolioType", params).Tables(0)
         Catch ex As Exception
             Throw ex
         End Try
@@ -233,8 +228,7 @@ Public Class ZENROLORReports
         params(0).Value = PortfolioTypeIDs
 
         Try
-            Dim dt As DataTable = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rpt_ZENROLORPortfolioswithNoStartofEndDatebyPortfolioType", params).Tables(0)
-            Return dt
+            Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "rpt_ZENROLORPortfolioswithNoStartofEndDatebyPortfolioType", params).Tables(0)
         Catch ex As Exception
             Throw ex
         End Try
