@@ -243,8 +243,7 @@ Partial Public Class webExtended
 
     Public Shared Function RemoteGetFilters() As DataSet
         Try
-            Dim result As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "Remote_VisualisationBoardFilters")
-            Return result
+            Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "Remote_VisualisationBoardFilters")
         Catch ex As Exception
             LogError.Write(ex)
             ' Returns Nothing on error, so callers must check for it before use.
