@@ -1280,35 +1280,26 @@ Public Class SystemSettingsExtended
 	''' table is empty; errors propagate.
 	''' </summary>
 	Public Shared Function getInvoiceStatementTemplates() As DataRow
-		Dim dr As DataRow
-
 		Dim ds As DataSet
 		ds = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select StatementEmailSubject, StatementEmailContent from SystemSettingExt")
 		If ds.Tables(0).Rows.Count > 0 Then
-			dr = ds.Tables(0).Rows(0)
-			Return dr
+			Return ds.Tables(0).Rows(0)
 		End If
 		Return Nothing
 	End Function
 	Public Shared Function getRCTIEmailTemplates() As DataRow
-		Dim dr As DataRow
-
 		Dim ds As DataSet
 		ds = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select RCTIEmailSubject, RCTIEmailContent from SystemSettingExt")
 		If ds.Tables(0).Rows.Count > 0 Then
-			dr = ds.Tables(0).Rows(0)
-			Return dr
+			Return ds.Tables(0).Rows(0)
 		End If
 		Return Nothing
 	End Function
 	Public Shared Function getCreditStatementTemplates() As DataRow
-		Dim dr As DataRow
-
 		Dim ds As DataSet
 		ds = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select CreditEmailSubject, CreditEmailContent from SystemSettingExt")
 		If ds.Tables(0).Rows.Count > 0 Then
-			dr = ds.Tables(0).Rows(0)
-			Return dr
+			Return ds.Tables(0).Rows(0)
 		End If
 		Return Nothing
 	End Function
@@ -1318,13 +1309,10 @@ Public Class SystemSettingsExtended
 	''' and treats Nothing or DBNull as empty.
 	''' </summary>
 	Public Shared Function getTransportationEmailTemplate() As DataRow
-		Dim dr As DataRow
-
 		Dim ds As DataSet
 		ds = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select TranEmailSubject, TranEmailContent from SystemSettingExt")
 		If ds.Tables(0).Rows.Count > 0 Then
-			dr = ds.Tables(0).Rows(0)
-			Return dr
+			Return ds.Tables(0).Rows(0)
 		End If
 		Return Nothing
 	End Function
@@ -1333,13 +1321,10 @@ Public Class SystemSettingsExtended
 	''' SelectBookingMessage reads the transport order subject and content from this row.
 	''' </summary>
 	Public Shared Function getTransportationOrderTemplate() As DataRow
-		Dim dr As DataRow
-
 		Dim ds As DataSet
 		ds = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select TranOrderEmailSubject, TranOrderEmailContent from SystemSettingExt")
 		If ds.Tables(0).Rows.Count > 0 Then
-			dr = ds.Tables(0).Rows(0)
-			Return dr
+			Return ds.Tables(0).Rows(0)
 		End If
 		Return Nothing
 	End Function
@@ -1348,13 +1333,10 @@ Public Class SystemSettingsExtended
 	''' SelectBookingMessage reads the transport docket subject and content from this row.
 	''' </summary>
 	Public Shared Function getTransportationDocketTemplate() As DataRow
-		Dim dr As DataRow
-
 		Dim ds As DataSet
 		ds = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select TranDocketEmailSubject, TranDocketEmailContent from SystemSettingExt")
 		If ds.Tables(0).Rows.Count > 0 Then
-			dr = ds.Tables(0).Rows(0)
-			Return dr
+			Return ds.Tables(0).Rows(0)
 		End If
 		Return Nothing
 	End Function
