@@ -18,10 +18,7 @@ Namespace DAL
 			params(1).Direction = ParameterDirection.Input
 			params(1).Value = "get"
 
-			Dim ds As DataSet = Nothing
-			ds = Microsoft.ApplicationBlocks.Data.SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spSiteAddressMachineAttachment", params)
-
-			Return ds
+			Return Microsoft.ApplicationBlocks.Data.SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spSiteAddressMachineAttachment", params)
 		End Function
 
 		Public Shared Function getMachineAttachment(ByVal SiteAddressID As Long, ByVal MachineID As Long) As DataTable
