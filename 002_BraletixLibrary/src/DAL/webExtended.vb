@@ -274,10 +274,10 @@ Partial Public Class webExtended
                     ' errors reach the Catch below, which returns -2 and skips createDocket even
                     ' though the docket row is already saved.
                     save_webDocketAttachment(data, WebDocketID)
-                    saveWebDocketToll(data, CLng(WebDocketID))
-                    saveWebDocketDumpsite(data, CLng(WebDocketID))
+                    saveWebDocketToll(data, WebDocketID)
+                    saveWebDocketDumpsite(data, WebDocketID)
                     save_webDocketLinkedJobAssets(data, WebDocketID)
-                    createDocket(CLng(WebDocketID), 1)
+                    createDocket(WebDocketID, 1)
                 End If
                 ' Returns 0 even when the docket ID came back as 0 and nothing else was stored.
                 Return 0
