@@ -133,8 +133,8 @@ Namespace DAL
             ElseIf mode = "StoodDownTags" Then
                 Dim lstBookingTags = getTags("BookingTags", True)
                 Dim lst = getTags("StoodDownTags", True)
-                Dim lst1 = getTags("BookingCustomField", True)
-                Dim ret = lstBookingTags.Union(lst).Union(lst1).ToList()
+                Dim lstBookingCustomFields = getTags("BookingCustomField", True)
+                Dim ret = lstBookingTags.Union(lst).Union(lstBookingCustomFields).ToList()
                 ret.Sort()
                 Return ret
             ElseIf mode = "InvoiceCreditTags" Then
