@@ -56,8 +56,8 @@ Public Class SecondCustomerMaterial
 	Public Shared Function SelectAllAsListSecondCustomerMaterial() As List(Of SecondCustomerMaterial)
 		Dim OutList As New List(Of SecondCustomerMaterial)
 		Try
-			Dim Set1 As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "SecondCustomerMaterial_SelectAll", Nothing)
-			For Each Row As DataRow In Set1.Tables(0).Rows
+			Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "SecondCustomerMaterial_SelectAll", Nothing)
+			For Each Row As DataRow In ds.Tables(0).Rows
 				OutList.Add(New SecondCustomerMaterial(Row))
 			Next
 			Return OutList
