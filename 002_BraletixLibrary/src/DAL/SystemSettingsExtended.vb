@@ -693,9 +693,9 @@ Public Class SystemSettingsExtended
 	''' </summary>
 	Public Shared Function SelectAccountingClass(ByVal AccountingPackageID As Integer) As String
 		Try
-			Dim dd As AccountingPackage = AccountingPackage.SelectAccountingPackage(AccountingPackageID)
-			If Not dd Is Nothing Then
-				Return Replace(dd.DLLFileName, ".dll", "")
+			Dim package As AccountingPackage = AccountingPackage.SelectAccountingPackage(AccountingPackageID)
+			If Not package Is Nothing Then
+				Return Replace(package.DLLFileName, ".dll", "")
 			End If
 			Return ""
 		Catch ex As Exception
