@@ -87,12 +87,12 @@ Partial Public Class webExtended
                 Return False
             End If
 
-            Dim affs As New List(Of String)
-            affs.Add(pdfFileLocation)
+            Dim attachments As New List(Of String)
+            attachments.Add(pdfFileLocation)
 
             ' Only the first message from CreateEmailMessages is sent, with the PDF as its sole
             ' attachment. Any non-empty result counts as failure.
-            errorMsg = EmailUtils.SendEmail(MyMessage.CreateEmailMessages(QuoteID, 0, Email, Content, Subject, affs, MessageTypeExt.NA)(0), 0, Nothing)
+            errorMsg = EmailUtils.SendEmail(MyMessage.CreateEmailMessages(QuoteID, 0, Email, Content, Subject, attachments, MessageTypeExt.NA)(0), 0, Nothing)
 
             If errorMsg.Length > 0 Then
                 Return False
