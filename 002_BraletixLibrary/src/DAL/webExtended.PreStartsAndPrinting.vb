@@ -187,7 +187,6 @@ Partial Public Class webExtended
                     Try
                         _img = Utils.convertBased642Image(_SignatureStr)
                     Catch ex As Exception
-                        Dim try_cont_here = 0
                     End Try
                 End If
             End If
@@ -254,7 +253,6 @@ Partial Public Class webExtended
                     Try
                         _img = Utils.convertBased642Image(_SignatureStr)
                     Catch ex As Exception
-                        Dim try_cont_here = 0
                     End Try
                 End If
             End If
@@ -317,7 +315,6 @@ Partial Public Class webExtended
                     Try
                         _img = Utils.convertBased642Image(_SignatureStr)
                     Catch ex As Exception
-                        Dim try_cont_here = 0
                     End Try
                 End If
             End If
