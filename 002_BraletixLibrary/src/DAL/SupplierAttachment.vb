@@ -127,7 +127,7 @@ Public Class SupplierAttachment
         Try
             ' The scalar result is discarded. A return of 0 therefore does not show that any row
             ' matched.
-            Dim id As Object = SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "SupplierAttachment_Update", args)
+            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "SupplierAttachment_Update", args)
             Return 0
         Catch ex As Exception
             Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
@@ -147,7 +147,7 @@ Public Class SupplierAttachment
         args(1).Value = UpdateVer
 
         Try
-            Dim id As Object = SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "SupplierAttachment_Delete", args)
+            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "SupplierAttachment_Delete", args)
             Return 0
         Catch ex As Exception
             Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
