@@ -139,7 +139,7 @@ Public Class SupplierAvailability
         args(8).Value = UpdateVer
 
         Try
-            Dim id As Object = SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "SupplierAvailability_Update", args)
+            SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "SupplierAvailability_Update", args)
             Return 0
         Catch ex As Exception
             Errors.LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
@@ -156,7 +156,7 @@ Public Class SupplierAvailability
         args(0).Direction = ParameterDirection.Input
         args(0).Value = SupplierAvailabilityID
 
-        Dim id As Object = SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "SupplierAvailability_Delete", args)
+        SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "SupplierAvailability_Delete", args)
     End Sub
 
     ''' <summary>
