@@ -50,7 +50,7 @@ Namespace DAL
             arParams(5).Value = CInt(SoftwareID)
             Try
                 ' The scalar result is not used; only the output parameters matter.
-                Dim ParamsOut As Object = SqlHelper.ExecuteScalar(utils.ConnectionString, CommandType.StoredProcedure, "UserLogged_LoginUser", arParams)
+                SqlHelper.ExecuteScalar(utils.ConnectionString, CommandType.StoredProcedure, "UserLogged_LoginUser", arParams)
                 ' The outputs are read only after the call. A DBNull in @Status or @UserLoggedID
                 ' cannot convert to Integer, so that case is logged and -1 is returned.
                 status = arParams(2).Value
@@ -97,7 +97,7 @@ Namespace DAL
             arParams(0).Direction = ParameterDirection.Output
             arParams(0).Value = allLogged
             Try
-                Dim ParamsOut As Object = SqlHelper.ExecuteScalar(utils.ConnectionString, CommandType.StoredProcedure, "UserLogged_CheckIfAllUsersAreLocked", arParams)
+                SqlHelper.ExecuteScalar(utils.ConnectionString, CommandType.StoredProcedure, "UserLogged_CheckIfAllUsersAreLocked", arParams)
                 allLogged = arParams(0).Value
                 Return True
             Catch oEx As Exception
@@ -281,7 +281,7 @@ Namespace DAL
                 params(2).Direction = ParameterDirection.Input
                 params(2).Value = status
 
-                Dim ds As Integer = SqlHelper.ExecuteNonQuery(utils.ConnectionString, CommandType.StoredProcedure, "ProcChat",
+                SqlHelper.ExecuteNonQuery(utils.ConnectionString, CommandType.StoredProcedure, "ProcChat",
                                                              params)
 
             Catch oEx As Exception
@@ -357,7 +357,7 @@ Namespace DAL
             Try
                 ' 0 means the procedure ran without error, not that a row was changed. The same
                 ' holds for the IP update and the delete.
-                Dim ParamsOut As Object = SqlHelper.ExecuteScalar(utils.ConnectionString, CommandType.StoredProcedure, "UserLogged_Update", arParams)
+                SqlHelper.ExecuteScalar(utils.ConnectionString, CommandType.StoredProcedure, "UserLogged_Update", arParams)
                 Return 0
             Catch oEx As Exception
                 LogError.Write(oEx)
@@ -379,7 +379,7 @@ Namespace DAL
             arParams(2).Direction = ParameterDirection.Input
             arParams(2).Value = Port
             Try
-                Dim ParamsOut As Object = SqlHelper.ExecuteScalar(utils.ConnectionString, CommandType.StoredProcedure, "UserLogged_UpdateIP", arParams)
+                SqlHelper.ExecuteScalar(utils.ConnectionString, CommandType.StoredProcedure, "UserLogged_UpdateIP", arParams)
                 Return 0
             Catch oEx As Exception
                 LogError.Write(oEx)
@@ -394,7 +394,7 @@ Namespace DAL
             arParams(0).Direction = ParameterDirection.Input
             arParams(0).Value = UserLoggedID
             Try
-                Dim ParamsOut As Object = SqlHelper.ExecuteScalar(utils.ConnectionString, CommandType.StoredProcedure, "UserLogged_Delete", arParams)
+                SqlHelper.ExecuteScalar(utils.ConnectionString, CommandType.StoredProcedure, "UserLogged_Delete", arParams)
                 Return 0
             Catch oEx As Exception
                 LogError.Write(oEx)
@@ -421,7 +421,7 @@ Namespace DAL
 
 
             Try
-                Dim ParamsOut As Object = SqlHelper.ExecuteScalar(utils.ConnectionString, CommandType.StoredProcedure, "UserLogged_Insert", arParams)
+                SqlHelper.ExecuteScalar(utils.ConnectionString, CommandType.StoredProcedure, "UserLogged_Insert", arParams)
                 ' A DBNull here cannot convert to Integer, so that case is logged and -1 is
                 ' returned with UserLoggedID unchanged.
                 UserLoggedID = CType(arParams(3).Value, Integer)
