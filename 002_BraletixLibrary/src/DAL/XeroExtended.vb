@@ -43,7 +43,7 @@ Namespace DAL
             SQLParams(1) = New SqlParameter("@mode", SqlDbType.VarChar)
             SQLParams(1).Direction = ParameterDirection.Input
             SQLParams(1).Value = "disconnect"
-            Dim objDS As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure,
+            SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure,
                             "spXERO", SQLParams)
         End Sub
         ''' <summary>
