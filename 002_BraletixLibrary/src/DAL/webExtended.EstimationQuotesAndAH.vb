@@ -431,20 +431,20 @@ Partial Public Class webExtended
                     ' neither, 4 = push. Any other value keeps the default of SMS only. The flag
                     ' named sendEmail selects the push channel, and sendNCN is set but not read
                     ' here.
-                    If spc.Preference = 0 Then
+                    If spc.Preference = OperatorComunicationPreference.SMSOnly Then
                         sendViaSMS = True
                         sendEmail = False
-                    ElseIf spc.Preference = 1 Then
+                    ElseIf spc.Preference = OperatorComunicationPreference.PUSHNotificationOnly Then
                         sendViaSMS = False
                         sendEmail = True
-                    ElseIf spc.Preference = 2 Then
+                    ElseIf spc.Preference = OperatorComunicationPreference.SMSAndPush Then
                         sendViaSMS = True
                         sendEmail = True
-                    ElseIf spc.Preference = 3 Then
+                    ElseIf spc.Preference = OperatorComunicationPreference.EmailOnly Then
                         sendViaSMS = False
                         sendEmail = False
                         sendNCN = True
-                    ElseIf spc.Preference = 4 Then
+                    ElseIf spc.Preference = OperatorComunicationPreference.PUSHAndEmail Then
                         sendViaSMS = False
                         sendEmail = True
                         sendNCN = True
@@ -540,20 +540,20 @@ Partial Public Class webExtended
                 Dim NZTime As Date = Utils.getServerDate()
 
                 If Not spc Is Nothing Then
-                    If spc.Preference = 0 Then
+                    If spc.Preference = OperatorComunicationPreference.SMSOnly Then
                         sendViaSMS = True
                         sendEmail = False
-                    ElseIf spc.Preference = 1 Then
+                    ElseIf spc.Preference = OperatorComunicationPreference.PUSHNotificationOnly Then
                         sendViaSMS = False
                         sendEmail = True
-                    ElseIf spc.Preference = 2 Then
+                    ElseIf spc.Preference = OperatorComunicationPreference.SMSAndPush Then
                         sendViaSMS = True
                         sendEmail = True
-                    ElseIf spc.Preference = 3 Then
+                    ElseIf spc.Preference = OperatorComunicationPreference.EmailOnly Then
                         sendViaSMS = False
                         sendEmail = False
                         sendNCN = True
-                    ElseIf spc.Preference = 4 Then
+                    ElseIf spc.Preference = OperatorComunicationPreference.PUSHAndEmail Then
                         sendViaSMS = False
                         sendEmail = True
                         sendNCN = True
