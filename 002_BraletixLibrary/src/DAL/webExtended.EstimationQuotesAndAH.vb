@@ -401,7 +401,7 @@ Partial Public Class webExtended
             If Not String.IsNullOrEmpty(smsProvider.ProviderId) Then
 
                 Dim sendViaSMS As Boolean = True
-                Dim sendEmail As Boolean = False
+                Dim sendViaPush As Boolean = False
                 Dim sendNCN As Boolean = False
 
                 Dim b As Booking = DAL.Booking.SelectBooking(BookingID)
@@ -428,25 +428,24 @@ Partial Public Class webExtended
 
                 If Not spc Is Nothing Then
                     ' Preference 0 = SMS only, 1 = push only, 2 = SMS with push as fallback, 3 =
-                    ' neither, 4 = push. Any other value keeps the default of SMS only. The flag
-                    ' named sendEmail selects the push channel, and sendNCN is set but not read
-                    ' here.
+                    ' neither, 4 = push. Any other value keeps the default of SMS only. sendNCN is
+                    ' set but not read here.
                     If spc.Preference = OperatorComunicationPreference.SMSOnly Then
                         sendViaSMS = True
-                        sendEmail = False
+                        sendViaPush = False
                     ElseIf spc.Preference = OperatorComunicationPreference.PUSHNotificationOnly Then
                         sendViaSMS = False
-                        sendEmail = True
+                        sendViaPush = True
                     ElseIf spc.Preference = OperatorComunicationPreference.SMSAndPush Then
                         sendViaSMS = True
-                        sendEmail = True
+                        sendViaPush = True
                     ElseIf spc.Preference = OperatorComunicationPreference.EmailOnly Then
                         sendViaSMS = False
-                        sendEmail = False
+                        sendViaPush = False
                         sendNCN = True
                     ElseIf spc.Preference = OperatorComunicationPreference.PUSHAndEmail Then
                         sendViaSMS = False
-                        sendEmail = True
+                        sendViaPush = True
                         sendNCN = True
                     End If
                 End If
@@ -473,7 +472,7 @@ Partial Public Class webExtended
                     End If
                 End If
 
-                If sendEmail Then
+                If sendViaPush Then
                     ' isSent is reset so the push attempt starts unsent, whatever the SMS attempt
                     ' did to the message.
                     MSG.isSent = False
@@ -513,7 +512,7 @@ Partial Public Class webExtended
             If Not String.IsNullOrEmpty(smsProvider.ProviderId) Then
 
                 Dim sendViaSMS As Boolean = True
-                Dim sendEmail As Boolean = False
+                Dim sendViaPush As Boolean = False
                 Dim sendNCN As Boolean = False
 
                 Dim b As Booking = DAL.Booking.SelectBooking(BookingID)
@@ -542,20 +541,20 @@ Partial Public Class webExtended
                 If Not spc Is Nothing Then
                     If spc.Preference = OperatorComunicationPreference.SMSOnly Then
                         sendViaSMS = True
-                        sendEmail = False
+                        sendViaPush = False
                     ElseIf spc.Preference = OperatorComunicationPreference.PUSHNotificationOnly Then
                         sendViaSMS = False
-                        sendEmail = True
+                        sendViaPush = True
                     ElseIf spc.Preference = OperatorComunicationPreference.SMSAndPush Then
                         sendViaSMS = True
-                        sendEmail = True
+                        sendViaPush = True
                     ElseIf spc.Preference = OperatorComunicationPreference.EmailOnly Then
                         sendViaSMS = False
-                        sendEmail = False
+                        sendViaPush = False
                         sendNCN = True
                     ElseIf spc.Preference = OperatorComunicationPreference.PUSHAndEmail Then
                         sendViaSMS = False
-                        sendEmail = True
+                        sendViaPush = True
                         sendNCN = True
                     End If
                 End If
@@ -578,7 +577,7 @@ Partial Public Class webExtended
                     End If
                 End If
 
-                If sendEmail Then
+                If sendViaPush Then
                     MSG.isSent = False
                     MSG.MsgType = MessageType.Push
                     MSG.MsgTypeExt = MessageTypeExt.OperatorSMS
