@@ -273,14 +273,14 @@ Namespace DAL
     Public Shared Function SelectAllAsListUserSetting() As List(Of UserSetting)
       Dim resultList As New List(Of UserSetting)
       Try
-        Dim dt As DataSet = SqlHelper.ExecuteDataset( _
+        Dim ds As DataSet = SqlHelper.ExecuteDataset( _
                                                    Utils.ConnectionString, _
                                                    CommandType.StoredProcedure, _
                                                    "UserSetting_SelectAll")
 
         ' A Nothing DataSet or one with no tables throws here. The Catch below turns that into
         ' Nothing as well.
-        For Each row As DataRow In dt.Tables(0).Rows
+        For Each row As DataRow In ds.Tables(0).Rows
           resultList.Add(New UserSetting(row))
         Next
 
