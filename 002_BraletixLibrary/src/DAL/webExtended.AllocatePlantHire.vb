@@ -154,15 +154,15 @@ Namespace DAL
                                                      ByVal Email As String, ByVal Position As String, ByVal Password As String) As Integer
             Try
 
-                Dim dt As CustomerContact = CustomerContact.SelectCustomerContact(CustomerContactID)
+                Dim contact As CustomerContact = CustomerContact.SelectCustomerContact(CustomerContactID)
                 ' Returns 1 when the contact exists and 0 when it does not. An exception is
                 ' swallowed, and the function then returns 0, the Integer default, because no
                 ' Return is reached.
-                If dt IsNot Nothing Then
+                If contact IsNot Nothing Then
                     ' Values the caller does not supply are carried over from the stored contact:
                     ' customer, updated-by, row version, and the mobile-docket and administrator
                     ' flags.
-                    CustomerContact.UpdateCustomerContact(CustomerContactID, dt.CustomerID, ContactName, ContactNumber, Now, dt.UpdatedBy, dt.UpdateVer, Email, Position, dt.isEnableMobileDocket, Email, Password, dt.isAdministrator, "")
+                    CustomerContact.UpdateCustomerContact(CustomerContactID, contact.CustomerID, ContactName, ContactNumber, Now, contact.UpdatedBy, contact.UpdateVer, Email, Position, contact.isEnableMobileDocket, Email, Password, contact.isAdministrator, "")
                     Return 1
                 Else : Return 0
                 End If
