@@ -1471,15 +1471,15 @@ Public Class SystemSettingsExtended
 	''' parse as Long all give 0.
 	''' </summary>
 	Public Shared Function getFuelLevyAccountingID() As Int64
-		Dim strInvoice As Long = 0
+		Dim fuelLevyAccountingId As Long = 0
 		Dim rdr As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select FuelLevyAccountingId from SystemSetting")
 		If rdr.Tables(0).Rows.Count > 0 Then
 			If Not DBNull.Value.Equals(rdr.Tables(0).Rows(0)("FuelLevyAccountingId")) Then
-				Long.TryParse(CStr(rdr.Tables(0).Rows(0)("FuelLevyAccountingId")), strInvoice)
+				Long.TryParse(CStr(rdr.Tables(0).Rows(0)("FuelLevyAccountingId")), fuelLevyAccountingId)
 			End If
 		End If
 
-		Return strInvoice
+		Return fuelLevyAccountingId
 	End Function
 
 	Public Shared Sub saveSystemExtended_SaveInvoiceStatement(ByVal StatementEmailSubject As String, ByVal StatementEmailContent As String)
