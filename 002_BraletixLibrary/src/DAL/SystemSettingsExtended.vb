@@ -1472,10 +1472,10 @@ Public Class SystemSettingsExtended
 	''' </summary>
 	Public Shared Function getFuelLevyAccountingID() As Int64
 		Dim fuelLevyAccountingId As Long = 0
-		Dim rdr As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select FuelLevyAccountingId from SystemSetting")
-		If rdr.Tables(0).Rows.Count > 0 Then
-			If Not DBNull.Value.Equals(rdr.Tables(0).Rows(0)("FuelLevyAccountingId")) Then
-				Long.TryParse(CStr(rdr.Tables(0).Rows(0)("FuelLevyAccountingId")), fuelLevyAccountingId)
+		Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select FuelLevyAccountingId from SystemSetting")
+		If ds.Tables(0).Rows.Count > 0 Then
+			If Not DBNull.Value.Equals(ds.Tables(0).Rows(0)("FuelLevyAccountingId")) Then
+				Long.TryParse(CStr(ds.Tables(0).Rows(0)("FuelLevyAccountingId")), fuelLevyAccountingId)
 			End If
 		End If
 
