@@ -157,8 +157,8 @@ Namespace DAL
             Get
                 Try
                     If m_Properties Is Nothing Then
-                        Dim arraySupplier As Supplier = New Supplier
-                        Dim properties() As PropertyInfo = arraySupplier.GetType().GetProperties()
+                        Dim newSupplier As Supplier = New Supplier
+                        Dim properties() As PropertyInfo = newSupplier.GetType().GetProperties()
                         If Not properties Is Nothing Then
                             m_Properties = New List(Of PropertyInfo)
                             For Each item As PropertyInfo In properties
