@@ -951,15 +951,15 @@ Public Class SystemSettingsExtended
 
 			Dim msgSettings As String = "", suppSettings As String = ""
 
-			Dim reader As DataSet
-			reader = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select top 1 isnull(SupplierRequest,'') as SupplierRequest, isnull(SMSFormat,'') as SMSFormat from SystemSetting")
+			Dim ds As DataSet
+			ds = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select top 1 isnull(SupplierRequest,'') as SupplierRequest, isnull(SMSFormat,'') as SMSFormat from SystemSetting")
 
-			If reader.Tables(0).Rows.Count > 0 Then
-				If Not System.DBNull.Value.Equals(reader.Tables(0).Rows(0)("SMSFormat")) Then
-					msgSettings = reader.Tables(0).Rows(0)("SMSFormat").ToString()
+			If ds.Tables(0).Rows.Count > 0 Then
+				If Not System.DBNull.Value.Equals(ds.Tables(0).Rows(0)("SMSFormat")) Then
+					msgSettings = ds.Tables(0).Rows(0)("SMSFormat").ToString()
 				End If
-				If Not System.DBNull.Value.Equals(reader.Tables(0).Rows(0)("SupplierRequest")) Then
-					suppSettings = reader.Tables(0).Rows(0)("SupplierRequest").ToString()
+				If Not System.DBNull.Value.Equals(ds.Tables(0).Rows(0)("SupplierRequest")) Then
+					suppSettings = ds.Tables(0).Rows(0)("SupplierRequest").ToString()
 				End If
 			End If
 
@@ -1205,12 +1205,12 @@ Public Class SystemSettingsExtended
 	Public Shared Function GetEmailSubject(ByVal emailSubjectType As EmailSubjectTemplate) As String
 		Try
 			Dim msgSettings As String = ""
-			Dim reader As DataSet
-			reader = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select top 1 isnull(EmailSubjects,'') as EmailSubjects from SystemSetting")
+			Dim ds As DataSet
+			ds = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select top 1 isnull(EmailSubjects,'') as EmailSubjects from SystemSetting")
 
-			If reader.Tables(0).Rows.Count > 0 Then
-				If Not System.DBNull.Value.Equals(reader.Tables(0).Rows(0)("EmailSubjects")) Then
-					msgSettings = reader.Tables(0).Rows(0)("EmailSubjects").ToString()
+			If ds.Tables(0).Rows.Count > 0 Then
+				If Not System.DBNull.Value.Equals(ds.Tables(0).Rows(0)("EmailSubjects")) Then
+					msgSettings = ds.Tables(0).Rows(0)("EmailSubjects").ToString()
 				End If
 			End If
 
@@ -1239,10 +1239,10 @@ Public Class SystemSettingsExtended
 	Public Shared Function CheckIfGPSIntegratorIsSelected() As Boolean
 		Try
 			Dim settings As String = ""
-			Dim reader As DataSet
-			reader = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select top 1 isnull(GPSIntegration,'') as GPSIntegration from SystemSetting")
-			If reader.Tables(0).Rows.Count > 0 AndAlso Not System.DBNull.Value.Equals(reader.Tables(0).Rows(0)("GPSIntegration")) Then
-				settings = reader.Tables(0).Rows(0)("GPSIntegration").ToString()
+			Dim ds As DataSet
+			ds = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select top 1 isnull(GPSIntegration,'') as GPSIntegration from SystemSetting")
+			If ds.Tables(0).Rows.Count > 0 AndAlso Not System.DBNull.Value.Equals(ds.Tables(0).Rows(0)("GPSIntegration")) Then
+				settings = ds.Tables(0).Rows(0)("GPSIntegration").ToString()
 			End If
 			If settings.Length = 0 Then Return False
 
