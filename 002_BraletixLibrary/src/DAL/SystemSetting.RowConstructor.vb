@@ -235,9 +235,9 @@ Partial Public Class SystemSetting
         If m_DefaultAsNonOperated AndAlso
             Not TypeOf Data("DefaultRentalType") Is DBNull Then
             Dim intRentalType As Integer = CInt(Data("DefaultRentalType"))
-            If intRentalType = 1 Then m_DefaultRentalType = BookingExtended.RentalTypeEnum.Operated
-            If intRentalType = 2 Then m_DefaultRentalType = BookingExtended.RentalTypeEnum.NonOperated
-            If intRentalType = 3 Then m_DefaultRentalType = BookingExtended.RentalTypeEnum.OperatorOnly
+            If intRentalType = BookingExtended.RentalTypeEnum.Operated Then m_DefaultRentalType = BookingExtended.RentalTypeEnum.Operated
+            If intRentalType = BookingExtended.RentalTypeEnum.NonOperated Then m_DefaultRentalType = BookingExtended.RentalTypeEnum.NonOperated
+            If intRentalType = BookingExtended.RentalTypeEnum.OperatorOnly Then m_DefaultRentalType = BookingExtended.RentalTypeEnum.OperatorOnly
         End If
 
         m_isNotCopyNoteWhenExtending = False
