@@ -131,7 +131,7 @@ namespace DesignerExample
                 ((IDesignerSerializationManager)manager).Context.Push(added);
                 var serializer = (CodeDomSerializer)((IDesignerSerializationManager)manager).GetSerializer(component.GetType(), typeof(CodeDomSerializer));
                 var code = new System.IO.StringWriter();
-                var statements = serializer.Serialize((IDesignerSerializationManager)manager, component) as System.CodeDom.CodeStatementCollection;
+                var statements = serializer.Serialize(manager, component) as System.CodeDom.CodeStatementCollection;
                 foreach (System.CodeDom.CodeStatement statement in (statements ?? new System.CodeDom.CodeStatementCollection()).Cast<System.CodeDom.CodeStatement>().Concat(statements == added ? new System.CodeDom.CodeStatement[0] : added.Cast<System.CodeDom.CodeStatement>()))
                     new Microsoft.CSharp.CSharpCodeProvider().GenerateCodeFromStatement(statement, code, new System.CodeDom.Compiler.CodeGeneratorOptions());
                 foreach (object error in manager.Errors) code.WriteLine("// error: " + error);
@@ -191,7 +191,7 @@ namespace DesignerExample
         public Type GetType(string name, bool throwOnError, bool ignoreCase)
             => Type.GetType(name, false, ignoreCase) ?? (DevExpress.VisualStudioInterop.Base.VisualStudioInterop.GetActiveProject() as DevExpress.VisualStudioInterop.Base.FolderProject)?.GetResourceClass(name)
                ?? AppDomain.CurrentDomain.GetAssemblies().Select(a => a.GetType(name, false, ignoreCase)).FirstOrDefault(t => t != null)
-               ?? (throwOnError ? throw new TypeLoadException(name) : (Type)null);
+               ?? (throwOnError ? throw new TypeLoadException(name) : null);
         public void ReferenceAssembly(AssemblyName name) { }
         public string GetPathOfAssembly(AssemblyName name) => GetAssembly(name)?.Location;
         static Type[] LoadableTypes(Assembly a) { try { return a.GetTypes(); } catch (ReflectionTypeLoadException e) { return e.Types.Where(t => t != null).ToArray(); } }

@@ -16,7 +16,7 @@ namespace DevExpress.Design.Filtering {
         /// Starts from the metric's current path.
         /// </summary>
         protected override string GetInitialValue() {
-            return ((Utils.Filtering.Internal.IEndUserFilteringElement)Metric).Path;
+            return Metric.Path;
         }
     }
     #endregion

@@ -13,7 +13,7 @@ namespace DevExpress.Design.Filtering {
         /// Starts from the description the metric already has.
         /// </summary>
         protected override string GetInitialValue() {
-            return ((Utils.Filtering.Internal.IEndUserFilteringElement)Metric).Description;
+            return Metric.Description;
         }
 
         /// <summary>

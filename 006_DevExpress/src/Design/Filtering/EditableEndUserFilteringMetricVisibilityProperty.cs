@@ -13,7 +13,7 @@ namespace DevExpress.Design.Filtering {
         /// Starts from the metric's current visibility.
         /// </summary>
         protected override bool GetInitialValue() {
-            return ((Utils.Filtering.Internal.IEndUserFilteringElement)Metric).IsVisible;
+            return Metric.IsVisible;
         }
 
         /// <summary>

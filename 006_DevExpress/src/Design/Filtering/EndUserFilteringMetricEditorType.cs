@@ -67,7 +67,7 @@ namespace DevExpress.Design.Filtering
             if (metricAttributes is ILookupMetricAttributes)
             {
                 var lookupMetricAttributes = metricAttributes as ILookupMetricAttributes;
-                currentValue = ((IBaseLookupMetricAttributes)lookupMetricAttributes).EditorType;
+                currentValue = lookupMetricAttributes.EditorType;
                 possibleValues = Enum.GetValues(typeof (LookupUIEditorType));
             }
             if (metricAttributes is IBooleanChoiceMetricAttributes)
@@ -79,7 +79,7 @@ namespace DevExpress.Design.Filtering
             if (metricAttributes is IEnumChoiceMetricAttributes)
             {
                 var enumChoiceMetricAttributes = metricAttributes as IEnumChoiceMetricAttributes;
-                currentValue = ((IBaseLookupMetricAttributes)enumChoiceMetricAttributes).EditorType;
+                currentValue = enumChoiceMetricAttributes.EditorType;
                 possibleValues = Enum.GetValues(typeof (LookupUIEditorType));
             }
         }
