@@ -85,14 +85,14 @@ namespace DevExpress.Design.DataAccess.UI {
             }
         }
         static IDataAccessConfiguratorContext GetDataAccessContext(IServiceProvider serviceProvider, object component, Type type, object metadataProvider) {
-            ITypeResolutionService typeResonationService = GetService<ITypeResolutionService>(serviceProvider);
+            ITypeResolutionService typeResolutionService = GetService<ITypeResolutionService>(serviceProvider);
             // Resolving the root component class name through the type resolution service happens
             // before the metadata is loaded; the returned type is discarded and missing types are
             // not thrown for.
-            if(typeResonationService != null) {
+            if(typeResolutionService != null) {
                 IDesignerHost designerHost = GetService<IDesignerHost>(serviceProvider);
                 if(designerHost != null && !String.IsNullOrEmpty(designerHost.RootComponentClassName))
-                    typeResonationService.GetType(designerHost.RootComponentClassName, false);
+                    typeResolutionService.GetType(designerHost.RootComponentClassName, false);
             }
             return GetDataAccessContext(component, type, metadataProvider);
         }
