@@ -55,10 +55,10 @@ namespace DevExpress.Design.Filtering
         /// </summary>
         public sealed override bool Equals(object obj)
         {
-            var otherRootMetric = obj as ILocalizableEUFObject<TCodeName>;
-            if (otherRootMetric == null)
+            var other = obj as ILocalizableEUFObject<TCodeName>;
+            if (other == null)
                 return false;
-            return object.Equals(codeName, otherRootMetric.GetCodeName());
+            return object.Equals(codeName, other.GetCodeName());
         }
 
         static LocalizableEndUserFilteringObject()
@@ -67,9 +67,9 @@ namespace DevExpress.Design.Filtering
             // checking them: MetricPropertyCodeName gives "MetricPropertyName" and
             // "MetricPropertyDescription". A shorter name throws and breaks the type initializer.
             var typeName = typeof(TCodeName).Name;
-            var res = typeName.Remove(typeName.Length - CodeNameSuffix.Length);
-            StringIdNameSuffix = res + "Name";
-            StringIdDescriptionSuffix = res + "Description";
+            var namePrefix = typeName.Remove(typeName.Length - CodeNameSuffix.Length);
+            StringIdNameSuffix = namePrefix + "Name";
+            StringIdDescriptionSuffix = namePrefix + "Description";
         }
 
         /// <summary>
