@@ -1,10 +1,9 @@
 namespace DevExpress.Design.DataAccess {
     class XPOItemsSourceSettingsBuilder : IDataSourceSettingsBuilder {
         public void Build(IDataSourceSettingsBuilderContext context) {
-            DataProcessingModeCodeName pm = context.ProcessingMode.GetCodeName();
             // Only the three XPO modes are accepted. They share one chain, so the chosen mode
             // changes nothing here.
-            switch(pm) {
+            switch(context.ProcessingMode.GetCodeName()) {
                 case DataProcessingModeCodeName.XPServerMode:
                 case DataProcessingModeCodeName.XPInstantFeedback:
                 case DataProcessingModeCodeName.XPCollection:
