@@ -10,10 +10,10 @@ using DevExpress.Utils.Filtering.Internal;
 namespace DevExpress.Design.Filtering.Services.Win {
     sealed class FilteringModelTypeConfigurationService : IFilteringModelTypeConfigurationService {
         public ITypeInfo GetModelTypeInfo(object component) {
-            var collection = component as FilteringUIContext;
-            if(collection == null || collection.ModelType == null)
+            var context = component as FilteringUIContext;
+            if(context == null || context.ModelType == null)
                 return null;
-            return new TypeInfo(collection.ModelType);
+            return new TypeInfo(context.ModelType);
         }
     }
 
