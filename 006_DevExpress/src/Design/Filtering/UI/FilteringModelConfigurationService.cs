@@ -24,9 +24,9 @@ namespace DevExpress.Design.Filtering.UI {
         /// </summary>
         void IFilteringModelConfigurationService.Configure(IServiceProvider serviceProvider, IFilteringModelConfiguratorContext configuratorContext) {
             var platform = configuratorContext.Metadata.Platform;
-            var validator = Platform.ServiceContainer.Resolve<Services.IFilteringModelPropertiesSerializer>(platform);
-            if(validator != null)
-                validator.Serialize(serviceProvider, configuratorContext);
+            var serializer = Platform.ServiceContainer.Resolve<Services.IFilteringModelPropertiesSerializer>(platform);
+            if(serializer != null)
+                serializer.Serialize(serviceProvider, configuratorContext);
         }
         #endregion
     }
