@@ -6,8 +6,8 @@ namespace DevExpress.Design.UI
     {
         static MessageDialog()
         {
-            var dependencyProp = new DependencyPropertyRegistrator<MessageDialog>();
-            dependencyProp.OverrideDefaultStyleKey(DefaultStyleKeyProperty);
+            var registrator = new DependencyPropertyRegistrator<MessageDialog>();
+            registrator.OverrideDefaultStyleKey(DefaultStyleKeyProperty);
         }
         /// <summary>
         /// Private, so every dialog gets its message and buttons. WPF allows AllowsTransparency
