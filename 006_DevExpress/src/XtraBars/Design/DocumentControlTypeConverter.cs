@@ -45,7 +45,7 @@ namespace DevExpress.XtraBars.Design {
 			SortedList<string, Type> types = new SortedList<string, Type>();
 			types.Add(None, null);
 			try {
-				Assembly projectAssembly = GetProjectAssemby(context);
+				Assembly projectAssembly = GetProjectAssembly(context);
 				bool mdiMode = GetIsMdiMode(context);
 				string rootTypeName = context?.GetService<IDesignerHost>()?.RootComponentClassName;
 				foreach(Type type in GetAllTypes(context)) {
@@ -69,7 +69,7 @@ namespace DevExpress.XtraBars.Design {
 			this.typesCache = types;
 			return new StandardValuesCollection(types.Values.ToArray());
 		}
-		Assembly GetProjectAssemby(ITypeDescriptorContext context) {
+		Assembly GetProjectAssembly(ITypeDescriptorContext context) {
 			IDesignerHost dh = context?.GetService<IDesignerHost>();
 			ITypeResolutionService resolutionService = context?.GetService<ITypeResolutionService>();
 			if(dh != null && resolutionService != null) {
