@@ -101,15 +101,15 @@ namespace DesignerExample
                         }
                         break;
                     case "action":
-                        var item = host.ActionLists(component).Cast<DesignerActionList>().SelectMany(l => l.GetSortedActionItems().Cast<DesignerActionItem>().Select(i => new { l, i }))
-                            .First(x => (x.i as DesignerActionMethodItem)?.MemberName == arg || (x.i as DesignerActionPropertyItem)?.MemberName == arg);
-                        if (item.i is DesignerActionMethodItem)
-                            try { item.l.GetType().GetMethod(arg, System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(item.l, null); }
+                        var item = host.ActionLists(component).Cast<DesignerActionList>().SelectMany(list => list.GetSortedActionItems().Cast<DesignerActionItem>().Select(action => new { list, action }))
+                            .First(x => (x.action as DesignerActionMethodItem)?.MemberName == arg || (x.action as DesignerActionPropertyItem)?.MemberName == arg);
+                        if (item.action is DesignerActionMethodItem)
+                            try { item.list.GetType().GetMethod(arg, System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(item.list, null); }
                             catch (System.Reflection.TargetInvocationException e) when (ExampleHost.MonoGap(e.InnerException)) { }
                         else
                         {
-                            var property = TypeDescriptor.GetProperties(item.l)[arg];
-                            property.SetValue(item.l, property.Converter.ConvertFromInvariantString(args[3]));
+                            var property = TypeDescriptor.GetProperties(item.list)[arg];
+                            property.SetValue(item.list, property.Converter.ConvertFromInvariantString(args[3]));
                         }
                         break;
                     case "edit":
