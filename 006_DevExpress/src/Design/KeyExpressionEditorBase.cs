@@ -56,7 +56,7 @@ namespace DevExpress.Design {
 			return false;
 		}
 		static PropertyDescriptorCollection GetProperties(object dataSource) {
-			var helper = (DataBrowserHelperBase)new DataBrowserHelper(true);
+			var helper = new DataBrowserHelper(true);
 			return helper.GetListItemProperties(dataSource);
 		}
 		protected virtual Type GetElementType(object component) {
