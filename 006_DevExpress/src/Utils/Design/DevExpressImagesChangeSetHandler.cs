@@ -18,6 +18,6 @@ namespace DevExpress.Utils.Design {
         /// <summary>
         /// The entry keeps the item's Uri so it resolves against the image assembly.
         /// </summary>
-        protected override ImageInfo CreateImageCore(RasterChangeSetItem item) => new DXGalleryImageInfo((string)item.Item.FriendlyName, item.Item.Uri, item.Item.Image);
+        protected override ImageInfo CreateImageCore(RasterChangeSetItem item) => new DXGalleryImageInfo(item.Item.FriendlyName, item.Item.Uri, item.Item.Image);
     }
 }

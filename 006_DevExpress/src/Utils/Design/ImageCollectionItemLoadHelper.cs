@@ -104,7 +104,7 @@ namespace DevExpress.Utils.Design {
             imageInfos = null;
             form.InitServices(context.DescriptorContext, uiWrapper);
             if(!ShouldRunViaModalDialogLauncher(context.InCollectionEditor) && ShowDialog(form, service) == DialogResult.OK) {
-                imageInfos = (form.ActivePage.GetValue() as IEnumerable<object>)?.Cast<ProjectSvgImageInfo>().ToList();
+                imageInfos = form.ActivePage.GetValue()?.Cast<ProjectSvgImageInfo>().ToList();
                 return imageInfos != null;
             }
             return false;
@@ -135,7 +135,7 @@ namespace DevExpress.Utils.Design {
                         var galleryPage = form.ActivePage as ImagePickerGalleryVectorPage;
                         // Names are made unique against the target collection and each other while the
                         // form is still open.
-                        imageInfos = CreateGalleryImageInfosFrom(galleryPage, ((IEnumerable<object>)galleryPage.GetValue()).Cast<VectorImageGalleryItem>(), (SvgImageInfoCollection)context.ImageInfos).ToList();
+                        imageInfos = CreateGalleryImageInfosFrom(galleryPage, galleryPage.GetValue().Cast<VectorImageGalleryItem>(), (SvgImageInfoCollection)context.ImageInfos).ToList();
                         return true;
                     }
                 }

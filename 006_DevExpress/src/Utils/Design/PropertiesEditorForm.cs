@@ -285,7 +285,7 @@ namespace DevExpress.Utils.Design {
         public void EditProperties() {
             // Uses the component's site as service provider and its site name as the caption; an
             // unsited component throws here.
-            EditProperties(Component, (IServiceProvider)Component.Site, Component.Site.Name);
+            EditProperties(Component, Component.Site, Component.Site.Name);
         }
         public static void EditProperties(IComponent editComponent, IServiceProvider provider, string formCaption) {
             BaseDesignerActionListGlyphHelper.HideSmartPanel(editComponent);

@@ -5,6 +5,6 @@ namespace DevExpress.Utils.Design {
         /// The bitmap is embedded under its friendly name, with no resource type attached.
         /// </summary>
         protected override ImageInfo CreateImageCore(RasterChangeSetItem item) => new
-            ImageInfo((string) item.Item.FriendlyName, item.Item.Image);
+            ImageInfo(item.Item.FriendlyName, item.Item.Image);
     }
 }

@@ -21,9 +21,9 @@ namespace DevExpress.Utils.Design {
 			return new ProjectAssembliesRasterImagesSelectorView(controller, serviceProvider);
 		}
 		protected override IProjectReferenceImageInfo<object> CreateImageInfo(string assemblyName, KeyValuePair<string, object> svgImageItem) {
-			// The double cast fails at runtime unless the stored value really is a Bitmap, which
+			// The cast fails at runtime unless the stored value really is a Bitmap, which
 			// holds for values produced by Image.FromStream here.
-			return new SolutionImageInfo(null, (Image)(Bitmap)svgImageItem.Value, assemblyName, svgImageItem.Key);
+			return new SolutionImageInfo(null, (Bitmap)svgImageItem.Value, assemblyName, svgImageItem.Key);
 		}
 	}
 	public class RasterImagesSelectorController : ProjectAssembliesImagesSelectorController {

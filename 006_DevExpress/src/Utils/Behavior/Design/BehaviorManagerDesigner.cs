@@ -182,7 +182,7 @@ namespace DevExpress.Utils.Behavior.Design {
 			if(manager == null)
 				return;
 			IEnumerable behaviors = value as IEnumerable;
-			IComponentChangeService service = GetComponentChangeService(((DevExpress.Utils.Behaviors.BehaviorManager)manager).Site);
+			IComponentChangeService service = GetComponentChangeService(manager.Site);
 			if(service != null)
 				service.OnComponentChanging(manager, null);
 			var designer = EditorContextHelper.GetDesigner(manager) as BehaviorManagerDesigner;

@@ -126,7 +126,7 @@ namespace DevExpress.Utils.Behavior.Design {
 			PropertyDescriptorCollection defaultProperties = TypeDescriptor.GetProperties(behaviorProperties);
 			PropertyDescriptorCollection filteredProperties = new PropertyDescriptorCollection(null);
 			// Index 1 of the serializer parameters is used here as the source type for the filter.
-			Type sourceType = (Type)((object[])behavior.GetSerializerParameters())[1];
+			Type sourceType = (Type)behavior.GetSerializerParameters()[1];
 			foreach(PropertyDescriptor defaultProperty in defaultProperties) {
 				if(defaultProperty.IsBrowsable && ShowProperty(sourceType, behaviorProperties, defaultProperty.Name))
 					filteredProperties.Add(new BehaviorPropertiesPropertyDescriptor(behaviorProperties, defaultProperty));
@@ -134,7 +134,7 @@ namespace DevExpress.Utils.Behavior.Design {
 			return filteredProperties;
 		}
 		public static bool AllowProperty(Behaviors.Behavior behavior, string propertyName) {
-			Type sourceType = (Type)((object[])behavior.GetSerializerParameters())[1];
+			Type sourceType = (Type)behavior.GetSerializerParameters()[1];
 			var properties = PropertiesProperty.GetValue(behavior, null) as BehaviorProperties;
 			IBehaviorPropertiesFilter filter = GetDefaultFilter(sourceType);
 			return filter == null || filter.AllowProperty(properties, propertyName);

@@ -43,7 +43,7 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
         Dictionary<object, ICustomGalleryContent> customContentCache = new Dictionary<object, ICustomGalleryContent>();
         public ImageGalleryControl() : base() {
             InitializeComponent();
-            ((CustomGalleryControlGallery)Gallery).EmptyText = "No image matches your filter. Change your selection in the Filter pane.";
+            Gallery.EmptyText = "No image matches your filter. Change your selection in the Filter pane.";
             searchControl1.TextChanged += new EventHandler(SearchControl1_TextChanged);
             wuiButtons.ButtonClick += WuiButtons_ButtonClick;
             // Both button panels share one handler. Filter lives on wuiButtons; AddToResources and
