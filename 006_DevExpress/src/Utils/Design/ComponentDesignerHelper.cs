@@ -112,13 +112,11 @@ namespace DevExpress.Utils.Design {
 			if(manager == null || codeObject == null) {
 				throw new ArgumentNullException(manager == null ? "manager" : "codeObject");
 			}
-			object result = null;
 			// Deserialization goes through the Component serializer, while serialization above
 			// uses the Control serializer.
 			CodeDomSerializer serializer = (CodeDomSerializer)manager.GetSerializer(typeof(Component), typeof(CodeDomSerializer));
 			if(serializer == null) return null;
-			result = serializer.Deserialize(manager, codeObject);
-			return result;
+			return serializer.Deserialize(manager, codeObject);
 		}
 	}
 	public class DXCollectionCodeDomSerializer : CollectionCodeDomSerializer {

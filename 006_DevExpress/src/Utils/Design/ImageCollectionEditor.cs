@@ -99,8 +99,7 @@ namespace DevExpress.Utils.Design
 			if (images != null) {
 				// This cast assumes InnerImages is a List of ImageInfo; another list type would
 				// throw here.
-				object[] objArray = ((List<ImageInfo>)images.InnerImages).ToArray<object>();
-				return objArray;
+				return ((List<ImageInfo>)images.InnerImages).ToArray<object>();
 			}
 			return base.GetItems(editValue);
 		}

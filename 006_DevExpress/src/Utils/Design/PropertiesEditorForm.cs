@@ -231,8 +231,7 @@ namespace DevExpress.Utils.Design {
         }
         static object GetPropertyValue(PropertyDescriptor pd, object @object) {
             try {
-                var value = pd.GetValue(@object);
-                return value;
+                return pd.GetValue(@object);
             }
             catch { return null; }
         }
