@@ -52,7 +52,7 @@ namespace DevExpress.Utils.Design {
 			return (string)strProp.GetValue(null);
 		}
 		public void ShowError(string errorMessage) {
-			DialogResult res = XtraDesignMessageBox.Show(errorMessage, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
+			XtraDesignMessageBox.Show(errorMessage, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
 		}
 		public System.IServiceProvider ServiceProvider { get; private set; }
 		/// <summary>

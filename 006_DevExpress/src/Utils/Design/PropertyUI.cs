@@ -378,10 +378,10 @@ namespace DevExpress.Utils.Design {
 					ComponentSmartTagPopupManager.Current.HideUI();
 					if(this.PropertyDescriptor is SmartDesignerActionList.SmartDesignerPropertyDescriptor) {
 						SmartDesignerActionList.SmartDesignerPropertyDescriptor simpleDesignerPropertyDescriptor = this.PropertyDescriptor as SmartDesignerActionList.SmartDesignerPropertyDescriptor;
-						object objSelected = EditorContextHelper.EditValue(EditorContextHelper.GetDesigner(RelatedComponent), simpleDesignerPropertyDescriptor.Instance, PropertyDescriptor.Name);
+						EditorContextHelper.EditValue(EditorContextHelper.GetDesigner(RelatedComponent), simpleDesignerPropertyDescriptor.Instance, PropertyDescriptor.Name);
 					}
 					else {
-						object objSelected = EditorContextHelper.EditValue(EditorContextHelper.GetDesigner(RelatedComponent), ActionList, PropertyDescriptor.Name);
+						EditorContextHelper.EditValue(EditorContextHelper.GetDesigner(RelatedComponent), ActionList, PropertyDescriptor.Name);
 					}
 				}
 			} catch(Exception ex) {
