@@ -158,13 +158,13 @@ namespace DevExpress.Utils.Behavior.Design {
             IEnumerable<Type> behaviorTypes = IsManager ? manager.GetAvailableBehaviorTypes() : manager.GetAvailableBehaviorTypes(behaviorOwner.GetType());
             List<DXCollectionEditorBase.ItemTypeInfo> infos = new List<DXCollectionEditorBase.ItemTypeInfo>();
             foreach(Type behaviorType in behaviorTypes) {
-                bool b = true;
+                bool canAdd = true;
                 if(IsManager) {
-                    b = BehaviorWrapperTargetTypeConverter.GetAvaliableComponentsForWrapper(behaviorType, manager, InnerEditList).Count > 0;
+                    canAdd = BehaviorWrapperTargetTypeConverter.GetAvaliableComponentsForWrapper(behaviorType, manager, InnerEditList).Count > 0;
                 } else {
-                    b = BehaviorWrapperTargetTypeConverter.GetAvaliableComponentsForWrapper(behaviorType, manager, InnerEditList).Contains(behaviorOwner);
+                    canAdd = BehaviorWrapperTargetTypeConverter.GetAvaliableComponentsForWrapper(behaviorType, manager, InnerEditList).Contains(behaviorOwner);
                 }
-                if(b) {
+                if(canAdd) {
                     string displayName = GetDisplayName(behaviorType);
                     infos.Add(new DXCollectionEditorBase.ItemTypeInfo() { Type = behaviorType, Image = null, DisplayName = displayName });
                 }

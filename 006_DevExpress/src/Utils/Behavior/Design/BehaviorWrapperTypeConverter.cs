@@ -216,15 +216,15 @@ namespace DevExpress.Utils.Behavior.Design {
             foreach(IComponent component in behaviorManager.Container.Components) {
                 IEnumerable<Type> behaviorTypes = behaviorManager.GetAvailableBehaviorTypes(component.GetType());
                 if(behaviorTypes.Contains(behaviorType)) {
-                    bool b = true;
+                    bool isAvailable = true;
                     foreach(var wrapper in listOfWrappers) {
                         if(wrapper.behaviorType != behaviorType) continue;
                         if(wrapper.Target == component) {
-                            b = false;
+                            isAvailable = false;
                             break;
                         }
                     }
-                    if(b) behaviorTargetComponents.Add(component);
+                    if(isAvailable) behaviorTargetComponents.Add(component);
                 }
             }
             return behaviorTargetComponents;

@@ -199,17 +199,17 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
         /// its type.
         /// </summary>
         public override bool IsItemVisible(DXImageGalleryItem item) {
-            bool b = true;
+            bool visible = true;
             // Any setting other than AnySize or Large is treated as Small.
             if(ItemSize != ItemSizeFilter.AnySize)
                 if(ItemSize == ItemSizeFilter.Large) {
-                    b = item.ItemSize == DXImageGalleryItemSize.Large;
+                    visible = item.ItemSize == DXImageGalleryItemSize.Large;
                 }
                 else
-                    b = item.ItemSize == DXImageGalleryItemSize.Small;
-            if(b)
-                b = ItemTypes.Contains(item.ItemType);
-            return b;
+                    visible = item.ItemSize == DXImageGalleryItemSize.Small;
+            if(visible)
+                visible = ItemTypes.Contains(item.ItemType);
+            return visible;
         }
         /// <summary>
         /// Built once and the same list is returned to every caller.
