@@ -333,11 +333,11 @@ namespace DevExpress.Utils.Design {
 		}
 		internal static MouseButtons GetButtons(Message msg) {
 			// The button flags are read from WParam.
-			int lp = GetInt(msg.WParam);
+			int wParam = GetInt(msg.WParam);
 			MouseButtons button = MouseButtons.None;
-			if((lp & 0x0001) != 0)
+			if((wParam & 0x0001) != 0)
 				button |= MouseButtons.Left;
-			if((lp & 0x0002) != 0)
+			if((wParam & 0x0002) != 0)
 				button |= MouseButtons.Right;
 			return button;
 		}
