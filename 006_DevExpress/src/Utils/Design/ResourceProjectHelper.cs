@@ -802,8 +802,8 @@ namespace DevExpress.Utils.Design {
             if(!string.IsNullOrEmpty(@namespace)) {
                 @namespace += ".";
             }
-            var c = GetProjectResXFileNames(false).Keys;
-            foreach (string resxFile in c) {
+            var resxFiles = GetProjectResXFileNames(false).Keys;
+            foreach (string resxFile in resxFiles) {
                 yield return @namespace + BuildResourceTypeNameCore(resxFile);
             }
         }
