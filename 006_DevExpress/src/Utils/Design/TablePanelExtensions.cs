@@ -7,13 +7,13 @@ namespace DevExpress.Utils.Design {
         /// <summary>
         /// Draws the bar with a perpendicular tick of length 2*sz at each end.
         /// </summary>
-        public static void DrawHorzIBar(this Graphics @this, XtraLayoutPanelIBar bar, int sz = 2) {
+        public static void DrawHorzIBar(this Graphics @this, XtraLayoutPanelIBar bar, int sz = XtraLayoutPanelIBar.ISize) {
             var pen = GetIBarPen(bar.Color);
             @this.DrawLine(pen, bar.Start, bar.End);
             @this.DrawLine(pen, bar.Start.WithOffset(0, -sz), bar.Start.WithOffset(0, sz));
             @this.DrawLine(pen, bar.End.WithOffset(0, -sz), bar.End.WithOffset(0, sz));
         }
-        public static void DrawVertIBar(this Graphics @this, XtraLayoutPanelIBar bar, int sz = 2) {
+        public static void DrawVertIBar(this Graphics @this, XtraLayoutPanelIBar bar, int sz = XtraLayoutPanelIBar.ISize) {
             var pen = GetIBarPen(bar.Color);
             @this.DrawLine(pen, bar.Start, bar.End);
             @this.DrawLine(pen, bar.Start.WithOffset(-sz, 0), bar.Start.WithOffset(sz, 0));
