@@ -20,10 +20,10 @@ namespace DevExpress.Utils.Design {
 			RasterImagesSelectorController controller = new RasterImagesSelectorController(component, this);
 			return new ProjectAssembliesRasterImagesSelectorView(controller, serviceProvider);
 		}
-		protected override IProjectReferenceImageInfo<object> CreateImageInfo(string assemblyName, KeyValuePair<string, object> svgImageItem) {
+		protected override IProjectReferenceImageInfo<object> CreateImageInfo(string assemblyName, KeyValuePair<string, object> imageItem) {
 			// The cast fails at runtime unless the stored value really is a Bitmap, which
 			// holds for values produced by Image.FromStream here.
-			return new SolutionImageInfo(null, (Bitmap)svgImageItem.Value, assemblyName, svgImageItem.Key);
+			return new SolutionImageInfo(null, (Bitmap)imageItem.Value, assemblyName, imageItem.Key);
 		}
 	}
 	public class RasterImagesSelectorController : ProjectAssembliesImagesSelectorController {
