@@ -34,12 +34,12 @@ namespace DevExpress.Utils.Design {
             return base.GetEditValueType(fileName);
         }
         protected override Image GetDisplayImage() {
-            object svgImage = GetSelectedImage();
-            Image image = svgImage as Image;
+            object selectedImage = GetSelectedImage();
+            Image image = selectedImage as Image;
             // Rendered values are raster images by default; an SvgImage is only rendered when SVG
             // is allowed.
-            if(image == null && AllowUseSvg && svgImage is SvgImage)
-                image = RenderSvgImage((SvgImage)svgImage);
+            if(image == null && AllowUseSvg && selectedImage is SvgImage)
+                image = RenderSvgImage((SvgImage)selectedImage);
             return image;
         }
         protected override bool IsImageStorageLoading() {
