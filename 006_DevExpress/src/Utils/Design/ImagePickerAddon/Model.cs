@@ -119,17 +119,17 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
         protected virtual void Store() {
             // Names are joined with ';', for example "Arrows;Navigation". Restore splits on ';',
             // so a name is matched only if it contains no ';'.
-            string str = string.Join(";", innerList.Select(x => x.CategoryName).ToArray());
-            propStore.AddProperty(strCategoies, str);
+            string categoryNames = string.Join(";", innerList.Select(x => x.CategoryName).ToArray());
+            propStore.AddProperty(strCategoies, categoryNames);
         }
         protected virtual void Restore() {
-            string str = propStore.RestoreProperty<string>(strCategoies, string.Empty);
+            string categoryNames = propStore.RestoreProperty<string>(strCategoies, string.Empty);
             // Empty entries are dropped, so an empty stored string hides every category.
-            var array = str.Split(new char[] { ';' }, StringSplitOptions.RemoveEmptyEntries).ToList();
+            var visibleCategoryNames = categoryNames.Split(new char[] { ';' }, StringSplitOptions.RemoveEmptyEntries).ToList();
             // Only categories from the source collection are shown or hidden. Stored names with no
             // matching category are ignored.
             foreach(var category in srcCollection) {
-                if(array.Contains(category.CategoryName))
+                if(visibleCategoryNames.Contains(category.CategoryName))
                     Show(category);
                 else
                     Hide(category);
@@ -228,18 +228,18 @@ namespace DevExpress.Utils.Design.ImagePickerAddon {
             base.Store();
             propStore.AddProperty("ItemSize", ItemSize);
             // Types are stored by enum name, for example "Office2013;DevAV".
-            string str = string.Join(";", ItemTypes.Select(x => x.ToString()).ToArray());
-            propStore.AddProperty("ItemTypes", str);
+            string typeNames = string.Join(";", ItemTypes.Select(x => x.ToString()).ToArray());
+            propStore.AddProperty("ItemTypes", typeNames);
         }
         protected override void Restore() {
             base.Restore();
             ItemSize = propStore.RestoreProperty<ItemSizeFilter>("ItemSize", ItemSizeFilter.AnySize);
-            string str = propStore.RestoreProperty<string>("ItemTypes", string.Empty);
-            var array = str.Split(new char[] { ';' }, StringSplitOptions.RemoveEmptyEntries).ToList();
+            string typeNames = propStore.RestoreProperty<string>("ItemTypes", string.Empty);
+            var visibleTypeNames = typeNames.Split(new char[] { ';' }, StringSplitOptions.RemoveEmptyEntries).ToList();
             // Every enum value missing from the stored string is hidden. Each change raises
             // FilterChanged directly, even inside a batch.
             foreach(var v in (DXImageGalleryItemType[])Enum.GetValues(typeof(DXImageGalleryItemType))) {
-                if(array.Contains(v.ToString()))
+                if(visibleTypeNames.Contains(v.ToString()))
                     ShowCollection(v);
                 else
                     HideCollection(v);
