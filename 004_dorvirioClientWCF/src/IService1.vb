@@ -630,8 +630,8 @@ Public Interface IService1
     Function AH_AllocateCrew(BookingID As Integer, Type As Integer, SupplierContactID As Integer) As Boolean
 
     ''' <summary>
-    ''' Every Byte() operation returns a DataSet compressed by Utils.CompressDataSet; clients must
-    ''' decompress it and treat a set named "EMPTY" as no rows.
+    ''' Returns a DataSet compressed by Utils.CompressDataSet; clients must decompress it and treat
+    ''' a set named "EMPTY" as no rows.
     ''' </summary>
     <OperationContract()>
     Function AH_GetAvailableSupplierAssetsMode2(BookingID As Integer) As Byte()
