@@ -527,13 +527,10 @@ Partial Public Class Data
                         If result > 0 Then
                             'create PDF and Email
                             Braletix.Library.DAL.webExtended.CreatePreStartPDF(result)
-
+                            'send contact pre start
+                            SendContactPreStart("prestart@tenant.example", result)
                         Else
                             m_log.[Error]("SubmitPreStart :: ERROR :: SUBMITTING PRE START JSON")
-                        End If
-                        'send contact pre start
-                        If result > 0 Then
-                            SendContactPreStart("prestart@tenant.example", result)
                         End If
                     Else
                         If result > 0 Then
