@@ -103,27 +103,27 @@ Public Partial Class Data
 
                 ' Send email to client.
                 Using message As New MailMessage(New MailAddress("noreply@mailer.example"), New MailAddress(clientEmailaddress))
-                message.Subject = strSubject
-                message.Body = strMessage
-                message.IsBodyHtml = False
+                    message.Subject = strSubject
+                    message.Body = strMessage
+                    message.IsBodyHtml = False
 
 
-                ' Add attachment path
-                If Not qPath = "" Then
-                    message.Attachments.Add(New System.Net.Mail.Attachment(qPath))
+                    ' Add attachment path
+                    If Not qPath = "" Then
+                        message.Attachments.Add(New System.Net.Mail.Attachment(qPath))
 
-                End If
-                ' Send the quote
-                Using mailClient = New SmtpClient()
-                mailClient.UseDefaultCredentials = False
-                mailClient.Credentials = New System.Net.NetworkCredential("info@mailer.example", "<SMTP_PASSWORD>")
-                Dim UseSSL As String = System.Configuration.ConfigurationManager.AppSettings("UseSSL")
-                mailClient.EnableSsl = String.IsNullOrEmpty(UseSSL) OrElse UseSSL = "1"
-                mailClient.Host = System.Configuration.ConfigurationManager.AppSettings("SMTPServer")
-                mailClient.Port = System.Configuration.ConfigurationManager.AppSettings("SMTPPort")
+                    End If
+                    ' Send the quote
+                    Using mailClient = New SmtpClient()
+                        mailClient.UseDefaultCredentials = False
+                        mailClient.Credentials = New System.Net.NetworkCredential("info@mailer.example", "<SMTP_PASSWORD>")
+                        Dim UseSSL As String = System.Configuration.ConfigurationManager.AppSettings("UseSSL")
+                        mailClient.EnableSsl = String.IsNullOrEmpty(UseSSL) OrElse UseSSL = "1"
+                        mailClient.Host = System.Configuration.ConfigurationManager.AppSettings("SMTPServer")
+                        mailClient.Port = System.Configuration.ConfigurationManager.AppSettings("SMTPPort")
 
-                mailClient.Send(message)
-                End Using
+                        mailClient.Send(message)
+                    End Using
                 End Using
 
 
