@@ -103,7 +103,6 @@ Namespace DAL
 
                 'Read Carrier Contact Details
                 Dim carrier = SupplierContact.SelectSupplierContact(carrierBooking.SupplierContactID)
-                If carrier IsNot Nothing Then ReceiverNumber = carrier.ContactNumber
 
                 ' CInt narrows the Int64 booking ID. A value above 2,147,483,647 throws
                 ' OverflowException, and the Catch returns that exception's text instead of a
@@ -116,6 +115,7 @@ Namespace DAL
                 End If
 
                 If carrier IsNot Nothing Then
+                    ReceiverNumber = carrier.ContactNumber
                     'Read Messaging setting to send
                     'Preference = 0 SMS only
                     'Preference = 1 Push only
@@ -224,7 +224,6 @@ Namespace DAL
 
                 'Read Carrier Contact Details
                 Dim carrier = SupplierContact.SelectSupplierContact(carrierBooking.SupplierContactID)
-                If carrier IsNot Nothing Then ReceiverNumber = carrier.ContactNumber
 
                 ' The same CInt narrowing applies here. A booking ID above Int32.MaxValue ends in
                 ' the Catch.
@@ -243,6 +242,7 @@ Namespace DAL
                 'Preference = 2 SMS and Push
                 'Preference = 3 No Alert (No SMS or Push)
                 If carrier IsNot Nothing Then
+                    ReceiverNumber = carrier.ContactNumber
                     ' Values outside 0 to 4 leave SMS only. Preference 3 sends nothing and
                     ' preference 4 sends push only.
                     If carrier.Preference = 0 Then

@@ -414,7 +414,6 @@ Partial Public Class webExtended
                 userMobile = usr.Mobile
 
                 Dim spc As SupplierContact = DAL.SupplierContact.SelectSupplierContact(b.SupplierContactID)
-                If Not spc Is Nothing Then operatorMobile = spc.ContactNumber
 
                 Dim message As String = BookingSMSExtended.GetSMSMessage(SystemSettingsExtended.BookingMessage.CancelledSMS, BookingID, False, False, "")
 
@@ -427,6 +426,7 @@ Partial Public Class webExtended
                 Dim NZTime As Date = Utils.getServerDate()
 
                 If Not spc Is Nothing Then
+                    operatorMobile = spc.ContactNumber
                     ' Preference 0 = SMS only, 1 = push only, 2 = SMS with push as fallback, 3 =
                     ' neither, 4 = push. Any other value keeps the default of SMS only. sendNCN is
                     ' set but not read here.
@@ -526,7 +526,6 @@ Partial Public Class webExtended
                 userMobile = usr.Mobile.Replace(" ", "").Trim()
 
                 Dim spc As SupplierContact = DAL.SupplierContact.SelectSupplierContact(b.SupplierContactID)
-                If Not spc Is Nothing Then operatorMobile = spc.ContactNumber.Replace(" ", "").Trim()
 
                 Dim message As String = BookingSMSExtended.GetSMSMessage(SystemSettingsExtended.BookingMessage.JobSMS, BookingID, False, False, "")
 
@@ -539,6 +538,7 @@ Partial Public Class webExtended
                 Dim NZTime As Date = Utils.getServerDate()
 
                 If Not spc Is Nothing Then
+                    operatorMobile = spc.ContactNumber.Replace(" ", "").Trim()
                     If spc.Preference = OperatorComunicationPreference.SMSOnly Then
                         sendViaSMS = True
                         sendViaPush = False
