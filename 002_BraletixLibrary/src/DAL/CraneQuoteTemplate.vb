@@ -121,7 +121,6 @@ Public Class CraneQuoteTemplate
                     End If
                 End If
                 richEdit.ExportToPdf(FileName, pdfExportOptions)
-                richEdit.Dispose() : richEdit = Nothing
 
                 Return FileName
             Catch ex2 As Exception

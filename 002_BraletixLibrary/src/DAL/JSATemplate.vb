@@ -86,8 +86,6 @@ Namespace DAL
                     xportOptions.ImageQuality = PdfJpegImageQuality.High
                     xportOptions.ConvertImagesToJpeg = False
                     rch.ExportToPdf(PDFFileName, xportOptions)
-                    rch.Dispose()
-                    rch = Nothing
                     Return PDFFileName
                 Catch ee As Exception
                     Return "ERROR:" & ee.Message

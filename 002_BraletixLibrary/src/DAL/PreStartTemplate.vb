@@ -320,9 +320,6 @@ Public Class PreStartTemplate
 
                 richControl.ExportToPdf(pdffile, pdfOptions)
 
-                richControl.Dispose()
-                richControl = Nothing
-
                 Return pdffile
 
             Catch ex As Exception
@@ -598,9 +595,6 @@ Public Class PreStartTemplate
                 pdfOptions.ConvertImagesToJpeg = False
 
                 richControl.ExportToPdf(pdfFileName, pdfOptions)
-
-                richControl.Dispose()
-                richControl = Nothing
 
                 Return pdfFileName
 

@@ -118,8 +118,6 @@ Namespace DAL
                     ' Images stay in their own format and are not recompressed as JPEG.
                     xportOptions.ConvertImagesToJpeg = False
                     rch.ExportToPdf(PDFFileName, xportOptions)
-                    rch.Dispose()
-                    rch = Nothing
                     Return PDFFileName
                 Catch ee As Exception
                     Return "ERROR:" & ee.Message

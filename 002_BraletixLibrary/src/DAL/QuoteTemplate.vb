@@ -137,8 +137,6 @@ Public Class QuoteTemplate
                     End If
 
                     myControl.ExportToPdf(pdfFileName, exOptions)
-                    myControl.Dispose()
-                    myControl = Nothing
 
                     Return pdfFileName
 
