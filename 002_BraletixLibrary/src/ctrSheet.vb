@@ -348,18 +348,17 @@ Public Class ctrSheet
                 Microsoft.ApplicationBlocks.Data.SqlHelper.ExecuteDataset(Utils.ConnectionString,
                                CommandType.Text, "truncate table import_UBDRef", Nothing)
                 Using bulkInsert As New SqlBulkCopy(Utils.ConnectionString)
-                bulkInsert.DestinationTableName = "import_UBDRef"
-                ' A timeout of 0 lets SqlBulkCopy run without a time limit for large sheets.
-                bulkInsert.BulkCopyTimeout = 0
-                For Each mapping As ColumnInplaceEditorHelper In Me.mMapping
-                    If mapping.EditValue IsNot Nothing AndAlso mapping.EditValue.ToString.Trim.Length > 0 Then
-                        ' The destination column is the parameter name without "@", e.g. "@RefNo"
-                        ' goes to RefNo. Unmapped grid columns are not copied.
-                        bulkInsert.ColumnMappings.Add(mapping.gridColumn.FieldName, mapping.EditValue.ToString.Replace("@", ""))
-                    End If
-                Next
-                bulkInsert.WriteToServer(Me.mData)
-                bulkInsert.Close()
+                    bulkInsert.DestinationTableName = "import_UBDRef"
+                    ' A timeout of 0 lets SqlBulkCopy run without a time limit for large sheets.
+                    bulkInsert.BulkCopyTimeout = 0
+                    For Each mapping As ColumnInplaceEditorHelper In Me.mMapping
+                        If mapping.EditValue IsNot Nothing AndAlso mapping.EditValue.ToString.Trim.Length > 0 Then
+                            ' The destination column is the parameter name without "@", e.g. "@RefNo"
+                            ' goes to RefNo. Unmapped grid columns are not copied.
+                            bulkInsert.ColumnMappings.Add(mapping.gridColumn.FieldName, mapping.EditValue.ToString.Replace("@", ""))
+                        End If
+                    Next
+                    bulkInsert.WriteToServer(Me.mData)
                 End Using
                 Dim bulkParam As List(Of System.Data.SqlClient.SqlParameter) = New List(Of SqlParameter)
                 Dim itemParams As System.Data.SqlClient.SqlParameter

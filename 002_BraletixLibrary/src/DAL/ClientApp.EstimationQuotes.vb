@@ -546,11 +546,11 @@ Partial Public Class ClientApp
         Else
             ' The report is built for the user who added the quote, not the session user.
             Using rpt As New rptQuoteMobile(EQuote.AddedBy)
-            dt.TableName = "QuoteMobile"
-            rpt.DataSource = dt
-            rpt.DataMember = "QuoteMobile"
-            rpt.CreateDocument()
-            rpt.ExportToPdf(fname)
+                dt.TableName = "QuoteMobile"
+                rpt.DataSource = dt
+                rpt.DataMember = "QuoteMobile"
+                rpt.CreateDocument()
+                rpt.ExportToPdf(fname)
             End Using
         End If
         Return fname

@@ -581,29 +581,27 @@ Public Class CustomerExtended
         Try
             Dim myDataSet As New DataSet
             Using myODBCConn As New System.Data.Odbc.OdbcConnection("DSN=EMS")
-            myODBCConn.Open()
-            Dim command As String
-            ' In Visual Basic a Nothing string also equals "", so a Nothing SearchText takes this
-            ' unfiltered branch and never reaches the Replace call.
-            If SearchText = "" Then
-                command = "Select CustomerID, Name from Customers"
-            Else
-                ' Single quotes are doubled before the text is put inside the LIKE literal. For
-                ' example, O'Brien becomes O''Brien. The filter is on LastName, but Name is what
-                ' is returned.
-                command = "Select CustomerID, Name from Customers WHERE LastName LIKE '%" + SearchText.Replace("'", "''") + "%'"
-            End If
-            Dim myODBCDataAdapter As New System.Data.Odbc.OdbcDataAdapter(command, myODBCConn)
-            myODBCDataAdapter.Fill(myDataSet, "Customers")
+                myODBCConn.Open()
+                Dim command As String
+                ' In Visual Basic a Nothing string also equals "", so a Nothing SearchText takes this
+                ' unfiltered branch and never reaches the Replace call.
+                If SearchText = "" Then
+                    command = "Select CustomerID, Name from Customers"
+                Else
+                    ' Single quotes are doubled before the text is put inside the LIKE literal. For
+                    ' example, O'Brien becomes O''Brien. The filter is on LastName, but Name is what
+                    ' is returned.
+                    command = "Select CustomerID, Name from Customers WHERE LastName LIKE '%" + SearchText.Replace("'", "''") + "%'"
+                End If
+                Dim myODBCDataAdapter As New System.Data.Odbc.OdbcDataAdapter(command, myODBCConn)
+                myODBCDataAdapter.Fill(myDataSet, "Customers")
 
-            myODBCConn.Close()
-            myODBCConn.Dispose()
 
-            If myDataSet Is Nothing Then Return Nothing
-            If myDataSet.Tables.Count < 1 Then Return Nothing
-            If myDataSet.Tables(0).Rows.Count < 1 Then Return Nothing
+                If myDataSet Is Nothing Then Return Nothing
+                If myDataSet.Tables.Count < 1 Then Return Nothing
+                If myDataSet.Tables(0).Rows.Count < 1 Then Return Nothing
 
-            Return myDataSet
+                Return myDataSet
             End Using
         Catch ex As Exception
             LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
@@ -712,20 +710,18 @@ Public Class CustomerExtended
         Try
             Dim myDataSet As New DataSet
             Using myODBCConn As New System.Data.Odbc.OdbcConnection("DSN=EMS")
-            myODBCConn.Open()
-            Dim command As String
-            command = "Select CustomerID, LastName, FirstName from Customers"
-            Dim myODBCDataAdapter As New System.Data.Odbc.OdbcDataAdapter(command, myODBCConn)
-            myODBCDataAdapter.Fill(myDataSet, "Customers")
+                myODBCConn.Open()
+                Dim command As String
+                command = "Select CustomerID, LastName, FirstName from Customers"
+                Dim myODBCDataAdapter As New System.Data.Odbc.OdbcDataAdapter(command, myODBCConn)
+                myODBCDataAdapter.Fill(myDataSet, "Customers")
 
-            myODBCConn.Close()
-            myODBCConn.Dispose()
 
-            If myDataSet Is Nothing Then Return Nothing
-            If myDataSet.Tables.Count < 1 Then Return Nothing
-            If myDataSet.Tables(0).Rows.Count < 1 Then Return Nothing
+                If myDataSet Is Nothing Then Return Nothing
+                If myDataSet.Tables.Count < 1 Then Return Nothing
+                If myDataSet.Tables(0).Rows.Count < 1 Then Return Nothing
 
-            Return myDataSet
+                Return myDataSet
             End Using
         Catch ex As Exception
             LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
@@ -824,19 +820,17 @@ Public Class CustomerExtended
         Try
             Dim myDataSet As New DataSet
             Using myODBCConn As New System.Data.Odbc.OdbcConnection("DSN=EMS")
-            myODBCConn.Open()
-            Dim command As String
-            command = "Select [Name], CreditLimit, OnHold, CurrentBalance, CustomerSince, CustomerID,PaymentCardNumber, PaymentNameOnCard, PaymentExpirationDate,MethodOfPaymentID from Customers Where CardRecordID=" & MYOBCardID
-            Dim myODBCDataAdapter As New System.Data.Odbc.OdbcDataAdapter(command, myODBCConn)
-            myODBCDataAdapter.Fill(myDataSet, "Customers")
+                myODBCConn.Open()
+                Dim command As String
+                command = "Select [Name], CreditLimit, OnHold, CurrentBalance, CustomerSince, CustomerID,PaymentCardNumber, PaymentNameOnCard, PaymentExpirationDate,MethodOfPaymentID from Customers Where CardRecordID=" & MYOBCardID
+                Dim myODBCDataAdapter As New System.Data.Odbc.OdbcDataAdapter(command, myODBCConn)
+                myODBCDataAdapter.Fill(myDataSet, "Customers")
 
-            myODBCConn.Close()
-            myODBCConn.Dispose()
-            If myDataSet Is Nothing Then Return Nothing
-            If myDataSet.Tables.Count < 1 Then Return Nothing
-            If myDataSet.Tables(0).Rows.Count < 1 Then Return Nothing
+                If myDataSet Is Nothing Then Return Nothing
+                If myDataSet.Tables.Count < 1 Then Return Nothing
+                If myDataSet.Tables(0).Rows.Count < 1 Then Return Nothing
 
-            Return myDataSet
+                Return myDataSet
             End Using
         Catch ex As Exception
             LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
@@ -851,19 +845,17 @@ Public Class CustomerExtended
         Try
             Dim myDataSet As New DataSet
             Using myODBCConn As New System.Data.Odbc.OdbcConnection("DSN=EMS")
-            myODBCConn.Open()
-            Dim command As String
-            command = "Select OnHold, MethodOfPaymentID, PaymentCardNumber, PaymentNameOnCard, PaymentExpirationDate from Customers Where CardRecordID=" & CustomerID
-            Dim myODBCDataAdapter As New System.Data.Odbc.OdbcDataAdapter(command, myODBCConn)
-            myODBCDataAdapter.Fill(myDataSet, "Customers")
+                myODBCConn.Open()
+                Dim command As String
+                command = "Select OnHold, MethodOfPaymentID, PaymentCardNumber, PaymentNameOnCard, PaymentExpirationDate from Customers Where CardRecordID=" & CustomerID
+                Dim myODBCDataAdapter As New System.Data.Odbc.OdbcDataAdapter(command, myODBCConn)
+                myODBCDataAdapter.Fill(myDataSet, "Customers")
 
-            myODBCConn.Close()
-            myODBCConn.Dispose()
-            If myDataSet Is Nothing Then Return Nothing
-            If myDataSet.Tables.Count < 1 Then Return Nothing
-            If myDataSet.Tables(0).Rows.Count < 1 Then Return Nothing
+                If myDataSet Is Nothing Then Return Nothing
+                If myDataSet.Tables.Count < 1 Then Return Nothing
+                If myDataSet.Tables(0).Rows.Count < 1 Then Return Nothing
 
-            Return myDataSet
+                Return myDataSet
             End Using
         Catch ex As Exception
             LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
@@ -893,20 +885,18 @@ Public Class CustomerExtended
 
             Dim myDataSet As New DataSet
             Using myODBCConn As New System.Data.Odbc.OdbcConnection("DSN=EMS")
-            myODBCConn.Open()
-            Dim command As String
-            command = "SELECT PaymentMethod, MethodType FROM PaymentMethods Where PaymentMethodID=" & MethodOfPaymentID
-            Dim myODBCDataAdapter As New System.Data.Odbc.OdbcDataAdapter(command, myODBCConn)
-            myODBCDataAdapter.Fill(myDataSet, "PaymentMethods")
+                myODBCConn.Open()
+                Dim command As String
+                command = "SELECT PaymentMethod, MethodType FROM PaymentMethods Where PaymentMethodID=" & MethodOfPaymentID
+                Dim myODBCDataAdapter As New System.Data.Odbc.OdbcDataAdapter(command, myODBCConn)
+                myODBCDataAdapter.Fill(myDataSet, "PaymentMethods")
 
-            myODBCConn.Close()
-            myODBCConn.Dispose()
 
-            If myDataSet Is Nothing Then Return Nothing
-            If myDataSet.Tables.Count < 1 Then Return Nothing
-            If myDataSet.Tables(0).Rows.Count < 1 Then Return Nothing
+                If myDataSet Is Nothing Then Return Nothing
+                If myDataSet.Tables.Count < 1 Then Return Nothing
+                If myDataSet.Tables(0).Rows.Count < 1 Then Return Nothing
 
-            Return myDataSet.Tables(0).Rows(0)
+                Return myDataSet.Tables(0).Rows(0)
             End Using
         Catch ex As Exception
             LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)

@@ -32,14 +32,12 @@ Public Class MYOBDataExtended
         Try
             Dim dsAddress As New DataSet
             Using Connection As New OdbcConnection(GlobalApp.ConnectionString)
-            Connection.Open()
-            Dim SqlStatement As String
-            SqlStatement = "Select * from Address WHERE Location=1 AND CardRecordID=" & CardRecordID
-            Dim ADPT As New OdbcDataAdapter(SqlStatement, Connection)
-            ADPT.Fill(dsAddress, "Address")
-            Connection.Close()
-            Connection.Dispose()
-            Return dsAddress
+                Connection.Open()
+                Dim SqlStatement As String
+                SqlStatement = "Select * from Address WHERE Location=1 AND CardRecordID=" & CardRecordID
+                Dim ADPT As New OdbcDataAdapter(SqlStatement, Connection)
+                ADPT.Fill(dsAddress, "Address")
+                Return dsAddress
             End Using
         Catch ex As Exception
             LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)

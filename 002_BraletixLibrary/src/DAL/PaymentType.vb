@@ -476,12 +476,11 @@ Public Class PaymentType
         ' ConnectionString. The data table must contain columns named code, name and id, and only
         ' those three are copied.
         Using bulk As New SqlClient.SqlBulkCopy(GlobalApp.ConnectionString)
-        bulk.DestinationTableName = "Account_imp"
-        bulk.ColumnMappings.Add("code", "code")
-        bulk.ColumnMappings.Add("name", "name")
-        bulk.ColumnMappings.Add("id", "id")
-        bulk.WriteToServer(data)
-        bulk.Close()
+            bulk.DestinationTableName = "Account_imp"
+            bulk.ColumnMappings.Add("code", "code")
+            bulk.ColumnMappings.Add("name", "name")
+            bulk.ColumnMappings.Add("id", "id")
+            bulk.WriteToServer(data)
         End Using
 
         ' The "import" step runs only after every row has been written to Account_imp.

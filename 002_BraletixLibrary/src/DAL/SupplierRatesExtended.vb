@@ -44,7 +44,6 @@ Namespace DAL
             ' The staged rows must carry the same user id passed in, because the procedure is told
             ' which rows to import through @UserId.
             copy.WriteToServer(data)
-            copy.Close()
             End Using
 
             Dim parasql2(1) As SqlParameter

@@ -19,13 +19,12 @@ Public Class SyncPayrollCategory
     ''' </summary>
     Public Shared Sub save(ByVal data As DataTable, ByVal source As String, AccountingPackageId As Integer)
         Using BulkCopy As SqlBulkCopy = New SqlBulkCopy(Braletix.Library.Utils.ConnectionString)
-        BulkCopy.DestinationTableName = "tmp_sync_Category"
-        For Each dc As DataColumn In data.Columns
-            BulkCopy.ColumnMappings.Add(dc.ColumnName, dc.ColumnName)
-        Next
+            BulkCopy.DestinationTableName = "tmp_sync_Category"
+            For Each dc As DataColumn In data.Columns
+                BulkCopy.ColumnMappings.Add(dc.ColumnName, dc.ColumnName)
+            Next
 
-        BulkCopy.WriteToServer(data)
-        BulkCopy.Close()
+            BulkCopy.WriteToServer(data)
         End Using
         Dim p(1) As SqlClient.SqlParameter
         p(0) = New SqlParameter("@source", SqlDbType.VarChar)

@@ -22,12 +22,12 @@ Namespace DAL
                 ' empty string, so callers cannot tell the two apart.
                 If ShowSMSOnSend Then
                     Using frmChangeSMS As New frmChangeSMSMessage("Tip SMS", smsBody, MessageTypeExt.NA, "")
-                    If frmChangeSMS.ShowDialog() = DialogResult.OK Then
-                        ' Only the first message from the dialog is used.
-                        smsBody = frmChangeSMS.Messages(0).Content
-                    Else
-                        smsBody = ""
-                    End If
+                        If frmChangeSMS.ShowDialog() = DialogResult.OK Then
+                            ' Only the first message from the dialog is used.
+                            smsBody = frmChangeSMS.Messages(0).Content
+                        Else
+                            smsBody = ""
+                        End If
                     End Using
                 End If
 

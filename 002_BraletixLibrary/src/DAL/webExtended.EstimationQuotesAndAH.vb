@@ -185,15 +185,15 @@ Partial Public Class webExtended
         End If
 
         Using xtraReport As New rptQuoteMobile(quote.AddedBy)
-        ' TableName and DataMember must stay equal so the report binds to this table.
-        dt.TableName = "QuoteMobile"
-        xtraReport.DataSource = dt
-        xtraReport.DataMember = "QuoteMobile"
-        ' The document is generated first so the export has rendered pages.
-        xtraReport.CreateDocument()
+            ' TableName and DataMember must stay equal so the report binds to this table.
+            dt.TableName = "QuoteMobile"
+            xtraReport.DataSource = dt
+            xtraReport.DataMember = "QuoteMobile"
+            ' The document is generated first so the export has rendered pages.
+            xtraReport.CreateDocument()
 
 
-        xtraReport.ExportToPdf(pdfFileLocation)
+            xtraReport.ExportToPdf(pdfFileLocation)
         End Using
 
         Return pdfFileLocation
