@@ -346,40 +346,36 @@ Partial Public Class ClientApp
                     ' "AB517.pdf".
                     Dim tempFileName As String = _dorvirio.Attachment.Utils.getFileTempPath(String.Format("{0}.pdf", dr("Quote_Number")))
 
-                    Dim rpt As New rptQuoteMobile(GlobalApp.UsUserID)
-                    Try
-                    ' The table name must match DataMember so the report binds to this table.
-                    dt.TableName = "QuoteMobile"
-                    rpt.DataSource = dt
-                    rpt.DataMember = "QuoteMobile"
+                    Using rpt As New rptQuoteMobile(GlobalApp.UsUserID)
+                        ' The table name must match DataMember so the report binds to this table.
+                        dt.TableName = "QuoteMobile"
+                        rpt.DataSource = dt
+                        rpt.DataMember = "QuoteMobile"
 
-                    ' Builds the report pages from the bound table before they are written to the
-                    ' PDF.
-                    rpt.CreateDocument()
+                        ' Builds the report pages from the bound table before they are written to the
+                        ' PDF.
+                        rpt.CreateDocument()
 
-                    rpt.ExportToPdf(tempFileName)
+                        rpt.ExportToPdf(tempFileName)
 
-                    Dim sendResult As Boolean = String.IsNullOrEmpty(EmailUtils.SendEmail($"As requested, Northwind Equipment Rentals (NER) has pleasure in submitting the attached quotation for above mentioned project." & vbCrLf &
-                    $"If you have any further queries, please do not hesitate contacting me to discuss." & vbCrLf & vbCrLf &
-                    $"Kind regards," & vbCrLf &
-                    $"{TeamMember.FullName}" & vbCrLf &
-                    $"{TeamMember.Position}" & vbCrLf &
-                    $"E: {TeamMember.Email}" & vbCrLf &
-                    $"M:{TeamMember.Mobile}" & vbCrLf,
-                    dr("Customer_Contact_Email").ToString,
-                    $"NER Contract Cartage Quotation -{dr("SiteName")}",
-                    "", TeamMember.Email, TeamMember.FullName,
-                    {tempFileName}, GlobalApp.UsUserID, 0L, 0L, MessageTypeExt.NA, CancellationToken.None, ""))
-                    If Not sendResult Then
-                        EmailEstimationQuote = False
-                        Exit Function
-                    End If
+                        Dim sendResult As Boolean = String.IsNullOrEmpty(EmailUtils.SendEmail($"As requested, Northwind Equipment Rentals (NER) has pleasure in submitting the attached quotation for above mentioned project." & vbCrLf &
+                        $"If you have any further queries, please do not hesitate contacting me to discuss." & vbCrLf & vbCrLf &
+                        $"Kind regards," & vbCrLf &
+                        $"{TeamMember.FullName}" & vbCrLf &
+                        $"{TeamMember.Position}" & vbCrLf &
+                        $"E: {TeamMember.Email}" & vbCrLf &
+                        $"M:{TeamMember.Mobile}" & vbCrLf,
+                        dr("Customer_Contact_Email").ToString,
+                        $"NER Contract Cartage Quotation -{dr("SiteName")}",
+                        "", TeamMember.Email, TeamMember.FullName,
+                        {tempFileName}, GlobalApp.UsUserID, 0L, 0L, MessageTypeExt.NA, CancellationToken.None, ""))
+                        If Not sendResult Then
+                            EmailEstimationQuote = False
+                            Exit Function
+                        End If
 
-                    ' The report is released once the export and send have finished or failed.
-                    Finally
-                    rpt.Dispose()
-                    rpt = Nothing
-                    End Try
+                        ' The report is released once the export and send have finished or failed.
+                    End Using
                 End If
             End If
 

@@ -552,34 +552,30 @@ Namespace DAL
                 ' example, quote number 1001 gives "1001.pdf".
                 Dim pdfPath As String = _dorvirio.Attachment.Utils.getFileTempPath(String.Format("{0}.pdf", dr("Quote_Number")))
 
-                Dim rep = New rptQuoteMobile(GlobalApp.UsUserID)
-                Try
-                ' The table name must match DataMember so that the report binds to this table.
-                dt.TableName = "QuoteMobile"
-                rep.DataSource = dt
-                rep.DataMember = "QuoteMobile"
-                ' The document is built before export, and the PDF must exist on disk before
-                ' SendEmail attaches it by path.
-                rep.CreateDocument()
+                Using rep As New rptQuoteMobile(GlobalApp.UsUserID)
+                    ' The table name must match DataMember so that the report binds to this table.
+                    dt.TableName = "QuoteMobile"
+                    rep.DataSource = dt
+                    rep.DataMember = "QuoteMobile"
+                    ' The document is built before export, and the PDF must exist on disk before
+                    ' SendEmail attaches it by path.
+                    rep.CreateDocument()
 
-                rep.ExportToPdf(pdfPath)
+                    rep.ExportToPdf(pdfPath)
 
-                ' SendEmail answers an empty string when the message went out.
-                Return String.IsNullOrEmpty(EmailUtils.SendEmail("As requested, Northgate Equipment (NGE) has pleasure in submitting the attached quotation for above mentioned project." & vbCrLf &
-                            "If you have any further queries, please do not hesitate contacting me to discuss." & vbCrLf & vbCrLf &
-                           "Kind regards," & vbCrLf &
-                           UserDetail.FullName & vbCrLf &
-                           UserDetail.Position & vbCrLf &
-                           "E: " & UserDetail.Email & vbCrLf &
-                          "M:" & UserDetail.Mobile & vbCrLf,
-                          dr("Customer_Contact_Email").ToString,
-                         $"NGE Contract Cartage Quotation -{dr("SiteName")}", "", UserDetail.Email,
-                                    UserDetail.FullName,
-                                    {pdfPath}, GlobalApp.UsUserID, 0L, 0L, SMSUtils.MessageTypeExt.NA, Nothing, ""))
-                Finally
-                    rep.Dispose()
-                    rep = Nothing
-                End Try
+                    ' SendEmail answers an empty string when the message went out.
+                    Return String.IsNullOrEmpty(EmailUtils.SendEmail("As requested, Northgate Equipment (NGE) has pleasure in submitting the attached quotation for above mentioned project." & vbCrLf &
+                                "If you have any further queries, please do not hesitate contacting me to discuss." & vbCrLf & vbCrLf &
+                               "Kind regards," & vbCrLf &
+                               UserDetail.FullName & vbCrLf &
+                               UserDetail.Position & vbCrLf &
+                               "E: " & UserDetail.Email & vbCrLf &
+                              "M:" & UserDetail.Mobile & vbCrLf,
+                              dr("Customer_Contact_Email").ToString,
+                             $"NGE Contract Cartage Quotation -{dr("SiteName")}", "", UserDetail.Email,
+                                        UserDetail.FullName,
+                                        {pdfPath}, GlobalApp.UsUserID, 0L, 0L, SMSUtils.MessageTypeExt.NA, Nothing, ""))
+                End Using
             Catch ex As Exception
 
             End Try
