@@ -320,7 +320,7 @@ Partial Public Class ClientApp
     ''' <summary>
     ''' Builds the quote PDF in a temp file and emails it to the customer contact, signed as the
     ''' session user (GlobalApp.UsUserID). Returns False when there is no print data, no contact
-    ''' email, or any exception occurs.
+    ''' email, the mail is not sent, or any exception occurs.
     ''' </summary>
     Public Shared Function EmailEstimationQuote(QuoteID As Long) As Boolean
         Try
