@@ -16,8 +16,6 @@ Namespace DAL
         Public Shared Function saveManualWebDocket(ByVal BookingId As Integer, ByVal SupplierContactID As Integer, ByVal MachineID As Integer, ByVal SupplierMachineId As Integer, ByVal StartTime As String, ByVal FinishTime As String, ByVal Lunch As Double, ByVal TravelTime As Double, ByVal PONumber As String, ByVal WorkDescription As String, ByVal DocketNum As String, _
                                                    ByVal depotReturn As String, ByVal leaveDepot As String, ByVal JobNotes As String, ByVal JobNumber As String, ByVal EstDuration As Decimal, ByVal TravelOption As Integer, ByVal userId As Integer, ByVal TruckLoadValue As Decimal, ByVal isHourly As Decimal) As Integer
 
-            Dim ParentDocketId As Integer
-
             ' The bound 19 gives twenty slots, indexes 0 to 19, and every slot is filled below. A
             ' new parameter needs a higher bound, or its assignment throws
             ' IndexOutOfRangeException.
@@ -108,8 +106,7 @@ Namespace DAL
             sqlPara(19).Direction = ParameterDirection.Input
             sqlPara(19).Value = isHourly
 
-            ParentDocketId = Convert.ToInt32(SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "save_ManuallyWebDocket", sqlPara))
-            Return ParentDocketId
+            Return Convert.ToInt32(SqlHelper.ExecuteScalar(Utils.ConnectionString, CommandType.StoredProcedure, "save_ManuallyWebDocket", sqlPara))
 
         End Function
 
