@@ -140,7 +140,6 @@ Namespace DAL
                         firstID = -1
                         lastDocketedRecurrentBooking = Nothing
                         nextRecurrentBooking = Nothing
-                        Integer.TryParse(row("BookingID").ToString(), bookingID)
 
                         If CheckBookingID(row, bookingID, result, sendResult) Then
                             If GetCustomerDetails(row, bookingID, result, sendResult, jobCustomer) Then
