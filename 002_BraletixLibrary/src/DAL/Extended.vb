@@ -59,9 +59,6 @@ Namespace DAL
 				Call LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
 				Throw
 			End Try
-
-			' Not reached; an exception is rethrown after it has been logged.
-			Return List
 		End Function
 
 		Public Shared Function SelectPriceListItemsByPriceListID(ByVal PriceListID As Integer) As DataSet

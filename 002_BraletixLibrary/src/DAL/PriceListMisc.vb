@@ -203,9 +203,6 @@ Public Class PriceListMisc
       Throw
     End Try
 
-    ' Not reached, since the Try block either returns or rethrows.
-    Return Nothing
-
   End Function
   ''' <summary>
   ''' Returns Nothing when no row matches. A failed call throws to the caller.
