@@ -690,8 +690,8 @@ Public Class InvoiceExtended
     End Function
 
     ''' <summary>
-    ''' Reads the next number straight from a scalar database function. The value is 1 until the
-    ''' read succeeds, and a failed read is logged and thrown to the caller.
+    ''' Reads the next number straight from a scalar database function. A failed read is logged
+    ''' and thrown to the caller.
     ''' </summary>
     Public Shared Function GetNextInvoiceNumber() As String
         Dim NextInvoiceNo As Integer = 1
@@ -708,10 +708,8 @@ Public Class InvoiceExtended
                     Using dr As SqlDataReader = cmd.ExecuteReader
                         dr.Read()
                         NextInvoiceNo = dr.Item(0)
-                        dr.Close()
                     End Using
                 End Using
-                cn.Close()
             End Using
         Catch ex As Exception
             LogError.Write(ex.Message & vbNewLine & ex.StackTrace, ex)
