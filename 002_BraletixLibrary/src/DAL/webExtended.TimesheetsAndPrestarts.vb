@@ -78,7 +78,8 @@ Namespace DAL
         ''' failure partway rolls back the rows from earlier calls.
         ''' </summary>
         Public Shared Function SubmitTimesheet(ByVal JSONString As String) As Boolean
-            ' Read committed, as each call ran without the transaction, and the longest time allowed.
+            ' Read committed, the level each call had before it ran in the transaction, and the longest
+            ' time allowed.
             Dim scope As New Transactions.TransactionScope(Transactions.TransactionScopeOption.Required, New Transactions.TransactionOptions With {.IsolationLevel = Transactions.IsolationLevel.ReadCommitted, .Timeout = Transactions.TransactionManager.MaximumTimeout})
             Try
                 Dim timesheet As WebTimeSheet = JsonConvert.DeserializeObject(Of WebTimeSheet)(JSONString)
