@@ -451,10 +451,6 @@ Namespace DAL.FileLocations
                     Return fileId
                 End If
 
-                If Not toFolder.StartsWith("/") Then
-                    toFolder = "/" & toFolder
-                End If
-
                 toFolder = "/" + toFolder.TrimStart("/"c)
                 ' Backslashes become slashes so that Windows-style paths can be used in the Graph
                 ' path address.
