@@ -473,8 +473,8 @@ Namespace DAL.FileLocations
                     If toFolderID.Length = 0 Then
                         toFolderID = getFolderId(toFolder)
                     End If
-                    If toFolderID.Length = 0 OrElse toFolderID.StartsWith("Error") Then
-                        Return If(toFolderID.Length = 0, "Error: folder not found " & toFolder, toFolderID)
+                    If toFolderID.StartsWith("Error") Then
+                        Return toFolderID
                     End If
                 End If
 
