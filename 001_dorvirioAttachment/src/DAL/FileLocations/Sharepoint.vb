@@ -586,9 +586,8 @@ Namespace DAL.FileLocations
                                         Return item.id
                                     End If
                                 Next
-                                Dim nextLink = JObject.Parse(response.Content)("@odata.nextLink")
-                                If nextLink IsNot Nothing AndAlso nextLink.ToString().Length > 0 Then
-                                    requestUri = nextLink.ToString()
+                                If Not String.IsNullOrEmpty(sharepointsearchresult.nextLink) Then
+                                    requestUri = sharepointsearchresult.nextLink
                                     retryCount = 0
                                     Continue For
                                 End If

@@ -10,6 +10,9 @@ Public Class SharepointSearchResponse
             _SharepoinSite = Value
         End Set
     End Property
+    ' The address of the next page of results; Nothing on the last page.
+    <Newtonsoft.Json.JsonProperty("@odata.nextLink")>
+    Public Property nextLink As String
 End Class
 
 Public Class SharepoinSearchResult
