@@ -147,7 +147,7 @@ Public Class ctrSheet
                 If sColor.Length > 0 Then
                     Try
                         Dim colorItem As Color = Color.FromName(sColor)
-                        If colorItem.IsEmpty OrElse Not colorItem.IsKnownColor Then colorItem = Color.Black
+                        If Not colorItem.IsKnownColor Then colorItem = Color.Black
                         row("mycolor") = colorItem.ToArgb
                     Catch ex As Exception
 
