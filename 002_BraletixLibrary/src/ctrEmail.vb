@@ -840,7 +840,7 @@ Public Class ctrEmail
                 ' folder, so files of the same name never share a zip. If the zip is still over the
                 ' limit the whole call fails instead of skipping the file.
                 Dim zipName As String = Path.GetFileNameWithoutExtension(fi.Name) & ".zip"
-                Dim zipDir As String = Path.Combine(tmpFld, Guid.NewGuid().ToString("N"))
+                Dim zipDir As String = Path.Combine(tmpFld, Utils.generateUniqueFileName())
                 Directory.CreateDirectory(zipDir)
                 Dim zipPath As String = Path.Combine(zipDir, zipName)
 
