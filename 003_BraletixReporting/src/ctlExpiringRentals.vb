@@ -76,8 +76,7 @@ Public Class ctlExpiringRentals
             Dim toDate As Date
             Dim fromDate As Date
 
-            errorProvider.SetError(cboMonth, "")
-            errorProvider.SetError(spYear, "")
+            errorProvider.ClearErrors()
 
             ' Index 0 is "Month" and index 1 is "Date Range", in the order of the designer item
             ' list.

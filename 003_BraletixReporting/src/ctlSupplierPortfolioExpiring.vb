@@ -142,11 +142,7 @@ Public Class ctlSupplierPortfolioExpiring
                 Me.cboSupplierType.Focus()
                 Exit Sub
             End If
-            Me.errorProvider.SetError(Me.cboSupplierType, "", DevExpress.XtraEditors.DXErrorProvider.ErrorType.None)
-            Me.errorProvider.SetError(Me.comboMonth, String.Empty)
-            Me.errorProvider.SetError(Me.spinYear, String.Empty)
-            Me.errorProvider.SetError(Me.cboToMonth, String.Empty)
-            Me.errorProvider.SetError(Me.spToYear, String.Empty)
+            Me.errorProvider.ClearErrors()
             If (Not (parent Is Nothing)) Then
                 ' The wait form opens just before the data call, and the Finally block closes it
                 ' on every exit from here on, including errors.

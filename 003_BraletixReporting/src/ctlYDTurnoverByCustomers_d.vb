@@ -66,9 +66,7 @@ Partial Public Class ctlYDTurnoverByCustomers
 
             End If
 
-            Me.errorProvider.SetError(spFiscalYear, String.Empty)
-            Me.errorProvider.SetError(Me.dtFrom, String.Empty)
-            Me.errorProvider.SetError(Me.dtTo, String.Empty)
+            Me.errorProvider.ClearErrors()
 
             If Not parentReportWF Is Nothing Then
                 parentReportWF.showWF()
