@@ -26,18 +26,8 @@ Public Class rptSupplierReport
     End Sub
 
     Sub New(ByVal supplierID As Integer)
-
+        Me.New()
         _supplierID = supplierID
-
-        ' This call is required by the Windows Form Designer.
-        InitializeComponent()
-
-        ' The shared header is sized to the width of its container slot, which is 787 units.
-        CType(XrSubreport3.ReportSource, rptReportsHeader).PageWidth = CInt(XrSubreport3.WidthF)
-
-        lblReportFooter.Text = GlobalApp.ReportFooterBrandName
-
-
     End Sub
 
     ''' <summary>
