@@ -15,47 +15,43 @@ Public Class rptWebDocketSummary
         Dim isShowToll As Boolean
         Dim showInternalNo As Boolean
 
-        Try
 
-            ' Replaces the footer text set in the designer.
-            lblFooter.Text = GlobalApp.ReportFooterBrandName
-
-
-            If data.Tables(0).Rows.Count > 0 Then
-                isShowToll = data.Tables(0).Rows(0).Item("isShowToll")
-            End If
-
-            If data.Tables(0).Rows.Count > 0 Then
-                showInternalNo = data.Tables(0).Rows(0).Item("ShowInternalJobNumber")
-            End If
-
-            Dim sub1 As rptWebDocketSummary_Sub1 = New rptWebDocketSummary_Sub1(signature, isShowToll, showInternalNo)
-            sub1.DataSource = data
-
-            ' Each empty table hides its section in the subreport before the subreport becomes the
-            ' header's report source.
-            If data.Tables("webDocketAttachment").Rows.Count = 0 Then
-                sub1.NoAttachment()
-            End If
-
-            If data.Tables("webDocketDumpSite").Rows.Count = 0 Then
-                sub1.NoDumpsite()
-            End If
-
-            If data.Tables("webPreStartQuestions").Rows.Count = 0 Then
-                sub1.NoQuestion()
-            End If
-
-            If data.Tables("webDocketTolls").Rows.Count = 0 Then
-                sub1.NoToll()
-            End If
-
-            XrSubreport1.ReportSource = sub1
+        ' Replaces the footer text set in the designer.
+        lblFooter.Text = GlobalApp.ReportFooterBrandName
 
 
-        Catch ex As Exception
-            Throw
-        End Try
+        If data.Tables(0).Rows.Count > 0 Then
+            isShowToll = data.Tables(0).Rows(0).Item("isShowToll")
+        End If
+
+        If data.Tables(0).Rows.Count > 0 Then
+            showInternalNo = data.Tables(0).Rows(0).Item("ShowInternalJobNumber")
+        End If
+
+        Dim sub1 As rptWebDocketSummary_Sub1 = New rptWebDocketSummary_Sub1(signature, isShowToll, showInternalNo)
+        sub1.DataSource = data
+
+        ' Each empty table hides its section in the subreport before the subreport becomes the
+        ' header's report source.
+        If data.Tables("webDocketAttachment").Rows.Count = 0 Then
+            sub1.NoAttachment()
+        End If
+
+        If data.Tables("webDocketDumpSite").Rows.Count = 0 Then
+            sub1.NoDumpsite()
+        End If
+
+        If data.Tables("webPreStartQuestions").Rows.Count = 0 Then
+            sub1.NoQuestion()
+        End If
+
+        If data.Tables("webDocketTolls").Rows.Count = 0 Then
+            sub1.NoToll()
+        End If
+
+        XrSubreport1.ReportSource = sub1
+
+
 
     End Sub
 

@@ -115,8 +115,6 @@ Public Class ctlMonthlySummary
                 mReportNonFleet.DataMember = "rptSupplierSummaryNonFleet"
                 If rc IsNot Nothing Then rc.ShowReport(mReportNonFleet)
             End If
-        Catch ex As Exception
-            Throw
         Finally
             If rc IsNot Nothing Then rc.closeWF()
         End Try

@@ -32,8 +32,6 @@ Public Class rptAssetPortfolioItemsMatrix
             Me.tbCompliance.BeginInit()
             Me.tbDetailCompliance.BeginInit()
             BuildHeader(data)
-        Catch ex As Exception
-            Throw
         Finally
             Me.tbCompliance.EndInit()
             Me.tbDetailCompliance.EndInit()
@@ -133,8 +131,6 @@ Public Class rptAssetPortfolioItemsMatrix
 
             Me.tbReportHeader.WidthF = Me.PageWidth - Me.Margins.Left - Margins.Right - tbReportHeader.LeftF
             Me.lbSupplier.WidthF = tbDetailCompliance.WidthF + tbMachine.WidthF
-        Catch ex As Exception
-            Throw
         Finally
 
         End Try

@@ -25,8 +25,6 @@ Public Class rptOperatorSkillsMatrixFull
             Me.tbDetailAsset.BeginInit()
             Me.tbDetailCompliance.BeginInit()
             Me.BuildHeader(data)
-        Catch ex As Exception
-            Throw
         Finally
             Me.tbAsset.EndInit()
             Me.tbCompliance.EndInit()
@@ -160,8 +158,6 @@ Public Class rptOperatorSkillsMatrixFull
 
             tbReportHeader.WidthF = Me.PageWidth - (Me.Margins.Left + Me.Margins.Right) - tbReportHeader.LeftF
 
-        Catch ex As Exception
-            Throw
         Finally
 
         End Try

@@ -42,8 +42,6 @@ Public Class rptPlantMovement
             LoadPickup(data.Tables(2))
             LoadSiteMoves(data.Tables(3))
 
-        Catch ex As Exception
-            Throw
         Finally
             EndUpdate()
         End Try

@@ -28,8 +28,6 @@ Public Class rptSupplierPortfolioItemsMatrix
             tbCompliance.BeginInit()
             tbDetailCompliance.BeginInit()
             BuildHeader(data)
-        Catch ex As Exception
-            Throw
         Finally
             tbCompliance.EndInit()
             tbDetailCompliance.EndInit()
@@ -102,8 +100,6 @@ Public Class rptSupplierPortfolioItemsMatrix
             PageWidth = rptWidth
             lblHeader.WidthF = PageWidth - Margins.Left - Margins.Right
             tbReportHeader.WidthF = PageWidth - Margins.Left - Margins.Right - tbReportHeader.LeftF
-        Catch ex As Exception
-            Throw
         Finally
 
         End Try

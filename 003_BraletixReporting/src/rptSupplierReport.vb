@@ -70,15 +70,11 @@ Public Class rptSupplierReport
 
         Dim tableName As String = "DT_SupplierReport"
 
-        Try
-            ' The rows are cleared first so that printing again does not add the same suppliers a
-            ' second time.
-            DS_SupplierReport1.DT_SupplierReport.Rows.Clear()
-            SqlHelper.FillDataset(Utils.ConnectionString, CommandType.Text, sqlquery, DS_SupplierReport1,
-                                  tableName)
-        Catch ex As Exception
-            Throw
-        End Try
+        ' The rows are cleared first so that printing again does not add the same suppliers a
+        ' second time.
+        DS_SupplierReport1.DT_SupplierReport.Rows.Clear()
+        SqlHelper.FillDataset(Utils.ConnectionString, CommandType.Text, sqlquery, DS_SupplierReport1,
+                              tableName)
 
 
     End Sub

@@ -19,8 +19,6 @@ Public Class rptTrainingComplianceRegister
             tbCompliance.BeginInit()
             tbDetailCompliance.BeginInit()
             Me.BuildHeader(data)
-        Catch ex As Exception
-            Throw
         Finally
             ' EndInit runs in Finally so the tables leave initialization even if building the
             ' header fails.
@@ -97,8 +95,6 @@ Public Class rptTrainingComplianceRegister
             Me.lblSupplier.WidthF = Me.tbCompliance.WidthF + Me.tbCompliance.LeftF - Me.lblSupplier.LeftF
             Me.lblHeader.WidthF = Me.lblSupplier.WidthF
             Me.tbReportHeader.WidthF = Me.PageWidth - Me.Margins.Left - Me.Margins.Right - Me.tbReportHeader.LeftF
-        Catch ex As Exception
-            Throw
         Finally
         End Try
 

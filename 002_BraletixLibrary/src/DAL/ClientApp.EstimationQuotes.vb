@@ -183,136 +183,132 @@ Partial Public Class ClientApp
                                                                 QuantityUnit As Integer, Price As Double,
                                                                 QuoteType As Integer, MachineID As Integer) As Integer
         Dim QuoteDetailID As Integer
-        Try
-            Dim ToAddressID As Long = 0
+        Dim ToAddressID As Long = 0
 
-            Dim strSqlStr As String = "select FromAddressID from EstimationQuote where QuoteID=@QuoteID"
-            Dim QuoteParams(0) As SqlParameter
-            QuoteParams(0) = New SqlParameter("@QuoteID", SqlDbType.BigInt)
-            QuoteParams(0).Direction = ParameterDirection.Input
-            QuoteParams(0).Value = QuoteID
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, strSqlStr, QuoteParams)
-            ' This runs before any insert is attempted. An unknown QuoteID, or a quote whose
-            ' FromAddressID is NULL, stops the call here.
-            If ds.Tables(0).Rows.Count = 0 Then
-                Throw New Exception("Cannot find this QuoteID")
-            End If
-            If Not (DBNull.Value.Equals(ds.Tables(0).Rows(0).Item("FromAddressID"))) Then
-                ToAddressID = CLng(ds.Tables(0).Rows(0).Item("FromAddressID"))
-            Else
-                Throw New Exception("Address is required")
-            End If
+        Dim strSqlStr As String = "select FromAddressID from EstimationQuote where QuoteID=@QuoteID"
+        Dim QuoteParams(0) As SqlParameter
+        QuoteParams(0) = New SqlParameter("@QuoteID", SqlDbType.BigInt)
+        QuoteParams(0).Direction = ParameterDirection.Input
+        QuoteParams(0).Value = QuoteID
+        Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, strSqlStr, QuoteParams)
+        ' This runs before any insert is attempted. An unknown QuoteID, or a quote whose
+        ' FromAddressID is NULL, stops the call here.
+        If ds.Tables(0).Rows.Count = 0 Then
+            Throw New Exception("Cannot find this QuoteID")
+        End If
+        If Not (DBNull.Value.Equals(ds.Tables(0).Rows(0).Item("FromAddressID"))) Then
+            ToAddressID = CLng(ds.Tables(0).Rows(0).Item("FromAddressID"))
+        Else
+            Throw New Exception("Address is required")
+        End If
 
 
-            Dim SQLparams(21) As SqlParameter
+        Dim SQLparams(21) As SqlParameter
 
-            SQLparams(0) = New SqlParameter("@QuoteID", SqlDbType.Int)
-            SQLparams(0).Direction = ParameterDirection.Input
-            SQLparams(0).Value = QuoteID
+        SQLparams(0) = New SqlParameter("@QuoteID", SqlDbType.Int)
+        SQLparams(0).Direction = ParameterDirection.Input
+        SQLparams(0).Value = QuoteID
 
-            SQLparams(1) = New SqlParameter("@QuoteType", SqlDbType.SmallInt)
-            SQLparams(1).Direction = ParameterDirection.Input
-            SQLparams(1).Value = QuoteType
+        SQLparams(1) = New SqlParameter("@QuoteType", SqlDbType.SmallInt)
+        SQLparams(1).Direction = ParameterDirection.Input
+        SQLparams(1).Value = QuoteType
 
-            SQLparams(2) = New SqlParameter("@AccessDetail", SqlDbType.NVarChar)
-            SQLparams(2).Direction = ParameterDirection.Input
-            SQLparams(2).Value = String.Empty
+        SQLparams(2) = New SqlParameter("@AccessDetail", SqlDbType.NVarChar)
+        SQLparams(2).Direction = ParameterDirection.Input
+        SQLparams(2).Value = String.Empty
 
-            SQLparams(3) = New SqlParameter("@MaterialTypeID", SqlDbType.Int)
-            SQLparams(3).Direction = ParameterDirection.Input
-            If MaterialTypeID > 0 Then
-                SQLparams(3).Value = MaterialTypeID
-            Else
-                SQLparams(3).Value = DBNull.Value
-            End If
+        SQLparams(3) = New SqlParameter("@MaterialTypeID", SqlDbType.Int)
+        SQLparams(3).Direction = ParameterDirection.Input
+        If MaterialTypeID > 0 Then
+            SQLparams(3).Value = MaterialTypeID
+        Else
+            SQLparams(3).Value = DBNull.Value
+        End If
 
-            SQLparams(4) = New SqlParameter("@AddressName", SqlDbType.NVarChar)
-            SQLparams(4).Direction = ParameterDirection.Input
-            SQLparams(4).Value = String.Empty
+        SQLparams(4) = New SqlParameter("@AddressName", SqlDbType.NVarChar)
+        SQLparams(4).Direction = ParameterDirection.Input
+        SQLparams(4).Value = String.Empty
 
-            SQLparams(5) = New SqlParameter("@ToAddressID", SqlDbType.BigInt)
-            SQLparams(5).Direction = ParameterDirection.Input
-            SQLparams(5).Value = ToAddressID
+        SQLparams(5) = New SqlParameter("@ToAddressID", SqlDbType.BigInt)
+        SQLparams(5).Direction = ParameterDirection.Input
+        SQLparams(5).Value = ToAddressID
 
-            SQLparams(6) = New SqlParameter("@DumpSiteID", SqlDbType.Int)
-            SQLparams(6).Direction = ParameterDirection.Input
-            SQLparams(6).Value = DBNull.Value
+        SQLparams(6) = New SqlParameter("@DumpSiteID", SqlDbType.Int)
+        SQLparams(6).Direction = ParameterDirection.Input
+        SQLparams(6).Value = DBNull.Value
 
-            SQLparams(7) = New SqlParameter("@QuoteDetailID", SqlDbType.Int)
-            SQLparams(7).Direction = ParameterDirection.InputOutput
-            SQLparams(7).Value = 0
+        SQLparams(7) = New SqlParameter("@QuoteDetailID", SqlDbType.Int)
+        SQLparams(7).Direction = ParameterDirection.InputOutput
+        SQLparams(7).Value = 0
 
-            ' The same Price is sent both as the per-cubic-metre quote rate and as @Price.
-            SQLparams(8) = New SqlParameter("@QuoteRateCMTRS", SqlDbType.Decimal)
-            SQLparams(8).Direction = ParameterDirection.Input
-            SQLparams(8).Value = Price
+        ' The same Price is sent both as the per-cubic-metre quote rate and as @Price.
+        SQLparams(8) = New SqlParameter("@QuoteRateCMTRS", SqlDbType.Decimal)
+        SQLparams(8).Direction = ParameterDirection.Input
+        SQLparams(8).Value = Price
 
-            SQLparams(9) = New SqlParameter("@QuoteRatePerLoad", SqlDbType.Decimal)
-            SQLparams(9).Direction = ParameterDirection.Input
-            SQLparams(9).Value = DBNull.Value
+        SQLparams(9) = New SqlParameter("@QuoteRatePerLoad", SqlDbType.Decimal)
+        SQLparams(9).Direction = ParameterDirection.Input
+        SQLparams(9).Value = DBNull.Value
 
-            SQLparams(10) = New SqlParameter("@TruckRateCMTRS", SqlDbType.Decimal)
-            SQLparams(10).Direction = ParameterDirection.Input
-            SQLparams(10).Value = DBNull.Value
+        SQLparams(10) = New SqlParameter("@TruckRateCMTRS", SqlDbType.Decimal)
+        SQLparams(10).Direction = ParameterDirection.Input
+        SQLparams(10).Value = DBNull.Value
 
-            SQLparams(11) = New SqlParameter("@TruckRatePerLoad", SqlDbType.Decimal)
-            SQLparams(11).Direction = ParameterDirection.Input
-            SQLparams(11).Value = DBNull.Value
+        SQLparams(11) = New SqlParameter("@TruckRatePerLoad", SqlDbType.Decimal)
+        SQLparams(11).Direction = ParameterDirection.Input
+        SQLparams(11).Value = DBNull.Value
 
-            SQLparams(12) = New SqlParameter("@DumpSiteRateCMTRS", SqlDbType.Decimal)
-            SQLparams(12).Direction = ParameterDirection.Input
-            SQLparams(12).Value = DBNull.Value
+        SQLparams(12) = New SqlParameter("@DumpSiteRateCMTRS", SqlDbType.Decimal)
+        SQLparams(12).Direction = ParameterDirection.Input
+        SQLparams(12).Value = DBNull.Value
 
-            SQLparams(13) = New SqlParameter("@DumpSiteRatePerLoad", SqlDbType.Decimal)
-            SQLparams(13).Direction = ParameterDirection.Input
-            SQLparams(13).Value = DBNull.Value
+        SQLparams(13) = New SqlParameter("@DumpSiteRatePerLoad", SqlDbType.Decimal)
+        SQLparams(13).Direction = ParameterDirection.Input
+        SQLparams(13).Value = DBNull.Value
 
-            SQLparams(14) = New SqlParameter("@TollPerLoad", SqlDbType.Decimal)
-            SQLparams(14).Direction = ParameterDirection.Input
-            SQLparams(14).Value = DBNull.Value
+        SQLparams(14) = New SqlParameter("@TollPerLoad", SqlDbType.Decimal)
+        SQLparams(14).Direction = ParameterDirection.Input
+        SQLparams(14).Value = DBNull.Value
 
-            SQLparams(15) = New SqlParameter("@Quantity", SqlDbType.Decimal)
-            SQLparams(15).Direction = ParameterDirection.Input
-            SQLparams(15).Value = Quantity
+        SQLparams(15) = New SqlParameter("@Quantity", SqlDbType.Decimal)
+        SQLparams(15).Direction = ParameterDirection.Input
+        SQLparams(15).Value = Quantity
 
-            ' QuantityUnit is an integer code but is passed as a Decimal parameter.
-            SQLparams(16) = New SqlParameter("@QuantityUnit", SqlDbType.Decimal)
-            SQLparams(16).Direction = ParameterDirection.Input
-            SQLparams(16).Value = QuantityUnit
+        ' QuantityUnit is an integer code but is passed as a Decimal parameter.
+        SQLparams(16) = New SqlParameter("@QuantityUnit", SqlDbType.Decimal)
+        SQLparams(16).Direction = ParameterDirection.Input
+        SQLparams(16).Value = QuantityUnit
 
-            SQLparams(17) = New SqlParameter("@Price", SqlDbType.Decimal)
-            SQLparams(17).Direction = ParameterDirection.Input
-            SQLparams(17).Value = Price
+        SQLparams(17) = New SqlParameter("@Price", SqlDbType.Decimal)
+        SQLparams(17).Direction = ParameterDirection.Input
+        SQLparams(17).Value = Price
 
-            SQLparams(18) = New SqlParameter("@MachineID", SqlDbType.Int)
-            SQLparams(18).Direction = ParameterDirection.Input
-            If MachineID > 0 Then
-                SQLparams(18).Value = MachineID
-            Else
-                SQLparams(18).Value = DBNull.Value
-            End If
+        SQLparams(18) = New SqlParameter("@MachineID", SqlDbType.Int)
+        SQLparams(18).Direction = ParameterDirection.Input
+        If MachineID > 0 Then
+            SQLparams(18).Value = MachineID
+        Else
+            SQLparams(18).Value = DBNull.Value
+        End If
 
-            SQLparams(19) = New SqlParameter("@DisposalSiteType", SqlDbType.SmallInt)
-            SQLparams(19).Direction = ParameterDirection.Input
-            SQLparams(19).Value = DBNull.Value
+        SQLparams(19) = New SqlParameter("@DisposalSiteType", SqlDbType.SmallInt)
+        SQLparams(19).Direction = ParameterDirection.Input
+        SQLparams(19).Value = DBNull.Value
 
-            SQLparams(20) = New SqlParameter("@DisposalCustomerID", SqlDbType.Int)
-            SQLparams(20).Direction = ParameterDirection.Input
-            SQLparams(20).Value = DBNull.Value
+        SQLparams(20) = New SqlParameter("@DisposalCustomerID", SqlDbType.Int)
+        SQLparams(20).Direction = ParameterDirection.Input
+        SQLparams(20).Value = DBNull.Value
 
-            SQLparams(21) = New SqlParameter("@DisposalContactID", SqlDbType.Int)
-            SQLparams(21).Direction = ParameterDirection.Input
-            SQLparams(21).Value = DBNull.Value
+        SQLparams(21) = New SqlParameter("@DisposalContactID", SqlDbType.Int)
+        SQLparams(21).Direction = ParameterDirection.Input
+        SQLparams(21).Value = DBNull.Value
 
-            SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "EstimationQuoteDetail_Insert",
-                                    SQLparams)
+        SqlHelper.ExecuteScalar(ConnectionString, CommandType.StoredProcedure, "EstimationQuoteDetail_Insert",
+                                SQLparams)
 
-            ' EstimationQuoteDetail_Insert returns the new line's key through this InputOutput
-            ' parameter.
-            QuoteDetailID = CType(SQLparams(7).Value, Integer)
-        Catch ex As Exception
-            Throw
-        End Try
+        ' EstimationQuoteDetail_Insert returns the new line's key through this InputOutput
+        ' parameter.
+        QuoteDetailID = CType(SQLparams(7).Value, Integer)
 
         Return QuoteDetailID
     End Function

@@ -144,8 +144,6 @@ Namespace DAL
 
                                 Next
 
-                            Catch ex As Exception
-                                Throw
                             Finally
                                 t.EndUpdate()
                             End Try

@@ -49,30 +49,22 @@ Public Class ModelExtended
         sParams(0).Value = MakeID
 
 
-        Try
-            Dim ds As DataSet
-            ds = SqlHelper.ExecuteDataset(Braletix.Library.Utils.ConnectionString, CommandType.StoredProcedure, "Model_SelectAll_By_MakeID", sParams)
+        Dim ds As DataSet
+        ds = SqlHelper.ExecuteDataset(Braletix.Library.Utils.ConnectionString, CommandType.StoredProcedure, "Model_SelectAll_By_MakeID", sParams)
 
-            If ds Is Nothing Then
-                Return Nothing
-            End If
+        If ds Is Nothing Then
+            Return Nothing
+        End If
 
-            If ds.Tables.Count < 1 Then
-                Return Nothing
-            End If
+        If ds.Tables.Count < 1 Then
+            Return Nothing
+        End If
 
-            If ds.Tables(0).Rows.Count < 1 Then
-                Return Nothing
-            End If
+        If ds.Tables(0).Rows.Count < 1 Then
+            Return Nothing
+        End If
 
-            Return ds
-        Catch ex As Exception
-            Throw
-        End Try
-
-        Return Nothing
-
-
+        Return ds
     End Function
 
     ''' <summary>

@@ -349,26 +349,20 @@ Public Class OperatorPortfolioExtended
         ' An empty result returns Nothing: no DataSet, no table or no rows. Any exception from the
         ' call is rethrown to the caller, so a database error is not taken for a month with no
         ' items. Callers must test for Nothing before indexing Tables.
-        Try
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "OperatorPortfolio_SelectAll_By_ExpiryMonth", arParams)
-            If ds Is Nothing Then
-                Return Nothing
-            End If
+        Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "OperatorPortfolio_SelectAll_By_ExpiryMonth", arParams)
+        If ds Is Nothing Then
+            Return Nothing
+        End If
 
-            If ds.Tables.Count < 1 Then
-                Return Nothing
-            End If
+        If ds.Tables.Count < 1 Then
+            Return Nothing
+        End If
 
-            If ds.Tables(0).Rows.Count < 1 Then
-                Return Nothing
-            End If
+        If ds.Tables(0).Rows.Count < 1 Then
+            Return Nothing
+        End If
 
-            Return ds
-        Catch
-            Throw
-        End Try
-
-        Return Nothing
+        Return ds
     End Function
 
     Public Shared Function ComplianceAlerts(Optional ByVal OperatorPortfolioID As Int32 = 0) As DataTable

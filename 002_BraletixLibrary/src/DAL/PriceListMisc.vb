@@ -184,24 +184,20 @@ Public Class PriceListMisc
     sqlParameters(0).Direction = ParameterDirection.Input
     sqlParameters(0).Value = Name
 
-    Try
       Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.Text, "select * from PriceListMisc where Name=@Name", sqlParameters)
       If ds Is Nothing Then
-        Return Nothing
+    Return Nothing
       End If
 
       If ds.Tables.Count < 1 Then
-        Return Nothing
+    Return Nothing
       End If
 
       If ds.Tables(0).Rows.Count < 1 Then
-        Return Nothing
+    Return Nothing
       End If
 
       Return New PriceListMisc(ds.Tables(0).Rows(0))
-    Catch ex As Exception
-      Throw
-    End Try
 
   End Function
   ''' <summary>
@@ -215,24 +211,20 @@ Public Class PriceListMisc
     sqlParameters(0).Direction = ParameterDirection.Input
     sqlParameters(0).Value = PriceListMiscID
 
-    Try
       Dim ds As DataSet = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "PriceListMisc_Select", sqlParameters)
       If ds Is Nothing Then
-        Return Nothing
+    Return Nothing
       End If
 
       If ds.Tables.Count < 1 Then
-        Return Nothing
+    Return Nothing
       End If
 
       If ds.Tables(0).Rows.Count < 1 Then
-        Return Nothing
+    Return Nothing
       End If
 
       Return New PriceListMisc(ds.Tables(0).Rows(0))
-    Catch ex As Exception
-      Throw
-    End Try
 
     Return Nothing
 

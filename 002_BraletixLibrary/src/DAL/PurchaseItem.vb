@@ -88,20 +88,13 @@ Public Class PurchaseItem
 		m_spArgs(0).Direction = ParameterDirection.Input
 		m_spArgs(0).Value = PurchaseItemID
 
-		Try
-			Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "PurchaseItem_Select", m_spArgs)
+		Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "PurchaseItem_Select", m_spArgs)
 
-			If ds Is Nothing Then Return Nothing
-			If ds.Tables.Count < 1 Then Return Nothing
-			If ds.Tables(0).Rows.Count < 1 Then Return Nothing
+		If ds Is Nothing Then Return Nothing
+		If ds.Tables.Count < 1 Then Return Nothing
+		If ds.Tables(0).Rows.Count < 1 Then Return Nothing
 
-			Return New PurchaseItem(ds.Tables(0).Rows(0))
-
-		Catch Ex As Exception
-			Throw
-		End Try
-
-		Return Nothing
+		Return New PurchaseItem(ds.Tables(0).Rows(0))
 
 	End Function
 

@@ -47,18 +47,14 @@ Public Class PurchaseItemExtended
         m_spArgs(1).Direction = ParameterDirection.Input
         m_spArgs(1).Value = SupplierID
 
-        Try
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "PurchaseItem_Select_ByDocketItemID", m_spArgs)
+        Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "PurchaseItem_Select_ByDocketItemID", m_spArgs)
 
-            If ds Is Nothing Then Return Nothing
-            If ds.Tables.Count < 1 Then Return Nothing
-            If ds.Tables(0).Rows.Count < 1 Then Return Nothing
+        If ds Is Nothing Then Return Nothing
+        If ds.Tables.Count < 1 Then Return Nothing
+        If ds.Tables(0).Rows.Count < 1 Then Return Nothing
 
-            Return New DAL.PurchaseItem(ds.Tables(0).Rows(0))
+        Return New DAL.PurchaseItem(ds.Tables(0).Rows(0))
 
-        Catch Ex As Exception
-            Throw
-        End Try
     End Function
 
 End Class

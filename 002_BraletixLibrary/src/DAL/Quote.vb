@@ -139,19 +139,13 @@ Namespace DAL
             params(0).Direction = ParameterDirection.Input
             params(0).Value = QuoteID
 
-            Try
-                Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "Quote_Select", params)
-                If ds Is Nothing Then Return Nothing
-                If ds.Tables.Count < 1 Then Return Nothing
-                If ds.Tables(0).Rows.Count < 1 Then Return Nothing
+            Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "Quote_Select", params)
+            If ds Is Nothing Then Return Nothing
+            If ds.Tables.Count < 1 Then Return Nothing
+            If ds.Tables(0).Rows.Count < 1 Then Return Nothing
 
-                ' Only the first row is mapped, even if the procedure returns more.
-                Return New Quote(ds.Tables(0).Rows(0))
-            Catch ex As Exception
-                Throw
-            End Try
-
-            Return Nothing
+            ' Only the first row is mapped, even if the procedure returns more.
+            Return New Quote(ds.Tables(0).Rows(0))
         End Function
 
         ''' <summary>
@@ -169,18 +163,12 @@ Namespace DAL
             params(1).Direction = ParameterDirection.Input
             params(1).Value = "GET_QUOTE_BY_EXTERNAL_ID"
 
-            Try
-                Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "QuoteFunctions", params)
-                If ds Is Nothing Then Return Nothing
-                If ds.Tables.Count < 1 Then Return Nothing
-                If ds.Tables(0).Rows.Count < 1 Then Return Nothing
+            Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "QuoteFunctions", params)
+            If ds Is Nothing Then Return Nothing
+            If ds.Tables.Count < 1 Then Return Nothing
+            If ds.Tables(0).Rows.Count < 1 Then Return Nothing
 
-                Return New Quote(ds.Tables(0).Rows(0))
-            Catch ex As Exception
-                Throw
-            End Try
-
-            Return Nothing
+            Return New Quote(ds.Tables(0).Rows(0))
         End Function
 
         ''' <summary>

@@ -583,8 +583,6 @@ Namespace DAL
                         characterProperties.FontSize = fontSizeHeader
                         richeditor.Document.EndUpdateCharacters(characterProperties)
 
-                    Catch ex As Exception
-                        Throw
                     Finally
                         oTable.EndUpdate()
                     End Try

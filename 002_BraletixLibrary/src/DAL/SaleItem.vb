@@ -129,19 +129,13 @@ Public Class SaleItem
         params(0).Direction = ParameterDirection.Input
         params(0).Value = SaleItemID
 
-        Try
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "SaleItem_Select", params)
+        Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "SaleItem_Select", params)
 
-            If ds Is Nothing Then Return Nothing
-            If ds.Tables.Count < 1 Then Return Nothing
-            If ds.Tables(0).Rows.Count < 1 Then Return Nothing
+        If ds Is Nothing Then Return Nothing
+        If ds.Tables.Count < 1 Then Return Nothing
+        If ds.Tables(0).Rows.Count < 1 Then Return Nothing
 
-            Return New SaleItem(ds.Tables(0).Rows(0))
-        Catch ex As Exception
-            Throw
-        End Try
-
-        Return Nothing
+        Return New SaleItem(ds.Tables(0).Rows(0))
     End Function
 
     ''' <summary>

@@ -155,22 +155,16 @@ Public Class SecondCustomer
 
     Public Shared Function SelectAllAsListSecondCustomer() As List(Of SecondCustomer)
         Dim SecondCustomers As List(Of SecondCustomer) = New List(Of SecondCustomer)
-        Try
-            Dim SecondCustomerData As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString,
-                                                                         CommandType.StoredProcedure,
-                                                                         "SecondCustomer_SelectAll", Nothing)
-            ' No rows give an empty list. One row with NULL in a required column stops the loop,
-            ' and the whole call then throws, not returning the rows already read.
-            For Each row As DataRow In SecondCustomerData.Tables(0).Rows
-                SecondCustomers.Add(New SecondCustomer(row))
-            Next
+        Dim SecondCustomerData As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString,
+                                                                     CommandType.StoredProcedure,
+                                                                     "SecondCustomer_SelectAll", Nothing)
+        ' No rows give an empty list. One row with NULL in a required column stops the loop,
+        ' and the whole call then throws, not returning the rows already read.
+        For Each row As DataRow In SecondCustomerData.Tables(0).Rows
+            SecondCustomers.Add(New SecondCustomer(row))
+        Next
 
-            Return SecondCustomers
-        Catch
-            Throw
-        End Try
-
-        Return Nothing
+        Return SecondCustomers
     End Function
 
     Public Shared Function SelectSecondCustomer(ByVal SecondCustomerID As Int32) As SecondCustomer
@@ -179,20 +173,14 @@ Public Class SecondCustomer
         Params(0) = New SqlClient.SqlParameter("@SecondCustomerID", SqlDbType.Int, 4)
         Params(0).Direction = ParameterDirection.Input
         Params(0).Value = SecondCustomerID
-        Try
-            Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, _
-                    "SecondCustomer_Select", Params)
-            ' Nothing covers a missing result, no table and no matching row alike; a failed call throws.
-            If ds Is Nothing Then Return Nothing
-            If ds.Tables.Count < 1 Then Return Nothing
-            If ds.Tables(0).Rows.Count < 1 Then Return Nothing
-            ' Only the first row is used.
-            Return New SecondCustomer(ds.Tables(0).Rows(0))
-        Catch
-            Throw
-        End Try
-
-        Return Nothing
+        Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, _
+                "SecondCustomer_Select", Params)
+        ' Nothing covers a missing result, no table and no matching row alike; a failed call throws.
+        If ds Is Nothing Then Return Nothing
+        If ds.Tables.Count < 1 Then Return Nothing
+        If ds.Tables(0).Rows.Count < 1 Then Return Nothing
+        ' Only the first row is used.
+        Return New SecondCustomer(ds.Tables(0).Rows(0))
     End Function
 
     ''' <summary>

@@ -258,33 +258,26 @@ Public Class TimeSheet
         Parameters(0).Direction = ParameterDirection.Input
         Parameters(0).Value = Id
 
-        Try
 
-            Dim ds As DataSet
+        Dim ds As DataSet
 
-            ds = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "TimeSheet_Select", Parameters)
+        ds = SqlHelper.ExecuteDataset(ConnectionString, CommandType.StoredProcedure, "TimeSheet_Select", Parameters)
 
-            ' A missing record ends in Nothing, and a failed query passes its exception to the
-            ' caller.
-            If ds Is Nothing Then
-                Return Nothing
-            End If
+        ' A missing record ends in Nothing, and a failed query passes its exception to the
+        ' caller.
+        If ds Is Nothing Then
+            Return Nothing
+        End If
 
-            If ds.Tables.Count < 1 Then
-                Return Nothing
-            End If
+        If ds.Tables.Count < 1 Then
+            Return Nothing
+        End If
 
-            If ds.Tables(0).Rows.Count < 1 Then
-                Return Nothing
-            End If
+        If ds.Tables(0).Rows.Count < 1 Then
+            Return Nothing
+        End If
 
-            Return New TimeSheet(ds.Tables(0).Rows(0))
-
-        Catch ex As System.Exception
-            Throw
-        End Try
-
-        Return Nothing
+        Return New TimeSheet(ds.Tables(0).Rows(0))
 
     End Function
     ''' <summary>

@@ -12,14 +12,10 @@ Namespace DAL
     ''' reading is passed on to the caller.
     ''' </summary>
     Public Shared Function LeaveRequestAlertUserIds() As String
-      Try
         Dim dsStatus As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, "select top 1 LeaveRequestAlertUserIds from SystemSettingExt")
         If dsStatus.Tables(0).Rows.Count > 0 AndAlso Not System.DBNull.Value.Equals(dsStatus.Tables(0).Rows.Item(0).Item("LeaveRequestAlertUserIds")) Then
-          Return dsStatus.Tables(0).Rows.Item(0).Item("LeaveRequestAlertUserIds").ToString()
+      Return dsStatus.Tables(0).Rows.Item(0).Item("LeaveRequestAlertUserIds").ToString()
         End If
-      Catch ex As Exception
-        Throw
-      End Try
       Return String.Empty
     End Function
 

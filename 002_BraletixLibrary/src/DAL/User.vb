@@ -87,27 +87,17 @@ Namespace DAL
 
         Public Shared Function SelectAllUser() As DataSet
             Dim m_dsUser As DataSet = Nothing
-            Try
-                m_dsUser = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "User_SelectAll", Nothing)
-                Return m_dsUser
-            Catch ex As Exception
-                Throw
-            End Try
-            Return Nothing
+            m_dsUser = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "User_SelectAll", Nothing)
+            Return m_dsUser
         End Function
 
         Public Shared Function SelectAllAsListUser() As List(Of User)
             Dim m_list As New List(Of User)
-            Try
-                Dim m_data As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "User_SelectAll", Nothing)
-                For Each r As DataRow In m_data.Tables(0).Rows
-                    m_list.Add(New User(r))
-                Next
-                Return m_list
-            Catch ex As Exception
-                Throw
-            End Try
-            Return Nothing
+            Dim m_data As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "User_SelectAll", Nothing)
+            For Each r As DataRow In m_data.Tables(0).Rows
+                m_list.Add(New User(r))
+            Next
+            Return m_list
         End Function
         Public Shared Function SelectUser(ByVal UserID As Integer, Optional ByVal cnn As String = "") As User
             Dim _params(0) As SqlParameter

@@ -360,14 +360,7 @@ Namespace DAL
         ''' </summary>
         Public Shared Function SelectAllwebDocket() As DataSet
 
-            Try
-                Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "webDocket_SelectAll", Nothing)
-
-            Catch ex As Exception
-                Throw
-            End Try
-
-            Return Nothing
+            Return SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "webDocket_SelectAll", Nothing)
 
         End Function
 
@@ -380,22 +373,15 @@ Namespace DAL
 
             Dim mList As New List(Of webDocket)
 
-            Try
 
-                Dim DS As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "webDocket_SelectAll", Nothing)
+            Dim DS As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "webDocket_SelectAll", Nothing)
 
-                ' A result without a first table throws here, and the Catch passes that on to the
-                ' caller.
-                For Each dr As DataRow In DS.Tables(0).Rows
-                    mList.Add(New webDocket(dr))
-                Next
-                Return mList
-
-            Catch ex As Exception
-                Throw
-            End Try
-
-            Return Nothing
+            ' A result without a first table throws here, and the Catch passes that on to the
+            ' caller.
+            For Each dr As DataRow In DS.Tables(0).Rows
+                mList.Add(New webDocket(dr))
+            Next
+            Return mList
 
         End Function
 
@@ -411,27 +397,22 @@ Namespace DAL
             sqlParameters(0).Direction = ParameterDirection.Input
             sqlParameters(0).Value = DocketID
 
-            Try
 
-                Dim DS As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "webDocket_Select", sqlParameters)
+            Dim DS As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "webDocket_Select", sqlParameters)
 
-                If DS Is Nothing Then
-                    Return Nothing
-                End If
+            If DS Is Nothing Then
+                Return Nothing
+            End If
 
-                If DS.Tables.Count < 1 Then
-                    Return Nothing
-                End If
+            If DS.Tables.Count < 1 Then
+                Return Nothing
+            End If
 
-                If DS.Tables(0).Rows.Count < 1 Then
-                    Return Nothing
-                End If
+            If DS.Tables(0).Rows.Count < 1 Then
+                Return Nothing
+            End If
 
-                Return New webDocket(DS.Tables(0).Rows(0))
-
-            Catch ex As Exception
-                Throw
-            End Try
+            Return New webDocket(DS.Tables(0).Rows(0))
 
         End Function
         ''' <summary>
@@ -446,27 +427,22 @@ Namespace DAL
             sqlParameters(0).Direction = ParameterDirection.Input
             sqlParameters(0).Value = BookingID
 
-            Try
 
-                Dim DS As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, "select * from webDocket where JobID=@BookingID", sqlParameters)
+            Dim DS As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.Text, "select * from webDocket where JobID=@BookingID", sqlParameters)
 
-                If DS Is Nothing Then
-                    Return Nothing
-                End If
+            If DS Is Nothing Then
+                Return Nothing
+            End If
 
-                If DS.Tables.Count < 1 Then
-                    Return Nothing
-                End If
+            If DS.Tables.Count < 1 Then
+                Return Nothing
+            End If
 
-                If DS.Tables(0).Rows.Count < 1 Then
-                    Return Nothing
-                End If
+            If DS.Tables(0).Rows.Count < 1 Then
+                Return Nothing
+            End If
 
-                Return New webDocket(DS.Tables(0).Rows(0))
-
-            Catch ex As Exception
-                Throw
-            End Try
+            Return New webDocket(DS.Tables(0).Rows(0))
 
         End Function
         ''' <summary>
