@@ -368,18 +368,12 @@ Partial Public Class BookingExtended
         AddParameterWithValue(comm, "DateFrom", DateFrom)
         AddParameterWithValue(comm, "DateTo", DateTo)
 
-        conn.Open()
         Dim da As DbDataAdapter = factory.CreateDataAdapter
         da.SelectCommand = comm
 
         Dim ds As DataSet = New DataSet
-        ' Fill leaves a connection in the state it found it. The explicit Open means the Close
-        ' below is needed to release it.
-        Try
-            da.Fill(ds)
-        Finally
-            conn.Close()
-        End Try
+        ' Fill opens the closed connection and closes it again, also when the query fails.
+        da.Fill(ds)
 
         Return ds
     End Function
