@@ -126,8 +126,9 @@ Public Class SOLMETIAStorage
                 Dim restResp = client.Execute(restReq)
                 lastResponse = restResp
                 
-                Dim statusCode = restResp.StatusCode
-                Return String.Empty
+                If restResp.StatusCode = HttpStatusCode.OK
+                    Return String.Empty
+                End If
                 
             Catch ex As System.Exception
                 lastError = ex
