@@ -1029,6 +1029,7 @@ Public Class ctrFileAttachment
                                     XtraMessageBox.Show("Cannot save file: " & vbNewLine & newFileName, "Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                                 End If
                             Catch ex As Exception
+                                errorCount += 1
                                 ' Resetting to 0 keeps the row pending, so the next Save tries it
                                 ' again. The record is deleted so it does not remain without its
                                 ' file.

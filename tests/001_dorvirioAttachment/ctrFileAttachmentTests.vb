@@ -125,6 +125,25 @@ Public Class ctrFileAttachmentTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A file where the record's folder should be stops the copy of a pending file: Save fails and
+    ''' the row stays pending.
+    ''' </summary>
+    <Fact>
+    Public Sub APendingFileThatCannotBeCopiedFailsSave()
+        Using db As New AttachmentStandIn(), host As New Form()
+            Dim ctr = Open(db, host, 0)
+            Dim source = Path.Combine(db.Folder, "plan.txt")
+            File.WriteAllText(source, "plan")
+            AddFile(db, ctr, source)
+            File.WriteAllText(Path.Combine(db.SharedFolder, "Portfolio9"), "")
+            Dim saved = True
+            FormSteps.Click(Sub() saved = ctr.Save(77), Sub(f) f.DialogResult = DialogResult.OK)
+            Assert.False(saved)
+            Assert.Equal(0L, CLng(Table(ctr).Rows(0)("FileAttachmentId")))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub FileSizeLimitComparesTheUnitFirstThenTheSize()
         Using db As New AttachmentStandIn()
