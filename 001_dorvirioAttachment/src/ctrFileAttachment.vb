@@ -1329,17 +1329,15 @@ Public Class ctrFileAttachment
                 Dim isChecked As Boolean = False
                 Select Case vwAttachments.FocusedColumn.FieldName
                     Case "isSignable"
-                        If dr.Table.Columns.Contains("SignOffTemplateId") Then
-                            If Not DBNull.Value.Equals(dr("isSignable")) Then isChecked = dr("isSignable")
-                            'update
-                            DAL.FileAttachmentExtended.updateSignable(dr("FileAttachmentId"), isChecked, DAL.FileAttachment.g_UserID)
-                            ' Unchecking signable also clears the template, with 0 in the database
-                            ' and DBNull in the row.
-                            If isChecked = False Then
+                        If Not DBNull.Value.Equals(dr("isSignable")) Then isChecked = dr("isSignable")
+                        'update
+                        DAL.FileAttachmentExtended.updateSignable(dr("FileAttachmentId"), isChecked, DAL.FileAttachment.g_UserID)
+                        ' When the table has a SignOffTemplateId column, unchecking signable also
+                        ' clears the template, with 0 in the database and DBNull in the row.
+                        If isChecked = False AndAlso dr.Table.Columns.Contains("SignOffTemplateId") Then
 
-                                DAL.FileAttachmentExtended.changeSignOffTemplate(dr("FileAttachmentId"), 0, DAL.FileAttachment.g_UserID)
-                                dr("SignOffTemplateId") = DBNull.Value
-                            End If
+                            DAL.FileAttachmentExtended.changeSignOffTemplate(dr("FileAttachmentId"), 0, DAL.FileAttachment.g_UserID)
+                            dr("SignOffTemplateId") = DBNull.Value
                         End If
                     Case "AddToInvoice"
 

@@ -271,21 +271,16 @@ Partial Public Class frmFileExplorer
                 Dim mBooleanValue As Boolean = False
                 Select Case vwAttachments.FocusedColumn.FieldName
                     Case "isSignable"
-                        ' Signable changes are saved only when the table has a SignOffTemplateId
-                        ' column. Without that column, toggling the cell changes the grid but not
-                        ' the database.
-                        If row.Table.Columns.Contains("SignOffTemplateId") Then
-                            If Not DBNull.Value.Equals(row("isSignable")) Then
-                                mBooleanValue = row("isSignable")
-                            End If
-                            DAL.FileAttachmentExtended.updateSignable(row("FileAttachmentId"), mBooleanValue, DAL.FileAttachment.g_UserID)
-                            ' Unchecking signable also clears the sign-off template, both in the
-                            ' database (id 0) and in the row (DBNull). This keeps a template from
-                            ' staying on a non-signable file.
-                            If mBooleanValue = False Then
-                                DAL.FileAttachmentExtended.changeSignOffTemplate(row("FileAttachmentId"), 0, DAL.FileAttachment.g_UserID)
-                                row("SignOffTemplateId") = DBNull.Value
-                            End If
+                        If Not DBNull.Value.Equals(row("isSignable")) Then
+                            mBooleanValue = row("isSignable")
+                        End If
+                        DAL.FileAttachmentExtended.updateSignable(row("FileAttachmentId"), mBooleanValue, DAL.FileAttachment.g_UserID)
+                        ' When the table has a SignOffTemplateId column, unchecking signable also
+                        ' clears the sign-off template, both in the database (id 0) and in the row
+                        ' (DBNull). This keeps a template from staying on a non-signable file.
+                        If mBooleanValue = False AndAlso row.Table.Columns.Contains("SignOffTemplateId") Then
+                            DAL.FileAttachmentExtended.changeSignOffTemplate(row("FileAttachmentId"), 0, DAL.FileAttachment.g_UserID)
+                            row("SignOffTemplateId") = DBNull.Value
                         End If
 
                     Case "AddToInvoice"

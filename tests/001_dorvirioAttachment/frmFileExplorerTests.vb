@@ -36,4 +36,23 @@ Public Class frmFileExplorerTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Signable ticked in the grid is saved, as the ribbon's Signable is, also when the search gives
+    ''' no sign-off template column.
+    ''' </summary>
+    <Fact>
+    Public Sub SignableTickedInTheGridIsSavedWithoutATemplateColumn()
+        Using db As New AttachmentStandIn()
+            db.Answer("spFileExplorer.search", AttachmentStandIn.AttachmentColumns.Replace(",SignOffTemplateId:Int64", ""), New Object() {7L, 9, 9L, "insurance-2025.pdf", "Certificate of currency", DateTime.Today, False, True, False, False, 1D, 999})
+            Using form As New frmFileExplorer(3, db.SharedFolder, db.ConnectionString, FileLocationTypes.SharedServerFolder, Nothing)
+                form.Show()
+                form.LoadFiles()
+                FormSteps.Pump(Function() TypeOf form.griAttachments.DataSource Is DataTable AndAlso CType(form.griAttachments.DataSource, DataTable).Rows.Count = 1)
+                form.griAttachments.CurrentCell = form.griAttachments.Rows(0).Cells("GridColumn4")
+                form.vwAttachments.SetRowCellValue(0, "isSignable", True)
+                Assert.Contains("spFileAttachment @Id=7 @bitfield=True @mode=isSignable", db.Executed)
+            End Using
+        End Using
+    End Sub
+
 End Class
