@@ -191,7 +191,7 @@ End Function
 ''' Returns 0 on success and -1 after a logged error. On success, BookingFeedbackId holds the id
 ''' written back by BookingFeedback_Insert.
 ''' </summary>
-Public Shared Function InsertBookingFeedback(ByVal BookingID As Integer,ByVal CustomerContactID As Integer,ByVal Rating As Integer,ByVal Feedback As Integer,ByRef BookingFeedbackId As Integer) As Integer
+Public Shared Function InsertBookingFeedback(ByVal BookingID As Integer,ByVal CustomerContactID As Integer,ByVal Rating As Integer,ByVal Feedback As String,ByRef BookingFeedbackId As Integer) As Integer
 	Dim params(4) As SqlParameter
 	params(0) = New SqlParameter("@BookingID",SqlDbType.Int,0)
 	params(0).Direction = ParameterDirection.Input

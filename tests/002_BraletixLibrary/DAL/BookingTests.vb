@@ -45,4 +45,12 @@ Public Class BookingTests
         Assert.Equal(0, job.DepotID)
         Assert.Equal(0L, job.TypeOfWorkId)
     End Sub
+
+    <Fact>
+    Public Sub FeedbackTextIsInserted()
+        Dim db As New StandInDatabase()
+        Dim id As Integer = 0
+        Assert.Equal(0, BookingFeedback.InsertBookingFeedback(7, 3, 5, "On time, tidy site", id))
+        Assert.Contains("StoredProcedure BookingFeedback_Insert @BookingID=7 @CustomerContactID=3 @Rating=5 @Feedback=On time, tidy site ", db.Executed)
+    End Sub
 End Class
