@@ -20,8 +20,12 @@ Namespace DAL
             parameters(1).Direction = ParameterDirection.Input
             parameters(1).Value = DumpSiteMaterialID
 
+            ' Cartage is kept as money (four decimal places); without a scale set, the output takes the
+            ' scale of the value 0 and the fraction is lost.
             parameters(2) = New SqlParameter("@Cartage", SqlDbType.Decimal, 0)
             parameters(2).Direction = ParameterDirection.Output
+            parameters(2).Precision = 19
+            parameters(2).Scale = 4
             parameters(2).Value = result
 
             Try
