@@ -32,7 +32,7 @@ Public Class EmailTests
         Dim db As New StandInDatabase()
         db.Answer("MicrosoftEmailConfig", "ClientId,refreshtoken,RedirectUrl,scopes,TenantId",
                   {EncryptUtils.EncryptString128Bit("client-1"), EncryptUtils.EncryptString128Bit("refresh-1"), "http://localhost/back", "Mail.Send", EncryptUtils.EncryptString128Bit("tenant-1")})
-        LocalWeb.Route(Function(r) If(r.Url.Contains("/token"), "{""access_token"":""access-1"",""expires_in"":3600}", ""),
+        LocalWeb.Route(Function(r) If(r.Url.Contains("/token"), "{""access_token"":""access-1"",""expires_in"":86400}", ""),
                        "https://login.microsoftonline.com/", "https://graph.microsoft.com/")
 
         Dim client As New EmailClients.Office365() With {.Message = NewMessage()}

@@ -26,11 +26,11 @@ Namespace DAL.EmailClients
                 _refresh_token = value
             End Set
         End Property
-        Public Property expires_in As Int16
+        Public Property expires_in As Integer
             Get
                 Return _expires_in
             End Get
-            Set(value As Int16)
+            Set(value As Integer)
                 _expires_in = value
                 ' Expiry is pulled in by 30 seconds, so the token reports expired slightly early;
                 ' for example expires_in = 3600 gives a valid_to 3570 seconds after assignment,
@@ -40,7 +40,7 @@ Namespace DAL.EmailClients
         End Property
         Private _access_token As String
         Private _refresh_token As String
-        Private _expires_in As Int16
+        Private _expires_in As Integer
         Private _scope As String
 
         Public Property scope As String
