@@ -256,7 +256,7 @@ Namespace DAL
 
             ' Returns 0 when the procedure runs without an exception and -1 after logging one. A 0
             ' does not report whether any row matched CustomerNoteID.
-            Dim sqlParams(6) As SqlParameter
+            Dim sqlParams(7) As SqlParameter
             sqlParams(0) = New SqlParameter("@CustomerNoteID", SqlDbType.Int, 0)
             sqlParams(0).Direction = ParameterDirection.Input
             sqlParams(0).Value = CustomerNoteID
@@ -279,6 +279,9 @@ Namespace DAL
             sqlParams(6) = New SqlParameter("@Add2JobInternalNote", SqlDbType.Bit)
             sqlParams(6).Direction = ParameterDirection.Input
             sqlParams(6).Value = Add2JobInternalNote
+            sqlParams(7) = New SqlParameter("@UpdateVer", SqlDbType.Timestamp, 8)
+            sqlParams(7).Direction = ParameterDirection.Input
+            sqlParams(7).Value = UpdateVer
 
             Try
                 SqlHelper.ExecuteScalar(

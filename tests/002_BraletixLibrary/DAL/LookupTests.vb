@@ -1,0 +1,12 @@
+Imports Braletix.Library.DAL
+
+<Collection("SQL stand-in")>
+Public Class LookupTests
+    <Fact>
+    Public Sub UpdatesSendEveryValueGiven()
+        Dim db As New StandInDatabase()
+        Assert.Equal(0, CustomerNote.UpdateCustomerNote(3, 9, "Gate code 1234", 2, New Date(2025, 5, 2), New Byte() {0, 0, 0, 0, 0, 0, 7, 209}, False, False))
+        Assert.Contains("StoredProcedure CustomerNote_Update @CustomerNoteID=3 ", db.Executed)
+        Assert.Contains(" @UpdateVer=", db.Executed)
+    End Sub
+End Class
