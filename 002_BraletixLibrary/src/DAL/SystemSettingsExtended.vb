@@ -453,7 +453,7 @@ Public Class SystemSettingsExtended
 		params(3).Value = IntegratedSecurity
 		params(4) = New SqlParameter("@DBUsername", SqlDbType.NVarChar, 50)
 		params(4).Direction = ParameterDirection.Input
-		params(4).Value = String.Empty
+		params(4).Value = DBUsername
 		params(5) = New SqlParameter("@DBPassword", SqlDbType.NVarChar, 50)
 		params(5).Direction = ParameterDirection.Input
 		params(5).Value = DBPassword

@@ -8,5 +8,7 @@ Public Class LookupTests
         Assert.Equal(0, CustomerNote.UpdateCustomerNote(3, 9, "Gate code 1234", 2, New Date(2025, 5, 2), New Byte() {0, 0, 0, 0, 0, 0, 7, 209}, False, False))
         Assert.Contains("StoredProcedure CustomerNote_Update @CustomerNoteID=3 ", db.Executed)
         Assert.Contains(" @UpdateVer=", db.Executed)
+        Assert.Equal(0, SystemSettingsExtended.UpdateSystemSetting_DB(db.ConnectionString, 1, "db-host", "plant", False, "report_user", "pw", New Date(2025, 5, 2)))
+        Assert.Contains("@DBUsername=report_user @DBPassword=pw", db.Executed)
     End Sub
 End Class
