@@ -72,7 +72,7 @@ Public Class SalesPerson
     ''' <summary>
     ''' Returns the first matching row, or Nothing when there is no match.
     ''' </summary>
-    Shared Function getSalesPersonByName(ByVal Name As Integer) As DataRow
+    Shared Function getSalesPersonByName(ByVal Name As String) As DataRow
         Dim paramsList(1) As SqlParameter
         paramsList(0) = New SqlParameter("@Name", SqlDbType.VarChar)
         paramsList(0).Direction = ParameterDirection.Input

@@ -3,6 +3,13 @@ Imports Braletix.Library.DAL
 <Collection("SQL stand-in")>
 Public Class LookupTests
     <Fact>
+    Public Sub LookupsAnswerWithTheRowAskedFor()
+        Dim db As New StandInDatabase()
+        db.Answer("spSalesPerson.by_name", "Id,Name", {7L, "Jo Smith"})
+        Assert.Equal(7L, SalesPerson.getSalesPersonByName("Jo Smith")("Id"))
+    End Sub
+
+    <Fact>
     Public Sub UpdatesSendEveryValueGiven()
         Dim db As New StandInDatabase()
         Assert.Equal(0, CustomerNote.UpdateCustomerNote(3, 9, "Gate code 1234", 2, New Date(2025, 5, 2), New Byte() {0, 0, 0, 0, 0, 0, 7, 209}, False, False))
