@@ -137,7 +137,7 @@ Public Class SafetyChecklist
 
         params(1) = New SqlClient.SqlParameter("@mode", SqlDbType.VarChar)
         params(1).Direction = ParameterDirection.Input
-        params(1).Value = "DisplayOrder"
+        params(1).Value = "byid"
 
         Dim ds As DataSet = SqlHelper.ExecuteDataset(Utils.ConnectionString, CommandType.StoredProcedure, "spSafetyChecklist", params)
 

@@ -7,6 +7,8 @@ Public Class LookupTests
         Dim db As New StandInDatabase()
         db.Answer("spSalesPerson.by_name", "Id,Name", {7L, "Jo Smith"})
         Assert.Equal(7L, SalesPerson.getSalesPersonByName("Jo Smith")("Id"))
+        db.Answer("spSafetyChecklist.byid", "Id,Question", {5L, "Harness checked?"})
+        Assert.Equal("Harness checked?", SafetyChecklist.getById(5)("Question"))
     End Sub
 
     <Fact>
