@@ -54,6 +54,22 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub PreStartServiceReadsTheSettingsFromTheDatabaseItIsGiven()
+        Dim given As New StandInDatabase()
+        given.Answer("SystemSetting", "SystemSettingID", {1})
+        given.Answer("SystemSetting_Select", StartTests.SettingsRow("CompanyName", "Acme Haulage"))
+        Dim old As New StandInDatabase()
+        Dim settings = GlobalApp.Settings
+        GlobalApp.Settings = Nothing
+        Try
+            DAL.webExtended.ServiceCreatePreStartPDF(5, given.ConnectionString)
+            Assert.Equal("Acme Haulage", GlobalApp.Settings.CompanyName)
+        Finally
+            GlobalApp.Settings = settings
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DocketSummaryPrintsTheTollsWhenAsked()
         Dim ds = Docket()
         ds.Tables("webDocket").Rows(0)("isShowToll") = "True"

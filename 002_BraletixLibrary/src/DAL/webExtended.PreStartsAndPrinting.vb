@@ -467,11 +467,11 @@ Partial Public Class webExtended
     Public Shared Function ServiceCreatePreStartPDF(ByVal BookingID As Integer, ByVal ConnectionString As String) As String
         Try
 
+            Utils.ConnectionString = ConnectionString
             If GlobalApp.Settings Is Nothing Then
                 GlobalApp.Settings = SystemSettingsExtended.SelectTopSystemSetting()
             End If
             Console.WriteLine("Step 1")
-            Utils.ConnectionString = ConnectionString
 
             _dorvirio.Attachment.DAL.FileAttachment.g_ConnectionString = ConnectionString
             _dorvirio.Attachment.DAL.FileAttachment.g_AttachmentLocation = _dorvirio.Attachment.DAL.FileAttachmentExtended.getFileLocation
