@@ -28,10 +28,10 @@ Public Class GEOUtils
                 Dim lng As XElement = location.Element("lng")
                 ret = New GEOLocation()
                 Dim x As Double = 0
-                Double.TryParse(lat.Value, x)
+                Double.TryParse(lat.Value, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, x)
                 ret.Lat = x
                 x = 0
-                Double.TryParse(lng.Value, x)
+                Double.TryParse(lng.Value, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, x)
                 ret.Lng = x
             Catch ex As Exception
 
@@ -52,7 +52,7 @@ Public Class GEOUtils
         Dim ret As String = ""
         While True
             Try
-                Dim request = WebRequest.Create($"{GOOGLE_API}/maps/api/geocode/json?latlng={lat},{lng}&key={GOOGLE_API_KEY}")
+                Dim request = WebRequest.Create(FormattableString.Invariant($"{GOOGLE_API}/maps/api/geocode/json?latlng={lat},{lng}&key={GOOGLE_API_KEY}"))
                 Dim response = request.GetResponse()
                 Dim res As String = ""
                 Using dataStream As Stream = response.GetResponseStream()
@@ -88,7 +88,7 @@ Public Class GEOUtils
         While True
             ret = Nothing
             Try
-                Using response = WebRequest.Create($"{GOOGLE_API}/maps/api/directions/json?origin={fromAdddress.Lat},{fromAdddress.Lng}&destination={toAddress.Lat},{toAddress.Lng}&key={GOOGLE_API_KEY}").GetResponse()
+                Using response = WebRequest.Create(FormattableString.Invariant($"{GOOGLE_API}/maps/api/directions/json?origin={fromAdddress.Lat},{fromAdddress.Lng}&destination={toAddress.Lat},{toAddress.Lng}&key={GOOGLE_API_KEY}")).GetResponse()
                     ret = JsonConvert.DeserializeObject(Of GEODirection)(New StreamReader(response.GetResponseStream()).ReadToEnd())
                 End Using
             Catch ex As Exception
