@@ -421,7 +421,7 @@ Partial Public Class Data
     End Function
 
     Public Function VerifyContactByID(CustomerContactID As Integer) As Boolean Implements IService1.VerifyContactByID
-        Return True
+        Return webExtended.GetCustomerContactByID(CustomerContactID) IsNot Nothing
     End Function
 
     Public Function ValidateCredentials(Username As String, Password As String) As Byte() Implements IService1.ValidateCredentials

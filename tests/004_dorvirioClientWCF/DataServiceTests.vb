@@ -80,6 +80,13 @@ Public Class DataServiceTests
         Assert.Equal("Amy", contacts.Tables(0).Rows(0)("ContactName"))
     End Sub
 
+    <Fact>
+    Public Sub ContactIsVerifiedOnlyWhenTheLookupFindsIt()
+        Assert.False(service.VerifyContactByID(999))
+        db.Answer("cp_GetCustomerContactByID", "CustomerContactID,ContactName", {3, "Amy"})
+        Assert.True(service.VerifyContactByID(3))
+    End Sub
+
     Private Const DocketColumns As String = "DocketID,SupplierContactID,JobID,MachineID,StartTime,FinishTime,DownTime,TravelTime,PONumber,WorkDescription,ContactName,Email,Signature,DateAdded,DateUpdated,DocketCreated,DocketNum,DateSubmitted,Latitude,Longitude,JobNotes"
 
     Private Shared Function Docket(docketId As Integer, bookingId As Integer) As Object()
