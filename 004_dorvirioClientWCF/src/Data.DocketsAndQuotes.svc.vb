@@ -116,7 +116,7 @@ Public Partial Class Data
                     ' Send the quote
                     Using mailClient = New SmtpClient()
                         mailClient.UseDefaultCredentials = False
-                        mailClient.Credentials = New System.Net.NetworkCredential("info@mailer.example", "<SMTP_PASSWORD>")
+                        mailClient.Credentials = New System.Net.NetworkCredential(System.Configuration.ConfigurationManager.AppSettings("SendSMTPAuthEmail"), System.Configuration.ConfigurationManager.AppSettings("SendSMTPPassword"))
                         Dim UseSSL As String = System.Configuration.ConfigurationManager.AppSettings("UseSSL")
                         mailClient.EnableSsl = String.IsNullOrEmpty(UseSSL) OrElse UseSSL = "1"
                         mailClient.Host = System.Configuration.ConfigurationManager.AppSettings("SMTPServer")

@@ -218,16 +218,20 @@ Public Class DataServiceTests
     End Sub
 
     ''' <summary>
-    ''' PrintQuote mails the quote to its client contact through the SMTP server of the SMTP settings.
+    ''' PrintQuote mails the quote to its client contact through the SMTP server and account of the
+    ''' SMTP settings.
     ''' </summary>
     <Fact>
     Public Sub QuoteIsMailedToItsContact()
         Dim smtp As New LocalSmtp()
-        Dim result = InOwnDomain(AddressOf MailQuote, SmtpSettings(smtp))
+        Dim result = InOwnDomain(AddressOf MailQuote, SmtpSettings(smtp) &
+                                 "<add key=""SendSMTPAuthEmail"" value=""quotes@localhost"" /><add key=""SendSMTPPassword"" value=""q-pass"" />")
         Assert.Equal("True", result(0))
         smtp.Session.Wait(10000)
         Assert.Contains("RCPT TO:<amy@mail.test>", smtp.Transcript.ToString())
         Assert.Contains("Subject: Quote Q-5", smtp.Transcript.ToString())
+        Dim login = Text.RegularExpressions.Regex.Match(smtp.Transcript.ToString(), "AUTH PLAIN (\S+)").Groups(1).Value
+        Assert.EndsWith("quotes@localhost" & vbNullChar & "q-pass", Text.Encoding.UTF8.GetString(Convert.FromBase64String(login)))
     End Sub
 
     Private Shared Sub MailQuote()
