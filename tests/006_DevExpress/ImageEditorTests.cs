@@ -151,6 +151,27 @@ namespace DevExpress.Design.Tests
         }
 
         [Fact]
+        public void TheDPIAwareEditorFormLoadsAsTheDesignersDocumentWithNoCollection()
+        {
+            // The designer makes the form through its parameterless constructor (no collection) and loads it in its view.
+            var errors = new List<Exception>();
+            System.Threading.ThreadExceptionEventHandler told = (s, e) => errors.Add(e.Exception);
+            Application.ThreadException += told;
+            try
+            {
+                using (var host = new ExampleHost(typeof(DPIAwareImageCollectionEditorForm)))
+                using (var frame = new Form())
+                {
+                    frame.Controls.Add((Control)host.View);
+                    frame.Show();
+                    DialogSteps.Pump(500, () => ((Form)host.Host.RootComponent).Visible);
+                }
+            }
+            finally { Application.ThreadException -= told; }
+            Assert.Empty(errors);
+        }
+
+        [Fact]
         public void TheImageEditorsFindTheirFactoryAndFileDialogByKindAndRefuseOtherKinds()
         {
             // The raster kind stands under several names: one factory and one file filter for all of them.

@@ -112,7 +112,7 @@ namespace DevExpress.Utils.Design {
 
         void InitializeDefaults() {
             TreeView.ExpandAll();
-            pmSelectImageList.Initialize(Controller.ImageList);
+            if(Controller != null) pmSelectImageList.Initialize(Controller.ImageList);
         }
 
         void BindControls() {
