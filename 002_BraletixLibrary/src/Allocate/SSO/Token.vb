@@ -4,10 +4,10 @@ Public Class Token
     Public Property refresh_token As String
     ''' <summary>
     ''' Setting this also fixes the expiry 30 seconds early. For example, 3600 set at 10:00:00 UTC
-    ''' gives 10:59:30. Int16 caps the value at 32767.
+    ''' gives 10:59:30.
     ''' </summary>
-    Public Property expires_in As Int16
-        Set(value As Int16)
+    Public Property expires_in As Integer
+        Set(value As Integer)
             Me._expires_in = value
             valid_to = DateTime.UtcNow.AddSeconds(Me._expires_in - 30)
         End Set
@@ -37,6 +37,6 @@ Public Class Token
 
     End Property
 
-    Private _expires_in As Int16
+    Private _expires_in As Integer
 End Class
 End Namespace
