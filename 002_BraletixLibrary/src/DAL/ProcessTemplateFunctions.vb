@@ -87,9 +87,8 @@ Public Class ProcessTemplateFunctions
 				Using f_out As FileStream = New FileStream(newFile, FileMode.Create, FileAccess.Write)
 					f_out.Write(tmplData, 0, tmplData.Length)
 				End Using
-				' Translation failures are caught and ignored. The PDF is still exported with
-				' whatever tags were replaced before the failure, and the Finally keeps
-				' BeginUpdate and EndUpdate paired so the export sees a settled document.
+				' A translation failure is returned as an ERROR result and no PDF is exported;
+				' the Finally keeps BeginUpdate and EndUpdate paired.
 				Using doc As New DevExpress.XtraRichEdit.RichEditControl
 					Try
 						doc.BeginUpdate()
@@ -102,7 +101,7 @@ Public Class ProcessTemplateFunctions
 						' table ST tags
 						BookingTagsTranslation.translateTableTags("SUB_INVOICE_TABLES", InvoiceId, doc.Document, "")
 					Catch ex As Exception
-
+						Return "ERROR:" & ex.Message
 					Finally
 						doc.EndUpdate()
 					End Try
@@ -206,8 +205,7 @@ Public Class ProcessTemplateFunctions
 
 	''' <summary>
 	''' The caller passes an Int64 id into this Integer parameter. An id above Int32.MaxValue raises
-	''' OverflowException at the call, and in the invoice methods that exception is absorbed by the
-	''' surrounding translation Catch.
+	''' OverflowException at the call, and the invoice methods return it as an ERROR result.
 	''' </summary>
 	Private Shared Sub translateInvoiceTags(ByVal InvoiceId As Integer, ByRef RTFDocument As DevExpress.XtraRichEdit.API.Native.Document)
 		' In VB the bound is the last index, so this declares three parameters, indices 0 to 2.
@@ -305,7 +303,7 @@ Public Class ProcessTemplateFunctions
 						' table ST tags
 						BookingTagsTranslation.translateTableTags("INVOICE_TABLES", InvoiceId, doc.Document, "")
 					Catch ex As Exception
-
+						Return "ERROR:" & ex.Message
 					Finally
 						doc.EndUpdate()
 					End Try

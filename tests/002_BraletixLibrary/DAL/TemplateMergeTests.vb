@@ -18,4 +18,16 @@ Public Class TemplateMergeTests
         message.TranslateField_New("SUBURB", "Kew")
         Assert.Equal("[Dear Sir,] SUBURB and SUBURB roads near Kew", message.Message)
     End Sub
+
+    <Fact>
+    Public Sub InvoicePdfIsNotMadeWhenItsTagsCannotBeTranslated()
+        Dim db As New StandInDatabase()
+        Dim template = StandInDatabase.Table("TemplateName,TemplateContent", {"Invoice.rtf", Text.Encoding.ASCII.GetBytes("{\rtf1\ansi Invoice [INVNUM]\par}")})
+        db.Answer("spTemplate.invoice_template_print", template)
+        db.Answer("spTemplate.subcontractor_template_print", template.Copy())
+        ' The invoice tags' query fails, as a database that cannot answer it does.
+        File.WriteAllText(Path.Combine(db.Folder, "spTagProcessing.translate_invoice.xml"), "<NewDataSet>")
+        Assert.StartsWith("ERROR:", ProcessTemplateFunctions.processInvoiceTemplate(41, 7, "INV-41"))
+        Assert.StartsWith("ERROR:", ProcessTemplateFunctions.processSubContractorInvoiceTemplate(41, 7))
+    End Sub
 End Class
