@@ -53,4 +53,23 @@ Public Class BookingTests
         Assert.Equal(0, BookingFeedback.InsertBookingFeedback(7, 3, 5, "On time, tidy site", id))
         Assert.Contains("StoredProcedure BookingFeedback_Insert @BookingID=7 @CustomerContactID=3 @Rating=5 @Feedback=On time, tidy site ", db.Executed)
     End Sub
+
+    <Fact>
+    Public Sub OperatorTakenOffAnotherCustomersJobOnAnExtendedDateKeepsThatJobsRates()
+        Dim db As New StandInDatabase()
+        Dim columns = "BookingID,CustomerID,SupplierID,SupplierContactID,BookingDate,BookingTime,WeeklyCharge,DailyCharge,MonthlyCharge,PaymentDays"
+        db.Answer("Booking_Select", columns, {7, 3, 5, 9, New Date(2025, 6, 2), New Date(2025, 6, 2, 7, 30, 0), 500D, 100D, 1500D, 7})
+        db.Answer("Booking_SelectAll_BySupplierContactIDAndDate", columns, {12, 8, 5, 9, New Date(2025, 6, 3), New Date(2025, 6, 3, 6, 0, 0), 900D, 200D, 3000D, 14})
+        Dim supplier = StandInDatabase.Table("SupplierID,SupplierTypeID,IsIndividual,LastName,LastUpdated,UpdatedBy,UpdateVer,AlwaysAvailable", {5, 1, False, "", New Date(2025, 1, 1), 1, New Byte() {}, True})
+        For Each c In "AccountingID,Name,FirstName,Address,Suburb,State,Country,PostCode,SMSMobile,Phone,Fax,Email,WWW,VolumeDiscount,LastSync,ABN,ACN,AccountName,BSB,AccountNo,SecondMobile,SupTags,Rating,SecondaryEmail".Split(","c)
+            supplier.Columns.Add(c)
+        Next
+        db.Answer("Supplier_Select", supplier)
+
+        ' The site has no working days on the stand-in, so the job is booked on a non-working day.
+        FormSteps.Click(Sub() BookingExtended.ExtendJob(Booking.SelectBooking(7), {New Date(2025, 6, 3)}, True), Sub(box) box.DialogResult = Windows.Forms.DialogResult.Yes)
+        Dim update = db.Executed.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Single(Function(l) l.StartsWith("StoredProcedure Booking_Update @BookingID=12 "))
+        Assert.Contains(" @CustomerID=8 @CustomerAbbreviation= @SupplierID=-1 @SupplierContactID=-1 ", update)
+        Assert.Contains(" @WeeklyCharge=900 @DailyCharge=200 @MonthlyCharge=3000 @PaymentDays=14 ", update)
+    End Sub
 End Class
