@@ -585,6 +585,7 @@ Partial Public Class BookingExtended
 
         ' Exceptions from the procedure are not caught here and reach the caller.
         SqlHelper.ExecuteNonQuery(ConnectionString, System.Data.CommandType.StoredProcedure, "spUpdateBookingRate", prams)
+        Return True
     End Function
 
     ''' <summary>

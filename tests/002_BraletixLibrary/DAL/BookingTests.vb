@@ -72,4 +72,11 @@ Public Class BookingTests
         Assert.Contains(" @CustomerID=8 @CustomerAbbreviation= @SupplierID=-1 @SupplierContactID=-1 ", update)
         Assert.Contains(" @WeeklyCharge=900 @DailyCharge=200 @MonthlyCharge=3000 @PaymentDays=14 ", update)
     End Sub
+
+    <Fact>
+    Public Sub BookingRateUpdateReportsSuccess()
+        Dim db As New StandInDatabase()
+        Assert.True(BookingExtended.updateBookingRate(7, 2, 95D, 1, 0))
+        Assert.Contains("StoredProcedure spUpdateBookingRate @BookingID=7 @rateType=2 @rate=95 ", db.Executed)
+    End Sub
 End Class
