@@ -527,12 +527,16 @@ Public Class SystemSettingsExtended
 	''' <summary>
 	''' Starts from tomorrow, keeps the current time of day, and checks only the weekday for site 0.
 	''' For example, on a Friday at 15:30 with Saturday and Sunday reported unavailable, the result
-	''' is Monday at 15:30. The loop ends only when some weekday reports True.
+	''' is Monday at 15:30. When all seven weekdays report False (none is worked, or the check
+	''' fails), the result is the current moment, as on failure.
 	''' </summary>
 	Public Shared Function GetNextWorkingDay() As Date
 		Try
 			Dim nextDate As Date = DateTime.Now.AddDays(1)
+			Dim daysChecked As Integer = 1
 			While CheckDayIsAvailable(nextDate.DayOfWeek, 0) = False
+				If daysChecked = 7 Then Return DateTime.Now
+				daysChecked += 1
 				nextDate = nextDate.AddDays(1)
 			End While
 			Return nextDate
@@ -543,13 +547,17 @@ Public Class SystemSettingsExtended
 	End Function
 
 	''' <summary>
-	''' Same walk, starting the day after checkDate and keeping checkDate's time of day. On failure
-	''' it returns the current moment rather than anything derived from checkDate.
+	''' Same walk, starting the day after checkDate and keeping checkDate's time of day. On failure,
+	''' and when no weekday reports True, it returns the current moment rather than anything
+	''' derived from checkDate.
 	''' </summary>
 	Public Shared Function GetNextWorkingDay(ByVal checkDate As Date) As Date
 		Try
 			Dim nextDate As Date = checkDate.AddDays(1)
+			Dim daysChecked As Integer = 1
 			While CheckDayIsAvailable(nextDate.DayOfWeek, 0) = False
+				If daysChecked = 7 Then Return DateTime.Now
+				daysChecked += 1
 				nextDate = nextDate.AddDays(1)
 			End While
 			Return nextDate

@@ -20,4 +20,13 @@ Public Class LookupTests
         Assert.Equal(0, SystemSettingsExtended.UpdateSystemSetting_DB(db.ConnectionString, 1, "db-host", "plant", False, "report_user", "pw", New Date(2025, 5, 2)))
         Assert.Contains("@DBUsername=report_user @DBPassword=pw", db.Executed)
     End Sub
+
+    <Fact>
+    Public Sub NextWorkingDayEndsWhenNoWeekdayIsReportedWorking()
+        Dim db As New StandInDatabase()
+        Dim before = DateTime.Now
+        Dim walk = Threading.Tasks.Task.Run(Function() {SystemSettingsExtended.GetNextWorkingDay(), SystemSettingsExtended.GetNextWorkingDay(New Date(2025, 5, 2))})
+        Assert.True(walk.Wait(60000), "GetNextWorkingDay did not end")
+        Assert.All(walk.Result, Sub(d) Assert.InRange(d, before, DateTime.Now))
+    End Sub
 End Class
