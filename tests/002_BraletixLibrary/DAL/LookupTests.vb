@@ -29,4 +29,11 @@ Public Class LookupTests
         Assert.True(walk.Wait(60000), "GetNextWorkingDay did not end")
         Assert.All(walk.Result, Sub(d) Assert.InRange(d, before, DateTime.Now))
     End Sub
+
+    <Fact>
+    Public Sub DefaultSecurityPermissionsLoadAsXml()
+        Dim doc As New Xml.XmlDocument()
+        doc.LoadXml(SystemSettingsExtended.DefaultSecurityPermissions)
+        Assert.Equal("True", doc.SelectSingleNode("/Settings/Booking/Add").InnerText)
+    End Sub
 End Class
