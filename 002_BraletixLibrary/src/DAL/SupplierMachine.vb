@@ -91,8 +91,8 @@ Public Class SupplierMachine
             Dim ds As DataSet
             ds = SqlHelper.ExecuteDataset((ConnectionString), CommandType.StoredProcedure, "SupplierMachine_Select", parameterVals)
 
-            ' Nothing covers no DataSet, no table, no row and any exception alike, so a caller
-            ' cannot tell a missing id from a failed query. Only the first row is read.
+            ' Nothing covers no DataSet, no table, no row and any exception alike; an exception
+            ' is logged. Only the first row is read.
             If ds Is Nothing Then
                 Return Nothing
             ElseIf ds.Tables.Count < 1 Then
@@ -105,6 +105,7 @@ Public Class SupplierMachine
 
             End If
         Catch ex As Exception
+            LogError.Write(ex.Message & vbCrLf & ex.StackTrace, ex)
             Return Nothing
         End Try
 

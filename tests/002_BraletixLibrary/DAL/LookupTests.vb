@@ -36,4 +36,14 @@ Public Class LookupTests
         doc.LoadXml(SystemSettingsExtended.DefaultSecurityPermissions)
         Assert.Equal("True", doc.SelectSingleNode("/Settings/Booking/Add").InnerText)
     End Sub
+
+    <Fact>
+    Public Sub AFailedSupplierMachineSelectIsLogged()
+        Dim db As New StandInDatabase()
+        db.Answer("SupplierMachine_Select", "SupplierMachineID,SupplierID", {4, 9})
+        Dim log = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "CrashLogs", String.Format("crash_{0:yyyyMMdd}.log", DateTime.UtcNow))
+        Dim logged = If(File.Exists(log), New FileInfo(log).Length, 0L)
+        Assert.Null(SupplierMachine.SelectSupplierMachine(4))
+        Assert.Contains("SelectSupplierMachine", File.ReadAllText(log).Substring(CInt(logged)))
+    End Sub
 End Class
