@@ -67,4 +67,28 @@ Public Class SecurityTests
         Assert.Equal("Bearer access-1", LocalWeb.Requests(1).Headers("Authorization"))
         Assert.Contains("Text Update [User] set refreshtoken=@refreshtoken where userId=@userId @refreshtoken=" & EncryptUtils.EncryptString128Bit("refresh-1") & " @userId=3", db.Executed)
     End Sub
+
+    <Fact>
+    Public Sub ARejectedRefreshTokenFallsBackToTheSignInWindow()
+        Dim db As New StandInDatabase()
+        db.Answer("sharepointConfig", "ClientId,RedirectUrl", {EncryptUtils.EncryptString128Bit("client-1"), "http://localhost/back"})
+        db.Answer("user", "refreshtoken", {EncryptUtils.EncryptString128Bit("refresh-1")})
+        LocalWeb.Route(Function(r) "{""error"":""invalid_grant"",""error_description"":""AADSTS70000: The provided value is not valid.""}", "https://login.microsoftonline.com/")
+
+        Dim sso As New MicsoftSSO(3, "Files.ReadWrite.All offline_access", "ann@mail.test")
+        Dim shown As String = Nothing
+        Dim connected As Boolean = True
+        FormSteps.Click(Sub() connected = sso.Connect(),
+                        Sub(window)
+                            shown = window.Text
+                            CType(window, Braletix.OAuth.frmAuthenticate).AuthenticationCode = "code-1"
+                            window.DialogResult = System.Windows.Forms.DialogResult.OK
+                        End Sub)
+
+        Assert.Equal("Connect SOLMETIA to Microsoft Account", shown)
+        Assert.False(connected)
+        Assert.Contains("grant_type=refresh_token", LocalWeb.Requests(0).Body)
+        Assert.Contains("code=code-1", LocalWeb.Requests(1).Body)
+        Assert.DoesNotContain("refreshtoken=@refreshtoken", db.Executed)
+    End Sub
 End Class

@@ -94,7 +94,7 @@ Public Class MicsoftSSO
     Public Function Connect() As Boolean
         If Me.refreshtoken.Length > 0 Then
             Dim tokenResult As Token = getTokenFromRefreshToken(refreshtoken)
-            If tokenResult IsNot Nothing AndAlso tokenResult.access_token.Length > 0 Then
+            If tokenResult IsNot Nothing AndAlso tokenResult.access_token IsNot Nothing AndAlso tokenResult.access_token.Length > 0 Then
                 access_token = tokenResult.access_token
                 ' The email check throws before save, so a token for a different account is never
                 ' stored.
@@ -125,7 +125,7 @@ Public Class MicsoftSSO
             oFrm.Dispose()
             If authenticationCode.Length = 0 Then Throw New Exception("Connect failed")
             Dim tokenResult As Token = Me.getAccessTokenFromAuthCode(authenticationCode)
-            If tokenResult.access_token.Length > 0 Then
+            If tokenResult.access_token IsNot Nothing AndAlso tokenResult.access_token.Length > 0 Then
                 ' Only the code exchange replaces the refresh token. Silent renewal keeps the
                 ' stored one.
                 refreshtoken = tokenResult.refresh_token
