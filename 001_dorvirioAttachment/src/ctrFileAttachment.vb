@@ -1065,8 +1065,9 @@ Public Class ctrFileAttachment
 
     Private Sub gcAttachments_DragEnter(sender As Object, e As DragEventArgs) Handles griAttachments.DragEnter
         If bbiAdd.Enabled AndAlso e.Data.GetDataPresent(DataFormats.FileDrop, False) Then
-            ' Only file drops are accepted, and only while adding is allowed.
-            e.Effect = DragDropEffects.Move
+            ' Only file drops are accepted, and only while adding is allowed. Copy, so the source
+            ' keeps the files that pending rows are still read from.
+            e.Effect = DragDropEffects.Copy
         Else
             e.Effect = DragDropEffects.None
         End If

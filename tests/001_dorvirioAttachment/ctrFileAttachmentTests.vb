@@ -126,6 +126,24 @@ Public Class ctrFileAttachmentTests
     End Sub
 
     ''' <summary>
+    ''' Files dragged from the shell are taken as a copy: a move would let the shell delete the file
+    ''' that the pending row is saved from.
+    ''' </summary>
+    <Fact>
+    Public Sub FilesDroppedFromTheShellAreTakenAsACopy()
+        Using db As New AttachmentStandIn(), host As New Form()
+            Dim ctr = Open(db, host, 0)
+            Dim source = Path.Combine(db.Folder, "plan.txt")
+            File.WriteAllText(source, "plan")
+            Dim drag As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {source}), 0, 0, 0, DragDropEffects.Copy Or DragDropEffects.Move, DragDropEffects.None)
+            GetType(Control).GetMethod("OnDragEnter", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(ctr.griAttachments, {drag})
+            Assert.Equal(DragDropEffects.Copy, drag.Effect)
+            GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(ctr.griAttachments, {drag})
+            Assert.Equal(source, Table(ctr).Rows.Cast(Of DataRow)().Single()("FullSourceFile"))
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' A file where the record's folder should be stops the copy of a pending file: Save fails and
     ''' the row stays pending.
     ''' </summary>
