@@ -1016,6 +1016,7 @@ Public Class ctrFileAttachment
                                 fileAttachmentId = DAL.FileAttachment.save_FileAttachment(fileAttachmentId, m_SourceType, SourceID, fileName, dr("Description") & "", DAL.FileAttachment.g_UserID, isViewable, DAL.DocumentType.NA, addToInvoice, isSignable, sSize)
                                 If fileAttachmentId > 0 Then
                                     dr("FileAttachmentId") = fileAttachmentId
+                                    dr("SourceId") = SourceID
                                     dr.AcceptChanges()
                                     ' The template is only stored for signable rows with a
                                     ' template id above 0; otherwise the default applies.

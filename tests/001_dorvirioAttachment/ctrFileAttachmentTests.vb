@@ -121,6 +121,8 @@ Public Class ctrFileAttachmentTests
 
             Assert.True(ctr.Save(77))
             Assert.Equal(42L, CLng(pending("FileAttachmentId")))
+            ' Viewing and deleting the saved row look for its file in the folder of record 77.
+            Assert.Equal(77L, CLng(pending("SourceId")))
             Assert.Equal("plan", File.ReadAllText(Path.Combine(db.SharedFolder, "Portfolio9", "plan.txt")))
         End Using
     End Sub
