@@ -1009,11 +1009,12 @@ Public Class ctrFileAttachment
                                 If Not DBNull.Value.Equals(dr("AddToInvoice")) Then addToInvoice = dr("AddToInvoice")
                                 If Not DBNull.Value.Equals(dr("isSignable")) Then isSignable = dr("isSignable")
                                 If Not DBNull.Value.Equals(dr("isViewable")) Then isViewable = dr("isViewable")
+                                Dim documentType As DAL.DocumentType = DAL.DocumentType.NA
+                                If Not DBNull.Value.Equals(dr("documentType")) Then documentType = dr("documentType")
                                 Dim newFileName As String = dr("FullSourceFile").ToString()
                                 Dim sSize As Decimal = Utils.SizeInKB(newFileName)
                                 ' Appending "" turns a DBNull description into an empty string.
-                                ' The stored documentType is always NA here.
-                                fileAttachmentId = DAL.FileAttachment.save_FileAttachment(fileAttachmentId, m_SourceType, SourceID, fileName, dr("Description") & "", DAL.FileAttachment.g_UserID, isViewable, DAL.DocumentType.NA, addToInvoice, isSignable, sSize)
+                                fileAttachmentId = DAL.FileAttachment.save_FileAttachment(fileAttachmentId, m_SourceType, SourceID, fileName, dr("Description") & "", DAL.FileAttachment.g_UserID, isViewable, documentType, addToInvoice, isSignable, sSize)
                                 If fileAttachmentId > 0 Then
                                     dr("FileAttachmentId") = fileAttachmentId
                                     dr("SourceId") = SourceID
