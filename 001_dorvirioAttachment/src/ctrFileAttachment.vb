@@ -589,7 +589,10 @@ Public Class ctrFileAttachment
             link.ExportToImage(stream, options)
             ' Rewound so the bitmap is read from the start of what was written.
             stream.Position = 0
-            bmp = New Bitmap(stream)
+            ' A copy is kept: a Bitmap read from a stream needs that stream while it is used.
+            Using exported As New Bitmap(stream)
+                bmp = New Bitmap(exported)
+            End Using
         End Using
         Return bmp
     End Function

@@ -483,7 +483,10 @@ Partial Public Class frmFileExplorer
             ' ExportToImage leaves the stream at its end, so it is rewound before the Bitmap reads
             ' it.
             stream.Position = 0
-            Return New Bitmap(stream)
+            ' A copy is returned: a Bitmap read from a stream needs that stream while it is used.
+            Using exported As New Bitmap(stream)
+                Return New Bitmap(exported)
+            End Using
         End Using
     End Function
 
