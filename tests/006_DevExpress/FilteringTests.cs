@@ -64,6 +64,28 @@ namespace DevExpress.Design.Tests
         }
 
         [Fact]
+        public void NoCustomAttributesFromTheContextClearTheStoredOnesInACommittedChange()
+        {
+            using (var host = new ExampleHost(typeof(Form)))
+            {
+                var filtering = (FilteringUIContext)host.Add(typeof(FilteringUIContext));
+                var context = FilteringModelConfiguratorWindow.CreateContext(filtering);
+                context.ModelType = new TypeInfo(typeof(Crane));
+                context.CustomAttributes = new[] { context.MetricAttributesFactory.Create("Rate", typeof(decimal), new Attribute[] { new DisplayAttribute { Name = "Day rate" } }) };
+                Finish(host, context);
+                Assert.Single(filtering.CustomMetricAttributes);
+
+                int changes = 0;
+                host.Host.TransactionClosed += (s, e) => { if (e.TransactionCommitted) changes++; };
+                context = FilteringModelConfiguratorWindow.CreateContext(filtering);
+                context.CustomAttributes = null;
+                Finish(host, context);
+                Assert.Equal(1, changes);
+                Assert.Empty(filtering.CustomMetricAttributes);
+            }
+        }
+
+        [Fact]
         public void NothingChangedLeavesTheComponentAndAnotherComponentIsNotWritten()
         {
             using (var host = new ExampleHost(typeof(Form)))

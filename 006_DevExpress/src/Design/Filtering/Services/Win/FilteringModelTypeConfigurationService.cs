@@ -90,7 +90,7 @@ namespace DevExpress.Design.Filtering.Services.Win {
             if((customAttributes == null || !customAttributes.Any()) && component.CustomMetricAttributes.Count == 0)
                 return false;
             component.CustomMetricAttributes.Clear();
-            foreach(var metricAttributes in customAttributes) {
+            foreach(var metricAttributes in customAttributes ?? Enumerable.Empty<IEndUserFilteringMetricAttributes>()) {
                 // Attributes declared on the model property with this path are the baseline the
                 // custom ones are compared against.
                 var defaultAttributes = GetPropertyDefaultAttributes(modelType, metricAttributes.Path);
