@@ -162,10 +162,11 @@ Public Class ctlPlantMovement
         cboMachine.Properties.DataSource = dt
 
         If pMachineId > 0 Then
-            ' Keeps the chosen asset type only if the new supplier's list still has it. Setting
-            ' EditValue here raises cboMachine_EditValueChanged, so the asset list reloads too.
+            ' Keeps the chosen asset type only if the new supplier's list still has it. The kept
+            ' value does not change, so no change event fires: the asset list is reloaded here.
             If (dt.Select("MachineId=" & pMachineId.ToString())).Length > 0 Then
                 cboMachine.EditValue = pMachineId
+                loadAsset()
             Else
                 cboMachine.EditValue = Nothing
             End If

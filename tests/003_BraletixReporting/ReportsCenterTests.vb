@@ -391,6 +391,30 @@ Public Class ReportsCenterTests
     End Sub
 
     ''' <summary>
+    ''' Plant Movement: a new supplier that also has the asset type picked keeps that type, and the
+    ''' asset list becomes the new supplier's assets of it.
+    ''' </summary>
+    <Fact>
+    Public Sub PlantMovementListsTheNewSuppliersAssetsOfTheKeptType()
+        Using db As New T()
+            Arrange(db, "PlantMovement")
+            db.Answer("Supplier_SelectAll_BySearch", T.Table(Suppliers, {5, "Hire Co", 1}, {6, "Other Hire", 1}))
+            db.Run(Sub() db.Centre.ctrPreview1.showreport("PlantMovement"))
+            Dim ctl = db.Centre.ctrPreview1.PanelControl1.Controls(0)
+            Dim supplier = DirectCast(Part(ctl, "cboSupplier"), BaseEdit), machine = DirectCast(Part(ctl, "cboMachine"), LookUpEdit), asset = DirectCast(Part(ctl, "cboAsset"), LookUpEdit)
+            db.Run(Sub()
+                       supplier.EditValue = 5
+                       machine.EditValue = 2L
+                   End Sub)
+            db.Answer("rptPlantMovement.Asset", T.Table("SupplierMachineID:Int64,AssetID", {8L, "B-8"}))
+            db.Run(Sub() supplier.EditValue = 6)
+            Assert.Equal(2, CInt(machine.EditValue))
+            Assert.Equal("B-8", DirectCast(asset.Properties.DataSource, DataTable).Rows(0)("AssetID"))
+            Assert.Empty(db.Dialogs)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' A skills matrix whose type columns cannot be laid out (a type without a name) tells its
     ''' caller, rather than printing the matrix without that column and the ones after it.
     ''' </summary>
