@@ -416,6 +416,8 @@ Partial Public Class Data : Implements IService1
         Catch ex As Exception
             m_log.Error("AddSupplierMachineConfigVerify :: ", ex)
             Return ex.Message
+        Finally
+            connection.Dispose()
         End Try
 
     End Function
