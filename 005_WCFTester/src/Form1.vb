@@ -219,13 +219,17 @@ Public Class Form1
             Dim url As String = System.Configuration.ConfigurationManager.AppSettings("ServiceAddress")
             remoteServiceClient.Endpoint.Address = New System.ServiceModel.EndpointAddress(url)
 
-            ' Both bounds are included, so this makes 191 calls one after another. The first
-            ' exception ends the loop and skips the remaining ids.
+            ' Both bounds are included, so this makes 191 calls one after another. A call that
+            ' fails does not stop the rest; the ids that failed are shown at the end.
+            Dim failed As New List(Of String)
             For I As Integer = 121656 To 121846
-
-                Dim str As String = remoteServiceClient.EmergencyResend(I)
-
+                Try
+                    Dim str As String = remoteServiceClient.EmergencyResend(I)
+                Catch ex As Exception
+                    failed.Add(I & ": " & ex.Message)
+                End Try
             Next
+            If failed.Count > 0 Then MessageBox.Show(String.Join(vbCrLf, failed))
 
         Catch ex As Exception
 
