@@ -483,7 +483,7 @@ Partial Public Class Data : Implements IService1
 
             Dim booking As DAL.Booking = Braletix.Library.DAL.Booking.SelectBooking(BookingID)
             Dim sc As DAL.SupplierContact = DAL.SupplierContact.SelectSupplierContact(booking.SupplierContactID)
-            Dim result As String = ""
+            Dim result As String = "OK"
 
             Dim cellPhoneNumber As String = ""
 
@@ -507,7 +507,7 @@ Partial Public Class Data : Implements IService1
             Else
                 result = DAL.webExtended.AH_SendJobDetails(BookingID)
             End If
-            Return True
+            Return result = "OK"
         Catch ex As Exception
             m_log.Error("AH_SendJobDetails :: ", ex)
             Return False

@@ -80,6 +80,23 @@ Public Class DataServiceTests
         Assert.Equal("Amy", contacts.Tables(0).Rows(0)("ContactName"))
     End Sub
 
+    ''' <summary>
+    ''' Job details for an operator who takes texts are not reported sent when the text cannot go
+    ''' (no SMS provider is set).
+    ''' </summary>
+    <Fact>
+    Public Sub JobDetailsThatAreNotTextedAreNotReportedSent()
+        db.Answer("Booking_Select", "BookingID,SupplierContactID,AddedBy", {5, 3, 1})
+        Dim contact = StandInDatabase.Table("SupplierContactID,SupplierID,ContactName,ContactNumber,SupplierTypeID,LastUpdated,UpdatedBy,UpdateVer,Preference", {3, 1, "Op Ray", "0400 111 222", 1, Date.Today, 1, New Byte() {1}, 0})
+        For Each column In ("Suburb,DriverLicense,IsFixed,GPSIdentifier,isEnableMobileDocket,UserName,Password,HighRiskNumber,ContactEmail,CFirstName,CLastName,EM_ContactNamePri,EM_RelationPri,EM_AddressPri,EM_WorkNumberPri,EM_MobilePri,EM_EmailPri," &
+                            "EM_ContactNameSec,EM_RelationSec,EM_AddressSec,EM_WorkNumberSec,EM_MobileSec,EM_EmailSec,EM_isAllergies,EM_Allergies,EM_isCurrentMedical,EM_CurrentMedical,EM_isMedicalCon,EM_MedicalCon,EM_BloodType,isOwner,IndStartDate,ConStartDate," &
+                            "SupContactTags,ONotes,OP365_userType,OP365_isJob,OP365_isEquipment,OP365_isCompliance,OP365_isTimesheet,OP365_isTransport,isMechanic,DepotId").Split(","c)
+            contact.Columns.Add(column)
+        Next
+        db.Answer("SupplierContact_Select", contact)
+        Assert.False(service.AH_SendJobDetails(5))
+    End Sub
+
     <Fact>
     Public Sub ContactIsVerifiedOnlyWhenTheLookupFindsIt()
         Assert.False(service.VerifyContactByID(999))
