@@ -542,8 +542,8 @@ Partial Public Class Data : Implements IService1
             m_log.Info("AH_ExtendJob :: BOOKING ID :: " & CStr(BookingiD))
             m_log.Info("AH_ExtendJob :: FROM :: " & DateFrom)
             m_log.Info("AH_ExtendJob :: TO :: " & DateTo)
-            DateFrom = Date.ParseExact(DateFrom, "d/M/yyyy", System.Globalization.CultureInfo.InvariantCulture).ToString("d/M/yyyy")
-            DateTo = Date.ParseExact(DateTo, "d/M/yyyy", System.Globalization.CultureInfo.InvariantCulture).ToString("d/M/yyyy")
+            DateFrom = Date.ParseExact(DateFrom, "d/M/yyyy", System.Globalization.CultureInfo.InvariantCulture).ToString("yyyy-MM-dd")
+            DateTo = Date.ParseExact(DateTo, "d/M/yyyy", System.Globalization.CultureInfo.InvariantCulture).ToString("yyyy-MM-dd")
             Dim extendedDates As Date() = Enumerable.Range(0, (CDate(DateTo) - CDate(DateFrom)).Days + 1).Select(Function(day) CDate(DateFrom).AddDays(day)).ToArray()
             DAL.BookingExtended.ExtendJob(DAL.Booking.SelectBooking(BookingiD), extendedDates, True)
             Return True

@@ -97,6 +97,15 @@ Public Class DataServiceTests
         Assert.False(service.AH_SendJobDetails(5))
     End Sub
 
+    ''' <summary>
+    ''' An extension's dates are read day first (d/M/yyyy) whatever the host's culture: 13/3/2025
+    ''' is the 13th of March, not a thirteenth month that fails the call.
+    ''' </summary>
+    <Fact>
+    Public Sub ExtensionDatesAreReadDayFirst()
+        Assert.True(service.AH_ExtendJob(5, "13/3/2025", "14/3/2025"))
+    End Sub
+
     <Fact>
     Public Sub ContactIsVerifiedOnlyWhenTheLookupFindsIt()
         Assert.False(service.VerifyContactByID(999))
