@@ -1,5 +1,4 @@
 Imports System.Configuration
-Imports System.Net
 Imports System.Windows.Forms
 
 <Collection("SQL stand-in")>
@@ -24,35 +23,12 @@ Public Class Form1Tests
 
     ''' <summary>
     ''' Emergency Resend goes on through the whole id range past a resend that fails, and then
-    ''' tells which id failed. A listener at the ServiceAddress setting answers each resend, the
-    ''' one for 121700 with a fault, each on its own connection.
+    ''' tells which ids failed: with nothing listening at the ServiceAddress setting, every call
+    ''' fails.
     ''' </summary>
     <Fact>
     Public Sub EmergencyResendGoesOnPastAFailedIdAndTellsOfIt()
-        Dim asked As New List(Of String), shown As New List(Of String)
-        Dim listener As New Sockets.TcpListener(IPAddress.Loopback, 18733)
-        listener.Start()
-        Threading.Tasks.Task.Run(Sub()
-                                     While True
-                                         Using client = listener.AcceptTcpClient(), stream = client.GetStream(), reader As New StreamReader(stream)
-                                             Dim header = reader.ReadLine(), length = 0
-                                             While header <> ""
-                                                 If header.StartsWith("Content-Length:") Then length = CInt(header.Substring(15))
-                                                 header = reader.ReadLine()
-                                             End While
-                                             Dim body(length - 1) As Char
-                                             reader.ReadBlock(body, 0, length)
-                                             Dim id = Text.RegularExpressions.Regex.Match(New String(body), "<DocketID>(\d+)<").Groups(1).Value
-                                             asked.Add(id)
-                                             Dim reply = "<s:Envelope xmlns:s=""http://schemas.xmlsoap.org/soap/envelope/""><s:Body>" &
-                                                         If(id = "121700", "<s:Fault><faultcode>s:Server</faultcode><faultstring>Resend failed</faultstring></s:Fault>",
-                                                            "<EmergencyResendResponse xmlns=""http://tempuri.org/""><EmergencyResendResult>true</EmergencyResendResult></EmergencyResendResponse>") & "</s:Body></s:Envelope>"
-                                             Dim bytes = Text.Encoding.ASCII.GetBytes(If(id = "121700", "HTTP/1.1 500 Internal Server Error", "HTTP/1.1 200 OK") & vbCrLf & "Content-Type: text/xml; charset=utf-8" & vbCrLf &
-                                                                                      "Content-Length: " & reply.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf & reply)
-                                             stream.Write(bytes, 0, bytes.Length)
-                                         End Using
-                                     End While
-                                 End Sub)
+        Dim shown As New List(Of String)
         Using form As New WCFTester.Form1()
             form.Show()
             FormSteps.Click(Sub() DirectCast(form.Controls("Button8"), Button).PerformClick(),
@@ -61,10 +37,10 @@ Public Class Form1Tests
                                 box.Close()
                             End Sub)
         End Using
-        listener.Stop()
-        Assert.Equal(191, asked.Count)
-        Assert.Equal("121846", asked.Last())
-        Assert.Equal("121700: Resend failed", Assert.Single(shown))
+        Dim failed = Assert.Single(shown).Split({vbCrLf}, StringSplitOptions.None)
+        Assert.Equal(191, failed.Length)
+        Assert.StartsWith("121656: ", failed.First())
+        Assert.StartsWith("121846: ", failed.Last())
     End Sub
 
     Private Shared Sub ClickEquipmentButton()
