@@ -1,4 +1,3 @@
-Imports System.Net
 Imports System.Windows.Forms
 Imports _dorvirio.Attachment
 Imports _dorvirio.Attachment.DAL
@@ -190,40 +189,12 @@ Public Class ctrFileAttachmentTests
     ''' </summary>
     <Fact>
     Public Sub AStorageCopyTheServiceRefusesFails()
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-        Using service As New HttpListener()
-            service.Prefixes.Add($"http://127.0.0.1:{port}/")
-            service.Start()
-            Threading.Tasks.Task.Run(Sub()
-                                         While service.IsListening
-                                             Dim context = service.GetContext()
-                                             context.Response.StatusCode = 404
-                                             context.Response.Close()
-                                         End While
-                                     End Sub)
-            WebRequest.RegisterPrefix("http://fileupload.storage.example/api/upload/copyfile", New ToPort(port))
-            Assert.Contains("Status: NotFound", Assert.ThrowsAny(Of Exception)(Function() SOLMETIAStorage.copyFile("Portfolio9/plan.txt", "Portfolio77/plan.txt", True)).Message)
-        End Using
+        LocalWeb.Route(Function(r)
+                           r.Status = 404
+                           Return ""
+                       End Function, "http://fileupload.storage.example/api/upload/copyfile")
+        Assert.Contains("Status: NotFound", Assert.ThrowsAny(Of Exception)(Function() SOLMETIAStorage.copyFile("Portfolio9/plan.txt", "Portfolio77/plan.txt", True)).Message)
     End Sub
-
-    ''' <summary>
-    ''' Sends a host's requests to a port of this machine.
-    ''' </summary>
-    Private Class ToPort
-        Implements IWebRequestCreate
-        Private ReadOnly mPort As Integer
-
-        Public Sub New(port As Integer)
-            mPort = port
-        End Sub
-
-        Private Function Create(uri As Uri) As WebRequest Implements IWebRequestCreate.Create
-            Return WebRequest.CreateHttp($"http://127.0.0.1:{mPort}{uri.PathAndQuery}")
-        End Function
-    End Class
 
     ''' <summary>
     ''' The shared folder comes from the settings row, which the code names in lower case

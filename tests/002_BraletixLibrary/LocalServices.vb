@@ -6,14 +6,16 @@ Imports System.Threading.Tasks
 ''' <summary>
 ''' Stands in for the outside web services: the hosts a test routes are sent (through WebRequest's
 ''' prefix registry, which WebRequest, WebClient and RestSharp go through) to one listener on this
-''' machine, as "/host/path?query". It keeps each request and answers with the test's Reply, its
-''' length given as a server gives it, so the client keeps the connection for its next call.
+''' machine, as "/host/path?query". It keeps each request and answers with the test's Reply (with the
+''' status the Reply sets on the request, 200 unless set), its length given as a server gives it, so
+''' the client keeps the connection for its next call.
 ''' </summary>
 Friend NotInheritable Class LocalWeb
     Implements IWebRequestCreate
 
     Public Class Request
         Public Method, Url, Body As String
+        Public Status As Integer = 200
         Public Headers As Specialized.NameValueCollection
     End Class
 
@@ -39,6 +41,7 @@ Friend NotInheritable Class LocalWeb
                              Requests.Add(r)
                          End SyncLock
                          Dim bytes = Encoding.UTF8.GetBytes(Reply(r))
+                         context.Response.StatusCode = r.Status
                          context.Response.ContentLength64 = bytes.Length
                          context.Response.OutputStream.Write(bytes, 0, bytes.Length)
                          context.Response.Close()
